@@ -1,0 +1,23 @@
+Imports System.Collections.Generic
+
+''' <summary>
+''' Property names mirror the lowercase fields of an elevation lookup's JSON response, so keep their
+''' spelling.
+''' </summary>
+Public Class GoogleMapsPathResult
+    Public Class Rootobject
+        Public Property results() As List(Of Result)
+        Public Property status() As String
+    End Class
+
+    Public Class Result
+        Public Property elevation() As Double
+        Public Property location() As Location
+        Public Property resolution() As Double
+    End Class
+
+    Public Class Location
+        Public Property lat() As Double
+        Public Property lng() As Double
+    End Class
+End Class

@@ -1,0 +1,39 @@
+Imports Autodesk.AutoCAD
+Imports Autodesk.AutoCAD.Interop
+Imports Autodesk.AutoCAD.Interop.Common
+Imports System.Math
+
+''' <summary>
+''' Holds a 3D polyline with a start and end station.
+''' </summary>
+Friend Class Update_Line
+
+	Private _3dpoly As Autodesk.AutoCAD.Interop.Common.Acad3DPolyline
+	Private _Featureline As Autodesk.AECC.Interop.Land.AeccLandFeatureLine
+	Private _ItemType As String = "3dpoly"
+	Private _StartStation As Double
+	Private _EndStation As Double
+
+	Private _ElevPoints As ArrayList
+	Private _OrigElevPoints As ArrayList
+
+	Sub New(UpdateLine As Acad3DPolyline, StartStation As Double, EndStation As Double)
+		_StartStation = StartStation
+		_EndStation = EndStation
+		_3dpoly = UpdateLine
+
+		For i As Integer = 0 To UBound(_3dpoly.Coordinates)
+			Dim MyPoint() As Double
+			MyPoint = _3dpoly.Coordinates(i)
+
+		Next
+	End Sub
+
+
+	ReadOnly Property ElevPointCount As Integer
+		Get
+			Return _ElevPoints.Count
+		End Get
+	End Property
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class ceAlignmentListBox
+    Inherits System.Windows.Forms.ListBox
+
+End Class

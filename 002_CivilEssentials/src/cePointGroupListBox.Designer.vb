@@ -1,0 +1,4 @@
+Partial Class cePointGroupListBox
+    Inherits System.Windows.Forms.ListBox
+
+End Class

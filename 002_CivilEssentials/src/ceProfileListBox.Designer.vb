@@ -1,0 +1,4 @@
+Partial Class ceProfileListBox
+    Inherits System.Windows.Forms.ListBox
+
+End Class

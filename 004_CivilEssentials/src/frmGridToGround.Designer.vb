@@ -1,0 +1,338 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmGridToGround
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.txtGridSize = New System.Windows.Forms.TextBox()
+        Me.chkGrid = New System.Windows.Forms.CheckBox()
+        Me.chkContours = New System.Windows.Forms.CheckBox()
+        Me.chkTriangles = New System.Windows.Forms.CheckBox()
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.cboSurfaceStyle = New System.Windows.Forms.ComboBox()
+        Me.cboLayer = New System.Windows.Forms.ComboBox()
+        Me.txtDescription = New System.Windows.Forms.TextBox()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.txtOffsetAmount = New System.Windows.Forms.TextBox()
+        Me.txtSurfaceName = New System.Windows.Forms.TextBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.cmdHelp = New System.Windows.Forms.Button()
+        Me.cmdCancel = New System.Windows.Forms.Button()
+        Me.cmdOk = New System.Windows.Forms.Button()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.lstSurface = New System.Windows.Forms.ListBox()
+        Me.GroupBox3.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GroupBox3
+        '
+        Me.GroupBox3.Controls.Add(Me.Label8)
+        Me.GroupBox3.Controls.Add(Me.Label3)
+        Me.GroupBox3.Controls.Add(Me.txtGridSize)
+        Me.GroupBox3.Controls.Add(Me.chkGrid)
+        Me.GroupBox3.Controls.Add(Me.chkContours)
+        Me.GroupBox3.Controls.Add(Me.chkTriangles)
+        Me.GroupBox3.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox3.Location = New System.Drawing.Point(5, 331)
+        Me.GroupBox3.Name = "GroupBox3"
+        Me.GroupBox3.Size = New System.Drawing.Size(346, 135)
+        Me.GroupBox3.TabIndex = 38
+        Me.GroupBox3.TabStop = False
+        Me.GroupBox3.Text = "Surface Creation Methods"
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label8.Location = New System.Drawing.Point(29, 59)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(232, 13)
+        Me.Label8.TabIndex = 5
+        Me.Label8.Text = "Only contours that are showing will be procesed"
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.Location = New System.Drawing.Point(30, 100)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(49, 13)
+        Me.Label3.TabIndex = 4
+        Me.Label3.Text = "Grid Size"
+        '
+        'txtGridSize
+        '
+        Me.txtGridSize.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtGridSize.Location = New System.Drawing.Point(94, 97)
+        Me.txtGridSize.Name = "txtGridSize"
+        Me.txtGridSize.Size = New System.Drawing.Size(66, 20)
+        Me.txtGridSize.TabIndex = 3
+        Me.txtGridSize.Text = "10"
+        '
+        'chkGrid
+        '
+        Me.chkGrid.AutoSize = True
+        Me.chkGrid.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkGrid.Location = New System.Drawing.Point(12, 80)
+        Me.chkGrid.Name = "chkGrid"
+        Me.chkGrid.Size = New System.Drawing.Size(130, 17)
+        Me.chkGrid.TabIndex = 2
+        Me.chkGrid.Text = "Sample surface points"
+        Me.chkGrid.UseVisualStyleBackColor = True
+        '
+        'chkContours
+        '
+        Me.chkContours.AutoSize = True
+        Me.chkContours.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkContours.Location = New System.Drawing.Point(12, 42)
+        Me.chkContours.Name = "chkContours"
+        Me.chkContours.Size = New System.Drawing.Size(141, 17)
+        Me.chkContours.TabIndex = 1
+        Me.chkContours.Text = "Process visible Contours"
+        Me.chkContours.UseVisualStyleBackColor = True
+        '
+        'chkTriangles
+        '
+        Me.chkTriangles.AutoSize = True
+        Me.chkTriangles.Checked = True
+        Me.chkTriangles.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkTriangles.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkTriangles.Location = New System.Drawing.Point(12, 19)
+        Me.chkTriangles.Name = "chkTriangles"
+        Me.chkTriangles.Size = New System.Drawing.Size(150, 17)
+        Me.chkTriangles.TabIndex = 0
+        Me.chkTriangles.Text = "Process Surface Triangles"
+        Me.chkTriangles.UseVisualStyleBackColor = True
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.Label10)
+        Me.GroupBox2.Controls.Add(Me.cboSurfaceStyle)
+        Me.GroupBox2.Controls.Add(Me.cboLayer)
+        Me.GroupBox2.Controls.Add(Me.txtDescription)
+        Me.GroupBox2.Controls.Add(Me.Label7)
+        Me.GroupBox2.Controls.Add(Me.Label6)
+        Me.GroupBox2.Controls.Add(Me.txtOffsetAmount)
+        Me.GroupBox2.Controls.Add(Me.txtSurfaceName)
+        Me.GroupBox2.Controls.Add(Me.Label5)
+        Me.GroupBox2.Controls.Add(Me.Label2)
+        Me.GroupBox2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBox2.Location = New System.Drawing.Point(5, 178)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(346, 144)
+        Me.GroupBox2.TabIndex = 37
+        Me.GroupBox2.TabStop = False
+        Me.GroupBox2.Text = "New Offset Surface Properties"
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label10.Location = New System.Drawing.Point(16, 109)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(70, 13)
+        Me.Label10.TabIndex = 36
+        Me.Label10.Text = "Surface Style"
+        '
+        'cboSurfaceStyle
+        '
+        Me.cboSurfaceStyle.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboSurfaceStyle.FormattingEnabled = True
+        Me.cboSurfaceStyle.Location = New System.Drawing.Point(147, 109)
+        Me.cboSurfaceStyle.Name = "cboSurfaceStyle"
+        Me.cboSurfaceStyle.Size = New System.Drawing.Size(142, 21)
+        Me.cboSurfaceStyle.TabIndex = 35
+        '
+        'cboLayer
+        '
+        Me.cboLayer.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboLayer.FormattingEnabled = True
+        Me.cboLayer.Location = New System.Drawing.Point(147, 85)
+        Me.cboLayer.Name = "cboLayer"
+        Me.cboLayer.Size = New System.Drawing.Size(142, 21)
+        Me.cboLayer.TabIndex = 34
+        '
+        'txtDescription
+        '
+        Me.txtDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtDescription.Location = New System.Drawing.Point(147, 62)
+        Me.txtDescription.Name = "txtDescription"
+        Me.txtDescription.Size = New System.Drawing.Size(142, 20)
+        Me.txtDescription.TabIndex = 33
+        Me.txtDescription.Text = "Transformation Surface"
+        '
+        'Label7
+        '
+        Me.Label7.AutoSize = True
+        Me.Label7.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label7.Location = New System.Drawing.Point(16, 85)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(33, 13)
+        Me.Label7.TabIndex = 32
+        Me.Label7.Text = "Layer"
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label6.Location = New System.Drawing.Point(16, 62)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(60, 13)
+        Me.Label6.TabIndex = 31
+        Me.Label6.Text = "Description"
+        '
+        'txtOffsetAmount
+        '
+        Me.txtOffsetAmount.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtOffsetAmount.Location = New System.Drawing.Point(147, 39)
+        Me.txtOffsetAmount.Name = "txtOffsetAmount"
+        Me.txtOffsetAmount.Size = New System.Drawing.Size(142, 20)
+        Me.txtOffsetAmount.TabIndex = 30
+        Me.txtOffsetAmount.Text = "1"
+        '
+        'txtSurfaceName
+        '
+        Me.txtSurfaceName.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtSurfaceName.Location = New System.Drawing.Point(147, 16)
+        Me.txtSurfaceName.Name = "txtSurfaceName"
+        Me.txtSurfaceName.Size = New System.Drawing.Size(142, 20)
+        Me.txtSurfaceName.TabIndex = 29
+        Me.txtSurfaceName.Text = "TransformSurface"
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.Location = New System.Drawing.Point(16, 16)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(35, 13)
+        Me.Label5.TabIndex = 28
+        Me.Label5.Text = "Name"
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(16, 39)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(110, 13)
+        Me.Label2.TabIndex = 26
+        Me.Label2.Text = "Transformation Factor"
+        '
+        'cmdHelp
+        '
+        Me.cmdHelp.Location = New System.Drawing.Point(247, 481)
+        Me.cmdHelp.Name = "cmdHelp"
+        Me.cmdHelp.Size = New System.Drawing.Size(107, 30)
+        Me.cmdHelp.TabIndex = 36
+        Me.cmdHelp.Text = "Help"
+        Me.cmdHelp.UseVisualStyleBackColor = True
+        '
+        'cmdCancel
+        '
+        Me.cmdCancel.Location = New System.Drawing.Point(124, 481)
+        Me.cmdCancel.Name = "cmdCancel"
+        Me.cmdCancel.Size = New System.Drawing.Size(105, 31)
+        Me.cmdCancel.TabIndex = 35
+        Me.cmdCancel.Text = "Cancel"
+        Me.cmdCancel.UseVisualStyleBackColor = True
+        '
+        'cmdOk
+        '
+        Me.cmdOk.Location = New System.Drawing.Point(4, 480)
+        Me.cmdOk.Name = "cmdOk"
+        Me.cmdOk.Size = New System.Drawing.Size(105, 33)
+        Me.cmdOk.TabIndex = 34
+        Me.cmdOk.Text = "Ok"
+        Me.cmdOk.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.ForeColor = System.Drawing.SystemColors.Desktop
+        Me.Label1.Location = New System.Drawing.Point(14, 12)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(108, 13)
+        Me.Label1.TabIndex = 33
+        Me.Label1.Text = "Surface To Offset"
+        '
+        'lstSurface
+        '
+        Me.lstSurface.FormattingEnabled = True
+        Me.lstSurface.Location = New System.Drawing.Point(150, 12)
+        Me.lstSurface.Name = "lstSurface"
+        Me.lstSurface.Size = New System.Drawing.Size(205, 160)
+        Me.lstSurface.TabIndex = 32
+        '
+        'frmGridToGround
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(374, 531)
+        Me.Controls.Add(Me.GroupBox3)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.Controls.Add(Me.cmdHelp)
+        Me.Controls.Add(Me.cmdCancel)
+        Me.Controls.Add(Me.cmdOk)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lstSurface)
+        Me.Name = "frmGridToGround"
+        Me.Text = "Grid To Ground"
+        Me.GroupBox3.ResumeLayout(False)
+        Me.GroupBox3.PerformLayout()
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtGridSize As System.Windows.Forms.TextBox
+    Friend WithEvents chkGrid As System.Windows.Forms.CheckBox
+    Friend WithEvents chkContours As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTriangles As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents cboSurfaceStyle As System.Windows.Forms.ComboBox
+    Friend WithEvents cboLayer As System.Windows.Forms.ComboBox
+    Friend WithEvents txtDescription As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txtOffsetAmount As System.Windows.Forms.TextBox
+    Friend WithEvents txtSurfaceName As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmdHelp As System.Windows.Forms.Button
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+    Friend WithEvents cmdOk As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lstSurface As System.Windows.Forms.ListBox
+End Class

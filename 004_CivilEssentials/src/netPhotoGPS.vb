@@ -1,0 +1,194 @@
+Option Compare Text
+Imports System.IO
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports System.Text
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.AutoCAD.EditorInput
+Imports OSGeo.MapGuide
+Imports Autodesk.Civil.ApplicationServices
+
+''' <summary>
+''' Places one block reference per selected photo at the GPS position read from the photo's EXIF
+''' data, converted to the drawing's coordinate system.
+''' </summary>
+Public Class netPhotoGPS
+    ''' <summary>
+    ''' Built on first use by CSTransform and then reused for every later photo.
+    ''' </summary>
+    Dim _cstransform As MgCoordinateSystemTransform = Nothing
+
+    Public Sub PhotoBlocks()
+        Dim ThisDbDoc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
+        Dim objEd As Editor = ThisDbDoc.Editor
+        Dim ThisDb As Database = ThisDbDoc.Database
+        ' Asked for only once, on the first photo, and reused for all the other files.
+        Dim photoBlockName As String = Nothing
+
+        'here will be designation of photoGPS block reference legend entity and ltype
+        Dim ofdPhotos As New System.Windows.Forms.OpenFileDialog
+        ofdPhotos.Multiselect = True
+        ofdPhotos.InitialDirectory = "C:\"
+
+        If ofdPhotos.ShowDialog = Windows.Forms.DialogResult.OK Then
+            For Each photofile As String In ofdPhotos.FileNames
+                Dim bm As New Bitmap(photofile)
+                Dim propertyItems As PropertyItem() = bm.PropertyItems
+
+                Dim E As New System.Text.ASCIIEncoding()
+                Dim latitude As Double = 0.0
+                Dim longitude As Double = 0.0
+                Dim NorS As String = Nothing
+                Dim EorW As String = Nothing
+                Dim ptMove As Autodesk.AutoCAD.Geometry.Point3d
+                For Each p As System.Drawing.Imaging.PropertyItem In propertyItems
+                    ' The value holds 8-byte rationals. Offset 0 is the first numerator and offset
+                    ' 8 the second. The second is read as hundredths.
+                    If p.Id = "2" Then
+                        Dim dblDegreesLat As Double = System.BitConverter.ToUInt32(p.Value, 0)
+                        Dim dblsecondsLat As Double = System.BitConverter.ToUInt32(p.Value, 8)
+                        System.BitConverter.ToUInt32(p.Value, 16)
+                        System.BitConverter.ToUInt32(p.Value, 20)
+                        ' Example: degrees 45 and raw 3075 give 30.75, so minutes is 30 and
+                        ' seconds is 0.75 * 60 * 10 = 450. The text "45.30450" becomes 45.3045.
+                        Dim dblSecondsDecimal As Double = dblsecondsLat / 100
+                        Dim minutesLat As Integer = Convert.ToInt32(Math.Truncate(dblSecondsDecimal))
+                        Dim deciminutesLat As String = minutesLat.ToString("G10")
+                        ' Pads to two digits so the minutes always take the first two places after
+                        ' the decimal point, for example 5 becomes "05".
+                        If minutesLat < 10 Then
+                            deciminutesLat = "0" & minutesLat.ToString("G10")
+                        End If
+                        Dim seconds As Double = (dblSecondsDecimal - minutesLat) * 60 * 10
+                        ' The joined text is turned into a Double by implicit conversion.
+                        longitude = (dblDegreesLat.ToString("G10") & "." & deciminutesLat & seconds.ToString("G10"))
+                    End If
+
+                    If p.Id = "4" Then
+                        Dim dblDegrees As Double = System.BitConverter.ToUInt32(p.Value, 0)
+                        Dim dblminutes As Double = System.BitConverter.ToUInt32(p.Value, 8)
+                        Dim dblMinutesDecimal As Double = dblminutes / 100
+                        Dim minutes As Integer = Convert.ToInt32(Math.Truncate(dblMinutesDecimal))
+                        Dim deciminutes As String = minutes.ToString("G10")
+                        If minutes < 10 Then
+                            deciminutes = "0" & minutes.ToString()
+                        End If
+                        Dim seconds As Double = (dblMinutesDecimal - minutes) * 60 * 10
+                        latitude = (dblDegrees.ToString("G10") & "." & deciminutes & seconds.ToString("G10"))
+                    End If
+
+                    ' The ASCII text may hold more than the letter. The loops below reduce it to a
+                    ' single "W" or "S" when that letter is present.
+                    If p.Id = "1" Then
+                        NorS = E.GetString(p.Value)
+                    End If
+                    If p.Id = "3" Then
+                        EorW = E.GetString(p.Value)
+                    End If
+
+                    ' Checked after every property item. The loop stops once all four values are
+                    ' found. If any is missing or zero, ptMove stays at the origin, and that
+                    ' origin is still converted and placed.
+                    If latitude > 0.0 And longitude > 0.0 And NorS IsNot Nothing And EorW IsNot Nothing Then
+                        Dim ca As Char() = EorW.ToCharArray()
+                        Dim temp As Char = "W"
+                        For Each c In ca
+                            If c = temp Then EorW = c.ToString
+                        Next
+
+                        Dim ca1 As Char() = NorS.ToCharArray()
+                        Dim temp1 As Char = "S"
+
+                        For Each c In ca1
+                            If c = temp1 Then NorS = c.ToString
+                        Next
+
+
+                        If NorS = "S" Then latitude = 1.0 - latitude
+                        If EorW = "W" Then longitude = 1.0 - longitude
+
+                        ptMove = New Autodesk.AutoCAD.Geometry.Point3d(latitude, longitude, 0.0)
+
+                        Exit For
+                    End If
+                Next
+
+                ' One transaction per photo, so a failure rolls back only that photo's block.
+                ' Blocks already committed stay.
+                Using ts As Transaction = ThisDb.TransactionManager.StartTransaction
+                    Try
+                        Dim objIds As New ObjectIdCollection
+
+                        'read the active layout tab
+                        Dim activetab As String = (Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("ctab")).ToString()
+
+                        If photoBlockName Is Nothing Then
+                            photoBlockName = objEd.GetString("Enter block name: ").StringResult
+                        End If
+
+                        'get bt and modelspace btr for placement
+                        Dim bt As BlockTable = CType(ts.GetObject(ThisDb.BlockTableId, OpenMode.ForRead), BlockTable)
+                        Dim btr As BlockTableRecord
+                        ' Blocks always go to model space, whatever layout is active.
+                        btr = ts.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+
+                        'get photo block reference for placement
+                        Dim str As ObjectId = bt(photoBlockName)
+                        ' Converts the LL84 point into the drawing's coordinate system.
+                        Dim oPP As Point3d = ConvertPointCoordinate(ptMove)
+                        Dim pt_bref As New BlockReference(oPP, str)
+
+                        'create and add the block reference to the database
+                        btr.AppendEntity(pt_bref)
+                        ts.AddNewlyCreatedDBObject(pt_bref, True)
+                        ts.Commit()
+                    Catch ex As Exception
+                        ' The error is shown and the loop goes on to the next file.
+                        MsgBox(ex.ToString)
+                        ts.Abort()
+                    End Try
+                End Using
+            Next
+        End If
+    End Sub
+    ''' <summary>
+    ''' Uses the 3D transform unless Z is NaN. PhotoBlocks always passes Z = 0.
+    ''' </summary>
+    Function ConvertPointCoordinate(ll84pnt As Point3d) As Point3d
+        Dim Xtfrm As OSGeo.MapGuide.MgCoordinate = Nothing
+        If CSTransform IsNot Nothing And Double.IsNaN(ll84pnt.Z) = False Then
+            Xtfrm = CSTransform.Transform(ll84pnt.X, ll84pnt.Y, ll84pnt.Z)
+        Else
+            Xtfrm = CSTransform.Transform(ll84pnt.X, ll84pnt.Y)
+        End If
+        Return New Point3d(Xtfrm.X, Xtfrm.Y, Xtfrm.Z)
+    End Function
+
+    ''' <summary>
+    ''' Cached for the life of this instance. A later change to the drawing's coordinate system is
+    ''' not picked up.
+    ''' </summary>
+    Private Property CSTransform As MgCoordinateSystemTransform
+        Get
+            If _cstransform IsNot Nothing Then
+                Return _cstransform
+            Else
+                ' Create Map Coordinate System Conversion
+                Dim userCoordinateSystem As String = CivilApplication.ActiveDocument.Settings.DrawingSettings.UnitZoneSettings.CoordinateSystemCode
+                Dim xtfrmFactory As New MgCoordinateSystemFactory
+                Dim fromCS As MgCoordinateSystem = xtfrmFactory.CreateFromCode(userCoordinateSystem)
+
+                Dim toCs As MgCoordinateSystem = xtfrmFactory.Create("LL84")
+                ' Source is LL84 and target is the drawing's system.
+                _cstransform = xtfrmFactory.GetTransform(toCs, fromCS)
+                Return _cstransform
+            End If
+        End Get
+        Set(value As MgCoordinateSystemTransform)
+            'not implemented
+        End Set
+    End Property
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmPipeEdit6
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents DataGridViewPipes As DataGridView
+    Friend WithEvents PipeEditTableBindingSource As BindingSource
+    Friend WithEvents PipeEdit As PipeEdit
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents DataGridViewStructures As DataGridView
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents GroupBox10 As GroupBox
+    Friend WithEvents rbShowCenter As RadioButton
+    Friend WithEvents rbShowProjected As RadioButton
+    Friend WithEvents chkShowDrop As CheckBox
+    Friend WithEvents GroupBox7 As GroupBox
+    Friend WithEvents cboSumpSettings As ComboBox
+    Friend WithEvents Label18 As Label
+    Friend WithEvents cmdBulkAdjust As Button
+    Friend WithEvents GroupBox9 As GroupBox
+    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents Label19 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents rbEnforceMinimum As RadioButton
+    Friend WithEvents rbHoldDifferences As RadioButton
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents rbSlopeAjustEnd As RadioButton
+    Friend WithEvents rbSlopeAdjustStart As RadioButton
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents cboSizeChangeCausesInvertOrObvert As ComboBox
+    Friend WithEvents cboResizePropogation As ComboBox
+    Friend WithEvents GroupBox8 As GroupBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label16 As Label
+    Friend WithEvents rbHoldGradeDownstream As RadioButton
+    Friend WithEvents rbHoldGradeUpstream As RadioButton
+    Friend WithEvents rbNoHoldGrade As RadioButton
+    Friend WithEvents cmdLoad As Button
+    Friend WithEvents cmdHere As Button
+    Friend WithEvents cmdCancel As Button
+    Friend WithEvents cmdOk As Button
+    Friend WithEvents lblError As Label
+    Friend WithEvents DropDownData As DropDownData
+    Friend WithEvents dgAttachedPipes As DataGridView
+    Friend WithEvents Label3 As Label
+    Friend WithEvents lblNoPipes As Label
+End Class
