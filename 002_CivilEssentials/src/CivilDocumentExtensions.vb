@@ -18,7 +18,7 @@ Imports Autodesk.AutoCAD.Geometry
 ''' </summary>
 Module CivilDocumentExtensions
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceElevationLabelStyles(ByVal civDoc As CivilDocument) _
             As Dictionary(Of String, ObjectId)
 
@@ -31,7 +31,7 @@ Module CivilDocumentExtensions
         Return dctLStyles
     End Function
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceElevationLabelStyleFromDrawing(ByVal civDoc As CivilDocument,
                                                              ByRef dwgPathAndName As String,
                                                              ByVal styleName As String) As Boolean
@@ -71,7 +71,7 @@ Module CivilDocumentExtensions
         End Try
     End Function
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceLabelStylesFromDrawing(ByVal civDoc As CivilDocument,
                                                              ByRef dwgLabelsToGet _
                                                              As List(Of CivilEssentials.SurfaceLabels.DrawingSurfaceLabel)) As Boolean
@@ -126,7 +126,7 @@ Module CivilDocumentExtensions
             ACAD.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf + ex.Message)
         End Try
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetMarkerStyleObjIdByName(ByVal civDoc As CivilDocument, ByVal markerStyleName As String) As ObjectId
         Dim mStyleId As ObjectId
         Try
@@ -138,7 +138,7 @@ Module CivilDocumentExtensions
         End Try
         Return mStyleId
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetProfileViewStaElevLabelStyleObjIdByName(ByVal civDoc As CivilDocument,
                                                                ByVal styleName As String) As ObjectId
         Dim sSOid As ObjectId
@@ -152,7 +152,7 @@ Module CivilDocumentExtensions
         Return sSOid
     End Function
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceSlopeLabelStyles(ByVal civDoc As CivilDocument) _
             As Dictionary(Of String, ObjectId)
 
@@ -164,7 +164,7 @@ Module CivilDocumentExtensions
         Return dctLStyles
     End Function
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetGeneralNoteLabelStyles(ByVal civDoc As CivilDocument) _
             As Dictionary(Of String, ObjectId)
 
@@ -180,7 +180,7 @@ Module CivilDocumentExtensions
         End Using
         Return dctLStyles
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetGeneralNoteLabelStyleObjId(ByVal civDoc As CivilDocument,
                                                   ByRef lblStyleName As String) As ObjectId
         ' Contains avoids the exception path. A missing name returns the style at index 0.
@@ -193,20 +193,20 @@ Module CivilDocumentExtensions
 
     End Function
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceElevationDefaultStyleId(ByVal civDoc As CivilDocument) As ObjectId
         Dim settingsNames As SettingsSurface _
                 = civDoc.Settings.GetSettings(Of SettingsCmdAddSurfaceSpotElevLabel)()
         Return settingsNames.Styles.SurfaceSpotElevationLabelStyleId.Value
     End Function
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceSlopeDefaultStyleId(ByVal civDoc As CivilDocument) As ObjectId
         Dim settingsNames As SettingsSurface _
                 = civDoc.Settings.GetSettings(Of SettingsCmdAddSurfaceSlopeLabel)()
         Return settingsNames.Styles.SurfaceSlopeLabelStyleId.Value
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceObjIdByName(ByVal civDoc As CivilDocument, ByVal surfName As String) _
             As ObjectId
 
@@ -222,7 +222,7 @@ Module CivilDocumentExtensions
         Next
         Return ObjectId.Null
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetStructureByName(ByVal civDoc As CivilDocument, ByVal strName As String) _
             As Autodesk.Civil.DatabaseServices.Structure
 
@@ -242,7 +242,7 @@ Module CivilDocumentExtensions
         Next
         Return Nothing
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfaceSlopeLabelStyleFromDrawing(ByVal civDoc As CivilDocument,
                                                              ByRef dwgPathAndName As String,
                                                              ByVal styleName As String) As Boolean
@@ -269,7 +269,7 @@ Module CivilDocumentExtensions
             ACAD.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf + ex.Message)
         End Try
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetPartsLists(ByVal civDoc As CivilDocument) As List(Of PartsListItem)
         Dim pL As New List(Of PartsListItem)
         Dim partsLists As PartsListCollection = civDoc.Styles.PartsListSet
@@ -315,7 +315,7 @@ Module CivilDocumentExtensions
     ''' <param name="civDoc">Active CivilDocument</param>
     ''' <param name="partFamilyObjId">ObjectId of part to work with</param>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub GetPipePartSizes(ByVal civDoc As CivilDocument, ByVal partFamilyObjId As ObjectId,
                               ByRef partFamily As PartFamilyItem)
         Dim prF As PartFamily = TryCast(partFamilyObjId.GetObject(OpenMode.ForRead), PartFamily)
@@ -360,7 +360,7 @@ Module CivilDocumentExtensions
     ''' <param name="civDoc">Active CivilDocument</param>
     ''' <param name="partFamilyObjId">ObjectId of part to work with</param>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub GetStructurePartSizes(ByVal civDoc As CivilDocument, ByVal partFamilyObjId As ObjectId,
                               ByRef partFamily As PartFamilyItem)
         ' Unlike the pipe version, there is no try around each size, so an error outside the
@@ -402,7 +402,7 @@ Module CivilDocumentExtensions
     ''' <param name="structureNullFamilyId">".IsNull will allow us to see if this is a success</param>
     ''' <param name="structureNullSizeId">".IsNull will allow us to see if this is a success</param>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub GetNullStructureObjectIdInfo(ByVal civDoc As CivilDocument, ByRef prtsList As List(Of PartsListItem),
                               ByRef structureNullFamilyId As ObjectId, ByRef structureNullSizeId As ObjectId)
         'List may already be populated but if not populate here.
@@ -437,7 +437,7 @@ Module CivilDocumentExtensions
     ''' <param name="ptGroupName">Point Group Name to search for</param>
     ''' <returns>ObjectId if found if not returns .NULL</returns>
     ''' <remarks>If the point gruop is not found an attempt is made to add it to the document</remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetPointGroupByName(ByVal civDoc As CivilDocument, ByVal ptGroupName As String) As ObjectId
         Try
             ' A missing group is created under this name. Any error is swallowed and the function
@@ -456,7 +456,7 @@ Module CivilDocumentExtensions
     ''' <param name="civDoc"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function IsMetricDrawing(ByVal civDoc As CivilDocument) As Boolean
 
         Dim myUnitType As Autodesk.Civil.Settings.DrawingUnitType =
@@ -470,7 +470,7 @@ Module CivilDocumentExtensions
     ''' <param name="civDoc">Active Civil3d Document</param>
     ''' <returns>List(ObjectId) of Profile Views in the drawing</returns>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetProfileViewObjIds(ByVal civDoc As CivilDocument) As List(Of ObjectId)
         Dim oIds As New List(Of ObjectId)
         ' Profile views from site alignments and siteless alignments are both gathered into one
@@ -491,7 +491,7 @@ Module CivilDocumentExtensions
     ''' <param name="civDoc">Active Civil3d Document</param>
     ''' <returns>ObjectId of the surface style, ObjectId.Null if there are none</returns>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetHideSurfaceStyle(ByVal civDoc As CivilDocument) As ObjectId
 
         Dim targetStyleId As ObjectId = ObjectId.Null
@@ -532,7 +532,7 @@ Module CivilDocumentExtensions
     ''' <param name="civDoc">Active Civil3d Document</param>
     ''' <returns>List(AcadListItem) of surfaces in the drawing</returns>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetSurfacesList(ByVal civDoc As CivilDocument) As List(Of AcadListItem)
         Dim surfList As New List(Of AcadListItem)
         For Each oId As ObjectId In civDoc.GetSurfaceIds()
@@ -552,7 +552,7 @@ Module CivilDocumentExtensions
     ''' <param name="styleCollectionName">Name of the style collection property</param>
     ''' <returns>The style collection, Nothing if it is not a style collection</returns>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetStyleCollectionByName(ByVal civDoc As CivilDocument,
                                     ByVal styleCollectionName As String) As Autodesk.Civil.DatabaseServices.Styles.StyleCollectionBase
         Dim scb As Autodesk.Civil.DatabaseServices.Styles.StyleCollectionBase
@@ -574,7 +574,7 @@ Module CivilDocumentExtensions
     ''' <param name="networkName">name of the network to return pipes from</param>
     ''' <returns>list of pressure pipes</returns>
     ''' <remarks></remarks>
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetPressureNetworkPipes(ByVal civDoc As CivilDocument, ByVal networkName As String) As List(Of Autodesk.Civil.DatabaseServices.PressurePipe)
         Dim pipes As New List(Of Autodesk.Civil.DatabaseServices.PressurePipe)
         ' Only the first network with a matching name is read. An unknown name gives an empty

@@ -14,8 +14,8 @@ namespace Autodesk.AECC.Interop.Land
     /// exactly, because late-bound calls are dispatched by these numbers rather than by member
     /// name.
     /// </summary>
-    [ComImport, Guid("E932044F-0087-4186-8DF9-3D5372B7DC57"), TypeIdentifier]
-    public interface IAeccLandFeatureLine : IAeccEntity
+    [ComImport, Guid("E932044F-0087-4186-8DF9-3D5372B7DC57")]
+    public partial interface IAeccLandFeatureLine : IAeccEntity
     {
         /// <summary>
         /// The members marked new re-declare IAeccEntity members so this interface's vtable lists
@@ -103,8 +103,8 @@ namespace Autodesk.AECC.Interop.Land
     /// Each coordinate has its own get/set dispatch entry, while GetPoint returns all three through
     /// out parameters in a single call.
     /// </summary>
-    [ComImport, Guid("E9320090-0087-4186-8DF9-3D5372B7DC57"), TypeIdentifier]
-    public interface IAeccPoint3d
+    [ComImport, Guid("E9320090-0087-4186-8DF9-3D5372B7DC57")]
+    public partial interface IAeccPoint3d
     {
         double X { [DispId(10051900), MethodImpl(MethodImplOptions.InternalCall)] get; [param: In] [DispId(10051900), MethodImpl(MethodImplOptions.InternalCall)] set; }
         double Y { [DispId(10051901), MethodImpl(MethodImplOptions.InternalCall)] get; [param: In] [DispId(10051901), MethodImpl(MethodImplOptions.InternalCall)] set; }
@@ -117,9 +117,9 @@ namespace Autodesk.AECC.Interop.Land
     /// DefaultMember("Item") lets late-bound and indexer-style access resolve to Item, which
     /// carries DispId 0, the COM default member.
     /// </summary>
-    [ComImport, Guid("E93202B7-0087-4186-8DF9-3D5372B7DC57"), TypeIdentifier]
+    [ComImport, Guid("E93202B7-0087-4186-8DF9-3D5372B7DC57")]
     [DefaultMember("Item")]
-    public interface IAeccPointDescriptionKeySets : IAecObject, IEnumerable
+    public partial interface IAeccPointDescriptionKeySets : IAecObject, IEnumerable
     {
         [DispId(10003952), MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
         AeccPointDescriptionKeySet Add([In, MarshalAs(UnmanagedType.BStr)] string Name);
@@ -132,8 +132,8 @@ namespace Autodesk.AECC.Interop.Land
         AeccPointDescriptionKeySet Item([In, MarshalAs(UnmanagedType.Struct)] object Index);
     }
 
-    [ComImport, Guid("E93202BB-0087-4186-8DF9-3D5372B7DC57"), TypeIdentifier]
-    public interface IAeccPointStyle : IAeccStyle
+    [ComImport, Guid("E93202BB-0087-4186-8DF9-3D5372B7DC57")]
+    public partial interface IAeccPointStyle : IAeccStyle
     {
         /// <summary>
         /// DispId 1028 is shared with the feature line's Delete, because both redeclare the same
@@ -156,7 +156,6 @@ namespace Autodesk.AECC.Interop.Land
     /// The enum values are written to the host as raw integers, so none of them may be renumbered.
     /// </summary>
     [Guid("E932022D-0087-4186-8DF9-3D5372B7DC57")]
-    [TypeIdentifier("E932008F-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Land.AeccProfileVerticalCurveType")]
 
     public enum AeccProfileVerticalCurveType
     {
@@ -168,7 +167,6 @@ namespace Autodesk.AECC.Interop.Land
     }
 
     [Guid("E932024F-0087-4186-8DF9-3D5372B7DC57")]
-    [TypeIdentifier("E932008F-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Land.AeccRoundingType")]
 
     public enum AeccRoundingType
     {
@@ -178,7 +176,6 @@ namespace Autodesk.AECC.Interop.Land
     }
 
     [Guid("E9320250-0087-4186-8DF9-3D5372B7DC57")]
-    [TypeIdentifier("E932008F-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Land.AeccSignType")]
 
     public enum AeccSignType
     {
@@ -188,7 +185,6 @@ namespace Autodesk.AECC.Interop.Land
     }
 
     [Guid("E932023D-0087-4186-8DF9-3D5372B7DC57")]
-    [TypeIdentifier("E932008F-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Land.AeccSurfaceType")]
 
     public enum AeccSurfaceType
     {
@@ -203,7 +199,6 @@ namespace Autodesk.AECC.Interop.Land
     }
 
     [Guid("E932021A-0087-4186-8DF9-3D5372B7DC57")]
-    [TypeIdentifier("E932008F-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Land.AeccTextAttachmentType")]
 
     public enum AeccTextAttachmentType
     {
@@ -224,7 +219,6 @@ namespace Autodesk.AECC.Interop.Land
     }
 
     [Guid("E932052D-0087-4186-8DF9-3D5372B7DC57")]
-    [TypeIdentifier("E932008F-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Land.AeccUDPClassificationApplyWay")]
 
     public enum AeccUDPClassificationApplyWay
     {

@@ -9,10 +9,9 @@ namespace Autodesk.AECC.Interop.Land;
 /// Points at the host's point-style collection. In a ComImport interface the members must stay in
 /// the host's slot order, so don't reorder or remove any of them.
 /// </summary>
-[TypeIdentifier]
 [Guid("E93202BC-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccPointStyles : IEnumerable
+public partial interface IAeccPointStyles : IEnumerable
 {
 	int Count
 	{

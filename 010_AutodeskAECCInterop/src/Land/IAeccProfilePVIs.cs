@@ -9,11 +9,10 @@ namespace Autodesk.AECC.Interop.Land;
 /// <summary>
 /// DefaultMember names Item as the indexer, which matches its DispId of 0.
 /// </summary>
-[TypeIdentifier]
 [Guid("E93202C2-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
 [DefaultMember("Item")]
-public interface IAeccProfilePVIs : IEnumerable
+public partial interface IAeccProfilePVIs : IEnumerable
 {
 	int Count
 	{

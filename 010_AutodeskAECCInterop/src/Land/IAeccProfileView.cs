@@ -7,10 +7,9 @@ namespace Autodesk.AECC.Interop.Land;
 /// A profile view drawn for an alignment. It extends IAeccGraph, and the inherited slots come
 /// first, so the declaration order here must follow the host's.
 /// </summary>
-[TypeIdentifier]
 [Guid("E93202CA-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccProfileView : IAeccGraph
+public partial interface IAeccProfileView : IAeccGraph
 {
 	/// <summary>
 	/// ObjectID is 64-bit. Don't narrow it when passing it back to ObjectIdToObject.

@@ -7,7 +7,6 @@ namespace Autodesk.AECC.Interop.Pipe;
 /// must match the host's numbering.
 /// </summary>
 [Guid("E936008A-0087-4186-8DF9-3D5372B7DC57")]
-[TypeIdentifier("E9360002-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Pipe.AeccPipeFlowDirection")]
 public enum AeccPipeFlowDirection
 {
 	/// <summary>

@@ -3,7 +3,6 @@ using System.Runtime.InteropServices;
 namespace Autodesk.AECC.Interop.Pipe;
 
 [Guid("E9360087-0087-4186-8DF9-3D5372B7DC57")]
-[TypeIdentifier("E9360002-0087-4186-8DF9-3D5372B7DC57", "Autodesk.AECC.Interop.Pipe.AeccStructureBoundingShape")]
 public enum AeccStructureBoundingShape
 {
 	/// <summary>

@@ -8,10 +8,9 @@ namespace Autodesk.AECC.Interop.Pipe;
 /// Adds the pipe collections on top of the land database. Its slots follow the inherited
 /// IAeccDatabase slots.
 /// </summary>
-[TypeIdentifier]
 [Guid("E9360032-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccPipeDatabase : IAeccDatabase
+public partial interface IAeccPipeDatabase : IAeccDatabase
 {
 	/// <summary>
 	/// These three getters sit at consecutive DispIds from 1000, in the host's order.

@@ -8,10 +8,9 @@ namespace Autodesk.AECC.Interop.UiLand;
 /// <summary>
 /// The root application object. Its members extend IAecBaseApplication in the host's slot order.
 /// </summary>
-[TypeIdentifier]
 [Guid("E9330002-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccApplication : IAecBaseApplication
+public partial interface IAeccApplication : IAecBaseApplication
 {
 	/// <summary>
 	/// Returns the underlying AutoCAD application object, not this wrapper.

@@ -9,10 +9,9 @@ namespace Autodesk.AECC.Interop.UiLand;
 /// <summary>
 /// The land document. Its members follow IAecBaseDocument in the host's slot order.
 /// </summary>
-[TypeIdentifier]
 [Guid("E9330004-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccDocument : IAecBaseDocument
+public partial interface IAeccDocument : IAecBaseDocument
 {
 	/// <summary>
 	/// Resolves a 64-bit ObjectID, such as IAeccProfileView.ObjectID, to a late-bound IDispatch

@@ -9,10 +9,9 @@ namespace Autodesk.AECC.Interop.UiPipe;
 /// Pipe application. It redeclares ActiveDocument at the same DispId, so a call through either
 /// interface reaches the same host member.
 /// </summary>
-[TypeIdentifier]
 [Guid("E9370002-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccPipeApplication : IAeccApplication
+public partial interface IAeccPipeApplication : IAeccApplication
 {
 	/// <summary>
 	/// new hides the inherited property. DispId 5 must stay equal to the base's.

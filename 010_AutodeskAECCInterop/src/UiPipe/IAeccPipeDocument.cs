@@ -9,10 +9,9 @@ namespace Autodesk.AECC.Interop.UiPipe;
 /// <summary>
 /// Pipe document. It adds PipeNetworks on top of the land document members.
 /// </summary>
-[TypeIdentifier]
 [Guid("E9370004-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccPipeDocument : IAeccDocument
+public partial interface IAeccPipeDocument : IAeccDocument
 {
 	/// <summary>
 	/// Same DispId as the base Settings. The redeclaration only gives it its own slot in this

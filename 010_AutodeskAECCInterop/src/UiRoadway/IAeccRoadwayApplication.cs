@@ -8,10 +8,9 @@ namespace Autodesk.AECC.Interop.UiRoadway;
 /// <summary>
 /// Roadway application. Like the pipe application, it only redeclares ActiveDocument at DispId 5.
 /// </summary>
-[TypeIdentifier]
 [Guid("E9350002-0087-4186-8DF9-3D5372B7DC57")]
 [ComImport]
-public interface IAeccRoadwayApplication : IAeccApplication
+public partial interface IAeccRoadwayApplication : IAeccApplication
 {
 	/// <summary>
 	/// new hides the base property. Keep DispId 5 so late-bound calls reach the same host member.

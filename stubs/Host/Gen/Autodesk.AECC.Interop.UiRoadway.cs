@@ -1,0 +1,9 @@
+using System;
+
+namespace Autodesk.AECC.Interop.UiRoadway
+{
+    public partial interface AeccRoadwayDocument
+    {
+            System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Roadway.AeccCorridor> Corridors { get; set; }
+    }
+}

@@ -1,0 +1,17 @@
+using System;
+
+namespace Autodesk.AutoCAD.BoundaryRepresentation
+{
+    public partial class Brep
+    {
+            public Brep(Autodesk.AutoCAD.DatabaseServices.Region acRegion) { throw new NotImplementedException(); }
+        public Autodesk.AutoCAD.BoundaryRepresentation.BrepEntity GetPointContainment(Autodesk.AutoCAD.Geometry.Point3d pt3d, Autodesk.AutoCAD.BoundaryRepresentation.PointContainment ptContainment) { throw new NotImplementedException(); }
+    }
+    public partial class BrepEntity
+    {
+    }
+    public enum PointContainment
+    {
+            Outside,
+    }
+}

@@ -1,0 +1,15 @@
+using System;
+
+namespace Autodesk.Gis.Map.ObjectData
+{
+    public partial class Table
+    {
+            public object FieldDefinitions(int i) { throw new NotImplementedException(); }
+    }
+    public partial class Tables : System.Collections.IEnumerable
+    {
+        public System.Collections.IEnumerator GetEnumerator() { throw new NotImplementedException(); }
+        public object this[object index] { get { throw new NotImplementedException(); } }
+            public System.Collections.Specialized.StringCollection GetTableNames() { throw new NotImplementedException(); }
+    }
+}

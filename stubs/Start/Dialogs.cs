@@ -1,0 +1,142 @@
+// The start program's dialog actions: a script line starting with "@" acts on the newest open window, as a
+// user would (see README.md, "Dialogs in a script").
+using System;
+using System.Collections;
+using System.Globalization;
+using System.Linq;
+using System.Windows.Forms;
+using StandIn;
+
+namespace HostStart
+{
+    public static class Dialogs
+    {
+        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
+
+        private static Control Find(Control parent, string name)
+        {
+            foreach (Control c in parent.Controls)
+            {
+                if (string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) return c;
+                var x = Find(c, name);
+                if (x != null) return x;
+            }
+            return null;
+        }
+
+        /// <summary>
+        /// @forms | @show | @set NAME text | @check NAME on|off | @select NAME index[,index...]|text |
+        /// @cell GRID row column text | @click NAME | @close [ok|cancel] | @shot file.png
+        /// </summary>
+        public static void Run(string line)
+        {
+            CommandLine.Write(line + "\n");
+            var parts = line.Substring(1).Split(new[] { ' ' }, 3, StringSplitOptions.RemoveEmptyEntries);
+            if (parts.Length == 0) return;
+            var verb = parts[0].ToLowerInvariant();
+            var form = Active;
+            if (verb == "forms") { foreach (Form f in Application.OpenForms) CommandLine.Write($"  {f.Name} \"{f.Text}\"{(f.Modal ? " (modal)" : "")}\n"); return; }
+            if (form == null) { CommandLine.Write("; no dialog is open\n"); return; }
+            try
+            {
+                switch (verb)
+                {
+                    case "show": Show(form, 1); return;
+                    case "close":
+                        form.DialogResult = parts.Length > 1 && parts[1].Equals("ok", StringComparison.OrdinalIgnoreCase) ? DialogResult.OK : DialogResult.Cancel;
+                        form.Close();
+                        return;
+                    case "shot":
+                        using (var bmp = new System.Drawing.Bitmap(Math.Max(1, form.Width), Math.Max(1, form.Height)))
+                        {
+                            form.DrawToBitmap(bmp, new System.Drawing.Rectangle(0, 0, bmp.Width, bmp.Height));
+                            bmp.Save(parts[1]);
+                        }
+                        return;
+                }
+                var c = parts.Length > 1 ? Find(form, parts[1]) : null;
+                if (c == null) { CommandLine.Write("; no control " + (parts.Length > 1 ? parts[1] : "") + " on " + form.Name + "\n"); return; }
+                var arg = parts.Length > 2 ? parts[2] : "";
+                switch (verb)
+                {
+                    case "click":
+                        if (c is Button b) b.PerformClick();
+                        else if (c is RadioButton r) r.Checked = true;
+                        else if (c is CheckBox cb) cb.Checked = !cb.Checked;
+                        else typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });
+                        break;
+                    case "set":
+                        if (c is NumericUpDown nud) nud.Value = decimal.Parse(arg, CultureInfo.InvariantCulture);
+                        else if (c is ComboBox combo && combo.DropDownStyle == ComboBoxStyle.DropDownList) combo.SelectedIndex = combo.FindStringExact(arg);
+                        else c.Text = arg;
+                        break;
+                    case "check":
+                        var on = !arg.Equals("off", StringComparison.OrdinalIgnoreCase);
+                        if (c is CheckBox chk) chk.Checked = on; else if (c is RadioButton rad) rad.Checked = on;
+                        break;
+                    case "select": Select(c, arg); break;
+                    case "cell":
+                        var g = (DataGridView)c; var p = arg.Split(new[] { ' ' }, 3);
+                        var cell = g.Rows[int.Parse(p[0], CultureInfo.InvariantCulture)].Cells[p[1]];
+                        g.CurrentCell = cell; g.BeginEdit(false); cell.Value = p.Length > 2 ? p[2] : ""; g.EndEdit();
+                        break;
+                    default: CommandLine.Write("; unknown dialog action " + verb + "\n"); break;
+                }
+            }
+            catch (Exception ex)
+            {
+                while (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ex = ex.InnerException;
+                CommandLine.Write("; error: " + ex.GetType().Name + ": " + ex.Message + "\n");
+            }
+        }
+
+        private static void Select(Control c, string arg)
+        {
+            bool numeric = arg.Split(',').All(x => int.TryParse(x.Trim(), out _));
+            switch (c)
+            {
+                case CheckedListBox clb:
+                    foreach (var x in arg.Split(',')) clb.SetItemChecked(int.Parse(x.Trim()), true);
+                    break;
+                case ListBox lb:
+                    if (lb.SelectionMode == SelectionMode.MultiExtended || lb.SelectionMode == SelectionMode.MultiSimple) lb.ClearSelected();
+                    if (numeric) foreach (var x in arg.Split(',')) lb.SetSelected(int.Parse(x.Trim()), true);
+                    else lb.SelectedIndex = lb.FindStringExact(arg);
+                    break;
+                case ComboBox cb: cb.SelectedIndex = numeric ? int.Parse(arg) : cb.FindStringExact(arg); break;
+                case ListView lv:
+                    foreach (ListViewItem it in lv.Items) it.Selected = false;
+                    if (numeric) foreach (var x in arg.Split(',')) { var it = lv.Items[int.Parse(x.Trim())]; it.Selected = true; if (lv.CheckBoxes) it.Checked = true; }
+                    else { var it = lv.FindItemWithText(arg); if (it != null) { it.Selected = true; if (lv.CheckBoxes) it.Checked = true; } }
+                    break;
+                case TreeView tv:
+                    tv.SelectedNode = tv.Nodes.Cast<TreeNode>().FirstOrDefault(n => n.Text == arg);
+                    break;
+            }
+        }
+
+        private static void Show(Control parent, int depth)
+        {
+            if (depth == 1) CommandLine.Write($"{parent.Name} \"{parent.Text}\"\n");
+            foreach (Control c in parent.Controls.Cast<Control>().OrderBy(x => x.TabIndex))
+            {
+                var pad = new string(' ', depth * 2);
+                string value;
+                switch (c)
+                {
+                    case CheckBox cb: value = cb.Text + (cb.Checked ? " [x]" : " [ ]"); break;
+                    case RadioButton rb: value = rb.Text + (rb.Checked ? " (o)" : " ( )"); break;
+                    case ListBox lb: value = Items(lb.Items) + " selected " + string.Join(",", lb.SelectedIndices.Cast<int>()); break;
+                    case ComboBox co: value = "\"" + co.Text + "\" of " + Items(co.Items); break;
+                    case ListView lv: value = string.Join(" | ", lv.Items.Cast<ListViewItem>().Select(i => (i.Selected || i.Checked ? "*" : "") + string.Join(";", i.SubItems.Cast<ListViewItem.ListViewSubItem>().Select(s => s.Text)))); break;
+                    case DataGridView g: value = g.Rows.Count + " rows: " + string.Join(" | ", g.Rows.Cast<DataGridViewRow>().Take(20).Select(r => string.Join(";", r.Cells.Cast<DataGridViewCell>().Select(x => Convert.ToString(x.Value, CultureInfo.InvariantCulture))))); break;
+                    default: value = "\"" + c.Text + "\""; break;
+                }
+                if (c.Name.Length > 0 || c.Controls.Count == 0) CommandLine.Write($"{pad}{c.Name} ({c.GetType().Name}{(c.Enabled ? "" : ", disabled")}{(c.Visible ? "" : ", hidden")}): {value}\n");
+                if (c.Controls.Count > 0 && !(c is NumericUpDown) && !(c is DataGridView)) Show(c, depth + 1);
+            }
+        }
+
+        private static string Items(IList items) => "[" + string.Join(", ", items.Cast<object>().Take(30).Select(o => Convert.ToString(o, CultureInfo.InvariantCulture))) + (items.Count > 30 ? ", ..." : "") + "]";
+    }
+}
