@@ -1,0 +1,13 @@
+// Host stand-in: Autodesk.Civil.DatabaseServices.ConnectorPositionType, part of the civil add-on.
+using System;
+
+namespace Autodesk.Civil.DatabaseServices
+{
+    public enum ConnectorPositionType
+    {
+        End,
+        EndConnectorPosition,
+        Start,
+        StartConnectorPosition,
+    }
+}

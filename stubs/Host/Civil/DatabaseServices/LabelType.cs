@@ -1,0 +1,50 @@
+// Host stand-in: Autodesk.Civil.DatabaseServices.LabelType, part of the civil add-on.
+using System;
+
+namespace Autodesk.Civil.DatabaseServices
+{
+    public enum LabelType
+    {
+        AlignmentVerticalGeometryPointLabelGroup,
+        ArcEntitiesGeometryPointLabelGroup,
+        ArcEntitiesPob,
+        ArcEntitiesPoi,
+        ArcEntitiesPoT,
+        ArcGeometryPoints,
+        CurveDataTable,
+        CurveEntitiesGeometryPointLabelGroup,
+        CurveEntitiesPob,
+        CurveEntitiesPoi,
+        CurveEntitiesPot,
+        CurveGeometryPoints,
+        CurveIntersection,
+        GeneralStationOffset,
+        LineCurveIntersection,
+        LineDataTable,
+        PointOfIntersection,
+        SegmentEndHi,
+        SegmentEndLo,
+        SegmentEndsHiLo,
+        SegmentEndsHiLo2,
+        SegmentSpiralCrossingPoint,
+        SpiralDataTable,
+        SpiralEntitiesGeometryPointLabelGroup,
+        SpiralEntitiesHiLo,
+        SpiralEntitiesHiPoint,
+        SpiralEntitiesLoPoint,
+        SpiralGeometryPoints,
+        SpiralIntersection,
+        SpiralLineIntersection,
+        SpiralStartOrEnd,
+        SpiralsToCurveCrossingPoint,
+        SpiralsToReverseCurveCrossingPoint,
+        StartOrEndCurveCrossingPoint,
+        StartOrEndSpiralCrossingPoint,
+        TangentEnd,
+        TangentStart,
+        TangentsToCurveCrossingPoint,
+        TangentsToSpiralCrossingPoint,
+        TangentToReverseCurveCrossingPoint,
+        TangentToSpiralCrossingPoint,
+    }
+}

@@ -1,0 +1,12 @@
+// Host stand-in: Autodesk.Civil.DatabaseServices.ProfileCircular, part of the civil add-on.
+using System;
+
+namespace Autodesk.Civil.DatabaseServices
+{
+    public partial class ProfileCircular : ProfileEntity
+    {
+        public object CurveType { get; set; }
+        public double PVIStation { get; set; }
+        public double HighLowPointStation { get; set; }
+    }
+}

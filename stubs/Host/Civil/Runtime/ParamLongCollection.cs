@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.Civil.Runtime.ParamLongCollection, part of the civil add-on.
+using System;
+
+namespace Autodesk.Civil.Runtime
+{
+    public partial class ParamLongCollection
+    {
+        public object this[object index] { get { throw new NotImplementedException(); } }
+        public double Count { get; set; }
+    }
+}

@@ -1,9 +1,0 @@
-using System;
-
-namespace Autodesk.AECC.Interop.UiRoadway
-{
-    public partial interface AeccRoadwayDocument
-    {
-            System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Roadway.AeccCorridor> Corridors { get; set; }
-    }
-}

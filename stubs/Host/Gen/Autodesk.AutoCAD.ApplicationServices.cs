@@ -1,9 +1,0 @@
-using System;
-
-namespace Autodesk.AutoCAD.ApplicationServices
-{
-    public static partial class DocumentExtension
-    {
-            public static object GetAcadDocument(Autodesk.AutoCAD.ApplicationServices.Document mdiActiveDocument) { throw new NotImplementedException(); }
-    }
-}

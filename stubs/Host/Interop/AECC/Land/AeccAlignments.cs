@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccAlignments, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Land
+{
+    public partial interface AeccAlignments : System.Collections.IEnumerable
+    {
+        double Count { get; set; }
+        Autodesk.AECC.Interop.Land.AeccAlignment this[object l] { get; }
+    }
+}

@@ -1,0 +1,10 @@
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccParcelSegment, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Land
+{
+    public partial interface AeccParcelSegment : System.Collections.IEnumerable
+    {
+        int Count { get; set; }
+    }
+}

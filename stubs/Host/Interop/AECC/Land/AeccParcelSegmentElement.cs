@@ -1,0 +1,16 @@
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccParcelSegmentElement, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Land
+{
+    public partial interface AeccParcelSegmentElement
+    {
+        double EndX { get; set; }
+        double EndY { get; set; }
+        double EndZ { get; set; }
+        Autodesk.AECC.Interop.Land.AeccParcelSegment ParcelSegment { get; set; }
+        double StartX { get; set; }
+        double StartY { get; set; }
+        double StartZ { get; set; }
+    }
+}

@@ -1,0 +1,13 @@
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVI, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Land
+{
+    public partial interface AeccProfilePVI
+    {
+        double Elevation { get; set; }
+        double GradeIn { get; set; }
+        double GradeOut { get; set; }
+        double Station { get; set; }
+    }
+}

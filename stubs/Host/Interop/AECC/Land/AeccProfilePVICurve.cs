@@ -1,0 +1,15 @@
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurve, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Land
+{
+    public partial interface AeccProfilePVICurve
+    {
+        double CurveLength { get; set; }
+        object Elevation { get; set; }
+        object GradeIn { get; set; }
+        object GradeOut { get; set; }
+        object Station { get; set; }
+        object VerticalCurveType { get; set; }
+    }
+}

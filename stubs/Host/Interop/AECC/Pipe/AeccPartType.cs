@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccPartType, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Pipe
+{
+    public enum AeccPartType
+    {
+        aeccPipe,
+        aeccStructure,
+    }
+}

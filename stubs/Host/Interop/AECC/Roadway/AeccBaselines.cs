@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.AECC.Interop.Roadway.AeccBaselines, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Roadway
+{
+    public partial interface AeccBaselines
+    {
+        double Count { get; set; }
+        Autodesk.AECC.Interop.Roadway.AeccBaseline this[int i] { get; }
+    }
+}

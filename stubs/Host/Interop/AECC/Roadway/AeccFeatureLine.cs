@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.AECC.Interop.Roadway.AeccFeatureLine, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Roadway
+{
+    public partial interface AeccFeatureLine
+    {
+        string CodeName { get; set; }
+        Autodesk.AECC.Interop.Roadway.AeccFeatureLinePoints FeatureLinePoints { get; set; }
+    }
+}

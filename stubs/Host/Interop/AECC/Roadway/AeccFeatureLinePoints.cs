@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.AECC.Interop.Roadway.AeccFeatureLinePoints, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.Roadway
+{
+    public partial interface AeccFeatureLinePoints
+    {
+        double Count { get; set; }
+        Autodesk.AECC.Interop.Roadway.AeccFeatureLinePoint this[int l] { get; }
+    }
+}

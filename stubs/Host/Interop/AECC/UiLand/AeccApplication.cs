@@ -1,0 +1,10 @@
+// Host stand-in: Autodesk.AECC.Interop.UiLand.AeccApplication, part of the civil add-on's COM automation.
+using System;
+
+namespace Autodesk.AECC.Interop.UiLand
+{
+    public partial interface AeccApplication
+    {
+        object ActiveDocument { get; set; }
+    }
+}

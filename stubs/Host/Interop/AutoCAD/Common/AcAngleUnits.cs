@@ -1,0 +1,10 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcAngleUnits, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public enum AcAngleUnits
+    {
+        acDegreeMinuteSeconds,
+    }
+}

@@ -1,0 +1,12 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.Acad3DPolyline, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public partial interface Acad3DPolyline
+    {
+        bool Closed { get; set; }
+        object Coordinates(int i);
+        void Move(double[] oT1Point, double[] oT2Point);
+    }
+}

@@ -1,0 +1,9 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcadArc, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public partial interface AcadArc
+    {
+    }
+}

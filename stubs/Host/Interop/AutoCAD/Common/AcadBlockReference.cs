@@ -1,0 +1,17 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcadBlockReference, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public partial interface AcadBlockReference
+    {
+        void Delete();
+        object GetAttributes();
+        string Handle { get; set; }
+        double InsertionPoint(int arg0);
+        string Layer { get; set; }
+        string Name { get; set; }
+        double Rotation { get; set; }
+        void Update();
+    }
+}

@@ -1,0 +1,12 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcadLine, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public partial interface AcadLine
+    {
+        void Delete();
+        double EndPoint(int arg0);
+        double StartPoint(int arg0);
+    }
+}

@@ -1,0 +1,13 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcadModelSpace, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public partial interface AcadModelSpace
+    {
+        Autodesk.AutoCAD.Interop.Common.AcadTable AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4);
+        Autodesk.AutoCAD.Interop.Common.Acad3DPolyline Add3DPoly(double[] pts);
+        Autodesk.AutoCAD.Interop.Common.AcadLWPolyline AddLightWeightPolyline(object plpt);
+        Autodesk.AutoCAD.Interop.Common.AcadBlockReference InsertBlock(double[] mylist, string subtagLoc, int arg2, int arg3, int arg4, int arg5);
+    }
+}

@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcadPoint, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public partial interface AcadPoint
+    {
+        double Coordinates(int arg0);
+        string Layer { get; set; }
+    }
+}

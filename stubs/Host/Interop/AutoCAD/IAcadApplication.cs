@@ -1,0 +1,11 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.IAcadApplication, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop
+{
+    public partial interface IAcadApplication
+    {
+        Autodesk.AECC.Interop.UiLand.IAeccApplication GetInterfaceObject(string m_sAeccAppProgId);
+        string Version { get; set; }
+    }
+}

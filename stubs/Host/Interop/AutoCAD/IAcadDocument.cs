@@ -1,0 +1,10 @@
+// Host stand-in: Autodesk.AutoCAD.Interop.IAcadDocument, part of the CAD host's COM automation.
+using System;
+
+namespace Autodesk.AutoCAD.Interop
+{
+    public partial interface IAcadDocument
+    {
+        object Database { get; set; }
+    }
+}
