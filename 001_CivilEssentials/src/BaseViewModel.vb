@@ -9,9 +9,9 @@ Public Class BaseViewModel
     ''' </summary>
     Public Property Parent As BaseViewModel
     ''' <summary>
-    ''' Parent is stored as given; Nothing marks a root.
+    ''' Parent is stored as given; Nothing (the default) marks a root.
     ''' </summary>
-    Public Sub New(ByRef _parent As BaseViewModel)
+    Public Sub New(Optional ByRef _parent As BaseViewModel = Nothing)
         Parent = _parent
     End Sub
     ''' <summary>

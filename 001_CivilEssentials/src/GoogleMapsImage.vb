@@ -11,7 +11,17 @@ Public Class GoogleMapsImage
     '' <summary>
     '' Represents the base url for the Google Maps Static Api
     '' </summary>
-    Public Const URL As String = "https://maps.googleapis.com/maps/api/staticmap?"
+    Public Shared ReadOnly Property URL As String
+        Get
+            Return ServiceAddress & "/maps/api/staticmap?"
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Address of the map web services (static maps, elevation): a setting, so that a run or a test can point it at
+    ''' a stand-in on its own machine.
+    ''' </summary>
+    Public Shared Property ServiceAddress As String = "https://maps.googleapis.com"
 
     '' <summary>
     '' This value is used to represent the lat/long value for the center point of the desired map image

@@ -172,8 +172,9 @@ Public Class GoogleMapsModel
                 Dim centerLatLongPt = topLeftPixel.PixelXYToLatLong(importZoom)
 
                 ' Results come back in degrees. The "* Math.PI / 180.0" lines below turn them into
-                ' the radians CogoPoint expects, using X as latitude and Y as longitude.
-                Dim imgNewItem As New GoogleMapsImage(centerLatLongPt, importZoom, SaveFolder, FileName, ApiKey)
+                ' the radians CogoPoint expects, using X as latitude and Y as longitude. This model
+                ' offers no image type: tiles are asked for as png and saved with the .png suffix.
+                Dim imgNewItem As New GoogleMapsImage(centerLatLongPt, importZoom, SaveFolder, FileName, ApiKey, ".png", "png")
                 'Get the 4 corners of the image based on distance from the center
                 Dim ySouthWorldCoord As Double = pt.Y + width / 2.0
                 ' Adding to Y gives the south edge, so Y grows southward in this world space. Each
@@ -236,7 +237,7 @@ Public Class GoogleMapsModel
     ''' model-space image linked to it. Tile file names must differ because all tiles share one
     ''' dictionary.
     ''' </summary>
-    Private Shared Sub AddImageData(ByVal db As Database, ByVal tr As Transaction, ByVal imageDict As DBDictionary, ByVal imageSatellite As GoogleMapsImage)
+    Friend Shared Sub AddImageData(ByVal db As Database, ByVal tr As Transaction, ByVal imageDict As DBDictionary, ByVal imageSatellite As GoogleMapsImage)
         ' Create a new RasterImageDef object.
         ' This defines both the file name of the
         ' image and also the raster image "file".
@@ -432,7 +433,7 @@ Public Class GoogleMapsModel
     Public Function GetPathPointsAsJSON(startLatLongPt As Point2d,
                                         endLatLongPt As Point2d,
                                         samplePts As Integer) As String
-        Dim baseUrl As String = "https://maps.googleapis.com/maps/api/elevation/json?path="
+        Dim baseUrl As String = GoogleMapsImage.ServiceAddress & "/maps/api/elevation/json?path="
         Dim requestUrl As String = baseUrl &
                                    String.Join(",", startLatLongPt.X.ToString(), startLatLongPt.Y.ToString()) & "|" &
                                    String.Join(",", endLatLongPt.X.ToString(), endLatLongPt.Y.ToString()) & "&samples=" & samplePts.ToString("0") & "&key=" & ApiKey

@@ -250,7 +250,7 @@ Partial Public Class GoogleMapsModel
                 tempCogoPt.Longitude = brLatLng.Y * Math.PI / 180
                 gMapImage.BottomRightPoint = tempCogoPt.Location
 
-                AddImageData(db, myTrans, imageDict, gMapImage)
+                CivilEssentials.GoogleMapsModel.AddImageData(db, myTrans, imageDict, gMapImage)
 
                 nnn += 1
             Next
@@ -446,7 +446,7 @@ Partial Public Class GoogleMapsModel
     ''' </summary>
     ''' <returns></returns>
     Function GetPathPointsAsJSON(startLatLongPt As Point2d, endLatLongPt As Point2d, samplePts As Integer) As String
-        Dim baseUrl As String = "https://maps.googleapis.com/maps/api/elevation/json?path="
+        Dim baseUrl As String = GoogleMapsImage.ServiceAddress & "/maps/api/elevation/json?path="
         Dim Path As String = baseUrl & String.Join(",", {startLatLongPt.X.ToString, startLatLongPt.Y.ToString}) &
             "|" & String.Join(",", {endLatLongPt.X.ToString, endLatLongPt.Y.ToString}) &
             "&samples=" & samplePts.ToString("0") &
@@ -657,7 +657,7 @@ Partial Public Class GoogleMapsModel
         Try
 
             'Make a test of the credentials
-            apiTestMapURL = "https://maps.googleapis.com/maps/api/staticmap?center=40.714%2c%20-73.998&zoom=12&size=400x400&key=" & apiKey
+            apiTestMapURL = GoogleMapsImage.URL & "center=40.714%2c%20-73.998&zoom=12&size=400x400&key=" & apiKey
             server_response = WRequest(apiTestMapURL, "GET", "")
 
             ' A 403 makes GetResponse throw. WRequest returns that exception's message, which

@@ -64,11 +64,12 @@ namespace NorvoTia
         }
 
         /// <summary>
-        /// This overload leaves _methodToExecute unset, so Execute would call a null delegate.
+        /// Execute runs the action with a null parameter; no evaluator, so the command may always run.
         /// </summary>
         public RelayCommand(Action<object> action)
         {
             _action = action;
+            _methodToExecute = () => _action(null);
         }
     }
 }

@@ -190,7 +190,7 @@ namespace Autodesk.AECC.Interop.Land
     {
         /// <summary>
         /// The aecck prefix is the type library's own spelling; renaming it would break the
-        /// TypeIdentifier match.
+        /// callers that name these members.
         /// </summary>
         aecckGridSurface = 1,
         aecckTinSurface = 2,

@@ -38,7 +38,6 @@ namespace Autodesk.AutoCAD.Geometry
         public override int GetHashCode() => X.GetHashCode() ^ (Y.GetHashCode() * 31);
         public override string ToString() => "(" + Fmt(X) + "," + Fmt(Y) + ")";
         internal static string Fmt(double d) => d.ToString("0.##########", CultureInfo.InvariantCulture);
-            public object WorldCoordToPixelXY(int importZoom) { throw new NotImplementedException(); }
     }
 
     public partial struct Point3d

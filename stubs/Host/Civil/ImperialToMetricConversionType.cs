@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.Civil.ImperialToMetricConversionType, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.ImperialToMetricConversionType, part of the civil add-on (the two copies of the
+// map-import model name the US survey foot in two ways: one value).
 using System;
 
 namespace Autodesk.Civil
@@ -6,5 +7,6 @@ namespace Autodesk.Civil
     public enum ImperialToMetricConversionType
     {
         UsSurveyFoot,
+        UsSurvey = UsSurveyFoot,
     }
 }
