@@ -24,7 +24,7 @@ Public Class CELayer
     ''' Unlocks the named layer in the working database. An unknown name changes nothing, and the
     ''' transaction still commits.
     ''' </summary>
-    Public Shared Sub IsLocked(ByVal lyrName As String)
+    Public Shared Function IsLocked(ByVal lyrName As String) As Boolean
         ' Null or empty names throw before any transaction is started.
         If lyrName Is Nothing OrElse lyrName.Length = 0 Then
             Throw New ArgumentNullException("Util.IRRALayer.IsLocked.lyrName")
@@ -51,7 +51,7 @@ Public Class CELayer
         Finally
             trans.Dispose()
         End Try
-    End Sub
+    End Function
     ''' <summary>
     ''' Turns the named layer on, thaws it and unlocks it. An unknown name changes nothing.
     ''' </summary>

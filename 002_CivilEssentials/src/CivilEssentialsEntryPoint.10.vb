@@ -27,16 +27,6 @@ Imports System.Windows.Forms
 
 Partial Public Class CivilEssentialsEntryPoint
 
-    ''' <summary>
-    ''' These are the AutoLISP result-type codes, the same values as LispDataType. They mark each
-    ''' TypedValue sent back as a real, string, entity name, list start, list end or nil.
-    ''' </summary>
-    Public Const RTREAL As Int32 = 5001
-    Public Const RTSTR As Int32 = 5005
-    Public Const RTENAME As Int32 = 5006
-    Public Const RTLB As Int32 = 5016
-    Public Const RTLE As Int32 = 5017
-    Public Const RTNIL As Int32 = 5019
 
     <LispFunctionAttribute("NET_SeldadorGetMappings")>
     Public Shared Function CET_GetObjectDataFieldMappings(args As ResultBuffer) As ResultBuffer

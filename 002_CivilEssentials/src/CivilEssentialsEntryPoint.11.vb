@@ -10,12 +10,6 @@ Imports Autodesk.AutoCAD.EditorInput
 
 Partial Public Class CivilEssentialsEntryPoint
 
-    ''' <summary>
-    ''' These are the AutoLISP result type codes for a string and for nil, used to build the
-    ''' ResultBuffers returned to Lisp.
-    ''' </summary>
-    Public Const RTSTR As Int32 = 5005
-    Public Const RTNIL As Int32 = 5019
 
 #Region "Import .IniFile (39  ) with Lisp----------------------------------------------------------"
 

@@ -543,7 +543,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
 
                     If labelId = SurfElevLabelID Then
-                        Dim elevationLabel As SurfaceElevationLabel = labelId.GetObject(OpenMode.ForWrite)
+                        Dim elevationLabel As SurfaceElevationLabel = labelId.GetObject(DatabaseServices.OpenMode.ForWrite)
                         If elevationLabel.CanRotate = True Then
                             elevationLabel.RotationAngle = rotation
                         Else
@@ -580,7 +580,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
                 ' The label is opened directly, without a type check. A non-structure-label id
                 ' fails the assignment and is reported by the message box.
-                Dim strucLabel As StructureLabel = labelId.GetObject(OpenMode.ForWrite)
+                Dim strucLabel As StructureLabel = labelId.GetObject(DatabaseServices.OpenMode.ForWrite)
                 If strucLabel.CanRotate = True Then
                     strucLabel.RotationAngle = rotation
                 Else
@@ -610,9 +610,9 @@ Partial Public Class CivilEssentialsEntryPoint
             Using tr As Transaction = db.TransactionManager.StartTransaction()
                 ' Anything that is not a Civil label is treated as a COGO point. If it is neither,
                 ' p is Nothing and setting LabelRotation throws, which lands in the Catch.
-                Dim label As Autodesk.Civil.DatabaseServices.Label = TryCast(id.GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Label)
+                Dim label As Autodesk.Civil.DatabaseServices.Label = TryCast(id.GetObject(DatabaseServices.OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Label)
                 If label Is Nothing Then
-                    Dim p As CogoPoint = TryCast(id.GetObject(OpenMode.ForWrite), CogoPoint)
+                    Dim p As CogoPoint = TryCast(id.GetObject(DatabaseServices.OpenMode.ForWrite), CogoPoint)
                     p.LabelRotation = rotation
                 Else
                     label.RotationAngle = rotation

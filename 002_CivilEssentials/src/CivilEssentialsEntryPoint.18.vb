@@ -86,7 +86,7 @@ Partial Public Class CivilEssentialsEntryPoint
             If (IsNothing(acadApp)) Then
                 ' GetObject with no path attaches to a running instance and throws if there is
                 ' none. The catch then starts a new instance.
-                acadApp = GetObject(, "Autocad.Application")
+                acadApp = Interaction.GetObject(, "Autocad.Application")
             End If
 
         Catch ex As System.Exception

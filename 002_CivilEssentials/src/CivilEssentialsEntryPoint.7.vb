@@ -652,7 +652,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 Dim r As New ceRelationShip(CType(tv.Value, String))
                 r.Delete()
                 Return True
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Return False
             End Try
         ElseIf tv.TypeCode = RTENAME And UBound(largs) = 1 Then
@@ -673,7 +673,7 @@ Partial Public Class CivilEssentialsEntryPoint
                     Dim r As New ceRelationShip(targetKey)
                     r.Delete()
                     Return True
-                Catch ex As Exception
+                Catch ex As System.Exception
                     Return False
                 End Try
             End If
@@ -735,7 +735,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 Else
                     Return Nothing
                 End If
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & ex.Message)
                 ' The exception message is written to the command line first, and then LISP
                 ' receives a buffer that holds a single nil.

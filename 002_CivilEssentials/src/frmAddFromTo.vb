@@ -1,4 +1,5 @@
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 
 ''' <summary>
 ''' Args must be set before the form is shown: the setter creates the collections that Load fills

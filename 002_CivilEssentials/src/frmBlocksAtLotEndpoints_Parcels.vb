@@ -4,6 +4,7 @@ Imports System
 Imports System.Math
 Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 
 
 Public Class frmBlocksAtLotEndpoints_Parcels

@@ -3,6 +3,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.Civil
 Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 
 Public Class frmNetworkPartValues
 #Region "Properties"

@@ -1,4 +1,5 @@
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 
 ''' <summary>
 ''' Dialog for editing station/width rows along one alignment; inputs come through qGL_Data, and the

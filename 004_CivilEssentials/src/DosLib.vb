@@ -1,5 +1,6 @@
 Option Compare Text
 Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
 ''' <summary>
 ''' Option Compare Text makes every = and &lt;&gt; string comparison in this file ignore case.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports Autodesk.Civil
 Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.Settings
 Module DoubleExtensions
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ApproximatelyEquals(ByVal val1 As Double, ByVal val2 As Double) As Boolean
         ' Fixed absolute tolerance, whatever the magnitude: 1.0000005 equals 1, but 1.000002 does
         ' not.
@@ -10,26 +10,26 @@ Module DoubleExtensions
         Return (Math.Abs(val1 - val2) <= tol)
     End Function
 
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function RoundToPipeElevation(ByVal elevation As Double) As Double
         ' AwayFromZero rounds halves outward: at zero places 2.5 gives 3 and -2.5 gives -3, where
         ' default rounding gives 2.
         Return Math.Round(elevation, CEUtil.ElevationPrecisionPipe, MidpointRounding.AwayFromZero)
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function RoundPipeSlope(ByVal pipeSlope As Double) As Double
         Return Math.Round(pipeSlope, CEUtil.SlopePipePrecision, MidpointRounding.AwayFromZero)
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToStringOnePlace(ByVal value As Double) As String
         ' 2.25 gives "2.3"; the format keeps a trailing zero, so 2 gives "2.0".
         Return Math.Round(value, 1, MidpointRounding.AwayFromZero).ToString("0.0")
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToStringTwoPlaces(ByVal value As Double) As String
         Return Math.Round(value, 2, MidpointRounding.AwayFromZero).ToString("0.00")
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToStringRound(ByVal value As Double, ByVal places As Integer) As String
         ' Places 3 builds "0.000", so 1.2 gives "1.200". Math.Round throws for places outside 0 to
         ' 15.
@@ -41,7 +41,7 @@ Module DoubleExtensions
     End Function
 
 #Region "Civil 3d Dialect Number Rounding Extensions"
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToPipeGrade(ByVal dGrade As Double) As String
         ' Reads the grade settings of the active document's pipe network; any failure returns an
         ' empty string.
@@ -100,12 +100,12 @@ Module DoubleExtensions
         End Try
     End Function
 #End Region
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToDegrees(ByVal value As Double) As Double
         ' PI/2 gives 90.
         Return (value * (180 / System.Math.PI))
     End Function
-    <Runtime.CompilerServices.Extension()>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToRadians(ByVal value As Double) As Double
         Return (value * (Math.PI / 180))
     End Function

@@ -1,5 +1,6 @@
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.AutoCAD.Runtime
 
 Public Class frmPVD
   Public qGL_RetVal As New ResultBuffer

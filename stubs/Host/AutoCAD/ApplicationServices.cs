@@ -84,8 +84,9 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void ShowModelessDialog(Form form) => ShowModelessDialog(null, form, true);
         public static void ShowModelessDialog(IWin32Window owner, Form form) => ShowModelessDialog(owner, form, true);
         public static void ShowModelessDialog(IWin32Window owner, Form form, bool persistSizeAndPosition) { if (owner == null) form.Show(); else form.Show(owner); }
+        public static void ShowModelessDialog(IntPtr owner, Form form, bool persistSizeAndPosition) => form.Show();
+        public static Autodesk.AutoCAD.Runtime.UserConfigurationManager UserConfigurationManager { get; } = new Autodesk.AutoCAD.Runtime.UserConfigurationManager();
             public static void ShowModelessWindow(System.Uri arg0) { throw new NotImplementedException(); }
-        public static object UserConfigurationManager { get; set; }
     }
 
     public enum DocumentLockMode { NotLocked = 0, Read = 1, ProtectedAutoWrite = 2, AutoWrite = 4, Write = 8, ExclusiveWrite = 16 }
@@ -219,9 +220,13 @@ namespace Autodesk.AutoCAD.ApplicationServices
         internal void RaiseCommandCancelled(string name) { CommandCancelled?.Invoke(this, new CommandEventArgs(name)); CommandInProgress = ""; }
         internal void RaiseCommandFailed(string name) { CommandFailed?.Invoke(this, new CommandEventArgs(name)); CommandInProgress = ""; }
         internal void Rename(string name) => Name = name;
-            public event EventHandler<System.EventArgs> LispCancelled;
-        public event EventHandler<System.EventArgs> LispEnded;
-        public object TransactionManager { get; set; }
+        public event EventHandler LispWillStart;
+        public event EventHandler LispCancelled;
+        public event EventHandler LispEnded;
+        internal void RaiseLispWillStart() => LispWillStart?.Invoke(this, EventArgs.Empty);
+        internal void RaiseLispEnded() => LispEnded?.Invoke(this, EventArgs.Empty);
+        internal void RaiseLispCancelled() => LispCancelled?.Invoke(this, EventArgs.Empty);
+        public TransactionManager TransactionManager => Database.TransactionManager;
         public object UnmanagedObject { get; set; }
     }
 }

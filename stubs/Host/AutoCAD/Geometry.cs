@@ -38,7 +38,6 @@ namespace Autodesk.AutoCAD.Geometry
         public override int GetHashCode() => X.GetHashCode() ^ (Y.GetHashCode() * 31);
         public override string ToString() => "(" + Fmt(X) + "," + Fmt(Y) + ")";
         internal static string Fmt(double d) => d.ToString("0.##########", CultureInfo.InvariantCulture);
-            public object WorldCoordToPixelXY(int importZoom) { throw new NotImplementedException(); }
     }
 
     public partial struct Point3d
@@ -243,7 +242,7 @@ namespace Autodesk.AutoCAD.Geometry
         public Vector3d Normal { get; }
     }
 
-    public partial class Point3dCollection : IEnumerable<Point3d>
+    public partial class Point3dCollection : Autodesk.AutoCAD.Runtime.DisposableWrapper, IEnumerable<Point3d>
     {
         private readonly List<Point3d> items = new List<Point3d>();
         public Point3dCollection() { }

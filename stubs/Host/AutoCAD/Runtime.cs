@@ -24,6 +24,7 @@ namespace Autodesk.AutoCAD.Runtime
     {
         public CommandMethodAttribute(string globalName) { GlobalName = globalName; }
         public CommandMethodAttribute(string globalName, CommandFlags flags) { GlobalName = globalName; Flags = flags; }
+        public CommandMethodAttribute(string groupName, string globalName, CommandFlags flags) { GroupName = groupName; GlobalName = globalName; Flags = flags; }
         public CommandMethodAttribute(string groupName, string globalName, string localizedNameId, CommandFlags flags) { GroupName = groupName; GlobalName = globalName; Flags = flags; }
         public string GlobalName { get; }
         public string GroupName { get; }
@@ -87,11 +88,68 @@ namespace Autodesk.AutoCAD.Runtime
     {
         public bool IsDisposed { get; protected set; }
         public virtual void Dispose() { IsDisposed = true; }
+        public static bool operator ==(DisposableWrapper a, DisposableWrapper b) => ReferenceEquals(a, b);
+        public static bool operator !=(DisposableWrapper a, DisposableWrapper b) => !ReferenceEquals(a, b);
+        public override bool Equals(object o) => ReferenceEquals(this, o);
+        public override int GetHashCode() => System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(this);
+    }
+
+    /// <summary>Distances and angles as text.</summary>
+    public static partial class Converter
+    {
+        /// <summary>A distance in the given format; only the decimal format with a precision is provided.</summary>
+        public static string DistanceToString(double value, Autodesk.AutoCAD.DatabaseServices.DistanceUnitFormat format, int precision) =>
+            value.ToString("F" + Math.Max(0, precision), System.Globalization.CultureInfo.InvariantCulture);
+    }
+
+    /// <summary>
+    /// A section of the user's profile. The stand-in's profile lives in the registry under
+    /// HKEY_CURRENT_USER\Software\HostStandIn\Profile; a property the profile does not set takes the
+    /// stand-in's default (Preferences\AeccUiNetwork100\SharedContentPath: the SharedContent folder
+    /// beside the stand-in).
+    /// </summary>
+    public partial interface IConfigurationSection : IDisposable
+    {
+    }
+
+    internal sealed class RegistryConfigurationSection : IConfigurationSection
+    {
+        private readonly string path;
+        internal RegistryConfigurationSection(string keyPath) { path = keyPath; }
+        private static readonly Dictionary<string, object> defaults = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase)
+        {
+            [@"Preferences\AeccUiNetwork100\SharedContentPath"] = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(typeof(RegistryConfigurationSection).Assembly.Location), "SharedContent"),
+        };
+        private string Relative => path.Length > Root.Length ? path.Substring(Root.Length + 1) : "";
+        internal const string Root = @"Software\HostStandIn\Profile";
+        public bool ContainsSubsection(string name)
+        {
+            using (var k = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(path + "\\" + name)) if (k != null) return true;
+            var prefix = (Relative.Length > 0 ? Relative + "\\" : "") + name + "\\";
+            return defaults.Keys.Any(d => d.StartsWith(prefix, StringComparison.OrdinalIgnoreCase));
+        }
+        public IConfigurationSection OpenSubsection(string name) => new RegistryConfigurationSection(path + "\\" + name);
+        public object ReadProperty(string name, object defaultValue)
+        {
+            using (var k = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(path))
+            {
+                var v = k?.GetValue(name);
+                if (v != null) return v;
+            }
+            return defaults.TryGetValue((Relative.Length > 0 ? Relative + "\\" : "") + name, out var d) ? d : defaultValue;
+        }
+        public void Dispose() { }
+    }
+
+    public partial class UserConfigurationManager
+    {
+        public IConfigurationSection OpenCurrentProfile() => new RegistryConfigurationSection(RegistryConfigurationSection.Root);
     }
 
     public partial class RXObject : DisposableWrapper
     {
         public static RXClass GetClass(Type type) => RXClass.GetClass(type);
+        public RXClass GetRXClass() => RXClass.GetClass(GetType());
     }
 
     /// <summary>
@@ -124,7 +182,6 @@ namespace Autodesk.AutoCAD.Runtime
             foreach (var t in typeof(RXClass).Assembly.GetTypes())
                 if (typeof(Autodesk.AutoCAD.DatabaseServices.DBObject).IsAssignableFrom(t)) yield return GetClass(t);
         }
-            public object GetRXClass() { throw new NotImplementedException(); }
     }
 
     /// <summary>Stand-in only: the run-time class name and DXF name of a stand-in class.</summary>

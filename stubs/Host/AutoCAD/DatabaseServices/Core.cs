@@ -74,7 +74,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public override bool Equals(object o) => o is ObjectId id && id == this;
         public override int GetHashCode() => handle.GetHashCode();
         public override string ToString() => "(" + handle.ToString() + ")";
-            public ObjectId(object arg0) { throw new NotImplementedException(); }
+        /// <summary>The id of an old-style id (see OldIdPtr) in the working database.</summary>
+        public ObjectId(IntPtr oldId) { db = HostApplicationServices.WorkingDatabase; handle = oldId.ToInt64(); }
     }
 
     public delegate void ObjectClosedEventHandler(object sender, ObjectClosedEventArgs e);
@@ -87,6 +88,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     {
         private ObjectId id;
         public ObjectId ObjectId { get => id; internal set => id = value; }
+        public ObjectId Id => id;
         /// <summary>Persisted: the owner (a block table record for entities, a dictionary or table otherwise).</summary>
         public ObjectId OwnerId { get; set; }
         public Handle Handle => id.Handle;
@@ -238,8 +240,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public IEnumerator<TypedValue> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
         public override string ToString() => string.Join(" ", items);
-            public void AddBooleanToResult(string arg0, bool @checked) { throw new NotImplementedException(); }
-        public void AddStringToResult(string arg0, string toString) { throw new NotImplementedException(); }
     }
 
     public partial class ObjectIdCollection : IEnumerable<ObjectId>

@@ -5,8 +5,8 @@ namespace Autodesk.AutoCAD.Runtime
 {
     public partial interface IConfigurationSection
     {
-        bool ContainsSubsection(string user_subsection);
-        Autodesk.AutoCAD.Runtime.IConfigurationSection OpenSubsection(string user_subsection);
-        object ReadProperty(string sharedPartPropString, string arg1);
+        bool ContainsSubsection(string name);
+        IConfigurationSection OpenSubsection(string name);
+        object ReadProperty(string name, object defaultValue);
     }
 }
