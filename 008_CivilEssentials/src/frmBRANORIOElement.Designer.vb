@@ -449,7 +449,7 @@ Partial Class frmBRANORIOElement
     Friend WithEvents Label1 As Label
     Friend WithEvents CheckBoxShouldUseOne As CheckBox
     Friend WithEvents CheckBoxShouldUsePipeStationing As CheckBox
-    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents CheckBoxAddLastPipeQ As CheckBox
     Friend WithEvents CheckBoxUseWSPGWOutput As CheckBox
     Friend WithEvents GroupBox3 As GroupBox
