@@ -242,7 +242,7 @@ namespace Autodesk.AutoCAD.Geometry
         public Vector3d Normal { get; }
     }
 
-    public partial class Point3dCollection : IEnumerable<Point3d>
+    public partial class Point3dCollection : Autodesk.AutoCAD.Runtime.DisposableWrapper, IEnumerable<Point3d>
     {
         private readonly List<Point3d> items = new List<Point3d>();
         public Point3dCollection() { }
