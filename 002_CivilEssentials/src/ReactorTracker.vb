@@ -73,7 +73,7 @@ Public NotInheritable Class ReactorTracker
 
     Private Shared Function GetDefaultPath() As String
         Dim name As AssemblyName = Assembly.GetExecutingAssembly().GetName()
-        Dim codeBasePath As String = name.CodeBase.Replace("file:///", "")
+        Dim codeBasePath As String = New Uri(name.CodeBase).LocalPath
         Return Path.GetDirectoryName(codeBasePath)
     End Function
 

@@ -1,7 +1,6 @@
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Runtime
-Imports Microsoft.VisualBasic
 Imports Autodesk.AutoCAD.ApplicationServices
 
 

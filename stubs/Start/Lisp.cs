@@ -82,7 +82,7 @@ namespace HostStart
             switch (a)
             {
                 case null: rb.Add(new TypedValue((int)LispDataType.Nil)); break;
-                case bool _: rb.Add(new TypedValue((int)LispDataType.T_atom)); break;
+                case bool _: rb.Add(new TypedValue((int)LispDataType.T_atom, true)); break;
                 case string s: rb.Add(new TypedValue((int)LispDataType.Text, s)); break;
                 case int n when n >= short.MinValue && n <= short.MaxValue: rb.Add(new TypedValue((int)LispDataType.Int16, (short)n)); break;
                 case int n: rb.Add(new TypedValue(5010, n)); break;

@@ -170,8 +170,8 @@ Friend Class AeccCogo_XYZ
                         ' The value is rounded and then written as text. With a precision of 2,
                         ' 101.236 is stored as "101.24" and 0.5 as "0.50". Digit grouping and the
                         ' decimal sign follow the regional settings.
-                        value = Math.Round(value, ElevationPrecision)
-                        CogoPoint.RawDescription = FormatNumber(value, ElevationPrecision, TriState.True, TriState.UseDefault, TriState.UseDefault)
+                        value = Math.Round(value, CEUtil.ElevationPrecision)
+                        CogoPoint.RawDescription = FormatNumber(value, CEUtil.ElevationPrecision, TriState.True, TriState.UseDefault, TriState.UseDefault)
                     Case Else
                         Throw New ArgumentException("Invalid XML Definition")
                 End Select

@@ -219,9 +219,12 @@ namespace Autodesk.AutoCAD.ApplicationServices
         internal void RaiseCommandCancelled(string name) { CommandCancelled?.Invoke(this, new CommandEventArgs(name)); CommandInProgress = ""; }
         internal void RaiseCommandFailed(string name) { CommandFailed?.Invoke(this, new CommandEventArgs(name)); CommandInProgress = ""; }
         internal void Rename(string name) => Name = name;
-            public event EventHandler<System.EventArgs> LispCancelled;
-        public event EventHandler<System.EventArgs> LispEnded;
-        public object TransactionManager { get; set; }
+        public event EventHandler LispEnded;
+        public event EventHandler LispCancelled;
+        /// <summary>The transactions of the document's database.</summary>
+        public Autodesk.AutoCAD.DatabaseServices.TransactionManager TransactionManager => Database.TransactionManager;
+        internal void RaiseLispEnded() => LispEnded?.Invoke(this, EventArgs.Empty);
+        internal void RaiseLispCancelled() => LispCancelled?.Invoke(this, EventArgs.Empty);
         public object UnmanagedObject { get; set; }
     }
 }

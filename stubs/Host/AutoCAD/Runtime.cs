@@ -119,6 +119,11 @@ namespace Autodesk.AutoCAD.Runtime
         }
         public bool IsDerivedFrom(RXClass other) => other != null && other.Type.IsAssignableFrom(Type);
         public override string ToString() => Name;
+        /// <summary>One run-time class object per class, so equal classes are the same object.</summary>
+        public static bool operator ==(RXClass a, RXClass b) => ReferenceEquals(a, b);
+        public static bool operator !=(RXClass a, RXClass b) => !ReferenceEquals(a, b);
+        public override bool Equals(object o) => ReferenceEquals(this, o);
+        public override int GetHashCode() => Type.GetHashCode();
         internal static IEnumerable<RXClass> All()
         {
             foreach (var t in typeof(RXClass).Assembly.GetTypes())

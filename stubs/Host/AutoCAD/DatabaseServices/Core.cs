@@ -238,6 +238,11 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public IEnumerator<TypedValue> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
         public override string ToString() => string.Join(" ", items);
+        /// <summary>Two buffers are equal when they hold the same values (callers compare with Nothing).</summary>
+        public static bool operator ==(ResultBuffer a, ResultBuffer b) => ReferenceEquals(a, b) || (!(a is null) && !(b is null) && a.items.SequenceEqual(b.items));
+        public static bool operator !=(ResultBuffer a, ResultBuffer b) => !(a == b);
+        public override bool Equals(object o) => o is ResultBuffer rb && rb == this;
+        public override int GetHashCode() => items.Count;
             public void AddBooleanToResult(string arg0, bool @checked) { throw new NotImplementedException(); }
         public void AddStringToResult(string arg0, string toString) { throw new NotImplementedException(); }
     }

@@ -114,6 +114,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public DBDictionaryEntry(string key, ObjectId value) { Key = key; Value = value; }
         public string Key { get; }
         public ObjectId Value { get; }
+        /// <summary>Callers walk a dictionary as plain dictionary entries (key and id).</summary>
+        public static implicit operator DictionaryEntry(DBDictionaryEntry e) => new DictionaryEntry(e.Key, e.Value);
     }
 
     /// <summary>A dictionary of named objects; the entries are persisted by key.</summary>

@@ -18,7 +18,7 @@ namespace Autodesk.AECC.Interop.UiLand
         System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Land.AeccProfileViewStyle> ProfileViewStyles { get; set; }
         object SelectionSets { get; set; }
         object Settings { get; set; }
-        object Sites(object text);
+        object Sites { get; set; }
         object Surfaces(string text);
         object SurfaceStyles { get; set; }
     }

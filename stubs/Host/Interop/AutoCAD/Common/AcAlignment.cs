@@ -3,8 +3,10 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
+    /// <summary>A text's justification; left (the default) is 0, any other is a non-zero value.</summary>
     public enum AcAlignment
     {
-        acAlignmentBottomCenter,
+        acAlignmentLeft = 0,
+        acAlignmentBottomCenter = 1,
     }
 }

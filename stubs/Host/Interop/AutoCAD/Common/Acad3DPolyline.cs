@@ -6,7 +6,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     public partial interface Acad3DPolyline
     {
         bool Closed { get; set; }
-        object Coordinates(int i);
+        object Coordinates { get; set; }
         void Move(double[] oT1Point, double[] oT2Point);
     }
 }

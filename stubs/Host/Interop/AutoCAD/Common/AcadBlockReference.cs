@@ -8,7 +8,7 @@ namespace Autodesk.AutoCAD.Interop.Common
         void Delete();
         object GetAttributes();
         string Handle { get; set; }
-        double InsertionPoint(int arg0);
+        object InsertionPoint { get; set; }
         string Layer { get; set; }
         string Name { get; set; }
         double Rotation { get; set; }

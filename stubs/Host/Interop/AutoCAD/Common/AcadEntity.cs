@@ -7,7 +7,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     {
         void GetBoundingBox(object boxmodelSize, object modelBox2);
         void GetXData(string arg0, object modelSize, object xData);
-        string Handle();
+        string Handle { get; }
         void Highlight(bool mode);
         string ObjectName { get; set; }
         void SetXData(short[] xcode3, object xdata3);

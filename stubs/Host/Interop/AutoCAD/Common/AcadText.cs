@@ -5,13 +5,13 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadText
     {
-        bool Alignment { get; set; }
+        Autodesk.AutoCAD.Interop.Common.AcAlignment Alignment { get; set; }
         void Delete();
         string Handle { get; set; }
-        double InsertionPoint(int arg0);
+        object InsertionPoint { get; set; }
         void Move(object textAlignmentPoint, double[] newLocation);
         double Rotation { get; set; }
-        double TextAlignmentPoint(int arg0);
+        object TextAlignmentPoint { get; set; }
         string TextString { get; set; }
         string Layer { get; set; }
     }
