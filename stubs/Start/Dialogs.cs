@@ -37,6 +37,8 @@ namespace HostStart
             var form = Active;
             if (verb == "forms") { foreach (Form f in Application.OpenForms) CommandLine.Write($"  {f.Name} \"{f.Text}\"{(f.Modal ? " (modal)" : "")}\n"); return; }
             if (form == null) { CommandLine.Write("; no dialog is open\n"); return; }
+            // Mono leaves a dialog disabled after a modal dialog it opened ends by Hide; Windows enables it again
+            if (!form.Enabled && !Application.OpenForms.Cast<Form>().Any(f => f != form && f.Visible && f.Modal)) form.Enabled = true;
             try
             {
                 switch (verb)
@@ -60,7 +62,8 @@ namespace HostStart
                 switch (verb)
                 {
                     case "click":
-                        if (c is Button b) b.PerformClick();
+                        // posted, so that a dialog the click opens runs its own loop outside this timer tick and takes the next lines
+                        if (c is Button b) { form.BeginInvoke((Action)(() => b.PerformClick())); }
                         else if (c is RadioButton r) r.Checked = true;
                         else if (c is CheckBox cb) cb.Checked = !cb.Checked;
                         else typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });

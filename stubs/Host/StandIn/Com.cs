@@ -133,38 +133,45 @@ namespace StandIn
 
 namespace StandIn
 {
-    /// <summary>The civil drawing settings; Settings.GeneralSettings.AmbientSettings.ElevationSettings.Precision.Value is the drawing's elevation precision.</summary>
+    /// <summary>The civil drawing settings: GeneralSettings.AmbientSettings holds the ambient precisions and units of the drawing.</summary>
     public sealed class ComSettingsRoot : Autodesk.AECC.Interop.Land.AeccSettingsRoot
     {
         private readonly Database db;
         internal ComSettingsRoot(Database database) { db = database; }
-        public object GeneralSettings { get => new ComSettingsNode("AmbientSettings", new ComSettingsNode("ElevationSettings", new ComSettingsNode("Precision", new ComSettingValue(ElevationPrecision(db))))); set => throw new InvalidOperationException("read-only"); }
+        public object GeneralSettings
+        {
+            get
+            {
+                var s = Autodesk.Civil.Settings.CivilDrawingSettings.Of(db);
+                var unit = s.DrawingUnits == Autodesk.Civil.Settings.DrawingUnitType.Feet ? Autodesk.AECC.Interop.Land.AeccCoordinateUnitType.aeccCoordinateUnitFoot : Autodesk.AECC.Interop.Land.AeccCoordinateUnitType.aeccCoordinateUnitMeter;
+                return new ComSettingsNode(("AmbientSettings", new ComSettingsNode(
+                    ("ElevationSettings", new ComSettingsNode(("Precision", new ComSettingValue(s.ElevationPrecision)))),
+                    ("DistanceSettings", new ComSettingsNode(("Precision", new ComSettingValue(s.DistancePrecision)), ("Unit", new ComSettingValue(unit)))),
+                    ("GradeSlopeSettings", new ComSettingsNode(("Precision", new ComSettingValue(s.SlopePrecision)))))));
+            }
+            set => throw new InvalidOperationException("read-only");
+        }
         public object DrawingSettings { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        /// <summary>The precision saved in the drawing (CivilDrawingSettings), 2 when the drawing has none.</summary>
-        internal static int ElevationPrecision(Database db) => db.AllObjects.OfType<CivilDrawingSettings>().Where(o => !o.IsErased).Select(o => o.ElevationPrecision).DefaultIfEmpty(2).First();
     }
 
-    /// <summary>A settings group of the automation settings tree; its one child is read by late binding.</summary>
+    /// <summary>A group of the automation settings tree; callers reach its children by late binding.</summary>
     public sealed class ComSettingsNode
     {
-        private readonly string name; private readonly object child;
-        internal ComSettingsNode(string childName, object childValue) { name = childName; child = childValue; }
-        public object AmbientSettings => Child("AmbientSettings");
-        public object ElevationSettings => Child("ElevationSettings");
-        public object Precision => Child("Precision");
-        private object Child(string n) => n == name ? child : throw new NotImplementedException(n);
+        private readonly System.Collections.Generic.Dictionary<string, object> children = new System.Collections.Generic.Dictionary<string, object>();
+        internal ComSettingsNode(params (string name, object value)[] items) { foreach (var i in items) children[i.name] = i.value; }
+        public object AmbientSettings => Child(nameof(AmbientSettings));
+        public object ElevationSettings => Child(nameof(ElevationSettings));
+        public object DistanceSettings => Child(nameof(DistanceSettings));
+        public object GradeSlopeSettings => Child(nameof(GradeSlopeSettings));
+        public object Precision => Child(nameof(Precision));
+        public object Unit => Child(nameof(Unit));
+        private object Child(string n) => children.TryGetValue(n, out var v) ? v : throw new NotImplementedException(n);
     }
 
     public sealed class ComSettingValue
     {
         internal ComSettingValue(object value) { Value = value; }
         public object Value { get; }
-    }
-
-    /// <summary>Stand-in only: the civil drawing settings saved with a drawing (a hand-made drawing may give one).</summary>
-    public partial class CivilDrawingSettings : DBObject
-    {
-        public int ElevationPrecision { get; set; } = 2;
     }
 
     /// <summary>The automation utility's plane geometry: angles from the X axis and polar points.</summary>

@@ -117,6 +117,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
             if (IsErased == erasing) return;
             IsErased = erasing;
             Database?.NoteErased(this, erasing);
+            // an entity's sub-entities (a block reference's attributes, a polyline's vertices) go with it
+            if (this is Entity && Database != null) foreach (var sub in Database.AllObjects.OfType<Entity>().Where(o => o.OwnerId == ObjectId)) sub.Erase(erasing);
         }
 
         /// <summary>All extended data; setting it replaces the data of each application the buffer names.</summary>

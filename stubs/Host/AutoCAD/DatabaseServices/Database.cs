@@ -100,11 +100,16 @@ namespace Autodesk.AutoCAD.DatabaseServices
             o.ObjectId = ObjectId.Null;
         }
 
+        /// <summary>Swaps the handles of two objects; each keeps the objects it owns.</summary>
         internal void SwapIds(DBObject a, DBObject b)
         {
             long ha = a.ObjectId.handle, hb = b.ObjectId.handle;
+            var ownedByA = objects.Values.Where(o => o.OwnerId.handle == ha && o.OwnerId.db == this).ToList();
+            var ownedByB = objects.Values.Where(o => o.OwnerId.handle == hb && o.OwnerId.db == this).ToList();
             objects[ha] = b; objects[hb] = a;
             a.ObjectId = new ObjectId(this, hb); b.ObjectId = new ObjectId(this, ha);
+            foreach (var o in ownedByA) o.OwnerId = a.ObjectId;
+            foreach (var o in ownedByB) o.OwnerId = b.ObjectId;
         }
 
         internal void NoteErased(DBObject o, bool erased)

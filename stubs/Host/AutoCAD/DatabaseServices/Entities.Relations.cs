@@ -1,4 +1,4 @@
-// Host stand-in: the COM automation faces of drawing entities (AcadEntity, AcadBlockReference,
+// Host stand-in: the COM automation faces of drawing entities (AcadEntity, AcadLine, AcadBlockReference,
 // AcadAttributeReference, AcadText), served by the managed objects themselves. A change made through
 // automation opens the object for write and closes it, so the database reports it as the host does.
 using System;
@@ -33,6 +33,13 @@ namespace Autodesk.AutoCAD.DatabaseServices
         void AcadEntity.GetBoundingBox(object boxmodelSize, object modelBox2) => throw new NotImplementedException();
         void AcadEntity.GetXData(string arg0, object modelSize, object xData) => throw new NotImplementedException();
         void AcadEntity.SetXData(short[] xcode3, object xdata3) => throw new NotImplementedException();
+    }
+
+    public partial class Line : AcadLine
+    {
+        double AcadLine.StartPoint(int i) => ComPoint(StartPoint)[i];
+        double AcadLine.EndPoint(int i) => ComPoint(EndPoint)[i];
+        void AcadLine.Delete() => Erase();
     }
 
     public partial class BlockReference : AcadBlockReference

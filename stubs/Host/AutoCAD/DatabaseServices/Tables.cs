@@ -139,9 +139,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Entries[key] = id;
             return id;
         }
+        /// <summary>Removes an entry, also one whose object is already erased.</summary>
         public ObjectId Remove(string key)
         {
-            var id = GetAt(key);
+            if (!Entries.TryGetValue(key, out var id)) throw new Autodesk.AutoCAD.Runtime.Exception(ErrorStatus.KeyNotFound, "no entry " + key);
             Entries.Remove(key);
             return id;
         }

@@ -12,7 +12,8 @@ namespace Autodesk.Civil.ApplicationServices
         public object GetSurfaceIds() { throw new NotImplementedException(); }
         public Autodesk.Civil.DatabaseServices.PointGroupCollection PointGroups { get; set; }
         public Autodesk.Civil.DatabaseServices.UDPClassificationCollection PointUDPClassifications { get; set; }
-        public object Settings { get; set; }
+        /// <summary>The drawing's civil settings (a SettingsRoot; callers reach its members by late binding).</summary>
+        public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Database);
         public object Styles() { throw new NotImplementedException(); }
         public System.Collections.IEnumerable GetSiteIds { get; set; }
         public System.Collections.IEnumerable PointUDPs { get; set; }
