@@ -312,6 +312,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         protected override IEnumerable<Point3d> Points() { yield return Position; }
     }
 
+    [RXName("AcDbPoint", "POINT")]
     public partial class DBPoint : Entity
     {
         public DBPoint() { }
@@ -325,6 +326,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum TextVerticalMode { TextBase = 0, TextBottom = 1, TextVerticalMid = 2, TextTop = 3 }
     public enum AttachmentPoint { TopLeft = 1, TopCenter = 2, TopRight = 3, MiddleLeft = 4, MiddleCenter = 5, MiddleRight = 6, BottomLeft = 7, BottomCenter = 8, BottomRight = 9, BaseLeft = 10, BaseCenter = 11, BaseRight = 12, BaseAlign = 13, BottomAlign = 14, MiddleAlign = 15, TopAlign = 16, BaseFit = 17, BottomFit = 18, MiddleFit = 19, TopFit = 20, BaseMid = 21, BottomMid = 22, MiddleMid = 23, TopMid = 24 }
 
+    [RXName("AcDbText", "TEXT")]
     public partial class DBText : Entity
     {
         public string TextString { get; set; } = "";
@@ -342,6 +344,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             public object Annotative { get; set; }
     }
 
+    [RXName("AcDbMText", "MTEXT")]
     public partial class MText : Entity
     {
         public string Contents { get; set; } = "";
@@ -361,6 +364,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>An insert of a block definition; its attributes are AttributeReference objects it owns.</summary>
+    [RXName("AcDbBlockReference", "INSERT")]
     public partial class BlockReference : Entity
     {
         public BlockReference() { }
@@ -397,6 +401,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
+    [RXName("AcDbAttributeDefinition", "ATTDEF")]
     public partial class AttributeDefinition : DBText
     {
         public string Tag { get; set; } = "";
@@ -405,6 +410,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public bool Invisible { get; set; }
     }
 
+    [RXName("AcDbAttribute", "ATTRIB")]
     public partial class AttributeReference : DBText
     {
         public string Tag { get; set; } = "";

@@ -1,20 +1,24 @@
-// Host stand-in: Autodesk.Civil.ApplicationServices.CivilDocument, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.ApplicationServices.CivilDocument, part of the civil add-on: the civil objects of
+// a drawing, found in its database.
 using System;
+using System.Linq;
+using Autodesk.Civil.DatabaseServices;
 
 namespace Autodesk.Civil.ApplicationServices
 {
     public partial class CivilDocument
     {
-        public Autodesk.Civil.DatabaseServices.CogoPointCollection CogoPoints { get; set; }
+        public CogoPointCollection CogoPoints => new CogoPointCollection(Database);
         public object GetAlignmentIds() { throw new NotImplementedException(); }
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetPipeNetworkIds() { throw new NotImplementedException(); }
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetSitelessAlignmentIds() { throw new NotImplementedException(); }
         public object GetSurfaceIds() { throw new NotImplementedException(); }
-        public Autodesk.Civil.DatabaseServices.PointGroupCollection PointGroups { get; set; }
-        public Autodesk.Civil.DatabaseServices.UDPClassificationCollection PointUDPClassifications { get; set; }
-        public object Settings { get; set; }
+        public PointGroupCollection PointGroups => new PointGroupCollection(Database);
+        public UDPClassificationCollection PointUDPClassifications => new UDPClassificationCollection(Database, "Point");
+        /// <summary>The user-defined property definitions of points, of every classification.</summary>
+        public System.Collections.Generic.IEnumerable<UDP> PointUDPs => UDPClassification.Of(Database, "Point").SelectMany(c => c.UDPs).ToList();
+        public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Database);
         public object Styles() { throw new NotImplementedException(); }
-        public System.Collections.IEnumerable GetSiteIds { get; set; }
-        public System.Collections.IEnumerable PointUDPs { get; set; }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSiteIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Site>().Select(s => s.ObjectId).ToArray());
     }
 }

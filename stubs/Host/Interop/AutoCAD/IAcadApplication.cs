@@ -1,11 +1,12 @@
-// Host stand-in: Autodesk.AutoCAD.Interop.IAcadApplication, part of the CAD host's COM automation.
+// Host stand-in: Autodesk.AutoCAD.Interop.IAcadApplication, part of the CAD host's COM automation; served by
+// StandIn.ComApplication.
 using System;
 
 namespace Autodesk.AutoCAD.Interop
 {
     public partial interface IAcadApplication
     {
-        Autodesk.AECC.Interop.UiLand.IAeccApplication GetInterfaceObject(string m_sAeccAppProgId);
-        string Version { get; set; }
+        Autodesk.AECC.Interop.UiLand.IAeccApplication GetInterfaceObject(string progId);
+        string Version { get; }
     }
 }

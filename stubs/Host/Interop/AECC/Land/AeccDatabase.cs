@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccDatabase, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccDatabase, part of the civil add-on's COM automation; served by
+// StandIn.ComDatabase.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -9,10 +10,10 @@ namespace Autodesk.AECC.Interop.Land
         Autodesk.AECC.Interop.Land.AeccProfileStyles LandProfileStyles { get; set; }
         object Layers();
         object ModelSpace { get; set; }
-        System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Land.AeccPointGroup> PointGroups { get; set; }
-        System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Land.AeccLabelStyle> PointLabelStyles { get; set; }
-        object Points { get; set; }
-        object Settings { get; set; }
+        Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; }
+        Autodesk.AECC.Interop.Land.AeccLabelStyles PointLabelStyles { get; }
+        Autodesk.AECC.Interop.Land.AeccPoints Points { get; }
+        object Settings { get; }
         object Surfaces { get; set; }
         Autodesk.AECC.Interop.Land.AeccSurfaceStyle SurfaceStyles(int i = default);
     }

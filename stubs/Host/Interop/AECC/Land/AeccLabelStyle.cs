@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccLabelStyle, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccLabelStyle, part of the civil add-on's COM automation; point
+// label styles are served by Autodesk.Civil.DatabaseServices.Styles.PointLabelStyle.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -6,8 +7,8 @@ namespace Autodesk.AECC.Interop.Land
     public partial interface AeccLabelStyle
     {
         void Delete();
+        string Name { get; set; }
         object LabelProperties { get; set; }
-        string Name();
         object TextComponents { get; set; }
     }
 }

@@ -1,11 +1,12 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccLabelStyles, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccLabelStyles, part of the civil add-on's COM automation; the point label styles of a drawing are StandIn.ComLabelStyles.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccLabelStyles : System.Collections.IEnumerable
     {
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccLabelStyle this[int i] { get; }
+        Autodesk.AECC.Interop.Land.AeccLabelStyle Add(string name);
+        int Count { get; }
+        Autodesk.AECC.Interop.Land.AeccLabelStyle this[object index] { get; }
     }
 }

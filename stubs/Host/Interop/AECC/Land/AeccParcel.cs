@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccParcel, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccParcel, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.Parcel.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -9,9 +10,9 @@ namespace Autodesk.AECC.Interop.Land
         void GetBoundingBox(object bdPT1, object bdPt2);
         object GetUserDefinedPropertyValue(object name);
         string Name { get; set; }
-        string ObjectID { get; set; }
-        object ParcelLoops { get; set; }
-        Autodesk.AECC.Interop.Land.AeccParcelStatistics Statistics { get; set; }
-        string StyleName { get; set; }
+        string ObjectID { get; }
+        object ParcelLoops { get; }
+        Autodesk.AECC.Interop.Land.AeccParcelStatistics Statistics { get; }
+        string StyleName { get; }
     }
 }

@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccPoint, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccPoint, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.CogoPoint.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -8,18 +9,18 @@ namespace Autodesk.AECC.Interop.Land
         void Delete();
         double Easting { get; set; }
         double Elevation { get; set; }
-        string FullDescription { get; set; }
-        string Handle { get; set; }
+        string FullDescription { get; }
+        string Handle { get; }
         string LabelStyle { get; set; }
         string Layer { get; set; }
-        double Location(int arg0);
+        double Location(int index);
         string Name { get; set; }
         double Northing { get; set; }
-        double Number { get; set; }
+        int Number { get; set; }
         string RawDescription { get; set; }
         double Rotation { get; set; }
         string Style { get; set; }
+        string StyleName { get; }
         void Update();
-        string StyleName { get; set; }
     }
 }

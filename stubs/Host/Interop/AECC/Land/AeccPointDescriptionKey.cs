@@ -1,4 +1,4 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccPointDescriptionKey, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccPointDescriptionKey, part of the civil add-on's COM automation; served by Autodesk.Civil.DatabaseServices.PointDescriptionKey.
 using System;
 
 namespace Autodesk.AECC.Interop.Land

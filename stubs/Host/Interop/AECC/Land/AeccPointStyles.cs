@@ -1,11 +1,9 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccPointStyles, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccPointStyles, part of the civil add-on's COM automation; the point styles of a drawing (StandIn.ComPointStyles).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccPointStyles : System.Collections.IEnumerable
+    public partial interface AeccPointStyles : IAeccPointStyles
     {
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccPointStyle this[int i] { get; }
     }
 }

@@ -1,13 +1,15 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccPoints, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccPoints, part of the civil add-on's COM automation; the points of a drawing (StandIn.ComPoints).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccPoints
+    public partial interface AeccPoints : System.Collections.IEnumerable
     {
+        /// <summary>Adds a point at x, y (the z is not used) with the next free point number.</summary>
         Autodesk.AECC.Interop.Land.AeccPoint Add(double[] coord);
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccPoint Find(int ptNum);
-        Autodesk.AECC.Interop.Land.AeccPoint this[object i] { get; }
+        int Count { get; }
+        /// <summary>The point with a number; a missing number fails.</summary>
+        Autodesk.AECC.Interop.Land.AeccPoint Find(int number);
+        Autodesk.AECC.Interop.Land.AeccPoint this[object index] { get; }
     }
 }

@@ -1,13 +1,13 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccSites, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccSites, part of the civil add-on's COM automation: the sites of a
+// drawing (StandIn.ComSites).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccSites : System.Collections.IEnumerable
     {
-        void Add(string arg0);
-        double Count { get; set; }
-        object this[int i] { get; }
-        object Parcels { get; set; }
+        Autodesk.AECC.Interop.Land.AeccSite Add(string name);
+        int Count { get; }
+        Autodesk.AECC.Interop.Land.AeccSite this[object index] { get; }
     }
 }

@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.IAeccDatabase, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.IAeccDatabase, part of the civil add-on's COM automation; served by
+// StandIn.ComDatabase.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -9,12 +10,12 @@ namespace Autodesk.AECC.Interop.Land
         Autodesk.AECC.Interop.Land.AeccAlignmentStyles AlignmentStyles();
         Autodesk.AECC.Interop.Land.AeccParcelLabelStyles ParcelLabelStyles();
         Autodesk.AECC.Interop.Land.AeccParcelStyles ParcelStyles();
-        Autodesk.AECC.Interop.Land.AeccUserDefinedPropertyClassification ParcelUserDefinedPropertyClassifications(int j);
-        Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; set; }
-        Autodesk.AECC.Interop.Land.AeccLabelStyles PointLabelStyles { get; set; }
-        Autodesk.AECC.Interop.Land.AeccPoints Points { get; set; }
-        Autodesk.AECC.Interop.Land.AeccPointStyles PointStyles { get; set; }
-        Autodesk.AECC.Interop.Land.AeccSites Sites(int arg0);
+        Autodesk.AECC.Interop.Land.AeccUserDefinedPropertyClassifications ParcelUserDefinedPropertyClassifications { get; }
+        Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; }
+        Autodesk.AECC.Interop.Land.AeccLabelStyles PointLabelStyles { get; }
+        Autodesk.AECC.Interop.Land.AeccPoints Points { get; }
+        Autodesk.AECC.Interop.Land.AeccPointStyles PointStyles { get; }
+        Autodesk.AECC.Interop.Land.AeccSites Sites { get; }
         Autodesk.AECC.Interop.Land.AeccSurfaces Surfaces { get; set; }
         Autodesk.AECC.Interop.Land.AeccSurfaceStyles SurfaceStyles();
         object ModelSpace { get; set; }

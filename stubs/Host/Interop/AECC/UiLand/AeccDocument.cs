@@ -1,25 +1,12 @@
-// Host stand-in: Autodesk.AECC.Interop.UiLand.AeccDocument, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.UiLand.AeccDocument, part of the civil add-on's COM automation; served by
+// StandIn.ComDocument. Its collections are those of IAeccDocument.
 using System;
 
 namespace Autodesk.AECC.Interop.UiLand
 {
-    public partial interface AeccDocument
+    public partial interface AeccDocument : IAeccDocument
     {
-        object AlignmentLabelStyleSets(int arg0);
-        object AlignmentsSiteless { get; set; }
-        object GetVariable(string arg0);
-        Autodesk.AutoCAD.Interop.Common.AcadEntity ObjectIdToObject(object toInt64);
-        string Path { get; set; }
-        Autodesk.AECC.Interop.Land.IAeccPointDescriptionKeySets PointDescriptionKeySets { get; set; }
-        object PointGroups();
-        object PointLabelStyles(string pointStyleName = default);
-        Autodesk.AECC.Interop.Land.AeccPoints Points { get; set; }
-        object PointStyles { get; set; }
-        System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Land.AeccProfileViewStyle> ProfileViewStyles { get; set; }
-        object SelectionSets { get; set; }
-        object Settings { get; set; }
-        object Sites(object text);
-        object Surfaces(string text);
-        object SurfaceStyles { get; set; }
+        /// <summary>The civil add-on's database of the drawing (AeccDatabase).</summary>
+        object Database { get; }
     }
 }

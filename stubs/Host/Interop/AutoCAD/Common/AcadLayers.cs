@@ -6,7 +6,8 @@ namespace Autodesk.AutoCAD.Interop.Common
     public partial interface AcadLayers : System.Collections.IEnumerable
     {
         AcadLayer Add(string tSymbolLayer);
-        int Count { get; set; }
-        AcadLayer this[string tSymbolLayer] { get; }
+        int Count { get; }
+        /// <summary>The layer with a name; a missing one fails.</summary>
+        AcadLayer Item(object index);
     }
 }

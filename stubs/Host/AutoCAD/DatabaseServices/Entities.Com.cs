@@ -1,0 +1,120 @@
+// Host stand-in: the COM automation faces (Autodesk.AutoCAD.Interop.Common) of the drawing's objects: layers,
+// block definitions, points, text, block references and attributes are their own COM objects.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Linq;
+using Autodesk.AutoCAD.Geometry;
+using Autodesk.AutoCAD.Interop.Common;
+
+namespace Autodesk.AutoCAD.DatabaseServices
+{
+    public abstract partial class DBObject : AcadObject
+    {
+        void AcadObject.Delete() => Erase();
+        /// <summary>The run-time class name, e.g. "AcDbPoint".</summary>
+        object AcadObject.ObjectName { get => Runtime.RXClass.GetClass(GetType()).Name; set => throw new NotSupportedException("ObjectName is read-only"); }
+        void AcadObject.SetXData(short[] codes, object[] values) => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, values[i])).ToArray());
+        /// <summary>The COM object with a handle written in hex, or Nothing.</summary>
+        internal static object ByHandleText(Database db, string hex) =>
+            long.TryParse(hex, System.Globalization.NumberStyles.HexNumber, null, out var h) ? db.TryGetObjectId(h).Target : null;
+        internal static double[] Xyz(Point3d p) => new[] { p.X, p.Y, p.Z };
+    }
+
+    public partial class LayerTable : AcadLayers
+    {
+        private IEnumerable<LayerTableRecord> Layers => Database.OwnedBy(ObjectId).OfType<LayerTableRecord>();
+        int AcadLayers.Count => Layers.Count();
+        AcadLayer AcadLayers.Item(object index) => index is string name ? (AcadLayer)this[name].Target : Layers.ElementAt(Convert.ToInt32(index));
+        /// <summary>Adds a layer, or gives the one of that name.</summary>
+        AcadLayer AcadLayers.Add(string name) => Has(name) ? (AcadLayer)this[name].Target : (AcadLayer)Add(new LayerTableRecord { Name = name }).Target;
+        IEnumerator IEnumerable.GetEnumerator() => Layers.ToList().GetEnumerator();
+    }
+
+    public partial class LayerTableRecord : AcadLayer { }
+
+    public partial class BlockTable : AcadBlocks
+    {
+        IEnumerator IEnumerable.GetEnumerator() => Database.OwnedBy(ObjectId).OfType<BlockTableRecord>().ToList().GetEnumerator();
+    }
+
+    public partial class BlockTableRecord : AcadBlock, AcadModelSpace
+    {
+        private List<Entity> Entities => Database.OwnedBy(ObjectId).OfType<Entity>().ToList();
+        double AcadBlock.Count { get => Entities.Count; set => throw new NotSupportedException(); }
+        bool AcadBlock.IsXRef { get => IsFromExternalReference; set => throw new NotSupportedException(); }
+        object AcadBlock.this[int i] => Entities[i];
+        /// <summary>Inserts a block by name, or a drawing file (its model space becoming a block named after the file).</summary>
+        AcadBlockReference AcadModelSpace.InsertBlock(double[] at, string name, int xs, int ys, int zs, int rotation)
+        {
+            var bt = (BlockTable)Database.BlockTableId.Target;
+            var blockName = System.IO.Path.GetFileNameWithoutExtension(DrawingFile.Normalize(name));
+            ObjectId def = bt.Has(blockName) ? bt[blockName] : ObjectId.Null;
+            if (def.IsNull)
+            {
+                var path = DrawingFile.Normalize(name);
+                if (!System.IO.File.Exists(path)) throw new Runtime.Exception(Runtime.ErrorStatus.FileNotFound, "cannot find " + name);
+                var src = new Database(false, true);
+                src.ReadDwgFile(path, System.IO.FileShare.Read, true, null);
+                var btr = new BlockTableRecord { Name = blockName };
+                def = bt.Add(btr);
+                foreach (var e in src.OwnedBy(src.ModelSpaceId).OfType<Entity>())
+                {
+                    var copy = (Entity)Activator.CreateInstance(e.GetType(), true);
+                    DrawingFile.Restore(copy, DrawingFile.Snapshot(e));
+                    btr.AppendEntity(copy);
+                }
+            }
+            var r = new BlockReference(new Point3d(at[0], at[1], at.Length > 2 ? at[2] : 0), def) { ScaleFactors = new Scale3d(xs, ys, zs), Rotation = rotation };
+            AppendEntity(r);
+            return r;
+        }
+        AcadTable AcadModelSpace.AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4) => throw new NotImplementedException();
+        Acad3DPolyline AcadModelSpace.Add3DPoly(double[] pts) => throw new NotImplementedException();
+        AcadLWPolyline AcadModelSpace.AddLightWeightPolyline(object plpt) => throw new NotImplementedException();
+    }
+
+    public partial class DBPoint : AcadPoint
+    {
+        double AcadPoint.Coordinates(int i) => Xyz(Position)[i];
+    }
+
+    public partial class DBText : AcadText
+    {
+        string AcadText.Handle { get => Handle.ToString(); set => throw new NotSupportedException(); }
+        double AcadText.InsertionPoint(int i) => Xyz(Position)[i];
+        double AcadText.TextAlignmentPoint(int i) => Xyz(AlignmentPoint)[i];
+        void AcadText.Delete() => Erase();
+        void AcadText.Move(object from, double[] to) => TransformBy(Matrix3d.Displacement(new Point3d(to[0], to[1], to.Length > 2 ? to[2] : 0) - new Point3d((double[])from)));
+        bool AcadText.Alignment { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+    }
+
+    public partial class MText : AcadMText
+    {
+        double AcadMText.InsertionPoint(int i) => Xyz(Location)[i];
+        object AcadMText.TextString { get => Text; set => Contents = Convert.ToString(value); }
+        void AcadMText.Delete() => Erase();
+    }
+
+    public partial class BlockReference : AcadBlockReference
+    {
+        string AcadBlockReference.Handle { get => Handle.ToString(); set => throw new NotSupportedException(); }
+        string AcadBlockReference.Name { get => Name; set => throw new NotSupportedException(); }
+        double AcadBlockReference.InsertionPoint(int i) => Xyz(Position)[i];
+        /// <summary>The attribute references, in order.</summary>
+        object AcadBlockReference.GetAttributes() => AttributeCollection.Cast<ObjectId>().Select(a => (AcadAttributeReference)a.Target).ToArray();
+        void AcadBlockReference.Delete() => Erase();
+        void AcadBlockReference.Update() { }
+    }
+
+    public partial class AttributeReference : AcadAttributeReference
+    {
+        string AcadAttributeReference.TagString { get => Tag; set => Tag = value; }
+        double AcadAttributeReference.InsertionPoint(int i) => Xyz(Position)[i];
+    }
+
+    public partial class AttributeDefinition : AcadAttribute
+    {
+        string AcadAttribute.TagString { get => Tag; set => Tag = value; }
+    }
+}

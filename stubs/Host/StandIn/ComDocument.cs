@@ -1,0 +1,130 @@
+// Host stand-in: the COM automation application and documents of the CAD host and of its civil add-on (land
+// application, document and database). They serve the same in-memory model as the managed side: a document's
+// collections are lists of the drawing's objects, which are their own COM objects.
+using System;
+using System.Linq;
+using Autodesk.AECC.Interop.Land;
+using Autodesk.AECC.Interop.UiLand;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.AutoCAD.Interop;
+using Autodesk.AutoCAD.Interop.Common;
+using Autodesk.Civil.DatabaseServices;
+using AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application;
+
+namespace StandIn
+{
+    public partial class ComApplication : AcadApplication, IAcadApplication
+    {
+        public AcadDocument ActiveDocument
+        {
+            get => ComDocument.Of(AcApp.DocumentManager.MdiActiveDocument);
+            set => AcApp.DocumentManager.MdiActiveDocument = ((ComDocument)value).Document;
+        }
+        public string Version => AcApp.Version.ToString(2) + "s";
+        /// <summary>The land application of the civil add-on answers its ProgIDs ("AeccXUiLand.AeccApplication.n"); any other fails.</summary>
+        public object GetInterfaceObject(string progId)
+        {
+            if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
+            throw new System.Runtime.InteropServices.COMException("cannot create " + progId);
+        }
+        IAeccApplication IAcadApplication.GetInterfaceObject(string progId) => (IAeccApplication)GetInterfaceObject(progId);
+        void AcadApplication.ZoomWindow(object corner1, object corner2) => throw new NotImplementedException();
+    }
+
+    public sealed class ComAeccApplication : AeccApplication
+    {
+        public static ComAeccApplication Instance { get; } = new ComAeccApplication();
+        public IAcadApplication Application => ComApplication.Instance;
+        public AcadDocument ActiveDocument { get => ComApplication.Instance.ActiveDocument; set => ComApplication.Instance.ActiveDocument = value; }
+        public void Init(IAcadApplication app) { }
+    }
+
+    public partial class ComDocument : AcadDocument, IAcadDocument, AeccDocument
+    {
+        private Database Db => Document.Database;
+        public object ActiveLayer { get => Db.Clayer.Target; set => Db.Clayer = DBObject.FromAcadObject(value); }
+        public object Blocks => Db.BlockTableId.Target;
+        public object Database => ComDatabase.Of(Db);
+        public string FullName => System.IO.Path.GetFullPath(DrawingFile.Normalize(Document.Name));
+        public string Path => System.IO.Path.GetDirectoryName(FullName);
+        public string GetVariable(string name) => Convert.ToString(AcApp.GetSystemVariable(name), System.Globalization.CultureInfo.InvariantCulture);
+        public object HandleToObject(object handle) => DBObject.ByHandleText(Db, Convert.ToString(handle)) ?? throw new ArgumentException("no object has handle " + handle);
+        public AcadLayers Layers => (AcadLayers)Db.LayerTableId.Target;
+        public AcadModelSpace ModelSpace => (AcadModelSpace)Db.ModelSpaceId.Target;
+        /// <summary>The object with an old-style id (which is its handle).</summary>
+        public object ObjectIdToObject(object id) => Db.TryGetObjectId(Convert.ToInt64(id)).Target ?? throw new ArgumentException("no object has id " + id);
+        public object ObjectIdToObject(long id) => ObjectIdToObject((object)id);
+        public AeccPointGroups PointGroups => new ComPointGroups(Db);
+        public AeccPoints Points => new ComPoints(Db);
+        public AeccPointStyles PointStyles => new ComPointStyles(Db);
+        public AeccLabelStyles PointLabelStyles => new ComLabelStyles(Db);
+        public AeccPointDescriptionKeySets PointDescriptionKeySets => new ComKeySets(Db);
+        public AeccSites Sites => new ComSites(Db);
+        public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Db);
+        AeccSettingsRoot IAeccDocument.Settings => new Autodesk.Civil.Settings.SettingsRoot(Db);
+        object IAeccDocument.GetVariable(string name) => AcApp.GetSystemVariable(name);
+        /// <summary>The drawing's objects that are COM surfaces.</summary>
+        public AeccSurfaces Surfaces => new ComSurfaces(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccSurface>());
+        /// <summary>The drawing's objects that are COM alignments.</summary>
+        public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccAlignment>());
+
+        bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        object AcadDocument.SelectionSets(string arg0) => throw new NotImplementedException();
+        object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        object AcadDocument.Utility { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
+        AcadSelectionSets IAeccDocument.SelectionSets => throw new NotImplementedException();
+        AeccSurfaceStyles IAeccDocument.SurfaceStyles => throw new NotImplementedException();
+        AeccProfileViewStyles IAeccDocument.ProfileViewStyles => throw new NotImplementedException();
+        AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => throw new NotImplementedException();
+    }
+
+    /// <summary>The civil add-on's database of a drawing: the same collections as its document.</summary>
+    public sealed class ComDatabase : AeccDatabase, IAeccDatabase
+    {
+        private readonly Database db;
+        private ComDatabase(Database database) { db = database; }
+        public static ComDatabase Of(Database db) => new ComDatabase(db);
+        public AeccPointGroups PointGroups => new ComPointGroups(db);
+        public AeccLabelStyles PointLabelStyles => new ComLabelStyles(db);
+        public AeccPoints Points => new ComPoints(db);
+        public AeccPointStyles PointStyles => new ComPointStyles(db);
+        public AeccSites Sites => new ComSites(db);
+        public object Settings => new Autodesk.Civil.Settings.SettingsRoot(db);
+        public AeccUserDefinedPropertyClassifications ParcelUserDefinedPropertyClassifications => new ComUDPClassifications(UDPClassification.Of(db, "Parcel"));
+        AeccSurfaces IAeccDatabase.Surfaces { get => new ComSurfaces(db.AllObjects.Where(o => !o.IsErased).OfType<AeccSurface>()); set => throw new NotSupportedException(); }
+        object AeccDatabase.Surfaces { get => ((IAeccDatabase)this).Surfaces; set => throw new NotSupportedException(); }
+
+        AeccFeatureLineStyle AeccDatabase.FeatureLineStyles(object value) => throw new NotImplementedException();
+        AeccProfileStyles AeccDatabase.LandProfileStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        object AeccDatabase.Layers() => throw new NotImplementedException();
+        public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        AeccSurfaceStyle AeccDatabase.SurfaceStyles(int i) => throw new NotImplementedException();
+        AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
+        AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
+        AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
+        AeccSurfaceStyles IAeccDatabase.SurfaceStyles() => throw new NotImplementedException();
+    }
+
+    /// <summary>The surfaces of a drawing, by position or name.</summary>
+    public sealed class ComSurfaces : ComList<AeccSurface>, AeccSurfaces
+    {
+        public ComSurfaces(System.Collections.Generic.IEnumerable<AeccSurface> l) : base(l, s => s.Name) { }
+        double AeccSurfaces.Count { get => Count; set => throw new NotSupportedException(); }
+        object AeccSurfaces.this[object i] => Find(i);
+        AeccTinSurface AeccSurfaces.AddTinSurface(AeccTinCreationData tinData) => throw new NotImplementedException();
+        AeccSurface AeccSurfaces.AddTinVolumeSurface(AeccTinVolumeCreationData data) => throw new NotImplementedException();
+        void AeccSurfaces.Remove(string text) => throw new NotImplementedException();
+    }
+
+    /// <summary>The alignments of a drawing, by position or name.</summary>
+    public sealed class ComAlignments : ComList<AeccAlignment>, AeccAlignmentsSiteless, AeccAlignments
+    {
+        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l) : base(l, a => a.Name) { }
+        public double Count { get => base.Count; set => throw new NotSupportedException(); }
+        public AeccAlignment this[object i] => Find(i);
+        AeccAlignment AeccAlignmentsSiteless.Add(string name, string layer, string style, string labelStyle) => throw new NotImplementedException();
+    }
+}
