@@ -58,12 +58,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
     public partial class AttributeReference : AcadAttributeReference
     {
-        string AcadAttributeReference.TagString { get => Tag; set => ComWrite(() => Tag = value); }
         string AcadAttributeReference.TextString { get => TextString; set => ComWrite(() => TextString = value); }
-        double AcadAttributeReference.InsertionPoint(int i) => ComPoint(Position)[i];
     }
 
-    [RXName("AcDbText", "TEXT")]
     public partial class DBText : AcadText
     {
         string AcadText.Handle { get => Handle.ToString(); set => throw new InvalidOperationException("Handle is read-only"); }

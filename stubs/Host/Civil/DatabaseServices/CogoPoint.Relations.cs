@@ -1,8 +1,6 @@
-// Host stand-in: the COM automation face (AeccPoint) of Autodesk.Civil.DatabaseServices.CogoPoint, as the
-// relationship code reads and writes points: position, elevation, raw description and number.
-using System;
+// Host stand-in: Autodesk.Civil.DatabaseServices.CogoPoint's COM automation face as the relationship code writes
+// it: a change of position or elevation through automation is reported to the database as the host does.
 using Autodesk.AECC.Interop.Land;
-using Autodesk.AutoCAD.Runtime;
 
 namespace Autodesk.AECC.Interop.Land
 {
@@ -13,24 +11,10 @@ namespace Autodesk.AECC.Interop.Land
 
 namespace Autodesk.Civil.DatabaseServices
 {
-    [RXName("AeccDbCogoPoint", "AECC_COGO_POINT")]
-    public partial class CogoPoint : AeccPoint
+    public partial class CogoPoint
     {
         double AeccPoint.Easting { get => Easting; set => ComWrite(() => Easting = value); }
         double AeccPoint.Northing { get => Northing; set => ComWrite(() => Northing = value); }
         double AeccPoint.Elevation { get => Elevation; set => ComWrite(() => Elevation = value); }
-        string AeccPoint.RawDescription { get => RawDescription ?? ""; set => ComWrite(() => RawDescription = value); }
-        double AeccPoint.Number { get => Convert.ToDouble(PointNumber ?? 0); set => throw new InvalidOperationException("a point keeps its number"); }
-        string AeccPoint.Handle { get => Handle.ToString(); set => throw new InvalidOperationException("Handle is read-only"); }
-        string AeccPoint.Layer { get => Layer; set => ComWrite(() => Layer = value); }
-        void AeccPoint.Delete() => Erase();
-        void AeccPoint.Update() { }
-        string AeccPoint.FullDescription { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        string AeccPoint.LabelStyle { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        double AeccPoint.Location(int arg0) => throw new NotImplementedException();
-        string AeccPoint.Name { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        double AeccPoint.Rotation { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        string AeccPoint.Style { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        string AeccPoint.StyleName { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
     }
 }

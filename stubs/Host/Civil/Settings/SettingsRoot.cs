@@ -1,41 +1,35 @@
-// Host stand-in: Autodesk.Civil.Settings.SettingsRoot and SettingsUnitZone, part of the civil add-on: the
-// drawing's civil settings, read from the settings object saved with the drawing (CivilDrawingSettings).
-using System.Linq;
+// Host stand-in: Autodesk.Civil.Settings, the settings the relationship and labelling code reads: the drawing's
+// units and scale (SettingsUnitZone) and the ambient precisions, reached through automation as
+// Settings.GeneralSettings.AmbientSettings.{Elevation,Distance,GradeSlope}Settings.{Precision,Unit}.Value.
 using Autodesk.AutoCAD.DatabaseServices;
+using StandIn;
 
 namespace Autodesk.Civil.Settings
 {
-    /// <summary>Stand-in only: the civil settings saved with a drawing; a drawing without one has these defaults.</summary>
-    public partial class CivilDrawingSettings : DBObject
+    public partial class SettingsUnitZone
     {
         public DrawingUnitType DrawingUnits { get; set; } = DrawingUnitType.Meters;
         public double DrawingScale { get; set; } = 1;
+    }
+
+    /// <summary>Stand-in only: the drawing's ambient precisions (the number of decimals shown).</summary>
+    public partial class SettingsAmbient : DBObject
+    {
         public int ElevationPrecision { get; set; } = 2;
         public int DistancePrecision { get; set; } = 2;
         public int SlopePrecision { get; set; } = 2;
-        internal static CivilDrawingSettings Of(Database db) => db?.AllObjects.OfType<CivilDrawingSettings>().FirstOrDefault(o => !o.IsErased) ?? new CivilDrawingSettings();
     }
 
     public partial class SettingsRoot
     {
-        private readonly Database db;
-        internal SettingsRoot(Database database) { db = database; }
-        public SettingsDrawing DrawingSettings => new SettingsDrawing(db);
-    }
-
-    public partial class SettingsDrawing
-    {
-        private readonly Database db;
-        public SettingsDrawing() { }
-        internal SettingsDrawing(Database database) { db = database; }
-        public SettingsUnitZone UnitZoneSettings => new SettingsUnitZone(db);
-    }
-
-    public partial class SettingsUnitZone
-    {
-        private readonly Database db;
-        internal SettingsUnitZone(Database database) { db = database; }
-        public DrawingUnitType DrawingUnits => CivilDrawingSettings.Of(db).DrawingUnits;
-        public double DrawingScale => CivilDrawingSettings.Of(db).DrawingScale;
+        private object AmbientTree()
+        {
+            var a = CivilData.Of<SettingsAmbient>(db);
+            var unit = CivilData.Of<SettingsUnitZone>(db).DrawingUnits == DrawingUnitType.Feet ? Autodesk.AECC.Interop.Land.AeccCoordinateUnitType.aeccCoordinateUnitFoot : Autodesk.AECC.Interop.Land.AeccCoordinateUnitType.aeccCoordinateUnitMeter;
+            return new ComSettingsNode(("AmbientSettings", new ComSettingsNode(
+                ("ElevationSettings", new ComSettingsNode(("Precision", new ComSettingValue(a.ElevationPrecision)))),
+                ("DistanceSettings", new ComSettingsNode(("Precision", new ComSettingValue(a.DistancePrecision)), ("Unit", new ComSettingValue(unit)))),
+                ("GradeSlopeSettings", new ComSettingsNode(("Precision", new ComSettingValue(a.SlopePrecision)))))));
+        }
     }
 }
