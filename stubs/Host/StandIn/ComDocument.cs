@@ -65,8 +65,8 @@ namespace StandIn
         object IAeccDocument.GetVariable(string name) => AcApp.GetSystemVariable(name);
         /// <summary>The drawing's objects that are COM surfaces.</summary>
         public AeccSurfaces Surfaces => new ComSurfaces(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccSurface>());
-        /// <summary>The drawing's objects that are COM alignments.</summary>
-        public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccAlignment>());
+        /// <summary>The drawing's alignments that belong to no site.</summary>
+        public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.Live<Alignment>().Where(a => a.SiteId.IsNull), Db);
 
         bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
@@ -76,8 +76,8 @@ namespace StandIn
         void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
         AcadSelectionSets IAeccDocument.SelectionSets => throw new NotImplementedException();
         AeccSurfaceStyles IAeccDocument.SurfaceStyles => throw new NotImplementedException();
-        AeccProfileViewStyles IAeccDocument.ProfileViewStyles => throw new NotImplementedException();
-        AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => throw new NotImplementedException();
+        AeccProfileViewStyles IAeccDocument.ProfileViewStyles => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileViewStyle>(Db);
+        AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.AlignmentLabelSetStyle>(Db);
     }
 
     /// <summary>The civil add-on's database of a drawing: the same collections as its document.</summary>
@@ -97,7 +97,7 @@ namespace StandIn
         object AeccDatabase.Surfaces { get => ((IAeccDatabase)this).Surfaces; set => throw new NotSupportedException(); }
 
         AeccFeatureLineStyle AeccDatabase.FeatureLineStyles(object value) => throw new NotImplementedException();
-        AeccProfileStyles AeccDatabase.LandProfileStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
         object AeccDatabase.Layers() => throw new NotImplementedException();
         public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AeccSurfaceStyle AeccDatabase.SurfaceStyles(int i) => throw new NotImplementedException();
@@ -122,9 +122,10 @@ namespace StandIn
     /// <summary>The alignments of a drawing, by position or name.</summary>
     public sealed class ComAlignments : ComList<AeccAlignment>, AeccAlignmentsSiteless, AeccAlignments
     {
-        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l) : base(l, a => a.Name) { }
+        private readonly Database db;
+        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l, Database database = null) : base(l, a => a.Name) { db = database; }
         public double Count { get => base.Count; set => throw new NotSupportedException(); }
         public AeccAlignment this[object i] => Find(i);
-        AeccAlignment AeccAlignmentsSiteless.Add(string name, string layer, string style, string labelStyle) => throw new NotImplementedException();
+        AeccAlignment AeccAlignmentsSiteless.Add(string name, string layer, string style, string labelStyleSet) => Alignment.Add(db, ObjectId.Null, name, layer, style, labelStyleSet);
     }
 }

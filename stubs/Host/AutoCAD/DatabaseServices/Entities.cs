@@ -241,7 +241,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Elevation = m.Transform(new Point3d(0, 0, Elevation)).Z;
         }
             public void ConvertFrom(Autodesk.AutoCAD.DatabaseServices.Polyline2d ply2D, bool arg1) { throw new NotImplementedException(); }
-        public Autodesk.AutoCAD.DatabaseServices.DBObjectCollection GetOffsetCurves(double q_offsetValue) { throw new NotImplementedException(); }
         public void IntersectWith(Autodesk.AutoCAD.DatabaseServices.Line line, object onBothOperands, Autodesk.AutoCAD.Geometry.Point3dCollection point3dLst, System.IntPtr zero, System.IntPtr zero4) { throw new NotImplementedException(); }
     }
 

@@ -12,8 +12,8 @@ namespace Autodesk.Civil.DatabaseServices
         public ObjectIdCollection GetParcelIds() => new ObjectIdCollection(Parcels().Select(p => p.ObjectId).ToArray());
         internal Parcel[] Parcels() => Database.Live<Parcel>().Where(p => p.SiteId == ObjectId).ToArray();
         object Autodesk.AECC.Interop.Land.AeccSite.Parcels => new StandIn.ComParcels(Parcels());
-        object Autodesk.AECC.Interop.Land.AeccSite.Alignments => throw new NotImplementedException();
+        object Autodesk.AECC.Interop.Land.AeccSite.Alignments => new StandIn.ComAlignments(Database.Live<Alignment>().Where(a => a.SiteId == ObjectId), Database);
         object Autodesk.AECC.Interop.Land.AeccSite.ParcelSegments => throw new NotImplementedException();
-        object Autodesk.AECC.Interop.Land.AeccSite.FeatureLines => throw new NotImplementedException();
+        object Autodesk.AECC.Interop.Land.AeccSite.FeatureLines => new StandIn.ComFeatureLines(this);
     }
 }

@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccAlignmentStyle, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccAlignmentStyle, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.Styles.AlignmentStyle.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -6,6 +7,6 @@ namespace Autodesk.AECC.Interop.Land
     public partial interface AeccAlignmentStyle
     {
         void Delete();
-        object Name { get; set; }
+        string Name { get; set; }
     }
 }

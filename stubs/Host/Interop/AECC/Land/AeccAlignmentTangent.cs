@@ -1,15 +1,20 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccAlignmentTangent, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccAlignmentTangent, part of the civil add-on's COM automation; served
+// by Autodesk.Civil.DatabaseServices.AlignmentLine.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccAlignmentTangent
     {
-        double EndEasting { get; set; }
-        double EndNorthing { get; set; }
-        int Id { get; set; }
-        double StartEasting { get; set; }
-        double StartingStation { get; set; }
-        double StartNorthing { get; set; }
+        int Id { get; }
+        double StartEasting { get; }
+        double StartNorthing { get; }
+        double EndEasting { get; }
+        double EndNorthing { get; }
+        double StartingStation { get; }
+        double Length { get; }
+        AeccAlignmentEntityType Type { get; }
+        int EntityBefore { get; }
+        int EntityAfter { get; }
     }
 }

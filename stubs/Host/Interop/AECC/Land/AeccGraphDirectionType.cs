@@ -5,6 +5,7 @@ namespace Autodesk.AECC.Interop.Land
 {
     public enum AeccGraphDirectionType
     {
-        aeccRightToLeft,
+        aeccLeftToRight = 0,
+        aeccRightToLeft = 1,
     }
 }

@@ -1,23 +1,26 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfile, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfile, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.Profile.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccProfile
     {
-        Autodesk.AECC.Interop.Land.AeccAlignment Alignment { get; set; }
+        Autodesk.AECC.Interop.Land.AeccAlignment Alignment { get; }
         void Delete();
-        object DisplayName { get; set; }
-        double ElevationAt(double dStation);
-        double EndingStation { get; set; }
-        object Entities { get; set; }
-        string Handle { get; set; }
+        object DisplayName { get; }
+        double ElevationAt(double station);
+        double EndingStation { get; }
+        /// <summary>The tangents and curves (Count, FirstEntity, LastEntity, EntityAtId).</summary>
+        object Entities { get; }
+        string Handle { get; }
         string Name { get; set; }
-        object PVIs { get; set; }
-        double StartingStation { get; set; }
+        /// <summary>The PVIs (an AeccProfilePVIs).</summary>
+        object PVIs { get; }
+        double StartingStation { get; }
         object Style { get; set; }
-        object StyleName { get; set; }
-        object Type { get; set; }
+        string StyleName { get; }
+        AeccProfileType Type { get; set; }
         void Update();
     }
 }

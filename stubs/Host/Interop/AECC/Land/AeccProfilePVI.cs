@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVI, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVI, part of the civil add-on's COM automation: a PVI of a
+// profile (StandIn.ComProfilePVI); its curve faces are AeccProfilePVICurveParabolic, -Circular and -Asymmetric.
 using System;
 
 namespace Autodesk.AECC.Interop.Land

@@ -1,15 +1,13 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurve, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurve, part of the civil add-on's COM automation: a PVI with a vertical
+// curve (StandIn.ComProfilePVI).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccProfilePVICurve
+    public partial interface AeccProfilePVICurve : AeccProfilePVI
     {
         double CurveLength { get; set; }
-        object Elevation { get; set; }
-        object GradeIn { get; set; }
-        object GradeOut { get; set; }
-        object Station { get; set; }
-        object VerticalCurveType { get; set; }
+        AeccProfileVerticalCurveType VerticalCurveType { get; }
+
     }
 }

@@ -1,17 +1,12 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurveAsymmetric, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurveAsymmetric, part of the civil add-on's COM automation: a PVI with a vertical
+// curve (StandIn.ComProfilePVI).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccProfilePVICurveAsymmetric
+    public partial interface AeccProfilePVICurveAsymmetric : AeccProfilePVICurve
     {
-        double CurveLength { get; set; }
-        object Elevation { get; set; }
-        object GradeIn { get; set; }
-        object GradeOut { get; set; }
-        object Station { get; set; }
-        object VerticalCurveType { get; set; }
-        object VerticalLength1 { get; set; }
-        object VerticalLength2 { get; set; }
+        double VerticalLength1 { get; set; }
+        double VerticalLength2 { get; set; }
     }
 }

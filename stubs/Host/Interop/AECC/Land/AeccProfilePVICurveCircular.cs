@@ -1,16 +1,11 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurveCircular, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurveCircular, part of the civil add-on's COM automation: a PVI with a vertical
+// curve (StandIn.ComProfilePVI).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccProfilePVICurveCircular
+    public partial interface AeccProfilePVICurveCircular : AeccProfilePVICurve
     {
-        double CurveLength { get; set; }
-        object Elevation { get; set; }
-        object GradeIn { get; set; }
-        object GradeOut { get; set; }
-        object Radius { get; set; }
-        object Station { get; set; }
-        object VerticalCurveType { get; set; }
+        double Radius { get; set; }
     }
 }

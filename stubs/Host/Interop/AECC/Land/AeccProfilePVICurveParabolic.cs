@@ -1,17 +1,12 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurveParabolic, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVICurveParabolic, part of the civil add-on's COM automation: a PVI with a vertical
+// curve (StandIn.ComProfilePVI).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccProfilePVICurveParabolic
+    public partial interface AeccProfilePVICurveParabolic : AeccProfilePVICurve
     {
-        double CurveLength { get; set; }
-        object Elevation { get; set; }
-        object GradeIn { get; set; }
-        object GradeOut { get; set; }
         double K { get; set; }
-        object Radius { get; set; }
-        object Station { get; set; }
-        object VerticalCurveType { get; set; }
+        double Radius { get; }
     }
 }

@@ -1,12 +1,10 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVIs, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfilePVIs, part of the civil add-on's COM automation: the PVIs of a
+// profile (StandIn.ComProfilePVIs).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccProfilePVIs
+    public partial interface AeccProfilePVIs : IAeccProfilePVIs
     {
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccProfilePVI this[int qLt_ii] { get; }
-        Autodesk.AECC.Interop.Land.AeccProfilePVI ItemAt(double station, double elevation);
     }
 }

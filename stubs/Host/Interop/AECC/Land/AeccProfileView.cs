@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfileView, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfileView, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.ProfileView.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -7,13 +8,14 @@ namespace Autodesk.AECC.Interop.Land
     {
         double ElevationMax { get; set; }
         double ElevationMin { get; set; }
-        void FindXYAtStationAndElevation(object stationStart, object elevationMin, double @out, double out2);
-        void GetBoundingBox(object minObj, object maxObj);
+        void FindXYAtStationAndElevation(double station, double elevation, ref double x, ref double y);
+        void GetBoundingBox(ref object minPoint, ref object maxPoint);
         string Name { get; set; }
-        object ObjectID { get; set; }
-        Autodesk.AECC.Interop.Land.AeccAlignment Parent { get; set; }
+        long ObjectID { get; }
+        Autodesk.AECC.Interop.Land.AeccAlignment Parent { get; }
         double StationStart { get; set; }
-        object Style { get; set; }
+        /// <summary>The view's style (GraphStyle.Direction).</summary>
+        object Style { get; }
         double VerticalScale { get; set; }
     }
 }

@@ -1,10 +1,11 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfileViews, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfileViews, part of the civil add-on's COM automation: the profile
+// views of an alignment (StandIn.ComProfileViews).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccProfileViews : System.Collections.IEnumerable
     {
-        object Count { get; set; }
+        int Count { get; }
     }
 }

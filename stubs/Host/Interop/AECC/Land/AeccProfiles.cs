@@ -1,11 +1,13 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfiles, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccProfiles, part of the civil add-on's COM automation: the profiles of
+// an alignment (StandIn.ComProfiles).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccProfiles : System.Collections.IEnumerable
     {
-        object Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccProfile this[int qLt_kk] { get; }
+        int Count { get; }
+        Autodesk.AECC.Interop.Land.AeccProfile this[int index] { get; }
+        Autodesk.AECC.Interop.Land.AeccProfile Add(string name, AeccProfileType type, object style);
     }
 }

@@ -1,16 +1,19 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.aeccProfileCurveCircular, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.aeccProfileCurveCircular, part of the civil add-on's COM automation; served by the
+// profile entities of Autodesk.Civil.DatabaseServices (ProfileEntity).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface aeccProfileCurveCircular
     {
-        double EndElevation { get; set; }
-        double EndStation { get; set; }
-        double PVIElevation { get; set; }
-        double PVIStation { get; set; }
-        object Radius { get; set; }
-        double StartElevation { get; set; }
-        double StartStation { get; set; }
+        double StartStation { get; }
+        double EndStation { get; }
+        double StartElevation { get; }
+        double EndElevation { get; }
+        double Length { get; }
+        AeccProfileEntityType Type { get; }
+        double PVIStation { get; }
+        double PVIElevation { get; }
+        double Radius { get; }
     }
 }

@@ -1,13 +1,17 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.aeccProfileTangent, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.aeccProfileTangent, part of the civil add-on's COM automation; served by the
+// profile entities of Autodesk.Civil.DatabaseServices (ProfileEntity).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface aeccProfileTangent
     {
-        double EndElevation { get; set; }
-        double EndStation { get; set; }
-        double StartElevation { get; set; }
-        double StartStation { get; set; }
+        double StartStation { get; }
+        double EndStation { get; }
+        double StartElevation { get; }
+        double EndElevation { get; }
+        double Length { get; }
+        AeccProfileEntityType Type { get; }
+
     }
 }
