@@ -21,10 +21,11 @@ namespace StandIn
             set => AcApp.DocumentManager.MdiActiveDocument = ((ComDocument)value).Document;
         }
         public string Version => AcApp.Version.ToString(2) + "s";
-        /// <summary>The land application of the civil add-on answers its ProgIDs ("AeccXUiLand.AeccApplication.n"); any other fails.</summary>
+        /// <summary>The land and roadway applications of the civil add-on answer their ProgIDs ("AeccXUiLand.AeccApplication.n", "AeccXUiRoadway.AeccRoadwayApplication.n"); any other fails.</summary>
         public object GetInterfaceObject(string progId)
         {
             if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
+            if (progId != null && progId.StartsWith("AeccXUiRoadway.AeccRoadwayApplication", StringComparison.OrdinalIgnoreCase)) return ComRoadwayApplication.Instance;
             throw new System.Runtime.InteropServices.COMException("cannot create " + progId);
         }
         IAeccApplication IAcadApplication.GetInterfaceObject(string progId) => (IAeccApplication)GetInterfaceObject(progId);

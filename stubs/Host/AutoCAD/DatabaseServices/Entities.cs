@@ -41,7 +41,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Highlight() { }
         public void Unhighlight() { }
         public void Draw() { }
-            public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) { throw new NotImplementedException(); }
+            public virtual void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) { throw new NotImplementedException(); }
         public object GetRXClass { get; set; }
     }
 

@@ -9,16 +9,17 @@ namespace Autodesk.Civil.ApplicationServices
     public partial class CivilDocument
     {
         public CogoPointCollection CogoPoints => new CogoPointCollection(Database);
-        public object GetAlignmentIds() { throw new NotImplementedException(); }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Select(a => a.ObjectId).ToArray());
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetPipeNetworkIds() { throw new NotImplementedException(); }
-        public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetSitelessAlignmentIds() { throw new NotImplementedException(); }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSitelessAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Where(a => a.SiteId.IsNull).Select(a => a.ObjectId).ToArray());
         public object GetSurfaceIds() { throw new NotImplementedException(); }
         public PointGroupCollection PointGroups => new PointGroupCollection(Database);
         public UDPClassificationCollection PointUDPClassifications => new UDPClassificationCollection(Database, "Point");
         /// <summary>The user-defined property definitions of points, of every classification.</summary>
         public System.Collections.Generic.IEnumerable<UDP> PointUDPs => UDPClassification.Of(Database, "Point").SelectMany(c => c.UDPs).ToList();
         public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Database);
-        public object Styles() { throw new NotImplementedException(); }
+        /// <summary>The styles of the drawing.</summary>
+        public object Styles => new StylesRoot(Database);
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSiteIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Site>().Select(s => s.ObjectId).ToArray());
     }
 }

@@ -85,10 +85,10 @@ namespace StandIn
     using Autodesk.Civil.DatabaseServices.Styles;
 
     /// <summary>The feature lines of a site.</summary>
-    public sealed class ComFeatureLines : ComList<AeccLandFeatureLine>, AeccLandFeatureLines
+    public sealed class ComSiteFeatureLines : ComList<AeccLandFeatureLine>, AeccLandFeatureLines
     {
         private readonly Site site;
-        internal ComFeatureLines(Site s) : base(s.Database.Live<FeatureLine>().Where(f => f.SiteId == s.ObjectId), f => f.DisplayName) { site = s; }
+        internal ComSiteFeatureLines(Site s) : base(s.Database.Live<FeatureLine>().Where(f => f.SiteId == s.ObjectId), f => f.DisplayName) { site = s; }
         public new double Count => base.Count;
         public AeccLandFeatureLine this[int index] => Find(index);
         /// <summary>A feature line of a polyline's vertices (given by its old-style id), at its elevation, in this site.</summary>

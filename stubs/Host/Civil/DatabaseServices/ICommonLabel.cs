@@ -1,12 +1,12 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.ICommonLabel, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.ICommonLabel, part of the civil add-on: what every label has.
 using System;
 
 namespace Autodesk.Civil.DatabaseServices
 {
     public partial interface ICommonLabel
     {
-        object AnchorInfo { get; set; }
-        Autodesk.AutoCAD.DatabaseServices.ObjectId GetReferenceTextTarget(Autodesk.AutoCAD.DatabaseServices.ObjectId txt);
-        System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetTextComponentIds { get; set; }
+        AnchorInfo AnchorInfo { get; }
+        Autodesk.AutoCAD.DatabaseServices.ObjectId GetReferenceTextTarget(Autodesk.AutoCAD.DatabaseServices.ObjectId componentId);
+        Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetTextComponentIds();
     }
 }

@@ -1,12 +1,17 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.LabelGroup, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.LabelGroup, part of the civil add-on: a group of labels of one
+// kind (LabelType) along a feature; its labels are the LabelGroupSubEntity objects it owns, showing the group's style.
 using System;
+using System.Collections.Generic;
+using System.Linq;
+using Autodesk.AutoCAD.DatabaseServices;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbLabelGroup", "AECC_LABEL_GROUP")]
     public partial class LabelGroup : Entity
     {
-        public object FeatureId { get; set; }
-        public object LabelType { get; set; }
-        public System.Collections.IEnumerable SubEntities { get; set; }
+        public ObjectId FeatureId { get; set; }
+        public LabelType LabelType { get; set; }
+        public IEnumerable<LabelGroupSubEntity> SubEntities => IsNewObject ? new List<LabelGroupSubEntity>() : Database.OwnedBy(ObjectId).OfType<LabelGroupSubEntity>().ToList();
     }
 }

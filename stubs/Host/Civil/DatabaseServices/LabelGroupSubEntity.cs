@@ -1,10 +1,22 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.LabelGroupSubEntity, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.LabelGroupSubEntity, part of the civil add-on: one label of a label
+// group, anchored at AnchorLocation, showing the group's style; a reference component names its target per label
+// (ReferenceTargets, by component name).
 using System;
+using System.Collections.Generic;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.AutoCAD.Geometry;
+using Autodesk.Civil.DatabaseServices.Styles;
 
 namespace Autodesk.Civil.DatabaseServices
 {
-    public partial class LabelGroupSubEntity
+    [OwnedBy(typeof(LabelGroup))]
+    public partial class LabelGroupSubEntity : DBObject, ICommonLabel
     {
-        public object AnchorInfo { get; set; }
+        public Point3d AnchorLocation { get; set; }
+        public Dictionary<string, ObjectId> ReferenceTargets { get; set; } = new Dictionary<string, ObjectId>(StringComparer.OrdinalIgnoreCase);
+        public AnchorInfo AnchorInfo => new AnchorInfo(AnchorLocation);
+        private LabelGroup Group => (LabelGroup)OwnerId.Target;
+        public ObjectIdCollection GetTextComponentIds() => (Group.StyleId.Target as LabelStyle)?.GetComponentIds() ?? new ObjectIdCollection();
+        public ObjectId GetReferenceTextTarget(ObjectId componentId) => ReferenceTargets.TryGetValue(LabelText.NameOf(componentId), out var id) ? id : ObjectId.Null;
     }
 }

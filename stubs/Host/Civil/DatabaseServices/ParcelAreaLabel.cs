@@ -5,6 +5,5 @@ namespace Autodesk.Civil.DatabaseServices
 {
     public partial class ParcelAreaLabel : Label
     {
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId FeatureId { get; set; }
     }
 }

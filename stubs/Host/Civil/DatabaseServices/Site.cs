@@ -14,6 +14,6 @@ namespace Autodesk.Civil.DatabaseServices
         object Autodesk.AECC.Interop.Land.AeccSite.Parcels => new StandIn.ComParcels(Parcels());
         object Autodesk.AECC.Interop.Land.AeccSite.Alignments => new StandIn.ComAlignments(Database.Live<Alignment>().Where(a => a.SiteId == ObjectId), Database);
         object Autodesk.AECC.Interop.Land.AeccSite.ParcelSegments => throw new NotImplementedException();
-        object Autodesk.AECC.Interop.Land.AeccSite.FeatureLines => new StandIn.ComFeatureLines(this);
+        object Autodesk.AECC.Interop.Land.AeccSite.FeatureLines => new StandIn.ComSiteFeatureLines(this);
     }
 }

@@ -6,7 +6,5 @@ namespace Autodesk.Civil.DatabaseServices
     public partial class StationElevationLabel : Label
     {
         public static object Create(Autodesk.AutoCAD.DatabaseServices.ObjectId objectId, Autodesk.AutoCAD.DatabaseServices.ObjectId labelBVCStyleObjId, Autodesk.AutoCAD.DatabaseServices.ObjectId labelBVCMarkerStyleObjId, double sta, object eleLoc) { throw new NotImplementedException(); }
-        public object FeatureId { get; set; }
-        public object LabelLocation { get; set; }
     }
 }

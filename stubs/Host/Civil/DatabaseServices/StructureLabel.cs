@@ -5,7 +5,5 @@ namespace Autodesk.Civil.DatabaseServices
 {
     public partial class StructureLabel : Label
     {
-        public bool CanRotate { get; set; }
-        public double RotationAngle { get; set; }
     }
 }

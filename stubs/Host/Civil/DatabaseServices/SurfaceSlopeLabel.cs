@@ -6,17 +6,11 @@ namespace Autodesk.Civil.DatabaseServices
     public partial class SurfaceSlopeLabel : Label
     {
         public static Autodesk.AutoCAD.DatabaseServices.ObjectId Create(Autodesk.AutoCAD.DatabaseServices.ObjectId objectId, Autodesk.AutoCAD.Geometry.Point2d arg1, Autodesk.AutoCAD.Geometry.Point2d arg2 = default) { throw new NotImplementedException(); }
-        public object Dragged() { throw new NotImplementedException(); }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId FeatureId { get; set; }
         public object GetRXClass { get; set; }
-        public System.Collections.IEnumerable GetTextComponentIds() { throw new NotImplementedException(); }
-        public bool IsTextComponentOverriden(Autodesk.AutoCAD.DatabaseServices.ObjectId arg0) { throw new NotImplementedException(); }
-        public object LabelLocation { get; set; }
         public object Location { get; set; }
         public object Location2 { get; set; }
         public object Reversed { get; set; }
         public object SlopeLabelType { get; set; }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId StyleId { get; set; }
         public object StyleName { get; set; }
     }
 }

@@ -1,13 +1,10 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.Styles.LabelStyleTextComponent, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.Styles.LabelStyleTextComponent, part of the civil add-on: a text
+// component of a label style.
 using System;
 
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
-    public partial class LabelStyleTextComponent
+    public partial class LabelStyleTextComponent : LabelStyleComponent
     {
-        public object General { get; set; }
-        public string Name { get; set; }
-        public object ObjectId { get; set; }
-        public object Text { get; set; }
     }
 }

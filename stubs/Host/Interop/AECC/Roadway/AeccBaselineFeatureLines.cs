@@ -5,6 +5,6 @@ namespace Autodesk.AECC.Interop.Roadway
 {
     public partial interface AeccBaselineFeatureLines
     {
-        Autodesk.AECC.Interop.Roadway.AeccFeatureLinesCol FeatureLinesCol { get; set; }
+        Autodesk.AECC.Interop.Roadway.AeccFeatureLinesCol FeatureLinesCol { get; }
     }
 }

@@ -3,9 +3,9 @@ using System;
 
 namespace Autodesk.AECC.Interop.Roadway
 {
-    public partial interface AeccBaselines
+    public partial interface AeccBaselines : System.Collections.IEnumerable
     {
-        double Count { get; set; }
+        double Count { get; }
         Autodesk.AECC.Interop.Roadway.AeccBaseline this[int i] { get; }
     }
 }

@@ -1,11 +1,12 @@
-// Host stand-in: Autodesk.AECC.Interop.Roadway.AeccFeatureLine, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Roadway.AeccFeatureLine, part of the civil add-on's COM automation: a corridor
+// feature line.
 using System;
 
 namespace Autodesk.AECC.Interop.Roadway
 {
     public partial interface AeccFeatureLine
     {
-        string CodeName { get; set; }
-        Autodesk.AECC.Interop.Roadway.AeccFeatureLinePoints FeatureLinePoints { get; set; }
+        string CodeName { get; }
+        Autodesk.AECC.Interop.Roadway.AeccFeatureLinePoints FeatureLinePoints { get; }
     }
 }

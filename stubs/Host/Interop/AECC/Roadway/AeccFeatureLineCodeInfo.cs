@@ -5,6 +5,6 @@ namespace Autodesk.AECC.Interop.Roadway
 {
     public partial interface AeccFeatureLineCodeInfo
     {
-        object CodeName { get; set; }
+        object CodeName { get; }
     }
 }

@@ -5,7 +5,7 @@ namespace Autodesk.AECC.Interop.Roadway
 {
     public partial interface AeccFeatureLinePoint
     {
-        double Station { get; set; }
-        double[] XYZ();
+        double Station { get; }
+        double[] XYZ { get; }
     }
 }

@@ -3,9 +3,9 @@ using System;
 
 namespace Autodesk.AECC.Interop.Roadway
 {
-    public partial interface AeccFeatureLinePoints
+    public partial interface AeccFeatureLinePoints : System.Collections.IEnumerable
     {
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Roadway.AeccFeatureLinePoint this[int l] { get; }
+        double Count { get; }
+        Autodesk.AECC.Interop.Roadway.AeccFeatureLinePoint this[int i] { get; }
     }
 }

@@ -3,9 +3,9 @@ using System;
 
 namespace Autodesk.AECC.Interop.Roadway
 {
-    public partial interface AeccFeatureLinesCol
+    public partial interface AeccFeatureLinesCol : System.Collections.IEnumerable
     {
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Roadway.AeccFeatureLines this[int j] { get; }
+        double Count { get; }
+        Autodesk.AECC.Interop.Roadway.AeccFeatureLines this[int i] { get; }
     }
 }
