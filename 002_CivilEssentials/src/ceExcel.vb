@@ -494,7 +494,7 @@ Public Class ceExcel
     End Function
 
 
-    Public Sub ExcelMergeCells(rowStart As Integer, rowEnd As Integer, columnStart As Integer, columnEnd As Integer, borderType As ExcelMergeCellBorderType, cellHAlign As ExcelMergeCellHAlignment, cellVAlign As ExcelMergeCellVAlignment)
+    Public Sub ExcelMergeCells(rowStart As Integer, rowEnd As Integer, columnStart As Integer, columnEnd As Integer, borderType As ExcelMergeCellBorderType, cellHAlign As ExcelMergeCellHAlignment, Optional cellVAlign As ExcelMergeCellVAlignment = ExcelMergeCellVAlignment.None)
         Dim MergeRange As Excel.Range
         MergeRange = ExcelWorkSheet.Range(ExcelWorkSheet.Cells(rowStart, columnStart), ExcelWorkSheet.Cells(rowEnd, columnEnd))
 
@@ -511,7 +511,7 @@ Public Class ceExcel
 
     End Sub
 
-    Public Sub ExcelBorders(rowStart As Integer, rowEnd As Integer, columnStart As Integer, columnEnd As Integer, borderType As ExcelMergeCellBorderType, alignHType As ExcelMergeCellHAlignment, alignVType As ExcelMergeCellVAlignment)
+    Public Sub ExcelBorders(rowStart As Integer, rowEnd As Integer, columnStart As Integer, columnEnd As Integer, borderType As ExcelMergeCellBorderType, alignHType As ExcelMergeCellHAlignment, Optional alignVType As ExcelMergeCellVAlignment = ExcelMergeCellVAlignment.None)
         'This assumes the range has already been merged.
         Dim AlignRange As Excel.Range
         AlignRange = ExcelWorkSheet.Range(ExcelWorkSheet.Cells(rowStart, columnStart), ExcelWorkSheet.Cells(rowEnd, columnEnd))
@@ -545,7 +545,7 @@ Public Class ceExcel
         ExcelAlign(rangeToUse, alignHType, alignVType)
 
     End Sub
-    Public Sub ExcelBordersInterior(rowStart As Integer, rowEnd As Integer, columnStart As Integer, columnEnd As Integer, borderType As ExcelMergeCellBorderType, alignHType As ExcelMergeCellHAlignment, alignVType As ExcelMergeCellVAlignment)
+    Public Sub ExcelBordersInterior(rowStart As Integer, rowEnd As Integer, columnStart As Integer, columnEnd As Integer, borderType As ExcelMergeCellBorderType, alignHType As ExcelMergeCellHAlignment, Optional alignVType As ExcelMergeCellVAlignment = ExcelMergeCellVAlignment.None)
         'This assumes the range has already been merged.
         Dim AlignRange As Excel.Range
         AlignRange = ExcelWorkSheet.Range(ExcelWorkSheet.Cells(rowStart, columnStart), ExcelWorkSheet.Cells(rowEnd, columnEnd))

@@ -242,7 +242,7 @@ namespace Autodesk.AutoCAD.Geometry
         public Vector3d Normal { get; }
     }
 
-    public partial class Point3dCollection : Autodesk.AutoCAD.Runtime.DisposableWrapper, IEnumerable<Point3d>
+    public partial class Point3dCollection : Autodesk.AutoCAD.Runtime.DisposableWrapper, IEnumerable
     {
         private readonly List<Point3d> items = new List<Point3d>();
         public Point3dCollection() { }
@@ -256,8 +256,8 @@ namespace Autodesk.AutoCAD.Geometry
         public bool Contains(Point3d p) => items.Contains(p);
         public int IndexOf(Point3d p) => items.IndexOf(p);
         public void CopyTo(Point3d[] array, int index) => items.CopyTo(array, index);
-        public IEnumerator<Point3d> GetEnumerator() => items.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
+        /// <summary>Enumerates the points as objects, as the host's collection does.</summary>
+        public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
     public partial class Point2dCollection : IEnumerable<Point2d>

@@ -15,6 +15,22 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         /// <summary>The components, in order.</summary>
         internal List<LabelStyleComponent> Components => Database.OwnedBy(ObjectId).OfType<LabelStyleComponent>().ToList();
         internal ObjectIdCollection GetComponentIds() => new ObjectIdCollection(Components.Select(c => c.ObjectId).ToArray());
+
+        /// <summary>Copies the style with its components into another drawing; a style of the same name and category there is replaced (Override).</summary>
+        public ObjectId ExportTo(Database target, Autodesk.Civil.StyleConflictResolverType resolver)
+        {
+            var old = target.Live<LabelStyle>().FirstOrDefault(x => string.Equals(x.Name, Name, StringComparison.OrdinalIgnoreCase) && string.Equals(x.Category, Category, StringComparison.OrdinalIgnoreCase));
+            if (old != null) { foreach (var c in old.Components) c.Erase(); old.Erase(); }
+            var copy = new LabelStyle { Name = Name, Category = Category };
+            var id = target.AddObject(copy, ObjectId.Null);
+            foreach (var c in Components)
+            {
+                var cc = (LabelStyleComponent)Activator.CreateInstance(c.GetType(), true);
+                DrawingFile.Restore(cc, DrawingFile.Snapshot(c));
+                target.AddObject(cc, id);
+            }
+            return id;
+        }
     }
 
     /// <summary>Stand-in only: a component of a label style: its name (General.Name) and contents (Text.Contents.Value).</summary>
