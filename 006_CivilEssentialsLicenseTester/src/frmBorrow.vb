@@ -21,7 +21,7 @@ Public Class frmBorrow
         myAssembly = System.Reflection.Assembly.GetExecutingAssembly().GetName()
         codebase = myAssembly.CodeBase
 
-        codebase = codebase.Substring(8)
+        codebase = New Uri(codebase).LocalPath.Replace("\"c, "/"c)
 
         codebaseParts = codebase.Split("/"c)
 

@@ -39,7 +39,7 @@ Friend Class frmRawFlexTest
         If lpret = 0 Then
             Text1.Text = "Checked Out a License"
         Else
-            errcode = CInt(LM_CLIEN.VB_ERRSTRING)
+            errcode = LM_CLIEN.LP_ERRSTRING(lp, errstring, 512)
             errstring = RTrim(errstring)
 
             Text1.Text = "Error :" & lpret & " : " & errstring
@@ -81,7 +81,7 @@ Friend Class frmRawFlexTest
         Dim cryptcode As Integer
         lic = Space(2048)
         afeature = "FEATURE f1 demo 1.00 permanent 0 0 HOSTID=ANY"
-        lpret = LM_CLIEN.LC_CRYPTSTR(afeature, lic, 2047, Nothing, 0, 186015179)  '... 0 - Success
+        lpret = LM_CLIEN.LC_CRYPTSTR(afeature, lic, 2047, "", 0, 186015179)  '... 0 - Success
         ' This strips the unused space padding left from the 2048-character buffer.
         lic = RTrim(lic)
         If lpret = 0 Then
