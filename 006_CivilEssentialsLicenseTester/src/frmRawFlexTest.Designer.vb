@@ -226,6 +226,7 @@
         Me.Exit_Renamed.Cursor = System.Windows.Forms.Cursors.Default
         Me.Exit_Renamed.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.Exit_Renamed.TabStop = True
+        Me.Exit_Renamed.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Exit_Renamed.Name = "Exit_Renamed"
         '
         'Crypt

@@ -31,6 +31,32 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub RawScreenIsRefusedByTheLicenceServer()
+        Dim f As New frmRawFlexTest
+        f.Show()
+        f._Init_0.PerformClick()
+        Assert.Equal("Initialized", f.Text1.Text)
+        f.cboLicense.Text = "Pipe Tools"
+        f.txtLicenseLocation.Text = "27000@licence-server"
+        f._Checkout_1.PerformClick()
+        Assert.StartsWith("Error :-15 : Cannot connect to license server system.", f.Text1.Text)
+        Assert.Contains("27000@licence-server", f.Text1.Text)
+        f.Heartbeat.PerformClick()
+        Assert.Equal("status:-15 Reconn: 1 Minutes: 5", f.Text1.Text)
+        f.Hostid.PerformClick()
+        Assert.Equal("HOSTID Successful.", f.Text1.Text)
+        f.Crypt.PerformClick()
+        Assert.Equal("Error :-43 : -43", f.Text1.Text)
+        Assert.False(IO.File.Exists("license.dat"))
+        f.List1.SelectedIndex = 0
+        f.Checkin.PerformClick()
+        Assert.Equal("Checked In a License", f.Text1.Text)
+        f.Exit_Renamed.PerformClick()
+        Assert.Equal("Checked In all Licenses", f.Text1.Text)
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub UtilitiesScreenRunsIpconfigPingAndLmstat()
         Dim out As String = IO.Path.GetTempFileName()
         Dim cmd As String = out & ".cmd"
@@ -86,14 +112,13 @@ Public Class ScreenTests
                                            names.Add(d.Name)
                                            DirectCast(d.Controls.Find(If(d.Name = "frmRawFlexTest", "Exit_Renamed", "cmdClose"), True)(0), Button).PerformClick()
                                        End Sub
-        ' a new main form for each button: under Mono a dialog hidden from a timer can leave its owner disabled
-        For Each b In {"cmdStandard", "cmdRaw", "cmdOtherUtil", "Button1"}
-            Using f As New frmMain
-                f.Show()
-                Dim click As Action = Sub() DirectCast(f.Controls(b), Button).PerformClick()
-                If b = "Button1" Then WithDialogs(click, Sub(box) box.AcceptButton.PerformClick(), close) Else WithDialogs(click, close)
-            End Using
-        Next
+        Dim f As New frmMain
+        f.Show()
+        WithDialogs(Sub() f.cmdStandard.PerformClick(), close)
+        WithDialogs(Sub() f.cmdRaw.PerformClick(), close)
+        WithDialogs(Sub() f.cmdOtherUtil.PerformClick(), close)
+        WithDialogs(Sub() f.Button1.PerformClick(), Sub(box) box.AcceptButton.PerformClick(), close)
+        f.Dispose()
         Assert.Equal({"frmActiveXTest", "frmRawFlexTest", "frmUtilities", "frmBorrow"}, names)
     End Sub
 
