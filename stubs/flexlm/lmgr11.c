@@ -30,7 +30,7 @@ static int copyout(char *buf, short *len, const char *s)
 
 short LP_SETUP(char *name, int *c1, int *c2, int *c3, int *c4, int *x1, int *x2)
 {
-    return 0; /* only records nothing: the server is first asked at checkout */
+    return 0; /* nothing to set up here: the server is first asked at checkout */
 }
 
 short LP_CHECKOUT(int policy, char *feature, char *version, int nlic, char *path, int *lpH)
@@ -82,7 +82,7 @@ short LP_HEARTBEAT(int *lpH, int *reconn, int *minutes)
     return LM_CANTCONNECT;
 }
 
-/* The Ethernet address of the first network interface (other than loopback) of this machine, as 12 hex digits. */
+/* The Ethernet address of this machine's first network interface by name (loopback left out), as 12 hex digits. */
 short LC_HOSTID(int type, char *buf, short *len)
 {
     char path[300], mac[64], id[13] = "";
