@@ -116,8 +116,9 @@ namespace StandIn
         public new System.Collections.IEnumerator GetEnumerator() => base.GetEnumerator();
     }
 
-    public sealed class ComLabelStyles : ComList<AeccLabelStyle>, AeccLabelStyles
+    public sealed class ComLabelStyles : ComList<AeccLabelStyle>, AeccLabelStyles, AeccPointLabelStyles
     {
+        object AeccPointLabelStyles.this[object index] => Find(index);
         private readonly Database db;
         public ComLabelStyles(Database database) : base(database.Live<PointLabelStyle>().Cast<AeccLabelStyle>(), s => s.Name) { db = database; }
         public AeccLabelStyle this[object index] => Find(index);

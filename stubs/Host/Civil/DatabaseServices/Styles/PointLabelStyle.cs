@@ -3,7 +3,7 @@ using System;
 
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
-    public partial class PointLabelStyle : StyleBase, Autodesk.AECC.Interop.Land.AeccLabelStyle
+    public partial class PointLabelStyle : StyleBase, Autodesk.AECC.Interop.Land.AeccLabelStyle, Autodesk.AECC.Interop.Land.AeccPointLabelStyle
     {
         public void Delete() => Erase();
         object Autodesk.AECC.Interop.Land.AeccLabelStyle.LabelProperties { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
