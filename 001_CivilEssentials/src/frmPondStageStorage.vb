@@ -55,7 +55,7 @@ Partial Public Class frmPondStageStorage
 
             ' Only TIN surfaces are listed, because the processing casts the chosen surface to a
             ' TIN surface.
-            If mySurface.Type = AECCLAND.AeccSurfaceType.aeccTinSurface Then
+            If mySurface.Type = AECCLAND.AeccSurfaceType.aecckTinSurface Then
 
                 cboSurface.Items.Add(mySurface.Name)
                 cboSurface2.Items.Add(mySurface.Name)

@@ -94,7 +94,7 @@ Partial Public Class frmSurface
                 ' This is the input surface picked in cboSurf, not the output.
                 SurfOut = Sfs.Item(cboSurf.Items(cboSurf.SelectedIndex))
 
-                If SurfOut.Type <> Autodesk.AECC.Interop.Land.AeccSurfaceType.aeccTinSurface Then
+                If SurfOut.Type <> Autodesk.AECC.Interop.Land.AeccSurfaceType.aecckTinSurface Then
                     MsgBox("Only TinSurfaces allowed")
                     GoTo skipend
                 End If

@@ -165,7 +165,7 @@ Public Class SurfaceLabelsExportImport
             For Each objectId As ObjectId In objectCollection
                 Try
 
-                    Dim surfaceLabelExportImport As ISurfaceLabelImportExport =
+                    Dim surfaceLabelExportImport As SurfaceElevationLabelExportImport =
                                     New SurfaceElevationLabelExportImport()
                     labelInfo = surfaceLabelExportImport.GetLabelNEZToWrite(ed, objectId, labelInfo)
 

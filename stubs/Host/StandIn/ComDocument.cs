@@ -64,7 +64,8 @@ namespace StandIn
         AeccSettingsRoot IAeccDocument.Settings => new Autodesk.Civil.Settings.SettingsRoot(Db);
         object IAeccDocument.GetVariable(string name) => AcApp.GetSystemVariable(name);
         /// <summary>The drawing's objects that are COM surfaces.</summary>
-        public AeccSurfaces Surfaces => new ComSurfaces(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccSurface>());
+        public AeccSurfaces Surfaces => new ComSurfaces(Db);
+        public AeccSurfaceStyles SurfaceStyles => new ComSurfaceStyles(Db);
         /// <summary>The drawing's objects that are COM alignments.</summary>
         public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccAlignment>());
 
@@ -75,7 +76,6 @@ namespace StandIn
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
         void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
         AcadSelectionSets IAeccDocument.SelectionSets => throw new NotImplementedException();
-        AeccSurfaceStyles IAeccDocument.SurfaceStyles => throw new NotImplementedException();
         AeccProfileViewStyles IAeccDocument.ProfileViewStyles => throw new NotImplementedException();
         AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => throw new NotImplementedException();
     }
@@ -93,30 +93,17 @@ namespace StandIn
         public AeccSites Sites => new ComSites(db);
         public object Settings => new Autodesk.Civil.Settings.SettingsRoot(db);
         public AeccUserDefinedPropertyClassifications ParcelUserDefinedPropertyClassifications => new ComUDPClassifications(UDPClassification.Of(db, "Parcel"));
-        AeccSurfaces IAeccDatabase.Surfaces { get => new ComSurfaces(db.AllObjects.Where(o => !o.IsErased).OfType<AeccSurface>()); set => throw new NotSupportedException(); }
-        object AeccDatabase.Surfaces { get => ((IAeccDatabase)this).Surfaces; set => throw new NotSupportedException(); }
+        public AeccSurfaces Surfaces => new ComSurfaces(db);
+        public AeccSurfaceStyles SurfaceStyles => new ComSurfaceStyles(db);
+        public AcadLayers Layers => (AcadLayers)db.LayerTableId.Target;
 
         AeccFeatureLineStyle AeccDatabase.FeatureLineStyles(object value) => throw new NotImplementedException();
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        object AeccDatabase.Layers() => throw new NotImplementedException();
         public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        AeccSurfaceStyle AeccDatabase.SurfaceStyles(int i) => throw new NotImplementedException();
         AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
         AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
         AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
-        AeccSurfaceStyles IAeccDatabase.SurfaceStyles() => throw new NotImplementedException();
-    }
-
-    /// <summary>The surfaces of a drawing, by position or name.</summary>
-    public sealed class ComSurfaces : ComList<AeccSurface>, AeccSurfaces
-    {
-        public ComSurfaces(System.Collections.Generic.IEnumerable<AeccSurface> l) : base(l, s => s.Name) { }
-        double AeccSurfaces.Count { get => Count; set => throw new NotSupportedException(); }
-        object AeccSurfaces.this[object i] => Find(i);
-        AeccTinSurface AeccSurfaces.AddTinSurface(AeccTinCreationData tinData) => throw new NotImplementedException();
-        AeccSurface AeccSurfaces.AddTinVolumeSurface(AeccTinVolumeCreationData data) => throw new NotImplementedException();
-        void AeccSurfaces.Remove(string text) => throw new NotImplementedException();
     }
 
     /// <summary>The alignments of a drawing, by position or name.</summary>

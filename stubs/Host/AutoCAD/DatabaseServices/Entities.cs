@@ -41,7 +41,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Highlight() { }
         public void Unhighlight() { }
         public void Draw() { }
-            public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) { throw new NotImplementedException(); }
+        /// <summary>Adds the simpler entities this one is made of (not added to the drawing) to the collection.</summary>
+        public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) => ExplodeTo(dbObjsCol);
+        internal virtual void ExplodeTo(DBObjectCollection result) => throw new NotImplementedException("exploding a " + GetType().Name);
         public object GetRXClass { get; set; }
     }
 

@@ -12,13 +12,15 @@ namespace Autodesk.Civil.ApplicationServices
         public object GetAlignmentIds() { throw new NotImplementedException(); }
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetPipeNetworkIds() { throw new NotImplementedException(); }
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetSitelessAlignmentIds() { throw new NotImplementedException(); }
-        public object GetSurfaceIds() { throw new NotImplementedException(); }
+        /// <summary>The surfaces of the drawing.</summary>
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSurfaceIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Surface>().Select(s => s.ObjectId).ToArray());
         public PointGroupCollection PointGroups => new PointGroupCollection(Database);
         public UDPClassificationCollection PointUDPClassifications => new UDPClassificationCollection(Database, "Point");
         /// <summary>The user-defined property definitions of points, of every classification.</summary>
         public System.Collections.Generic.IEnumerable<UDP> PointUDPs => UDPClassification.Of(Database, "Point").SelectMany(c => c.UDPs).ToList();
         public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Database);
-        public object Styles() { throw new NotImplementedException(); }
+        /// <summary>The styles of the drawing by kind (reached by late binding).</summary>
+        public object Styles() => new Autodesk.Civil.DatabaseServices.Styles.StylesRoot(Database);
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSiteIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Site>().Select(s => s.ObjectId).ToArray());
     }
 }

@@ -1,12 +1,13 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.CatchmentLabel, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.CatchmentLabel, part of the civil add-on: a label of a catchment
+// (FeatureId) whose text fields show the catchment's properties.
 using System;
+using Autodesk.AutoCAD.Runtime;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [RXName("AeccDbCatchmentLabel", "AECC_CATCHMENT_LABEL")]
     public partial class CatchmentLabel : Label
     {
-        public object GetTextComponentIds() { throw new NotImplementedException(); }
-        public string GetTextComponentOverride(object arg0) { throw new NotImplementedException(); }
-        public void SetTextComponentOverride(object arg0, string oldLabelTextOverrideOfInterestVal) { throw new NotImplementedException(); }
+        internal override string Field(string name, LabelText.Format format) => (FeatureId.Target as Catchment)?.Field(name, format);
     }
 }

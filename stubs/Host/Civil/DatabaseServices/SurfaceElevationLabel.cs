@@ -1,29 +1,43 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.SurfaceElevationLabel, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.SurfaceElevationLabel, part of the civil add-on: a spot elevation
+// label of a surface (FeatureId) at a location.
 using System;
+using System.Linq;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.AutoCAD.Geometry;
+using Autodesk.AutoCAD.Runtime;
+using Autodesk.Civil.DatabaseServices.Styles;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [RXName("AeccDbSurfaceElevLabel", "AECC_SURFACE_ELEVATION_LABEL")]
     public partial class SurfaceElevationLabel : Label
     {
+        public Point3d Location { get; set; }
         public double AnchorMarkerRotationAngle { get; set; }
-        public object AnchorMarkerStyleId { get; set; }
-        public bool CanRotate { get; set; }
-        public static Autodesk.AutoCAD.DatabaseServices.ObjectId Create(Autodesk.AutoCAD.DatabaseServices.ObjectId styleId, object location) { throw new NotImplementedException(); }
+        public ObjectId AnchorMarkerStyleId { get; set; }
+        public bool CanRotate => true;
+        /// <summary>Whether the label text was dragged away from its location (to LabelLocation).</summary>
         public bool Dragged { get; set; }
-        public object DraggedOffset { get; set; }
-        public object FeatureId { get; set; }
+        public Vector3d DraggedOffset => Dragged ? LabelLocation - Location : new Vector3d(0, 0, 0);
+        public bool Pinned { get; set; }
+        public bool Reversed { get; set; }
+        public ObjectId LinetypeId
+        {
+            get => Database?.Live<LinetypeTableRecord>().Where(l => string.Equals(l.Name, Linetype, StringComparison.OrdinalIgnoreCase)).Select(l => l.ObjectId).FirstOrDefault() ?? ObjectId.Null;
+            set => Linetype = ((LinetypeTableRecord)value.Target).Name;
+        }
+
+        public static ObjectId Create(ObjectId surfaceId, Point2d location) => Create(surfaceId, new Point3d(location.X, location.Y, 0));
+        /// <summary>Adds a spot elevation label of a surface at a plan location (in the surface's database), with the first spot elevation label style.</summary>
+        public static ObjectId Create(ObjectId surfaceId, Point3d location)
+        {
+            var s = surfaceId.Target as Surface ?? throw new Autodesk.AutoCAD.Runtime.Exception(ErrorStatus.InvalidInput, "the label's feature must be a surface");
+            var db = s.Database;
+            var style = db.Live<LabelStyle>().FirstOrDefault(l => l.Kind == LabelStyleKind.SurfaceSpotElevation);
+            var p = new Point3d(location.X, location.Y, s.FindElevationAtXY(location.X, location.Y));
+            return db.AddObject(new SurfaceElevationLabel { FeatureId = surfaceId, Location = p, LabelLocation = p, StyleId = style?.ObjectId ?? ObjectId.Null }, db.ModelSpaceId);
+        }
+
         public static Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetAvailableSurfaceElevationLabelIds(Autodesk.AutoCAD.DatabaseServices.ObjectId surfaceLabelStyleId) { throw new NotImplementedException(); }
-        public object GetRXClass() { throw new NotImplementedException(); }
-        public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetTextComponentIds() { throw new NotImplementedException(); }
-        public bool IsTextComponentOverriden(Autodesk.AutoCAD.DatabaseServices.ObjectId contentId) { throw new NotImplementedException(); }
-        public Autodesk.AutoCAD.Geometry.Point3d LabelLocation { get; set; }
-        public object LinetypeId { get; set; }
-        public object Location { get; set; }
-        public object Pinned { get; set; }
-        public object Reversed { get; set; }
-        public double RotationAngle { get; set; }
-        public void SetTextComponentOverride(Autodesk.AutoCAD.DatabaseServices.ObjectId contentId, object value) { throw new NotImplementedException(); }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId StyleId { get; set; }
-        public object StyleName { get; set; }
     }
 }

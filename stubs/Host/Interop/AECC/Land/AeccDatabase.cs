@@ -8,13 +8,13 @@ namespace Autodesk.AECC.Interop.Land
     {
         Autodesk.AECC.Interop.Land.AeccFeatureLineStyle FeatureLineStyles(object value);
         Autodesk.AECC.Interop.Land.AeccProfileStyles LandProfileStyles { get; set; }
-        object Layers();
+        Autodesk.AutoCAD.Interop.Common.AcadLayers Layers { get; }
         object ModelSpace { get; set; }
         Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; }
         Autodesk.AECC.Interop.Land.AeccLabelStyles PointLabelStyles { get; }
         Autodesk.AECC.Interop.Land.AeccPoints Points { get; }
         object Settings { get; }
-        object Surfaces { get; set; }
-        Autodesk.AECC.Interop.Land.AeccSurfaceStyle SurfaceStyles(int i = default);
+        Autodesk.AECC.Interop.Land.AeccSurfaces Surfaces { get; }
+        Autodesk.AECC.Interop.Land.AeccSurfaceStyles SurfaceStyles { get; }
     }
 }

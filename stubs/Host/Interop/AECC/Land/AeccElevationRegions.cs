@@ -5,6 +5,6 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccElevationRegions : System.Collections.IEnumerable
     {
-        object this[object index] { get; }
+        Autodesk.AECC.Interop.Land.AeccElevationRegion this[object index] { get; }
     }
 }

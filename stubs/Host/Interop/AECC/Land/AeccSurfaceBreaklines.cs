@@ -1,14 +1,15 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccSurfaceBreaklines, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccSurfaceBreaklines, part of the civil add-on's COM automation:
+// the breaklines of a TIN surface.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccSurfaceBreaklines
+    public partial interface AeccSurfaceBreaklines : System.Collections.IEnumerable
     {
-        void AddStandardBreakline(Autodesk.AutoCAD.Interop.Common.AcadEntity[] ae, string arg1);
-        double Count { get; set; }
+        /// <summary>Adds one breakline from an entity or an array of entities (lines, polylines, 3D polylines).</summary>
+        object AddStandardBreakline(object entities, string name, double midOrdinateDistance = 1.0);
+        double Count { get; }
         object this[long i] { get; }
-        void Remove(int arg0);
-        void AddStandardBreakline(object oEntities, string arg1, double arg2);
+        void Remove(int index);
     }
 }

@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccSurfaceStyle, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccSurfaceStyle, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.Styles.SurfaceStyle.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -6,8 +7,6 @@ namespace Autodesk.AECC.Interop.Land
     public partial interface AeccSurfaceStyle
     {
         void Delete();
-        object Name { get; set; }
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccSurfaceStyle this[int n] { get; }
+        string Name { get; set; }
     }
 }

@@ -1,14 +1,15 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccSurfaces, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccSurfaces, part of the civil add-on's COM automation; served by
+// StandIn.ComSurfaces (the drawing's surfaces).
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccSurfaces : System.Collections.IEnumerable
     {
-        Autodesk.AECC.Interop.Land.AeccTinSurface AddTinSurface(Autodesk.AECC.Interop.Land.AeccTinCreationData tinData);
-        Autodesk.AECC.Interop.Land.AeccSurface AddTinVolumeSurface(Autodesk.AECC.Interop.Land.AeccTinVolumeCreationData oAeccSurfaceVolCriData);
-        double Count { get; set; }
+        Autodesk.AECC.Interop.Land.AeccTinSurface AddTinSurface(Autodesk.AECC.Interop.Land.AeccTinCreationData data);
+        Autodesk.AECC.Interop.Land.AeccTinVolumeSurface AddTinVolumeSurface(Autodesk.AECC.Interop.Land.AeccTinVolumeCreationData data);
+        double Count { get; }
         object this[object i] { get; }
-        void Remove(string text);
+        void Remove(string name);
     }
 }

@@ -1,14 +1,12 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccTinVolumeSurface, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccTinVolumeSurface, part of the civil add-on's COM automation;
+// served by Autodesk.Civil.DatabaseServices.TinVolumeSurface.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccTinVolumeSurface
+    public partial interface AeccTinVolumeSurface : AeccSurface
     {
-        void Delete();
-        double OutputTriangles { get; set; }
         void Rebuild();
-        object Statistics { get; set; }
         void Update();
     }
 }

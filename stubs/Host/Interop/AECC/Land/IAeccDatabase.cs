@@ -16,8 +16,8 @@ namespace Autodesk.AECC.Interop.Land
         Autodesk.AECC.Interop.Land.AeccPoints Points { get; }
         Autodesk.AECC.Interop.Land.AeccPointStyles PointStyles { get; }
         Autodesk.AECC.Interop.Land.AeccSites Sites { get; }
-        Autodesk.AECC.Interop.Land.AeccSurfaces Surfaces { get; set; }
-        Autodesk.AECC.Interop.Land.AeccSurfaceStyles SurfaceStyles();
+        Autodesk.AECC.Interop.Land.AeccSurfaces Surfaces { get; }
+        Autodesk.AECC.Interop.Land.AeccSurfaceStyles SurfaceStyles { get; }
         object ModelSpace { get; set; }
     }
 }
