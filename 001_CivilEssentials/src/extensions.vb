@@ -5,6 +5,7 @@ Module Extensions
     ''' <summary>
     ''' Measures text width by laying out a temporary MText that is never added to the database.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Function GetTextWidth(source As String, textHeight As Double, textStyleId As ObjectId, cellWidthPadding As Double) As Double
 
         Try

@@ -14,7 +14,7 @@ Public Class frmLotRemainder
         Dim objResBuff As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim typedValueArray As Autodesk.AutoCAD.DatabaseServices.TypedValue()
 
-        objResBuff = CivilEssentials.GetGroup(InputData, "neworexisting")
+        objResBuff = ceResultBuffer.GetGroup(InputData, "neworexisting")
         If objResBuff IsNot Nothing Then
             typedValueArray = objResBuff.AsArray()
             ' Any value other than "newexcel" selects the existing spreadsheet.
@@ -27,13 +27,13 @@ Public Class frmLotRemainder
             End If
         End If
 
-        objResBuff = CivilEssentials.GetGroup(InputData, "excelfilename")
+        objResBuff = ceResultBuffer.GetGroup(InputData, "excelfilename")
         If objResBuff IsNot Nothing Then
             typedValueArray = objResBuff.AsArray()
             txtExcelFile.Text = typedValueArray(0).Value
         End If
 
-        objResBuff = CivilEssentials.GetGroup(InputData, "frontage")
+        objResBuff = ceResultBuffer.GetGroup(InputData, "frontage")
         If objResBuff IsNot Nothing Then
             typedValueArray = objResBuff.AsArray()
             frontage.Text = typedValueArray(0).Value.ToString
@@ -41,14 +41,14 @@ Public Class frmLotRemainder
 
         Dim i, j As Integer
         Dim templist As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        objResBuff = CivilEssentials.GetGroup(InputData, "lotfronts")
+        objResBuff = ceResultBuffer.GetGroup(InputData, "lotfronts")
         If objResBuff IsNot Nothing Then
 
 
-            Dim numlots As Integer = (CivilEssentials.ListLength(objResBuff))
+            Dim numlots As Integer = (ceResultBuffer.ListLength(objResBuff))
             For i = 0 To numlots - 1
                 ' A list entry that comes back as Nothing adds no row.
-                templist = CivilEssentials.Nth(objResBuff, i)
+                templist = ceResultBuffer.Nth(objResBuff, i)
                 If templist IsNot Nothing Then
                     typedValueArray = templist.AsArray()
                     j = dglots.Rows.Add

@@ -36,7 +36,7 @@ Partial Friend Class frmSubsiteManager
         Dim ed As Editor = acDoc.Editor
         Dim filterlist(0) As TypedValue
 
-        filterlist(0) = New TypedValue(Autodesk.AutoCAD.Runtime.DxfCode.Start, "LWPOLYLINE,POLYLINE")
+        filterlist(0) = New TypedValue(DxfCode.Start, "LWPOLYLINE,POLYLINE")
         Dim filter As New SelectionFilter(filterlist)
 
         Dim opts As New PromptSelectionOptions()

@@ -63,8 +63,8 @@ Public Class GradeTool
 
     'Dialog box fields
     Public Property WhichField As String
-    Public Property Grade1_2Field As GradeClass
-    Public Property Grade2_3Field As GradeClass
+    Public Property Grade1_2Field As frmGradeTool.GradeClass
+    Public Property Grade2_3Field As frmGradeTool.GradeClass
     ''' <summary>
     ''' Decimal places. SlopeRounding is passed to Math.Round for interpolated grades, and
     ''' ElevRounding is used when elevations are written.
@@ -129,8 +129,8 @@ Public Class GradeTool
     End Function
 
     Public Sub CreateGradeFields(ByRef txtGrade1_2 As TextBox, ByRef lblGrade1_2 As Label, ByRef lblGrade1_2b As Label, ByRef txtGrade2_3 As TextBox, ByRef lblGrade2_3a As Label, ByRef lblGrade2_3b As Label)
-        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, Me.SlopeRounding)
-        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, Me.SlopeRounding)
+        Grade1_2Field = New frmGradeTool.GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, Me.SlopeRounding)
+        Grade2_3Field = New frmGradeTool.GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, Me.SlopeRounding)
 
     End Sub
 

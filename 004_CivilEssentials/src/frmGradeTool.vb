@@ -1325,7 +1325,7 @@ Public Class frmGradeTool
     ''' Binds a grade text box to its "Actual:" label pair so full-precision grades survive the
     ''' rounded display.
     ''' </summary>
-    Private Class GradeClass
+    Public Class GradeClass
 
         Private myTextBox As TextBox
         Private myLabelBox As Label

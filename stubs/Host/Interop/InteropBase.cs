@@ -58,13 +58,6 @@ namespace Autodesk.AECC.Interop.Land
     }
 }
 
-namespace Autodesk.AutoCAD.Interop
-{
-    public partial interface AcadSelectionSets : IEnumerable
-    {
-    }
-}
-
 namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadAcCmColor

@@ -5,6 +5,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
 {
     public enum CellAlignment
     {
-        MiddleCenter,
+        TopLeft = 1, TopCenter = 2, TopRight = 3, MiddleLeft = 4, MiddleCenter = 5, MiddleRight = 6, BottomLeft = 7, BottomCenter = 8, BottomRight = 9,
     }
 }

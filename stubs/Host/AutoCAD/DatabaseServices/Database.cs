@@ -151,7 +151,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public Autodesk.AutoCAD.DatabaseServices.ObjectId Insert(string myfilename, Autodesk.AutoCAD.DatabaseServices.Database acPasteDb, bool arg2) { throw new NotImplementedException(); }
         public void LoadLineTypeFile(string linetypeName, string filenameLinetype) { throw new NotImplementedException(); }
         public void ResolveXrefs(bool arg0, bool arg1) { throw new NotImplementedException(); }
-        public object Tablestyle { get; set; }
         public int Userr3 { get; set; }
     }
 

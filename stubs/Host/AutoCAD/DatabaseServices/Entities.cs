@@ -382,7 +382,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Rotation = Math.Atan2(x.Y - Position.Y, x.X - Position.X);
             foreach (var a in Database?.OwnedBy(ObjectId).OfType<AttributeReference>() ?? Enumerable.Empty<AttributeReference>()) a.TransformBy(m);
         }
-            public object Hyperlinks { get; set; }
+        public HyperLinkCollection Hyperlinks { get; } = new HyperLinkCollection();
     }
 
     public partial class AttributeCollection : IEnumerable<ObjectId>

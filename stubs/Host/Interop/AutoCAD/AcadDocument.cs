@@ -19,7 +19,7 @@ namespace Autodesk.AutoCAD.Interop
         Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; set; }
         Autodesk.AECC.Interop.Land.AeccPoints Points { get; set; }
         System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Land.AeccPointStyle> PointStyles { get; set; }
-        object SelectionSets(string arg0);
+        Autodesk.AutoCAD.Interop.AcadSelectionSets SelectionSets { get; }
         object Settings { get; set; }
         object TextStyles { get; set; }
         object Utility { get; set; }

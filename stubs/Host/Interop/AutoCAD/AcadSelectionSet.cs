@@ -6,10 +6,12 @@ namespace Autodesk.AutoCAD.Interop
     public partial interface AcadSelectionSet : System.Collections.IEnumerable
     {
         void AddItems(Autodesk.AutoCAD.Interop.Common.AcadEntity[] ents);
-        double Count { get; set; }
-        object this[int i] { get; }
-        void Select(object acSelectionSetAll, object arg1, object arg2, short[] dxfCodes, object[] dxfData);
-        void SelectOnScreen(short[] nT, object[] vD);
-        void Select(Autodesk.AutoCAD.Interop.Common.AcSelect arg0, short[] dxfCodes, object[] dxfData);
+        int Count { get; }
+        void Delete();
+        Autodesk.AutoCAD.Interop.Common.AcadEntity this[int i] { get; }
+        string Name { get; }
+        /// <summary>Selects by mode (here: all of the drawing) and a filter of DXF group codes and values.</summary>
+        void Select(Autodesk.AutoCAD.Interop.Common.AcSelect mode, object point1 = null, object point2 = null, object filterType = null, object filterData = null);
+        void SelectOnScreen(object filterType = null, object filterData = null);
     }
 }

@@ -14,7 +14,7 @@ namespace Autodesk.AECC.Interop.Land
         Autodesk.AECC.Interop.Land.AeccLabelStyles PointLabelStyles { get; set; }
         Autodesk.AECC.Interop.Land.AeccPoints Points { get; set; }
         Autodesk.AECC.Interop.Land.AeccPointStyles PointStyles { get; set; }
-        Autodesk.AECC.Interop.Land.AeccSites Sites(int arg0);
+        Autodesk.AECC.Interop.Land.AeccSites Sites { get; }
         Autodesk.AECC.Interop.Land.AeccSurfaces Surfaces { get; set; }
         Autodesk.AECC.Interop.Land.AeccSurfaceStyles SurfaceStyles();
         object ModelSpace { get; set; }

@@ -18,8 +18,8 @@ namespace Autodesk.AECC.Interop.UiLand
         System.Collections.Generic.IEnumerable<Autodesk.AECC.Interop.Land.AeccProfileViewStyle> ProfileViewStyles { get; set; }
         object SelectionSets { get; set; }
         object Settings { get; set; }
-        object Sites(object text);
-        object Surfaces(string text);
+        Autodesk.AECC.Interop.Land.AeccSites Sites { get; }
+        Autodesk.AECC.Interop.Land.AeccSurfaces Surfaces { get; }
         object SurfaceStyles { get; set; }
     }
 }

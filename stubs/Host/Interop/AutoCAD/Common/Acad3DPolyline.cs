@@ -3,10 +3,11 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface Acad3DPolyline
+    public partial interface Acad3DPolyline : AcadEntity
     {
         bool Closed { get; set; }
-        object Coordinates(int i);
-        void Move(double[] oT1Point, double[] oT2Point);
+        /// <summary>The vertices as x, y, z triples.</summary>
+        object Coordinates { get; set; }
+        void Move(object fromPoint, object toPoint);
     }
 }

@@ -3,9 +3,9 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadAttributeReference
+    public partial interface AcadAttributeReference : AcadEntity
     {
-        double InsertionPoint(int arg0);
+        object InsertionPoint { get; set; }
         string TagString { get; set; }
         string TextString { get; set; }
     }

@@ -3,15 +3,13 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadBlockReference
+    public partial interface AcadBlockReference : AcadEntity
     {
-        void Delete();
+        /// <summary>The attribute references, as an array of AcadAttributeReference.</summary>
         object GetAttributes();
-        string Handle { get; set; }
-        double InsertionPoint(int arg0);
-        string Layer { get; set; }
-        string Name { get; set; }
+        /// <summary>The insertion point as x, y, z.</summary>
+        object InsertionPoint { get; set; }
+        string Name { get; }
         double Rotation { get; set; }
-        void Update();
     }
 }

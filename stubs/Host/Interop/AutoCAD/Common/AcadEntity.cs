@@ -3,14 +3,11 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadEntity
+    public partial interface AcadEntity : AcadObject
     {
-        void GetBoundingBox(object boxmodelSize, object modelBox2);
-        void GetXData(string arg0, object modelSize, object xData);
-        string Handle();
+        void GetBoundingBox(ref object minPoint, ref object maxPoint);
         void Highlight(bool mode);
-        string ObjectName { get; set; }
-        void SetXData(short[] xcode3, object xdata3);
+        string Layer { get; set; }
         void Update();
     }
 }

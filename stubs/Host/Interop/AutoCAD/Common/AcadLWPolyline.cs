@@ -3,15 +3,15 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadLWPolyline
+    public partial interface AcadLWPolyline : AcadEntity
     {
-        object this[object index] { get; }
-        double Area { get; set; }
-        object Coordinates(int sUserOrder);
-        void Delete();
+        double Area { get; }
+        bool Closed { get; set; }
+        /// <summary>The vertices as x, y pairs.</summary>
+        object Coordinates { get; set; }
         double Elevation { get; set; }
-        double GetBulge(int q_i);
-        object IntersectWith(Autodesk.AutoCAD.Interop.Common.AcadLine acadLn1, object acExtendNone);
-        object Offset(double value);
+        double GetBulge(int index);
+        object IntersectWith(Autodesk.AutoCAD.Interop.Common.AcadEntity other, object extendOption);
+        object Offset(double distance);
     }
 }

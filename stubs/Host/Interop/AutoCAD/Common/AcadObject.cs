@@ -6,7 +6,10 @@ namespace Autodesk.AutoCAD.Interop.Common
     public partial interface AcadObject
     {
         void Delete();
-        object ObjectName { get; set; }
-        void SetXData(short[] valueType, object[] values);
+        string Handle { get; }
+        string ObjectName { get; }
+        /// <summary>Extended data of one application: type codes and values as arrays.</summary>
+        void GetXData(string appName, ref object xDataType, ref object xDataValue);
+        void SetXData(object xDataType, object xDataValue);
     }
 }

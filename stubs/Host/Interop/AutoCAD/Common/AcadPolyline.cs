@@ -3,9 +3,12 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadPolyline
+    public partial interface AcadPolyline : AcadEntity
     {
-        object Coordinates(long ip);
+        double Area { get; }
+        bool Closed { get; set; }
+        /// <summary>The vertices as x, y, z triples.</summary>
+        object Coordinates { get; set; }
         double Elevation { get; set; }
     }
 }
