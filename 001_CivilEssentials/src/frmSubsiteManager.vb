@@ -688,7 +688,7 @@ Partial Friend Class frmSubsiteManager
         If dgSubsites.CurrentCell Is Nothing = False Then
             Me.txtclip.Text = dgSubsites.CurrentCell.Value
             txtclip.Copy()
-            My.Computer.Clipboard.SetText(dgSubsites.CurrentCell.Value)
+            Clipboard.SetText(dgSubsites.CurrentCell.Value)
         End If
     End Sub
 

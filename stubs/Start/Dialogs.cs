@@ -13,12 +13,15 @@ namespace HostStart
     {
         private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
 
-        private static Control Find(Control parent, string name)
+        private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true);
+
+        /// <summary>A control by name, or (for unnamed buttons such as a message box's) by its text.</summary>
+        private static Control FindBy(Control parent, string name, bool byText)
         {
             foreach (Control c in parent.Controls)
             {
-                if (string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) return c;
-                var x = Find(c, name);
+                if (string.Equals(byText ? c.Text.Replace("&", "") : c.Name, name, StringComparison.OrdinalIgnoreCase)) return c;
+                var x = FindBy(c, name, byText);
                 if (x != null) return x;
             }
             return null;

@@ -62,6 +62,8 @@ namespace Autodesk.AutoCAD.ApplicationServices.Core
         public static void ShowAlertDialog(string message) => MessageBox.Show(message, "AutoCAD");
         /// <summary>The COM automation application.</summary>
         public static object AcadApplication => StandIn.Com.Application;
+        public static DialogResult ShowModalDialog(Form form) => Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(form);
+        public static void ShowModelessDialog(Form form) => Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(form);
     }
 }
 
