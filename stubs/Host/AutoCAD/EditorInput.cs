@@ -175,7 +175,7 @@ namespace Autodesk.AutoCAD.EditorInput
 
     /// <summary>
     /// A selection filter of DXF groups: 0 (DXF name, with * and ? wildcards and comma lists), 8 (layer),
-    /// 2 (block name), 62 (colour index) and the -4 operators &lt;OR, &lt;AND, &lt;NOT with their closers.
+    /// 2 (block name), 62 (colour index), 1001 (extended data application) and the -4 operators &lt;OR, &lt;AND, &lt;NOT with their closers.
     /// </summary>
     public partial class SelectionFilter
     {
@@ -219,6 +219,7 @@ namespace Autodesk.AutoCAD.EditorInput
                 case 8: return o is Entity e && Wild(v, e.Layer);
                 case 2: return o is BlockReference b && Wild(v, b.Name);
                 case 62: return o is Entity c && c.ColorIndex.ToString(CultureInfo.InvariantCulture) == v;
+                case 1001: return o.XDataByApp.ContainsKey(v);
                 default: return true;
             }
         }

@@ -1,4 +1,5 @@
 // Host stand-in: the civil add-on's application and its document (the civil objects of a drawing).
+using System.Linq;
 using System.Runtime.CompilerServices;
 using Autodesk.AutoCAD.DatabaseServices;
 
@@ -17,5 +18,7 @@ namespace Autodesk.Civil.ApplicationServices
         /// <summary>The drawing database whose civil objects this document holds.</summary>
         public Database Database { get; }
         public static CivilDocument GetCivilDocument(Database db) => db == null ? null : docs.GetValue(db, d => new CivilDocument(d));
+        /// <summary>The sites of the drawing.</summary>
+        public ObjectIdCollection GetSiteIds() => new ObjectIdCollection(Database.AllObjects.Where(o => !o.IsErased).OfType<Autodesk.Civil.DatabaseServices.Site>().Select(s => s.ObjectId).ToArray());
     }
 }

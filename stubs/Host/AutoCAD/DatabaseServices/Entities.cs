@@ -153,6 +153,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A lightweight polyline: 2D vertices with bulges at one elevation; a parameter per segment.</summary>
+    [Autodesk.AutoCAD.Runtime.RXName("AcDbPolyline", "LWPOLYLINE")]
     public partial class Polyline : Curve
     {
         public Polyline() { }
@@ -248,6 +249,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum Poly3dType { SimplePoly = 0, QuadSplinePoly = 1, CubicSplinePoly = 2 }
 
     /// <summary>A 3D polyline; its vertices are PolylineVertex3d objects it owns, in handle order.</summary>
+    [Autodesk.AutoCAD.Runtime.RXName("AcDb3dPolyline", "POLYLINE")]
     public partial class Polyline3d : Curve, IEnumerable<ObjectId>
     {
         private List<Point3d> pending = new List<Point3d>();
@@ -312,6 +314,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         protected override IEnumerable<Point3d> Points() { yield return Position; }
     }
 
+    [Autodesk.AutoCAD.Runtime.RXName("AcDbPoint", "POINT")]
     public partial class DBPoint : Entity
     {
         public DBPoint() { }
@@ -325,6 +328,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum TextVerticalMode { TextBase = 0, TextBottom = 1, TextVerticalMid = 2, TextTop = 3 }
     public enum AttachmentPoint { TopLeft = 1, TopCenter = 2, TopRight = 3, MiddleLeft = 4, MiddleCenter = 5, MiddleRight = 6, BottomLeft = 7, BottomCenter = 8, BottomRight = 9, BaseLeft = 10, BaseCenter = 11, BaseRight = 12, BaseAlign = 13, BottomAlign = 14, MiddleAlign = 15, TopAlign = 16, BaseFit = 17, BottomFit = 18, MiddleFit = 19, TopFit = 20, BaseMid = 21, BottomMid = 22, MiddleMid = 23, TopMid = 24 }
 
+    [Autodesk.AutoCAD.Runtime.RXName("AcDbText", "TEXT")]
     public partial class DBText : Entity
     {
         public string TextString { get; set; } = "";
@@ -361,6 +365,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>An insert of a block definition; its attributes are AttributeReference objects it owns.</summary>
+    [Autodesk.AutoCAD.Runtime.RXName("AcDbBlockReference", "INSERT")]
     public partial class BlockReference : Entity
     {
         public BlockReference() { }
@@ -397,6 +402,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
+    [Autodesk.AutoCAD.Runtime.RXName("AcDbAttributeDefinition", "ATTDEF")]
     public partial class AttributeDefinition : DBText
     {
         public string Tag { get; set; } = "";
@@ -405,6 +411,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public bool Invisible { get; set; }
     }
 
+    [Autodesk.AutoCAD.Runtime.RXName("AcDbAttribute", "ATTRIB")]
     public partial class AttributeReference : DBText
     {
         public string Tag { get; set; } = "";

@@ -3,6 +3,7 @@ using System;
 
 namespace Autodesk.AutoCAD.DatabaseServices
 {
+    [Autodesk.AutoCAD.Runtime.RXName("AcDb2dPolyline", "POLYLINE")]
     public partial class Polyline2d : Entity, System.Collections.IEnumerable
     {
         public System.Collections.IEnumerator GetEnumerator() { throw new NotImplementedException(); }

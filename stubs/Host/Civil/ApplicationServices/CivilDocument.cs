@@ -14,7 +14,6 @@ namespace Autodesk.Civil.ApplicationServices
         public Autodesk.Civil.DatabaseServices.UDPClassificationCollection PointUDPClassifications { get; set; }
         public object Settings { get; set; }
         public object Styles() { throw new NotImplementedException(); }
-        public System.Collections.IEnumerable GetSiteIds { get; set; }
         public System.Collections.IEnumerable PointUDPs { get; set; }
     }
 }

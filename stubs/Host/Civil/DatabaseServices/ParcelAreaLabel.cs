@@ -1,10 +1,11 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.ParcelAreaLabel, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.ParcelAreaLabel, part of the civil add-on: the area label of a
+// parcel; FeatureId (from Label) is the parcel.
 using System;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbParcelFaceLabel", "AECC_PARCEL_FACE_LABEL")]
     public partial class ParcelAreaLabel : Label
     {
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId FeatureId { get; set; }
     }
 }

@@ -5,7 +5,7 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccDatabase
     {
-        Autodesk.AECC.Interop.Land.AeccFeatureLineStyle FeatureLineStyles(object value);
+        StandIn.ComCollection<Autodesk.AECC.Interop.Land.AeccFeatureLineStyle> FeatureLineStyles { get; }
         Autodesk.AECC.Interop.Land.AeccProfileStyles LandProfileStyles { get; set; }
         object Layers();
         object ModelSpace { get; set; }

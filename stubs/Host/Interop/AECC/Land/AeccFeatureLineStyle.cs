@@ -5,5 +5,6 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccFeatureLineStyle
     {
+        string Name { get; set; }
     }
 }

@@ -3,10 +3,11 @@ using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccLandFeatureLines
+    public partial interface AeccLandFeatureLines : System.Collections.IEnumerable
     {
-        Autodesk.AECC.Interop.Land.AeccLandFeatureLine AddFromPolyline(object pline_name, object q_FeatureLineStyle);
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccLandFeatureLine this[int j] { get; }
+        /// <summary>A feature line of a polyline (given by its old-style id), with a style.</summary>
+        AeccLandFeatureLine AddFromPolyline(object polylineOldId, AeccFeatureLineStyle style);
+        int Count { get; }
+        AeccLandFeatureLine this[object index] { get; }
     }
 }

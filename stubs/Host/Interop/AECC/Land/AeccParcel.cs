@@ -6,12 +6,12 @@ namespace Autodesk.AECC.Interop.Land
     public partial interface AeccParcel
     {
         object AreaLabelStyle { get; set; }
-        void GetBoundingBox(object bdPT1, object bdPt2);
+        void GetBoundingBox(ref object minPoint, ref object maxPoint);
         object GetUserDefinedPropertyValue(object name);
         string Name { get; set; }
-        string ObjectID { get; set; }
-        object ParcelLoops { get; set; }
-        Autodesk.AECC.Interop.Land.AeccParcelStatistics Statistics { get; set; }
+        long ObjectID { get; }
+        AeccParcelLoops ParcelLoops { get; }
+        AeccParcelStatistics Statistics { get; }
         string StyleName { get; set; }
     }
 }

@@ -5,7 +5,7 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccParcelLoop : System.Collections.IEnumerable
     {
-        object this[object index] { get; }
-        double Count { get; set; }
+        int Count { get; }
+        AeccParcelSegmentElement this[object index] { get; }
     }
 }

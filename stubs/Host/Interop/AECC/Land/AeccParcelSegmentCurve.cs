@@ -3,15 +3,8 @@ using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccParcelSegmentCurve
+    public partial interface AeccParcelSegmentCurve : AeccParcelSegmentElement
     {
-        double Bulge { get; set; }
-        double EndX { get; set; }
-        double EndY { get; set; }
-        double EndZ { get; set; }
-        Autodesk.AECC.Interop.Land.AeccParcelSegment ParcelSegment { get; set; }
-        double StartX { get; set; }
-        double StartY { get; set; }
-        double StartZ { get; set; }
+        double Bulge { get; }
     }
 }

@@ -5,12 +5,13 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccParcelSegmentElement
     {
-        double EndX { get; set; }
-        double EndY { get; set; }
-        double EndZ { get; set; }
-        Autodesk.AECC.Interop.Land.AeccParcelSegment ParcelSegment { get; set; }
-        double StartX { get; set; }
-        double StartY { get; set; }
-        double StartZ { get; set; }
+        double EndX { get; }
+        double EndY { get; }
+        double EndZ { get; }
+        /// <summary>The parcel segment the element belongs to (Nothing when no segment of the site holds it).</summary>
+        AeccParcelSegment ParcelSegment { get; }
+        double StartX { get; }
+        double StartY { get; }
+        double StartZ { get; }
     }
 }

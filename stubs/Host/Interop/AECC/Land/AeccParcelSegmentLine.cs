@@ -3,14 +3,7 @@ using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
-    public partial interface AeccParcelSegmentLine
+    public partial interface AeccParcelSegmentLine : AeccParcelSegmentElement
     {
-        double EndX { get; set; }
-        double EndY { get; set; }
-        double EndZ { get; set; }
-        Autodesk.AECC.Interop.Land.AeccParcelSegment ParcelSegment { get; set; }
-        double StartX { get; set; }
-        double StartY { get; set; }
-        double StartZ { get; set; }
     }
 }

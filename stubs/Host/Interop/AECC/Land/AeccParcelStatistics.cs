@@ -5,7 +5,7 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccParcelStatistics
     {
-        object Area { get; set; }
-        object Perimeter { get; set; }
+        double Area { get; }
+        double Perimeter { get; }
     }
 }

@@ -5,7 +5,8 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccParcels : System.Collections.IEnumerable
     {
-        double Count { get; set; }
-        Autodesk.AECC.Interop.Land.AeccParcel this[int l] { get; }
+        int Count { get; }
+        AeccParcel this[object index] { get; }
+        object Properties { get; }
     }
 }

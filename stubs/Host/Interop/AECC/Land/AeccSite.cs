@@ -5,9 +5,10 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccSite
     {
-        object Alignments { get; set; }
+        object Alignments { get; }
+        AeccLandFeatureLines FeatureLines { get; }
         string Name { get; set; }
-        object Parcels { get; set; }
-        object ParcelSegments { get; set; }
+        AeccParcels Parcels { get; }
+        AeccParcelSegments ParcelSegments { get; }
     }
 }

@@ -5,9 +5,8 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccSites : System.Collections.IEnumerable
     {
-        void Add(string arg0);
-        double Count { get; set; }
-        object this[int i] { get; }
-        object Parcels { get; set; }
+        AeccSite Add(string name);
+        int Count { get; }
+        AeccSite this[object index] { get; }
     }
 }
