@@ -1,79 +1,83 @@
-Imports System.Data
-
 ''' <summary>
-''' Typed data set of the drop-down lists: one table, DropDownString, of code / display value pairs
-''' with the pipe shape code of each entry.
+''' The typed data set behind the pipe editor's size lists: one table, DropDownString, of codes with
+''' the text shown for them and the pipe shape code of the size.
 ''' </summary>
-<System.ComponentModel.DesignerCategory("code")>
 Public Class DropDownData
-    Inherits DataSet
+    Inherits Global.System.Data.DataSet
 
-    Private ReadOnly tableDropDownString As DropDownStringDataTable
+    Private tableDropDownString As DropDownStringDataTable
 
     Public Sub New()
-        DataSetName = "DropDownData"
-        tableDropDownString = New DropDownStringDataTable()
-        Tables.Add(tableDropDownString)
+        MyBase.New()
+        Me.BeginInit()
+        Me.DataSetName = "DropDownData"
+        Me.tableDropDownString = New DropDownStringDataTable()
+        MyBase.Tables.Add(Me.tableDropDownString)
+        Me.EndInit()
     End Sub
 
-    Public ReadOnly Property DropDownString As DropDownStringDataTable
+    Public ReadOnly Property DropDownString() As DropDownStringDataTable
         Get
-            Return tableDropDownString
+            Return Me.tableDropDownString
         End Get
     End Property
 
     Public Class DropDownStringDataTable
-        Inherits DataTable
+        Inherits Global.System.Data.TypedTableBase(Of DropDownStringRow)
 
         Public Sub New()
-            MyBase.New("DropDownString")
-            Columns.Add("DataCode", GetType(String))
-            Columns.Add("DisplayValue", GetType(String))
-            Columns.Add("PipeShapeCodeType", GetType(Integer))
+            MyBase.New()
+            Me.TableName = "DropDownString"
+            Me.Columns.Add("DataCode", GetType(String))
+            Me.Columns.Add("DisplayValue", GetType(String))
+            Me.Columns.Add("PipeShapeCodeType", GetType(Integer))
         End Sub
 
-        Protected Overrides Function NewRowFromBuilder(builder As DataRowBuilder) As DataRow
+        Protected Overrides Function CreateInstance() As Global.System.Data.DataTable
+            Return New DropDownStringDataTable()
+        End Function
+
+        Protected Overrides Function NewRowFromBuilder(ByVal builder As Global.System.Data.DataRowBuilder) As Global.System.Data.DataRow
             Return New DropDownStringRow(builder)
         End Function
 
-        Protected Overrides Function GetRowType() As Type
+        Protected Overrides Function GetRowType() As Global.System.Type
             Return GetType(DropDownStringRow)
         End Function
     End Class
 
     Public Class DropDownStringRow
-        Inherits DataRow
+        Inherits Global.System.Data.DataRow
 
-        Friend Sub New(builder As DataRowBuilder)
-            MyBase.New(builder)
+        Friend Sub New(ByVal rb As Global.System.Data.DataRowBuilder)
+            MyBase.New(rb)
         End Sub
 
-        Public Property DataCode As String
+        Public Property DataCode() As String
             Get
-                Return CStr(Me("DataCode"))
+                Return CType(Me("DataCode"), String)
             End Get
             Set(value As String)
                 Me("DataCode") = value
             End Set
         End Property
 
-        Public Property DisplayValue As String
+        Public Property DisplayValue() As String
             Get
-                Return CStr(Me("DisplayValue"))
+                Return CType(Me("DisplayValue"), String)
             End Get
             Set(value As String)
                 Me("DisplayValue") = value
             End Set
         End Property
 
-        Public Property PipeShapeCodeType As Integer
+        Public Property PipeShapeCodeType() As Integer
             Get
-                Return CInt(Me("PipeShapeCodeType"))
+                Return CType(Me("PipeShapeCodeType"), Integer)
             End Get
             Set(value As Integer)
                 Me("PipeShapeCodeType") = value
             End Set
         End Property
     End Class
-
 End Class
