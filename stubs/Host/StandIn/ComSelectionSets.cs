@@ -25,7 +25,7 @@ namespace StandIn
         public AcadSelectionSet Add(string name)
         {
             if (Sets.Any(s => string.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))) throw new System.Runtime.InteropServices.COMException("Duplicate record name");
-            var set = new ComSelectionSet(this, name, doc.Db); Sets.Add(set); return set;
+            var set = new ComSelectionSet(this, name, doc.Document.Database); Sets.Add(set); return set;
         }
         public int Count => Sets.Count;
         public AcadSelectionSet this[object index] => index is string n

@@ -1,61 +1,99 @@
-// Host stand-in: the COM automation faces of polylines, 3D polylines, block references and attribute references
-// (AcadLWPolyline, Acad3DPolyline, AcadBlockReference, AcadAttributeReference): the same objects as the managed side.
+// Host stand-in: the COM automation faces (Autodesk.AutoCAD.Interop.Common) of the drawing's objects: layers,
+// block definitions, points, text, block references and attributes are their own COM objects.
 using System;
+using System.Collections;
+using System.Collections.Generic;
 using System.Linq;
 using Autodesk.AutoCAD.Geometry;
 using Autodesk.AutoCAD.Interop.Common;
 
 namespace Autodesk.AutoCAD.DatabaseServices
 {
-    internal static class ComPoint
+    public abstract partial class DBObject : AcadObject
     {
-        internal static double[] Of(Point3d p) => new[] { p.X, p.Y, p.Z };
-        internal static double[] Values(object a) => ((Array)a).Cast<object>().Select(Convert.ToDouble).ToArray();
-        internal static Point3d ToPoint(object a) { var v = Values(a); return new Point3d(v[0], v[1], v.Length > 2 ? v[2] : 0); }
+        void AcadObject.Delete() => Erase();
+        /// <summary>The run-time class name, e.g. "AcDbPoint".</summary>
+        object AcadObject.ObjectName { get => Runtime.RXClass.GetClass(GetType()).Name; set => throw new NotSupportedException("ObjectName is read-only"); }
+        void AcadObject.SetXData(short[] codes, object[] values) => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, values[i])).ToArray());
+        /// <summary>The COM object with a handle written in hex, or Nothing.</summary>
+        internal static object ByHandleText(Database db, string hex) =>
+            long.TryParse(hex, System.Globalization.NumberStyles.HexNumber, null, out var h) ? db.TryGetObjectId(h).Target : null;
+        internal static double[] Xyz(Point3d p) => new[] { p.X, p.Y, p.Z };
     }
 
-    public partial class Polyline : AcadLWPolyline
+    public partial class LayerTable : AcadLayers
     {
-        object AcadLWPolyline.Coordinates
+        private IEnumerable<LayerTableRecord> Layers => Database.OwnedBy(ObjectId).OfType<LayerTableRecord>();
+        int AcadLayers.Count => Layers.Count();
+        AcadLayer AcadLayers.Item(object index) => index is string name ? (AcadLayer)this[name].Target : Layers.ElementAt(Convert.ToInt32(index));
+        /// <summary>Adds a layer, or gives the one of that name.</summary>
+        AcadLayer AcadLayers.Add(string name) => Has(name) ? (AcadLayer)this[name].Target : (AcadLayer)Add(new LayerTableRecord { Name = name }).Target;
+        IEnumerator IEnumerable.GetEnumerator() => Layers.ToList().GetEnumerator();
+    }
+
+    public partial class LayerTableRecord : AcadLayer { }
+
+    public partial class BlockTable : AcadBlocks
+    {
+        IEnumerator IEnumerable.GetEnumerator() => Database.OwnedBy(ObjectId).OfType<BlockTableRecord>().ToList().GetEnumerator();
+    }
+
+    public partial class BlockTableRecord : AcadBlock, AcadModelSpace
+    {
+        private List<Entity> Entities => Database.OwnedBy(ObjectId).OfType<Entity>().ToList();
+        double AcadBlock.Count { get => Entities.Count; set => throw new NotSupportedException(); }
+        bool AcadBlock.IsXRef { get => IsFromExternalReference; set => throw new NotSupportedException(); }
+        object AcadBlock.this[int i] => Entities[i];
+        /// <summary>Inserts a block by name, or a drawing file (its model space becoming a block named after the file).</summary>
+        AcadBlockReference AcadModelSpace.InsertBlock(double[] at, string name, int xs, int ys, int zs, int rotation)
         {
-            get => Vertices.SelectMany(v => new[] { v.X, v.Y }).ToArray();
-            set
+            var bt = (BlockTable)Database.BlockTableId.Target;
+            var blockName = System.IO.Path.GetFileNameWithoutExtension(DrawingFile.Normalize(name));
+            ObjectId def = bt.Has(blockName) ? bt[blockName] : ObjectId.Null;
+            if (def.IsNull)
             {
-                var v = ComPoint.Values(value);
-                Vertices = Enumerable.Range(0, v.Length / 2).Select(i => new Point2d(v[2 * i], v[2 * i + 1])).ToList();
-                while (Bulges.Count < Vertices.Count) Bulges.Add(0);
-                if (Bulges.Count > Vertices.Count) Bulges.RemoveRange(Vertices.Count, Bulges.Count - Vertices.Count);
+                var path = DrawingFile.Normalize(name);
+                if (!System.IO.File.Exists(path)) throw new Runtime.Exception(Runtime.ErrorStatus.FileNotFound, "cannot find " + name);
+                var src = new Database(false, true);
+                src.ReadDwgFile(path, System.IO.FileShare.Read, true, null);
+                var btr = new BlockTableRecord { Name = blockName };
+                def = bt.Add(btr);
+                foreach (var e in src.OwnedBy(src.ModelSpaceId).OfType<Entity>())
+                {
+                    var copy = (Entity)Activator.CreateInstance(e.GetType(), true);
+                    DrawingFile.Restore(copy, DrawingFile.Snapshot(e));
+                    btr.AppendEntity(copy);
+                }
             }
+            var r = new BlockReference(new Point3d(at[0], at[1], at.Length > 2 ? at[2] : 0), def) { ScaleFactors = new Scale3d(xs, ys, zs), Rotation = rotation };
+            AppendEntity(r);
+            return r;
         }
-        double AcadLWPolyline.GetBulge(int index) => GetBulgeAt(index);
-        object AcadLWPolyline.IntersectWith(AcadEntity other, object extendOption) => throw new NotImplementedException("the stand-in does not serve IntersectWith through COM yet");
-        object AcadLWPolyline.Offset(double distance) => throw new NotImplementedException("the stand-in does not serve Offset through COM yet");
+        AcadTable AcadModelSpace.AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4) => throw new NotImplementedException();
+        Acad3DPolyline AcadModelSpace.Add3DPoly(double[] pts) => throw new NotImplementedException();
+        AcadLWPolyline AcadModelSpace.AddLightWeightPolyline(object plpt) => throw new NotImplementedException();
     }
 
-    public partial class Polyline3d : Acad3DPolyline
+    public partial class DBPoint : AcadPoint
     {
-        object Acad3DPolyline.Coordinates
-        {
-            get => this.Cast<ObjectId>().SelectMany(i => ComPoint.Of(((PolylineVertex3d)i.Target).Position)).ToArray();
-            set
-            {
-                var v = ComPoint.Values(value);
-                foreach (var i in this.Cast<ObjectId>().ToList()) i.Target.Erase();
-                for (int k = 0; k + 2 < v.Length; k += 3) AppendVertex(new PolylineVertex3d(new Point3d(v[k], v[k + 1], v[k + 2])));
-            }
-        }
-        void Acad3DPolyline.Move(object fromPoint, object toPoint) => TransformBy(Matrix3d.Displacement(ComPoint.ToPoint(toPoint) - ComPoint.ToPoint(fromPoint)));
+        double AcadPoint.Coordinates(int i) => Xyz(Position)[i];
     }
 
-    public partial class BlockReference : AcadBlockReference
+    public partial class MText : AcadMText
     {
-        object AcadBlockReference.GetAttributes() => AttributeCollection.Cast<ObjectId>().Select(i => (AcadAttributeReference)i.Target).ToArray();
-        object AcadBlockReference.InsertionPoint { get => ComPoint.Of(Position); set => TransformBy(Matrix3d.Displacement(ComPoint.ToPoint(value) - Position)); }
+        double AcadMText.InsertionPoint(int i) => Xyz(Location)[i];
+        object AcadMText.TextString { get => Text; set => Contents = Convert.ToString(value); }
+        void AcadMText.Delete() => Erase();
     }
 
     public partial class AttributeReference : AcadAttributeReference
     {
-        object AcadAttributeReference.InsertionPoint { get => ComPoint.Of(Position); set => Position = ComPoint.ToPoint(value); }
         string AcadAttributeReference.TagString { get => Tag; set => Tag = value; }
+        double AcadAttributeReference.InsertionPoint(int i) => Xyz(Position)[i];
+    }
+
+    public partial class AttributeDefinition : AcadAttribute
+    {
+        string AcadAttribute.TagString { get => Tag; set => Tag = value; }
     }
 }

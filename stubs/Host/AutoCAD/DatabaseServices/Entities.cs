@@ -153,7 +153,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A lightweight polyline: 2D vertices with bulges at one elevation; a parameter per segment.</summary>
-    [Autodesk.AutoCAD.Runtime.RXName("AcDbPolyline", "LWPOLYLINE")]
+    [RXName("AcDbPolyline", "LWPOLYLINE")]
     public partial class Polyline : Curve
     {
         public Polyline() { }
@@ -249,7 +249,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum Poly3dType { SimplePoly = 0, QuadSplinePoly = 1, CubicSplinePoly = 2 }
 
     /// <summary>A 3D polyline; its vertices are PolylineVertex3d objects it owns, in handle order.</summary>
-    [Autodesk.AutoCAD.Runtime.RXName("AcDb3dPolyline", "POLYLINE")]
+    [RXName("AcDb3dPolyline", "POLYLINE")]
     public partial class Polyline3d : Curve, IEnumerable<ObjectId>
     {
         private List<Point3d> pending = new List<Point3d>();
@@ -314,7 +314,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         protected override IEnumerable<Point3d> Points() { yield return Position; }
     }
 
-    [Autodesk.AutoCAD.Runtime.RXName("AcDbPoint", "POINT")]
+    [RXName("AcDbPoint", "POINT")]
     public partial class DBPoint : Entity
     {
         public DBPoint() { }
@@ -328,7 +328,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum TextVerticalMode { TextBase = 0, TextBottom = 1, TextVerticalMid = 2, TextTop = 3 }
     public enum AttachmentPoint { TopLeft = 1, TopCenter = 2, TopRight = 3, MiddleLeft = 4, MiddleCenter = 5, MiddleRight = 6, BottomLeft = 7, BottomCenter = 8, BottomRight = 9, BaseLeft = 10, BaseCenter = 11, BaseRight = 12, BaseAlign = 13, BottomAlign = 14, MiddleAlign = 15, TopAlign = 16, BaseFit = 17, BottomFit = 18, MiddleFit = 19, TopFit = 20, BaseMid = 21, BottomMid = 22, MiddleMid = 23, TopMid = 24 }
 
-    [Autodesk.AutoCAD.Runtime.RXName("AcDbText", "TEXT")]
+    [RXName("AcDbText", "TEXT")]
     public partial class DBText : Entity
     {
         public string TextString { get; set; } = "";
@@ -346,6 +346,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             public object Annotative { get; set; }
     }
 
+    [RXName("AcDbMText", "MTEXT")]
     public partial class MText : Entity
     {
         public string Contents { get; set; } = "";
@@ -365,7 +366,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>An insert of a block definition; its attributes are AttributeReference objects it owns.</summary>
-    [Autodesk.AutoCAD.Runtime.RXName("AcDbBlockReference", "INSERT")]
+    [RXName("AcDbBlockReference", "INSERT")]
     public partial class BlockReference : Entity
     {
         public BlockReference() { }
@@ -387,7 +388,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Rotation = Math.Atan2(x.Y - Position.Y, x.X - Position.X);
             foreach (var a in Database?.OwnedBy(ObjectId).OfType<AttributeReference>() ?? Enumerable.Empty<AttributeReference>()) a.TransformBy(m);
         }
-        public HyperLinkCollection Hyperlinks { get; } = new HyperLinkCollection();
+            public object Hyperlinks { get; set; }
     }
 
     public partial class AttributeCollection : IEnumerable<ObjectId>
@@ -402,7 +403,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
-    [Autodesk.AutoCAD.Runtime.RXName("AcDbAttributeDefinition", "ATTDEF")]
+    [RXName("AcDbAttributeDefinition", "ATTDEF")]
     public partial class AttributeDefinition : DBText
     {
         public string Tag { get; set; } = "";
@@ -411,7 +412,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public bool Invisible { get; set; }
     }
 
-    [Autodesk.AutoCAD.Runtime.RXName("AcDbAttribute", "ATTRIB")]
+    [RXName("AcDbAttribute", "ATTRIB")]
     public partial class AttributeReference : DBText
     {
         public string Tag { get; set; } = "";

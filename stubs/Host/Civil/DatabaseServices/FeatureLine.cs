@@ -155,10 +155,10 @@ namespace Autodesk.Civil.DatabaseServices
 
 namespace StandIn
 {
-    public partial class ComFeatureLines : ComCollection<AeccLandFeatureLine>, AeccLandFeatureLines
+    public partial class ComFeatureLines : ComList<AeccLandFeatureLine>, AeccLandFeatureLines
     {
         private readonly Autodesk.Civil.DatabaseServices.Site site;
-        public ComFeatureLines(Autodesk.Civil.DatabaseServices.Site site) : base(() => site.Members<Autodesk.Civil.DatabaseServices.FeatureLine>()) { this.site = site; }
+        public ComFeatureLines(Autodesk.Civil.DatabaseServices.Site site) : base(site.Members<Autodesk.Civil.DatabaseServices.FeatureLine>(), f => ((Autodesk.Civil.DatabaseServices.FeatureLine)f).Name) { this.site = site; }
         /// <summary>A feature line of the site with the polyline's vertices (the polyline stays).</summary>
         public AeccLandFeatureLine AddFromPolyline(object polylineOldId, AeccFeatureLineStyle style)
         {
@@ -168,10 +168,10 @@ namespace StandIn
             var fl = new Autodesk.Civil.DatabaseServices.FeatureLine { SiteId = site.ObjectId, StyleName = style?.Name ?? "", Layer = src.Layer };
             fl.Vertices = Autodesk.Civil.DatabaseServices.FeatureLine.VerticesOf(src);
             fl.IsPI = fl.Vertices.Select(v => true).ToList();
-            fl.Name = "Feature Line - (" + (Items.Count + 1) + ")";
+            fl.Name = "Feature Line - (" + (Count + 1) + ")";
             site.Database.AddObject(fl, site.Database.ModelSpaceId);
             return fl;
         }
-        AeccLandFeatureLine AeccLandFeatureLines.this[object index] => Item(index);
+        AeccLandFeatureLine AeccLandFeatureLines.this[object index] => Find(index);
     }
 }

@@ -1,6 +1,7 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.Parcel, part of the civil add-on: a parcel of a site, a closed
-// boundary (vertices with bulges) whose area and perimeter are computed from it. Its COM face is AeccParcel:
-// one loop of line and curve elements, each reporting the site's parcel segment that runs along it.
+// Host stand-in: Autodesk.Civil.DatabaseServices.Parcel, part of the civil add-on: a parcel of a site (SiteId), a
+// closed boundary of vertices with bulges whose area and perimeter are computed from it, with its user-defined
+// property classification and values. The COM side (AeccParcel) is the same object: one loop of line and curve
+// elements, each reporting the site's parcel segment that runs along it.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -14,14 +15,19 @@ namespace Autodesk.Civil.DatabaseServices
     [Autodesk.AutoCAD.Runtime.RXName("AeccDbFace", "AECC_PARCEL")]
     public partial class Parcel : Entity, AeccParcel, AeccParcelStatistics, ISiteMember
     {
+        private double area;
+        /// <summary>Persisted: the area; computed from the boundary when the parcel has one.</summary>
+        [Persisted] public double Area { get => Vertices.Count > 2 ? Boundary().Area : area; set => area = value; }
         public string Name { get; set; } = "";
         public ObjectId SiteId { get; set; }
         public string StyleName { get; set; } = "Standard";
-        public object AreaLabelStyle { get; set; } = "Standard";
+        /// <summary>Persisted: the name of the user-defined property classification the parcel uses.</summary>
+        public string UDPClassificationName { get; set; } = "Unclassified";
+        /// <summary>Persisted: the user-defined property values, by property name, as text.</summary>
+        [Persisted] internal Dictionary<string, string> UDPValues { get; set; } = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        /// <summary>Persisted: the boundary, a closed run of vertices with the bulge of the side after each.</summary>
         [Persisted] internal List<Point2d> Vertices { get; set; } = new List<Point2d>();
         [Persisted] internal List<double> Bulges { get; set; } = new List<double>();
-        /// <summary>User-defined property values by property name.</summary>
-        [Persisted] internal Dictionary<string, string> UserDefinedProperties { get; set; } = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 
         internal Polyline Boundary()
         {
@@ -29,30 +35,37 @@ namespace Autodesk.Civil.DatabaseServices
             for (int i = 0; i < Vertices.Count; i++) p.AddVertexAt(i, Vertices[i], i < Bulges.Count ? Bulges[i] : 0, 0, 0);
             return p;
         }
-        public double Area => Boundary().Area;
         public double Perimeter => Boundary().Length;
         protected override IEnumerable<Point3d> Points() => Vertices.Select(v => new Point3d(v.X, v.Y, 0));
         public override void TransformBy(Matrix3d m) { for (int i = 0; i < Vertices.Count; i++) { var p = m.Transform(new Point3d(Vertices[i].X, Vertices[i].Y, 0)); Vertices[i] = new Point2d(p.X, p.Y); } }
 
+        /// <summary>The value of a parcel property of the drawing, typed as its definition; an unknown name fails.</summary>
+        public object GetUserDefinedPropertyValue(string name)
+        {
+            var udp = UDPClassification.Of(Database, "Parcel").SelectMany(c => c.UDPs).FirstOrDefault(u => string.Equals(u.Name, name, StringComparison.OrdinalIgnoreCase))
+                ?? throw new ArgumentException("there is no parcel property " + name);
+            return udp.ValueOf(UDPValues);
+        }
+        object AeccParcel.GetUserDefinedPropertyValue(object name) => GetUserDefinedPropertyValue(Convert.ToString(name));
+        string AeccParcel.ObjectID => ObjectId.OldId.ToString();
+        object AeccParcel.AreaLabelStyle { get; set; } = "Standard";
         void AeccParcel.GetBoundingBox(ref object minPoint, ref object maxPoint) => ((Autodesk.AutoCAD.Interop.Common.AcadEntity)this).GetBoundingBox(ref minPoint, ref maxPoint);
-        object AeccParcel.GetUserDefinedPropertyValue(object name) =>
-            UserDefinedProperties.TryGetValue(Convert.ToString(name), out var v) ? v : throw new ArgumentException("the parcel has no property " + name);
-        long AeccParcel.ObjectID => ObjectId.OldId;
-        AeccParcelLoops AeccParcel.ParcelLoops => new StandIn.ComParcelLoops(this);
+        /// <summary>One loop: the boundary's sides as line and curve elements.</summary>
+        object AeccParcel.ParcelLoops => new[] { new StandIn.ComParcelLoop(Elements()) };
         AeccParcelStatistics AeccParcel.Statistics => this;
-        double AeccParcelStatistics.Area => Area;
-        double AeccParcelStatistics.Perimeter => Perimeter;
+        string AeccParcel.StyleName => StyleName;
+        object AeccParcelStatistics.Area { get => Area; set => throw new NotSupportedException("the area is computed"); }
+        object AeccParcelStatistics.Perimeter { get => Perimeter; set => throw new NotSupportedException("the perimeter is computed"); }
 
         /// <summary>The boundary as line and curve elements, each with the site's segment that holds it.</summary>
         internal List<AeccParcelSegmentElement> Elements()
         {
-            var segs = Database == null || SiteId.IsNull ? new List<ParcelSegment>() : ((Site)SiteId.GetObject(OpenMode.ForRead)).Members<ParcelSegment>().ToList();
+            var segs = SiteId.IsNull ? new ParcelSegment[0] : ((Site)SiteId.GetObject(OpenMode.ForRead)).Members<ParcelSegment>();
             var l = new List<AeccParcelSegmentElement>();
             for (int i = 0; i < Vertices.Count; i++)
             {
                 var a = Vertices[i]; var b = Vertices[(i + 1) % Vertices.Count]; var bulge = i < Bulges.Count ? Bulges[i] : 0;
-                var owner = segs.FirstOrDefault(s => s.Holds(a, b, bulge));
-                l.Add(StandIn.ParcelElement.Of(a, b, bulge, owner));
+                l.Add(StandIn.ParcelElement.Of(a, b, bulge, segs.FirstOrDefault(s => s.Holds(a, b, bulge))));
             }
             return l;
         }
@@ -64,7 +77,7 @@ namespace StandIn
     /// <summary>A line or curve of a parcel boundary or of a parcel segment.</summary>
     public class ParcelElement : AeccParcelSegmentElement
     {
-        protected Point2d a, b;
+        private readonly Point2d a, b;
         private readonly AeccParcelSegment segment;
         protected ParcelElement(Point2d start, Point2d end, AeccParcelSegment seg) { a = start; b = end; segment = seg; }
         public static AeccParcelSegmentElement Of(Point2d start, Point2d end, double bulge, AeccParcelSegment seg) =>
@@ -80,26 +93,9 @@ namespace StandIn
         public double Bulge { get; }
     }
 
-    public class ComParcelLoops : AeccParcelLoops
+    public class ComParcelLoop : ComList<AeccParcelSegmentElement>, AeccParcelLoop
     {
-        private readonly Autodesk.Civil.DatabaseServices.Parcel parcel;
-        internal ComParcelLoops(Autodesk.Civil.DatabaseServices.Parcel p) { parcel = p; }
-        public IEnumerator GetEnumerator() { yield return new ComParcelLoop(parcel.Elements()); }
-    }
-
-    public class ComParcelLoop : AeccParcelLoop
-    {
-        private readonly List<AeccParcelSegmentElement> elements;
-        internal ComParcelLoop(List<AeccParcelSegmentElement> e) { elements = e; }
-        public int Count => elements.Count;
-        public AeccParcelSegmentElement this[object index] => elements[Convert.ToInt32(index)];
-        public IEnumerator GetEnumerator() => elements.GetEnumerator();
-    }
-
-    public partial class ComParcels : ComCollection<AeccParcel>, AeccParcels
-    {
-        public ComParcels(Autodesk.Civil.DatabaseServices.Site site) : base(() => site.Members<Autodesk.Civil.DatabaseServices.Parcel>()) { }
-        AeccParcel AeccParcels.this[object index] => Item(index);
-        object AeccParcels.Properties => throw new NotImplementedException("the stand-in does not serve the parcel properties (user-defined property classifications) yet");
+        internal ComParcelLoop(IEnumerable<AeccParcelSegmentElement> e) : base(e) { }
+        public AeccParcelSegmentElement this[object index] => Find(index);
     }
 }

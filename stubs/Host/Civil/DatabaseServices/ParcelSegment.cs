@@ -63,10 +63,10 @@ namespace Autodesk.Civil.DatabaseServices
 
 namespace StandIn
 {
-    public partial class ComParcelSegments : ComCollection<AeccParcelSegment>, AeccParcelSegments
+    public partial class ComParcelSegments : ComList<AeccParcelSegment>, AeccParcelSegments
     {
         private readonly Autodesk.Civil.DatabaseServices.Site site;
-        public ComParcelSegments(Autodesk.Civil.DatabaseServices.Site site) : base(() => site.Members<Autodesk.Civil.DatabaseServices.ParcelSegment>()) { this.site = site; }
+        public ComParcelSegments(Autodesk.Civil.DatabaseServices.Site site) : base(site.Members<Autodesk.Civil.DatabaseServices.ParcelSegment>()) { this.site = site; }
 
         private AeccParcelSegment Add(IEnumerable<Point2d> vertices, IEnumerable<double> bulges, string layer)
         {
@@ -97,6 +97,6 @@ namespace StandIn
             return seg;
         }
         public void Remove(AeccParcelSegment segment) => ((DBObject)segment).Erase();
-        AeccParcelSegment AeccParcelSegments.this[object index] => Item(index);
+        AeccParcelSegment AeccParcelSegments.this[object index] => Find(index);
     }
 }

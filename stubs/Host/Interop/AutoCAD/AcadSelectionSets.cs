@@ -7,6 +7,7 @@ namespace Autodesk.AutoCAD.Interop
     {
         Autodesk.AutoCAD.Interop.AcadSelectionSet Add(string name);
         int Count { get; }
+        /// <summary>A set by name or position.</summary>
         Autodesk.AutoCAD.Interop.AcadSelectionSet this[object index] { get; }
     }
 }

@@ -5,7 +5,7 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccParcelStatistics
     {
-        double Area { get; }
-        double Perimeter { get; }
+        object Area { get; set; }
+        object Perimeter { get; set; }
     }
 }

@@ -1,4 +1,5 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccSite, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccSite, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.Site.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
@@ -6,9 +7,9 @@ namespace Autodesk.AECC.Interop.Land
     public partial interface AeccSite
     {
         object Alignments { get; }
-        AeccLandFeatureLines FeatureLines { get; }
         string Name { get; set; }
-        AeccParcels Parcels { get; }
-        AeccParcelSegments ParcelSegments { get; }
+        object Parcels { get; }
+        object ParcelSegments { get; }
+        object FeatureLines { get; }
     }
 }

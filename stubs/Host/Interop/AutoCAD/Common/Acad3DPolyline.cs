@@ -6,8 +6,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     public partial interface Acad3DPolyline : AcadEntity
     {
         bool Closed { get; set; }
-        /// <summary>The vertices as x, y, z triples.</summary>
         object Coordinates { get; set; }
-        void Move(object fromPoint, object toPoint);
+        void Move(double[] oT1Point, double[] oT2Point);
     }
 }

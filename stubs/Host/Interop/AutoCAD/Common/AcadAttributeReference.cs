@@ -3,9 +3,9 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadAttributeReference : AcadEntity
+    public partial interface AcadAttributeReference
     {
-        object InsertionPoint { get; set; }
+        double InsertionPoint(int arg0);
         string TagString { get; set; }
         string TextString { get; set; }
     }

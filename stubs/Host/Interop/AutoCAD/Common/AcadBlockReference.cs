@@ -3,13 +3,15 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadBlockReference : AcadEntity
+    public partial interface AcadBlockReference
     {
-        /// <summary>The attribute references, as an array of AcadAttributeReference.</summary>
+        void Delete();
         object GetAttributes();
-        /// <summary>The insertion point as x, y, z.</summary>
+        string Handle { get; set; }
         object InsertionPoint { get; set; }
-        string Name { get; }
+        string Layer { get; set; }
+        string Name { get; set; }
         double Rotation { get; set; }
+        void Update();
     }
 }

@@ -3,11 +3,15 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadEntity : AcadObject
+    public partial interface AcadEntity
     {
         void GetBoundingBox(ref object minPoint, ref object maxPoint);
+        /// <summary>Extended data of one application: type codes and values as arrays (both Nothing when there is none).</summary>
+        void GetXData(string appName, ref object xDataType, ref object xDataValue);
+        string Handle { get; }
         void Highlight(bool mode);
-        string Layer { get; set; }
+        string ObjectName { get; set; }
+        void SetXData(short[] xcode3, object xdata3);
         void Update();
     }
 }
