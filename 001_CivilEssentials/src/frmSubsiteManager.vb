@@ -36,7 +36,7 @@ Partial Friend Class frmSubsiteManager
         Dim ed As Editor = acDoc.Editor
         Dim filterlist(0) As TypedValue
 
-        filterlist(0) = New TypedValue(Autodesk.AutoCAD.Runtime.DxfCode.Start, "LWPOLYLINE,POLYLINE")
+        filterlist(0) = New TypedValue(DxfCode.Start, "LWPOLYLINE,POLYLINE")
         Dim filter As New SelectionFilter(filterlist)
 
         Dim opts As New PromptSelectionOptions()
@@ -688,7 +688,7 @@ Partial Friend Class frmSubsiteManager
         If dgSubsites.CurrentCell Is Nothing = False Then
             Me.txtclip.Text = dgSubsites.CurrentCell.Value
             txtclip.Copy()
-            My.Computer.Clipboard.SetText(dgSubsites.CurrentCell.Value)
+            Clipboard.SetText(dgSubsites.CurrentCell.Value)
         End If
     End Sub
 

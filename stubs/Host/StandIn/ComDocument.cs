@@ -71,11 +71,11 @@ namespace StandIn
 
         bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        object AcadDocument.SelectionSets(string arg0) => throw new NotImplementedException();
+        AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
         void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
-        AcadSelectionSets IAeccDocument.SelectionSets => throw new NotImplementedException();
+        AcadSelectionSets IAeccDocument.SelectionSets => SelectionSets;
         AeccProfileViewStyles IAeccDocument.ProfileViewStyles => throw new NotImplementedException();
         AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => throw new NotImplementedException();
     }
@@ -97,7 +97,8 @@ namespace StandIn
         public AeccSurfaceStyles SurfaceStyles => new ComSurfaceStyles(db);
         public AcadLayers Layers => (AcadLayers)db.LayerTableId.Target;
 
-        AeccFeatureLineStyle AeccDatabase.FeatureLineStyles(object value) => throw new NotImplementedException();
+        /// <summary>The feature line styles, by position or name.</summary>
+        public object FeatureLineStyles => new ComFeatureLineStyles(db);
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }

@@ -6,7 +6,8 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccDatabase
     {
-        Autodesk.AECC.Interop.Land.AeccFeatureLineStyle FeatureLineStyles(object value);
+        /// <summary>The feature line styles (Item by position or name).</summary>
+        object FeatureLineStyles { get; }
         Autodesk.AECC.Interop.Land.AeccProfileStyles LandProfileStyles { get; set; }
         Autodesk.AutoCAD.Interop.Common.AcadLayers Layers { get; }
         object ModelSpace { get; set; }

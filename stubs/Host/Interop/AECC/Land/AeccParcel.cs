@@ -7,7 +7,7 @@ namespace Autodesk.AECC.Interop.Land
     public partial interface AeccParcel
     {
         object AreaLabelStyle { get; set; }
-        void GetBoundingBox(object bdPT1, object bdPt2);
+        void GetBoundingBox(ref object minPoint, ref object maxPoint);
         object GetUserDefinedPropertyValue(object name);
         string Name { get; set; }
         string ObjectID { get; }

@@ -3,7 +3,7 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface Acad3DPolyline
+    public partial interface Acad3DPolyline : AcadEntity
     {
         bool Closed { get; set; }
         object Coordinates { get; set; }

@@ -5,8 +5,9 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadEntity
     {
-        void GetBoundingBox(object boxmodelSize, object modelBox2);
-        void GetXData(string arg0, object modelSize, object xData);
+        void GetBoundingBox(ref object minPoint, ref object maxPoint);
+        /// <summary>Extended data of one application: type codes and values as arrays (both Nothing when there is none).</summary>
+        void GetXData(string appName, ref object xDataType, ref object xDataValue);
         string Handle { get; }
         void Highlight(bool mode);
         string ObjectName { get; set; }
