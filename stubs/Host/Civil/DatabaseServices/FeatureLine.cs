@@ -13,7 +13,7 @@ using Autodesk.AutoCAD.Geometry;
 namespace Autodesk.Civil.DatabaseServices
 {
     [Autodesk.AutoCAD.Runtime.RXName("AeccDbFeatureLine", "AECC_FEATURE_LINE")]
-    public partial class FeatureLine : Entity, AeccLandFeatureLine, ISiteMember
+    public partial class FeatureLine : Autodesk.AutoCAD.DatabaseServices.Curve, AeccLandFeatureLine, ISiteMember
     {
         public string Name { get; set; } = "";
         public ObjectId SiteId { get; set; }
