@@ -13,12 +13,15 @@ namespace HostStart
     {
         private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
 
-        private static Control Find(Control parent, string name)
+        private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true);
+
+        /// <summary>A control by name, or (for unnamed buttons such as a message box's) by its text.</summary>
+        private static Control FindBy(Control parent, string name, bool byText)
         {
             foreach (Control c in parent.Controls)
             {
-                if (string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) return c;
-                var x = Find(c, name);
+                if (string.Equals(byText ? c.Text.Replace("&", "") : c.Name, name, StringComparison.OrdinalIgnoreCase)) return c;
+                var x = FindBy(c, name, byText);
                 if (x != null) return x;
             }
             return null;
@@ -62,8 +65,7 @@ namespace HostStart
                 switch (verb)
                 {
                     case "click":
-                        // posted, so that a dialog the click opens runs its own loop outside this timer tick and takes the next lines
-                        if (c is Button b) { form.BeginInvoke((Action)(() => b.PerformClick())); }
+                        if (c is Button b) b.PerformClick();
                         else if (c is RadioButton r) r.Checked = true;
                         else if (c is CheckBox cb) cb.Checked = !cb.Checked;
                         else typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });

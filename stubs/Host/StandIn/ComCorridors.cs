@@ -35,22 +35,22 @@ namespace StandIn
 
     public sealed class ComBaselineFeatureLines : AeccBaselineFeatureLines
     {
-        internal ComBaselineFeatureLines(List<ComFeatureLines> groups) { FeatureLinesCol = new ComFeatureLinesCol(groups); }
+        internal ComBaselineFeatureLines(List<ComCorridorFeatureLines> groups) { FeatureLinesCol = new ComCorridorFeatureLinesCol(groups); }
         public AeccFeatureLinesCol FeatureLinesCol { get; }
     }
 
     /// <summary>The feature line collections of a baseline, one per point code.</summary>
-    public sealed class ComFeatureLinesCol : ComList<AeccFeatureLines>, AeccFeatureLinesCol
+    public sealed class ComCorridorFeatureLinesCol : ComList<AeccFeatureLines>, AeccFeatureLinesCol
     {
-        internal ComFeatureLinesCol(IEnumerable<ComFeatureLines> l) : base(l) { }
+        internal ComCorridorFeatureLinesCol(IEnumerable<ComCorridorFeatureLines> l) : base(l) { }
         public new double Count => base.Count;
         public AeccFeatureLines this[int i] => Find(i);
     }
 
     /// <summary>The feature lines of one code.</summary>
-    public sealed class ComFeatureLines : ComList<AeccFeatureLine>, AeccFeatureLines
+    public sealed class ComCorridorFeatureLines : ComList<AeccFeatureLine>, AeccFeatureLines
     {
-        internal ComFeatureLines(string code, IEnumerable<ComFeatureLine> l) : base(l) { CodeName = code; }
+        internal ComCorridorFeatureLines(string code, IEnumerable<ComCorridorFeatureLine> l) : base(l) { CodeName = code; }
         internal string CodeName { get; }
         public new double Count => base.Count;
         public AeccFeatureLine this[int i] => Find(i);
@@ -64,25 +64,25 @@ namespace StandIn
         object AeccFeatureLineCodeInfo.CodeName => CodeName;
     }
 
-    public sealed class ComFeatureLine : AeccFeatureLine
+    public sealed class ComCorridorFeatureLine : AeccFeatureLine
     {
-        internal ComFeatureLine(string code, List<ComFeatureLinePoint> pts) { CodeName = code; FeatureLinePoints = new ComFeatureLinePoints(pts); }
+        internal ComCorridorFeatureLine(string code, List<ComCorridorFeatureLinePoint> pts) { CodeName = code; FeatureLinePoints = new ComCorridorFeatureLinePoints(pts); }
         public string CodeName { get; }
         public AeccFeatureLinePoints FeatureLinePoints { get; }
     }
 
-    public sealed class ComFeatureLinePoints : ComList<AeccFeatureLinePoint>, AeccFeatureLinePoints
+    public sealed class ComCorridorFeatureLinePoints : ComList<AeccFeatureLinePoint>, AeccFeatureLinePoints
     {
-        internal ComFeatureLinePoints(IEnumerable<ComFeatureLinePoint> l) : base(l) { }
+        internal ComCorridorFeatureLinePoints(IEnumerable<ComCorridorFeatureLinePoint> l) : base(l) { }
         public new double Count => base.Count;
         public AeccFeatureLinePoint this[int i] => Find(i);
     }
 
     /// <summary>A point of a corridor feature line: its station and drawing point.</summary>
-    public sealed class ComFeatureLinePoint : AeccFeatureLinePoint
+    public sealed class ComCorridorFeatureLinePoint : AeccFeatureLinePoint
     {
         private readonly Point3d p;
-        internal ComFeatureLinePoint(double station, Point3d point) { Station = station; p = point; }
+        internal ComCorridorFeatureLinePoint(double station, Point3d point) { Station = station; p = point; }
         public double Station { get; }
         public double[] XYZ => new[] { p.X, p.Y, p.Z };
     }

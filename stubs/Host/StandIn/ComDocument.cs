@@ -53,7 +53,7 @@ namespace StandIn
         public AcadLayers Layers => (AcadLayers)Db.LayerTableId.Target;
         public AcadModelSpace ModelSpace => (AcadModelSpace)Db.ModelSpaceId.Target;
         /// <summary>The object with an old-style id (which is its handle).</summary>
-        public object ObjectIdToObject(object id) => Db.TryGetObjectId(Convert.ToInt64(id)).Target ?? throw new ArgumentException("no object has id " + id);
+        public object ObjectIdToObject(object id) => Db.TryGetObjectId(id is IntPtr p ? p.ToInt64() : Convert.ToInt64(id)).Target ?? throw new ArgumentException("no object has id " + id);
         public object ObjectIdToObject(long id) => ObjectIdToObject((object)id);
         public AeccPointGroups PointGroups => new ComPointGroups(Db);
         public AeccPoints Points => new ComPoints(Db);
@@ -65,18 +65,18 @@ namespace StandIn
         AeccSettingsRoot IAeccDocument.Settings => new Autodesk.Civil.Settings.SettingsRoot(Db);
         object IAeccDocument.GetVariable(string name) => AcApp.GetSystemVariable(name);
         /// <summary>The drawing's objects that are COM surfaces.</summary>
-        public AeccSurfaces Surfaces => new ComSurfaces(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccSurface>());
+        public AeccSurfaces Surfaces => new ComSurfaces(Db);
+        public AeccSurfaceStyles SurfaceStyles => new ComSurfaceStyles(Db);
         /// <summary>The drawing's alignments that belong to no site.</summary>
         public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.Live<Alignment>().Where(a => a.SiteId.IsNull), Db);
 
         bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        object AcadDocument.SelectionSets(string arg0) => throw new NotImplementedException();
+        AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
         void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
-        AcadSelectionSets IAeccDocument.SelectionSets => throw new NotImplementedException();
-        AeccSurfaceStyles IAeccDocument.SurfaceStyles => throw new NotImplementedException();
+        AcadSelectionSets IAeccDocument.SelectionSets => SelectionSets;
         AeccProfileViewStyles IAeccDocument.ProfileViewStyles => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileViewStyle>(Db);
         AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.AlignmentLabelSetStyle>(Db);
     }
@@ -94,30 +94,18 @@ namespace StandIn
         public AeccSites Sites => new ComSites(db);
         public object Settings => new Autodesk.Civil.Settings.SettingsRoot(db);
         public AeccUserDefinedPropertyClassifications ParcelUserDefinedPropertyClassifications => new ComUDPClassifications(UDPClassification.Of(db, "Parcel"));
-        AeccSurfaces IAeccDatabase.Surfaces { get => new ComSurfaces(db.AllObjects.Where(o => !o.IsErased).OfType<AeccSurface>()); set => throw new NotSupportedException(); }
-        object AeccDatabase.Surfaces { get => ((IAeccDatabase)this).Surfaces; set => throw new NotSupportedException(); }
+        public AeccSurfaces Surfaces => new ComSurfaces(db);
+        public AeccSurfaceStyles SurfaceStyles => new ComSurfaceStyles(db);
+        public AcadLayers Layers => (AcadLayers)db.LayerTableId.Target;
 
-        AeccFeatureLineStyle AeccDatabase.FeatureLineStyles(object value) => throw new NotImplementedException();
+        /// <summary>The feature line styles, by position or name.</summary>
+        public object FeatureLineStyles => new ComFeatureLineStyles(db);
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
-        object AeccDatabase.Layers() => throw new NotImplementedException();
         public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        AeccSurfaceStyle AeccDatabase.SurfaceStyles(int i) => throw new NotImplementedException();
         AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
         AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
         AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
-        AeccSurfaceStyles IAeccDatabase.SurfaceStyles() => throw new NotImplementedException();
-    }
-
-    /// <summary>The surfaces of a drawing, by position or name.</summary>
-    public sealed class ComSurfaces : ComList<AeccSurface>, AeccSurfaces
-    {
-        public ComSurfaces(System.Collections.Generic.IEnumerable<AeccSurface> l) : base(l, s => s.Name) { }
-        double AeccSurfaces.Count { get => Count; set => throw new NotSupportedException(); }
-        object AeccSurfaces.this[object i] => Find(i);
-        AeccTinSurface AeccSurfaces.AddTinSurface(AeccTinCreationData tinData) => throw new NotImplementedException();
-        AeccSurface AeccSurfaces.AddTinVolumeSurface(AeccTinVolumeCreationData data) => throw new NotImplementedException();
-        void AeccSurfaces.Remove(string text) => throw new NotImplementedException();
     }
 
     /// <summary>The alignments of a drawing, by position or name.</summary>

@@ -116,8 +116,9 @@ namespace StandIn
         public new System.Collections.IEnumerator GetEnumerator() => base.GetEnumerator();
     }
 
-    public sealed class ComLabelStyles : ComList<AeccLabelStyle>, AeccLabelStyles
+    public sealed class ComLabelStyles : ComList<AeccLabelStyle>, AeccLabelStyles, AeccPointLabelStyles
     {
+        object AeccPointLabelStyles.this[object index] => Find(index);
         private readonly Database db;
         public ComLabelStyles(Database database) : base(database.Live<PointLabelStyle>().Cast<AeccLabelStyle>(), s => s.Name) { db = database; }
         public AeccLabelStyle this[object index] => Find(index);
@@ -147,5 +148,18 @@ namespace StandIn
             db.AddObject(style, ObjectId.Null);
             return style;
         }
+    }
+}
+
+namespace StandIn
+{
+    using Autodesk.AECC.Interop.Land;
+    using Autodesk.Civil.DatabaseServices.Styles;
+
+    /// <summary>The feature line styles of a drawing, by position or name.</summary>
+    public sealed class ComFeatureLineStyles : ComList<AeccFeatureLineStyle>
+    {
+        public ComFeatureLineStyles(Autodesk.AutoCAD.DatabaseServices.Database database) : base(database.Live<FeatureLineStyle>().Cast<AeccFeatureLineStyle>(), s => s.Name) { }
+        public AeccFeatureLineStyle this[object index] => Find(index);
     }
 }

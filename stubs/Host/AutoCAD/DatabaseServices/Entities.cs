@@ -41,7 +41,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Highlight() { }
         public void Unhighlight() { }
         public void Draw() { }
-            public virtual void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) { throw new NotImplementedException(); }
+        /// <summary>Adds the simpler entities this one is made of (not added to the drawing) to the collection.</summary>
+        public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) => ExplodeTo(dbObjsCol);
+        internal virtual void ExplodeTo(DBObjectCollection result) => throw new NotImplementedException("exploding a " + GetType().Name);
         public object GetRXClass { get; set; }
     }
 
@@ -153,6 +155,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A lightweight polyline: 2D vertices with bulges at one elevation; a parameter per segment.</summary>
+    [RXName("AcDbPolyline", "LWPOLYLINE")]
     public partial class Polyline : Curve
     {
         public Polyline() { }
@@ -247,6 +250,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum Poly3dType { SimplePoly = 0, QuadSplinePoly = 1, CubicSplinePoly = 2 }
 
     /// <summary>A 3D polyline; its vertices are PolylineVertex3d objects it owns, in handle order.</summary>
+    [RXName("AcDb3dPolyline", "POLYLINE")]
     public partial class Polyline3d : Curve, IEnumerable<ObjectId>
     {
         private List<Point3d> pending = new List<Point3d>();

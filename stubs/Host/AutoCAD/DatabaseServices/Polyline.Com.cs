@@ -1,4 +1,4 @@
-// Host stand-in: the COM automation face (AcadLWPolyline) of a lightweight polyline, and its offset curves.
+// Host stand-in: a lightweight polyline's vertices by index through COM (AcadLWPolyline), and its offset curves.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -10,23 +10,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public partial class Polyline : AcadLWPolyline
     {
         object AcadLWPolyline.this[object index] { get { var p = Vertices[Convert.ToInt32(index)]; return new[] { p.X, p.Y }; } }
-        object AcadLWPolyline.Coordinates
-        {
-            get => Vertices.SelectMany(v => new[] { v.X, v.Y }).ToArray();
-            set
-            {
-                var a = ((Array)value).Cast<object>().Select(Convert.ToDouble).ToArray();
-                ComWrite(() =>
-                {
-                    Vertices = Enumerable.Range(0, a.Length / 2).Select(i => new Point2d(a[2 * i], a[2 * i + 1])).ToList();
-                    Bulges = Vertices.Select((v, i) => i < Bulges.Count ? Bulges[i] : 0).ToList();
-                });
-            }
-        }
-        void AcadLWPolyline.Delete() => ComWrite(() => Erase());
-        double AcadLWPolyline.GetBulge(int index) => Bulges[index];
-        object AcadLWPolyline.IntersectWith(AcadLine acadLn1, object acExtendNone) => throw new NotImplementedException();
-        object AcadLWPolyline.Offset(double value) => throw new NotImplementedException();
 
         /// <summary>
         /// The curve at a distance to the left (positive) of this one: each line moved sideways, each arc's radius

@@ -12,14 +12,15 @@ namespace Autodesk.Civil.ApplicationServices
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Select(a => a.ObjectId).ToArray());
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetPipeNetworkIds() { throw new NotImplementedException(); }
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSitelessAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Where(a => a.SiteId.IsNull).Select(a => a.ObjectId).ToArray());
-        public object GetSurfaceIds() { throw new NotImplementedException(); }
+        /// <summary>The surfaces of the drawing.</summary>
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSurfaceIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Surface>().Select(s => s.ObjectId).ToArray());
         public PointGroupCollection PointGroups => new PointGroupCollection(Database);
         public UDPClassificationCollection PointUDPClassifications => new UDPClassificationCollection(Database, "Point");
         /// <summary>The user-defined property definitions of points, of every classification.</summary>
         public System.Collections.Generic.IEnumerable<UDP> PointUDPs => UDPClassification.Of(Database, "Point").SelectMany(c => c.UDPs).ToList();
         public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Database);
-        /// <summary>The styles of the drawing.</summary>
-        public object Styles => new StylesRoot(Database);
+        /// <summary>The styles of the drawing by kind (reached by late binding).</summary>
+        public object Styles() => new Autodesk.Civil.DatabaseServices.Styles.StylesRoot(Database);
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSiteIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Site>().Select(s => s.ObjectId).ToArray());
     }
 }

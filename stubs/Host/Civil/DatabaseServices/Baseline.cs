@@ -29,26 +29,26 @@ namespace Autodesk.Civil.DatabaseServices
         /// The feature lines: per point code, one line for each place the code takes in the assemblies (counted from the
         /// left), joining that point from station to station.
         /// </summary>
-        internal List<StandIn.ComFeatureLines> FeatureLineGroups()
+        internal List<StandIn.ComCorridorFeatureLines> FeatureLineGroups()
         {
-            var groups = new List<StandIn.ComFeatureLines>();
+            var groups = new List<StandIn.ComCorridorFeatureLines>();
             var asm = Assemblies;
             var codes = asm.SelectMany(a => a.Calculated().SelectMany(p => p.CorridorCodes)).Distinct(StringComparer.OrdinalIgnoreCase).ToList();
             foreach (var code in codes)
             {
-                var lines = new List<StandIn.ComFeatureLine>();
+                var lines = new List<StandIn.ComCorridorFeatureLine>();
                 for (int k = 0; ; k++)
                 {
-                    var pts = new List<StandIn.ComFeatureLinePoint>();
+                    var pts = new List<StandIn.ComCorridorFeatureLinePoint>();
                     foreach (var a in asm)
                     {
                         var onCode = a.GetPointsByCode(code).OrderBy(p => p.StationOffsetElevationToBaseline.Y).ToList();
-                        if (k < onCode.Count) pts.Add(new StandIn.ComFeatureLinePoint(a.Station, StationOffsetElevationToXYZ(onCode[k].StationOffsetElevationToBaseline)));
+                        if (k < onCode.Count) pts.Add(new StandIn.ComCorridorFeatureLinePoint(a.Station, StationOffsetElevationToXYZ(onCode[k].StationOffsetElevationToBaseline)));
                     }
                     if (pts.Count == 0) break;
-                    lines.Add(new StandIn.ComFeatureLine(code, pts));
+                    lines.Add(new StandIn.ComCorridorFeatureLine(code, pts));
                 }
-                groups.Add(new StandIn.ComFeatureLines(code, lines));
+                groups.Add(new StandIn.ComCorridorFeatureLines(code, lines));
             }
             return groups;
         }

@@ -1,13 +1,10 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.Label, part of the civil add-on: a label of a feature, anchored at
-// AnchorLocation and drawn at LabelLocation, showing the text components of its style (StyleId). A component's text
-// can be overridden per label (TextOverrides, by component name); a reference component names its target object
-// per label (ReferenceTargets). Fields "<[Station Value]>", "<[Offset Value]>" (on the feature's alignment) and
-// "<[Profile Elevation]>" (of a reference component's profile) show the values at the anchor.
+// Host stand-in: Autodesk.Civil.DatabaseServices.Label, part of the civil add-on: a label of a feature (FeatureId),
+// anchored at AnchorLocation and drawn at LabelLocation with a label style whose text components it may override.
+// A reference text component shows a value of another object, which each label names (ReferenceTargets, by the
+// component's handle). Exploding a label gives one text per component.
 using System;
 using System.Collections.Generic;
-using System.Globalization;
 using System.Linq;
-using System.Text.RegularExpressions;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.AutoCAD.Geometry;
 using Autodesk.Civil.DatabaseServices.Styles;
@@ -20,34 +17,62 @@ namespace Autodesk.Civil.DatabaseServices
         public ObjectId FeatureId { get; set; }
         public Point3d AnchorLocation { get; set; }
         public Point3d LabelLocation { get; set; }
-        public bool Dragged { get; set; }
         public double RotationAngle { get; set; }
-        public bool CanRotate { get; set; } = true;
-        public Dictionary<string, string> TextOverrides { get; set; } = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
-        public Dictionary<string, ObjectId> ReferenceTargets { get; set; } = new Dictionary<string, ObjectId>(StringComparer.OrdinalIgnoreCase);
+        /// <summary>Persisted: the overridden text of components, by the component's handle.</summary>
+        [Persisted] internal Dictionary<string, string> TextOverrides { get; set; } = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        /// <summary>Persisted: the object each reference text component refers to, by the component's handle.</summary>
+        [Persisted] internal Dictionary<string, ObjectId> ReferenceTargets { get; set; } = new Dictionary<string, ObjectId>(StringComparer.OrdinalIgnoreCase);
 
-        public AnchorInfo AnchorInfo => new AnchorInfo(AnchorLocation);
-        /// <summary>The components of the label's style.</summary>
-        public ObjectIdCollection GetTextComponentIds() => (StyleId.Target as LabelStyle)?.GetComponentIds() ?? new ObjectIdCollection();
-        public bool IsTextComponentOverriden(ObjectId componentId) => TextOverrides.ContainsKey(LabelText.NameOf(componentId));
-        public string GetTextComponentOverride(ObjectId componentId) => TextOverrides.TryGetValue(LabelText.NameOf(componentId), out var t) ? t : "";
-        public void SetTextComponentOverride(ObjectId componentId, string text) => TextOverrides[LabelText.NameOf(componentId)] = text ?? "";
-        public ObjectId GetReferenceTextTarget(ObjectId componentId) => ReferenceTargets.TryGetValue(LabelText.NameOf(componentId), out var id) ? id : ObjectId.Null;
+        /// <summary>Where the label is anchored on its feature.</summary>
+        public AnchorInfo AnchorInfo => new AnchorInfo(AnchorPoint);
+        internal virtual Point3d AnchorPoint => AnchorLocation;
+        public ObjectId GetReferenceTextTarget(ObjectId componentId) => ReferenceTargets.TryGetValue(componentId.Handle.ToString(), out var id) ? id : ObjectId.Null;
 
-        /// <summary>Pieces of text, one per component, showing its (overridden) text with the fields filled in.</summary>
-        public override void Explode(DBObjectCollection pieces)
+        /// <summary>The text components of the label's style.</summary>
+        public ObjectIdCollection GetTextComponentIds() => new ObjectIdCollection(((StyleId.Target as LabelStyle)?.TextComponentIds ?? new List<ObjectId>()).ToArray());
+        public bool IsTextComponentOverriden(ObjectId componentId) => TextOverrides.ContainsKey(componentId.Handle.ToString());
+        /// <summary>The override of a component, or "" when it has none.</summary>
+        public string GetTextComponentOverride(ObjectId componentId) => TextOverrides.TryGetValue(componentId.Handle.ToString(), out var s) ? s : "";
+        /// <summary>Overrides a component's text; an empty text removes the override.</summary>
+        public void SetTextComponentOverride(ObjectId componentId, string text)
         {
-            int i = 0;
-            foreach (var c in (StyleId.Target as LabelStyle)?.Components ?? new List<LabelStyleComponent>())
+            if (!GetTextComponentIds().Contains(componentId)) throw new Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput, "the component is not one of the label's style");
+            Database?.TransactionManager.NoteOpenForWrite(this);
+            if (string.IsNullOrEmpty(text)) TextOverrides.Remove(componentId.Handle.ToString()); else TextOverrides[componentId.Handle.ToString()] = text;
+        }
+        public string StyleName => (StyleId.Target as StyleBase)?.Name ?? "";
+
+        /// <summary>The text a component shows: its override or its contents, with the property fields filled in.</summary>
+        internal string TextOf(LabelStyleTextComponent c) => LabelText.Resolve(IsTextComponentOverriden(c.ObjectId) ? GetTextComponentOverride(c.ObjectId) : c.Contents, Field);
+        /// <summary>
+        /// The value of a property field for this label's feature: on an alignment (or a profile's alignment),
+        /// "Station Value" and "Offset Value" at the anchor; other fields have no value here.
+        /// </summary>
+        internal virtual string Field(string name, LabelText.Format format)
+        {
+            var al = FeatureId.Target as Alignment ?? (FeatureId.Target as Profile)?.AlignmentId.Target as Alignment;
+            if (al == null) return null;
+            double sta = 0, off = 0;
+            try { al.StationOffset(AnchorPoint.X, AnchorPoint.Y, ref sta, ref off); } catch (ArgumentException) { return null; }
+            switch (name.ToLowerInvariant())
             {
-                var text = TextOverrides.TryGetValue(c.Name, out var o) ? o : c.Contents;
-                var at = LabelLocation + new Vector3d(0, -3.75 * i++, 0).TransformBy(Matrix3d.Rotation(RotationAngle, Vector3d.ZAxis, Point3d.Origin));
-                pieces.Add(new DBText { TextString = LabelText.Fill(text, Database, FeatureId, AnchorLocation, GetReferenceTextTarget(c.ObjectId)), Position = at, Rotation = RotationAngle, Height = 2.5, Layer = Layer });
+                case "station value": return al.GetStationStringWithEquations(sta);
+                case "offset value": return format.Number(off);
+                default: return null;
             }
         }
 
-        protected override IEnumerable<Point3d> Points() { yield return AnchorLocation; yield return LabelLocation; }
-        public override void TransformBy(Matrix3d m) { AnchorLocation = m.Transform(AnchorLocation); LabelLocation = m.Transform(LabelLocation); }
+        internal override void ExplodeTo(DBObjectCollection result)
+        {
+            double h = 0;
+            foreach (var id in GetTextComponentIds())
+            {
+                var at = LabelLocation + new Vector3d(0, -h, 0).TransformBy(Matrix3d.Rotation(RotationAngle, Vector3d.ZAxis, Point3d.Origin));
+                result.Add(new DBText { TextString = TextOf((LabelStyleTextComponent)id.Target), Position = at, Rotation = RotationAngle, Layer = Layer });
+                h += 2.5 * 1.667;
+            }
+        }
+        protected override IEnumerable<Point3d> Points() { yield return AnchorPoint; yield return LabelLocation; }
     }
 
     /// <summary>Where a label is anchored.</summary>
@@ -57,33 +82,27 @@ namespace Autodesk.Civil.DatabaseServices
         public Point3d Location { get; }
     }
 
-    /// <summary>Stand-in only: the fields of label text.</summary>
+    /// <summary>Stand-in only: fills the property fields of label text, written &lt;[Property name(format codes)]&gt;.</summary>
     internal static class LabelText
     {
-        internal static string NameOf(ObjectId componentId) => (componentId.Target as LabelStyleComponent)?.Name ?? throw new ArgumentException("the id is not a label style component's");
-
-        /// <summary>The text with its station, offset and profile elevation fields filled in; other fields stay as they are.</summary>
-        internal static string Fill(string text, Database db, ObjectId featureId, Point3d anchor, ObjectId reference)
+        /// <summary>Format codes: U unit, P precision, the rest (rounding, sign, capitalization) as given.</summary>
+        internal sealed class Format
         {
-            return Regex.Replace(text ?? "", @"<\[([^\(\]]+)(\([^\)]*\))?\]>", m =>
+            public string Unit = ""; public int? Precision;
+            public Format(string codes)
             {
-                var name = m.Groups[1].Value.Trim();
-                var al = featureId.Target as Alignment ?? (featureId.Target as Profile)?.AlignmentId.Target as Alignment ?? (reference.Target as Profile)?.AlignmentId.Target as Alignment;
-                double sta = 0, off = 0;
-                bool on = false;
-                if (al != null) { try { al.StationOffset(anchor.X, anchor.Y, ref sta, ref off); on = true; } catch (ArgumentException) { } }
-                string F(double v) => v.ToString("0.00", CultureInfo.InvariantCulture);
-                switch (name.ToLowerInvariant())
+                foreach (var c in (codes ?? "").Split('|').Select(x => x.Trim()))
                 {
-                    case "station value": return on ? al.GetStationStringWithEquations(sta) : "???";
-                    case "offset value": return on ? F(off) : "???";
-                    case "profile elevation":
-                        var p = reference.Target as Profile ?? featureId.Target as Profile;
-                        if (p == null || !on) return "???";
-                        try { return F(p.ElevationAt(sta)); } catch (ArgumentException) { return "???"; }
-                    default: return m.Value;
+                    if (c.StartsWith("U") && c.Length > 1) Unit = c.Substring(1);
+                    else if (c.StartsWith("P") && int.TryParse(c.Substring(1), out var p)) Precision = p;
                 }
-            });
+            }
+            public string Number(double v) => Precision == null ? v.ToString(System.Globalization.CultureInfo.InvariantCulture) : v.ToString("F" + Precision.Value, System.Globalization.CultureInfo.InvariantCulture);
         }
+
+        private static readonly System.Text.RegularExpressions.Regex field = new System.Text.RegularExpressions.Regex(@"<\[(?<name>[^\(\]]+)(\((?<codes>[^\)]*)\))?\]>");
+        /// <summary>Replaces each field by its value; a property the feature does not have shows as ???.</summary>
+        internal static string Resolve(string text, Func<string, Format, string> value) =>
+            field.Replace(text ?? "", m => value(m.Groups["name"].Value.Trim(), new Format(m.Groups["codes"].Value)) ?? "???");
     }
 }

@@ -1,6 +1,6 @@
 // Host stand-in: Autodesk.Civil.DatabaseServices.LabelGroupSubEntity, part of the civil add-on: one label of a label
 // group, anchored at AnchorLocation, showing the group's style; a reference component names its target per label
-// (ReferenceTargets, by component name).
+// (ReferenceTargets, by the component's handle).
 using System;
 using System.Collections.Generic;
 using Autodesk.AutoCAD.DatabaseServices;
@@ -16,7 +16,7 @@ namespace Autodesk.Civil.DatabaseServices
         public Dictionary<string, ObjectId> ReferenceTargets { get; set; } = new Dictionary<string, ObjectId>(StringComparer.OrdinalIgnoreCase);
         public AnchorInfo AnchorInfo => new AnchorInfo(AnchorLocation);
         private LabelGroup Group => (LabelGroup)OwnerId.Target;
-        public ObjectIdCollection GetTextComponentIds() => (Group.StyleId.Target as LabelStyle)?.GetComponentIds() ?? new ObjectIdCollection();
-        public ObjectId GetReferenceTextTarget(ObjectId componentId) => ReferenceTargets.TryGetValue(LabelText.NameOf(componentId), out var id) ? id : ObjectId.Null;
+        public ObjectIdCollection GetTextComponentIds() => new ObjectIdCollection(((Group.StyleId.Target as LabelStyle)?.TextComponentIds ?? new List<ObjectId>()).ToArray());
+        public ObjectId GetReferenceTextTarget(ObjectId componentId) => ReferenceTargets.TryGetValue(componentId.Handle.ToString(), out var id) ? id : ObjectId.Null;
     }
 }

@@ -5,5 +5,6 @@ namespace Autodesk.Civil.DatabaseServices
 {
     public partial class StructureLabel : Label
     {
+        public bool CanRotate => true;
     }
 }

@@ -23,7 +23,8 @@ namespace Autodesk.AutoCAD.Interop
         Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; }
         Autodesk.AECC.Interop.Land.AeccPoints Points { get; }
         Autodesk.AECC.Interop.Land.AeccPointStyles PointStyles { get; }
-        object SelectionSets(string arg0);
+        /// <summary>The named selection sets of the document.</summary>
+        Autodesk.AutoCAD.Interop.AcadSelectionSets SelectionSets { get; }
         object Settings { get; }
         object TextStyles { get; set; }
         object Utility { get; set; }

@@ -13,8 +13,6 @@ namespace Autodesk.Civil.DatabaseServices.Styles
     public partial class AlignmentLabelSetStyle : StyleBase, Autodesk.AECC.Interop.Land.AeccAlignmentLabelStyleSet { }
 
     public partial class ProfileStyle : StyleBase, Autodesk.AECC.Interop.Land.AeccProfileStyle { }
-
-    public partial class FeatureLineStyle : StyleBase, Autodesk.AECC.Interop.Land.AeccFeatureLineStyle { }
 }
 
 namespace Autodesk.AECC.Interop.Land

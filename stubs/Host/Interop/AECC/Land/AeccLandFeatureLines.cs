@@ -1,13 +1,13 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccLandFeatureLines, part of the civil add-on's COM automation: the
-// feature lines of a site (StandIn.ComFeatureLines).
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccLandFeatureLines, part of the civil add-on's COM automation.
 using System;
 
 namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccLandFeatureLines : System.Collections.IEnumerable
     {
-        Autodesk.AECC.Interop.Land.AeccLandFeatureLine AddFromPolyline(object polylineId, object style);
-        double Count { get; }
-        Autodesk.AECC.Interop.Land.AeccLandFeatureLine this[int index] { get; }
+        /// <summary>A feature line of a polyline (given by its old-style id), with a style.</summary>
+        AeccLandFeatureLine AddFromPolyline(object polylineOldId, AeccFeatureLineStyle style);
+        int Count { get; }
+        AeccLandFeatureLine this[object index] { get; }
     }
 }
