@@ -10,6 +10,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public partial class Polyline : AcadLWPolyline
     {
         object AcadLWPolyline.this[object index] { get { var p = Vertices[Convert.ToInt32(index)]; return new[] { p.X, p.Y }; } }
+        void AcadLWPolyline.Delete() => ComWrite(() => Erase());
 
         /// <summary>
         /// The curve at a distance to the left (positive) of this one: each line moved sideways, each arc's radius

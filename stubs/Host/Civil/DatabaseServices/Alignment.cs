@@ -156,7 +156,11 @@ namespace Autodesk.Civil.DatabaseServices
         internal Alignment Owner => (Alignment)OwnerId.Target;
         internal int Id => (int)Handle.Value;
         internal double StationAtStart { get { double s = Owner.StartingStation; foreach (var x in Owner.Segments) { if (x == this) break; s += x.Length; } return s; } }
-        internal int Neighbour(int step) { var l = Owner.Segments; var i = l.IndexOf(this) + step; return i >= 0 && i < l.Count ? l[i].Id : 0; }
+        /// <summary>COM: the kind of entity, and the ids of the entities before and after it (-1 for none).</summary>
+        public abstract AeccAlignmentEntityType Type { get; }
+        public int EntityBefore => Neighbour(-1);
+        public int EntityAfter => Neighbour(1);
+        internal int Neighbour(int step) { var l = Owner.Segments; var i = l.IndexOf(this) + step; return i >= 0 && i < l.Count ? l[i].Id : -1; }
         protected const double Tol = 1e-6;
     }
 
@@ -166,6 +170,7 @@ namespace Autodesk.Civil.DatabaseServices
         public AlignmentLine(Point2d start, Point2d end) { Start = start; End = end; }
         public override double Length => Start.GetDistanceTo(End);
         internal override double Bulge => 0;
+        public override AeccAlignmentEntityType Type => AeccAlignmentEntityType.aeccTangent;
         internal override Vector2d DirectionAt(double along) => (End - Start).GetNormal();
         internal override Point2d PointAt(double along, double offset)
         {
@@ -185,9 +190,6 @@ namespace Autodesk.Civil.DatabaseServices
         double AeccAlignmentTangent.EndNorthing => End.Y;
         double AeccAlignmentTangent.StartingStation => StationAtStart;
         double AeccAlignmentTangent.Length => Length;
-        AeccAlignmentEntityType AeccAlignmentTangent.Type => AeccAlignmentEntityType.aeccTangent;
-        int AeccAlignmentTangent.EntityBefore => Neighbour(-1);
-        int AeccAlignmentTangent.EntityAfter => Neighbour(1);
     }
 
     /// <summary>An arc of an alignment, from Start to End about Center, clockwise or not.</summary>
@@ -210,6 +212,7 @@ namespace Autodesk.Civil.DatabaseServices
             }
         }
         public override double Length => Radius * Sweep;
+        public override AeccAlignmentEntityType Type => AeccAlignmentEntityType.aeccArc;
         internal override double Bulge => Math.Tan(Sweep / 4) * (Clockwise ? -1 : 1);
         private int Sign => Clockwise ? -1 : 1;
         internal override Point2d PointAt(double along, double offset)
@@ -260,9 +263,6 @@ namespace Autodesk.Civil.DatabaseServices
         bool AeccAlignmentArc.Clockwise => Clockwise;
         double AeccAlignmentArc.StartingStation => StationAtStart;
         double AeccAlignmentArc.Length => Length;
-        AeccAlignmentEntityType AeccAlignmentArc.Type => AeccAlignmentEntityType.aeccArc;
-        int AeccAlignmentArc.EntityBefore => Neighbour(-1);
-        int AeccAlignmentArc.EntityAfter => Neighbour(1);
     }
 
     /// <summary>The COM entity collection of an alignment: its segments by id, first to last; new ones are added at the end.</summary>
@@ -271,8 +271,10 @@ namespace Autodesk.Civil.DatabaseServices
         private readonly Alignment al;
         internal ComAlignmentEntities(Alignment a) { al = a; }
         public int Count => al.Segments.Count;
-        public int FirstEntity => al.Segments.FirstOrDefault()?.Id ?? 0;
-        public int LastEntity => al.Segments.LastOrDefault()?.Id ?? 0;
+        /// <summary>The id of the first entity; -1 when there is none.</summary>
+        public int FirstEntity => al.Segments.FirstOrDefault()?.Id ?? -1;
+        /// <summary>The id of the last entity; -1 when there is none.</summary>
+        public int LastEntity => al.Segments.LastOrDefault()?.Id ?? -1;
         public object EntityAtId(int id) => al.Segments.FirstOrDefault(s => s.Id == id) ?? throw new ArgumentException("the alignment has no entity " + id);
         public object Item(int index) => al.Segments[index];
         public IEnumerator GetEnumerator() => al.Segments.GetEnumerator();

@@ -12,6 +12,7 @@ namespace Autodesk.AutoCAD.Interop.Common
         /// <summary>The vertices as x, y pairs.</summary>
         object Coordinates { get; set; }
         double Elevation { get; set; }
+        void Delete();
         double GetBulge(int index);
         object IntersectWith(Autodesk.AutoCAD.Interop.Common.AcadEntity other, object extendOption);
         object Offset(double distance);
