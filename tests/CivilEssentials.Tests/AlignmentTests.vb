@@ -22,6 +22,8 @@ ProfileStyle 103
   Name = Design
 ProfileViewStyle 104
   Name = Standard
+FeatureLineStyle 105
+  Name = Standard
 Alignment 110
   Name = Main
   StyleId = #101
@@ -120,6 +122,39 @@ ProfileView 140
         Dim fg = Db.AllObjects.OfType(Of Profile).Single(Function(p) p.AlignmentId = joined.ObjectId)
         Assert.Equal(5, fg.PVIs.Count)
         Assert.Equal(102, fg.ElevationAt(100 + Math.PI * 25 + 10 + 50), 6)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub OffsetAlignmentMakesGradedFeatureLinesEachSide()
+        host = Start()
+        StandIn.CommandLine.SetInput(New IO.StringReader("110" & vbLf))
+        Dim f As New FrmMultipliAlignmentOffset2FeatureLines
+        Assert.True(f.Init())
+        Assert.Equal("0", f.LayerLeft1.SelectedItem)
+        f.Show()
+        f.chBoxLeft1.Checked = True
+        f.OffsetLeft1.Value = 5
+        f.GradeLeft1.Value = 2
+        f.DeltaLeft1.Value = 0.5D
+        f.LayerLeft1.SelectedItem = "Roads"
+        f.chBoxRight1.Checked = True
+        f.OffsetRight1.Value = 4
+        f.btnOK.PerformClick()
+
+        Dim lines = Db.AllObjects.OfType(Of FeatureLine).Where(Function(l) Not l.IsErased).ToList()
+        Assert.Equal(2, lines.Count)
+        ' left: 5 m off the line and arc (radius 45), lowered 2 % over its 5 m from the 0.5 delta
+        Dim left = lines.Single(Function(l) l.Layer = "Roads")
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(0, 5, 0.4), left.StartPoint)
+        Assert.Equal(145, left.EndPoint.X, 6)
+        Assert.Equal(50, left.EndPoint.Y, 6)
+        Dim right = lines.Single(Function(l) l.Layer = "0")
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(0, -4, 0), right.StartPoint)
+        Assert.Equal(154, right.EndPoint.X, 6)
+        ' the helper polylines are gone
+        Assert.Empty(Db.AllObjects.OfType(Of Polyline).Where(Function(p) Not p.IsErased))
         f.Dispose()
         host.Stop()
     End Sub

@@ -160,9 +160,11 @@ namespace StandIn
         private readonly Autodesk.Civil.DatabaseServices.Site site;
         public ComFeatureLines(Autodesk.Civil.DatabaseServices.Site site) : base(site.Members<Autodesk.Civil.DatabaseServices.FeatureLine>(), f => ((Autodesk.Civil.DatabaseServices.FeatureLine)f).Name) { this.site = site; }
         /// <summary>A feature line of the site with the polyline's vertices (the polyline stays).</summary>
-        public AeccLandFeatureLine AddFromPolyline(object polylineOldId, AeccFeatureLineStyle style)
+        public AeccLandFeatureLine AddFromPolyline(object polylineOldId, object styleOrName)
         {
-            var id = site.Database.TryGetObjectId(Convert.ToInt64(polylineOldId));
+            var style = styleOrName == null ? null : styleOrName as AeccFeatureLineStyle ?? site.Database.Live<Autodesk.Civil.DatabaseServices.Styles.FeatureLineStyle>()
+                .FirstOrDefault(s => string.Equals(s.Name, Convert.ToString(styleOrName), StringComparison.OrdinalIgnoreCase)) ?? throw new ArgumentException("there is no feature line style " + styleOrName);
+            var id = site.Database.TryGetObjectId(polylineOldId is IntPtr p ? p.ToInt64() : Convert.ToInt64(polylineOldId));
             if (id.IsNull || id.IsErased) throw new System.Runtime.InteropServices.COMException("no polyline with that id");
             var src = (Autodesk.AutoCAD.DatabaseServices.Entity)id.GetObject(OpenMode.ForRead);
             var fl = new Autodesk.Civil.DatabaseServices.FeatureLine { SiteId = site.ObjectId, StyleName = style?.Name ?? "", Layer = src.Layer };

@@ -5,8 +5,8 @@ namespace Autodesk.AECC.Interop.Land
 {
     public partial interface AeccLandFeatureLines : System.Collections.IEnumerable
     {
-        /// <summary>A feature line of a polyline (given by its old-style id), with a style.</summary>
-        AeccLandFeatureLine AddFromPolyline(object polylineOldId, AeccFeatureLineStyle style);
+        /// <summary>A feature line of a polyline (given by its old-style id), with a style (a style object or its name).</summary>
+        AeccLandFeatureLine AddFromPolyline(object polylineOldId, object style);
         int Count { get; }
         AeccLandFeatureLine this[object index] { get; }
     }
