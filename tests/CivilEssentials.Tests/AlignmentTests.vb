@@ -159,4 +159,26 @@ ProfileView 140
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub ProfileEditorChangesAPviFromTheGrid()
+        host = Start()
+        StandIn.CommandLine.SetInput(New IO.StringReader("130 40,-150" & vbLf))
+        Dim f As New frmProfileEdit
+        f.q_GridInit()
+        Assert.Equal("Main FG", f.qGL_Profile.Name)
+        f.Show()
+        Dim g = f.ProfileDataGridView
+        ' the 40 m parabola at 80: 5 % in, 3.061 % out, K 40 / 8.061
+        Assert.Equal("5.000%", g.Rows(1).Cells("GRADE_IN").FormattedValue)
+        Assert.Equal("Crest", g.Rows(1).Cells("PROFILE_CURVE_TYPE").FormattedValue)
+        Assert.Equal("4.9620", g.Rows(1).Cells("K_VALUE").FormattedValue)
+        g.Rows(2).Cells("PVI_ELEVATION").Value = 102D
+        f.btn_UptadeProfile.PerformClick()
+        Dim fg = Named(Of Profile)("Main FG")
+        Assert.Equal(102, fg.ElevationAt(178), 6)
+        Assert.Equal(103, fg.ElevationAt(129), 6)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
 End Class

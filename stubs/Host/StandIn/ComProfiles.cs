@@ -91,16 +91,16 @@ namespace StandIn
         /// <summary>The grade from the PVI before; setting it moves this PVI's elevation.</summary>
         public double GradeIn
         {
-            get { var p = Near(-1) ?? throw new InvalidOperationException("the first PVI has no grade in"); return (Pvi.Elevation - p.Elevation) / (Pvi.Station - p.Station); }
-            set { var p = Near(-1) ?? throw new InvalidOperationException("the first PVI has no grade in"); Write(() => Pvi.Elevation = p.Elevation + value * (Pvi.Station - p.Station)); }
+            get { var p = Near(-1) ?? throw new ArgumentException("the first PVI has no grade in"); return (Pvi.Elevation - p.Elevation) / (Pvi.Station - p.Station); }
+            set { var p = Near(-1) ?? throw new ArgumentException("the first PVI has no grade in"); Write(() => Pvi.Elevation = p.Elevation + value * (Pvi.Station - p.Station)); }
         }
         /// <summary>The grade to the PVI after; setting it moves that PVI's elevation.</summary>
         public double GradeOut
         {
-            get { var n = Near(1) ?? throw new InvalidOperationException("the last PVI has no grade out"); return (n.Elevation - Pvi.Elevation) / (n.Station - Pvi.Station); }
+            get { var n = Near(1) ?? throw new ArgumentException("the last PVI has no grade out"); return (n.Elevation - Pvi.Elevation) / (n.Station - Pvi.Station); }
             set
             {
-                var n = Near(1) ?? throw new InvalidOperationException("the last PVI has no grade out");
+                var n = Near(1) ?? throw new ArgumentException("the last PVI has no grade out");
                 Pvi.Owner.Database.TransactionManager.TopTransaction?.Track(n);
                 Write(() => n.Elevation = Pvi.Elevation + value * (n.Station - Pvi.Station));
             }
