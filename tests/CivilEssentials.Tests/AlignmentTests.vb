@@ -79,6 +79,32 @@ ProfileView 140
   VerticalScale = 10
 "
 
+    ''' <summary>A corridor along Main and its FG profile: a 7 m road (codes CL, ETW) applied at stations 0, 50 and 100.</summary>
+    Friend Const CorridorDrawing As String =
+"Corridor 150
+  Name = Road
+  Layer = Roads
+Baseline 151
+  AlignmentId = #110
+  ProfileId = #130
+BaselineRegion
+  Name = Region 1
+  StartStation = 0
+  EndStation = 100
+AppliedAssembly
+  Station = 0
+  Points = ETW:-3.5,99.93; CL:0,100; ETW:3.5,99.93
+  Links = TOP:0,1; TOP:1,2
+AppliedAssembly
+  Station = 50
+  Points = ETW:-3.5,102.43; CL:0,102.5; ETW:3.5,102.43
+  Links = TOP:0,1; TOP:1,2
+AppliedAssembly
+  Station = 100
+  Points = ETW:-3.5,103.43; CL:0,103.5; ETW:3.5,103.43
+  Links = TOP:0,1; TOP:1,2
+"
+
     Private host As HostStart.Host
 
     ''' <summary>Starts the host on the drawing (with extra objects appended).</summary>
@@ -177,6 +203,51 @@ ProfileView 140
         Dim fg = Named(Of Profile)("Main FG")
         Assert.Equal(102, fg.ElevationAt(178), 6)
         Assert.Equal(103, fg.ElevationAt(129), 6)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorridorFeatureLinePointsByCode()
+        host = Start(CorridorDrawing)
+        ' the LISP arguments are the corridor's name and its baseline's profile name
+        Assert.Equal("((""ETW"" ((0.0 0.0 3.5 99.93) (50.0 50.0 3.5 102.43) (100.0 100.0 3.5 103.43))) " &
+                     "(""ETW"" ((0.0 0.0 -3.5 99.93) (50.0 50.0 -3.5 102.43) (100.0 100.0 -3.5 103.43))) " &
+                     "(""CL"" ((0.0 0.0 0.0 100.0) (50.0 50.0 0.0 102.5) (100.0 100.0 0.0 103.5))))",
+                     HostStart.Lisp.Print(ceCorridor.GetCorridorFeatureLinePoints("road", "Main FG")))
+        Assert.Equal("(0.0 50.0 100.0)", HostStart.Lisp.Print(ceCorridor.GetCorridorStations("Road", "Main FG")))
+        Assert.Equal("((""ETW"" 50.0 3.5 102.43) (""ETW"" 50.0 -3.5 102.43) (""CL"" 50.0 0.0 102.5))", HostStart.Lisp.Print(ceCorridor.GetCorridorFeatureLinePointsByStation("Road", "Main FG", 50)))
+        ' another profile name matches no baseline: an empty list
+        Assert.Equal("()", HostStart.Lisp.Print(ceCorridor.GetCorridorStations("Road", "Branch FG")))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorridorReportListsCodesAndFeatureLines()
+        host = Start(CorridorDrawing)
+        Dim f As New frmCorridorReport
+        f.Show()
+        Assert.Equal({"ETW", "CL"}, f.lstFeatureLine.Items.Cast(Of String).ToArray())
+        f.cmdOk.PerformClick()
+        Assert.Contains("Baseline #0  Station 0 to 100", f.txtProgress.Text)
+        Assert.Contains("There are 2collection(s) of feature lines", f.txtProgress.Text)
+        Assert.Contains("Has 2 feature lines in this collection", f.txtProgress.Text)
+        Assert.Contains("3 points on the feature line", f.txtProgress.Text)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SelectCorridorFeatureLineGivesItsPoints()
+        host = Start(CorridorDrawing)
+        Dim f As New frmSelectCorridorFeatureLine
+        f.SetSelectMode("MULTI")
+        f.Show()
+        Assert.Equal({"ETW", "CL"}, f.lstFeatureline.Items.Cast(Of String).ToArray())
+        f.lstFeatureline.SetSelected(1, True)
+        f.cmdOk.PerformClick()
+        Assert.Equal("OK", f.ExitCondition)
+        Assert.Equal("((""Road"" ""CL"" ((0.0 0.0 0.0 100.0) (50.0 50.0 0.0 102.5) (100.0 100.0 0.0 103.5))))", HostStart.Lisp.Print(f.GetCorridorFeatureLinePoints()))
         f.Dispose()
         host.Stop()
     End Sub
