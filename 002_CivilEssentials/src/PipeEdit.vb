@@ -12,7 +12,7 @@ Partial Public Class PipeEdit
 
     Partial Class PipeEditTableDataTable
 
-        Private Sub PipeEditTableDataTable_Initialized(sender As Object, e As EventArgs)
+        Private Sub PipeEditTableDataTable_Initialized(sender As Object, e As EventArgs) Handles Me.Initialized
             ' HoldGrade is compared in uppercase against "DOWNSTREAM". Any other value takes
             ' the upstream branch.
             Settings_HoldGrade = "Downstream"
@@ -27,7 +27,7 @@ Partial Public Class PipeEdit
             AllowProcessRowChangedEvent = True
         End Sub
 
-        Private Sub PipeEditTableDataTable_ColumnChanging(sender As Object, e As DataColumnChangeEventArgs)
+        Private Sub PipeEditTableDataTable_ColumnChanging(sender As Object, e As DataColumnChangeEventArgs) Handles Me.ColumnChanging
             If AllowProcessRowChangedEvent = True Then
                 ' ColumnChanging runs before the new value is stored, so this is the only
                 ' point where the old value can be read. It is captured only while processing
@@ -36,7 +36,7 @@ Partial Public Class PipeEdit
             End If
         End Sub
 
-        Private Sub PipeEditTableDataTable_ColumnChanged(sender As Object, e As DataColumnChangeEventArgs)
+        Private Sub PipeEditTableDataTable_ColumnChanged(sender As Object, e As DataColumnChangeEventArgs) Handles Me.ColumnChanged
             ' The adjust steps write to rows of this same table, which raises ColumnChanged
             ' again. This guard stops those writes from starting another round of adjustments.
             If Not AllowProcessRowChangedEvent Then Exit Sub

@@ -441,10 +441,10 @@ Public Class ceStructure
 
                 Dim id As ObjectId = res.ObjectId
                 ' OldIdPtr converts the ObjectId to the id the COM document expects.
-                Dim profilePart As Autodesk.AECC.Interop.Pipe.AeccGraphProfileNetworkPart = AeccCOMApp.ActiveDocument.ObjectIdToObject(CLng(id.OldIdPtr))
+                Dim profilePart As Autodesk.AECC.Interop.Pipe.AeccGraphProfileNetworkPart = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(CLng(id.OldIdPtr))
 
 
-                Dim PipeDoc As Autodesk.AECC.Interop.UiPipe.IAeccPipeDocument = PipeCOMApp.ActiveDocument
+                Dim PipeDoc As Autodesk.AECC.Interop.UiPipe.IAeccPipeDocument = ceApp.PipeCOMApp.ActiveDocument
 
                 Dim MyNetwoks As Autodesk.AECC.Interop.Pipe.AeccPipeNetworks = PipeDoc.PipeNetworks
                 For Each Network As Autodesk.AECC.Interop.Pipe.AeccPipeNetwork In MyNetwoks

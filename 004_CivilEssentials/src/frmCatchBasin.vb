@@ -212,12 +212,12 @@ Public Class frmCatchBasin
         ' is selected, and SurfaceObjId is left unset in that case.
         ReturnResult = New ResultBuffer
         If cboSurface.SelectedIndex > -1 Then
-            ReturnResult.AddStringToResult("surface", cboSurface.SelectedItem.ToString)
+            AddStringToResult(ReturnResult, "surface", cboSurface.SelectedItem.ToString)
             SurfaceObjId = doc.GetSurfaceObjIdByName(cboSurface.SelectedItem.ToString)
         Else
-            ReturnResult.AddStringToResult("surface", "NONE")
+            AddStringToResult(ReturnResult, "surface", "NONE")
         End If
-        ReturnResult.AddBooleanToResult("addtoprofile", chkAddToProfile.Checked)
+        AddBooleanToResult(ReturnResult, "addtoprofile", chkAddToProfile.Checked)
 
     End Sub
 

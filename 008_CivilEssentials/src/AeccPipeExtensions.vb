@@ -39,6 +39,7 @@ Module AeccPipeExtensions
     ''' </summary>
     ''' <param name="pipe"></param>
     ''' <returns></returns>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetAlignmentName(ByVal pipe As AeccPipe) As String
         If pipe.Alignment IsNot Nothing Then
             Return pipe.Alignment.Name
@@ -52,6 +53,7 @@ Module AeccPipeExtensions
     ''' </summary>
     ''' <param name="pipe"></param>
     ''' <returns></returns>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetDeflectionAngle(ByVal pipe As AeccPipe) As String
         Try
             ' True when the start end sits higher, so the branch below uses the end structure. In
@@ -111,6 +113,7 @@ Module AeccPipeExtensions
         Return "N/A"
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetAngle(ByVal Ax As Double, ByVal Ay As Double, ByVal Bx As Double, ByVal By As Double, ByVal Cx As Double, ByVal Cy As Double) As Double
         Dim BC As Double = Math.Sqrt((Ax - Bx) ^ 2 + (Ay - By) ^ 2)
         Dim AC As Double = Math.Sqrt((Ax - Cx) ^ 2 + (Ay - Cy) ^ 2)
@@ -137,6 +140,7 @@ Module AeccPipeExtensions
     End Function
 
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function CrossProductLengthJR(ByVal Ax As Double, ByVal Ay As Double, ByVal Bx As Double, ByVal By As Double, ByVal Cx As Double, ByVal Cy As Double) As Single
 
         ' The differences are computed in Double and then narrowed to Single, so only about seven
@@ -152,6 +156,7 @@ Module AeccPipeExtensions
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ATan2JR(ByVal opp As Double, ByVal adj As Double) As Double
         Dim theta As Object = Nothing
         If adj = 0 Then
@@ -172,6 +177,7 @@ Module AeccPipeExtensions
     ''' </summary>
     ''' <param name="pipe"></param>
     ''' <returns></returns>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function HasAreaXData(ByVal pipe As AeccPipe) As Boolean
         Dim raType As Object = Nothing
         Dim raData As Object = Nothing
@@ -190,6 +196,7 @@ Module AeccPipeExtensions
     ''' </summary>
     ''' <param name="pipe"></param>
     ''' <returns></returns>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetDownStreamPipe(ByVal pipe As AeccPipe, ByVal pipes As List(Of AeccPipe)) As AeccPipe
         If pipe.EndStructure Is Nothing Then Return Nothing
         ' A pipe is returned only when the end structure's part type is eEndSectionStart and more
@@ -213,6 +220,7 @@ Module AeccPipeExtensions
     ''' </summary>
     ''' <param name="pipe"></param>
     ''' <returns></returns>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetUpStreamPipe(ByVal pipe As AeccPipe, ByVal pipes As List(Of AeccPipe)) As AeccPipe
         If pipe.StartStructure Is Nothing Then Return Nothing
         ' This mirrors GetDownStreamPipe: it requires the eEndSectionStart part type, more than
@@ -234,6 +242,7 @@ Module AeccPipeExtensions
     ''' </summary>
     ''' <param name="pipe">Pipe to use to retrieve the part data field's information.</param>
     ''' <param name="description">Description to search for.</param>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetContextByDescription(ByVal pipe As AeccPipe,
                                          ByVal description As String) As PartDataFieldInfo
 
@@ -632,6 +641,7 @@ Module AeccPipeExtensions
         Return pipe.EndStructure.Name = structureName
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetManningsValue(pipe As AeccPipe) As Double
         Try
             Dim aeccNotFoundDataField As AeccPartDataField = pipe.PartDataRecord().Find("ACMan")
@@ -660,6 +670,7 @@ Module AeccPipeExtensions
             _DescriptionToContext = Value
         End Set
     End Property
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub ResizeByInnerDiaOrWidthViaSwapPart(pipeCOM As AeccPipe, dInnerDiaOrWidth As Double, bUseClosestSize As Boolean, Optional dInnerHeight As Double = 0)
 
         DebugProc.ddebug(1, "ResizeByInnerDiaOrWidthViaSwapPart - starting ")
@@ -742,6 +753,7 @@ Module AeccPipeExtensions
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetPipeDiamterValueForPipeEdit(pipe As AeccPipe) As String
 
         If pipe.SweptShape = AeccSweptShape.eShapeBox Then
@@ -753,6 +765,7 @@ Module AeccPipeExtensions
         End If
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetPipeInnerDepth(ByVal pipe As AeccPipe) As Double
 
         If pipe.SweptShape = AeccSweptShape.eShapeBox Then
@@ -770,6 +783,7 @@ Module AeccPipeExtensions
     ''' <param name="pipeCOM"></param>
     ''' <returns></returns>
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetNETPipe(pipeCOM As AeccPipe) As Pipe
         Dim oIDptr As ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipeCOM)
         ' The returned object is open for write and is tied to the caller's transaction.
@@ -785,6 +799,7 @@ Module AeccPipeExtensions
     ''' <returns>
     ''' Return double.MinValue if there was a failure to find the angle between the pipes.
     ''' </returns>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetDeflectionAngleBetweenPipes(ByVal pipe As AeccPipe, ByRef pipeRef As AeccPipe) As Double
         Try
             Dim CtoB As Vector3d
@@ -822,6 +837,7 @@ Module AeccPipeExtensions
     ''' <returns>
     ''' Return double.MinValue if there was a failure to find the angle.
     ''' </returns>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function GetDeflectionAngleByPoints(ByVal pipe As AeccPipe, ByVal startPt As Point3d, ByVal endPt As Point3d) As Double
         Try
             ' The reference vector points from endPt back toward startPt.
@@ -857,6 +873,7 @@ Module AeccPipeExtensions
     ''' Builds an arc from the pipe's lower end through the pipe's midpoint and computes a polar point from the arc's start.
     ''' </para>
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub GetCurvePipeTestDirectionPoints(ByVal pipe As AeccPipe, ByRef startPt As Point2d, ByRef endPt As Point2d)
         ' The managed pipe is opened for write, so an open transaction is required.
         Dim civPipe As Pipe = GetNETPipe(pipe)
