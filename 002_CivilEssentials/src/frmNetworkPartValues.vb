@@ -60,7 +60,7 @@ Public Class frmNetworkPartValues
             civilDoc.GetStructurePartSizes(part.ObjId, part)
         End If
 
-        For Each size In part.Sizes
+        For Each size As PartSizeItem In part.Sizes
             ComboBoxStructurePartSize.Items.Add(size)
         Next
         ' This still throws if the family has no sizes after the query.
@@ -77,7 +77,7 @@ Public Class frmNetworkPartValues
             civilDoc.GetPipePartSizes(part.ObjId, part)
         End If
 
-        For Each size In part.Sizes
+        For Each size As PartSizeItem In part.Sizes
             ComboBoxPipePartSize.Items.Add(size)
         Next
         ComboBoxPipePartSize.SelectedIndex = 0

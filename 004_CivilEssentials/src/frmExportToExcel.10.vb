@@ -462,7 +462,7 @@ Partial Public Class frmExportToExcel
                     If PipeNtwrkPartValues Is Nothing Then
                         lblStatus.Text = "Please wait .... setting up..."
                         Windows.Forms.Application.DoEvents()
-                        PipeNtwrkPartValues = New PipeNetworkPartValues(TwoD:=True)
+                        PipeNtwrkPartValues = New PipeNetworkPartValues(True)
                     End If
 
                     TabControl1.Enabled = False

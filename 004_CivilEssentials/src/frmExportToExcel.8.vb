@@ -318,7 +318,7 @@ Partial Public Class frmExportToExcel
     Private Sub cmdLoadSettings_Click(sender As Object, e As EventArgs) Handles cmdLoadSettings.Click
         ' Lets the user choose a saved XML settings file and load it into the dialog. Only the
         ' file chosen here is read; the registry and the drawing are not touched.
-        Dim OFD As OpenFileDialog = New OpenFileDialog
+        Dim OFD As Windows.Forms.OpenFileDialog = New Windows.Forms.OpenFileDialog
         OFD.Filter = "Settings File(*.xml)|*.xml"
         OFD.Title = "Please specify your settings file:"
         OFD.DefaultExt = ".xml"

@@ -162,7 +162,7 @@ Partial Public Class frmExportToExcel
 
     ''' <summary>
     ''' Declared Auto, so on Windows the Unicode entry point is used and pszText is marshalled as
-    ''' UTF-16. The message constants below must therefore be the wide-character ones. lParam is
+    ''' UTF-16. The message constants (frmExportToExcel.11.vb) must therefore be the wide-character ones. lParam is
     ''' ByRef so the control receives a pointer to the structure, not a copy of its fields.
     ''' </summary>
     Private Declare Auto Function SendMessage Lib "user32.dll" _
@@ -171,38 +171,6 @@ Partial Public Class frmExportToExcel
          ByVal wParam As IntPtr, _
          ByRef lParam As LVITEM) As IntPtr
 
-    ''' <summary>
-    ''' Field order and types mirror the native list-view item structure. Reordering, removing or
-    ''' inserting a field shifts the offsets the control reads and corrupts the call.
-    ''' </summary>
-    Private Structure LVITEM
-        Dim mask As Integer
-        Dim iItem As Integer
-        Dim iSubItem As Integer
-        Dim state As Integer
-        Dim stateMask As Integer
-        ''' <summary>
-        ''' LPTStr follows the Auto character set of the SendMessage declaration, so the text width
-        ''' stays consistent with the wide-character message used.
-        ''' </summary>
-        <MarshalAs(UnmanagedType.LPTStr)> _
-        Dim pszText As String
-        Dim cchTextMax As Integer
-        Dim iImage As Integer
-        Dim lParam As IntPtr
-    End Structure
-
-    ''' <summary>
-    ''' Tells the control that only state and stateMask carry data for this call. The text, image
-    ''' and lParam fields are ignored.
-    ''' </summary>
-    Private Const LVIF_STATE = &H8
-    Private Const LVM_FIRST = &H1000
-    ''' <summary>
-    ''' LVM_FIRST + 76 is the wide-character set-item message, which matches the Unicode marshalling
-    ''' chosen by Declare Auto. The ANSI message at a different offset would misread pszText.
-    ''' </summary>
-    Private Const LVM_SETITEM = LVM_FIRST + 76
 
 
 End Class

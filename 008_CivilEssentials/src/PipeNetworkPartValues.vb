@@ -53,6 +53,13 @@ Public Class PipeNetworkPartValues
         doc.GetNullStructureObjectIdInfo(PartListItems, StructureNullFamilyId, StructureNullSizeId)
 
     End Sub
+    ''' <summary>
+    ''' Reads stored values but never shows the dialog. When nothing is stored, only defaults are
+    ''' set and the family and size ids stay null.
+    ''' </summary>
+    Public Sub New(ByRef catchBasinFrm As frmCatchBasin)
+        LoadStoredData(False)
+    End Sub
     Private Sub LoadStoredData(shouldShowFormIfNotFound As Boolean)
         ' The result is Nothing when the drawing has no stored values. Only in that case are
         ' defaults set and the form offered.

@@ -139,13 +139,19 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public Document MdiActiveDocument
         {
             get => active;
-            set { if (value == active) return; active = value; DocumentActivated?.Invoke(this, new DocumentCollectionEventArgs(value)); }
+            set
+            {
+                if (value == active) return;
+                if (active != null) DocumentToBeDeactivated?.Invoke(this, new DocumentCollectionEventArgs(active));
+                active = value; DocumentActivated?.Invoke(this, new DocumentCollectionEventArgs(value));
+            }
         }
         public Document CurrentDocument => active;
         public int Count => docs.Count;
         public bool IsApplicationContext => false;
         public event DocumentCollectionEventHandler DocumentCreated;
         public event DocumentCollectionEventHandler DocumentActivated;
+        public event DocumentCollectionEventHandler DocumentToBeDeactivated;
         public event DocumentCollectionEventHandler DocumentToBeDestroyed;
         public event DocumentDestroyedEventHandler DocumentDestroyed;
         public event DocumentLockModeChangedEventHandler DocumentLockModeChanged;

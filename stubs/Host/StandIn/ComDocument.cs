@@ -25,6 +25,7 @@ namespace StandIn
         public object GetInterfaceObject(string progId)
         {
             if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
+            if (progId != null && progId.StartsWith("AeccXUiPipe.AeccPipeApplication", StringComparison.OrdinalIgnoreCase)) return ComPipeApplication.Instance;
             throw new System.Runtime.InteropServices.COMException("cannot create " + progId);
         }
         IAeccApplication IAcadApplication.GetInterfaceObject(string progId) => (IAeccApplication)GetInterfaceObject(progId);
@@ -69,7 +70,7 @@ namespace StandIn
         public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccAlignment>());
 
         bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => PipeNetworks; set => throw new NotSupportedException(); }
         object AcadDocument.SelectionSets(string arg0) => throw new NotImplementedException();
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
@@ -81,7 +82,7 @@ namespace StandIn
     }
 
     /// <summary>The civil add-on's database of a drawing: the same collections as its document.</summary>
-    public sealed class ComDatabase : AeccDatabase, IAeccDatabase
+    public sealed partial class ComDatabase : AeccDatabase, IAeccDatabase
     {
         private readonly Database db;
         private ComDatabase(Database database) { db = database; }

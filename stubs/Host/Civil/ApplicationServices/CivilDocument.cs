@@ -10,7 +10,7 @@ namespace Autodesk.Civil.ApplicationServices
     {
         public CogoPointCollection CogoPoints => new CogoPointCollection(Database);
         public object GetAlignmentIds() { throw new NotImplementedException(); }
-        public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetPipeNetworkIds() { throw new NotImplementedException(); }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetPipeNetworkIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Network>().Select(n => n.ObjectId).ToArray());
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetSitelessAlignmentIds() { throw new NotImplementedException(); }
         public object GetSurfaceIds() { throw new NotImplementedException(); }
         public PointGroupCollection PointGroups => new PointGroupCollection(Database);
@@ -18,7 +18,8 @@ namespace Autodesk.Civil.ApplicationServices
         /// <summary>The user-defined property definitions of points, of every classification.</summary>
         public System.Collections.Generic.IEnumerable<UDP> PointUDPs => UDPClassification.Of(Database, "Point").SelectMany(c => c.UDPs).ToList();
         public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Database);
-        public object Styles() { throw new NotImplementedException(); }
+        /// <summary>The style collections (a StylesRoot), reached by late binding.</summary>
+        public object Styles => new Autodesk.Civil.DatabaseServices.Styles.StylesRoot(Database);
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSiteIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Site>().Select(s => s.ObjectId).ToArray());
     }
 }

@@ -1,13 +1,11 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.ConnectorPositionType, part of the civil add-on.
-using System;
-
+// Host stand-in: Autodesk.Civil.DatabaseServices.ConnectorPositionType, part of the civil add-on: an end of a pipe.
 namespace Autodesk.Civil.DatabaseServices
 {
     public enum ConnectorPositionType
     {
-        End,
-        EndConnectorPosition,
-        Start,
-        StartConnectorPosition,
+        Start = 0,
+        End = 1,
+        StartConnectorPosition = Start,
+        EndConnectorPosition = End,
     }
 }

@@ -1,10 +1,9 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.PartSubEntityType, part of the civil add-on.
-using System;
-
+// Host stand-in: Autodesk.Civil.DatabaseServices.PartSubEntityType, part of the civil add-on: the shape of a pipe's path.
 namespace Autodesk.Civil.DatabaseServices
 {
     public enum PartSubEntityType
     {
+        Line,
         Curve,
     }
 }

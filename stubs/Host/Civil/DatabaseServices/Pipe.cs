@@ -1,41 +1,160 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.Pipe, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.Pipe, part of the civil add-on: a straight gravity pipe given by
+// its centre line, connected at each end to a structure (or to none), with its part size, flow direction and
+// hydraulic and energy grade lines. The COM side (AeccPipe) is served by the same object.
 using System;
+using System.Linq;
+using Autodesk.AECC.Interop.Land;
+using Autodesk.AECC.Interop.Pipe;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.Civil.DatabaseServices.Styles;
+using Autodesk.AutoCAD.Geometry;
+using Autodesk.AutoCAD.Runtime;
 
 namespace Autodesk.Civil.DatabaseServices
 {
-    public partial class Pipe : Part
+    [RXName("AeccDbPipe", "AECC_PIPE")]
+    public partial class Pipe : Part, AeccPipe
     {
-        public void AddToProfileView(Autodesk.AutoCAD.DatabaseServices.ObjectId profViewId) { throw new NotImplementedException(); }
-        public void AdjustEndpoint(Autodesk.Civil.DatabaseServices.ConnectorPositionType pipeEnd, Autodesk.Civil.DatabaseServices.PipeEndLocation locationPt, double subtractPoint) { throw new NotImplementedException(); }
-        public void ApplyRules() { throw new NotImplementedException(); }
-        public void ConnectToStructure(object end, Autodesk.AutoCAD.DatabaseServices.ObjectId breakStructObjId, bool arg2) { throw new NotImplementedException(); }
-        public void Disconnect(object end) { throw new NotImplementedException(); }
-        public double EndParam { get; set; }
-        public Autodesk.AutoCAD.Geometry.Point3d EndPoint { get; set; }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId EndStructureId { get; set; }
-        public object FlowDirectionMethod { get; set; }
+        public Point3d StartPoint { get; set; }
+        public Point3d EndPoint { get; set; }
+        public ObjectId StartStructureId { get; set; }
+        public ObjectId EndStructureId { get; set; }
+        public FlowDirectionMethodType FlowDirectionMethod { get; set; }
         public double FlowRate { get; set; }
-        public Autodesk.AutoCAD.Geometry.Point3d GetClosestPointTo(Autodesk.AutoCAD.Geometry.Point3d pt) { throw new NotImplementedException(); }
-        public double GetParamAtPoint(Autodesk.AutoCAD.Geometry.Point3d closestPointToWall) { throw new NotImplementedException(); }
-        public Autodesk.AutoCAD.Geometry.Point3d GetPointAtParam(object existingPipeStrtR) { throw new NotImplementedException(); }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetProfileViewsDisplayingMe() { throw new NotImplementedException(); }
-        public Autodesk.AutoCAD.Geometry.Vector3d GetSecondDerivative(double currentStation) { throw new NotImplementedException(); }
-        public double InnerDiameterOrWidth { get; set; }
-        public double InnerHeight { get; set; }
-        public object Length3DCenterToCenter { get; set; }
-        public string Name { get; set; }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId NetworkId { get; set; }
-        public object NetworkName { get; set; }
-        public double OuterDiameterOrWidth { get; set; }
-        public Autodesk.Civil.DatabaseServices.PartDataRecord PartData { get; set; }
-        public double Radius { get; set; }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId RefSurfaceId { get; set; }
-        public object RuleSetStyleId { get; set; }
-        public double StartParam { get; set; }
-        public Autodesk.AutoCAD.Geometry.Point3d StartPoint { get; set; }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId StartStructureId { get; set; }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId StyleId { get; set; }
-        public object SubEntityType { get; set; }
-        public void SwapPartFamilyAndSize(Autodesk.AutoCAD.DatabaseServices.ObjectId familyObjId, Autodesk.AutoCAD.DatabaseServices.ObjectId objId) { throw new NotImplementedException(); }
+        public double HGLUp { get; set; }
+        public double HGLDown { get; set; }
+        public double EGLUp { get; set; }
+        public double EGLDown { get; set; }
+
+        /// <summary>Round pipes have an inner diameter; box sections an inner width and height (all in metres).</summary>
+        public bool IsBox => Family?.Shape == "Rectangular";
+        public double InnerDiameterOrWidth => IsBox ? SizeMetres(403) : SizeMetres(407);
+        public double InnerHeight => IsBox ? SizeMetres(402) : SizeMetres(407);
+        public double WallThickness => SizeMetres(406);
+        public double OuterDiameterOrWidth => InnerDiameterOrWidth + 2 * WallThickness;
+        public double OuterHeight => InnerHeight + 2 * WallThickness;
+        public double Radius => 0;
+        public PartSubEntityType SubEntityType => PartSubEntityType.Line;
+        public double Length2D => new Point2d(StartPoint.X, StartPoint.Y).GetDistanceTo(new Point2d(EndPoint.X, EndPoint.Y));
+        public double Length3DCenterToCenter => StartPoint.DistanceTo(EndPoint);
+        /// <summary>Rise over run from start to end (negative when the end is lower).</summary>
+        public double Slope => Length2D == 0 ? 0 : (EndPoint.Z - StartPoint.Z) / Length2D;
+        public double StartInvert => StartPoint.Z - InnerHeight / 2;
+        public double EndInvert => EndPoint.Z - InnerHeight / 2;
+        public double StartParam => 0;
+        public double EndParam => Length3DCenterToCenter;
+        public Point3d GetPointAtParam(double p) => EndParam == 0 ? StartPoint : StartPoint + (EndPoint - StartPoint) * (p / EndParam);
+        public double GetParamAtPoint(Point3d pt) => StartPoint.DistanceTo(GetClosestPointTo(pt));
+        public Point3d GetClosestPointTo(Point3d pt)
+        {
+            var d = EndPoint - StartPoint; double l2 = d.DotProduct(d);
+            double t = l2 == 0 ? 0 : Math.Max(0, Math.Min(1, (pt - StartPoint).DotProduct(d) / l2));
+            return StartPoint + d * t;
+        }
+        /// <summary>Whether the flow runs from start to end.</summary>
+        internal bool FlowsStartToEnd => FlowDirectionMethod != FlowDirectionMethodType.EndToStart;
+
+        public void ConnectToStructure(ConnectorPositionType end, ObjectId structureId, bool applyRules)
+        {
+            if (!(structureId.Target is Structure s) || s.NetworkId != NetworkId) throw new Autodesk.AutoCAD.Runtime.Exception(ErrorStatus.InvalidInput, "the structure is not of the pipe's network");
+            UpgradeOpen();
+            if (end == ConnectorPositionType.Start) StartStructureId = structureId; else EndStructureId = structureId;
+        }
+        public void Disconnect(ConnectorPositionType end)
+        {
+            UpgradeOpen();
+            if (end == ConnectorPositionType.Start) StartStructureId = ObjectId.Null; else EndStructureId = ObjectId.Null;
+        }
+        /// <summary>Keeps the inverts when the size changes: the centre line moves with the new inner height.</summary>
+        private double heightBefore;
+        public new void SwapPartFamilyAndSize(ObjectId familyId, ObjectId sizeId) { heightBefore = InnerHeight; base.SwapPartFamilyAndSize(familyId, sizeId); }
+        protected override void OnResized()
+        {
+            double dz = (InnerHeight - heightBefore) / 2;
+            StartPoint += new Vector3d(0, 0, dz); EndPoint += new Vector3d(0, 0, dz);
+        }
+
+        protected override System.Collections.Generic.IEnumerable<Point3d> Points() { yield return StartPoint; yield return EndPoint; }
+        public override void TransformBy(Matrix3d m) { StartPoint = m.Transform(StartPoint); EndPoint = m.Transform(EndPoint); }
+
+        public void AdjustEndpoint(ConnectorPositionType pipeEnd, PipeEndLocation location, double offset) => throw new NotImplementedException("pipe end adjustment");
+        public ObjectIdCollection GetProfileViewsDisplayingMe() => new ObjectIdCollection();
+        public Vector3d GetSecondDerivative(double param) => new Vector3d(0, 0, 0);
+
+        // ---- the COM face (AeccPipe) ----
+        string IAeccPipe.Handle => Handle.ToString();
+        long AeccPipe.ObjectID => ObjectId.OldId;
+        AeccAlignment AeccPipe.Alignment { get => RefAlignmentId.Target as AeccAlignment; set { UpgradeOpen(); RefAlignmentId = DBObject.FromAcadObject(value); } }
+        AeccSurface AeccPipe.Surface { get => RefSurfaceId.Target as AeccSurface; set { UpgradeOpen(); RefSurfaceId = DBObject.FromAcadObject(value); } }
+        AeccGeoEntityPosition AeccPipe.StartPoint => new StandIn.ComPipeEnd(this, true);
+        AeccGeoEntityPosition AeccPipe.EndPoint => new StandIn.ComPipeEnd(this, false);
+        AeccStructure AeccPipe.StartStructure => StartStructureId.Target as Structure;
+        AeccStructure AeccPipe.EndStructure => EndStructureId.Target as Structure;
+        AeccPipeFlowDirection AeccPipe.FlowDirection
+        {
+            get => FlowDirectionMethod == FlowDirectionMethodType.EndToStart ? AeccPipeFlowDirection.aeccPipeFlowDirectionEndToStart :
+                   FlowDirectionMethod == FlowDirectionMethodType.Bidirectional ? AeccPipeFlowDirection.aeccPipeFlowDirectionBidirectional : AeccPipeFlowDirection.aeccPipeFlowDirectionStartToEnd;
+            set
+            {
+                UpgradeOpen();
+                FlowDirectionMethod = value == AeccPipeFlowDirection.aeccPipeFlowDirectionEndToStart ? FlowDirectionMethodType.EndToStart :
+                    value == AeccPipeFlowDirection.aeccPipeFlowDirectionBidirectional ? FlowDirectionMethodType.Bidirectional : FlowDirectionMethodType.StartToEnd;
+            }
+        }
+        string AeccPipe.Description { get => Description; set { UpgradeOpen(); Description = value; } }
+        double AeccPipe.HGLUp { get => HGLUp; set { UpgradeOpen(); HGLUp = value; } }
+        double AeccPipe.HGLDown { get => HGLDown; set { UpgradeOpen(); HGLDown = value; } }
+        double AeccPipe.EGLUp { get => EGLUp; set { UpgradeOpen(); EGLUp = value; } }
+        double AeccPipe.EGLDown { get => EGLDown; set { UpgradeOpen(); EGLDown = value; } }
+        double AeccPipe.Length3D => Length3DCenterToCenter;
+        /// <summary>The material: the family's unless the pipe was given one.</summary>
+        string AeccPipe.Material { get => Convert.ToString(PartData.Lookup("Mat")?.Value ?? ""); set { UpgradeOpen(); DataValues["Mat"] = value ?? ""; } }
+        /// <summary>Cover over the outside crown against the reference surface at the ends (0 without a surface).</summary>
+        double AeccPipe.MaximumCover => Covers().DefaultIfEmpty(0).Max();
+        double AeccPipe.MinimumCover => Covers().DefaultIfEmpty(0).Min();
+        private System.Collections.Generic.IEnumerable<double> Covers()
+        {
+            if (!(RefSurfaceId.Target is Autodesk.Civil.DatabaseServices.Surface s)) yield break;
+            foreach (var p in new[] { StartPoint, EndPoint })
+            {
+                double z;
+                try { z = Convert.ToDouble(s.FindElevationAtXY(p.X, p.Y)); } catch (System.Exception) { continue; }
+                yield return z - (p.Z + OuterHeight / 2);
+            }
+        }
+        AeccPartDataRecord AeccPipe.PartDataRecord => PartData;
+        AeccPartFamily AeccPipe.PartFamily => Family;
+        int AeccPipe.PartType => 1;
+        double[] AeccPipe.PointAtParam(double p) => DBObject.Xyz(GetPointAtParam(p));
+        double AeccPipe.Slope
+        {
+            get => Slope;
+            set { UpgradeOpen(); EndPoint = new Point3d(EndPoint.X, EndPoint.Y, StartPoint.Z + value * Length2D); }
+        }
+        AeccPipeStyle AeccPipe.Style { get => StyleId.Target as AeccPipeStyle; set { UpgradeOpen(); StyleId = DBObject.FromAcadObject(value); } }
+        int AeccPipe.SweptShape => IsBox ? (int)AeccSweptShape.eShapeBox : (int)AeccSweptShape.eShapeCircular;
+        void AeccPipe.Update() { }
+        void AeccPipe.GetXData(string app, out object types, out object values)
+        {
+            var rb = GetXDataForApplication(app);
+            types = rb?.AsArray().Select(t => t.TypeCode).ToArray();
+            values = rb?.AsArray().Select(t => t.Value).ToArray();
+        }
+        void AeccPipe.SetXData(short[] codes, object[] values) => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, values[i])).ToArray());
+        /// <summary>Takes the size of the family (by its GUID) whose inner diameter or width is nearest to, or the first not below, the one asked for.</summary>
+        void AeccPipe.ResizeByInnerDiaOrWidth(string guid, double inner, bool useClosest)
+        {
+            var fam = PartsCatalogue.Lists(Database).SelectMany(l => l.Families).FirstOrDefault(f => f.Guid == guid) ?? throw new ArgumentException("no part family " + guid);
+            var sizes = fam.Sizes.Select(s => (s, w: (fam.Shape == "Rectangular" ? s.SizeDataRecord.Number(403) : s.SizeDataRecord.Number(407)) / 1000)).ToList();
+            var pick = useClosest ? sizes.OrderBy(x => Math.Abs(x.w - inner)).FirstOrDefault() : sizes.Where(x => x.w >= inner - 1e-9).OrderBy(x => x.w).FirstOrDefault();
+            if (pick.s == null) throw new ArgumentException("no size of " + fam.Name + " fits " + inner);
+            SwapPartFamilyAndSize(fam.ObjectId, pick.s.ObjectId);
+        }
+        void AeccPipe.SwapPartFamilyAndSize(string guid, AeccPartSizeFilter size)
+        {
+            var s = (PartSize)size;
+            if (s.Family?.Guid != guid) throw new ArgumentException("the size is not of family " + guid);
+            SwapPartFamilyAndSize(s.OwnerId, s.ObjectId);
+        }
     }
 }

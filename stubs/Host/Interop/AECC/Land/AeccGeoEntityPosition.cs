@@ -1,12 +1,12 @@
-// Host stand-in: Autodesk.AECC.Interop.Land.AeccGeoEntityPosition, part of the civil add-on's COM automation.
-using System;
-
+// Host stand-in: Autodesk.AECC.Interop.Land.AeccGeoEntityPosition, part of the civil add-on's COM automation: a
+// point of an object (a pipe end, a structure's position) whose coordinates can be read and written.
 namespace Autodesk.AECC.Interop.Land
 {
-    public enum AeccGeoEntityPosition
+    public partial interface AeccGeoEntityPosition
     {
-        X,
-        Y,
-        Z,
+        double X { get; set; }
+        double Y { get; set; }
+        double Z { get; set; }
+        void GetPoint(out double x, out double y, out double z);
     }
 }

@@ -1,5 +1,6 @@
-// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccPipeStyle, part of the civil add-on's COM automation.
-using System;
+// Host stand-in: the pipe and structure styles of the civil add-on's COM automation (AeccPipeStyle(s),
+// AeccStructureStyle(s)); served by Autodesk.Civil.DatabaseServices.Styles.PipeStyle and StructureStyle.
+using System.Collections;
 
 namespace Autodesk.AECC.Interop.Pipe
 {
@@ -7,5 +8,23 @@ namespace Autodesk.AECC.Interop.Pipe
     {
         void Delete();
         string Name { get; set; }
+    }
+
+    public partial interface AeccPipeStyles : IEnumerable
+    {
+        double Count { get; }
+        AeccPipeStyle Item(object i);
+    }
+
+    public partial interface AeccStructureStyle
+    {
+        void Delete();
+        string Name { get; set; }
+    }
+
+    public partial interface AeccStructureStyles : IEnumerable
+    {
+        double Count { get; }
+        AeccStructureStyle Item(object i);
     }
 }

@@ -1,38 +1,43 @@
-// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccStructure, part of the civil add-on's COM automation.
-using System;
+// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccStructure, part of the civil add-on's COM automation; served by
+// Autodesk.Civil.DatabaseServices.Structure.
+using Autodesk.AECC.Interop.Land;
 
 namespace Autodesk.AECC.Interop.Pipe
 {
     public partial interface AeccStructure
     {
-        Autodesk.AECC.Interop.Land.AeccAlignment Alignment { get; set; }
-        Autodesk.AECC.Interop.Pipe.AeccStructureBoundingShape BoundingShape { get; set; }
-        Autodesk.AECC.Interop.Pipe.AeccPipe ConnectedPipe(object i);
-        string ConnectedPipeNames { get; set; }
-        Autodesk.AECC.Interop.Pipe.AeccPipe ConnectedPipes(int i);
-        double ConnectedPipesCount { get; set; }
-        Autodesk.AECC.Interop.Pipe.AeccStructureControlSumpBy ControlSumpBy { get; set; }
+        string Name { get; set; }
         string Description { get; set; }
-        object Handle { get; set; }
-        Autodesk.AECC.Interop.Pipe.AeccPipe this[int k] { get; }
-        object ObjectID { get; set; }
-        object ObjectName { get; set; }
-        Autodesk.AECC.Interop.Pipe.AeccPartDataRecord PartDataRecord { get; set; }
-        Autodesk.AECC.Interop.Pipe.AeccPartFamily PartFamily { get; set; }
-        int PartType { get; set; }
-        object Position { get; set; }
+        string Handle { get; }
+        long ObjectID { get; }
+        string ObjectName { get; }
+        AeccAlignment Alignment { get; set; }
+        AeccSurface Surface { get; set; }
+        AeccStructureBoundingShape BoundingShape { get; }
+        /// <summary>The connected pipe at a position (0-based).</summary>
+        AeccPipe ConnectedPipe(int i);
+        AeccPipe ConnectedPipes(int i);
+        AeccStructureStyle Style { get; set; }
+        AeccPipe this[int i] { get; }
+        int ConnectedPipesCount { get; }
+        string ConnectedPipeNames { get; }
+        AeccStructureControlSumpBy ControlSumpBy { get; set; }
+        AeccPartDataRecord PartDataRecord { get; }
+        AeccPartFamily PartFamily { get; }
+        /// <summary>101 for a null structure, 100 for any other.</summary>
+        int PartType { get; }
+        AeccGeoEntityPosition Position { get; }
         void ResizeByPipeDepths();
-        void ResizeJunctionStructureByRimAndSumpElevations(object guid, object rimElevation, object sumpElevation);
+        void ResizeJunctionStructureByRimAndSumpElevations(string partFamilyGuid, double rimElevation, double sumpElevation);
         double RimElevation { get; set; }
         double Rotation { get; set; }
-        double StructureDiameterOrWidth { get; set; }
-        object StructureHeight { get; set; }
-        double StructureInnerDiameterOrWidth { get; set; }
-        double StructureLength { get; set; }
+        double StructureDiameterOrWidth { get; }
+        double StructureHeight { get; }
+        double StructureInnerDiameterOrWidth { get; }
+        double StructureLength { get; }
         double SumpDepth { get; set; }
         double SumpElevation { get; set; }
-        Autodesk.AECC.Interop.Land.AeccSurface Surface { get; set; }
+        void SetUdpProperty(string description, string value);
         void Update();
-        string Name { get; set; }
     }
 }

@@ -1,11 +1,11 @@
-// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccSweptShape, part of the civil add-on's COM automation.
-using System;
-
+// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccSweptShape, part of the civil add-on's COM automation: the
+// cross-section of a pipe (the code compares it with 3 for box sections).
 namespace Autodesk.AECC.Interop.Pipe
 {
     public enum AeccSweptShape
     {
-        aeccBox,
-        eShapeBox,
+        eShapeCircular = 1,
+        eShapeBox = 3,
+        aeccBox = eShapeBox,
     }
 }
