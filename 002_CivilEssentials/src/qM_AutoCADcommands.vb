@@ -132,7 +132,7 @@ Module qM_AutoCADcommands
     ''' <summary>
     ''' Select a point on the current database with a base point
     ''' </summary> 
-    Public Overloads Function qF_GetPoint(q_Message As String, q_ptBase As Point3d) As Point3d
+    Public Function qF_GetPoint(q_Message As String, q_ptBase As Point3d) As Point3d
         ' setup environment
         Dim doc As Document = Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database

@@ -71,11 +71,11 @@ namespace StandIn
 
         bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => PipeNetworks; set => throw new NotSupportedException(); }
-        object AcadDocument.SelectionSets(string arg0) => throw new NotImplementedException();
+        public AcadSelectionSets SelectionSets => ComSelectionSets.Of(this);
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
         void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
-        AcadSelectionSets IAeccDocument.SelectionSets => throw new NotImplementedException();
+        AcadSelectionSets IAeccDocument.SelectionSets => SelectionSets;
         AeccSurfaceStyles IAeccDocument.SurfaceStyles => throw new NotImplementedException();
         AeccProfileViewStyles IAeccDocument.ProfileViewStyles => throw new NotImplementedException();
         AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => throw new NotImplementedException();

@@ -134,6 +134,7 @@ namespace Autodesk.Civil.DatabaseServices
         AeccPipeStyle AeccPipe.Style { get => StyleId.Target as AeccPipeStyle; set { UpgradeOpen(); StyleId = DBObject.FromAcadObject(value); } }
         int AeccPipe.SweptShape => IsBox ? (int)AeccSweptShape.eShapeBox : (int)AeccSweptShape.eShapeCircular;
         void AeccPipe.Update() { }
+        object AeccPipe.this[double index] => throw new NotImplementedException("pipe properties by number");
         void AeccPipe.GetXData(string app, out object types, out object values)
         {
             var rb = GetXDataForApplication(app);

@@ -23,7 +23,7 @@ namespace Autodesk.AutoCAD.Interop
         Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; }
         Autodesk.AECC.Interop.Land.AeccPoints Points { get; }
         Autodesk.AECC.Interop.Land.AeccPointStyles PointStyles { get; }
-        object SelectionSets(string arg0);
+        AcadSelectionSets SelectionSets { get; }
         object Settings { get; }
         object TextStyles { get; set; }
         object Utility { get; set; }

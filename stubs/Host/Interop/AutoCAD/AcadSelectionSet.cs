@@ -10,6 +10,7 @@ namespace Autodesk.AutoCAD.Interop
         object this[int i] { get; }
         void Select(object acSelectionSetAll, object arg1, object arg2, short[] dxfCodes, object[] dxfData);
         void SelectOnScreen(short[] nT, object[] vD);
+        void Delete();
         void Select(Autodesk.AutoCAD.Interop.Common.AcSelect arg0, short[] dxfCodes, object[] dxfData);
     }
 }

@@ -7,5 +7,6 @@ namespace Autodesk.AutoCAD.Interop
     public partial interface AcadSelectionSets
     {
         object Item(object index);
+        AcadSelectionSet Add(string name);
     }
 }

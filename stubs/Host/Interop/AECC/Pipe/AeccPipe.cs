@@ -44,5 +44,6 @@ namespace Autodesk.AECC.Interop.Pipe
         void SwapPartFamilyAndSize(string partFamilyGuid, AeccPartSizeFilter sizeFilter);
         int SweptShape { get; }
         void Update();
+        object this[double index] { get; }
     }
 }
