@@ -220,7 +220,7 @@ Module CivilDocumentExtensions
                 End If
             End If
         Next
-        Return ObjectId.Null
+        Return Autodesk.AutoCAD.DatabaseServices.ObjectId.Null
     End Function
     <System.Runtime.CompilerServices.Extension()>
     Public Function GetStructureByName(ByVal civDoc As CivilDocument, ByVal strName As String) _
@@ -494,11 +494,11 @@ Module CivilDocumentExtensions
     <System.Runtime.CompilerServices.Extension()>
     Public Function GetHideSurfaceStyle(ByVal civDoc As CivilDocument) As ObjectId
 
-        Dim targetStyleId As ObjectId = ObjectId.Null
+        Dim targetStyleId As ObjectId = Autodesk.AutoCAD.DatabaseServices.ObjectId.Null
         ' Starting at Double.MaxValue lets the first style always be taken. The count ranges from
         ' 0 to 12.
         Dim MinVisible As Double = Double.MaxValue
-        For Each id In civDoc.Styles.SurfaceStyles
+        For Each id As Autodesk.AutoCAD.DatabaseServices.ObjectId In civDoc.Styles.SurfaceStyles
             Dim styleId As ObjectId = id
             Dim numVisible As Double = 0
             Dim surfSt As SurfaceStyle = TryCast(styleId.GetObject(OpenMode.ForRead), SurfaceStyle)
