@@ -149,3 +149,16 @@ namespace StandIn
         }
     }
 }
+
+namespace StandIn
+{
+    using Autodesk.AECC.Interop.Land;
+    using Autodesk.Civil.DatabaseServices.Styles;
+
+    /// <summary>The feature line styles of a drawing, by position or name.</summary>
+    public sealed class ComFeatureLineStyles : ComList<AeccFeatureLineStyle>
+    {
+        public ComFeatureLineStyles(Autodesk.AutoCAD.DatabaseServices.Database database) : base(database.Live<FeatureLineStyle>().Cast<AeccFeatureLineStyle>(), s => s.Name) { }
+        public AeccFeatureLineStyle this[object index] => Find(index);
+    }
+}

@@ -30,9 +30,26 @@ namespace Autodesk.AutoCAD.DatabaseServices
         string AcadEntity.ObjectName { get => RXClass.GetClass(GetType()).Name; set => throw new InvalidOperationException("ObjectName is read-only"); }
         void AcadEntity.Highlight(bool mode) { }
         void AcadEntity.Update() { }
-        void AcadEntity.GetBoundingBox(object boxmodelSize, object modelBox2) => throw new NotImplementedException();
-        void AcadEntity.GetXData(string arg0, object modelSize, object xData) => throw new NotImplementedException();
-        void AcadEntity.SetXData(short[] xcode3, object xdata3) => throw new NotImplementedException();
+        void AcadEntity.GetBoundingBox(ref object minPoint, ref object maxPoint)
+        {
+            var x = GeometricExtents;
+            minPoint = ComPoint(x.MinPoint);
+            maxPoint = ComPoint(x.MaxPoint);
+        }
+        void AcadEntity.GetXData(string appName, ref object xDataType, ref object xDataValue)
+        {
+            if (!XDataByApp.TryGetValue(appName ?? "", out var l)) { xDataType = null; xDataValue = null; return; }
+            xDataType = l.Select(t => t.TypeCode).ToArray();
+            xDataValue = l.Select(t => t.Value).ToArray();
+        }
+        /// <summary>Replaces the extended data of the application the data starts with (registered when new).</summary>
+        void AcadEntity.SetXData(short[] codes, object values)
+        {
+            var v = ((Array)values).Cast<object>().ToArray();
+            var app = codes.Length > 0 && codes[0] == (short)DxfCode.ExtendedDataRegAppName ? Convert.ToString(v[0]) : null;
+            if (app != null && Database != null && !Database.HasRegApp(app)) Database.AddObject(new RegAppTableRecord { Name = app }, Database.RegAppTableId);
+            ComWrite(() => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, v[i])).ToArray()));
+        }
     }
 
     public partial class Line : AcadLine

@@ -22,29 +22,10 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         void AeccStructureStyle.Delete() => PartStyles.Delete(this);
     }
 
-    /// <summary>The styles of one kind, as ids, by position or name.</summary>
-    public partial class StyleCollectionBase : System.Collections.IEnumerable
+    public sealed partial class StylesRoot
     {
-        private readonly List<ObjectId> ids;
-        internal StyleCollectionBase() { ids = new List<ObjectId>(); }
-        internal StyleCollectionBase(IEnumerable<StyleBase> styles) { ids = styles.Select(s => s.ObjectId).ToList(); }
-        public int Count => ids.Count;
-        public ObjectId this[int i] => ids[i];
-        public ObjectId this[string name] => ids.FirstOrDefault(i => string.Equals(((StyleBase)i.Target).Name, name, StringComparison.OrdinalIgnoreCase));
-        public bool Contains(string name) => !this[name].IsNull;
-        public System.Collections.IEnumerator GetEnumerator() => ids.GetEnumerator();
-    }
-
-    public partial class PipeStyleCollection : StyleCollectionBase { internal PipeStyleCollection(Database db) : base(PartStyles.All<PipeStyle>(db)) { } }
-    public partial class StructureStyleCollection : StyleCollectionBase { internal StructureStyleCollection(Database db) : base(PartStyles.All<StructureStyle>(db)) { } }
-
-    /// <summary>The style collections of a civil document.</summary>
-    public partial class StylesRoot
-    {
-        private readonly Database db;
-        internal StylesRoot(Database database) { db = database; }
-        public PipeStyleCollection PipeStyles => new PipeStyleCollection(db);
-        public StructureStyleCollection StructureStyles => new StructureStyleCollection(db);
+        public StyleCollectionBase PipeStyles => new StyleCollectionBase(() => PartStyles.All<PipeStyle>(db).Cast<StyleBase>().ToList());
+        public StyleCollectionBase StructureStyles => new StyleCollectionBase(() => PartStyles.All<StructureStyle>(db).Cast<StyleBase>().ToList());
         public PartsListCollection PartsListSet => new PartsListCollection(db);
     }
 }
