@@ -24,8 +24,20 @@ namespace Autodesk.Civil.DatabaseServices
 
         public virtual PartType PartType { get => PartType.Pipe; set => throw new InvalidOperationException("a pipe is a pipe"); }
         public string NetworkName => (NetworkId.Target as Network)?.Name ?? "";
-        public PartFamily Family => PartFamilyId.Target as PartFamily;
-        public PartSize Size => PartSizeId.Target as PartSize;
+        /// <summary>Persisted: the size by name (a hand-made drawing names it; the drawing's parts lists are searched on first use).</summary>
+        [Persisted] internal string SizeName { get; set; } = "";
+        public PartSize Size
+        {
+            get
+            {
+                if (PartSizeId.Target is PartSize s) return s;
+                if (SizeName.Length == 0 || Database == null) return null;
+                s = PartsCatalogue.Lists(Database).SelectMany(l => l.Families).SelectMany(f => f.Sizes).FirstOrDefault(x => string.Equals(x.Name, SizeName, StringComparison.OrdinalIgnoreCase));
+                if (s != null) { PartSizeId = s.ObjectId; PartFamilyId = s.OwnerId; }
+                return s;
+            }
+        }
+        public PartFamily Family => PartFamilyId.Target as PartFamily ?? Size?.Family;
         public string PartFamilyName => Family?.Name ?? "";
         public string PartSizeName => Size?.Name ?? "";
 
@@ -66,7 +78,7 @@ namespace Autodesk.Civil.DatabaseServices
             if (!(familyId.Target is PartFamily f) || !(sizeId.Target is PartSize s) || s.OwnerId != familyId) throw new ArgumentException("the size is not one of the family");
             if (Family != null && f.Domain != Family.Domain) throw new ArgumentException("the family is of another domain");
             UpgradeOpen();
-            PartFamilyId = familyId; PartSizeId = sizeId;
+            PartFamilyId = familyId; PartSizeId = sizeId; SizeName = s.Name;
             OnResized();
         }
         protected virtual void OnResized() { }
