@@ -376,48 +376,260 @@ Partial Public Class PipeEdit
             End Set
         End Property
 
-        Public Function IspipeEditEndInvertNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndInvertColumn)
+        Public Function IspipeEditNetworkNameNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNetworkNameColumn)
         End Function
 
-        Public Function IspipeEditEndInvertProjectedNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndInvertProjectedColumn)
+        Public Function IspipeEditStartStructnameNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructnameColumn)
         End Function
 
-        Public Function IspipeEditEndStructDiameterNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructDiameterColumn)
+        Public Function IspipeEditStartStructRimNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructRimColumn)
         End Function
 
-        Public Function IspipeEditEndStructNameNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructNameColumn)
+        Public Function IspipeEditStartStructSumpNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructSumpColumn)
         End Function
 
-        Public Function IspipeEditPipeLengthNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeLengthColumn)
-        End Function
-
-        Public Function IspipeEditPipeNameNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeNameColumn)
-        End Function
-
-        Public Function IspipeEditPipeShapeTypeNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeShapeTypeColumn)
-        End Function
-
-        Public Function IspipeEditStartInvertNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartInvertColumn)
-        End Function
-
-        Public Function IspipeEditStartInvertProjectedNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartInvertProjectedColumn)
+        Public Function IspipeEditStartStructSumpelevNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructSumpelevColumn)
         End Function
 
         Public Function IspipeEditStartStructDiameterNull() As Boolean
             Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructDiameterColumn)
         End Function
 
-        Public Function IspipeEditStartStructnameNull() As Boolean
-            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructnameColumn)
+        Public Function IspipeEditStartStructDropNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructDropColumn)
+        End Function
+
+        Public Function IspipeEditStartStructDropCenterNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructDropCenterColumn)
+        End Function
+
+        Public Function IspipeEditStartStructAngleNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructAngleColumn)
+        End Function
+
+        Public Function IspipeEditEndStructNameNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructNameColumn)
+        End Function
+
+        Public Function IspipeEditEndStructRimNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructRimColumn)
+        End Function
+
+        Public Function IspipeEditEndStructSumpNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructSumpColumn)
+        End Function
+
+        Public Function IspipeEditEndStructSumpElevNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructSumpElevColumn)
+        End Function
+
+        Public Function IspipeEditEndStructDiameterNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructDiameterColumn)
+        End Function
+
+        Public Function IspipeEditEndStructDropNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructDropColumn)
+        End Function
+
+        Public Function IspipeEditEndStructDropCenterNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructDropCenterColumn)
+        End Function
+
+        Public Function IspipeEditEndStructAngleNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructAngleColumn)
+        End Function
+
+        Public Function IspipeEditAlignmentNameNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditAlignmentNameColumn)
+        End Function
+
+        Public Function IspipeEditPipeNameNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeNameColumn)
+        End Function
+
+        Public Function IspipeEditPipeDescriptionNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeDescriptionColumn)
+        End Function
+
+        Public Function IspipeEditPipeLengthNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeLengthColumn)
+        End Function
+
+        Public Function IspipeEditPipeDiameterValueNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeDiameterValueColumn)
+        End Function
+
+        Public Function IspipeEditPipePartFamilyDropDownNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipePartFamilyDropDownColumn)
+        End Function
+
+        Public Function IspipeEditPipeThicknessNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeThicknessColumn)
+        End Function
+
+        Public Function IspipeEditStartInvertNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartInvertColumn)
+        End Function
+
+        Public Function IspipeEditEndInvertNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndInvertColumn)
+        End Function
+
+        Public Function IspipeEditSlopeNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditSlopeColumn)
+        End Function
+
+        Public Function IspipeEditMaterialNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditMaterialColumn)
+        End Function
+
+        Public Function IspipeEditStartObvertNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartObvertColumn)
+        End Function
+
+        Public Function IspipeEditEndObvertNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndObvertColumn)
+        End Function
+
+        Public Function IspipeEditPipeRunNameNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeRunNameColumn)
+        End Function
+
+        Public Function IspipeEditNextPipe1Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe1Column)
+        End Function
+
+        Public Function IspipeEditNextPipe2Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe2Column)
+        End Function
+
+        Public Function IspipeEditNextPipe3Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe3Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe1Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe1Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe2Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe2Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe3Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe3Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe4Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe4Column)
+        End Function
+
+        Public Function IspipeEditSortOrderNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditSortOrderColumn)
+        End Function
+
+        Public Function IspipeEditStartInvertProjectedNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartInvertProjectedColumn)
+        End Function
+
+        Public Function IspipeEditEndInvertProjectedNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndInvertProjectedColumn)
+        End Function
+
+        Public Function IspipeEditPrevPipe5Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe5Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe6Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe6Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe7Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe7Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe8Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe8Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe9Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe9Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe10Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe10Column)
+        End Function
+
+        Public Function IspipeEditPrevPipe11Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPrevPipe11Column)
+        End Function
+
+        Public Function IspipeEditNextPipe5Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe5Column)
+        End Function
+
+        Public Function IspipeEditNextPipe6Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe6Column)
+        End Function
+
+        Public Function IspipeEditNextPipe7Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe7Column)
+        End Function
+
+        Public Function IspipeEditNextPipe8Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe8Column)
+        End Function
+
+        Public Function IspipeEditNextPipe9Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe9Column)
+        End Function
+
+        Public Function IspipeEditNextPipe10Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe10Column)
+        End Function
+
+        Public Function IspipeEditNextPipe11Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe11Column)
+        End Function
+
+        Public Function IspipeEditNextPipe4Null() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditNextPipe4Column)
+        End Function
+
+        Public Function IspipeEditPipeDiameterDropDownNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeDiameterDropDownColumn)
+        End Function
+
+        Public Function IspipeEditPipeHeightValueNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeHeightValueColumn)
+        End Function
+
+        Public Function IspipeEditPipeWidthValueNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeWidthValueColumn)
+        End Function
+
+        Public Function IspipeEditPipeShapeTypeNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditPipeShapeTypeColumn)
+        End Function
+
+        Public Function IspipeEditStartStructRadiusNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructRadiusColumn)
+        End Function
+
+        Public Function IspipeEditEndStructRadiusNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditEndStructRadiusColumn)
+        End Function
+
+        Public Function IspipeEditStartStructMaxInvertDiffNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructMaxInvertDiffColumn)
+        End Function
+
+        Public Function IspipeEditStartStructMaxInvertDiffCenterNull() As Boolean
+            Return Me.IsNull(Me.tablePipeEditTable.pipeEditStartStructMaxInvertDiffCenterColumn)
         End Function
     End Class
 

@@ -85,7 +85,7 @@ Partial Class frmPipeEdit6
     ''' This is the Visual Basic Collection, not a generic list. Its index starts at 1, its string
     ''' keys ignore case, and adding a key that already exists throws.
     ''' </summary>
-    Dim DropDownBindings As Collection
+    Dim DropDownBindings As New Collection
     ''' <summary>
     ''' Starts False, so cell value changes in the pipe grid are ignored until this is set to True.
     ''' </summary>

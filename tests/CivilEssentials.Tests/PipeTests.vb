@@ -102,4 +102,43 @@ Pipe 111
         Assert.Equal(96.0, b.SumpElevation)
         Assert.Equal(1.0, b.SumpDepth, 6)
     End Sub
+
+    ''' <summary>Opens the pipe editor on pipes P1 and P2 as NET_PipeEditor does (modal), runs an action in it once it is up, then hides it.</summary>
+    Private Shared Sub Editor(db As Database, action As Action(Of frmPipeEdit6))
+        Using frm As New frmPipeEdit6("")
+            frm.SelectResultBuffer = New ResultBuffer(New TypedValue(5006, db.GetObjectId(False, New Handle(&H110), 0)), New TypedValue(5006, db.GetObjectId(False, New Handle(&H111), 0)))
+            Dim loaded As Boolean
+            AddHandler frm.Load, Sub() loaded = True
+            Using t As New Timer With {.Interval = 50}
+                AddHandler t.Tick, Sub()
+                                       If Not loaded Then Return
+                                       t.Stop()
+                                       action(frm)
+                                       frm.Hide()
+                                   End Sub
+                t.Start()
+                AcApp.ShowModalDialog(frm)
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function Row(frm As frmPipeEdit6, i As Integer) As PipeEdit.PipeEditTableRow
+        Return CType(CType(frm.DataGridViewPipes.Rows(i).DataBoundItem, DataRowView).Row, PipeEdit.PipeEditTableRow)
+    End Function
+
+    <Fact>
+    Public Sub PipeEditorShowsTheSelectedPipesAndSavesAGridEditToTheDrawing()
+        Dim db = Open(Storm)
+        Dim names As New List(Of String)
+        Editor(db, Sub(frm)
+                       names.AddRange(frm.DataGridViewPipes.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+                       Assert.Equal(97.0, Row(frm, 0).pipeEditStartInvert, 6)
+                       frm.DataGridViewPipes.Rows(0).Cells(2).Value = 97.2
+                       frm.cmdOk.PerformClick()
+                   End Sub)
+        Assert.Equal({"P1", "P2"}, names)
+        Dim p = Parts(Of Pipe)(db)
+        Assert.Equal(97.2, p(0).StartInvert, 6)
+        Assert.Equal(96.5, p(0).EndInvert, 6)
+    End Sub
 End Class

@@ -96,3 +96,12 @@ namespace StandIn
         public void GetPoint(out double x, out double y, out double z) { x = X; y = Y; z = Z; }
     }
 }
+
+namespace StandIn
+{
+    public partial class ComDocument
+    {
+        /// <summary>The stand-in draws nothing, so a regeneration has nothing to redo.</summary>
+        public void Regen(object which) { }
+    }
+}

@@ -5,6 +5,6 @@ namespace Autodesk.AutoCAD.ApplicationServices
 {
     public static partial class DocumentExtension
     {
-        public static object GetAcadDocument(Autodesk.AutoCAD.ApplicationServices.Document mdiActiveDocument) { throw new NotImplementedException(); }
+        public static object GetAcadDocument(Autodesk.AutoCAD.ApplicationServices.Document document) => document.GetAcadDocument();
     }
 }

@@ -37,7 +37,7 @@ namespace Autodesk.Civil.DatabaseServices
         public object Value { get; set; }
         internal PartDataField Copy() => (PartDataField)MemberwiseClone();
 
-        object AeccPartDataField.Tag { get => Value; set => Value = value; }
+        public object Tag { get => Value; set => Value = value; }
         object AeccPartDataField.Index { get => Index; set => throw new NotSupportedException("Index is read-only"); }
         object AeccPartDataField.Type { get => DataType; set => DataType = Convert.ToString(value); }
         object AeccPartDataField.Usage { get => "Size"; set => throw new NotSupportedException(); }
@@ -68,12 +68,12 @@ namespace Autodesk.Civil.DatabaseServices
         internal double Number(object key) => Convert.ToDouble(Lookup(key)?.Value ?? 0.0, CultureInfo.InvariantCulture);
 
         // ---- COM face ----
-        double AeccPartDataRecord.Count { get => fields.Count; set => throw new NotSupportedException("Count is read-only"); }
-        AeccPartDataField AeccPartDataRecord.Item(object i) => i is string ? GetDataFieldBy(i) : fields[Convert.ToInt32(i)];
-        AeccPartDataField AeccPartDataRecord.FindByContext(object context) => GetDataFieldBy(context);
-        AeccPartDataField AeccPartDataRecord.Find(string name) => GetDataFieldBy(name);
+        public double Count { get => fields.Count; set => throw new NotSupportedException("Count is read-only"); }
+        public AeccPartDataField Item(object i) => i is string ? GetDataFieldBy(i) : fields[Convert.ToInt32(i)];
+        public AeccPartDataField FindByContext(object context) => GetDataFieldBy(context);
+        public AeccPartDataField Find(string name) => GetDataFieldBy(name);
         /// <summary>Adds a field (the host's user data on a part): a description with a value.</summary>
-        void AeccPartDataRecord.Append(string description, double value)
+        public void Append(string description, double value)
         {
             fields.Add(new PartDataField { Name = description, Description = description, Value = value, DataType = "Double", Index = fields.Count });
             Changed?.Invoke(this);
@@ -100,7 +100,7 @@ namespace Autodesk.Civil.DatabaseServices
         string AeccPartFamily.Name { get => Name; set => Name = value; }
         string AeccPartFamily.Guid { get => Guid; set => Guid = value; }
         AeccPipeNetworkDomain AeccPartFamily.Domain { get => Domain == DomainType.Pipe ? AeccPipeNetworkDomain.aeccDomPipe : AeccPipeNetworkDomain.aeccDomStructure; set => throw new NotSupportedException(); }
-        object AeccPartFamily.SizeFilters { get => new StandIn.ComSizeFilters(Sizes); set => throw new NotSupportedException(); }
+        public AeccPartSizeFilters SizeFilters => new StandIn.ComSizeFilters(Sizes);
         object AeccPartFamily.ObjectID { get => ObjectId.OldId; set => throw new NotSupportedException(); }
         object AeccPartFamily.Handle { get => Handle.ToString(); set => throw new NotSupportedException(); }
         object AeccPartFamily.ObjectName { get => "AeccDbPartFamily"; set => throw new NotSupportedException(); }
@@ -239,7 +239,8 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         public PartDataRecord SizeDataRecord => new PartDataRecord(PartsCatalogue.Fields(this));
 
         string AeccPartSizeFilter.Name { get => Name; set => Name = value; }
-        object AeccPartSizeFilter.PartDataRecord { get => SizeDataRecord; set => throw new NotSupportedException(); }
+        public PartDataRecord PartDataRecord => SizeDataRecord;
+        AeccPartDataRecord AeccPartSizeFilter.PartDataRecord => SizeDataRecord;
         object AeccPartSizeFilter.ObjectID { get => ObjectId.OldId; set => throw new NotSupportedException(); }
         object AeccPartSizeFilter.Handle { get => Handle.ToString(); set => throw new NotSupportedException(); }
         object AeccPartSizeFilter.ObjectName { get => "AeccDbPartSizeFilter"; set => throw new NotSupportedException(); }

@@ -4,7 +4,7 @@ using System.Collections;
 
 namespace Autodesk.AECC.Interop.Pipe
 {
-    public partial interface AeccPartDataRecord
+    public partial interface AeccPartDataRecord : IEnumerable
     {
         double Count { get; set; }
         /// <summary>The field of a context (its number or enum) or of a name; an unknown one is an ArgumentException.</summary>
@@ -39,7 +39,7 @@ namespace Autodesk.AECC.Interop.Pipe
         object ObjectID { get; set; }
         object ObjectName { get; set; }
         object OwnerID { get; set; }
-        object SizeFilters { get; set; }
+        AeccPartSizeFilters SizeFilters { get; }
         object Type { get; set; }
     }
 
@@ -52,7 +52,7 @@ namespace Autodesk.AECC.Interop.Pipe
         object ObjectID { get; set; }
         object ObjectName { get; set; }
         object OwnerID { get; set; }
-        object PartDataRecord { get; set; }
+        AeccPartDataRecord PartDataRecord { get; }
     }
 
     public partial interface AeccPartSizeFilters : IEnumerable
