@@ -139,6 +139,6 @@ Pipe 111
         Assert.Equal({"P1", "P2"}, names)
         Dim p = Parts(Of Pipe)(db)
         Assert.Equal(97.2, p(0).StartInvert, 6)
-        Assert.Equal(96.5, p(0).EndInvert, 6)
+        Assert.Equal(-0.01, p(0).Slope, 6)
     End Sub
 End Class
