@@ -83,6 +83,62 @@ Module PipeFunctions
     End Sub
 
     ''' <summary>
+    ''' Lowers the sumps of the structures at both ends of a pipe below the pipe's inverts (the copy in part 002).
+    ''' </summary>
+    Public Sub CheckSumps(ByVal CurrentPipe As AeccPipe)
+        'check sumps at both ends of a profile
+        '
+        Dim strFamilyguid As String
+        ' For each end that has a structure, the sump is only ever lowered, never raised, to 0.15
+        ' below the pipe end's Z less half its inner diameter or width.
+        Dim pField As AeccPartDataField
+        Dim dblSumpElevation As Double
+        '
+        'start structure
+        dblSumpElevation = CurrentPipe.StartPoint.Z - CurrentPipe.InnerDiameterOrWidth / 2
+
+        If Not CurrentPipe.StartStructure Is Nothing Then
+            If CurrentPipe.StartStructure.SumpElevation > dblSumpElevation Then
+                CurrentPipe.StartStructure.SumpElevation = dblSumpElevation - 0.15
+                Try
+                    strFamilyguid = CurrentPipe.StartStructure.PartFamily.Guid
+                    ' Resizing keeps the rim and sets the new sump.
+                    CurrentPipe.StartStructure _
+                        .ResizeJunctionStructureByRimAndSumpElevations(strFamilyguid, _
+                                                                       CurrentPipe.StartStructure.RimElevation, _
+                                                                       dblSumpElevation - 0.15)
+                Catch
+                    ' If the resize throws, sump control is switched to elevation just long enough
+                    ' for the direct assignment to take, then put back.
+                    Dim ControlBy As AeccStructureControlSumpBy = CurrentPipe.StartStructure.ControlSumpBy
+                    CurrentPipe.StartStructure.ControlSumpBy = AeccStructureControlSumpBy.aeccElevation
+                    CurrentPipe.StartStructure.SumpElevation = dblSumpElevation - 0.15
+                    CurrentPipe.StartStructure.ControlSumpBy = ControlBy
+                End Try
+            End If
+        End If
+        '
+        'end structure
+        dblSumpElevation = CurrentPipe.EndPoint.Z - CurrentPipe.InnerDiameterOrWidth / 2
+        If Not CurrentPipe.EndStructure Is Nothing Then
+            If CurrentPipe.EndStructure.SumpElevation > dblSumpElevation Then
+                Try
+                    strFamilyguid = CurrentPipe.EndStructure.PartFamily.Guid
+                    CurrentPipe.EndStructure _
+                        .ResizeJunctionStructureByRimAndSumpElevations(strFamilyguid, _
+                                                                       CurrentPipe.EndStructure.RimElevation, _
+                                                                       dblSumpElevation - 0.15)
+                Catch
+                    Dim ControlBy As AeccStructureControlSumpBy = CurrentPipe.EndStructure.ControlSumpBy
+                    CurrentPipe.EndStructure.ControlSumpBy = AeccStructureControlSumpBy.aeccElevation
+                    CurrentPipe.EndStructure.SumpElevation = dblSumpElevation - 0.15
+                    CurrentPipe.EndStructure.ControlSumpBy = ControlBy
+                End Try
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Returns the name of the first size filter whose size, the part data field with context 401,
     ''' equals the pipe's inner diameter or width, or an empty string when none does.
     ''' </summary>

@@ -21,10 +21,10 @@ namespace Autodesk.Civil.DatabaseServices
         public ObjectId EndStructureId { get; set; }
         public FlowDirectionMethodType FlowDirectionMethod { get; set; }
         public double FlowRate { get; set; }
-        public double HGLUp { get; set; }
-        public double HGLDown { get; set; }
-        public double EGLUp { get; set; }
-        public double EGLDown { get; set; }
+        public double HydraulicGradeLineUp { get; set; }
+        public double HydraulicGradeLineDown { get; set; }
+        public double EnergyGradeLineUp { get; set; }
+        public double EnergyGradeLineDown { get; set; }
 
         /// <summary>Round pipes have an inner diameter; box sections an inner width and height (all in metres).</summary>
         public bool IsBox => Family?.Shape == "Rectangular";
@@ -102,10 +102,10 @@ namespace Autodesk.Civil.DatabaseServices
             }
         }
         string AeccPipe.Description { get => Description; set { UpgradeOpen(); Description = value; } }
-        double AeccPipe.HGLUp { get => HGLUp; set { UpgradeOpen(); HGLUp = value; } }
-        double AeccPipe.HGLDown { get => HGLDown; set { UpgradeOpen(); HGLDown = value; } }
-        double AeccPipe.EGLUp { get => EGLUp; set { UpgradeOpen(); EGLUp = value; } }
-        double AeccPipe.EGLDown { get => EGLDown; set { UpgradeOpen(); EGLDown = value; } }
+        public double HGLUp { get => HydraulicGradeLineUp; set { UpgradeOpen(); HydraulicGradeLineUp = value; } }
+        public double HGLDown { get => HydraulicGradeLineDown; set { UpgradeOpen(); HydraulicGradeLineDown = value; } }
+        public double EGLUp { get => EnergyGradeLineUp; set { UpgradeOpen(); EnergyGradeLineUp = value; } }
+        public double EGLDown { get => EnergyGradeLineDown; set { UpgradeOpen(); EnergyGradeLineDown = value; } }
         double AeccPipe.Length3D => Length3DCenterToCenter;
         /// <summary>The material: the family's unless the pipe was given one.</summary>
         string AeccPipe.Material { get => Convert.ToString(PartData.Lookup("Mat")?.Value ?? ""); set { UpgradeOpen(); DataValues["Mat"] = value ?? ""; } }
