@@ -21,11 +21,12 @@ namespace StandIn
             set => AcApp.DocumentManager.MdiActiveDocument = ((ComDocument)value).Document;
         }
         public string Version => AcApp.Version.ToString(2) + "s";
-        /// <summary>The land and roadway applications of the civil add-on answer their ProgIDs ("AeccXUiLand.AeccApplication.n", "AeccXUiRoadway.AeccRoadwayApplication.n"); any other fails.</summary>
+        /// <summary>The land, roadway and pipe applications of the civil add-on answer their ProgIDs ("AeccXUiLand.AeccApplication.n", ...); any other fails.</summary>
         public object GetInterfaceObject(string progId)
         {
             if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
             if (progId != null && progId.StartsWith("AeccXUiRoadway.AeccRoadwayApplication", StringComparison.OrdinalIgnoreCase)) return ComRoadwayApplication.Instance;
+            if (progId != null && progId.StartsWith("AeccXUiPipe.AeccPipeApplication", StringComparison.OrdinalIgnoreCase)) return ComPipeApplication.Instance;
             throw new System.Runtime.InteropServices.COMException("cannot create " + progId);
         }
         IAeccApplication IAcadApplication.GetInterfaceObject(string progId) => (IAeccApplication)GetInterfaceObject(progId);
@@ -71,7 +72,7 @@ namespace StandIn
         public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.Live<Alignment>().Where(a => a.SiteId.IsNull), Db);
 
         bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => PipeNetworks; set => throw new NotSupportedException(); }
         AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
@@ -82,7 +83,7 @@ namespace StandIn
     }
 
     /// <summary>The civil add-on's database of a drawing: the same collections as its document.</summary>
-    public sealed class ComDatabase : AeccDatabase, IAeccDatabase
+    public sealed partial class ComDatabase : AeccDatabase, IAeccDatabase
     {
         private readonly Database db;
         private ComDatabase(Database database) { db = database; }
