@@ -112,8 +112,18 @@ namespace StandIn
     /// <summary>The alignments of a drawing, by position or name.</summary>
     public sealed class ComAlignments : ComList<AeccAlignment>, AeccAlignmentsSiteless, AeccAlignments
     {
-        private readonly Database db;
-        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l, Database database = null) : base(l, a => a.Name) { db = database; }
+        private readonly Database db; private readonly ObjectId site;
+        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l, Database database = null, ObjectId siteId = default) : base(l, a => a.Name) { db = database; site = siteId; }
+        /// <summary>An alignment of the lines and arcs of a polyline (given by its old-style id), in this collection's site.</summary>
+        public AeccAlignment AddFromPolyline(string name, string layer, object polylineId, string style, string labelStyleSet, bool addCurvesBetweenTangents, bool eraseExisting)
+        {
+            var pl = db.TryGetObjectId(polylineId is IntPtr p ? p.ToInt64() : Convert.ToInt64(polylineId));
+            if (!(pl.Target is Polyline) || pl.IsErased) throw new ArgumentException("the id is not a polyline's");
+            var options = new PolylineOptions { PlineId = pl, AddCurvesBetweenTangents = addCurvesBetweenTangents, EraseExistingEntities = eraseExisting };
+            var al = (Alignment)Alignment.Create(Autodesk.Civil.ApplicationServices.CivilDocument.GetCivilDocument(db), options, name, null, style, labelStyleSet, layer).Target;
+            al.SiteId = site;
+            return al;
+        }
         public double Count { get => base.Count; set => throw new NotSupportedException(); }
         public AeccAlignment this[object i] => Find(i);
         AeccAlignment AeccAlignmentsSiteless.Add(string name, string layer, string style, string labelStyleSet) => Alignment.Add(db, ObjectId.Null, name, layer, style, labelStyleSet);

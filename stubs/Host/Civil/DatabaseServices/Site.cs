@@ -14,7 +14,7 @@ namespace Autodesk.Civil.DatabaseServices
         /// <summary>The objects of a kind that belong to this site.</summary>
         internal T[] Members<T>() where T : DBObject, ISiteMember => Database.Live<T>().Where(m => m.SiteId == ObjectId).ToArray();
         object Autodesk.AECC.Interop.Land.AeccSite.Parcels => new StandIn.ComParcels(Parcels());
-        object Autodesk.AECC.Interop.Land.AeccSite.Alignments => new StandIn.ComAlignments(Database.Live<Alignment>().Where(a => a.SiteId == ObjectId), Database);
+        object Autodesk.AECC.Interop.Land.AeccSite.Alignments => new StandIn.ComAlignments(Database.Live<Alignment>().Where(a => a.SiteId == ObjectId), Database, ObjectId);
         /// <summary>The parcel segments (AeccParcelSegments): they add segments from lines, curves and entities.</summary>
         object Autodesk.AECC.Interop.Land.AeccSite.ParcelSegments => new StandIn.ComParcelSegments(this);
         /// <summary>The feature lines (AeccLandFeatureLines): they add feature lines from polylines.</summary>

@@ -39,6 +39,8 @@ namespace Autodesk.Civil.DatabaseServices
             return db.AddObject(new SurfaceElevationLabel { FeatureId = surfaceId, Location = p, LabelLocation = p, StyleId = style?.ObjectId ?? ObjectId.Null }, db.ModelSpaceId);
         }
 
-        public static Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetAvailableSurfaceElevationLabelIds(Autodesk.AutoCAD.DatabaseServices.ObjectId surfaceLabelStyleId) { throw new NotImplementedException(); }
+        /// <summary>The spot elevation labels of a surface (or with a label style), given its id.</summary>
+        public static ObjectIdCollection GetAvailableSurfaceElevationLabelIds(ObjectId surfaceOrStyleId) =>
+            new ObjectIdCollection(surfaceOrStyleId.Database.Live<SurfaceElevationLabel>().Where(l => l.FeatureId == surfaceOrStyleId || l.StyleId == surfaceOrStyleId).Select(l => l.ObjectId).ToArray());
     }
 }
