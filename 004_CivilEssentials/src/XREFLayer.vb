@@ -68,11 +68,11 @@ Public Class XREFLayer
             'Get all the XREF layers in each resolved XREF.
             If xref.XrefStatus = XrefStatus.Resolved Then 'Only find layers for resolved XREFs, otherwise, nothing and  errors abound.
 
-                ' btr.Database is the referenced drawing's own database, so its layers are read in
-                ' a separate transaction on that database.
+                ' xref.Database is the referenced drawing's own database (btr.Database is the host's),
+                ' so its layers are read in a separate transaction on that database.
                 Dim btr As BlockTableRecord = TryCast(tr.GetObject(xref.BlockTableRecordId, OpenMode.ForRead), BlockTableRecord)
-                Using xDB As Transaction = btr.Database.TransactionManager.StartTransaction
-                    Dim xrefLayTable = TryCast(xDB.GetObject(btr.Database.LayerTableId, OpenMode.ForRead), LayerTable)
+                Using xDB As Transaction = xref.Database.TransactionManager.StartTransaction
+                    Dim xrefLayTable = TryCast(xDB.GetObject(xref.Database.LayerTableId, OpenMode.ForRead), LayerTable)
 
                     'Loop through all layers in the XREF.
                     For Each objX In xrefLayTable

@@ -16,7 +16,7 @@ namespace Autodesk.AutoCAD.ApplicationServices.Core
         private static DocumentCollection docs;
         private static readonly Dictionary<string, object> sysvars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase)
         {
-            ["OSMODE"] = (short)0, ["LUPREC"] = (short)4, ["VIEWSIZE"] = 100.0, ["TEXTSTYLE"] = "Standard", ["CTAB"] = "Model",
+            ["OSMODE"] = (short)0, ["LUPREC"] = (short)4, ["VIEWSIZE"] = 100.0, ["TEXTSTYLE"] = "Standard", ["CTAB"] = "Model", ["CVPORT"] = (short)1,
             // the sign-in service is not rebuilt: nobody is signed in
             ["ONLINEUSERID"] = "",
         };

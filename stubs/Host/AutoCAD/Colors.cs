@@ -31,6 +31,8 @@ namespace Autodesk.AutoCAD.Colors
         public override string ToString() => ColorName;
         public override bool Equals(object o) => o is Color c && c.ColorMethod == ColorMethod && c.ColorIndex == ColorIndex && c.Red == Red && c.Green == Green && c.Blue == Blue;
         public override int GetHashCode() => ColorIndex ^ (Red << 8) ^ (Green << 16) ^ (Blue << 24);
+        public static bool operator ==(Color a, Color b) => a is null ? b is null : a.Equals(b);
+        public static bool operator !=(Color a, Color b) => !(a == b);
 
         // the first nine index colours; the rest are shaded from the hue wheel of 10..249 and the greys of 250..255
         private static readonly (byte, byte, byte)[] basic = { (0, 0, 0), (255, 0, 0), (255, 255, 0), (0, 255, 0), (0, 255, 255), (0, 0, 255), (255, 0, 255), (255, 255, 255), (128, 128, 128), (192, 192, 192) };

@@ -254,7 +254,17 @@ namespace Autodesk.AutoCAD.EditorInput
         internal Editor(Document d) { doc = d; }
         public Document Document => doc;
         public Matrix3d CurrentUserCoordinateSystem { get; set; } = Matrix3d.Identity;
-        public ObjectId CurrentViewportObjectId => doc.Database.PaperSpaceVportId;
+        /// <summary>In model space the active viewport record; in a layout the viewport numbered CVPORT (1: paper space itself).</summary>
+        public ObjectId CurrentViewportObjectId
+        {
+            get
+            {
+                var db = doc.Database;
+                if (db.TileMode) return db.Live<ViewportTableRecord>().Select(r => r.ObjectId).FirstOrDefault();
+                var v = db.LayoutViewport(Convert.ToInt32(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("CVPORT")));
+                return v.IsNull ? db.PaperSpaceVportId : v;
+            }
+        }
         public bool IsQuiescent => true;
         public event PointMonitorEventHandler PointMonitor;
         public event EventHandler EnteringQuiescentState;

@@ -1,5 +1,6 @@
 // Host stand-in: the host's windows and its own file, colour and line type dialogs.
 using System;
+using System.Linq;
 
 namespace Autodesk.AutoCAD.Windows
 {
@@ -9,17 +10,52 @@ namespace Autodesk.AutoCAD.Windows
         public IntPtr Handle => IntPtr.Zero;
     }
 
+    /// <summary>The host's colour dialog: a window with the colour as text (an index 1-255, ByLayer, ByBlock or
+    /// "rgb r,g,b") in txtColor and the buttons OK and Cancel.</summary>
     public partial class ColorDialog
     {
-            public Autodesk.AutoCAD.Colors.Color Color { get; set; }
+        public Autodesk.AutoCAD.Colors.Color Color { get; set; }
         public bool IncludeByBlockByLayer { get; set; }
-        public System.Windows.Forms.DialogResult ShowDialog() { throw new NotImplementedException(); }
+        public System.Windows.Forms.DialogResult ShowDialog()
+        {
+            var text = Color == null ? "" : Color.IsByLayer ? "ByLayer" : Color.IsByBlock ? "ByBlock" : Color.ColorMethod == Autodesk.AutoCAD.Colors.ColorMethod.ByColor ? $"rgb {Color.Red},{Color.Green},{Color.Blue}" : Color.ColorIndex.ToString();
+            var box = new System.Windows.Forms.TextBox { Name = "txtColor", Text = text, Left = 10, Top = 10, Width = 200 };
+            var r = HostDialog.Show("Select Color", box, () => Color = (Autodesk.AutoCAD.Colors.Color)Autodesk.AutoCAD.DatabaseServices.DrawingFile.FromText(box.Text, typeof(Autodesk.AutoCAD.Colors.Color), null));
+            return r;
+        }
     }
 
+    /// <summary>The host's line type dialog: the line types of the working drawing in cboLinetype, OK and Cancel.</summary>
     public partial class LinetypeDialog
     {
-            public object Linetype { get; set; }
-        public System.Windows.Forms.DialogResult ShowDialog { get; set; }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectId Linetype { get; set; }
+        public System.Windows.Forms.DialogResult ShowDialog()
+        {
+            var db = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase;
+            var records = db.Live<Autodesk.AutoCAD.DatabaseServices.LinetypeTableRecord>().ToList();
+            var box = new System.Windows.Forms.ComboBox { Name = "cboLinetype", DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList, Left = 10, Top = 10, Width = 200 };
+            box.Items.AddRange(records.Select(l => (object)l.Name).ToArray());
+            box.SelectedIndex = records.FindIndex(l => l.ObjectId == Linetype);
+            return HostDialog.Show("Select Linetype", box, () => Linetype = box.SelectedIndex < 0 ? Autodesk.AutoCAD.DatabaseServices.ObjectId.Null : records[box.SelectedIndex].ObjectId);
+        }
+    }
+
+    /// <summary>Stand-in only: a modal window with one input and the buttons OK and Cancel; OK takes the input.</summary>
+    internal static class HostDialog
+    {
+        internal static System.Windows.Forms.DialogResult Show(string title, System.Windows.Forms.Control input, Action take)
+        {
+            using (var f = new System.Windows.Forms.Form { Name = "HostDialog", Text = title, Width = 240, Height = 110, FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog })
+            {
+                var ok = new System.Windows.Forms.Button { Name = "OK", Text = "OK", Left = 10, Top = 40, DialogResult = System.Windows.Forms.DialogResult.OK };
+                var cancel = new System.Windows.Forms.Button { Name = "Cancel", Text = "Cancel", Left = 100, Top = 40, DialogResult = System.Windows.Forms.DialogResult.Cancel };
+                f.Controls.AddRange(new System.Windows.Forms.Control[] { input, ok, cancel });
+                f.AcceptButton = ok; f.CancelButton = cancel;
+                var r = f.ShowDialog();
+                if (r == System.Windows.Forms.DialogResult.OK) take();
+                return r;
+            }
+        }
     }
 
     public partial class SaveFileDialog

@@ -38,7 +38,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public ObjectId PaperSpaceId => BlockId(BlockTableRecord.PaperSpace);
         /// <summary>Model space while TileMode is on, paper space otherwise.</summary>
         public ObjectId CurrentSpaceId => TileMode ? ModelSpaceId : PaperSpaceId;
-        public ObjectId PaperSpaceVportId => objects.Values.OfType<ViewportTableRecord>().Select(v => v.ObjectId).FirstOrDefault();
+        /// <summary>Paper space's own viewport (the viewport entity numbered 1 in paper space), else the active viewport record.</summary>
+        public ObjectId PaperSpaceVportId => LayoutViewport(1) is var v && !v.IsNull ? v : objects.Values.OfType<ViewportTableRecord>().Select(r => r.ObjectId).FirstOrDefault();
+        /// <summary>Stand-in only: the paper-space viewport entity with a number, or Null.</summary>
+        internal ObjectId LayoutViewport(int number) => objects.Values.OfType<Viewport>().Where(v => !v.IsErased && v.OwnerId == PaperSpaceId && v.Number == number).Select(v => v.ObjectId).FirstOrDefault();
         public bool TileMode { get; set; } = true;
         /// <summary>The current layer.</summary>
         public ObjectId Clayer { get; set; }
@@ -147,10 +150,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void CloseInput(bool closeFile) { }
 
         public override void Dispose() { IsDisposed = true; }
-            public Autodesk.AutoCAD.DatabaseServices.XrefGraph GetHostDwgXrefGraph(bool arg0) { throw new NotImplementedException(); }
         public Autodesk.AutoCAD.DatabaseServices.ObjectId Insert(string myfilename, Autodesk.AutoCAD.DatabaseServices.Database acPasteDb, bool arg2) { throw new NotImplementedException(); }
         public void LoadLineTypeFile(string linetypeName, string filenameLinetype) { throw new NotImplementedException(); }
-        public void ResolveXrefs(bool arg0, bool arg1) { throw new NotImplementedException(); }
         public object Tablestyle { get; set; }
         public int Userr3 { get; set; }
     }

@@ -361,6 +361,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>An insert of a block definition; its attributes are AttributeReference objects it owns.</summary>
+    [RXName("AcDbBlockReference", "INSERT")]
     public partial class BlockReference : Entity
     {
         public BlockReference() { }

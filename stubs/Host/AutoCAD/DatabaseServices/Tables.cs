@@ -76,7 +76,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         {
             if (LinetypeObjectId.IsNull) LinetypeObjectId = Database.Live<LinetypeTableRecord>().Where(l => l.Name == "Continuous").Select(l => l.ObjectId).FirstOrDefault();
         }
-            public Autodesk.AutoCAD.DatabaseServices.LayerViewportProperties GetViewportOverrides(Autodesk.AutoCAD.DatabaseServices.ObjectId locationTableRecordId) { throw new NotImplementedException(); }
     }
 
     public partial class LinetypeTableRecord : SymbolTableRecord

@@ -1,10 +1,12 @@
-// Host stand-in: Autodesk.AutoCAD.DatabaseServices.XrefGraph, part of the CAD host.
+// Host stand-in: Autodesk.AutoCAD.DatabaseServices.XrefGraph, part of the CAD host: the drawings a drawing
+// references, as a tree below the drawing itself (see Database.Xrefs.cs).
 using System;
 
 namespace Autodesk.AutoCAD.DatabaseServices
 {
     public partial class XrefGraph
     {
-        public Autodesk.AutoCAD.DatabaseServices.GraphNode RootNode { get; set; }
+        internal XrefGraph(GraphNode root) { RootNode = root; }
+        public GraphNode RootNode { get; }
     }
 }

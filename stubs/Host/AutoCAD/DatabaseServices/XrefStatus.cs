@@ -5,6 +5,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
 {
     public enum XrefStatus
     {
-        Resolved,
+        NotAnXref = 0,
+        Resolved = 1,
+        FileNotFound = 3,
     }
 }

@@ -3,6 +3,7 @@ using System;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbNetwork", "AECC_NETWORK")]
     public partial class Network : Entity
     {
         public void AddLinePipe(Autodesk.AutoCAD.DatabaseServices.ObjectId pipeFamilyId, Autodesk.AutoCAD.DatabaseServices.ObjectId pipeSizeId, Autodesk.AutoCAD.Geometry.LineSegment3d lineSegment, Autodesk.AutoCAD.DatabaseServices.ObjectId pipeObjId, bool arg4) { throw new NotImplementedException(); }

@@ -3,6 +3,7 @@ using System;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbVAlignment", "AECC_PROFILE")]
     public partial class Profile : Entity
     {
         public Autodesk.AutoCAD.DatabaseServices.ObjectId AlignmentId { get; set; }

@@ -3,6 +3,7 @@ using System;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbSurfaceTin", "AECC_TIN_SURFACE")]
     public partial class TinSurface : Surface
     {
         public void AddVertices(Autodesk.AutoCAD.Geometry.Point3dCollection pts3DCollection) { throw new NotImplementedException(); }

@@ -3,7 +3,8 @@ using System;
 
 namespace Autodesk.Civil.DatabaseServices
 {
-    public partial class ViewFrame
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbViewFrame", "AECC_VIEWFRAME")]
+    public partial class ViewFrame : Entity
     {
         public bool IsReferenceObject { get; set; }
         public string Name { get; set; }
