@@ -10,7 +10,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public partial class Database
     {
         /// <summary>Reads the drawing of every xref block (again, unless onlyNew and already read).</summary>
-        public void ResolveXrefs(bool useThreadEngine, bool doNewOnly)
+        public void ResolveXrefs(bool useThreadEngine, bool doNewOnly) => ResolveXrefs(doNewOnly, new System.Collections.Generic.List<string> { Filename });
+
+        /// <summary>Resolves, leaving unresolved an xref back to a drawing already on the chain (a circular reference).</summary>
+        private void ResolveXrefs(bool doNewOnly, System.Collections.Generic.List<string> chain)
         {
             foreach (var btr in Live<BlockTableRecord>().Where(b => b.IsFromExternalReference))
             {
@@ -18,10 +21,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
                 btr.XrefDatabase = null;
                 var path = DrawingFile.Normalize(btr.PathName);
                 if (!Path.IsPathRooted(path) && !string.IsNullOrEmpty(Filename)) path = Path.Combine(Path.GetDirectoryName(Filename), path);
-                if (!File.Exists(path)) continue;
+                if (!File.Exists(path) || chain.Contains(Path.GetFullPath(path))) continue;
                 var x = new Database(false, true);
                 x.ReadDwgFile(path, FileShare.Read, true, "");
-                x.ResolveXrefs(useThreadEngine, doNewOnly);
+                x.ResolveXrefs(doNewOnly, new System.Collections.Generic.List<string>(chain) { x.Filename });
                 btr.XrefDatabase = x;
             }
         }

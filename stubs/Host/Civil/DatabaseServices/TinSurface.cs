@@ -12,7 +12,6 @@ namespace Autodesk.Civil.DatabaseServices
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection ExtractContoursAt(double currElev) { throw new NotImplementedException(); }
         public double FindElevationAtXY(object x, object y) { throw new NotImplementedException(); }
         public object GetVerticesInsidePolylines(Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection boundaryLines2) { throw new NotImplementedException(); }
-        public string Name { get; set; }
         public Autodesk.AutoCAD.Geometry.Point3dCollection SampleElevations(Autodesk.AutoCAD.DatabaseServices.ObjectId objectId) { throw new NotImplementedException(); }
     }
 }

@@ -1,0 +1,135 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
+Imports CivilEssentials
+Imports Xunit
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
+
+''' <summary>
+''' Drawing data and utilities: map object data, xrefs and data shortcuts, styles, xdata, the Excel bridge, selection
+''' sets. Hand-made drawings are written to a folder of their own and opened as the active document.
+''' </summary>
+Public Class DrawingDataTests
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "drawingdata_" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(folder)
+    End Sub
+
+    Private Function Drawing(name As String, ParamArray lines() As String) As String
+        Dim file = Path.Combine(folder, name)
+        System.IO.File.WriteAllLines(file, lines)
+        Return file
+    End Function
+
+    Private Function Open(name As String, ParamArray lines() As String) As Database
+        Return AcApp.DocumentManager.Open(Drawing(name, lines)).Database
+    End Function
+
+    ''' <summary>Acts on the dialog of type T once it shows (from a timer of the thread that opens it).</summary>
+    Private Shared Sub OnDialog(Of T As Form)(act As Action(Of T), Optional name As String = Nothing)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso (name Is Nothing OrElse x.Name = name))
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                act(f)
+                            End Sub
+        tm.Start()
+    End Sub
+
+    Private Shared Function Layer(db As Database, name As String) As LayerTableRecord
+        Using tr = db.TransactionManager.StartTransaction()
+            Return CType(tr.GetObject(CType(tr.GetObject(db.LayerTableId, OpenMode.ForRead), LayerTable)(name), OpenMode.ForRead), LayerTableRecord)
+        End Using
+    End Function
+
+    ' The xref Site (site.dwg) has C-ROAD blue and dashed, C-WALK green; the host's copies differ in C-ROAD's colour.
+    Private Sub SiteDrawings()
+        Drawing("site.dwg", "LinetypeTableRecord 100", "  Name = DASHED",
+                "LayerTableRecord 101", "  Name = C-ROAD", "  Color = 5", "  LinetypeObjectId = #100",
+                "LayerTableRecord 102", "  Name = C-WALK", "  Color = 3", "  LinetypeObjectId = #100",
+                "TinSurface 103", "  Name = EG", "  IsReferenceObject = True")
+    End Sub
+    Private Function HostDrawing() As Database
+        SiteDrawings()
+        Return Open("host.dwg", "LinetypeTableRecord 100", "  Name = Site|DASHED",
+                    "LayerTableRecord 101", "  Name = Site|C-ROAD", "  Color = 1", "  LinetypeObjectId = #100",
+                    "LayerTableRecord 102", "  Name = Site|C-WALK", "  Color = 3", "  LinetypeObjectId = #100",
+                    "BlockTableRecord 103", "  Name = Site", "  PathName = site.dwg",
+                    "BlockReference 104", "  BlockTableRecord = #103",
+                    "BlockTableRecord 105", "  Name = Old", "  PathName = gone.dwg",
+                    "BlockTableRecord 106", "  Name = Tree",
+                    "BlockReference 107", "  BlockTableRecord = #106",
+                    "Alignment 108", "  Name = Main", "  IsReferenceObject = True",
+                    "Profile 109", "  Name = Main FG", "  AlignmentId = #108", "  IsReferenceObject = True",
+                    "Alignment 10A", "  Name = Local")
+    End Function
+
+    <Fact>
+    Public Sub FolderListsEachDrawingsXrefsAndDataShortcuts()
+        HostDrawing()
+        Dim result = FolderDrawingReferences.GetDrawingXrefsAndDataShortcuts(folder).OrderBy(Function(d) d.DWGName).ToList()
+        Assert.Equal("(host.dwg XREF: " & Path.Combine(folder, "site.dwg") & ",gone.dwg, DS: Alignment: Main Profile: Main FG)", result(0).ToString())
+        Assert.Equal("(site.dwg XREF: , DS: Surface: EG)", result(1).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub XrefLayerDialogListsMismatchedColoursAndResetTakesTheXrefs()
+        Dim db = HostDrawing()
+        Dim listed As String = Nothing
+        OnDialog(Of frmXREFLayers)(Sub(f)
+                                       Dim lv = CType(f.Controls.Find("ListViewLayers", True)(0), ListView)
+                                       listed = String.Join("|", lv.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(";", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))))
+                                       lv.Items(0).Selected = True
+                                       CType(f.Controls.Find("ButtonReset", True)(0), Button).PerformClick()
+                                       listed &= " after " & lv.Items.Count
+                                       f.Close()
+                                   End Sub)
+        Assert.Equal("success", XREFLayer.CompareXREFLayers("help"))
+        Assert.Equal("C-ROAD;1;5 after 0", listed)
+        Assert.Equal(5, Layer(db, "Site|C-ROAD").Color.ColorIndex)
+    End Sub
+
+    <Fact>
+    Public Sub XrefViewportColourRecoloursTheDependentLayersOfThePickedXrefOnly()
+        Dim db = HostDrawing()
+        StandIn.CommandLine.SetInput(New StringReader("104 107" & vbLf))
+        OnDialog(Of Form)(Sub(f)
+                              f.Controls("txtColor").Text = "rgb 10,20,30"
+                              CType(f.Controls("OK"), Button).PerformClick()
+                          End Sub, "HostDialog")
+        Assert.Equal("success", XREFLayer.ChangeXREFVPLayerColor())
+        Assert.Equal("10,20,30", Layer(db, "Site|C-WALK").Color.ColorName)
+        Assert.Equal("10,20,30", Layer(db, "Site|C-ROAD").Color.ColorName)
+    End Sub
+
+    <Fact>
+    Public Sub XrefViewportColourInALayoutViewportOverridesThatViewportOnly()
+        Dim db = HostDrawing()
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim ps = CType(tr.GetObject(db.PaperSpaceId, OpenMode.ForWrite), BlockTableRecord)
+            ps.AppendEntity(New Viewport With {.Number = 1})
+            ps.AppendEntity(New Viewport With {.Number = 2})
+            tr.Commit()
+        End Using
+        db.TileMode = False
+        AcApp.SetSystemVariable("CVPORT", 2)
+        Try
+            StandIn.CommandLine.SetInput(New StringReader("104" & vbLf))
+            OnDialog(Of Form)(Sub(f)
+                                  f.Controls("txtColor").Text = "2"
+                                  CType(f.Controls("OK"), Button).PerformClick()
+                              End Sub, "HostDialog")
+            Assert.Equal("success", XREFLayer.ChangeXREFVPLayerColor())
+            Dim road = Layer(db, "Site|C-ROAD")
+            Assert.Equal(1, road.Color.ColorIndex)
+            road.UpgradeOpen()
+            Assert.Equal(2, road.GetViewportOverrides(db.LayoutViewport(2)).Color.ColorIndex)
+            Assert.Equal(1, road.GetViewportOverrides(db.LayoutViewport(1)).Color.ColorIndex)
+        Finally
+            AcApp.SetSystemVariable("CVPORT", 1)
+        End Try
+    End Sub
+End Class
