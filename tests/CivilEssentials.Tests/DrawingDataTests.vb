@@ -39,6 +39,11 @@ Public Class DrawingDataTests
         tm.Start()
     End Sub
 
+    ''' <summary>The arguments of a LISP call written as the start program reads them, e.g. ("A" (1 2)).</summary>
+    Private Shared Function Args(text As String) As ResultBuffer
+        Return HostStart.Lisp.ToResultBuffer(HostStart.Lisp.Parse(text))
+    End Function
+
     Private Shared Function Layer(db As Database, name As String) As LayerTableRecord
         Using tr = db.TransactionManager.StartTransaction()
             Return CType(tr.GetObject(CType(tr.GetObject(db.LayerTableId, OpenMode.ForRead), LayerTable)(name), OpenMode.ForRead), LayerTableRecord)
@@ -131,5 +136,39 @@ Public Class DrawingDataTests
         Finally
             AcApp.SetSystemVariable("CVPORT", 1)
         End Try
+    End Sub
+
+    Private Function MappingDrawing() As FieldMappingToOBD
+        Drawing("base.dwg", "Table 100", "  Name = ROADS", "  Fields = WIDTH")
+        Open("od.dwg", "Table 100", "  Name = PIPES", "  Fields = DIA;MATERIAL", "Table 101", "  Name = PARCELS", "  Fields = OWNER",
+             "AttachedDrawing 102", "  Path = base.dwg")
+        Return New FieldMappingToOBD(Args("((""PIPES"" ((""Diameter"" ""DIA"") (""Material"" ""MATERIAL"")) (""Diameter"" ""Material"" ""Length"")))").AsArray.ToList)
+    End Function
+
+    <Fact>
+    Public Sub FieldMappingDialogOffersTheDrawingsOwnTablesAndReturnsTheMapping()
+        Dim mapping = MappingDrawing()
+        Dim frm As New frmFieldMappingToOBD(mapping)
+        Dim grid As String = Nothing
+        OnDialog(Of frmFieldMappingToOBD)(Sub(f)
+                                              Dim g = f.DataGridViewObjectDataFields
+                                              grid = f.ComboBoxObjectData.Text & ": " & String.Join("|", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & "=" & r.Cells(1).Value))
+                                              g.Rows(2).Cells(1).Value = "DIA"
+                                              f.cmdOk.PerformClick()
+                                          End Sub)
+        Assert.Equal(DialogResult.OK, frm.ShowDialog())
+        Assert.Equal({"PIPES", "PARCELS"}, mapping.ObjectDataInDrawing.Keys.ToArray())
+        Assert.Equal({"", "DIA", "MATERIAL"}, mapping.ObjectDataInDrawing("PIPES").ToArray())
+        Assert.Equal("PIPES: Diameter=DIA|Material=MATERIAL|Length=", grid)
+        Assert.Equal("PIPES", frm.NewMappedValues.DefaultObjectDataTableName)
+        Assert.Equal("DIA", frm.NewMappedValues.GetMappingValue("Length"))
+    End Sub
+
+    <Fact>
+    Public Sub FieldMappingRefusesADrawingWithoutTablesOfItsOwn()
+        Drawing("base.dwg", "Table 100", "  Name = ROADS", "  Fields = WIDTH")
+        Open("od.dwg", "AttachedDrawing 100", "  Path = base.dwg")
+        Dim ex = Assert.Throws(Of ArgumentException)(Function() New FieldMappingToOBD(Args("((""ROADS"" ((""Width"" ""WIDTH"")) (""Width"")))").AsArray.ToList))
+        Assert.Equal("No Object Data Tables in Drawing", ex.Message)
     End Sub
 End Class
