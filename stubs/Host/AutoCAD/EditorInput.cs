@@ -175,11 +175,14 @@ namespace Autodesk.AutoCAD.EditorInput
 
     /// <summary>
     /// A selection filter of DXF groups: 0 (DXF name, with * and ? wildcards and comma lists), 8 (layer),
-    /// 2 (block name), 62 (colour index) and the -4 operators &lt;OR, &lt;AND, &lt;NOT with their closers.
+    /// 2 (block name), 6 (line type), 7 (text style), 3 (dimension style), 62 (colour index), 38 (elevation)
+    /// and the -4 operators &lt;OR, &lt;AND, &lt;NOT, &lt;XOR with their closers, and the relational
+    /// operators (&lt;, &lt;=, &gt;, &gt;=, =, !=, /=, &lt;&gt;, *) that compare the number of the group after them.
     /// </summary>
     public partial class SelectionFilter
     {
         private readonly TypedValue[] list;
+        private static readonly string[] relational = { "<", "<=", ">", ">=", "=", "!=", "/=", "<>", "*" };
         public SelectionFilter(TypedValue[] values) { list = values ?? new TypedValue[0]; }
         public TypedValue[] GetFilter() => list;
         internal bool Matches(DBObject o)
@@ -196,7 +199,8 @@ namespace Autodesk.AutoCAD.EditorInput
                 if (tv.TypeCode == (short)DxfCode.Operator)
                 {
                     var s = Convert.ToString(tv.Value).Trim().ToUpperInvariant();
-                    if (s.StartsWith("<")) results.Add(All(o, ref i, s.Substring(1), s.Substring(1) + ">"));
+                    if (relational.Contains(s)) { if (i < list.Length) results.Add(Compare(o, s, list[i++])); }
+                    else if (s.StartsWith("<")) results.Add(All(o, ref i, s.Substring(1), s.Substring(1) + ">"));
                     else if (s.EndsWith(">")) break;
                     continue;
                 }
@@ -218,8 +222,38 @@ namespace Autodesk.AutoCAD.EditorInput
                 case 0: return Wild(v, o.ObjectId.IsNull ? RXClass.GetClass(o.GetType()).DxfName : o.ObjectId.ObjectClass.DxfName);
                 case 8: return o is Entity e && Wild(v, e.Layer);
                 case 2: return o is BlockReference b && Wild(v, b.Name);
+                case 6: return o is Entity l && Wild(v, l.Linetype);
+                case 7: return TextStyle(o) is string ts && Wild(v, ts);
+                case 3: return false;
                 case 62: return o is Entity c && c.ColorIndex.ToString(CultureInfo.InvariantCulture) == v;
+                case 38: return Compare(o, "=", tv);
                 default: return true;
+            }
+        }
+        /// <summary>The text style name of a text, Nothing for other objects.</summary>
+        private static string TextStyle(DBObject o)
+        {
+            var id = o is DBText t ? t.TextStyleId : o is MText m ? m.TextStyleId : (ObjectId?)null;
+            if (id == null) return null;
+            return id.Value.IsNull ? "Standard" : (id.Value.GetObject(OpenMode.ForRead) as TextStyleTableRecord)?.Name;
+        }
+        /// <summary>Compares the object's number of a group (38: its Elevation) with the group's value.</summary>
+        private static bool Compare(DBObject o, string op, TypedValue tv)
+        {
+            double value;
+            if (tv.TypeCode == 38 && o.GetType().GetProperty("Elevation")?.GetValue(o) is double z) value = z;
+            else if (tv.TypeCode == 62 && o is Entity e) value = e.ColorIndex;
+            else return false;
+            double x = Convert.ToDouble(tv.Value, CultureInfo.InvariantCulture);
+            switch (op)
+            {
+                case "<": return value < x;
+                case "<=": return value <= x;
+                case ">": return value > x;
+                case ">=": return value >= x;
+                case "!=": case "/=": case "<>": return value != x;
+                case "*": return true;
+                default: return value == x;
             }
         }
         private static bool Wild(string pattern, string value) =>
