@@ -82,7 +82,7 @@ namespace HostStart
             switch (a)
             {
                 case null: rb.Add(new TypedValue((int)LispDataType.Nil)); break;
-                case bool _: rb.Add(new TypedValue((int)LispDataType.T_atom)); break;
+                case bool _: rb.Add(new TypedValue((int)LispDataType.T_atom, true)); break;
                 case string s: rb.Add(new TypedValue((int)LispDataType.Text, s)); break;
                 case int n when n >= short.MinValue && n <= short.MaxValue: rb.Add(new TypedValue((int)LispDataType.Int16, (short)n)); break;
                 case int n: rb.Add(new TypedValue(5010, n)); break;
@@ -94,9 +94,10 @@ namespace HostStart
                     rb.Add(new TypedValue((int)LispDataType.Point3d, new Point3d(c[0], c[1], c.Length > 2 ? c[2] : 0)));
                     break;
                 case List<object> l:
-                    rb.Add(new TypedValue((int)LispDataType.ListBegin));
+                    // list markers carry -1, as the plug-in's readers of LISP lists expect
+                    rb.Add(new TypedValue((int)LispDataType.ListBegin, -1));
                     foreach (var x in l) Add(rb, x);
-                    rb.Add(new TypedValue((int)LispDataType.ListEnd));
+                    rb.Add(new TypedValue((int)LispDataType.ListEnd, -1));
                     break;
             }
         }
@@ -126,6 +127,7 @@ namespace HostStart
                     case (short)LispDataType.ListEnd: var done = cur; cur = stack.Count > 0 ? stack.Pop() : new List<object>(); cur.Add(done); break;
                     case (short)LispDataType.Nil: cur.Add(null); break;
                     case (short)LispDataType.T_atom: cur.Add(true); break;
+                    case (short)LispDataType.Double: cur.Add(Convert.ToDouble(tv.Value, Inv)); break;
                     default: cur.Add(tv.Value); break;
                 }
             }

@@ -171,4 +171,19 @@ Public Class DrawingDataTests
         Dim ex = Assert.Throws(Of ArgumentException)(Function() New FieldMappingToOBD(Args("((""ROADS"" ((""Width"" ""WIDTH"")) (""Width"")))").AsArray.ToList))
         Assert.Equal("No Object Data Tables in Drawing", ex.Message)
     End Sub
+
+    <Fact>
+    Public Sub EditUtilTableDialogStartsFromTheGivenValuesAndReturnsThemKeyed()
+        Dim frm As New frmEditUtilTable
+        frm.qGL_Data = Args("(((""txtDescription"" ""Water main"") (""txtWidth"" 2.5) (""lblMultiVisible"" T)))").AsArray
+        Dim shown As String = Nothing
+        OnDialog(Of frmEditUtilTable)(Sub(f)
+                                          shown = f.txtDescription.Text & ";" & f.txtWidth.Value & ";" & f.lblMulti.Visible
+                                          f.txtRadii.Value = 4
+                                          f.cmdOK.PerformClick()
+                                      End Sub)
+        frm.ShowDialog()
+        Assert.Equal("Water main;2.5;True", shown)
+        Assert.Equal("((""frmEditUtilTable_var_Return"" ""OK"") (""txtDescription"" ""Water main"") (""txtWidth"" 2.5) (""txtRadii"" 4.0))", HostStart.Lisp.Print(frm.qGL_RetVal))
+    End Sub
 End Class

@@ -237,6 +237,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Add(TypedValue value) => items.Add(value);
         public void Add(object value) => items.Add(value is TypedValue tv ? tv : throw new ArgumentException("a ResultBuffer holds TypedValues"));
         public TypedValue[] AsArray() => items.ToArray();
+        /// <summary>Releases the values: the buffer is empty afterwards.</summary>
+        public override void Dispose() { items.Clear(); IsDisposed = true; }
         public IEnumerator<TypedValue> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
         public override string ToString() => string.Join(" ", items);
