@@ -69,8 +69,33 @@ namespace Autodesk.AutoCAD.Windows
 
 namespace Autodesk.AutoCAD.Windows.Data
 {
+    /// <summary>The hatch patterns the host knows: SOLID and those named ("*NAME,") in the acad.pat support file, if found.</summary>
     public partial class HatchPatterns
     {
-            public static object Instance { get; set; }
+        public static HatchPatterns Instance { get; } = new HatchPatterns();
+        public IObservable<string> AllPatterns
+        {
+            get
+            {
+                var names = new System.Collections.Generic.List<string> { "SOLID" };
+                string file = null;
+                try { file = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.FindFile("acad.pat", null, Autodesk.AutoCAD.DatabaseServices.FindFileHint.Default); } catch (Autodesk.AutoCAD.Runtime.Exception) { }
+                if (file != null) names.AddRange(System.IO.File.ReadAllLines(file).Where(l => l.StartsWith("*")).Select(l => l.Substring(1).Split(',')[0].Trim()));
+                return new Patterns(names);
+            }
+        }
+
+        private sealed class Patterns : IObservable<string>, IDisposable
+        {
+            private readonly System.Collections.Generic.List<string> names;
+            internal Patterns(System.Collections.Generic.List<string> list) { names = list; }
+            public IDisposable Subscribe(IObserver<string> observer)
+            {
+                foreach (var n in names) observer.OnNext(n);
+                observer.OnCompleted();
+                return this;
+            }
+            public void Dispose() { }
+        }
     }
 }
