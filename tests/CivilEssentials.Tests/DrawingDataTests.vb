@@ -186,4 +186,20 @@ Public Class DrawingDataTests
         Assert.Equal("Water main;2.5;True", shown)
         Assert.Equal("((""frmEditUtilTable_var_Return"" ""OK"") (""txtDescription"" ""Water main"") (""txtWidth"" 2.5) (""txtRadii"" 4.0))", HostStart.Lisp.Print(frm.qGL_RetVal))
     End Sub
+
+    <Fact>
+    Public Sub TestGraphFormRedrawsAtTheTypedExaggeration()
+        Dim frm As New z_TestFrm4_UC
+        Dim result As String = Nothing
+        OnDialog(Of z_TestFrm4_UC)(Sub(f)
+                                       f.Button1.PerformClick()
+                                       f.TextBox3.Text = "2.5"
+                                       f.Button2.PerformClick()
+                                       Dim c = f.Controls.OfType(Of frmUC_DrawRect).Single()
+                                       result = c.VerticalExaggeration.ToString(Globalization.CultureInfo.InvariantCulture)
+                                       f.Close()
+                                   End Sub)
+        frm.ShowDialog()
+        Assert.Equal("2.5", result)
+    End Sub
 End Class
