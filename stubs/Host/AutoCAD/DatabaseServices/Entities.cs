@@ -42,7 +42,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Unhighlight() { }
         public void Draw() { }
             public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) { throw new NotImplementedException(); }
-        public object GetRXClass { get; set; }
     }
 
     public enum LineWeight { ByLayer = -1, ByBlock = -2, ByLineWeightDefault = -3, LineWeight000 = 0 }
