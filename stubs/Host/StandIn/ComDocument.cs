@@ -69,7 +69,9 @@ namespace StandIn
         /// <summary>The drawing's objects that are COM alignments.</summary>
         public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccAlignment>());
 
-        bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        private bool objectSnapMode = true;
+        /// <summary>Whether object snaps apply to points given through automation (the stand-in has no snapping).</summary>
+        bool AcadDocument.ObjectSnapMode { get => objectSnapMode; set => objectSnapMode = value; }
         Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }

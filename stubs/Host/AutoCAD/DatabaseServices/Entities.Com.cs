@@ -67,6 +67,13 @@ namespace Autodesk.AutoCAD.DatabaseServices
             }
             var r = new BlockReference(new Point3d(at[0], at[1], at.Length > 2 ? at[2] : 0), def) { ScaleFactors = new Scale3d(xs, ys, zs), Rotation = rotation };
             AppendEntity(r);
+            // the insert gets an attribute reference of each (not constant) attribute definition of the block
+            foreach (var ad in Database.OwnedBy(def).OfType<AttributeDefinition>().Where(a => !a.Constant))
+            {
+                var ar = new AttributeReference();
+                ar.SetAttributeFromBlock(ad, r.BlockTransform);
+                r.AttributeCollection.AppendAttribute(ar);
+            }
             return r;
         }
         AcadTable AcadModelSpace.AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4) => throw new NotImplementedException();

@@ -25,6 +25,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
     public abstract partial class Entity : AcadEntity
     {
+        /// <summary>Automation reached by late binding: erases the object.</summary>
+        public void Delete() => Erase();
         string AcadEntity.Handle => Handle.ToString();
         /// <summary>The run-time class name, e.g. AcDbBlockReference.</summary>
         string AcadEntity.ObjectName { get => RXClass.GetClass(GetType()).Name; set => throw new InvalidOperationException("ObjectName is read-only"); }
@@ -36,14 +38,17 @@ namespace Autodesk.AutoCAD.DatabaseServices
             minPoint = ComPoint(x.MinPoint);
             maxPoint = ComPoint(x.MaxPoint);
         }
-        void AcadEntity.GetXData(string appName, ref object xDataType, ref object xDataValue)
+        void AcadEntity.GetXData(string appName, ref object xDataType, ref object xDataValue) => GetXData(appName, ref xDataType, ref xDataValue);
+        /// <summary>Automation (also reached by late binding): the extended data of one application as type codes and values.</summary>
+        public void GetXData(string appName, ref object xDataType, ref object xDataValue)
         {
             if (!XDataByApp.TryGetValue(appName ?? "", out var l)) { xDataType = null; xDataValue = null; return; }
             xDataType = l.Select(t => t.TypeCode).ToArray();
             xDataValue = l.Select(t => t.Value).ToArray();
         }
-        /// <summary>Replaces the extended data of the application the data starts with (registered when new).</summary>
-        void AcadEntity.SetXData(short[] codes, object values)
+        void AcadEntity.SetXData(short[] codes, object values) => SetXData(codes, values);
+        /// <summary>Automation (also reached by late binding): replaces the extended data of the application the data starts with (registered when new).</summary>
+        public void SetXData(short[] codes, object values)
         {
             var v = ((Array)values).Cast<object>().ToArray();
             var app = codes.Length > 0 && codes[0] == (short)DxfCode.ExtendedDataRegAppName ? Convert.ToString(v[0]) : null;
