@@ -12,7 +12,6 @@ Public Class BlockLegend
     ''' Returns a one-item Text buffer reporting the outcome. A cancelled point pick returns an
     ''' error text and leaves the drawing unchanged.
     ''' </summary>
-    <CommandMethod("BlockLegend")> _
     Public Function BlockLegend_Core(rbfArgs As ResultBuffer) As ResultBuffer
         Try
             Dim db As Database = Application.DocumentManager _
