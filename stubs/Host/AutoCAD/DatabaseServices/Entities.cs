@@ -427,6 +427,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Position = blockTransform.Transform(definition.Position);
             AlignmentPoint = blockTransform.Transform(definition.AlignmentPoint);
         }
-            public object TextStyleName { get; set; }
+        /// <summary>The name of the text style (TextStyleId); Standard when none is set.</summary>
+        public string TextStyleName => (TextStyleId.IsNull ? null : (TextStyleId.Target as TextStyleTableRecord)?.Name) ?? "Standard";
     }
 }
