@@ -122,7 +122,7 @@ Partial Public Class frmSurface
 
         ' Splitting on "|" gives the padded ID in element 0 and the spaced depth in element 1.
         ' This relies on the parcel ID never containing "|".
-        Dim astrTemp As String() = lstParcel.Items(lstParcel.SelectedIndex).ToString.Split("|", StringSplitOptions.None)
+        Dim astrTemp As String() = lstParcel.Items(lstParcel.SelectedIndex).ToString.Split({"|"}, StringSplitOptions.None)
         Dim strParcelID As String = astrTemp(0)
         d = Convert.ToDouble(Trim(astrTemp(1)))
 

@@ -1,7 +1,6 @@
 Imports Autodesk.Civil.ApplicationServices
 Imports Autodesk.Civil.DatabaseServices
 Imports Autodesk.Civil.DatabaseServices.Styles
-Imports Autodesk.Civil.DatabaseServices.Styles.LabelStyle
 Imports Autodesk.Civil
 Imports Autodesk.Civil.Settings
 Imports CivilEssentials.SurfaceLabels

@@ -70,8 +70,28 @@ namespace Autodesk.AutoCAD.DatabaseServices
             return r;
         }
         AcadTable AcadModelSpace.AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4) => throw new NotImplementedException();
-        Acad3DPolyline AcadModelSpace.Add3DPoly(double[] pts) => throw new NotImplementedException();
-        AcadLWPolyline AcadModelSpace.AddLightWeightPolyline(object plpt) => throw new NotImplementedException();
+        /// <summary>Adds a 3D polyline through x, y, z triples.</summary>
+        Acad3DPolyline AcadModelSpace.Add3DPoly(double[] pts)
+        {
+            var p = new Polyline3d(Poly3dType.SimplePoly, new Point3dCollection(Enumerable.Range(0, pts.Length / 3).Select(i => new Point3d(pts[3 * i], pts[3 * i + 1], pts[3 * i + 2])).ToArray()), false);
+            AppendEntity(p);
+            return p;
+        }
+        /// <summary>Adds a lightweight polyline through x, y pairs.</summary>
+        AcadLWPolyline AcadModelSpace.AddLightWeightPolyline(object xy)
+        {
+            var v = ((Array)xy).Cast<object>().Select(Convert.ToDouble).ToArray();
+            var p = new Polyline();
+            for (int i = 0; i + 1 < v.Length; i += 2) p.AddVertexAt(i / 2, new Point2d(v[i], v[i + 1]), 0, 0, 0);
+            AppendEntity(p);
+            return p;
+        }
+        AcadLine AcadModelSpace.AddLine(object start, object end)
+        {
+            var l = new Line(ComPoint(start), ComPoint(end));
+            AppendEntity(l);
+            return l;
+        }
     }
 
     public partial class DBPoint : AcadPoint

@@ -15,6 +15,19 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         public LabelStyleKind Kind { get; set; }
         /// <summary>The ids of the style's text components, in order.</summary>
         internal List<ObjectId> TextComponentIds => IsNewObject ? new List<ObjectId>() : Database.OwnedBy(ObjectId).OfType<LabelStyleTextComponent>().Select(c => c.ObjectId).ToList();
+
+        /// <summary>
+        /// Copies the style with its text components into another drawing. A style of the same name and kind there is
+        /// given this style's components (Override) or kept as it is.
+        /// </summary>
+        public void ExportTo(Database target, StyleConflictResolverType resolver)
+        {
+            var same = target.Live<LabelStyle>().FirstOrDefault(s => s.Kind == Kind && string.Equals(s.Name, Name, StringComparison.OrdinalIgnoreCase));
+            if (same != null && resolver != StyleConflictResolverType.Override) return;
+            if (same == null) { same = new LabelStyle { Name = Name, Kind = Kind }; target.AddObject(same, ObjectId.Null); }
+            foreach (var c in target.OwnedBy(same.ObjectId).OfType<LabelStyleTextComponent>()) c.Erase();
+            foreach (LabelStyleTextComponent c in TextComponentIds.Select(id => id.Target)) target.AddObject(new LabelStyleTextComponent { Name = c.Name, Contents = c.Contents }, same.ObjectId);
+        }
     }
 
     /// <summary>A text component of a label style: its name and contents (text with property fields such as &lt;[Name(CP)]&gt;).</summary>

@@ -3,7 +3,7 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadEntity
+    public partial interface AcadEntity : AcadObject
     {
         void GetBoundingBox(ref object minPoint, ref object maxPoint);
         /// <summary>Extended data of one application: type codes and values as arrays (both Nothing when there is none).</summary>

@@ -3,7 +3,7 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadLine
+    public partial interface AcadLine : AcadEntity
     {
         void Delete();
         double EndPoint(int arg0);
