@@ -10,7 +10,7 @@ namespace Autodesk.Civil.ApplicationServices
     {
         public CogoPointCollection CogoPoints => new CogoPointCollection(Database);
         public object GetAlignmentIds() { throw new NotImplementedException(); }
-        public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetPipeNetworkIds() { throw new NotImplementedException(); }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetPipeNetworkIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Network>().Select(n => n.ObjectId).ToArray());
         public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetSitelessAlignmentIds() { throw new NotImplementedException(); }
         /// <summary>The surfaces of the drawing.</summary>
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSurfaceIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Surface>().Select(s => s.ObjectId).ToArray());
