@@ -25,6 +25,7 @@ namespace StandIn
         public object GetInterfaceObject(string progId)
         {
             if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
+            if (progId != null && progId.StartsWith("AeccXUiPipe.AeccPipeApplication", StringComparison.OrdinalIgnoreCase)) return ComPipeApplication.Instance;
             throw new System.Runtime.InteropServices.COMException("cannot create " + progId);
         }
         IAeccApplication IAcadApplication.GetInterfaceObject(string progId) => (IAeccApplication)GetInterfaceObject(progId);
@@ -72,7 +73,7 @@ namespace StandIn
         private bool objectSnapMode = true;
         /// <summary>Whether object snaps apply to points given through automation (the stand-in has no snapping).</summary>
         bool AcadDocument.ObjectSnapMode { get => objectSnapMode; set => objectSnapMode = value; }
-        Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => PipeNetworks; set => throw new NotSupportedException(); }
         AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
@@ -83,7 +84,7 @@ namespace StandIn
     }
 
     /// <summary>The civil add-on's database of a drawing: the same collections as its document.</summary>
-    public sealed class ComDatabase : AeccDatabase, IAeccDatabase
+    public sealed partial class ComDatabase : AeccDatabase, IAeccDatabase
     {
         private readonly Database db;
         private ComDatabase(Database database) { db = database; }
