@@ -94,7 +94,7 @@ namespace HostStart
                     rb.Add(new TypedValue((int)LispDataType.Point3d, new Point3d(c[0], c[1], c.Length > 2 ? c[2] : 0)));
                     break;
                 case List<object> l:
-                    // list markers carry -1, as the plug-in's readers of LISP lists expect
+                    // the host passes -1 as the value of the list brackets; the plug-in's list readers test for it
                     rb.Add(new TypedValue((int)LispDataType.ListBegin, -1));
                     foreach (var x in l) Add(rb, x);
                     rb.Add(new TypedValue((int)LispDataType.ListEnd, -1));
@@ -127,7 +127,6 @@ namespace HostStart
                     case (short)LispDataType.ListEnd: var done = cur; cur = stack.Count > 0 ? stack.Pop() : new List<object>(); cur.Add(done); break;
                     case (short)LispDataType.Nil: cur.Add(null); break;
                     case (short)LispDataType.T_atom: cur.Add(true); break;
-                    case (short)LispDataType.Double: cur.Add(Convert.ToDouble(tv.Value, Inv)); break;
                     default: cur.Add(tv.Value); break;
                 }
             }

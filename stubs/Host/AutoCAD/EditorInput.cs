@@ -175,9 +175,9 @@ namespace Autodesk.AutoCAD.EditorInput
 
     /// <summary>
     /// A selection filter of DXF groups: 0 (DXF name, with * and ? wildcards and comma lists), 8 (layer),
-    /// 2 (block name), 6 (line type), 7 (text style), 3 (dimension style), 62 (colour index), 38 (elevation)
-    /// and the -4 operators &lt;OR, &lt;AND, &lt;NOT, &lt;XOR with their closers, and the relational
-    /// operators (&lt;, &lt;=, &gt;, &gt;=, =, !=, /=, &lt;&gt;, *) that compare the number of the group after them.
+    /// 2 (block name), 6 (line type), 7 (text style), 3 (dimension style), 62 (colour index), 38 (elevation),
+    /// 1001 (extended data application) and the -4 operators &lt;OR, &lt;AND, &lt;NOT, &lt;XOR with their closers,
+    /// and the relational operators (&lt;, &lt;=, &gt;, &gt;=, =, !=, /=, &lt;&gt;, *) that compare the number of the group after them.
     /// </summary>
     public partial class SelectionFilter
     {
@@ -227,6 +227,7 @@ namespace Autodesk.AutoCAD.EditorInput
                 case 3: return false;
                 case 62: return o is Entity c && c.ColorIndex.ToString(CultureInfo.InvariantCulture) == v;
                 case 38: return Compare(o, "=", tv);
+                case 1001: return o.XDataByApp.ContainsKey(v);
                 default: return true;
             }
         }

@@ -119,6 +119,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
             if (IsErased == erasing) return;
             IsErased = erasing;
             Database?.NoteErased(this, erasing);
+            // an entity's sub-entities (a block reference's attributes, a polyline's vertices) go with it
+            if (this is Entity && Database != null) foreach (var sub in Database.AllObjects.OfType<Entity>().Where(o => o.OwnerId == ObjectId)) sub.Erase(erasing);
         }
 
         /// <summary>All extended data; setting it replaces the data of each application the buffer names.</summary>
@@ -237,11 +239,11 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Add(TypedValue value) => items.Add(value);
         public void Add(object value) => items.Add(value is TypedValue tv ? tv : throw new ArgumentException("a ResultBuffer holds TypedValues"));
         public TypedValue[] AsArray() => items.ToArray();
-        /// <summary>Releases the values: the buffer is empty afterwards.</summary>
-        public override void Dispose() { items.Clear(); IsDisposed = true; }
         public IEnumerator<TypedValue> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
         public override string ToString() => string.Join(" ", items);
+        /// <summary>Frees the values; a later Add starts a new list.</summary>
+        public override void Dispose() { items.Clear(); IsDisposed = true; }
     }
 
     public partial class ObjectIdCollection : IEnumerable<ObjectId>

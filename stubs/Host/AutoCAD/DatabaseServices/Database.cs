@@ -103,11 +103,16 @@ namespace Autodesk.AutoCAD.DatabaseServices
             o.ObjectId = ObjectId.Null;
         }
 
+        /// <summary>Swaps the handles of two objects; each keeps the objects it owns.</summary>
         internal void SwapIds(DBObject a, DBObject b)
         {
             long ha = a.ObjectId.handle, hb = b.ObjectId.handle;
+            var ownedByA = objects.Values.Where(o => o.OwnerId.handle == ha && o.OwnerId.db == this).ToList();
+            var ownedByB = objects.Values.Where(o => o.OwnerId.handle == hb && o.OwnerId.db == this).ToList();
             objects[ha] = b; objects[hb] = a;
             a.ObjectId = new ObjectId(this, hb); b.ObjectId = new ObjectId(this, ha);
+            foreach (var o in ownedByA) o.OwnerId = a.ObjectId;
+            foreach (var o in ownedByB) o.OwnerId = b.ObjectId;
         }
 
         internal void NoteErased(DBObject o, bool erased)
@@ -152,7 +157,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public override void Dispose() { IsDisposed = true; }
         public Autodesk.AutoCAD.DatabaseServices.ObjectId Insert(string myfilename, Autodesk.AutoCAD.DatabaseServices.Database acPasteDb, bool arg2) { throw new NotImplementedException(); }
         public void LoadLineTypeFile(string linetypeName, string filenameLinetype) { throw new NotImplementedException(); }
-        public object Tablestyle { get; set; }
         public int Userr3 { get; set; }
     }
 

@@ -41,7 +41,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void Highlight() { }
         public void Unhighlight() { }
         public void Draw() { }
-            public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) { throw new NotImplementedException(); }
+        /// <summary>Adds the simpler entities this one is made of (not added to the drawing) to the collection.</summary>
+        public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) => ExplodeTo(dbObjsCol);
+        internal virtual void ExplodeTo(DBObjectCollection result) => throw new NotImplementedException("exploding a " + GetType().Name);
     }
 
     public enum LineWeight { ByLayer = -1, ByBlock = -2, ByLineWeightDefault = -3, LineWeight000 = 0 }
@@ -152,6 +154,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A lightweight polyline: 2D vertices with bulges at one elevation; a parameter per segment.</summary>
+    [RXName("AcDbPolyline", "LWPOLYLINE")]
     public partial class Polyline : Curve
     {
         public Polyline() { }
@@ -247,6 +250,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum Poly3dType { SimplePoly = 0, QuadSplinePoly = 1, CubicSplinePoly = 2 }
 
     /// <summary>A 3D polyline; its vertices are PolylineVertex3d objects it owns, in handle order.</summary>
+    [RXName("AcDb3dPolyline", "POLYLINE")]
     public partial class Polyline3d : Curve, IEnumerable<ObjectId>
     {
         private List<Point3d> pending = new List<Point3d>();
@@ -311,6 +315,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         protected override IEnumerable<Point3d> Points() { yield return Position; }
     }
 
+    [RXName("AcDbPoint", "POINT")]
     public partial class DBPoint : Entity
     {
         public DBPoint() { }
@@ -324,6 +329,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public enum TextVerticalMode { TextBase = 0, TextBottom = 1, TextVerticalMid = 2, TextTop = 3 }
     public enum AttachmentPoint { TopLeft = 1, TopCenter = 2, TopRight = 3, MiddleLeft = 4, MiddleCenter = 5, MiddleRight = 6, BottomLeft = 7, BottomCenter = 8, BottomRight = 9, BaseLeft = 10, BaseCenter = 11, BaseRight = 12, BaseAlign = 13, BottomAlign = 14, MiddleAlign = 15, TopAlign = 16, BaseFit = 17, BottomFit = 18, MiddleFit = 19, TopFit = 20, BaseMid = 21, BottomMid = 22, MiddleMid = 23, TopMid = 24 }
 
+    [RXName("AcDbText", "TEXT")]
     public partial class DBText : Entity
     {
         public string TextString { get; set; } = "";
@@ -341,6 +347,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             public object Annotative { get; set; }
     }
 
+    [RXName("AcDbMText", "MTEXT")]
     public partial class MText : Entity
     {
         public string Contents { get; set; } = "";
@@ -397,6 +404,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
+    [RXName("AcDbAttributeDefinition", "ATTDEF")]
     public partial class AttributeDefinition : DBText
     {
         public string Tag { get; set; } = "";
@@ -405,6 +413,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public bool Invisible { get; set; }
     }
 
+    [RXName("AcDbAttribute", "ATTRIB")]
     public partial class AttributeReference : DBText
     {
         public string Tag { get; set; } = "";
@@ -417,6 +426,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Position = blockTransform.Transform(definition.Position);
             AlignmentPoint = blockTransform.Transform(definition.AlignmentPoint);
         }
-            public object TextStyleName { get; set; }
+        /// <summary>The name of the text style (TextStyleId); Standard when none is set.</summary>
+        public string TextStyleName => (TextStyleId.IsNull ? null : (TextStyleId.Target as TextStyleTableRecord)?.Name) ?? "Standard";
     }
 }

@@ -3,10 +3,10 @@ using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface Acad3DPolyline
+    public partial interface Acad3DPolyline : AcadEntity
     {
         bool Closed { get; set; }
-        object Coordinates(int i);
+        object Coordinates { get; set; }
         void Move(double[] oT1Point, double[] oT2Point);
     }
 }
