@@ -9,9 +9,9 @@ namespace Autodesk.Civil.ApplicationServices
     public partial class CivilDocument
     {
         public CogoPointCollection CogoPoints => new CogoPointCollection(Database);
-        public object GetAlignmentIds() { throw new NotImplementedException(); }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Select(a => a.ObjectId).ToArray());
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetPipeNetworkIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Network>().Select(n => n.ObjectId).ToArray());
-        public System.Collections.Generic.IEnumerable<Autodesk.AutoCAD.DatabaseServices.ObjectId> GetSitelessAlignmentIds() { throw new NotImplementedException(); }
+        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSitelessAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Where(a => a.SiteId.IsNull).Select(a => a.ObjectId).ToArray());
         /// <summary>The surfaces of the drawing.</summary>
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSurfaceIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Surface>().Select(s => s.ObjectId).ToArray());
         public PointGroupCollection PointGroups => new PointGroupCollection(Database);

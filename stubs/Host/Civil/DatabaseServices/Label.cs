@@ -1,5 +1,7 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.Label, part of the civil add-on: a label of a feature (FeatureId)
-// drawn with a label style whose text components it may override. Exploding a label gives one text per component.
+// Host stand-in: Autodesk.Civil.DatabaseServices.Label, part of the civil add-on: a label of a feature (FeatureId),
+// anchored at AnchorLocation and drawn at LabelLocation with a label style whose text components it may override.
+// A reference text component shows a value of another object, which each label names (ReferenceTargets, by the
+// component's handle). Exploding a label gives one text per component.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -9,15 +11,22 @@ using Autodesk.Civil.DatabaseServices.Styles;
 
 namespace Autodesk.Civil.DatabaseServices
 {
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbLabel", "AECC_LABEL")]
     public partial class Label : Entity
     {
-        public object AnchorInfo { get; set; }
         public ObjectId FeatureId { get; set; }
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId GetReferenceTextTarget(Autodesk.AutoCAD.DatabaseServices.ObjectId txt) { throw new NotImplementedException(); }
+        public Point3d AnchorLocation { get; set; }
         public Point3d LabelLocation { get; set; }
         public double RotationAngle { get; set; }
         /// <summary>Persisted: the overridden text of components, by the component's handle.</summary>
         [Persisted] internal Dictionary<string, string> TextOverrides { get; set; } = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        /// <summary>Persisted: the object each reference text component refers to, by the component's handle.</summary>
+        [Persisted] internal Dictionary<string, ObjectId> ReferenceTargets { get; set; } = new Dictionary<string, ObjectId>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>Where the label is anchored on its feature.</summary>
+        public AnchorInfo AnchorInfo => new AnchorInfo(AnchorPoint);
+        internal virtual Point3d AnchorPoint => AnchorLocation;
+        public ObjectId GetReferenceTextTarget(ObjectId componentId) => ReferenceTargets.TryGetValue(componentId.Handle.ToString(), out var id) ? id : ObjectId.Null;
 
         /// <summary>The text components of the label's style.</summary>
         public ObjectIdCollection GetTextComponentIds() => new ObjectIdCollection(((StyleId.Target as LabelStyle)?.TextComponentIds ?? new List<ObjectId>()).ToArray());
@@ -35,18 +44,42 @@ namespace Autodesk.Civil.DatabaseServices
 
         /// <summary>The text a component shows: its override or its contents, with the property fields filled in.</summary>
         internal string TextOf(LabelStyleTextComponent c) => LabelText.Resolve(IsTextComponentOverriden(c.ObjectId) ? GetTextComponentOverride(c.ObjectId) : c.Contents, Field);
-        /// <summary>The value of a property field (e.g. "Name" with its format codes) for this label's feature.</summary>
-        internal virtual string Field(string name, LabelText.Format format) => null;
+        /// <summary>
+        /// The value of a property field for this label's feature: on an alignment (or a profile's alignment),
+        /// "Station Value" and "Offset Value" at the anchor; other fields have no value here.
+        /// </summary>
+        internal virtual string Field(string name, LabelText.Format format)
+        {
+            var al = FeatureId.Target as Alignment ?? (FeatureId.Target as Profile)?.AlignmentId.Target as Alignment;
+            if (al == null) return null;
+            double sta = 0, off = 0;
+            try { al.StationOffset(AnchorPoint.X, AnchorPoint.Y, ref sta, ref off); } catch (ArgumentException) { return null; }
+            switch (name.ToLowerInvariant())
+            {
+                case "station value": return al.GetStationStringWithEquations(sta);
+                case "offset value": return format.Number(off);
+                default: return null;
+            }
+        }
 
         internal override void ExplodeTo(DBObjectCollection result)
         {
             double h = 0;
             foreach (var id in GetTextComponentIds())
             {
-                result.Add(new DBText { TextString = TextOf((LabelStyleTextComponent)id.Target), Position = LabelLocation + new Vector3d(0, -h, 0), Rotation = RotationAngle, Layer = Layer });
+                var at = LabelLocation + new Vector3d(0, -h, 0).TransformBy(Matrix3d.Rotation(RotationAngle, Vector3d.ZAxis, Point3d.Origin));
+                result.Add(new DBText { TextString = TextOf((LabelStyleTextComponent)id.Target), Position = at, Rotation = RotationAngle, Layer = Layer });
                 h += 2.5 * 1.667;
             }
         }
+        protected override IEnumerable<Point3d> Points() { yield return AnchorPoint; yield return LabelLocation; }
+    }
+
+    /// <summary>Where a label is anchored.</summary>
+    public sealed class AnchorInfo
+    {
+        internal AnchorInfo(Point3d location) { Location = location; }
+        public Point3d Location { get; }
     }
 
     /// <summary>Stand-in only: fills the property fields of label text, written &lt;[Property name(format codes)]&gt;.</summary>
