@@ -41,7 +41,7 @@ namespace Autodesk.Civil.DatabaseServices
             return db.AddObject(new TinSurface { Name = name ?? "", StyleId = styleId }, db.ModelSpaceId);
         }
 
-        public void AddVertices(Point3dCollection points) { Edit(); Vertices.AddRange(points); }
+        public void AddVertices(Point3dCollection points) { Edit(); Vertices.AddRange(points.Cast<Point3d>()); }
 
         /// <summary>The surface's vertices that lie inside (or on) any of the closed polylines.</summary>
         public TinSurfaceVertex[] GetVerticesInsidePolylines(ObjectIdCollection polylines)

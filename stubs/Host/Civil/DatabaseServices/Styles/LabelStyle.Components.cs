@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.DatabaseServices;
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
     /// <summary>Stand-in only: which labels a label style is for (the style collection it is listed in).</summary>
-    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment }
+    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset }
 
     public partial class LabelStyle
     {
@@ -20,13 +20,19 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         /// Copies the style with its text components into another drawing. A style of the same name and kind there is
         /// given this style's components (Override) or kept as it is.
         /// </summary>
-        public void ExportTo(Database target, StyleConflictResolverType resolver)
+        public ObjectId ExportTo(Database target, StyleConflictResolverType resolver)
         {
             var same = target.Live<LabelStyle>().FirstOrDefault(s => s.Kind == Kind && string.Equals(s.Name, Name, StringComparison.OrdinalIgnoreCase));
-            if (same != null && resolver != StyleConflictResolverType.Override) return;
+            if (same != null && resolver != StyleConflictResolverType.Override) return same.ObjectId;
             if (same == null) { same = new LabelStyle { Name = Name, Kind = Kind }; target.AddObject(same, ObjectId.Null); }
             foreach (var c in target.OwnedBy(same.ObjectId).OfType<LabelStyleTextComponent>()) c.Erase();
-            foreach (LabelStyleTextComponent c in TextComponentIds.Select(id => id.Target)) target.AddObject(new LabelStyleTextComponent { Name = c.Name, Contents = c.Contents }, same.ObjectId);
+            foreach (LabelStyleTextComponent c in TextComponentIds.Select(id => id.Target))
+            {
+                var copy = new LabelStyleTextComponent();
+                DrawingFile.Restore(copy, DrawingFile.Snapshot(c));
+                target.AddObject(copy, same.ObjectId);
+            }
+            return same.ObjectId;
         }
     }
 
@@ -56,6 +62,8 @@ namespace Autodesk.Civil.DatabaseServices.Styles
             private readonly LabelStyleTextComponent c;
             internal GeneralPart(LabelStyleTextComponent component) { c = component; }
             public string Name { get => c.Name; set => c.Name = value ?? ""; }
+            /// <summary>The kind of object a reference text component refers to ("" for plain text).</summary>
+            public string ReferenceTextObjectType => (c as LabelStyleReferenceTextComponent)?.ReferenceTextObjectType ?? "";
         }
     }
 }
