@@ -139,8 +139,8 @@ Public Class DrawingDataTests
     End Sub
 
     Private Function MappingDrawing() As FieldMappingToOBD
-        Drawing("base.dwg", "Table 100", "  Name = ROADS", "  Fields = WIDTH")
-        Open("od.dwg", "Table 100", "  Name = PIPES", "  Fields = DIA;MATERIAL", "Table 101", "  Name = PARCELS", "  Fields = OWNER",
+        Drawing("base.dwg", "Autodesk.Gis.Map.ObjectData.Table 100", "  Name = ROADS", "  Fields = WIDTH")
+        Open("od.dwg", "Autodesk.Gis.Map.ObjectData.Table 100", "  Name = PIPES", "  Fields = DIA;MATERIAL", "Autodesk.Gis.Map.ObjectData.Table 101", "  Name = PARCELS", "  Fields = OWNER",
              "AttachedDrawing 102", "  Path = base.dwg")
         Return New FieldMappingToOBD(Args("((""PIPES"" ((""Diameter"" ""DIA"") (""Material"" ""MATERIAL"")) (""Diameter"" ""Material"" ""Length"")))").AsArray.ToList)
     End Function
@@ -166,7 +166,7 @@ Public Class DrawingDataTests
 
     <Fact>
     Public Sub FieldMappingRefusesADrawingWithoutTablesOfItsOwn()
-        Drawing("base.dwg", "Table 100", "  Name = ROADS", "  Fields = WIDTH")
+        Drawing("base.dwg", "Autodesk.Gis.Map.ObjectData.Table 100", "  Name = ROADS", "  Fields = WIDTH")
         Open("od.dwg", "AttachedDrawing 100", "  Path = base.dwg")
         Dim ex = Assert.Throws(Of ArgumentException)(Function() New FieldMappingToOBD(Args("((""ROADS"" ((""Width"" ""WIDTH"")) (""Width"")))").AsArray.ToList))
         Assert.Equal("No Object Data Tables in Drawing", ex.Message)
