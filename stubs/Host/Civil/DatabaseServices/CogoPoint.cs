@@ -73,10 +73,11 @@ namespace Autodesk.Civil.DatabaseServices
             set => StyleId = (StyleBase.Named<PointStyle>(Database, value) ?? throw new ArgumentException("there is no point style " + value)).ObjectId;
         }
         string Autodesk.AECC.Interop.Land.AeccPoint.StyleName => ((Autodesk.AECC.Interop.Land.AeccPoint)this).Style;
-        string Autodesk.AECC.Interop.Land.AeccPoint.LabelStyle
+        /// <summary>The point's label style object (Nothing for none); set by the style or by its name.</summary>
+        object Autodesk.AECC.Interop.Land.AeccPoint.LabelStyle
         {
-            get => (LabelStyleId.Target as PointLabelStyle)?.Name ?? "";
-            set => LabelStyleId = (StyleBase.Named<PointLabelStyle>(Database, value) ?? throw new ArgumentException("there is no point label style " + value)).ObjectId;
+            get => LabelStyleId.Target as PointLabelStyle;
+            set => LabelStyleId = (value as PointLabelStyle ?? StyleBase.Named<PointLabelStyle>(Database, Convert.ToString(value)) ?? throw new ArgumentException("there is no point label style " + value)).ObjectId;
         }
         void Autodesk.AECC.Interop.Land.AeccPoint.Delete() => Erase();
         /// <summary>Changes made through the COM face take effect at once; Update has nothing left to do.</summary>

@@ -11,7 +11,7 @@ namespace Autodesk.AECC.Interop.Land
         double Elevation { get; set; }
         string FullDescription { get; }
         string Handle { get; }
-        string LabelStyle { get; set; }
+        object LabelStyle { get; set; }
         string Layer { get; set; }
         double Location(int index);
         string Name { get; set; }
