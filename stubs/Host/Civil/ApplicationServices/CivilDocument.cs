@@ -20,7 +20,7 @@ namespace Autodesk.Civil.ApplicationServices
         public System.Collections.Generic.IEnumerable<UDP> PointUDPs => UDPClassification.Of(Database, "Point").SelectMany(c => c.UDPs).ToList();
         public object Settings => new Autodesk.Civil.Settings.SettingsRoot(Database);
         /// <summary>The styles of the drawing by kind (reached by late binding).</summary>
-        public object Styles() => new Autodesk.Civil.DatabaseServices.Styles.StylesRoot(Database);
+        public Autodesk.Civil.DatabaseServices.Styles.StylesRoot Styles => new Autodesk.Civil.DatabaseServices.Styles.StylesRoot(Database);
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSiteIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Site>().Select(s => s.ObjectId).ToArray());
     }
 }

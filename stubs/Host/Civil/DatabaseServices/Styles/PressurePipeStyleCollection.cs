@@ -1,10 +1,12 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.Styles.PressurePipeStyleCollection, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.Styles.PressurePipeStyleCollection, part of the civil add-on: the
+// drawing's pressure pipe styles.
 using System;
+using System.Collections.Generic;
 
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
     public partial class PressurePipeStyleCollection : StyleCollectionBase
     {
-        public Autodesk.AutoCAD.DatabaseServices.ObjectId Item(string styleName) { throw new NotImplementedException(); }
+        internal PressurePipeStyleCollection(Func<List<StyleBase>> list) : base(list) { }
     }
 }
