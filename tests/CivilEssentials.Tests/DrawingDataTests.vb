@@ -202,4 +202,34 @@ Public Class DrawingDataTests
         frm.ShowDialog()
         Assert.Equal("2.5", result)
     End Sub
+
+    <Fact>
+    Public Sub PurgeStylesDeletesTheUnusedStylesOfEveryKindButStandard()
+        Const S = "Autodesk.Civil.DatabaseServices.Styles."
+        Dim db = Open("purge.dwg", S & "SurfaceStyle 100", "  Name = Contours", S & "SurfaceStyle 101", "  Name = Border", S & "SurfaceStyle 102", "  Name = standard",
+             "TinSurface 103", "  Name = EG", "  StyleId = #100",
+             S & "PointStyle 104", "  Name = Tree", S & "PointStyle 105", "  Name = Marker", S & "PointLabelStyle 106", "  Name = Elev", S & "PointLabelStyle 107", "  Name = Name Only",
+             "CogoPoint 108", "  PointNumber = 1", "  StyleId = #104", "  LabelStyleId = #106",
+             S & "AlignmentStyle 109", "  Name = Layout", S & "AlignmentStyle 10A", "  Name = Design",
+             S & "LabelStyle 10B", "  Name = Sta", "  Kind = AlignmentStationOffset", S & "LabelStyle 10C", "  Name = Sta Big", "  Kind = AlignmentStationOffset",
+             "Alignment 10D", "  Name = Main", "  StyleId = #109", "Label 10E", "  FeatureId = #10D", "  StyleId = #10B",
+             S & "ParcelStyle 10F", "  Name = Lot", S & "ParcelStyle 110", "  Name = Open Space",
+             "Site 111", "  Name = Lots", "Parcel 112", "  Name = Lot 1", "  SiteId = #111", "  StyleName = Lot",
+             S & "LabelStyle 115", "  Name = Area", "  Kind = ParcelArea", S & "LabelStyle 116", "  Name = Area Big", "  Kind = ParcelArea", "ParcelAreaLabel 117", "  FeatureId = #112", "  StyleId = #115",
+             S & "PipeStyle 113", "  Name = Standard", S & "PipeStyle 114", "  Name = Double Line")
+        Dim frm As New frmPurgeStyles
+        Dim log As String = Nothing
+        OnDialog(Of frmPurgeStyles)(Sub(f)
+                                        f.chkBox_SelectAll.Checked = True
+                                        f.btnOk.PerformClick()
+                                        log = f.txtProgress.Text
+                                        f.Close()
+                                    End Sub)
+        frm.ShowDialog()
+        Assert.Equal("Starting Purge|Surface Labels Styles are not purged in Civil 3d 2008|Deleted Surface Style Border|Deleted Point Style Marker|" &
+                     "Deleted Label Style Name Only|Deleted Alignment Style Design|Deleted Alignment Label Style Sta Big|Deleted Parcel Label Style Area Big|Deleted Parcel Style Open Space|" &
+                     "Deleted Pipe Style Double Line|Purge Finished ", log.Replace(vbCrLf, "|"))
+        Assert.Equal({"Contours", "standard", "Tree", "Elev", "Layout", "Sta", "Lot", "Standard", "Area"},
+                     db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.Styles.StyleBase).Where(Function(x) Not x.IsErased AndAlso Not TypeOf x Is Autodesk.Civil.DatabaseServices.Styles.StructureStyle).Select(Function(x) x.Name).ToArray())
+    End Sub
 End Class

@@ -136,7 +136,8 @@ namespace Autodesk.Civil.DatabaseServices
             var e = Extents3d.Of(Segments.SelectMany(s => new[] { s.PointAt(0, 0), s.PointAt(s.Length / 2, 0), s.PointAt(s.Length, 0) }).Select(p => new Point3d(p.X, p.Y, 0)));
             min = ComPoint(e.MinPoint); max = ComPoint(e.MaxPoint);
         }
-        AeccAlignmentLabels AeccAlignment.Labels() => throw new NotImplementedException();
+        /// <summary>The labels of the alignment (labels whose feature it is).</summary>
+        AeccAlignmentLabels AeccAlignment.Labels() => new StandIn.ComAlignmentLabels(Database.Live<Label>().Where(l => l.FeatureId == ObjectId));
         protected override IEnumerable<Point3d> Points() => Segments.SelectMany(s => new[] { s.Start, s.End }).Select(p => new Point3d(p.X, p.Y, 0));
     }
 

@@ -48,7 +48,18 @@ namespace Autodesk.Civil.DatabaseServices
         }
         object AeccParcel.GetUserDefinedPropertyValue(object name) => GetUserDefinedPropertyValue(Convert.ToString(name));
         string AeccParcel.ObjectID => ObjectId.OldId.ToString();
-        object AeccParcel.AreaLabelStyle { get; set; } = "Standard";
+        /// <summary>The style of the parcel's area label (Nothing without a label); set by the style or its name.</summary>
+        object AeccParcel.AreaLabelStyle
+        {
+            get => AreaLabel?.StyleId.Target as Autodesk.Civil.DatabaseServices.Styles.LabelStyle;
+            set
+            {
+                var label = AreaLabel ?? throw new InvalidOperationException("the parcel " + Name + " has no area label");
+                label.UpgradeOpen();
+                label.StyleId = (value as Autodesk.Civil.DatabaseServices.Styles.LabelStyle ?? Database.Live<Autodesk.Civil.DatabaseServices.Styles.LabelStyle>().FirstOrDefault(s => s.Kind == Autodesk.Civil.DatabaseServices.Styles.LabelStyleKind.ParcelArea && string.Equals(s.Name, Convert.ToString(value), StringComparison.OrdinalIgnoreCase)) ?? throw new ArgumentException("there is no parcel area label style " + value)).ObjectId;
+            }
+        }
+        private ParcelAreaLabel AreaLabel => Database?.Live<ParcelAreaLabel>().FirstOrDefault(l => l.FeatureId == ObjectId);
         void AeccParcel.GetBoundingBox(ref object minPoint, ref object maxPoint) => ((Autodesk.AutoCAD.Interop.Common.AcadEntity)this).GetBoundingBox(ref minPoint, ref maxPoint);
         /// <summary>One loop: the boundary's sides as line and curve elements.</summary>
         object AeccParcel.ParcelLoops => new[] { new StandIn.ComParcelLoop(Elements()) };

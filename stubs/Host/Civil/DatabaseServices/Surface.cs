@@ -123,6 +123,8 @@ namespace Autodesk.Civil.DatabaseServices
             get => (StyleId.Target as StyleBase)?.Name ?? "";
             set => StyleId = (StyleBase.Named<SurfaceStyle>(Database, value) ?? throw new ArgumentException("there is no surface style " + value)).ObjectId;
         }
+        /// <summary>The name of the surface's style.</summary>
+        public string StyleName => Style;
         public object SurfaceAnalysis => new Analysis(this);
         public abstract AeccSurfaceType Type { get; }
 

@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.DatabaseServices;
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
     /// <summary>Stand-in only: which labels a label style is for (the style collection it is listed in).</summary>
-    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset, GeneralNote, ProfileViewStationElevation }
+    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset, GeneralNote, ProfileViewStationElevation, AlignmentCurve, AlignmentSpiral, AlignmentLine, AlignmentTangentIntersection, ParcelArea }
 
     public partial class LabelStyle
     {

@@ -16,6 +16,7 @@ namespace Autodesk.AECC.Interop.Land
         object OutputTriangles { get; }
         object Statistics { get; }
         string Style { get; set; }
+        string StyleName { get; }
         object SurfaceAnalysis { get; }
         AeccSurfaceType Type { get; }
     }
