@@ -71,7 +71,9 @@ namespace StandIn
         /// <summary>The drawing's alignments that belong to no site.</summary>
         public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.Live<Alignment>().Where(a => a.SiteId.IsNull), Db);
 
-        bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        private bool objectSnapMode = true;
+        /// <summary>Whether object snaps apply to points given through automation (the stand-in has no snapping).</summary>
+        bool AcadDocument.ObjectSnapMode { get => objectSnapMode; set => objectSnapMode = value; }
         Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => PipeNetworks; set => throw new NotSupportedException(); }
         AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
@@ -103,10 +105,6 @@ namespace StandIn
         public object FeatureLineStyles => new ComFeatureLineStyles(db);
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
         public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
-        AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
-        AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
     }
 
     /// <summary>The alignments of a drawing, by position or name.</summary>

@@ -44,7 +44,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         /// <summary>Adds the simpler entities this one is made of (not added to the drawing) to the collection.</summary>
         public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) => ExplodeTo(dbObjsCol);
         internal virtual void ExplodeTo(DBObjectCollection result) => throw new NotImplementedException("exploding a " + GetType().Name);
-        public object GetRXClass { get; set; }
     }
 
     public enum LineWeight { ByLayer = -1, ByBlock = -2, ByLineWeightDefault = -3, LineWeight000 = 0 }
@@ -426,6 +425,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Position = blockTransform.Transform(definition.Position);
             AlignmentPoint = blockTransform.Transform(definition.AlignmentPoint);
         }
-            public object TextStyleName { get; set; }
+        /// <summary>The name of the text style (TextStyleId); Standard when none is set.</summary>
+        public string TextStyleName => (TextStyleId.IsNull ? null : (TextStyleId.Target as TextStyleTableRecord)?.Name) ?? "Standard";
     }
 }

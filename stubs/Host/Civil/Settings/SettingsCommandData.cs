@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.Globalization;
+using System.Reflection;
 using Autodesk.AutoCAD.DatabaseServices;
 
 namespace Autodesk.Civil.Settings
@@ -41,6 +42,14 @@ namespace Autodesk.Civil.Settings
 
     public partial class SettingsRoot
     {
+        /// <summary>
+        /// The settings of one kind: the drawing's settings object when the kind is a drawing object, else the settings of one
+        /// command (a class with a constructor taking the drawing).
+        /// </summary>
+        public T GetSettings<T>() where T : class =>
+            typeof(DBObject).IsAssignableFrom(typeof(T))
+                ? (T)typeof(StandIn.CivilData).GetMethod("Of", BindingFlags.Static | BindingFlags.NonPublic).MakeGenericMethod(typeof(T)).Invoke(null, new object[] { db })
+                : (T)Activator.CreateInstance(typeof(T), BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic, null, new object[] { db }, CultureInfo.InvariantCulture);
         /// <summary>The numbers new line and curve tags start from (Creation.LinesStartingNumber, CurvesStartingNumber).</summary>
         public object TagSettings => new TagSettingsValues(db);
         /// <summary>The id of the data shortcut project the drawing is associated with ("" for none).</summary>

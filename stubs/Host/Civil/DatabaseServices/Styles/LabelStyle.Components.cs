@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.DatabaseServices;
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
     /// <summary>Stand-in only: which labels a label style is for (the style collection it is listed in).</summary>
-    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset }
+    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset, GeneralNote, ProfileViewStationElevation, AlignmentCurve, AlignmentSpiral, AlignmentLine, AlignmentTangentIntersection, ParcelArea }
 
     public partial class LabelStyle
     {
@@ -16,19 +16,23 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         /// <summary>The ids of the style's text components, in order.</summary>
         internal List<ObjectId> TextComponentIds => IsNewObject ? new List<ObjectId>() : Database.OwnedBy(ObjectId).OfType<LabelStyleTextComponent>().Select(c => c.ObjectId).ToList();
 
-        /// <summary>Copies the style with its components into another drawing; a style of the same name and kind there is replaced.</summary>
-        public ObjectId ExportTo(Database target, Autodesk.Civil.StyleConflictResolverType resolver)
+        /// <summary>
+        /// Copies the style with its text components into another drawing. A style of the same name and kind there is
+        /// given this style's components (Override) or kept as it is.
+        /// </summary>
+        public ObjectId ExportTo(Database target, StyleConflictResolverType resolver)
         {
-            var old = target.Live<LabelStyle>().FirstOrDefault(x => string.Equals(x.Name, Name, StringComparison.OrdinalIgnoreCase) && x.Kind == Kind);
-            if (old != null) { foreach (var c in target.OwnedBy(old.ObjectId)) c.Erase(); old.Erase(); }
-            var id = target.AddObject(new LabelStyle { Name = Name, Kind = Kind }, ObjectId.Null);
-            foreach (var c in Database.OwnedBy(ObjectId).OfType<LabelStyleTextComponent>())
+            var same = target.Live<LabelStyle>().FirstOrDefault(s => s.Kind == Kind && string.Equals(s.Name, Name, StringComparison.OrdinalIgnoreCase));
+            if (same != null && resolver != StyleConflictResolverType.Override) return same.ObjectId;
+            if (same == null) { same = new LabelStyle { Name = Name, Kind = Kind }; target.AddObject(same, ObjectId.Null); }
+            foreach (var c in target.OwnedBy(same.ObjectId).OfType<LabelStyleTextComponent>()) c.Erase();
+            foreach (LabelStyleTextComponent c in TextComponentIds.Select(id => id.Target))
             {
-                var copy = (LabelStyleTextComponent)Activator.CreateInstance(c.GetType(), true);
+                var copy = new LabelStyleTextComponent();
                 DrawingFile.Restore(copy, DrawingFile.Snapshot(c));
-                target.AddObject(copy, id);
+                target.AddObject(copy, same.ObjectId);
             }
-            return id;
+            return same.ObjectId;
         }
     }
 

@@ -1,0 +1,235 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Runtime
+Imports CivilEssentials
+Imports Xunit
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
+
+''' <summary>
+''' Drawing data and utilities: map object data, xrefs and data shortcuts, styles, xdata, the Excel bridge, selection
+''' sets. Hand-made drawings are written to a folder of their own and opened as the active document.
+''' </summary>
+Public Class DrawingDataTests
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "drawingdata_" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(folder)
+    End Sub
+
+    Private Function Drawing(name As String, ParamArray lines() As String) As String
+        Dim file = Path.Combine(folder, name)
+        System.IO.File.WriteAllLines(file, lines)
+        Return file
+    End Function
+
+    Private Function Open(name As String, ParamArray lines() As String) As Database
+        Return AcApp.DocumentManager.Open(Drawing(name, lines)).Database
+    End Function
+
+    ''' <summary>Acts on the dialog of type T once it shows (from a timer of the thread that opens it).</summary>
+    Private Shared Sub OnDialog(Of T As Form)(act As Action(Of T), Optional name As String = Nothing)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso (name Is Nothing OrElse x.Name = name))
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                act(f)
+                            End Sub
+        tm.Start()
+    End Sub
+
+    ''' <summary>The arguments of a LISP call written as the start program reads them, e.g. ("A" (1 2)).</summary>
+    Private Shared Function Args(text As String) As ResultBuffer
+        Return HostStart.Lisp.ToResultBuffer(HostStart.Lisp.Parse(text))
+    End Function
+
+    Private Shared Function Layer(db As Database, name As String) As LayerTableRecord
+        Using tr = db.TransactionManager.StartTransaction()
+            Return CType(tr.GetObject(CType(tr.GetObject(db.LayerTableId, OpenMode.ForRead), LayerTable)(name), OpenMode.ForRead), LayerTableRecord)
+        End Using
+    End Function
+
+    ' The xref Site (site.dwg) has C-ROAD blue and dashed, C-WALK green; the host's copies differ in C-ROAD's colour.
+    Private Sub SiteDrawings()
+        Drawing("site.dwg", "LinetypeTableRecord 100", "  Name = DASHED",
+                "LayerTableRecord 101", "  Name = C-ROAD", "  Color = 5", "  LinetypeObjectId = #100",
+                "LayerTableRecord 102", "  Name = C-WALK", "  Color = 3", "  LinetypeObjectId = #100",
+                "TinSurface 103", "  Name = EG", "  IsReferenceObject = True")
+    End Sub
+    Private Function HostDrawing() As Database
+        SiteDrawings()
+        Return Open("host.dwg", "LinetypeTableRecord 100", "  Name = Site|DASHED",
+                    "LayerTableRecord 101", "  Name = Site|C-ROAD", "  Color = 1", "  LinetypeObjectId = #100",
+                    "LayerTableRecord 102", "  Name = Site|C-WALK", "  Color = 3", "  LinetypeObjectId = #100",
+                    "BlockTableRecord 103", "  Name = Site", "  PathName = site.dwg",
+                    "BlockReference 104", "  BlockTableRecord = #103",
+                    "BlockTableRecord 105", "  Name = Old", "  PathName = gone.dwg",
+                    "BlockTableRecord 106", "  Name = Tree",
+                    "BlockReference 107", "  BlockTableRecord = #106",
+                    "Alignment 108", "  Name = Main", "  IsReferenceObject = True",
+                    "Profile 109", "  Name = Main FG", "  AlignmentId = #108", "  IsReferenceObject = True",
+                    "Alignment 10A", "  Name = Local")
+    End Function
+
+    <Fact>
+    Public Sub FolderListsEachDrawingsXrefsAndDataShortcuts()
+        HostDrawing()
+        Dim result = FolderDrawingReferences.GetDrawingXrefsAndDataShortcuts(folder).OrderBy(Function(d) d.DWGName).ToList()
+        Assert.Equal("(host.dwg XREF: " & Path.Combine(folder, "site.dwg") & ",gone.dwg, DS: Alignment: Main Profile: Main FG)", result(0).ToString())
+        Assert.Equal("(site.dwg XREF: , DS: Surface: EG)", result(1).ToString())
+    End Sub
+
+    <Fact>
+    Public Sub XrefLayerDialogListsMismatchedColoursAndResetTakesTheXrefs()
+        Dim db = HostDrawing()
+        Dim listed As String = Nothing
+        OnDialog(Of frmXREFLayers)(Sub(f)
+                                       Dim lv = CType(f.Controls.Find("ListViewLayers", True)(0), ListView)
+                                       listed = String.Join("|", lv.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(";", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))))
+                                       lv.Items(0).Selected = True
+                                       CType(f.Controls.Find("ButtonReset", True)(0), Button).PerformClick()
+                                       listed &= " after " & lv.Items.Count
+                                       f.Close()
+                                   End Sub)
+        Assert.Equal("success", XREFLayer.CompareXREFLayers("help"))
+        Assert.Equal("C-ROAD;1;5 after 0", listed)
+        Assert.Equal(5, Layer(db, "Site|C-ROAD").Color.ColorIndex)
+    End Sub
+
+    <Fact>
+    Public Sub XrefViewportColourRecoloursTheDependentLayersOfThePickedXrefOnly()
+        Dim db = HostDrawing()
+        StandIn.CommandLine.SetInput(New StringReader("104 107" & vbLf))
+        OnDialog(Of Form)(Sub(f)
+                              f.Controls("txtColor").Text = "rgb 10,20,30"
+                              CType(f.Controls("OK"), Button).PerformClick()
+                          End Sub, "HostDialog")
+        Assert.Equal("success", XREFLayer.ChangeXREFVPLayerColor())
+        Assert.Equal("10,20,30", Layer(db, "Site|C-WALK").Color.ColorName)
+        Assert.Equal("10,20,30", Layer(db, "Site|C-ROAD").Color.ColorName)
+    End Sub
+
+    <Fact>
+    Public Sub XrefViewportColourInALayoutViewportOverridesThatViewportOnly()
+        Dim db = HostDrawing()
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim ps = CType(tr.GetObject(db.PaperSpaceId, OpenMode.ForWrite), BlockTableRecord)
+            ps.AppendEntity(New Viewport With {.Number = 1})
+            ps.AppendEntity(New Viewport With {.Number = 2})
+            tr.Commit()
+        End Using
+        db.TileMode = False
+        AcApp.SetSystemVariable("CVPORT", 2)
+        Try
+            StandIn.CommandLine.SetInput(New StringReader("104" & vbLf))
+            OnDialog(Of Form)(Sub(f)
+                                  f.Controls("txtColor").Text = "2"
+                                  CType(f.Controls("OK"), Button).PerformClick()
+                              End Sub, "HostDialog")
+            Assert.Equal("success", XREFLayer.ChangeXREFVPLayerColor())
+            Dim road = Layer(db, "Site|C-ROAD")
+            Assert.Equal(1, road.Color.ColorIndex)
+            road.UpgradeOpen()
+            Assert.Equal(2, road.GetViewportOverrides(db.LayoutViewport(2)).Color.ColorIndex)
+            Assert.Equal(1, road.GetViewportOverrides(db.LayoutViewport(1)).Color.ColorIndex)
+        Finally
+            AcApp.SetSystemVariable("CVPORT", 1)
+        End Try
+    End Sub
+
+    Private Function MappingDrawing() As FieldMappingToOBD
+        Drawing("base.dwg", "Autodesk.Gis.Map.ObjectData.Table 100", "  Name = ROADS", "  Fields = WIDTH")
+        Open("od.dwg", "Autodesk.Gis.Map.ObjectData.Table 100", "  Name = PIPES", "  Fields = DIA;MATERIAL", "Autodesk.Gis.Map.ObjectData.Table 101", "  Name = PARCELS", "  Fields = OWNER",
+             "AttachedDrawing 102", "  Path = base.dwg")
+        Return New FieldMappingToOBD(Args("((""PIPES"" ((""Diameter"" ""DIA"") (""Material"" ""MATERIAL"")) (""Diameter"" ""Material"" ""Length"")))").AsArray.ToList)
+    End Function
+
+    <Fact>
+    Public Sub FieldMappingDialogOffersTheDrawingsOwnTablesAndReturnsTheMapping()
+        Dim mapping = MappingDrawing()
+        Dim frm As New frmFieldMappingToOBD(mapping)
+        Dim grid As String = Nothing
+        OnDialog(Of frmFieldMappingToOBD)(Sub(f)
+                                              Dim g = f.DataGridViewObjectDataFields
+                                              grid = f.ComboBoxObjectData.Text & ": " & String.Join("|", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & "=" & r.Cells(1).Value))
+                                              g.Rows(2).Cells(1).Value = "DIA"
+                                              f.cmdOk.PerformClick()
+                                          End Sub)
+        Assert.Equal(DialogResult.OK, frm.ShowDialog())
+        Assert.Equal({"PIPES", "PARCELS"}, mapping.ObjectDataInDrawing.Keys.ToArray())
+        Assert.Equal({"", "DIA", "MATERIAL"}, mapping.ObjectDataInDrawing("PIPES").ToArray())
+        Assert.Equal("PIPES: Diameter=DIA|Material=MATERIAL|Length=", grid)
+        Assert.Equal("PIPES", frm.NewMappedValues.DefaultObjectDataTableName)
+        Assert.Equal("DIA", frm.NewMappedValues.GetMappingValue("Length"))
+    End Sub
+
+    <Fact>
+    Public Sub FieldMappingRefusesADrawingWithoutTablesOfItsOwn()
+        Drawing("base.dwg", "Autodesk.Gis.Map.ObjectData.Table 100", "  Name = ROADS", "  Fields = WIDTH")
+        Open("od.dwg", "AttachedDrawing 100", "  Path = base.dwg")
+        Dim ex = Assert.Throws(Of ArgumentException)(Function() New FieldMappingToOBD(Args("((""ROADS"" ((""Width"" ""WIDTH"")) (""Width"")))").AsArray.ToList))
+        Assert.Equal("No Object Data Tables in Drawing", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub EditUtilTableDialogStartsFromTheGivenValuesAndReturnsThemKeyed()
+        Dim frm As New frmEditUtilTable
+        frm.qGL_Data = Args("(((""txtDescription"" ""Water main"") (""txtWidth"" 2.5) (""lblMultiVisible"" T)))").AsArray
+        Dim shown As String = Nothing
+        OnDialog(Of frmEditUtilTable)(Sub(f)
+                                          shown = f.txtDescription.Text & ";" & f.txtWidth.Value & ";" & f.lblMulti.Visible
+                                          f.txtRadii.Value = 4
+                                          f.cmdOK.PerformClick()
+                                      End Sub)
+        frm.ShowDialog()
+        Assert.Equal("Water main;2.5;True", shown)
+        Assert.Equal("((""frmEditUtilTable_var_Return"" ""OK"") (""txtDescription"" ""Water main"") (""txtWidth"" 2.5) (""txtRadii"" 4.0))", HostStart.Lisp.Print(frm.qGL_RetVal))
+    End Sub
+
+    <Fact>
+    Public Sub TestGraphFormRedrawsAtTheTypedExaggeration()
+        Dim frm As New z_TestFrm4_UC
+        Dim result As String = Nothing
+        OnDialog(Of z_TestFrm4_UC)(Sub(f)
+                                       f.Button1.PerformClick()
+                                       f.TextBox3.Text = "2.5"
+                                       f.Button2.PerformClick()
+                                       Dim c = f.Controls.OfType(Of frmUC_DrawRect).Single()
+                                       result = c.VerticalExaggeration.ToString(Globalization.CultureInfo.InvariantCulture)
+                                       f.Close()
+                                   End Sub)
+        frm.ShowDialog()
+        Assert.Equal("2.5", result)
+    End Sub
+
+    <Fact>
+    Public Sub PurgeStylesDeletesTheUnusedStylesOfEveryKindButStandard()
+        Const S = "Autodesk.Civil.DatabaseServices.Styles."
+        Dim db = Open("purge.dwg", S & "SurfaceStyle 100", "  Name = Contours", S & "SurfaceStyle 101", "  Name = Border", S & "SurfaceStyle 102", "  Name = standard",
+             "TinSurface 103", "  Name = EG", "  StyleId = #100",
+             S & "PointStyle 104", "  Name = Tree", S & "PointStyle 105", "  Name = Marker", S & "PointLabelStyle 106", "  Name = Elev", S & "PointLabelStyle 107", "  Name = Name Only",
+             "CogoPoint 108", "  PointNumber = 1", "  StyleId = #104", "  LabelStyleId = #106",
+             S & "AlignmentStyle 109", "  Name = Layout", S & "AlignmentStyle 10A", "  Name = Design",
+             S & "LabelStyle 10B", "  Name = Sta", "  Kind = AlignmentStationOffset", S & "LabelStyle 10C", "  Name = Sta Big", "  Kind = AlignmentStationOffset",
+             "Alignment 10D", "  Name = Main", "  StyleId = #109", "Label 10E", "  FeatureId = #10D", "  StyleId = #10B",
+             S & "ParcelStyle 10F", "  Name = Lot", S & "ParcelStyle 110", "  Name = Open Space",
+             "Site 111", "  Name = Lots", "Parcel 112", "  Name = Lot 1", "  SiteId = #111", "  StyleName = Lot",
+             S & "LabelStyle 115", "  Name = Area", "  Kind = ParcelArea", S & "LabelStyle 116", "  Name = Area Big", "  Kind = ParcelArea", "ParcelAreaLabel 117", "  FeatureId = #112", "  StyleId = #115",
+             S & "PipeStyle 113", "  Name = Standard", S & "PipeStyle 114", "  Name = Double Line")
+        Dim frm As New frmPurgeStyles
+        Dim log As String = Nothing
+        OnDialog(Of frmPurgeStyles)(Sub(f)
+                                        f.chkBox_SelectAll.Checked = True
+                                        f.btnOk.PerformClick()
+                                        log = f.txtProgress.Text
+                                        f.Close()
+                                    End Sub)
+        frm.ShowDialog()
+        Assert.Equal("Starting Purge|Surface Labels Styles are not purged in Civil 3d 2008|Deleted Surface Style Border|Deleted Point Style Marker|" &
+                     "Deleted Label Style Name Only|Deleted Alignment Style Design|Deleted Alignment Label Style Sta Big|Deleted Parcel Label Style Area Big|Deleted Parcel Style Open Space|" &
+                     "Deleted Pipe Style Double Line|Purge Finished ", log.Replace(vbCrLf, "|"))
+        Assert.Equal({"Contours", "standard", "Tree", "Elev", "Layout", "Sta", "Lot", "Standard", "Area"},
+                     db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.Styles.StyleBase).Where(Function(x) Not x.IsErased AndAlso Not TypeOf x Is Autodesk.Civil.DatabaseServices.Styles.StructureStyle).Select(Function(x) x.Name).ToArray())
+    End Sub
+End Class
