@@ -178,6 +178,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         private (Point2d a, Point2d b, double bulge) Seg(int i) => (Vertices[i], Vertices[(i + 1) % Vertices.Count], Bulges[i]);
         private static Point2d OnSeg(Point2d a, Point2d b, double bulge, double f)
         {
+            if (f == 0) return a;
+            if (f == 1) return b;
             if (Math.Abs(bulge) < 1e-12) return new Point2d(a.X + (b.X - a.X) * f, a.Y + (b.Y - a.Y) * f);
             double chord = a.GetDistanceTo(b), theta = 4 * Math.Atan(bulge), r = chord / (2 * Math.Sin(theta / 2));
             double mx = (a.X + b.X) / 2, my = (a.Y + b.Y) / 2, ux = (b.X - a.X) / chord, uy = (b.Y - a.Y) / chord;
