@@ -252,4 +252,33 @@ AppliedAssembly
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub QuantityReportAddsTheDrawingsShortcutProjectToTheReport()
+        host = Start("SettingsCommandData
+  Values = AssociateShortcutProjectId=Highway 7_0c0a3e0e-5d4f-4a7e-9b1b-2f6d2c9e8a11
+")
+        Dim report = IO.Path.Combine(IO.Path.GetTempPath(), "QuantityReportTemp.xml")
+        IO.File.WriteAllText(report, "<AeccEarthworkXML><Volume>12</Volume><CustomInfo><UserName>old</UserName></CustomInfo></AeccEarthworkXML>")
+        ' the report opens in the browser stand-in (stubs/browser), which logs what it shows
+        Dim stubs = IO.Path.GetDirectoryName(GetType(AlignmentTests).Assembly.Location)
+        Do Until IO.Directory.Exists(IO.Path.Combine(stubs, "stubs", "browser")) : stubs = IO.Path.GetDirectoryName(stubs) : Loop
+        Dim log = IO.Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(stubs, "stubs", "browser") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("STANDIN_BROWSER_LOG", log)
+        QuantityReport.RunCommand()
+        Dim x = XDocument.Load(report)
+        Dim info = x.Root.Elements("CustomInfo").Single()
+        Assert.Equal("Highway 7_0c0a3e0e-5d4f-4a7e-9b1b-2f6d2c9e8a11", info.Element("DataShortcutProjectId").Value)
+        ' the project id less its last 37 characters (a separator and the id)
+        Assert.Equal("Highway 7", info.Element("DataShortcutName").Value)
+        Assert.Equal(Environment.UserName, info.Element("UserName").Value)
+        Assert.Equal("12", x.Root.Element("Volume").Value)
+        For i = 1 To 50
+            If IO.File.ReadAllText(log).Length > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal(report, IO.File.ReadAllText(log).Trim())
+        host.Stop()
+    End Sub
+
 End Class
