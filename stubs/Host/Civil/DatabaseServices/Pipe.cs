@@ -84,6 +84,7 @@ namespace Autodesk.Civil.DatabaseServices
         // ---- the COM face (AeccPipe) ----
         string IAeccPipe.Handle => Handle.ToString();
         long AeccPipe.ObjectID => ObjectId.OldId;
+        object AeccPipe.InnerDiameterOrWidth => InnerDiameterOrWidth;
         AeccAlignment AeccPipe.Alignment { get => RefAlignmentId.Target as AeccAlignment; set { UpgradeOpen(); RefAlignmentId = DBObject.FromAcadObject(value); } }
         AeccSurface AeccPipe.Surface { get => RefSurfaceId.Target as AeccSurface; set { UpgradeOpen(); RefSurfaceId = DBObject.FromAcadObject(value); } }
         AeccGeoEntityPosition AeccPipe.StartPoint => new StandIn.ComPipeEnd(this, true);
