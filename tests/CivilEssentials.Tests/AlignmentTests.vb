@@ -105,7 +105,88 @@ AppliedAssembly
   Links = TOP:0,1; TOP:1,2
 "
 
+    ''' <summary>Label styles (station offset with a profile reference, general line and curve), labels, a label group, a surface, a section view.</summary>
+    Friend Const LabelDrawing As String =
+"LabelStyle 200
+  Name = Station Offset
+  Kind = AlignmentStationOffset
+LabelStyleTextComponent 201
+  Name = Station
+  Contents = STA <[Station Value(Uft|P2)]> OFF <[Offset Value(Uft|P2)]>
+LabelStyleReferenceTextComponent 202
+  Name = FG
+  Contents = FG
+  ReferenceTextObjectType = Profile
+LabelStyle 203
+  Name = Line Std
+  Kind = GeneralLine
+LabelStyleTextComponent 204
+  Name = Bearing
+  Contents = General Segment Start
+LabelStyle 205
+  Name = Curve Std
+  Kind = GeneralCurve
+Label 210
+  StyleId = #200
+  FeatureId = #110
+  AnchorLocation = 40,2,0
+  LabelLocation = 40,10,0
+  ReferenceTargets = 202=#130
+Polyline 220
+  Layer = Roads
+  Vertices = 0,100; 50,100; 100,150
+  Bulges = 0; 0.41421356; 0
+GeneralSegmentLabel 221
+  StyleId = #203
+  FeatureId = #220
+  Ratio = 0.5
+  AnchorLocation = 25,100,0
+  LabelLocation = 25,105,0
+GeneralSegmentLabel 222
+  StyleId = #205
+  FeatureId = #220
+  Ratio = 1.5
+  AnchorLocation = 85.36,114.64,0
+  LabelLocation = 85,120,0
+AlignmentVerticalGeometryPointLabelGroup 230
+  FeatureId = #110
+  LabelType = AlignmentVerticalGeometryPointLabelGroup
+  StyleId = #200
+  VerticalAlignment = #130
+LabelGroupSubEntity
+  AnchorLocation = 0,0,0
+  ReferenceTargets = 202=#130
+LabelGroupSubEntity
+  AnchorLocation = 80,0,0
+  ReferenceTargets = 202=#130
+TinSurface 240
+  Name = EG
+  Vertices = 0,-50,95; 200,-50,96; 0,200,97; 200,200,98
+SurfaceElevationLabel 241
+  FeatureId = #240
+  Location = 50,50,0
+  LabelLocation = 50,50,0
+StructureLabel 250
+  LabelLocation = 10,10,0
+SectionView 260
+  ElevationMin = 90
+  ElevationMax = 110
+  OffsetLeft = 20
+  OffsetRight = 20
+  IsElevationRangeAutomatic = True
+  IsOffsetRangeAutomatic = True
+Site 270
+  Name = Site 1
+Polyline 280
+  Vertices = 0,-100; 60,-100
+  Bulges = 0; 0
+"
+
     Private host As HostStart.Host
+
+    Private Function Lisp(text As String) As String
+        Return HostStart.Lisp.Print(host.CallLisp(text))
+    End Function
 
     ''' <summary>Starts the host on the drawing (with extra objects appended).</summary>
     Friend Shared Function Start(Optional extra As String = "") As HostStart.Host
@@ -278,6 +359,80 @@ AppliedAssembly
             Threading.Thread.Sleep(100)
         Next
         Assert.Equal(report, IO.File.ReadAllText(log).Trim())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub AlignmentFromPolylineFollowsItsLineAndArc()
+        host = Start(LabelDrawing)
+        Dim id = host.CallLisp("(NET_CreateAlignmentFromPolyline #220 ""Road P"" """" ""Standard"" ""Standard"" ""Roads"")")
+        Dim al = CType(CType(id, ObjectId).GetObject(OpenMode.ForRead), Alignment)
+        ' 50 m line, then a quarter circle of radius 50
+        Assert.Equal(50 + Math.PI * 25, al.EndingStation, 6)
+        Dim x, y As Double
+        al.PointLocation(50 + Math.PI * 12.5, 0, x, y)
+        Assert.Equal(50 + 50 * Math.Sin(Math.PI / 4), x, 6)
+        Assert.Equal(150 - 50 * Math.Cos(Math.PI / 4), y, 6)
+        ' an unknown style makes no alignment
+        Assert.Equal("nil", Lisp("(NET_CreateAlignmentFromPolyline #220 ""Road Q"" """" ""Nope"" ""Standard"" ""Roads"")"))
+        Assert.Equal(3, Db.AllObjects.OfType(Of Alignment).Count(Function(a) Not a.IsErased))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LabelTextIsReadOverriddenAndItsProfileElevationFound()
+        host = Start(LabelDrawing)
+        Assert.Equal("((""Station"" ""STA <[Station Value(Uft|P2)]> OFF <[Offset Value(Uft|P2)]>"" ""STA 0+40.00 OFF -2.00"" nil nil) (""FG"" ""FG"" ""FG"" nil nil))", Lisp("(NET_Get_Label_Info #210)"))
+        Assert.Equal("""Success""", Lisp("(NET_Set_Label_Info #210 ""Station"" ""Begin here"")"))
+        Assert.Equal("""Component Not Found""", Lisp("(NET_Set_Label_Info #210 ""Nope"" ""x"")"))
+        Assert.Contains("(""Station"" ""STA <[Station Value(Uft|P2)]> OFF <[Offset Value(Uft|P2)]>"" ""Begin here"" T ""Begin here"")", Lisp("(NET_Get_Label_Info #210)"))
+        ' dragged 5 m on: the FG profile under the label at station 45
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorDragLabel #210 (0.0 0.0 0.0) (5.0 -3.0 0.0))"))
+        Assert.Equal("(""Main FG"" 102.25)", Lisp("(NET_GetLabelProfElev #210)"))
+        Assert.Equal("110", Lisp("(NET_Get_Label_Object #210)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LabelsAreRotatedAndLocated()
+        host = Start(LabelDrawing)
+        Lisp("(NET_SeldadorRotateLabel #210 0.5)")
+        Assert.Equal("""done""", Lisp("(NET_rotateDotNet #240 #241 0.25)"))
+        Assert.Equal("""done""", Lisp("(NET_rotateDotNetStructure #250 1.0)"))
+        Assert.Equal({0.5, 0.25, 1.0}, {"210", "241", "250"}.Select(Function(h) CType(Db.GetObjectId(False, New Handle(Convert.ToInt64(h, 16)), 0).GetObject(OpenMode.ForRead), Label).RotationAngle))
+        ' a general segment label gives where its segment starts, and whether it is a line or a curve
+        Assert.Equal("((25.0 100.0 0.0) ""StartPoint"" (0.0 100.0 0.0))", Lisp("(NET_SeldadorLabelLocation #221)"))
+        Assert.Equal("""Line""", Lisp("(ce_GetLineOrCurveLabelProperties #221)"))
+        Assert.Equal("""Curve""", Lisp("(ce_GetLineOrCurveLabelProperties #222)"))
+        Assert.StartsWith("""Error: ", Lisp("(ce_GetLineOrCurveLabelProperties #210)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub AlignmentLabelGroupBecomesPointsWithStationsAndProfileElevations()
+        host = Start(LabelDrawing)
+        Dim ids = CType(host.CallLisp("(NET_AlignmentLabelToPoint #230)"), ResultBuffer).AsArray().Select(Function(v) CType(CType(v.Value, ObjectId).GetObject(OpenMode.ForRead), CogoPoint)).ToList()
+        Assert.Equal({"0+00.00 Start", "0+80.00 PVI"}, ids.Select(Function(p) p.RawDescription))
+        ' at the first station the profile's end is no inner station, so the elevation is 0; at the PVI it is on the curve
+        Assert.Equal(0, ids(0).Location.Z)
+        Assert.Equal(104 + (-3 / 98 - 0.05) * 40 / 8, ids(1).Location.Z, 6)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LabelCommandSettingsTakeKnownStylesOnly()
+        host = Start(LabelDrawing)
+        Assert.Equal("nil", Lisp("(ce_UpdateAddSegmentCurveLabelCommandSettings ""Curve Std"")"))
+        Assert.Equal("""Curve label style not found!""", Lisp("(ce_UpdateAddSegmentCurveLabelCommandSettings ""Line Std"")"))
+        Assert.Equal("nil", Lisp("(ce_UpdateAddSegmentLineLabelsCommandSettings ""Line Std"")"))
+        Assert.Equal("nil", Lisp("(ce_UpdateAddStationOffsetLabelCommandSettings ""Station Offset"")"))
+        Dim settings = Db.AllObjects.OfType(Of Autodesk.Civil.Settings.SettingsCmdAddSegmentLabel).Single()
+        Assert.Equal("Curve Std", settings.CurveLabelStyle)
+        Assert.Equal("Line Std", Db.AllObjects.OfType(Of Autodesk.Civil.Settings.SettingsCmdAddSegmentLabels).Single().LineLabelStyle)
+        Assert.Equal("Station Offset", Db.AllObjects.OfType(Of Autodesk.Civil.Settings.SettingsCmdAddAlignmentOffLbl).Single().StationOffsetLabelStyle)
+        Assert.Equal("nil", Lisp("(ce_UpdateTagSettingsLineAndCurveStartingNumbers 10 20)"))
+        Assert.Equal("""Both line and curve numbers need to be provided.""", Lisp("(ce_UpdateTagSettingsLineAndCurveStartingNumbers 10)"))
+        Assert.Equal("(10.0 20.0)", Lisp("(ce_GetTagSettingsLineAndCurveStartingNumbers)"))
         host.Stop()
     End Sub
 
