@@ -103,6 +103,14 @@ AppliedAssembly
   Station = 100
   Points = ETW:-3.5,103.43; CL:0,103.5; ETW:3.5,103.43
   Links = TOP:0,1; TOP:1,2
+SuperelevationCriticalStation 160
+  OwnerId = #110
+  Station = 100
+  StationType = BeginFullSuper
+  TransitionDescription = Full super
+  Slopes = LeftOutLane=0.04; LeftInLane=0.04; RightInLane=-0.04; RightOutLane=-0.04
+  SmoothingLengths = LeftOutLane=10
+  GradeBreaks = LeftOutShoulder
 "
 
     ''' <summary>Label styles (station offset with a profile reference, general line and curve), labels, a label group, a surface, a section view.</summary>
@@ -433,6 +441,43 @@ Polyline 280
         Assert.Equal("nil", Lisp("(ce_UpdateTagSettingsLineAndCurveStartingNumbers 10 20)"))
         Assert.Equal("""Both line and curve numbers need to be provided.""", Lisp("(ce_UpdateTagSettingsLineAndCurveStartingNumbers 10)"))
         Assert.Equal("(10.0 20.0)", Lisp("(ce_GetTagSettingsLineAndCurveStartingNumbers)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorridorLinksSuperelevationAndTableFromTheCorridorData()
+        host = Start(CorridorDrawing)
+        Assert.StartsWith("(""DatumList"" (((0.0 -3.5 99.93) (0.0 0.0 100.0)) ((0.0 0.0 100.0) (0.0 3.5 99.93)) ((50.0 -3.5 102.43)", Lisp("(NET_SeldadorGetCorridorStationOffsetElevationPoints #150 ""TOP"")"))
+        ' the slopes, smoothing lengths and grade breaks of the eight segments; a segment the station does not set gives -99999
+        Assert.Equal("(""SuperelevStaList"" ((""BeginFullSuper"" 100.0 ""Full super"" 0.04 0.04 -0.04 -0.04 -99999.0 -99999.0 -99999.0 -99999.0 " &
+                     "10.0 -99999.0 -99999.0 -99999.0 -99999.0 -99999.0 -99999.0 -99999.0 ""False"" ""False"" ""False"" ""False"" ""True"" ""False"" ""False"" ""False"")))",
+                     Lisp("(NET_SeldadorGetSuperelevationInfo #110)"))
+        Assert.Equal("nil", Lisp("(NET_SeldadorGetSuperelevationInfo #150)"))
+        Dim xlsx = IO.Path.Combine(IO.Path.GetTempPath(), "road-" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorTableFromCorridor #150 ""ETW"" """" """" """" """" """" ""TOP"" """ & xlsx & """)"))
+        Assert.True(IO.File.Exists(xlsx))
+        ' the sheet left open for the user: a station per two rows, left edge offset over elevation, left cross fall
+        Dim sheet = GetType(ceExcel).GetField("ExcelWorkSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(CorridorExportToExcel.oExcel)
+        Assert.Equal({"0+000.00", "0+050.00", "0+100.00"}, {14, 16, 18}.Select(Function(r) CStr(sheet.Cells(r, 1).Value)))
+        Assert.Equal("-3.50", CStr(sheet.Cells(16, 7).Value))
+        Assert.Equal("102.43", CStr(sheet.Cells(17, 7).Value))
+        Assert.Equal("-2.00%", CStr(sheet.Cells(16, 6).Value))
+        Assert.Equal("""Error Converting passed values.""", Lisp("(NET_SeldadorTableFromCorridor #150 ""ETW"")"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SectionViewRangesAreSetFromLisp()
+        host = Start(LabelDrawing)
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorChangeViewportOffsets #260 ""12.5"" ""17.5"")"))
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorChangeViewportElevations #260 ""95"" ""105.5"")"))
+        Dim sv = Db.AllObjects.OfType(Of SectionView).Single()
+        Assert.Equal({12.5, 17.5, 95, 105.5}, {sv.OffsetLeft, sv.OffsetRight, sv.ElevationMin, sv.ElevationMax})
+        Assert.False(sv.IsOffsetRangeAutomatic Or sv.IsElevationRangeAutomatic)
+        ' two values instead of three leave the view as it is; a label is no section view
+        Assert.Null(host.CallLisp("(NET_SeldadorChangeViewportOffsets #260 ""1"")"))
+        Assert.Equal("nil", Lisp("(NET_SeldadorChangeViewportElevations #210 ""90"" ""100"")"))
+        Assert.Equal(95, sv.ElevationMin)
         host.Stop()
     End Sub
 
