@@ -481,4 +481,41 @@ Polyline 280
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub PointsOfAGroupArePlottedInTheChosenProfileView()
+        host = Start("CogoPoint 300
+  PointNumber = 1
+  Location = 20,3,101
+  RawDescription = TREE
+CogoPoint 301
+  PointNumber = 2
+  Location = 70,-4,103
+  RawDescription = POST
+PointGroup 302
+  Name = Along Main
+  IncludeNumbers = 1-2
+")
+        ' the dialogs' answers, as the start program reads them: a missing block scale is refused first
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@select CePointGroupListBox1 0", "@click cmdOK", "@close ok",
+            "@set txtBlockScale 1", "@set txtTextHeight 2", "@click cmdOK", "@click cmdOK", "")))
+        host.RunCommand("CE_pts2profile")
+        ' station 20 at elevation 101 in the view whose corner (0,-200) shows station 0 at 95, ten times exaggerated
+        Dim marks = Db.AllObjects.OfType(Of DBPoint).Where(Function(p) Not p.IsErased).Select(Function(p) p.Position).ToList()
+        Assert.Equal({New Autodesk.AutoCAD.Geometry.Point3d(20, -140, 101), New Autodesk.AutoCAD.Geometry.Point3d(70, -120, 103)}, marks)
+        Dim texts = Db.AllObjects.OfType(Of DBText).Where(Function(t) Not t.IsErased).Select(Function(t) t.TextString.Trim()).ToList()
+        Assert.Equal({"0+20.00 3.00  LT 101.00 TREE", "0+70.00 4.00  RT 103.00 POST"}, texts)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub MultipleProfilesDialogListsTheDrawingsAlignmentsAndStyles()
+        host = Start("TinSurface 240
+  Name = EG
+")
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@check chkSelectAll on", "@set txtDistanceBetween 25", "@click cmdOk", "")))
+        Assert.Equal("((""returncode"" ""OK"") (""spacing"" ""25"") (""surface"" ""EG"") (""layout"" 0.0) (""alignments"" (""Branch"" ""Main"")) (""profilestyle"" ""Design"") (""profileviewstyle"" ""Standard""))",
+                     Lisp("(CE_CreateMultipleProfiles)"))
+        host.Stop()
+    End Sub
+
 End Class
