@@ -518,4 +518,60 @@ PointGroup 302
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub LandXmlGeometryRoundTripsWithItsElementTypes()
+        Dim geom As New LandXMLClass.CoordGeom With {.name = "Main",
+            .Items = {New LandXMLClass.Line With {.Start = New LandXMLClass.PointType, .End = New LandXMLClass.PointType}, New LandXMLClass.Spiral},
+            .Feature = {New LandXMLClass.Feature}}
+        Dim ser As New Xml.Serialization.XmlSerializer(GetType(LandXMLClass.CoordGeom))
+        Dim w As New IO.StringWriter
+        ser.Serialize(w, geom)
+        Dim x = XDocument.Parse(w.ToString())
+        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.2"
+        Assert.Equal({"Line", "Spiral", "Feature"}, x.Root.Elements().Select(Function(e) e.Name.LocalName))
+        Assert.Equal({"Start", "End"}, x.Root.Element(ns + "Line").Elements().Select(Function(e) e.Name.LocalName))
+        Dim back = CType(ser.Deserialize(New IO.StringReader(w.ToString())), LandXMLClass.CoordGeom)
+        Assert.IsType(Of LandXMLClass.Line)(back.Items(0))
+        Assert.IsType(Of LandXMLClass.Spiral)(back.Items(1))
+        Assert.Single(back.Feature)
+    End Sub
+
+    <Fact>
+    Public Sub ProfileStationsAreClassifiedAlongTangentsAndCurves()
+        host = Start()
+        Dim fg = Named(Of Profile)("Main FG")
+        ' the 40 m crest at 80: its high point where the 5 % grade has turned level
+        Dim crest = 60 + 0.05 * 40 / (0.05 + 3 / 98)
+        Assert.Equal({"0 Start", "60 TanCurve", "80 PVI", Math.Round(crest, 3).ToString("0.###") & " HighPoint", "100 CurveTan", "178 End"},
+                     fg.GetProfileStations().Select(Function(t) Math.Round(t.Item1, 3).ToString("0.###") & " " & t.Item2))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub StationChecksFailBeyondTheAlignmentsEndsButSnapRoundingAtThem()
+        host = Start()
+        Dim main = Named(Of Alignment)("Main")
+        Dim sta, off, x, y As Double
+        Assert.False(main.StationOffsetWithCheck(-5, 2, sta, off))
+        Assert.True(main.StationOffsetWithCheck(150 + 3, 50, sta, off))
+        Assert.Equal(main.EndingStation, sta, 9)
+        Assert.Equal(3, off, 9)
+        ' a station a hair past the end is taken as the end; one a metre past fails
+        Assert.True(main.PointLocationWithCheck(main.EndingStation + 0.0000005, 0, x, y))
+        Assert.Equal(150, x, 6)
+        Assert.False(main.PointLocationWithCheck(main.EndingStation + 1, 0, x, y))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LinkSlopeFallsAwayFromTheAxisOnEitherSide()
+        Dim left As New CorridorLinkData
+        left.LinkPointsSOE.AddRange({New Autodesk.AutoCAD.Geometry.Point3d(10, -2, 10), New Autodesk.AutoCAD.Geometry.Point3d(10, -5, 9.7)})
+        Assert.Equal(-0.1, left.LinkSlope, 9)
+        Dim right As New CorridorLinkData
+        right.LinkPointsSOE.AddRange({New Autodesk.AutoCAD.Geometry.Point3d(10, 5, 9.7), New Autodesk.AutoCAD.Geometry.Point3d(10, 2, 10)})
+        Assert.Equal(-0.1, right.LinkSlope, 9)
+        Assert.Equal(0, New CorridorLinkData().LinkSlope)
+    End Sub
+
 End Class
