@@ -574,4 +574,18 @@ PointGroup 302
         Assert.Equal(0, New CorridorLinkData().LinkSlope)
     End Sub
 
+    <Fact>
+    Public Sub AlignmentSettingsDialogRefusesAnEmptyNameAndTheCurveFromArcTakesItsSite()
+        host = Start(LabelDrawing)
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@set txtAlnName ", "@click cmdOK", "@close ok", "@set txtAlnName Road B", "@click cmdOK", "")))
+        Assert.Equal("(""Road B"" ""0"" ""Standard"" ""Standard"")", Lisp("(CE_Create_Alignment_From_Pline)"))
+        ' the test alignment "test" from the polyline 280 (old id 640), in the first site; the polyline is used up
+        host.CallLisp("(CE_CreateProfileFromArc 640)")
+        Dim t = Named(Of Alignment)("test")
+        Assert.Equal(Named(Of Site)("Site 1").ObjectId, t.SiteId)
+        Assert.Equal(60, t.EndingStation, 9)
+        Assert.Null(host.CallLisp("(CE_CreateProfileFromArc 640)"))
+        host.Stop()
+    End Sub
+
 End Class
