@@ -54,7 +54,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     'CE_SetIni
     <LispFunction("CE_SetIni")>
-    Public Shared Function DOS_SetIni(ByVal args As ResultBuffer) As ResultBuffer
+    Public Shared Function DOS_SetIni(ByVal args As ResultBuffer) As Object
 
 
         ' Exactly four arguments are required: section, key, value, file.

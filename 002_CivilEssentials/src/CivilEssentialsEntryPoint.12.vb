@@ -32,7 +32,7 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' the script, and Nothing becomes nil.
     ''' </summary>
     <LispFunction("CE_MkDir")>
-    Public Shared Function DOS_MkDir(args As ResultBuffer) As ResultBuffer
+    Public Shared Function DOS_MkDir(args As ResultBuffer) As Object
         If args.AsArray.Length > 1 Then
             Util.Print_To_Command_Line($"; error: too many arguments")
             Return Nothing
@@ -50,7 +50,7 @@ Partial Public Class CivilEssentialsEntryPoint
         If result Is Nothing Then
             Return Nothing
         Else
-            Return DirectCast(result, ResultBuffer)
+            Return result
         End If
     End Function
 
@@ -105,7 +105,7 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' This takes exactly two arguments, source then destination, in that order.
     ''' </summary>
     <LispFunction("CE_Copy")>
-    Public Shared Function DOS_Copy(args As ResultBuffer) As ResultBuffer
+    Public Shared Function DOS_Copy(args As ResultBuffer) As Object
 
         If args.AsArray.Length > 2 Then
             Util.Print_To_Command_Line($"; error: too many arguments")
@@ -125,7 +125,7 @@ Partial Public Class CivilEssentialsEntryPoint
         If result Is Nothing Then
             Return Nothing
         Else
-            Return DirectCast(result, ResultBuffer)
+            Return result
         End If
 
     End Function
@@ -134,7 +134,7 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' This takes exactly one argument, the path to delete.
     ''' </summary>
     <LispFunction("CE_Delete")>
-    Public Shared Function DOS_Delete(args As ResultBuffer) As ResultBuffer
+    Public Shared Function DOS_Delete(args As ResultBuffer) As Object
         If args.AsArray.Length > 1 Then
             Util.Print_To_Command_Line($"; error: too many arguments")
             Return Nothing
@@ -150,7 +150,7 @@ Partial Public Class CivilEssentialsEntryPoint
         If result Is Nothing Then
             Return Nothing
         Else
-            Return DirectCast(result, ResultBuffer)
+            Return result
         End If
     End Function
 
