@@ -84,10 +84,16 @@ namespace StandIn
             finally { Prompting = false; }
         }
 
+        /// <summary>True when the last text written ended a line (or nothing was written).</summary>
+        public static bool AtLineStart { get; private set; } = true;
+
         public static void Write(string text)
         {
-            Output.Write(text.Replace("\r", ""));
+            text = text.Replace("\r", "");
+            if (text.Length == 0) return;
+            Output.Write(text);
             Output.Flush();
+            AtLineStart = text.EndsWith("\n");
         }
     }
 }
