@@ -2,6 +2,7 @@
 // user would (see README.md, "Dialogs in a script").
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
@@ -13,7 +14,16 @@ namespace HostStart
     {
         private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
 
-        private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true);
+        private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true) ?? FindByType(parent, name);
+
+        /// <summary>"Type#n": the n-th control (from 0, in tree order) of a type, for unnamed controls such as a file dialog's.</summary>
+        private static Control FindByType(Control parent, string name)
+        {
+            var p = name.Split('#');
+            if (p.Length != 2 || !int.TryParse(p[1], out var n)) return null;
+            return All(parent).Where(c => c.GetType().Name.Equals(p[0], StringComparison.OrdinalIgnoreCase)).Skip(n).FirstOrDefault();
+        }
+        private static IEnumerable<Control> All(Control parent) => parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
 
         /// <summary>A control by name, or (for unnamed buttons such as a message box's) by its text.</summary>
         private static Control FindBy(Control parent, string name, bool byText)
