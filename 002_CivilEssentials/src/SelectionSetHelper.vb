@@ -361,12 +361,12 @@ Public Class SelectionSetHelper
                 If ElevationVal.Contains("=") Then
 
                     typeVals.Add(New TypedValue(DxfCode.Operator, "<="))
-                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.ToDouble))
+                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.Trim("<"c, ">"c, "="c).ToDouble))
 
                 Else
 
                     typeVals.Add(New TypedValue(DxfCode.Operator, "<"))
-                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.ToDouble))
+                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.Trim("<"c, ">"c, "="c).ToDouble))
 
                 End If
 
@@ -375,12 +375,12 @@ Public Class SelectionSetHelper
                 If ElevationVal.Contains("=") Then
 
                     typeVals.Add(New TypedValue(DxfCode.Operator, ">="))
-                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.ToDouble))
+                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.Trim("<"c, ">"c, "="c).ToDouble))
 
                 Else
 
                     typeVals.Add(New TypedValue(DxfCode.Operator, ">"))
-                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.ToDouble))
+                    typeVals.Add(New TypedValue(DxfCode.Elevation, ElevationVal.Trim("<"c, ">"c, "="c).ToDouble))
 
                 End If
 

@@ -232,4 +232,40 @@ Public Class DrawingDataTests
         Assert.Equal({"Contours", "standard", "Tree", "Elev", "Layout", "Sta", "Lot", "Standard", "Area"},
                      db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.Styles.StyleBase).Where(Function(x) Not x.IsErased AndAlso Not TypeOf x Is Autodesk.Civil.DatabaseServices.Styles.StructureStyle).Select(Function(x) x.Name).ToArray())
     End Sub
+
+    Private Function SelectionDrawing() As Autodesk.AutoCAD.EditorInput.Editor
+        Open("sel.dwg", "LayerTableRecord 100", "  Name = Roads", "Polyline 101", "  Layer = Roads", "  Elevation = 12",
+             "Polyline 102", "  Layer = Roads", "  Elevation = 30", "Line 103", "  Layer = Walks", "Circle 104", "  Layer = Roads")
+        SelectionSetHelper.CleanHelper()
+        Return AcApp.DocumentManager.MdiActiveDocument.Editor
+    End Function
+
+    ''' <summary>Runs the selection set dialog: the layer of a picked object, the elevation typed, Analyze, OK.</summary>
+    Private Function SelectByLayerAndElevation(elevation As String) As String
+        Dim ed = SelectionDrawing()
+        StandIn.CommandLine.SetInput(New StringReader("101" & vbLf))
+        Dim result As String = Nothing
+        OnDialog(Of frmSelectionSet)(Sub(f)
+                                         f.CheckBoxPickLayer.Checked = True
+                                         f.ButtonPickObjects.PerformClick()
+                                         f.CheckBoxPickElevation.Checked = True
+                                         f.TextBoxSearchElevations.Text = elevation
+                                         f.ButtonAnalyze.PerformClick()
+                                         result = f.TextBoxSearchLayers.Text & ": " & f.LabelResults.Text
+                                         f.cmdOK.PerformClick()
+                                     End Sub)
+        Assert.Equal(DialogResult.OK, New frmSelectionSet("help").ShowDialog())
+        Dim implied = ed.SelectImplied()
+        Return result & " " & If(implied.Value Is Nothing, "", String.Join(",", implied.Value.GetObjectIds().Select(Function(i) i.Handle.ToString())))
+    End Function
+
+    <Fact>
+    Public Sub SelectionSetSelectsTheObjectsOfThePickedLayerInTheElevationRange()
+        Assert.Equal("Roads: 1 objects selected! 101", SelectByLayerAndElevation("10-20"))
+    End Sub
+
+    <Fact>
+    Public Sub SelectionSetElevationBelowAValueComparesWithThatValue()
+        Assert.Equal("Roads: 1 objects selected! 101", SelectByLayerAndElevation("<20"))
+    End Sub
 End Class
