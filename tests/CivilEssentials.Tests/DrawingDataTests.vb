@@ -268,4 +268,70 @@ Public Class DrawingDataTests
     Public Sub SelectionSetElevationBelowAValueComparesWithThatValue()
         Assert.Equal("Roads: 1 objects selected! 101", SelectByLayerAndElevation("<20"))
     End Sub
+
+    Private Shared host As HostStart.Host
+
+    ''' <summary>A LISP call through the start program's host (the plug-in loaded once), on the active drawing.</summary>
+    Private Shared Function Lisp(text As String) As String
+        If host Is Nothing Then
+            host = New HostStart.Host()
+            host.Load(GetType(FieldMappingToOBD).Assembly)
+        End If
+        Return HostStart.Lisp.Print(host.CallLisp(text))
+    End Function
+
+    <Fact>
+    Public Sub ExtendedDataTagsTheEntityUnderItsApplication()
+        Dim db = Open("xd.dwg", "RegAppTableRecord 100", "  Name = TAGS", "Line 101", "  End = 10,0,0", "Circle 102", "  Radius = 2")
+        Assert.Equal("nil", Lisp("(CE_ExtendedData #101 ""TAGS"" ""valve"")"))
+        Assert.Equal("nil", Lisp("(CE_ExtendedData2 #102 ""TAGS"" ""hydrant"")"))
+        Assert.Equal("nil", Lisp("(CE_ExtendedData #102 ""TAGS"")"))
+        Dim xd = Function(h As Integer) HostStart.Lisp.Print(db.GetObjectId(False, New Handle(h), 0).GetObject(OpenMode.ForRead).GetXDataForApplication("TAGS"))
+        Assert.Equal("(""TAGS"" ""valve"")", xd(&H101))
+        Assert.Equal("(""TAGS"" ""hydrant"")", xd(&H102))
+    End Sub
+
+    ''' <summary>A workbook of pipes (name, network, size, material) on a sheet "Pipes".</summary>
+    Private Function PipesWorkbook() As String
+        Dim file = Path.Combine(folder, "pipes.xlsx")
+        Dim wb = New Microsoft.Office.Interop.Excel.ApplicationClass().Workbooks.Add()
+        Dim ws = wb.ActiveSheet
+        ws.Name = "Pipes"
+        Dim rows = {"Name,Network,Size,Material", "P-1,Storm,300,PVC", "P-2,Storm,450,Concrete", "P-3,Sanitary,200,PVC"}
+        For r = 0 To rows.Length - 1
+            Dim cells = rows(r).Split(","c)
+            For c = 0 To cells.Length - 1
+                ws.Cells(r + 1, c + 1).Value = cells(c)
+            Next
+        Next
+        wb.SaveAs(file)
+        Return file.Replace("\", "/")
+    End Function
+
+    <Fact>
+    Public Sub ExcelBridgeWritesIntoTheFoundRowAndSavesTheWorkbook()
+        Dim file = PipesWorkbook()
+        Open("xl.dwg")
+        Assert.Equal("T", Lisp("(ce_ExcelOpen2 """ & file & """ ""Pipes"")"))
+        Assert.Equal("3", Lisp("(ce_ExcelWrite ""A"" ""P-2"" ""E"" (""checked"" 12.5))"))
+        Assert.Equal("T", Lisp("(ce_ExcelSaveClose)"))
+        Assert.Equal("T", Lisp("(ce_ExcelOpen """ & file & """)"))
+        Assert.Equal("((""E3"" ""checked"") (""F"" 3 ""12.5""))", Lisp("(ce_ExcelReadMulti ((""E3"") (""F"" 3)))"))
+        Assert.Equal("T", Lisp("(ce_ExcelClose)"))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelFindMultiMatchesWholeCellsOrPartsWithTheWildCard()
+        Dim file = PipesWorkbook()
+        Open("xl.dwg")
+        Lisp("(ce_ExcelOpen """ & file & """)")
+        Assert.Equal("3", Lisp("(ce_ExcelFindMulti 1 ((""B"" ""storm "") (""D"" ""Concrete"")))"))
+        Assert.Equal("0", Lisp("(ce_ExcelFindMulti 1 ((""D"" ""conc"")))"))
+        Assert.Equal("3", Lisp("(ce_ExcelFindMultiWildCard 1 ((""D"" ""conc"")))"))
+        Assert.Equal("0", Lisp("(ce_ExcelWriteAndAdd ""A"" ""P-9"" ""A"" (""P-9"" ""Storm""))"))
+        Assert.Equal("5", Lisp("(ce_ExcelFind ""A"" ""P-9"" ""B"" ""Storm"")"))
+        Lisp("(ce_ExcelClose)")
+        Assert.Equal("nil", Lisp("(ce_ExcelRead ""A1"")"))
+        Assert.Equal("0", Lisp("(ce_ExcelWrite ""A"" ""P-1"" ""E"" (""x""))"))
+    End Sub
 End Class
