@@ -84,7 +84,10 @@ namespace HostStart
                     case "cell":
                         var g = (DataGridView)c; var p = arg.Split(new[] { ' ' }, 3);
                         var cell = g.Rows[int.Parse(p[0], CultureInfo.InvariantCulture)].Cells[p[1]];
-                        g.CurrentCell = cell; g.BeginEdit(false); cell.Value = p.Length > 2 ? p[2] : ""; g.EndEdit();
+                        g.CurrentCell = cell; g.BeginEdit(false);
+                        // typed into the editing box when the cell has one (committing the edit keeps that text), else set
+                        if (g.EditingControl != null) g.EditingControl.Text = p.Length > 2 ? p[2] : ""; else cell.Value = p.Length > 2 ? p[2] : "";
+                        g.EndEdit();
                         break;
                     default: CommandLine.Write("; unknown dialog action " + verb + "\n"); break;
                 }

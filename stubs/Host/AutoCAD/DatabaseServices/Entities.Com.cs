@@ -14,7 +14,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         void AcadObject.Delete() => Erase();
         /// <summary>The run-time class name, e.g. "AcDbPoint".</summary>
         object AcadObject.ObjectName { get => Runtime.RXClass.GetClass(GetType()).Name; set => throw new NotSupportedException("ObjectName is read-only"); }
-        void AcadObject.SetXData(short[] codes, object[] values) => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, values[i])).ToArray());
+        void AcadObject.SetXData(short[] codes, object[] values) => ComSetXData(codes, values);
         /// <summary>The COM object with a handle written in hex, or Nothing.</summary>
         internal static object ByHandleText(Database db, string hex) =>
             long.TryParse(hex, System.Globalization.NumberStyles.HexNumber, null, out var h) ? db.TryGetObjectId(h).Target : null;

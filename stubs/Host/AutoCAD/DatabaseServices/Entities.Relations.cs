@@ -20,6 +20,14 @@ namespace Autodesk.AutoCAD.DatabaseServices
             if (top == null && Database != null) { Database.RaiseModified(this); RaiseClosed(); }
         }
         internal static double[] ComPoint(Point3d p) => new[] { p.X, p.Y, p.Z };
+        /// <summary>Automation's SetXData: replaces the data of the application it starts with (registered when new).</summary>
+        internal void ComSetXData(short[] codes, object values)
+        {
+            var v = ((Array)values).Cast<object>().ToArray();
+            var app = codes.Length > 0 && codes[0] == (short)DxfCode.ExtendedDataRegAppName ? Convert.ToString(v[0]) : null;
+            if (app != null && Database != null && !Database.HasRegApp(app)) Database.AddObject(new RegAppTableRecord { Name = app }, Database.RegAppTableId);
+            ComWrite(() => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, v[i])).ToArray()));
+        }
         internal static Point3d ComPoint(object value) => new Point3d(((Array)value).Cast<object>().Select(Convert.ToDouble).ToArray());
     }
 
@@ -48,13 +56,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
         void AcadEntity.SetXData(short[] codes, object values) => SetXData(codes, values);
         /// <summary>Automation (also reached by late binding): replaces the extended data of the application the data starts with (registered when new).</summary>
-        public void SetXData(short[] codes, object values)
-        {
-            var v = ((Array)values).Cast<object>().ToArray();
-            var app = codes.Length > 0 && codes[0] == (short)DxfCode.ExtendedDataRegAppName ? Convert.ToString(v[0]) : null;
-            if (app != null && Database != null && !Database.HasRegApp(app)) Database.AddObject(new RegAppTableRecord { Name = app }, Database.RegAppTableId);
-            ComWrite(() => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, v[i])).ToArray()));
-        }
+        public void SetXData(short[] codes, object values) => ComSetXData(codes, values);
     }
 
     public partial class Line : AcadLine

@@ -1,0 +1,172 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports CivilEssentials
+Imports HostStart
+Imports StandIn
+Imports Xunit
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
+Imports AcadApp = Autodesk.AutoCAD.ApplicationServices.Application
+
+''' <summary>
+''' Lots and parcels, placing blocks, subsites, feature lines, 3D polylines and legends: each job run through the
+''' plug-in's own forms and classes as its entry point calls them, on a hand-made drawing, with dialog actions and
+''' prompt answers fed through the start program's command line.
+''' </summary>
+Public Class LotTests
+    Private Shared host As Host
+    Private ReadOnly output As New StringWriter()
+    Private folder As String
+
+    ''' <summary>Blocks with attributes and inserts, a site of two parcels, two surfaces, subsite outlines, point groups.</summary>
+    Private Const Drawing As String =
+"LayerTableRecord 100
+  Name = LOTS
+LayerTableRecord 101
+  Name = SUBSITES
+BlockTableRecord 110
+  Name = ELEV
+AttributeDefinition 111
+  OwnerId = #110
+  Tag = ELEV
+  Position = 1,0,0
+BlockTableRecord 120
+  Name = TREE
+Circle 121
+  OwnerId = #120
+  Radius = 2
+BlockReference 130
+  BlockTableRecord = #110
+  Position = 100,100,50.25
+  Layer = LOTS
+Site 200
+  Name = Subdivision
+Parcel 210
+  Name = Lot 1
+  SiteId = #200
+  Vertices = 0,0; 50,0; 50,40; 0,40
+Parcel 211
+  Name = Lot 2
+  SiteId = #200
+  Vertices = 50,0; 100,0; 100,40; 50,40
+TinSurface 220
+  Name = EG
+  Vertices = -10,-10,100; 200,-10,104; 200,100,106; -10,100,102
+TinSurface 221
+  Name = FG
+  Vertices = -10,-10,101; 200,-10,103; 200,100,105; -10,100,103
+Polyline 230
+  Layer = SUBSITES
+  Vertices = 0,0; 30,0; 30,20; 0,20
+  Bulges = 0; 0; 0; 0
+  Closed = True
+Polyline 231
+  Layer = SUBSITES
+  Vertices = 40,0; 60,0; 60,10; 40,10
+  Bulges = 0; 0; 0; 0
+  Closed = True
+PointGroup 240
+  Name = Lots
+"
+
+    ''' <summary>The subsite label block: name, topsoil and pregrade attributes.</summary>
+    Private Const SubTag As String =
+"AttributeDefinition 100
+  Tag = NAME
+AttributeDefinition 101
+  Tag = TOPSOIL
+  Position = 0,-1,0
+AttributeDefinition 102
+  Tag = PREGRADE
+  Position = 0,-2,0
+"
+
+    Private Const Templates As String =
+"<NewDataSet><lotlinedesigner><SettingName>Standard Lot</SettingName><rownum>1</rownum><PointName>FL</PointName><Anchor>Front of Lot</Anchor>" &
+"<Offset>0</Offset><RefType></RefType><GradeBefore>0</GradeBefore><DeltaBefore>0</DeltaBefore><GradeAfter>2</GradeAfter><DeltaAfter>0</DeltaAfter>" &
+"<Orientation></Orientation><RawDescription>FL</RawDescription></lotlinedesigner><lotlinedesigner><SettingName>Standard Lot</SettingName>" &
+"<rownum>2</rownum><PointName>BC</PointName><Anchor>Previous Point</Anchor><Offset>5</Offset><RefType>Previous Point</RefType>" &
+"<GradeBefore>2</GradeBefore><DeltaBefore>0</DeltaBefore><GradeAfter>0</GradeAfter><DeltaAfter>0</DeltaAfter><Orientation></Orientation>" &
+"<RawDescription>BC</RawDescription></lotlinedesigner></NewDataSet>"
+
+    ''' <summary>Opens the drawing (with its support files beside it) in the plug-in's session, with the command line's next input lines.</summary>
+    Private Function Open(ParamArray input As String()) As Database
+        folder = Path.Combine(Path.GetTempPath(), "lots_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "lots.dwg"), Drawing)
+        File.WriteAllText(Path.Combine(folder, "subtag.dwg"), SubTag)
+        File.WriteAllText(Path.Combine(folder, "menusettings.ini"), "")
+        File.WriteAllText(Path.Combine(folder, "civilessentials.xml"), Templates)
+        CommandLine.Output = output
+        CommandLine.SetInput(New StringReader(String.Join(vbLf, input)))
+        AcApp.DocumentManager.Open(Path.Combine(folder, "lots.dwg"))
+        If host Is Nothing Then
+            host = New Host()
+            host.Load(GetType(GT_Block).Assembly)
+        End If
+        Return AcApp.DocumentManager.MdiActiveDocument.Database
+    End Function
+
+    ''' <summary>The arguments of a LISP call, e.g. Args("(""a"" 1)") for (f ("a" 1)).</summary>
+    Private Shared Function Args(text As String) As ResultBuffer
+        Return Lisp.ToResultBuffer(Lisp.Parse("(f " & text & ")").Skip(1))
+    End Function
+
+    Private Shared Function Live(Of T As DBObject)(db As Database) As List(Of T)
+        Return db.AllObjects.OfType(Of T)().Where(Function(o) Not o.IsErased).ToList()
+    End Function
+
+    <Fact>
+    Public Sub LotLineTemplateIsSavedUnderANewName()
+        Open("@select lstSelectedTemplate 0", "@click cmdSaveAs", "@set txtTemplateName Corner Lot", "@click cmdSave", "@click cmdOk")
+        Using form As New frmLotLineDesigner
+            AcadApp.ShowModalDialog(form)
+        End Using
+        Dim saved As New DataSet
+        saved.ReadXml(Path.Combine(folder, "civilessentials.xml"))
+        Dim rows = saved.Tables("lotlinedesigner").Select("SettingName = 'Corner Lot'")
+        Assert.Equal({"FL", "BC"}, rows.Select(Function(r) CStr(r("PointName"))))
+    End Sub
+
+    <Fact>
+    Public Sub BlocksOnParcelsAsksForASurfaceThenReturnsTheChosenParcels()
+        Open("@select lstParcels 1", "@click cmdOk", "@click OK", "@select cboSurface EG", "@click cmdOk")
+        Using form As New frmBlocksAtLotEndpoints_Parcels With {.Arguments = Args("((""pointnumber"" ""100"") (""closestdistance"" ""0.5""))")}
+            AcadApp.ShowModalDialog(form)
+            Assert.Equal({"Subdivision              Lot 1", "Subdivision              Lot 2"}, form.lstParcels.Items.Cast(Of String)())
+            Assert.EndsWith("(""surface"" ""EG"") (""addelevation"" ""1"") (""parcellist"" ((""Subdivision"" ""Lot 2""))))", Lisp.Print(form.Arguments))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SubsitesAreListedWithTheirAreasAndLabelled()
+        Dim db = Open("@select lstLayers SUBSITES", "@click cmdSelect", "@click cmdLabel", "@click OK", "@click cmdClose", "@click No")
+        Using form As New frmSubsiteManager
+            form.ShowDialog()
+        End Using
+        Dim labels = Live(Of BlockReference)(db).Where(Function(b) b.Name = "subtag").OrderBy(Function(b) b.Position.X).ToList()
+        Assert.Equal({"SUB1", "SUB2"}, labels.Select(Function(b) CType(b.AttributeCollection(0).GetObject(OpenMode.ForRead), AttributeReference).TextString))
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(15, 10, 0), labels(0).Position)
+        Dim outline = Live(Of Autodesk.AutoCAD.DatabaseServices.Polyline)(db).First()
+        Assert.Equal(labels(0).Handle.ToString(), CStr(outline.GetXDataForApplication("Subsite_Labelling").AsArray()(1).Value))
+    End Sub
+
+    <Fact>
+    Public Sub SubsitesNeedANumericStartCount()
+        Open("@cell dgDefault 0 DefaultValue one", "@select lstLayers SUBSITES", "@click cmdSelect", "@click OK", "@click cmdClose")
+        Using form As New frmSubsiteManager
+            form.ShowDialog()
+            Assert.Equal(0, form.dgSubsites.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FeatureLinesByDeltaRefuseTheSameSurfaceTwice()
+        Open("@select lstSurfs EG", "@select lstSurfs2 EG", "@click cmdOk", "@click OK", "@select lstSurfs2 FG", "@click cmdOk")
+        Using form As New frmEditFeatureLinesByDelta
+            AcadApp.ShowModalDialog(form)
+            Dim result = Lisp.Print(form.Arguments)
+            Assert.Contains("(""returncode"" ""OK"")", result)
+            Assert.Contains("(""surface"" ""EG"") (""surfaceforfrontpl"" ""FG"")", result)
+        End Using
+    End Sub
+End Class
