@@ -11,7 +11,9 @@ namespace HostStart
 {
     public static class Dialogs
     {
-        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
+        /// <summary>The newest open window; one whose result is set (a message box just answered) is on its way out.</summary>
+        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.DialogResult == DialogResult.None)
+            ?? Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
 
         private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true);
 
@@ -65,8 +67,8 @@ namespace HostStart
                 switch (verb)
                 {
                     case "click":
-                        // posted, so that a dialog the click opens runs its own loop outside this timer tick and takes the next lines
-                        if (c is Button b) { form.BeginInvoke((Action)(() => b.PerformClick())); }
+                        // the action itself runs from the message queue (see Program), so a dialog the click opens takes the next lines
+                        if (c is Button b) b.PerformClick();
                         else if (c is RadioButton r) r.Checked = true;
                         else if (c is CheckBox cb) cb.Checked = !cb.Checked;
                         else typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });

@@ -169,4 +169,67 @@ AttributeDefinition 102
             Assert.Contains("(""surface"" ""EG"") (""surfaceforfrontpl"" ""FG"")", result)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CalcAreaWantsAnExistingHydraflowFileWhenItIsToBeUpdated()
+        Open("@check chkUpdateHydraFlow on", "@click cmdOk", "@click OK", "@check chkUpdateHydraFlow off", "@click cmdOk")
+        Using form As New frmCalcArea With {.qGL_Data = Args("((""frmCalcArea_Starting_Area_Number"" 5))").AsArray()}
+            AcadApp.ShowModalDialog(form)
+            Assert.StartsWith("((""frmCalcArea_Starting_Area_Number"" 5)", Lisp.Print(form.qGL_RetVal))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MultiplePolylineRowsAreMirroredAndReturnedOnOk()
+        Open("@set txtL1O -12", "@set txtL1E 0.5", "@click cmdMirror", "@set txtR1E 0.75", "@click cmdOk", "@click Yes")
+        Using dlg As New frm3dPline With {.LeftUse1 = True, .RightUse1 = False}
+            AcadApp.ShowModalDialog(dlg)
+            Assert.Equal(1, dlg.ISGUTTER)
+            Assert.True(dlg.RightUse1)
+            Assert.Equal("-12", dlg.RightOffset1)
+            Assert.Equal("0.75", dlg.RightElev1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BlockLegendTabulatesEveryBlockDefinition()
+        Dim db = Open("200,200")
+        Call New BlockLegend().RunCommandBlockLegend()
+        Dim legend = Live(Of Table)(db).Single()
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(200, 200, 0), legend.Position)
+        Assert.Equal({"Symbol", "ELEV", "TREE"}, Enumerable.Range(0, legend.NumRows).Select(Function(r) legend.Cells(r, If(r = 0, 0, 1)).Contents(0).TextString))
+        Assert.Equal("ELEV", CType(legend.Cells(1, 0).Contents(0).BlockTableRecordId.GetObject(OpenMode.ForRead), BlockTableRecord).Name)
+    End Sub
+
+    <Fact>
+    Public Sub BlockLegendFromListKeepsTheNamedBlocksAndTheGivenSizes()
+        Dim db = Open()
+        Dim result = New BlockLegend().BlockLegend_Core(Args("(""ELEV"" ""nosuch"") 400 200 5.0 20.0 1.0 ""Sym"" ""Desc"""))
+        Assert.Equal("""ProbableSuccess""", Lisp.Print(result))
+        Dim legend = Live(Of Table)(db).Single()
+        Assert.Equal(2, legend.NumRows)
+        Assert.Equal({5.0, 20.0}, {legend.Columns(0).Width, legend.Columns(1).Width})
+        Assert.Equal(1.0, legend.Rows(1).TextHeight)
+        Assert.Equal({"Sym", "Desc", "ELEV"}, {legend.Cells(0, 0).Contents(0).TextString, legend.Cells(0, 1).Contents(0).TextString, legend.Cells(1, 1).Contents(0).TextString})
+    End Sub
+
+    <Fact>
+    Public Sub BlockLegendWithoutAnInsertionPointAddsNoTable()
+        Dim db = Open("*cancel*")
+        Assert.Equal("""Error Getting Insert Point""", Lisp.Print(New BlockLegend().BlockLegend_Core(Args("(""ELEV"")"))))
+        Assert.Empty(Live(Of Table)(db))
+    End Sub
+
+    <Fact>
+    Public Sub ListPickHandsBackThePickedTextOrNil()
+        Open("@select lstItems 1", "@click cmdOK", "@click cmdCancel")
+        Using pick As New frmLPick With {.qGL_Data = Args("""Lot 1"" ""Lot 2""").AsArray()}
+            AcadApp.ShowModalDialog(pick)
+            Assert.Equal("""Lot 2""", Lisp.Print(pick.qGL_RetVal))
+        End Using
+        Using pick As New frmLPick With {.qGL_Data = Args("""Lot 1""").AsArray()}
+            AcadApp.ShowModalDialog(pick)
+            Assert.Equal("nil", Lisp.Print(pick.qGL_RetVal))
+        End Using
+    End Sub
 End Class
