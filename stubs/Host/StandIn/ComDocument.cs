@@ -21,10 +21,11 @@ namespace StandIn
             set => AcApp.DocumentManager.MdiActiveDocument = ((ComDocument)value).Document;
         }
         public string Version => AcApp.Version.ToString(2) + "s";
-        /// <summary>The land application of the civil add-on answers its ProgIDs ("AeccXUiLand.AeccApplication.n"); any other fails.</summary>
+        /// <summary>The land, roadway and pipe applications of the civil add-on answer their ProgIDs ("AeccXUiLand.AeccApplication.n", ...); any other fails.</summary>
         public object GetInterfaceObject(string progId)
         {
             if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
+            if (progId != null && progId.StartsWith("AeccXUiRoadway.AeccRoadwayApplication", StringComparison.OrdinalIgnoreCase)) return ComRoadwayApplication.Instance;
             if (progId != null && progId.StartsWith("AeccXUiPipe.AeccPipeApplication", StringComparison.OrdinalIgnoreCase)) return ComPipeApplication.Instance;
             throw new System.Runtime.InteropServices.COMException("cannot create " + progId);
         }
@@ -53,7 +54,7 @@ namespace StandIn
         public AcadLayers Layers => (AcadLayers)Db.LayerTableId.Target;
         public AcadModelSpace ModelSpace => (AcadModelSpace)Db.ModelSpaceId.Target;
         /// <summary>The object with an old-style id (which is its handle).</summary>
-        public object ObjectIdToObject(object id) => Db.TryGetObjectId(Convert.ToInt64(id)).Target ?? throw new ArgumentException("no object has id " + id);
+        public object ObjectIdToObject(object id) => Db.TryGetObjectId(id is IntPtr p ? p.ToInt64() : Convert.ToInt64(id)).Target ?? throw new ArgumentException("no object has id " + id);
         public object ObjectIdToObject(long id) => ObjectIdToObject((object)id);
         public AeccPointGroups PointGroups => new ComPointGroups(Db);
         public AeccPoints Points => new ComPoints(Db);
@@ -67,8 +68,8 @@ namespace StandIn
         /// <summary>The drawing's objects that are COM surfaces.</summary>
         public AeccSurfaces Surfaces => new ComSurfaces(Db);
         public AeccSurfaceStyles SurfaceStyles => new ComSurfaceStyles(Db);
-        /// <summary>The drawing's objects that are COM alignments.</summary>
-        public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.AllObjects.Where(o => !o.IsErased).OfType<AeccAlignment>());
+        /// <summary>The drawing's alignments that belong to no site.</summary>
+        public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.Live<Alignment>().Where(a => a.SiteId.IsNull), Db);
 
         private bool objectSnapMode = true;
         /// <summary>Whether object snaps apply to points given through automation (the stand-in has no snapping).</summary>
@@ -79,8 +80,8 @@ namespace StandIn
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
         void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
         AcadSelectionSets IAeccDocument.SelectionSets => SelectionSets;
-        AeccProfileViewStyles IAeccDocument.ProfileViewStyles => throw new NotImplementedException();
-        AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => throw new NotImplementedException();
+        AeccProfileViewStyles IAeccDocument.ProfileViewStyles => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileViewStyle>(Db);
+        AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.AlignmentLabelSetStyle>(Db);
     }
 
     /// <summary>The civil add-on's database of a drawing: the same collections as its document.</summary>
@@ -102,7 +103,7 @@ namespace StandIn
 
         /// <summary>The feature line styles, by position or name.</summary>
         public object FeatureLineStyles => new ComFeatureLineStyles(db);
-        AeccProfileStyles AeccDatabase.LandProfileStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
         public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
@@ -113,9 +114,10 @@ namespace StandIn
     /// <summary>The alignments of a drawing, by position or name.</summary>
     public sealed class ComAlignments : ComList<AeccAlignment>, AeccAlignmentsSiteless, AeccAlignments
     {
-        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l) : base(l, a => a.Name) { }
+        private readonly Database db;
+        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l, Database database = null) : base(l, a => a.Name) { db = database; }
         public double Count { get => base.Count; set => throw new NotSupportedException(); }
         public AeccAlignment this[object i] => Find(i);
-        AeccAlignment AeccAlignmentsSiteless.Add(string name, string layer, string style, string labelStyle) => throw new NotImplementedException();
+        AeccAlignment AeccAlignmentsSiteless.Add(string name, string layer, string style, string labelStyleSet) => Alignment.Add(db, ObjectId.Null, name, layer, style, labelStyleSet);
     }
 }

@@ -13,6 +13,7 @@ namespace Autodesk.Civil.DatabaseServices
     public partial class SurfaceSlopeLabel : Label
     {
         public Point3d Location { get; set; }
+        internal override Point3d AnchorPoint => Location;
         public Point3d Location2 { get; set; }
         public SurfaceSlopeLabelType SlopeLabelType { get; set; }
         public bool Reversed { get; set; }
