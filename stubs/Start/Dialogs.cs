@@ -30,7 +30,7 @@ namespace HostStart
         }
 
         /// <summary>
-        /// @forms | @show | @set NAME text | @check NAME on|off | @select NAME index[,index...]|text |
+        /// @forms | @show | @set NAME text | @key NAME Enter|Tab... | @check NAME on|off | @select NAME index[,index...]|text |
         /// @cell GRID row column text | @click NAME | @close [ok|cancel] | @shot file.png
         /// </summary>
         public static void Run(string line)
@@ -77,6 +77,11 @@ namespace HostStart
                         if (c is NumericUpDown nud) nud.Value = decimal.Parse(arg, CultureInfo.InvariantCulture);
                         else if (c is ComboBox combo && combo.DropDownStyle == ComboBoxStyle.DropDownList) combo.SelectedIndex = combo.FindStringExact(arg);
                         else c.Text = arg;
+                        break;
+                    case "key":
+                        // a key pressed in the control, as its KeyDown handler sees it
+                        typeof(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(c, new object[] { new KeyEventArgs((Keys)Enum.Parse(typeof(Keys), arg, true)) });
                         break;
                     case "check":
                         var on = !arg.Equals("off", StringComparison.OrdinalIgnoreCase);
