@@ -38,6 +38,10 @@ BlockReference 130
   BlockTableRecord = #110
   Position = 100,100,50.25
   Layer = LOTS
+BlockReference 140
+  BlockTableRecord = #110
+  Position = 150,100,51.5
+  Layer = LOTS
 Site 200
   Name = Subdivision
 Parcel 210
@@ -48,6 +52,14 @@ Parcel 211
   Name = Lot 2
   SiteId = #200
   Vertices = 50,0; 100,0; 100,40; 50,40
+ParcelSegment 212
+  SiteId = #200
+  Vertices = 0,0; 25,0; 50,0; 100,0
+ParcelSegment 213
+  SiteId = #200
+  Vertices = 50,0; 50,40
+ParcelAreaLabel 214
+  FeatureId = #210
 TinSurface 220
   Name = EG
   Vertices = -10,-10,100; 200,-10,104; 200,100,106; -10,100,102
@@ -106,6 +118,12 @@ AttributeDefinition 102
         Return AcApp.DocumentManager.MdiActiveDocument.Database
     End Function
 
+    ''' <summary>Runs the command line (commands, LISP calls, dialog actions, prompt answers) as the start program does; returns what it printed.</summary>
+    Private Function Run() As String
+        host.Run()
+        Return output.ToString()
+    End Function
+
     ''' <summary>The arguments of a LISP call, e.g. Args("(""a"" 1)") for (f ("a" 1)).</summary>
     Private Shared Function Args(text As String) As ResultBuffer
         Return Lisp.ToResultBuffer(Lisp.Parse("(f " & text & ")").Skip(1))
@@ -116,11 +134,28 @@ AttributeDefinition 102
     End Function
 
     <Fact>
+    Public Sub ParcelSegmentOptimizerDropsTheStraightThroughVerticesOfALotLine()
+        Dim db = Open()
+        Dim result = ParcelSegmentOptimizer.OptimizeParcel(db.TryGetObjectId(&H214), db.TryGetObjectId(&H212), True)
+        Assert.Equal("""Done.""", Lisp.Print(result))
+        Dim frontage = Live(Of Autodesk.Civil.DatabaseServices.ParcelSegment)(db).Where(Function(g) g.Vertices.Count <> 2 OrElse g.Vertices(0).X <> 50).Single()
+        Assert.Equal({0.0, 100.0}, frontage.Vertices.Select(Function(v) v.X))
+        Assert.True(db.TryGetObjectId(&H212).IsErased)
+        Assert.Empty(Live(Of Autodesk.AutoCAD.DatabaseServices.Polyline)(db).Where(Function(p) p.Layer <> "SUBSITES"))
+    End Sub
+
+    <Fact>
+    Public Sub ParcelSegmentOptimizerWantsAParcelAndALotLine()
+        Dim db = Open()
+        Assert.Equal("""Parcel not selected.""", Lisp.Print(ParcelSegmentOptimizer.OptimizeParcel(db.TryGetObjectId(&H200), db.TryGetObjectId(&H212), True)))
+        Assert.Equal("""Parcel segement not selected.""", Lisp.Print(ParcelSegmentOptimizer.OptimizeParcel(db.TryGetObjectId(&H214), db.TryGetObjectId(&H214), True)))
+        Assert.False(db.TryGetObjectId(&H212).IsErased)
+    End Sub
+
+    <Fact>
     Public Sub LotLineTemplateIsSavedUnderANewName()
-        Open("@select lstSelectedTemplate 0", "@click cmdSaveAs", "@set txtTemplateName Corner Lot", "@click cmdSave", "@click cmdOk")
-        Using form As New frmLotLineDesigner
-            AcadApp.ShowModalDialog(form)
-        End Using
+        Open("(CE_LotLineDesignerNew)", "@select lstSelectedTemplate 0", "@click cmdSaveAs", "@set txtTemplateName Corner Lot", "@click cmdSave", "@click cmdOk")
+        Run()
         Dim saved As New DataSet
         saved.ReadXml(Path.Combine(folder, "civilessentials.xml"))
         Dim rows = saved.Tables("lotlinedesigner").Select("SettingName = 'Corner Lot'")
@@ -139,10 +174,8 @@ AttributeDefinition 102
 
     <Fact>
     Public Sub SubsitesAreListedWithTheirAreasAndLabelled()
-        Dim db = Open("@select lstLayers SUBSITES", "@click cmdSelect", "@click cmdLabel", "@click OK", "@click cmdClose", "@click No")
-        Using form As New frmSubsiteManager
-            form.ShowDialog()
-        End Using
+        Dim db = Open("(ceSubsiteManager)", "@select lstLayers SUBSITES", "@click cmdSelect", "@click cmdLabel", "@click OK", "@click cmdClose", "@click No")
+        Run()
         Dim labels = Live(Of BlockReference)(db).Where(Function(b) b.Name = "subtag").OrderBy(Function(b) b.Position.X).ToList()
         Assert.Equal({"SUB1", "SUB2"}, labels.Select(Function(b) CType(b.AttributeCollection(0).GetObject(OpenMode.ForRead), AttributeReference).TextString))
         Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(15, 10, 0), labels(0).Position)
@@ -157,6 +190,22 @@ AttributeDefinition 102
             form.ShowDialog()
             Assert.Equal(0, form.dgSubsites.Rows.Count)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub GradeToolHoldsTheGradeFromTheFirstBlockToTheSecond()
+        Dim db = Open("ce_GradeTool", "130", "140", "@click rbHoldGrade", "@set txtGrade1_2 3", "@key txtGrade1_2 Enter", "@click cmdUpdate", "@click cmdClose")
+        Run()
+        Assert.Equal(51.75, CType(db.TryGetObjectId(&H140).GetObject(OpenMode.ForRead), BlockReference).Position.Z, 6)
+    End Sub
+
+    <Fact>
+    Public Sub GradeToolOpensNothingWhenTheSecondPickIsCancelled()
+        Dim db = Open("ce_GradeTool", "130", "*cancel*")
+        Dim before = Windows.Forms.Application.OpenForms.OfType(Of frmGradeToolModeless)().Count()
+        Run()
+        Assert.Equal(before, Windows.Forms.Application.OpenForms.OfType(Of frmGradeToolModeless)().Count())
+        Assert.Equal(51.5, CType(db.TryGetObjectId(&H140).GetObject(OpenMode.ForRead), BlockReference).Position.Z, 6)
     End Sub
 
     <Fact>
@@ -181,20 +230,16 @@ AttributeDefinition 102
 
     <Fact>
     Public Sub MultiplePolylineRowsAreMirroredAndReturnedOnOk()
-        Open("@set txtL1O -12", "@set txtL1E 0.5", "@click cmdMirror", "@set txtR1E 0.75", "@click cmdOk", "@click Yes")
-        Using dlg As New frm3dPline With {.LeftUse1 = True, .RightUse1 = False}
-            AcadApp.ShowModalDialog(dlg)
-            Assert.Equal(1, dlg.ISGUTTER)
-            Assert.True(dlg.RightUse1)
-            Assert.Equal("-12", dlg.RightOffset1)
-            Assert.Equal("0.75", dlg.RightElev1)
-        End Using
+        Dim rows = String.Join(" ", Enumerable.Repeat("0 """" """" """" 0", 4)) ' four rows of use, offset, elevation, layer, block at end
+        Open("(NET_frm3dPline 0 " & rows & " 1 ""0"" ""0"" ""CL"" " & rows & ")", "@check chkL1 on", "@set txtL1O -12", "@set txtL1E 0.5", "@click cmdMirror",
+             "@set txtR1E 0.75", "@click cmdOk", "@click Yes")
+        Assert.Contains("(1 nil """" """" """" nil nil """" """" """" nil nil """" """" """" nil T ""-12"" ""0.5"" """" nil T ""0"" ""0"" ""CL"" T ""-12"" ""0.75"" """" nil", Run())
     End Sub
 
     <Fact>
     Public Sub BlockLegendTabulatesEveryBlockDefinition()
-        Dim db = Open("200,200")
-        Call New BlockLegend().RunCommandBlockLegend()
+        Dim db = Open("BlockLegendManual", "200,200")
+        Run()
         Dim legend = Live(Of Table)(db).Single()
         Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(200, 200, 0), legend.Position)
         Assert.Equal({"Symbol", "ELEV", "TREE"}, Enumerable.Range(0, legend.NumRows).Select(Function(r) legend.Cells(r, If(r = 0, 0, 1)).Contents(0).TextString))
@@ -222,14 +267,8 @@ AttributeDefinition 102
 
     <Fact>
     Public Sub ListPickHandsBackThePickedTextOrNil()
-        Open("@select lstItems 1", "@click cmdOK", "@click cmdCancel")
-        Using pick As New frmLPick With {.qGL_Data = Args("""Lot 1"" ""Lot 2""").AsArray()}
-            AcadApp.ShowModalDialog(pick)
-            Assert.Equal("""Lot 2""", Lisp.Print(pick.qGL_RetVal))
-        End Using
-        Using pick As New frmLPick With {.qGL_Data = Args("""Lot 1""").AsArray()}
-            AcadApp.ShowModalDialog(pick)
-            Assert.Equal("nil", Lisp.Print(pick.qGL_RetVal))
-        End Using
+        Open("(net_frmLPick ""Lot 1"" ""Lot 2"")", "@select lstItems 1", "@click cmdOK", "(net_frmLPick ""Lot 1"")", "@click cmdCancel")
+        Dim printed = Run().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal({"""Lot 2""", "nil"}, printed.Where(Function(l) Not l.StartsWith("(") AndAlso Not l.StartsWith("@") AndAlso Not l.StartsWith("Loaded")))
     End Sub
 End Class
