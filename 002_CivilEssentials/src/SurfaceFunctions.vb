@@ -27,7 +27,7 @@ Module SurfaceFunctions
 			' The application object is cached in the module and looked up only while unset. Any
 			' error from the lookup is swallowed here.
 			If IsNothing(m_oAcadApp) Then
-				m_oAcadApp = GetObject(, "Autocad.Application")
+				m_oAcadApp = ceApp.AcadCOMApp
 			End If
 		Catch ex As Exception
 			Dim message As String
@@ -37,7 +37,7 @@ Module SurfaceFunctions
 		m_oAeccDb = m_oAeccApp.ActiveDocument.Database
 
 		Dim m_oAeccTopoCreation As Autodesk.AECC.Interop.Land.AeccTinCreationData
-		m_oAeccTopoCreation = Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New System.Guid("E93200C2-0082-4186-8DF9-3D5372B7DC57")))
+		m_oAeccTopoCreation = New Autodesk.AECC.Interop.Land.AeccTinCreationData
 		m_oAeccTopoCreation.BaseLayer = BaseLayer
 		m_oAeccTopoCreation.Description = Description
 		m_oAeccTopoCreation.Layer = Layer
@@ -61,7 +61,7 @@ Module SurfaceFunctions
 
 		Try
 			If IsNothing(m_oAcadApp) Then
-				m_oAcadApp = GetObject(, m_sAcadProdID)
+				m_oAcadApp = ceApp.AcadCOMApp
 			End If
 		Catch ex As Exception
 			Dim message As String
@@ -79,7 +79,7 @@ Module SurfaceFunctions
 		Dim oAeccSurfaceTwo As Autodesk.AECC.Interop.Land.AeccSurface
 		oAeccSurfaceTwo = oAeccSurfaces.Item(SurfaceTwo)
 		Dim oAeccSurfaceVolCriData As Autodesk.AECC.Interop.Land.AeccTinVolumeCreationData
-		oAeccSurfaceVolCriData = Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(New System.Guid("E93200C3-0082-4186-8DF9-3D5372B7DC57")))
+		oAeccSurfaceVolCriData = New Autodesk.AECC.Interop.Land.AeccTinVolumeCreationData
 		' The base and comparison surfaces are passed in argument order; swapping them swaps which
 		' surface the volume is measured from.
 		oAeccSurfaceVolCriData.BaseSurface = oAeccSurfaceOne
@@ -106,7 +106,7 @@ Module SurfaceFunctions
 
 		Try
 			If IsNothing(m_oAcadApp) Then
-				m_oAcadApp = GetObject(, "Autocad.Application")
+				m_oAcadApp = ceApp.AcadCOMApp
 			End If
 		Catch ex As Exception
 			Dim message As String
@@ -192,7 +192,7 @@ Module SurfaceFunctions
 
 		Try
 			If IsNothing(m_oAcadApp) Then
-				m_oAcadApp = GetObject(, "Autocad.Application")
+				m_oAcadApp = ceApp.AcadCOMApp
 			End If
 		Catch ex As Exception
 			Dim message As String
@@ -232,7 +232,7 @@ Module SurfaceFunctions
 
 		Try
 			If IsNothing(m_oAcadApp) Then
-				m_oAcadApp = GetObject(, "Autocad.Application")
+				m_oAcadApp = ceApp.AcadCOMApp
 			End If
 		Catch ex As Exception
 			Dim message As String
@@ -284,7 +284,7 @@ Module SurfaceFunctions
 
 		Try
 			If IsNothing(m_oAcadApp) Then
-				m_oAcadApp = GetObject(, "Autocad.Application")
+				m_oAcadApp = ceApp.AcadCOMApp
 			End If
 		Catch ex As Exception
 			Dim message As String
@@ -308,7 +308,7 @@ Module SurfaceFunctions
 		Dim j As Integer = 0
 		Dim t As Integer
 
-		Dim vertList As List(Of Double())
+		Dim vertList As New List(Of Double())
 
 		t = UBound(out)
 		Do Until (j + 2) >= t

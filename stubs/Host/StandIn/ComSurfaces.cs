@@ -22,10 +22,11 @@ namespace StandIn
             if (!(data.BaseSurface is Surface b) || !(data.ComparisonSurface is Surface c)) throw new ArgumentException("a volume surface needs a base and a comparison surface");
             return (AeccTinVolumeSurface)Add(new TinVolumeSurface { BaseSurfaceId = b.ObjectId, ComparisonSurfaceId = c.ObjectId }, data.Name, data.Description, data.Layer, data.Style);
         }
-        /// <summary>Adds a named surface; the name must be new and the style must exist.</summary>
+        /// <summary>Adds a surface; a name must be new (no name gives "Surface n"), and the style must exist.</summary>
         private Surface Add(Surface s, string name, string description, string layer, string style)
         {
-            if (string.IsNullOrEmpty(name) || items.Any(x => string.Equals(x.Name, name, StringComparison.OrdinalIgnoreCase))) throw new ArgumentException("the surface name " + name + " is empty or taken");
+            if (string.IsNullOrEmpty(name)) name = Enumerable.Range(1, items.Count + 1).Select(n => "Surface " + n).First(n => items.All(x => !string.Equals(x.Name, n, StringComparison.OrdinalIgnoreCase)));
+            if (items.Any(x => string.Equals(x.Name, name, StringComparison.OrdinalIgnoreCase))) throw new ArgumentException("there is a surface named " + name + " already");
             var st = StyleBase.Named<SurfaceStyle>(db, style) ?? throw new ArgumentException("there is no surface style " + style);
             s.Name = name; s.Description = description ?? ""; s.StyleId = st.ObjectId;
             if (!string.IsNullOrEmpty(layer)) s.Layer = layer;
