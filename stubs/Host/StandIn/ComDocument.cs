@@ -71,7 +71,9 @@ namespace StandIn
         /// <summary>The drawing's alignments that belong to no site.</summary>
         public AeccAlignmentsSiteless AlignmentsSiteless => new ComAlignments(Db.Live<Alignment>().Where(a => a.SiteId.IsNull), Db);
 
-        bool AcadDocument.ObjectSnapMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        private bool objectSnapMode = true;
+        /// <summary>Whether object snaps apply to points given through automation (the stand-in has no snapping).</summary>
+        bool AcadDocument.ObjectSnapMode { get => objectSnapMode; set => objectSnapMode = value; }
         Autodesk.AECC.Interop.Pipe.AeccPipeNetworks AcadDocument.PipeNetworks { get => PipeNetworks; set => throw new NotSupportedException(); }
         AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }

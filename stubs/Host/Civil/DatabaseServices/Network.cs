@@ -13,7 +13,7 @@ using Autodesk.Civil.ApplicationServices;
 
 namespace Autodesk.Civil.DatabaseServices
 {
-    [RXName("AeccDbPipeNetwork", "AECC_PIPE_NETWORK")]
+    [RXName("AeccDbPipeNetwork", "AECC_NETWORK")]
     public partial class Network : Entity, AeccPipeNetwork
     {
         public string Name { get; set; } = "";
@@ -22,7 +22,8 @@ namespace Autodesk.Civil.DatabaseServices
         public ObjectId ReferenceSurfaceId { get; set; }
         public string StructureNameTemplate { get; set; } = "Structure - (<[Next Counter(CP)]>)";
         public string PipeNameTemplate { get; set; } = "Pipe - (<[Next Counter(CP)]>)";
-        public bool IsReferenceObject => false;
+        /// <summary>True for a data-shortcut reference to a network of another drawing.</summary>
+        public bool IsReferenceObject { get; set; }
 
         internal List<Pipe> PipeList => Database.Live<Pipe>().Where(p => p.NetworkId == ObjectId).OrderBy(p => p.ObjectId.OldId).ToList();
         internal List<Structure> StructureList => Database.Live<Structure>().Where(s => s.NetworkId == ObjectId).OrderBy(s => s.ObjectId.OldId).ToList();
