@@ -43,7 +43,7 @@ namespace StandIn
     {
         private Database Db => Document.Database;
         public object ActiveLayer { get => Db.Clayer.Target; set => Db.Clayer = DBObject.FromAcadObject(value); }
-        public object Blocks => Db.BlockTableId.Target;
+        public object Blocks => ((BlockTable)Db.BlockTableId.Target).Com;
         public object Database => ComDatabase.Of(Db);
         public string FullName => System.IO.Path.GetFullPath(DrawingFile.Normalize(Document.Name));
         public string Path => System.IO.Path.GetDirectoryName(FullName);
@@ -106,6 +106,13 @@ namespace StandIn
         AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
         AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
         AeccSurfaceStyles IAeccDatabase.SurfaceStyles() => throw new NotImplementedException();
+    }
+
+    /// <summary>The block definitions of a drawing, by position or name.</summary>
+    public sealed class ComBlocks : ComList<AcadBlock>, AcadBlocks
+    {
+        public ComBlocks(System.Collections.Generic.IEnumerable<BlockTableRecord> l) : base(l, b => b.Name) { }
+        public AcadBlock Item(object index) => Find(index);
     }
 
     /// <summary>The surfaces of a drawing, by position or name.</summary>

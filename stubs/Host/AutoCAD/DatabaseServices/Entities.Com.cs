@@ -33,9 +33,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
     public partial class LayerTableRecord : AcadLayer { }
 
-    public partial class BlockTable : AcadBlocks
+    public partial class BlockTable
     {
-        IEnumerator IEnumerable.GetEnumerator() => Database.OwnedBy(ObjectId).OfType<BlockTableRecord>().ToList().GetEnumerator();
+        /// <summary>The COM face of the block table: its block definitions by name (its own indexer gives ids).</summary>
+        internal AcadBlocks Com => new StandIn.ComBlocks(Database.OwnedBy(ObjectId).OfType<BlockTableRecord>());
     }
 
     public partial class BlockTableRecord : AcadBlock, AcadModelSpace

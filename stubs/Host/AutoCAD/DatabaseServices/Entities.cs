@@ -410,7 +410,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public bool Invisible { get; set; }
     }
 
-    [RXName("AcDbAttribute", "ATTRIB")]
+    [RXName("AcDbAttribute", "ATTRIB"), OwnedBy(typeof(BlockReference))]
     public partial class AttributeReference : DBText
     {
         public string Tag { get; set; } = "";

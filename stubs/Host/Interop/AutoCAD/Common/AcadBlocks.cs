@@ -5,5 +5,6 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadBlocks : System.Collections.IEnumerable
     {
+        Autodesk.AutoCAD.Interop.Common.AcadBlock Item(object index);
     }
 }
