@@ -45,7 +45,7 @@ namespace StandIn
     {
         private Database Db => Document.Database;
         public object ActiveLayer { get => Db.Clayer.Target; set => Db.Clayer = DBObject.FromAcadObject(value); }
-        public object Blocks => Db.BlockTableId.Target;
+        public object Blocks => ((BlockTable)Db.BlockTableId.Target).Com;
         public object Database => ComDatabase.Of(Db);
         public string FullName => System.IO.Path.GetFullPath(DrawingFile.Normalize(Document.Name));
         public string Path => System.IO.Path.GetDirectoryName(FullName);
@@ -109,6 +109,28 @@ namespace StandIn
         AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
         AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
         AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
+<<<<<<< HEAD
+=======
+        AeccSurfaceStyles IAeccDatabase.SurfaceStyles() => throw new NotImplementedException();
+    }
+
+    /// <summary>The block definitions of a drawing, by position or name.</summary>
+    public sealed class ComBlocks : ComList<AcadBlock>, AcadBlocks
+    {
+        public ComBlocks(System.Collections.Generic.IEnumerable<BlockTableRecord> l) : base(l, b => b.Name) { }
+        public AcadBlock Item(object index) => Find(index);
+    }
+
+    /// <summary>The surfaces of a drawing, by position or name.</summary>
+    public sealed class ComSurfaces : ComList<AeccSurface>, AeccSurfaces
+    {
+        public ComSurfaces(System.Collections.Generic.IEnumerable<AeccSurface> l) : base(l, s => s.Name) { }
+        double AeccSurfaces.Count { get => Count; set => throw new NotSupportedException(); }
+        object AeccSurfaces.this[object i] => Find(i);
+        AeccTinSurface AeccSurfaces.AddTinSurface(AeccTinCreationData tinData) => throw new NotImplementedException();
+        AeccSurface AeccSurfaces.AddTinVolumeSurface(AeccTinVolumeCreationData data) => throw new NotImplementedException();
+        void AeccSurfaces.Remove(string text) => throw new NotImplementedException();
+>>>>>>> points
     }
 
     /// <summary>The alignments of a drawing, by position or name.</summary>
