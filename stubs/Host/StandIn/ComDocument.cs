@@ -109,9 +109,6 @@ namespace StandIn
         AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
         AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
         AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
-<<<<<<< HEAD
-=======
-        AeccSurfaceStyles IAeccDatabase.SurfaceStyles() => throw new NotImplementedException();
     }
 
     /// <summary>The block definitions of a drawing, by position or name.</summary>
@@ -119,18 +116,6 @@ namespace StandIn
     {
         public ComBlocks(System.Collections.Generic.IEnumerable<BlockTableRecord> l) : base(l, b => b.Name) { }
         public AcadBlock Item(object index) => Find(index);
-    }
-
-    /// <summary>The surfaces of a drawing, by position or name.</summary>
-    public sealed class ComSurfaces : ComList<AeccSurface>, AeccSurfaces
-    {
-        public ComSurfaces(System.Collections.Generic.IEnumerable<AeccSurface> l) : base(l, s => s.Name) { }
-        double AeccSurfaces.Count { get => Count; set => throw new NotSupportedException(); }
-        object AeccSurfaces.this[object i] => Find(i);
-        AeccTinSurface AeccSurfaces.AddTinSurface(AeccTinCreationData tinData) => throw new NotImplementedException();
-        AeccSurface AeccSurfaces.AddTinVolumeSurface(AeccTinVolumeCreationData data) => throw new NotImplementedException();
-        void AeccSurfaces.Remove(string text) => throw new NotImplementedException();
->>>>>>> points
     }
 
     /// <summary>The alignments of a drawing, by position or name.</summary>
