@@ -39,6 +39,7 @@ namespace StandIn
         public object GradeSlopeSettings => Child(nameof(GradeSlopeSettings));
         public object Precision => Child(nameof(Precision));
         public object Unit => Child(nameof(Unit));
+        public object VolumeSettings => Child(nameof(VolumeSettings));
         private object Child(string n) => children.TryGetValue(n, out var v) ? v : throw new System.NotImplementedException(n);
     }
 

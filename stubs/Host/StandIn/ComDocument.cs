@@ -104,7 +104,7 @@ namespace StandIn
         /// <summary>The feature line styles, by position or name.</summary>
         public object FeatureLineStyles => new ComFeatureLineStyles(db);
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
-        public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public AcadModelSpace ModelSpace => (AcadModelSpace)db.ModelSpaceId.Target;
         AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
         AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();

@@ -64,6 +64,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Clayer = AddObject(new LayerTableRecord { Name = "0" }, lt);
             var ltt = AddObject(new LinetypeTable(), ObjectId.Null);
             foreach (var n in new[] { "ByBlock", "ByLayer", "Continuous" }) AddObject(new LinetypeTableRecord { Name = n }, ltt);
+            ((LayerTableRecord)Clayer.Target).LinetypeObjectId = Live<LinetypeTableRecord>().Single(l => l.Name == "Continuous").ObjectId;
             AddObject(new TextStyleTableRecord { Name = "Standard" }, AddObject(new TextStyleTable(), ObjectId.Null));
             AddObject(new DimStyleTableRecord { Name = "Standard" }, AddObject(new DimStyleTable(), ObjectId.Null));
             AddObject(new RegAppTableRecord { Name = "ACAD" }, AddObject(new RegAppTable(), ObjectId.Null));

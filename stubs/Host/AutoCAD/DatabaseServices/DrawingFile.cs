@@ -265,7 +265,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             if (handMade)
             {
                 var fresh = new Database(true, true);
-                foreach (var o in fresh.AllObjects) { var copy = (DBObject)Activator.CreateInstance(o.GetType(), true); Restore(copy, Snapshot(o)); copy.OwnerId = o.OwnerId.IsNull ? ObjectId.Null : new ObjectId(db, o.OwnerId.handle); db.AddLoaded(copy, copy.OwnerId, o.Handle.Value); }
+                foreach (var o in fresh.AllObjects) { var copy = (DBObject)Activator.CreateInstance(o.GetType(), true); db.AddLoaded(copy, o.OwnerId.IsNull ? ObjectId.Null : new ObjectId(db, o.OwnerId.handle), o.Handle.Value); Restore(copy, Snapshot(o)); }
                 db.Clayer = new ObjectId(db, fresh.Clayer.handle);
             }
             var lastOfType = new Dictionary<Type, DBObject>();

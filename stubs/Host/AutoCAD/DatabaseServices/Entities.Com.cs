@@ -77,7 +77,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             }
             return r;
         }
-        AcadTable AcadModelSpace.AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4) => throw new NotImplementedException();
         /// <summary>Adds a 3D polyline through x, y, z triples.</summary>
         Acad3DPolyline AcadModelSpace.Add3DPoly(double[] pts)
         {

@@ -85,7 +85,7 @@ namespace Autodesk.Civil.DatabaseServices
     /// <summary>Stand-in only: fills the property fields of label text, written &lt;[Property name(format codes)]&gt;.</summary>
     internal static class LabelText
     {
-        /// <summary>Format codes: U unit, P precision, the rest (rounding, sign, capitalization) as given.</summary>
+        /// <summary>Format codes: the first U code is the unit, P the precision; the rest (rounding, sign, capitalization) are kept as given.</summary>
         internal sealed class Format
         {
             public string Unit = ""; public int? Precision;
@@ -93,7 +93,7 @@ namespace Autodesk.Civil.DatabaseServices
             {
                 foreach (var c in (codes ?? "").Split('|').Select(x => x.Trim()))
                 {
-                    if (c.StartsWith("U") && c.Length > 1) Unit = c.Substring(1);
+                    if (c.StartsWith("U") && c.Length > 1 && Unit.Length == 0) Unit = c.Substring(1);
                     else if (c.StartsWith("P") && int.TryParse(c.Substring(1), out var p)) Precision = p;
                 }
             }

@@ -17,8 +17,8 @@ namespace Autodesk.Civil.DatabaseServices
         public double AnchorMarkerRotationAngle { get; set; }
         public ObjectId AnchorMarkerStyleId { get; set; }
         public bool CanRotate => true;
-        /// <summary>Whether the label text was dragged away from its location (to LabelLocation).</summary>
-        public bool Dragged { get; set; }
+        /// <summary>Whether the label text was dragged away from its location (its LabelLocation is elsewhere in plan).</summary>
+        public bool Dragged => new Point2d(LabelLocation.X, LabelLocation.Y).GetDistanceTo(new Point2d(Location.X, Location.Y)) > 1e-9;
         public Vector3d DraggedOffset => Dragged ? LabelLocation - Location : new Vector3d(0, 0, 0);
         public bool Pinned { get; set; }
         public bool Reversed { get; set; }

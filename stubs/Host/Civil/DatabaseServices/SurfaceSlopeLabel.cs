@@ -17,8 +17,8 @@ namespace Autodesk.Civil.DatabaseServices
         public Point3d Location2 { get; set; }
         public SurfaceSlopeLabelType SlopeLabelType { get; set; }
         public bool Reversed { get; set; }
-        public bool IsDragged { get; set; }
-        public bool Dragged() => IsDragged;
+        /// <summary>Whether the label text was dragged away from its location (its LabelLocation is elsewhere in plan).</summary>
+        public bool Dragged() => new Point2d(LabelLocation.X, LabelLocation.Y).GetDistanceTo(new Point2d(Location.X, Location.Y)) > 1e-9;
 
         public static ObjectId Create(ObjectId surfaceId, Point2d location) => Add(surfaceId, location, location, SurfaceSlopeLabelType.OnePoint);
         public static ObjectId Create(ObjectId surfaceId, Point2d location, Point2d location2) => Add(surfaceId, location, location2, SurfaceSlopeLabelType.TwoPoint);

@@ -24,7 +24,7 @@ namespace Autodesk.Civil.DatabaseServices
             foreach (var p in points)
             {
                 if (double.IsNaN(p.Z) || double.IsInfinity(p.Z)) continue;
-                if (clip != null && clip.Count > 0 && !clip.Any(b => Inside(b, p.X, p.Y))) continue;
+                if (clip != null && clip.Count > 0 && !clip.Any(b => Inside(b, p.X, p.Y) || OnRing(b, p.X, p.Y))) continue;
                 var k = (Key(p.X), Key(p.Y));
                 if (byXY.TryGetValue(k, out var i)) tin.V[i] = p; else { byXY[k] = tin.V.Count; tin.V.Add(p); }
             }
@@ -96,6 +96,18 @@ namespace Autodesk.Civil.DatabaseServices
                 if ((a.Y > y) != (b.Y > y) && x < (b.X - a.X) * (y - a.Y) / (b.Y - a.Y) + a.X) inside = !inside;
             }
             return inside;
+        }
+
+        /// <summary>Whether a point lies on an edge of a ring.</summary>
+        public static bool OnRing(IList<Point2d> r, double x, double y)
+        {
+            var p = new Point2d(x, y);
+            for (int i = 0; i < r.Count; i++)
+            {
+                Point2d a = r[i], b = r[(i + 1) % r.Count];
+                if (Math.Abs(a.GetDistanceTo(p) + p.GetDistanceTo(b) - a.GetDistanceTo(b)) < 1e-7) return true;
+            }
+            return false;
         }
 
         /// <summary>The elevation at a point of the plan, or null where no triangle covers it.</summary>

@@ -28,11 +28,11 @@ namespace Autodesk.Civil.DatabaseServices
         internal override (IEnumerable<Point3d>, IList<List<Point2d>>, IList<List<Point2d>>, IList<List<Point2d>>) Data()
         {
             var items = Items;
-            List<List<Point2d>> Rings(AeccBoundaryType t) => items.Where(i => i.Kind == SurfaceDefinitionKind.Boundary && i.BoundaryType == t).Select(i => i.Points.Select(p => new Point2d(p.X, p.Y)).ToList()).ToList();
-            var pts = GroupPoints.Concat(Vertices).Concat(items.Where(i => i.Kind != SurfaceDefinitionKind.Boundary).SelectMany(i => i.Points));
+            List<List<Point2d>> Rings(AeccBoundaryType t) => items.Where(i => i.Kind == SurfaceDefinitionKind.Boundary && i.BoundaryType == t).Select(i => i.CurrentPoints.Select(p => new Point2d(p.X, p.Y)).ToList()).ToList();
+            var pts = GroupPoints.Concat(Vertices).Concat(items.Where(i => i.Kind != SurfaceDefinitionKind.Boundary).SelectMany(i => i.CurrentPoints));
             return (pts.ToList(), Rings(AeccBoundaryType.aeccBoundaryOuter), Rings(AeccBoundaryType.aeccBoundaryDataClip), null);
         }
-        internal override string DataKey() => Key(Vertices) + "|" + Key(GroupPoints) + "|" + string.Join("|", Items.Select(i => i.Handle + ":" + i.BoundaryType + ":" + Key(i.Points)));
+        internal override string DataKey() => Key(Vertices) + "|" + Key(GroupPoints) + "|" + string.Join("|", Items.Select(i => i.Handle + ":" + i.BoundaryType + ":" + Key(i.CurrentPoints)));
 
         /// <summary>Adds an empty TIN surface with a name and style to the working drawing's model space.</summary>
         public static ObjectId Create(string name, ObjectId styleId)
@@ -47,18 +47,8 @@ namespace Autodesk.Civil.DatabaseServices
         public TinSurfaceVertex[] GetVerticesInsidePolylines(ObjectIdCollection polylines)
         {
             var rings = polylines.Cast<ObjectId>().Select(id => PointsOf(id.GetObject(OpenMode.ForRead)).Select(p => new Point2d(p.X, p.Y)).ToList()).ToList();
-            return Model.V.Where(v => rings.Any(r => Tin.Inside(r, v.X, v.Y) || OnRing(r, v))).Select(v => new TinSurfaceVertex(v)).ToArray();
+            return Model.V.Where(v => rings.Any(r => Tin.Inside(r, v.X, v.Y) || Tin.OnRing(r, v.X, v.Y))).Select(v => new TinSurfaceVertex(v)).ToArray();
         }
-        private static bool OnRing(List<Point2d> r, Point3d v)
-        {
-            for (int i = 0; i < r.Count; i++)
-            {
-                Point2d a = r[i], b = r[(i + 1) % r.Count]; var p = new Point2d(v.X, v.Y);
-                if (Math.Abs(a.GetDistanceTo(p) + p.GetDistanceTo(b) - a.GetDistanceTo(b)) < 1e-7) return true;
-            }
-            return false;
-        }
-
         private void Edit() => Database?.TransactionManager.NoteOpenForWrite(this);
 
         /// <summary>Adds a definition item (breakline, boundary, contours) taking the points of entities.</summary>
@@ -177,5 +167,7 @@ namespace Autodesk.Civil.DatabaseServices
         /// <summary>The entity a breakline took (by position).</summary>
         public object BreaklineEntities(int index) => index >= 0 && index < EntityIds.Count ? EntityIds[index].Target : throw new ArgumentException("there is no entity " + index);
         public object BoundaryEntity => EntityIds.Count > 0 ? EntityIds[0].Target : null;
+        /// <summary>The item's points now: those of its entities while they all exist (a moved entity moves them), else the points it took.</summary>
+        internal List<Point3d> CurrentPoints => EntityIds.Count > 0 && EntityIds.All(id => !id.IsErased) ? EntityIds.SelectMany(id => Surface.PointsOf(id.Target)).ToList() : Points;
     }
 }

@@ -10,7 +10,7 @@ namespace Autodesk.AECC.Interop.Land
         object FeatureLineStyles { get; }
         Autodesk.AECC.Interop.Land.AeccProfileStyles LandProfileStyles { get; set; }
         Autodesk.AutoCAD.Interop.Common.AcadLayers Layers { get; }
-        object ModelSpace { get; set; }
+        Autodesk.AutoCAD.Interop.Common.AcadModelSpace ModelSpace { get; }
         Autodesk.AECC.Interop.Land.AeccPointGroups PointGroups { get; }
         Autodesk.AECC.Interop.Land.AeccLabelStyles PointLabelStyles { get; }
         Autodesk.AECC.Interop.Land.AeccPoints Points { get; }

@@ -18,6 +18,6 @@ namespace Autodesk.AECC.Interop.Land
         Autodesk.AECC.Interop.Land.AeccSites Sites { get; }
         Autodesk.AECC.Interop.Land.AeccSurfaces Surfaces { get; }
         Autodesk.AECC.Interop.Land.AeccSurfaceStyles SurfaceStyles { get; }
-        object ModelSpace { get; set; }
+        Autodesk.AutoCAD.Interop.Common.AcadModelSpace ModelSpace { get; }
     }
 }

@@ -5,7 +5,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadModelSpace
     {
-        Autodesk.AutoCAD.Interop.Common.AcadTable AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4);
+        Autodesk.AutoCAD.Interop.Common.AcadTable AddTable(double[] insertionPoint, long rows, int columns, int rowHeight, int columnWidth);
         Autodesk.AutoCAD.Interop.Common.Acad3DPolyline Add3DPoly(double[] pts);
         Autodesk.AutoCAD.Interop.Common.AcadLWPolyline AddLightWeightPolyline(object plpt);
         Autodesk.AutoCAD.Interop.Common.AcadLine AddLine(object startPoint, object endPoint);

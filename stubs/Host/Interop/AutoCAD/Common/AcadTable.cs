@@ -1,13 +1,15 @@
-// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcadTable, part of the CAD host's COM automation.
+// Host stand-in: Autodesk.AutoCAD.Interop.Common.AcadTable, part of the CAD host's COM automation; served by
+// Autodesk.AutoCAD.DatabaseServices.Table.
 using System;
 
 namespace Autodesk.AutoCAD.Interop.Common
 {
-    public partial interface AcadTable
+    public partial interface AcadTable : AcadEntity
     {
-        int Height { get; set; }
+        double Height { get; set; }
         bool RegenerateTableSuppressed { get; set; }
-        void SetText(double arg0, int arg1, object arg2);
-        void SetTextHeight(int arg0, int arg1);
+        void SetText(int row, int column, object text);
+        /// <summary>Text height of the rows of some kinds: data rows 1, the title row 2, the header row 4 (added together).</summary>
+        void SetTextHeight(int rowTypes, double height);
     }
 }

@@ -1,0 +1,206 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.Civil.DatabaseServices
+Imports CivilEssentials
+Imports StandIn
+Imports Xunit
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
+
+''' <summary>
+''' The surface, volume and watershed jobs, run through the plug-in's LISP functions, commands and forms on a
+''' hand-made drawing of two surfaces (EG sloping from 100 to 106 with a low point of 101 in the middle, FG flat at
+''' 101), with prompt answers and dialog actions fed through the start program's command line.
+''' </summary>
+Public Class SurfaceTests
+    Private Const Drawing As String = "SurfaceStyle 101
+  Name = Standard
+  PlanVisible = Boundary; Triangles
+SurfaceStyle 102
+  Name = Hide
+TinSurface 110
+  Name = EG
+  Layer = 0
+  StyleId = #101
+  Vertices = 0,0,100; 100,0,102; 100,100,106; 0,100,104; 50,50,101
+TinSurface 111
+  Name = FG
+  Layer = 0
+  StyleId = #101
+  Vertices = 0,0,101; 100,0,101; 100,100,101; 0,100,101
+LabelStyle 120
+  Name = Spot Elevation
+  Kind = SurfaceSpotElevation
+LabelStyleTextComponent 121
+  Name = Elevation
+  Contents = EL
+SurfaceElevationLabel 130
+  Layer = 0
+  FeatureId = #110
+  StyleId = #120
+  Location = 50,50,101
+  LabelLocation = 55,52,0
+LabelStyle 140
+  Name = Catchment
+  Kind = Catchment
+LabelStyleTextComponent 141
+  Name = Text
+  Contents = <[Name(CP)]>
+Catchment 150
+  Name = C-1
+  Description = north lot
+  Boundary = 0,0; 40,0; 40,25; 0,25
+  RunoffCoefficient = 0.55
+  TimeOfConcentration = 12.5
+  TimeOfConcentrationCalculationMethod = User-Defined
+  ReferenceSurfaceId = #110
+CatchmentLabel 151
+  Layer = 0
+  FeatureId = #150
+  StyleId = #140
+"
+    Private host As HostStart.Host
+    Private ReadOnly output As New StringWriter()
+
+    ''' <summary>Opens the drawing in the plug-in's session, with the command line's next input lines.</summary>
+    Private Function Start(ParamArray input As String()) As Database
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "surfaces-" & Guid.NewGuid().ToString("N") & ".dwg")
+        File.WriteAllText(path, Drawing)
+        CommandLine.Output = output
+        Answer(input)
+        host = New HostStart.Host
+        Assert.True(host.Start(path, GetType(SurfaceFunctions).Assembly.Location))
+        Return AcApp.DocumentManager.MdiActiveDocument.Database
+    End Function
+
+    Private Shared Sub Answer(ParamArray input As String())
+        CommandLine.SetInput(New StringReader(String.Join(vbLf, input)))
+    End Sub
+
+    Private Function Lisp(text As String) As String
+        Return HostStart.Lisp.Print(host.CallLisp(text))
+    End Function
+
+    Private Shared Function Named(Of T As Surface)(db As Database, name As String) As T
+        Return db.AllObjects.OfType(Of T)().Single(Function(s) Not s.IsErased AndAlso s.Name = name)
+    End Function
+
+    <Fact>
+    Public Sub LispFunctionsQueryAndBuildSurfaces()
+        Dim db = Start()
+        Assert.Equal("(""EG"" ""FG"")", Lisp("(net_surftest)"))
+        ' four triangles around the low point, three corners each
+        Assert.Equal(12, Lisp("(NET_GetSurfaceTriangles ""EG"")").Split({"("c}).Length - 2)
+        Dim contour = Lisp("(NET_ExtractSurfaceContoursAtElevation #110 103.0)")
+        Dim pl = db.AllObjects.OfType(Of Polyline).Single()
+        Assert.Equal("<Entity name: " & pl.Handle.ToString() & ">", contour)
+        Assert.Equal(103, pl.Elevation)
+        ' the comparison surface FG against the base EG: fill where FG is above EG
+        Assert.Equal("""tempvol""", Lisp("(NET_Create3dVolumeSurface ""EG"" ""FG"")"))
+        Dim vol = Named(Of TinVolumeSurface)(db, "tempvol")
+        Assert.Equal(625, CDbl(CallByName(vol.Statistics, "FillVolume", CallType.Get)), 6)
+        Assert.Equal(13958.333333, CDbl(CallByName(vol.Statistics, "CutVolume", CallType.Get)), 5)
+        Lisp("(NET_CopyPointsSurfaceToSurface ""EG"" ""FG"")")
+        Assert.Equal(104, Named(Of TinSurface)(db, "FG").FindElevationAtXY(0, 100), 6)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CreationDialogsReturnTheChosenSurfaceAndSettings()
+        Start("@select lstSurface 1", "@set txtSurfaceName OFFS", "@set txtOffsetAmount 2.5", "@click cmdOk")
+        Assert.Equal("(""OK"" ""FG"" ""OFFS"" ""2.5"" ""SURFACEBOUNDARY"" ""Offset Surface"" ""0"" ""Standard"" T nil nil 10.0)", Lisp("(NET_OffsetSurface)"))
+        Dim src = IO.Path.GetTempFileName(), dst = IO.Path.GetTempFileName()
+        File.WriteAllText(src, "<LandXML><CgPoints><CgPoint name=""1"">1000 2000 50</CgPoint></CgPoints></LandXML>")
+        Assert.Equal("""1 coordinates scaled by 1.5 into " & dst & """", Lisp("(ce_GridToGround """ & src & """ """ & dst & """ 1.5)"))
+        Assert.Contains(">1500 3000 50<", File.ReadAllText(dst))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SurfToggleHidesEverySurfaceAndThenRestoresItsStyle()
+        Dim db = Start()
+        Using tr = db.TransactionManager.StartTransaction()
+            Named(Of TinSurface)(db, "FG").Style = "Hide"
+            tr.Commit()
+        End Using
+        SurfacesToggle.RunCommand()
+        Assert.All({"EG", "FG"}, Sub(n) Assert.Equal("Hide", Named(Of TinSurface)(db, n).Style))
+        SurfacesToggle.RunCommand()
+        Assert.Equal("Standard", Named(Of TinSurface)(db, "EG").Style)
+        Assert.Equal("Hide", Named(Of TinSurface)(db, "FG").Style)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LabelsExportedFromOneSurfaceAreImportedOnAnother()
+        Dim db = Start("all", "all")
+        Dim file = IO.Path.GetTempFileName(), nez = IO.Path.GetTempFileName()
+        Lisp("(NET_SeldadorExportSurfaceLabels """ & file & """)")
+        Lisp("(NET_SeldadorExportSurfaceLabelsNEZ """ & nez & """)")
+        Assert.Equal("50,50,101", IO.File.ReadAllText(nez).Trim())
+        Assert.Contains("|SurfaceName:EG", IO.File.ReadAllText(file))
+        Lisp("(NET_SeldadorImportSurfaceLabels """ & file & """ ""SurfaceName|EG|FG"" ""SurfaceName|EG"")")
+        Dim made = db.AllObjects.OfType(Of SurfaceElevationLabel)().Single(Function(l) Not l.IsErased AndAlso l.Handle.Value <> &H130)
+        Assert.Equal(Named(Of TinSurface)(db, "FG").ObjectId, made.FeatureId)
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(55, 52, 0), made.LabelLocation)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PondStorageTabulatesTheVolumeBelowEachElevation()
+        Dim db = Start("0,0")
+        Dim csv = IO.Path.GetTempFileName()
+        Dim f As New frmPondStageStorage
+        f.Show()
+        f.cboSurface.SelectedIndex = 0
+        f.txtStart.Text = "100"
+        f.txtEnd.Text = "104"
+        f.txtIncrement.Text = "2"
+        f.chkExportData2CSV.Checked = True
+        f.txtExportData2CSV.Text = csv
+        f.cmdOk.PerformClick()
+        Assert.Equal({"Pond Stage Storage Analysis", "Elevation,Volume,Area", "100,0,0", "102,4111.11,0", "104,17666.67,0"}, IO.File.ReadAllLines(csv))
+        ' the temporary surfaces are gone, the table stays
+        Assert.Equal(2, db.AllObjects.OfType(Of Surface)().Count(Function(s) Not s.IsErased))
+        Assert.Equal(5, db.AllObjects.OfType(Of Table)().Single().NumRows)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CatchmentAndWatershedJobsReadTheDrawing()
+        Start("@show", "@close cancel")
+        Assert.Equal("(""C-1"" ""north lot"" ""1000.00"" ""10763.91"" """" """" """" ""EG"" ""0.550"" ""User-Defined"" ""12.500"")", Lisp("(NET_SeldadorCatchmentInformation #150)"))
+        Assert.Equal("""0.550""", Lisp("(NET_SeldadorCatchmentCoefficient #150)"))
+        Assert.Equal("OK", WatershedAreaDelineation.RunCommand())
+        Assert.Contains("ComboBoxSurfaceList (ComboBox): ""EG"" of [EG, FG]", output.ToString())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ElevationOutsideTheDatumCountsAsOver()
+        Dim db = Start()
+        Dim eg = Named(Of TinSurface)(db, "EG")
+        Assert.Throws(Of Autodesk.AutoCAD.Runtime.Exception)(Function() eg.FindElevationAtXY(150, 50))
+        Assert.Equal(Double.MinValue, eg.FindElevationAtXYWithCatch(150, 50))
+        ' FG's corners: the one above EG's (0,0) and those below EG's other corners; none outside
+        Dim overUnder = Lisp("(NET_GetOutputPointsOverUnder #111 #110)")
+        Assert.StartsWith("(((0.0 0.0 101.0)) (", overUnder)
+        Assert.All({"(100.0 0.0 101.0)", "(100.0 100.0 101.0)", "(0.0 100.0 101.0)"}, Sub(p) Assert.Contains(p, overUnder))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub GridToGroundNamesWhatIsMissing()
+        Start()
+        Assert.Equal("""No to xml file provided or scale factor""", Lisp("(ce_GridToGround ""a.xml"")"))
+        Assert.Equal("""File does not exist.""", Lisp("(ce_GridToGround ""/nonexistent.xml"" ""b.xml"" 1.0)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub OffsetDialogRefusesAnEmptyNameAndCancels()
+        Start("@set txtSurfaceName ", "@click cmdOk", "@click OK", "@click cmdCancel")
+        Assert.Equal("""CANCEL""", Lisp("(NET_OffsetSurface)"))
+        host.Stop()
+    End Sub
+End Class
