@@ -44,7 +44,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         /// <summary>Adds the simpler entities this one is made of (not added to the drawing) to the collection.</summary>
         public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) => ExplodeTo(dbObjsCol);
         internal virtual void ExplodeTo(DBObjectCollection result) => throw new NotImplementedException("exploding a " + GetType().Name);
-        public object GetRXClass { get; set; }
     }
 
     public enum LineWeight { ByLayer = -1, ByBlock = -2, ByLineWeightDefault = -3, LineWeight000 = 0 }
@@ -413,7 +412,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public bool Invisible { get; set; }
     }
 
-    [RXName("AcDbAttribute", "ATTRIB")]
+    [RXName("AcDbAttribute", "ATTRIB"), OwnedBy(typeof(BlockReference))]
     public partial class AttributeReference : DBText
     {
         public string Tag { get; set; } = "";

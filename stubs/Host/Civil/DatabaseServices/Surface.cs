@@ -17,7 +17,8 @@ namespace Autodesk.Civil.DatabaseServices
     {
         public string Name { get; set; } = "";
         public string Description { get; set; } = "";
-        public bool IsReferenceObject => false;
+        /// <summary>True for a data-shortcut reference to a surface of another drawing.</summary>
+        public bool IsReferenceObject { get; set; }
         /// <summary>Persisted: the elevation analysis regions (minimum, maximum, colour of each).</summary>
         [Persisted] internal List<double> RegionMinimums { get; set; } = new List<double>();
         [Persisted] internal List<double> RegionMaximums { get; set; } = new List<double>();

@@ -50,8 +50,6 @@ namespace Autodesk.Civil.Settings
 
     public partial class SettingsRoot : Autodesk.AECC.Interop.Pipe.AeccPipeSettingsRoot
     {
-        /// <summary>The drawing's settings object of a kind.</summary>
-        public T GetSettings<T>() where T : DBObject, new() => StandIn.CivilData.Of<T>(db);
         Autodesk.AECC.Interop.Pipe.AeccPartLists Autodesk.AECC.Interop.Pipe.AeccPipeSettingsRoot.PartLists => new StandIn.ComPartLists(PartsCatalogue.Lists(db));
         object Autodesk.AECC.Interop.Pipe.AeccPipeSettingsRoot.PipeSettings => GeneralSettings;
     }

@@ -20,13 +20,19 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         /// Copies the style with its text components into another drawing. A style of the same name and kind there is
         /// given this style's components (Override) or kept as it is.
         /// </summary>
-        public void ExportTo(Database target, StyleConflictResolverType resolver)
+        public ObjectId ExportTo(Database target, StyleConflictResolverType resolver)
         {
             var same = target.Live<LabelStyle>().FirstOrDefault(s => s.Kind == Kind && string.Equals(s.Name, Name, StringComparison.OrdinalIgnoreCase));
-            if (same != null && resolver != StyleConflictResolverType.Override) return;
+            if (same != null && resolver != StyleConflictResolverType.Override) return same.ObjectId;
             if (same == null) { same = new LabelStyle { Name = Name, Kind = Kind }; target.AddObject(same, ObjectId.Null); }
             foreach (var c in target.OwnedBy(same.ObjectId).OfType<LabelStyleTextComponent>()) c.Erase();
-            foreach (LabelStyleTextComponent c in TextComponentIds.Select(id => id.Target)) target.AddObject(new LabelStyleTextComponent { Name = c.Name, Contents = c.Contents }, same.ObjectId);
+            foreach (LabelStyleTextComponent c in TextComponentIds.Select(id => id.Target))
+            {
+                var copy = new LabelStyleTextComponent();
+                DrawingFile.Restore(copy, DrawingFile.Snapshot(c));
+                target.AddObject(copy, same.ObjectId);
+            }
+            return same.ObjectId;
         }
     }
 
