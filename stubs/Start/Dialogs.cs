@@ -12,7 +12,9 @@ namespace HostStart
 {
     public static class Dialogs
     {
-        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
+        /// <summary>The newest open window; one whose result is set (a message box just answered) is on its way out.</summary>
+        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.DialogResult == DialogResult.None)
+            ?? Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
 
         private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true) ?? FindByType(parent, name);
 
@@ -38,7 +40,7 @@ namespace HostStart
         }
 
         /// <summary>
-        /// @forms | @show | @set NAME text | @check NAME on|off | @select NAME index[,index...]|text |
+        /// @forms | @show | @set NAME text | @key NAME Enter|Tab... | @check NAME on|off | @select NAME index[,index...]|text |
         /// @cell GRID row column text | @click NAME | @close [ok|cancel] | @shot file.png
         /// </summary>
         public static void Run(string line)
@@ -75,6 +77,7 @@ namespace HostStart
                 switch (verb)
                 {
                     case "click":
+                        // the action itself runs from the message queue (see Program), so a dialog the click opens takes the next lines
                         if (c is Button b) b.PerformClick();
                         else if (c is RadioButton r) r.Checked = true;
                         else if (c is CheckBox cb) cb.Checked = !cb.Checked;
@@ -85,6 +88,11 @@ namespace HostStart
                         else if (c is ComboBox combo && combo.DropDownStyle == ComboBoxStyle.DropDownList) combo.SelectedIndex = combo.FindStringExact(arg);
                         else c.Text = arg;
                         break;
+                    case "key":
+                        // a key pressed in the control, as its KeyDown handler sees it
+                        typeof(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(c, new object[] { new KeyEventArgs((Keys)Enum.Parse(typeof(Keys), arg, true)) });
+                        break;
                     case "check":
                         var on = !arg.Equals("off", StringComparison.OrdinalIgnoreCase);
                         if (c is CheckBox chk) chk.Checked = on; else if (c is RadioButton rad) rad.Checked = on;
@@ -93,7 +101,10 @@ namespace HostStart
                     case "cell":
                         var g = (DataGridView)c; var p = arg.Split(new[] { ' ' }, 3);
                         var cell = g.Rows[int.Parse(p[0], CultureInfo.InvariantCulture)].Cells[p[1]];
-                        g.CurrentCell = cell; g.BeginEdit(false); cell.Value = p.Length > 2 ? p[2] : ""; g.EndEdit();
+                        g.CurrentCell = cell; g.BeginEdit(false);
+                        // typed into the editing box when the cell has one (committing the edit keeps that text), else set
+                        if (g.EditingControl != null) g.EditingControl.Text = p.Length > 2 ? p[2] : ""; else cell.Value = p.Length > 2 ? p[2] : "";
+                        g.EndEdit();
                         break;
                     default: CommandLine.Write("; unknown dialog action " + verb + "\n"); break;
                 }

@@ -21,7 +21,7 @@ namespace StandIn
             set => AcApp.DocumentManager.MdiActiveDocument = ((ComDocument)value).Document;
         }
         public string Version => AcApp.Version.ToString(2) + "s";
-        /// <summary>The land and roadway applications of the civil add-on answer their ProgIDs ("AeccXUiLand.AeccApplication.n", "AeccXUiRoadway.AeccRoadwayApplication.n"); any other fails.</summary>
+        /// <summary>The land, roadway and pipe applications of the civil add-on answer their ProgIDs ("AeccXUiLand.AeccApplication.n", ...); any other fails.</summary>
         public object GetInterfaceObject(string progId)
         {
             if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
@@ -45,7 +45,7 @@ namespace StandIn
     {
         private Database Db => Document.Database;
         public object ActiveLayer { get => Db.Clayer.Target; set => Db.Clayer = DBObject.FromAcadObject(value); }
-        public object Blocks => Db.BlockTableId.Target;
+        public object Blocks => ((BlockTable)Db.BlockTableId.Target).Com;
         public object Database => ComDatabase.Of(Db);
         public string FullName => System.IO.Path.GetFullPath(DrawingFile.Normalize(Document.Name));
         public string Path => System.IO.Path.GetDirectoryName(FullName);
@@ -104,14 +104,35 @@ namespace StandIn
         /// <summary>The feature line styles, by position or name.</summary>
         public object FeatureLineStyles => new ComFeatureLineStyles(db);
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
-        public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public AcadModelSpace ModelSpace => (AcadModelSpace)db.ModelSpaceId.Target;
+        AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
+        AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
+        AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
+    }
+
+    /// <summary>The block definitions of a drawing, by position or name.</summary>
+    public sealed class ComBlocks : ComList<AcadBlock>, AcadBlocks
+    {
+        public ComBlocks(System.Collections.Generic.IEnumerable<BlockTableRecord> l) : base(l, b => b.Name) { }
+        public AcadBlock Item(object index) => Find(index);
     }
 
     /// <summary>The alignments of a drawing, by position or name.</summary>
     public sealed class ComAlignments : ComList<AeccAlignment>, AeccAlignmentsSiteless, AeccAlignments
     {
-        private readonly Database db;
-        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l, Database database = null) : base(l, a => a.Name) { db = database; }
+        private readonly Database db; private readonly ObjectId site;
+        public ComAlignments(System.Collections.Generic.IEnumerable<AeccAlignment> l, Database database = null, ObjectId siteId = default) : base(l, a => a.Name) { db = database; site = siteId; }
+        /// <summary>An alignment of the lines and arcs of a polyline (given by its old-style id), in this collection's site.</summary>
+        public AeccAlignment AddFromPolyline(string name, string layer, object polylineId, string style, string labelStyleSet, bool addCurvesBetweenTangents, bool eraseExisting)
+        {
+            var pl = db.TryGetObjectId(polylineId is IntPtr p ? p.ToInt64() : Convert.ToInt64(polylineId));
+            if (!(pl.Target is Polyline) || pl.IsErased) throw new ArgumentException("the id is not a polyline's");
+            var options = new PolylineOptions { PlineId = pl, AddCurvesBetweenTangents = addCurvesBetweenTangents, EraseExistingEntities = eraseExisting };
+            var al = (Alignment)Alignment.Create(Autodesk.Civil.ApplicationServices.CivilDocument.GetCivilDocument(db), options, name, null, style, labelStyleSet, layer).Target;
+            al.SiteId = site;
+            return al;
+        }
         public double Count { get => base.Count; set => throw new NotSupportedException(); }
         public AeccAlignment this[object i] => Find(i);
         AeccAlignment AeccAlignmentsSiteless.Add(string name, string layer, string style, string labelStyleSet) => Alignment.Add(db, ObjectId.Null, name, layer, style, labelStyleSet);

@@ -14,7 +14,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         void AcadObject.Delete() => Erase();
         /// <summary>The run-time class name, e.g. "AcDbPoint".</summary>
         object AcadObject.ObjectName { get => Runtime.RXClass.GetClass(GetType()).Name; set => throw new NotSupportedException("ObjectName is read-only"); }
-        void AcadObject.SetXData(short[] codes, object[] values) => XData = new ResultBuffer(codes.Select((c, i) => new TypedValue(c, values[i])).ToArray());
+        void AcadObject.SetXData(short[] codes, object[] values) => ComSetXData(codes, values);
         /// <summary>The COM object with a handle written in hex, or Nothing.</summary>
         internal static object ByHandleText(Database db, string hex) =>
             long.TryParse(hex, System.Globalization.NumberStyles.HexNumber, null, out var h) ? db.TryGetObjectId(h).Target : null;
@@ -33,9 +33,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
     public partial class LayerTableRecord : AcadLayer { }
 
-    public partial class BlockTable : AcadBlocks
+    public partial class BlockTable
     {
-        IEnumerator IEnumerable.GetEnumerator() => Database.OwnedBy(ObjectId).OfType<BlockTableRecord>().ToList().GetEnumerator();
+        /// <summary>The COM face of the block table: its block definitions by name (its own indexer gives ids).</summary>
+        internal AcadBlocks Com => new StandIn.ComBlocks(Database.OwnedBy(ObjectId).OfType<BlockTableRecord>());
     }
 
     public partial class BlockTableRecord : AcadBlock, AcadModelSpace
@@ -76,7 +77,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             }
             return r;
         }
-        AcadTable AcadModelSpace.AddTable(double[] arg0, long arg1, int arg2, int arg3, int arg4) => throw new NotImplementedException();
         /// <summary>Adds a 3D polyline through x, y, z triples.</summary>
         Acad3DPolyline AcadModelSpace.Add3DPoly(double[] pts)
         {

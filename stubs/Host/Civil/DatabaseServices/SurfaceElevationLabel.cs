@@ -17,8 +17,8 @@ namespace Autodesk.Civil.DatabaseServices
         public double AnchorMarkerRotationAngle { get; set; }
         public ObjectId AnchorMarkerStyleId { get; set; }
         public bool CanRotate => true;
-        /// <summary>Whether the label text was dragged away from its location (to LabelLocation).</summary>
-        public bool Dragged { get; set; }
+        /// <summary>Whether the label text was dragged away from its location (its LabelLocation is elsewhere in plan).</summary>
+        public bool Dragged => new Point2d(LabelLocation.X, LabelLocation.Y).GetDistanceTo(new Point2d(Location.X, Location.Y)) > 1e-9;
         public Vector3d DraggedOffset => Dragged ? LabelLocation - Location : new Vector3d(0, 0, 0);
         public bool Pinned { get; set; }
         public bool Reversed { get; set; }
@@ -39,6 +39,8 @@ namespace Autodesk.Civil.DatabaseServices
             return db.AddObject(new SurfaceElevationLabel { FeatureId = surfaceId, Location = p, LabelLocation = p, StyleId = style?.ObjectId ?? ObjectId.Null }, db.ModelSpaceId);
         }
 
-        public static Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetAvailableSurfaceElevationLabelIds(Autodesk.AutoCAD.DatabaseServices.ObjectId surfaceLabelStyleId) { throw new NotImplementedException(); }
+        /// <summary>The spot elevation labels of a surface (or with a label style), given its id.</summary>
+        public static ObjectIdCollection GetAvailableSurfaceElevationLabelIds(ObjectId surfaceOrStyleId) =>
+            new ObjectIdCollection(surfaceOrStyleId.Database.Live<SurfaceElevationLabel>().Where(l => l.FeatureId == surfaceOrStyleId || l.StyleId == surfaceOrStyleId).Select(l => l.ObjectId).ToArray());
     }
 }

@@ -1,19 +1,19 @@
 // Host stand-in: Autodesk.Civil.Settings.SettingsCmdAddAlignmentOffLbl, part of the civil add-on: the settings of the
-// command that adds alignment station offset labels (StyleSettings.StationOffsetLabelStyle, by name).
+// command that adds alignment station offset labels (StyleSettings.StationOffsetLabelStyle, by name); one object per drawing.
 using System;
 using Autodesk.AutoCAD.DatabaseServices;
 
 namespace Autodesk.Civil.Settings
 {
-    public partial class SettingsCmdAddAlignmentOffLbl
+    public partial class SettingsCmdAddAlignmentOffLbl : DBObject
     {
-        internal SettingsCmdAddAlignmentOffLbl(Database db) { StyleSettings = new OffsetLabelStyles(db); }
-        public OffsetLabelStyles StyleSettings { get; }
+        public string StationOffsetLabelStyle { get; set; } = "Standard";
+        public OffsetLabelStyles StyleSettings => new OffsetLabelStyles(new SettingText(this, () => StationOffsetLabelStyle, v => StationOffsetLabelStyle = v));
 
         public sealed class OffsetLabelStyles
         {
-            internal OffsetLabelStyles(Database db) { StationOffsetLabelStyle = new SettingValue<string>(db, nameof(SettingsCmdAddAlignmentOffLbl) + ".StyleSettings.StationOffsetLabelStyle", "Standard"); }
-            public SettingValue<string> StationOffsetLabelStyle { get; }
+            internal OffsetLabelStyles(SettingText style) { StationOffsetLabelStyle = style; }
+            public SettingText StationOffsetLabelStyle { get; }
         }
     }
 }
