@@ -75,6 +75,21 @@ Pipe 111
         Return db
     End Function
 
+    Public Sub Run(lines As String())
+        Open(Storm)
+        Dim h As New HostStart.Host()
+        h.Load(GetType(CreateNetworks).Assembly)
+        For Each l In lines
+            Try
+                h.Execute(l)
+            Catch ex As Exception
+                output.WriteLine("EX " & ex.ToString())
+            End Try
+            File.WriteAllText("/tmp/probe.txt", output.ToString())
+        Next
+        File.WriteAllText("/tmp/probe.txt", output.ToString())
+    End Sub
+
     Private Shared Function Parts(Of T As Part)(db As Database) As List(Of T)
         Return db.AllObjects.OfType(Of T)().Where(Function(p) Not p.IsErased).OrderBy(Function(p) p.Name).ToList()
     End Function
@@ -140,5 +155,12 @@ Pipe 111
         Dim p = Parts(Of Pipe)(db)
         Assert.Equal(97.2, p(0).StartInvert, 6)
         Assert.Equal(-0.01, p(0).Slope, 6)
+    End Sub
+End Class
+Public Class PipeProbe
+    <Fact>
+    Public Sub Probe()
+        Dim t0 As New PipeTests()
+        t0.Run(IO.File.ReadAllLines("/tmp/probe.scr"))
     End Sub
 End Class

@@ -53,7 +53,7 @@ namespace StandIn
         public AcadLayers Layers => (AcadLayers)Db.LayerTableId.Target;
         public AcadModelSpace ModelSpace => (AcadModelSpace)Db.ModelSpaceId.Target;
         /// <summary>The object with an old-style id (which is its handle).</summary>
-        public object ObjectIdToObject(object id) => Db.TryGetObjectId(Convert.ToInt64(id)).Target ?? throw new ArgumentException("no object has id " + id);
+        public object ObjectIdToObject(object id) => Db.TryGetObjectId(id is IntPtr p ? p.ToInt64() : Convert.ToInt64(id)).Target ?? throw new ArgumentException("no object has id " + id);
         public object ObjectIdToObject(long id) => ObjectIdToObject((object)id);
         public AeccPointGroups PointGroups => new ComPointGroups(Db);
         public AeccPoints Points => new ComPoints(Db);

@@ -38,6 +38,8 @@ namespace Autodesk.Civil.DatabaseServices
             }
         }
         public PartFamily Family => PartFamilyId.Target as PartFamily ?? Size?.Family;
+        /// <summary>The family (also what late-bound COM callers ask for).</summary>
+        public PartFamily PartFamily => Family;
         public string PartFamilyName => Family?.Name ?? "";
         public string PartSizeName => Size?.Name ?? "";
 

@@ -9,7 +9,7 @@ namespace Autodesk.Civil.Settings
     {
         private readonly Database db;
         internal SettingsDrawing(Database database) { db = database; }
-        public object ObjectLayerSettings { get; set; }
+        public SettingsObjectLayers ObjectLayerSettings => new SettingsObjectLayers(db);
         public SettingsUnitZone UnitZoneSettings => StandIn.CivilData.Of<SettingsUnitZone>(db);
     }
 
