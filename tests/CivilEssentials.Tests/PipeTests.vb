@@ -75,20 +75,10 @@ Pipe 111
         Return db
     End Function
 
-    Public Sub Run(lines As String())
-        Open(Storm)
-        Dim h As New HostStart.Host()
-        h.Load(GetType(CreateNetworks).Assembly)
-        For Each l In lines
-            Try
-                h.Execute(l)
-            Catch ex As Exception
-                output.WriteLine("EX " & ex.ToString())
-            End Try
-            File.WriteAllText("/tmp/probe.txt", output.ToString())
-        Next
-        File.WriteAllText("/tmp/probe.txt", output.ToString())
-    End Sub
+    ''' <summary>Calls a LISP function as the start program does for "(NAME arg ...)" and prints its result.</summary>
+    Private Shared Function Lisp(text As String) As String
+        Return HostStart.Lisp.Print(host.CallLisp(text))
+    End Function
 
     Private Shared Function Parts(Of T As Part)(db As Database) As List(Of T)
         Return db.AllObjects.OfType(Of T)().Where(Function(p) Not p.IsErased).OrderBy(Function(p) p.Name).ToList()
@@ -156,11 +146,59 @@ Pipe 111
         Assert.Equal(97.2, p(0).StartInvert, 6)
         Assert.Equal(-0.01, p(0).Slope, 6)
     End Sub
-End Class
-Public Class PipeProbe
     <Fact>
-    Public Sub Probe()
-        Dim t0 As New PipeTests()
-        t0.Run(IO.File.ReadAllLines("/tmp/probe.scr"))
+    Public Sub PipeApiMovesAPipeEndSetsGradeLinesAndWalksTheRun()
+        Dim db = Open(Storm)
+        Assert.Equal("1", Lisp("(CE_UpdatePipeInfo #110 ""ENDPOINT"" (50.0 0.0 96.85))"))
+        Assert.Equal("""Success""", Lisp("(CE_SetStructureHGL #102 96.8)"))
+        Assert.Equal("((""StartStructure"" <Entity name: 101>) (""Pipe1"" <Entity name: 110>) (""EndStructure1"" <Entity name: 102>))", Lisp("(ce_pipeSpanningDownStream ""MH1"")"))
+        Dim p = Parts(Of Pipe)(db)
+        Assert.Equal(96.7, p(0).EndInvert, 6)
+        Assert.Equal(96.8, p(0).HydraulicGradeLineDown)
+        Assert.Equal(96.8, p(1).HydraulicGradeLineUp)
+        Assert.Equal("0", Lisp("(CE_UpdatePipeInfo #101 ""ENDPOINT"" (50.0 0.0 96.85))"))
+    End Sub
+
+    <Fact>
+    Public Sub ResizeBySwapPartTakesTheFamilySizeThatFitsAndKeepsTheInverts()
+        Dim db = Open(Storm)
+        Assert.Equal("1", Lisp("(CE_ResizeBySwapPart #110 450.0)"))
+        Dim p = Parts(Of Pipe)(db)(0)
+        Assert.Equal("450 mm Concrete Pipe", p.PartSizeName)
+        Assert.Equal(97.0, p.StartInvert, 6)
+        Assert.Equal(96.5, p.EndInvert, 6)
+    End Sub
+
+    <Fact>
+    Public Sub CheckSumpsLowersOnlyASumpAboveThePipeInvert()
+        Dim db = Open(Storm.Replace("SumpElevation = 95.5", "SumpElevation = 96.7"))
+        Dim pipe = CType(db.GetObjectId(False, New Handle(&H110), 0).GetObject(OpenMode.ForRead), Pipe)
+        PipeFunctions.CheckSumps(pipe)
+        Dim s = Parts(Of [Structure])(db)
+        Assert.Equal(96.0, s(0).SumpElevation, 6)
+        Assert.Equal(96.5 - 0.15, s(1).SumpElevation, 6)
+    End Sub
+
+    <Fact>
+    Public Sub DefaultStructureLayerIsSetToALayerOfTheDrawing()
+        Open("LayerTableRecord 100" & vbLf & "  Name = C-STORM" & vbLf)
+        Assert.Equal("""0""", Lisp("(ce_GetPipeLayer)"))
+        Assert.Equal("""done""", Lisp("(ce_SetStructureLayer ""C-STORM"")"))
+        Assert.Equal("""C-STORM""", Lisp("(ce_GetStructureLayer)"))
+        Assert.Equal("""0""", Lisp("(ce_GetPipeLayer)"))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelBridgeWritesAWorkbookFileAndReadsItBack()
+        Open("")
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelWriteString(2, 3, "MH1")
+        x.ExcelSaveAndClose()
+        Dim y As New ceExcel
+        Assert.True(y.ExcelOpen(file))
+        Assert.Equal("MH1", y.ExcelRead("C2"))
+        Assert.Null(y.ExcelRead("C3"))
     End Sub
 End Class
