@@ -25,8 +25,8 @@ namespace StandIn
         public object GetInterfaceObject(string progId)
         {
             if (progId != null && progId.StartsWith("AeccXUiLand.AeccApplication", StringComparison.OrdinalIgnoreCase)) return ComAeccApplication.Instance;
-            if (progId != null && progId.StartsWith("AeccXUiRoadway.AeccRoadwayApplication", StringComparison.OrdinalIgnoreCase)) return ComRoadwayApplication.Instance;
             if (progId != null && progId.StartsWith("AeccXUiPipe.AeccPipeApplication", StringComparison.OrdinalIgnoreCase)) return ComPipeApplication.Instance;
+            if (progId != null && progId.StartsWith("AeccXUiRoadway.AeccRoadwayApplication", StringComparison.OrdinalIgnoreCase)) return ComRoadwayApplication.Instance;
             throw new System.Runtime.InteropServices.COMException("cannot create " + progId);
         }
         IAeccApplication IAcadApplication.GetInterfaceObject(string progId) => (IAeccApplication)GetInterfaceObject(progId);
@@ -45,7 +45,7 @@ namespace StandIn
     {
         private Database Db => Document.Database;
         public object ActiveLayer { get => Db.Clayer.Target; set => Db.Clayer = DBObject.FromAcadObject(value); }
-        public object Blocks => Db.BlockTableId.Target;
+        public object Blocks => ((BlockTable)Db.BlockTableId.Target).Com;
         public object Database => ComDatabase.Of(Db);
         public string FullName => System.IO.Path.GetFullPath(DrawingFile.Normalize(Document.Name));
         public string Path => System.IO.Path.GetDirectoryName(FullName);
@@ -104,7 +104,14 @@ namespace StandIn
         /// <summary>The feature line styles, by position or name.</summary>
         public object FeatureLineStyles => new ComFeatureLineStyles(db);
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
-        public object ModelSpace { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public AcadModelSpace ModelSpace => (AcadModelSpace)db.ModelSpaceId.Target;
+    }
+
+    /// <summary>The block definitions of a drawing, by position or name.</summary>
+    public sealed class ComBlocks : ComList<AcadBlock>, AcadBlocks
+    {
+        public ComBlocks(System.Collections.Generic.IEnumerable<BlockTableRecord> l) : base(l, b => b.Name) { }
+        public AcadBlock Item(object index) => Find(index);
     }
 
     /// <summary>The alignments of a drawing, by position or name.</summary>
