@@ -1,0 +1,291 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.Civil.DatabaseServices
+Imports Xunit
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
+
+''' <summary>
+''' Relationships, run through the start program's host on hand-made drawings: the manager's LISP API and forms,
+''' the auto-update events with their queue, and the reactor tracker.
+''' </summary>
+Public Class RelationshipTests
+    Private Shared ReadOnly Host As HostStart.Host = StartHost()
+
+    ' Point 100 at (0,0) elevation 100, point 101 at (30,40), 50 apart; a line between them; two SPOT blocks with an
+    ' ELEV attribute; the slope label blocks.
+    Private Const Drawing As String =
+        "CogoPoint 100" & vbLf & "  Location = 0,0,100" & vbLf &
+        "CogoPoint 101" & vbLf & "  Location = 30,40,50" & vbLf &
+        "Line 102" & vbLf & "  Start = 0,0,0" & vbLf & "  End = 30,40,0" & vbLf &
+        "BlockTableRecord 110" & vbLf & "  Name = SPOT" & vbLf &
+        "BlockReference 111" & vbLf & "  BlockTableRecord = #110" & vbLf & "  Position = 60,80,0" & vbLf &
+        "AttributeReference 112" & vbLf & "  OwnerId = #111" & vbLf & "  Tag = ELEV" & vbLf & "  TextString = 12.5" & vbLf &
+        "BlockReference 113" & vbLf & "  BlockTableRecord = #110" & vbLf & "  Position = 90,120,0" & vbLf &
+        "AttributeReference 114" & vbLf & "  OwnerId = #113" & vbLf & "  Tag = ELEV" & vbLf & "  TextString = 0" & vbLf &
+        "BlockTableRecord 130" & vbLf & "  Name = lab_gr_u" & vbLf &
+        "AttributeDefinition 131" & vbLf & "  OwnerId = #130" & vbLf & "  Tag = %GR" & vbLf &
+        "BlockTableRecord 132" & vbLf & "  Name = lab_gr_d" & vbLf &
+        "AttributeDefinition 133" & vbLf & "  OwnerId = #132" & vbLf & "  Tag = %GR" & vbLf
+
+    ' A plane TIN surface z = 100 + x/10, a level feature line at elevation 10 along y = 50, points 100 and 101.
+    Private Const Ground As String =
+        "TinSurface 140" & vbLf & "  Name = EG" & vbLf & "  Vertices = 0,0,100; 100,0,110; 100,100,110; 0,100,100" & vbLf &
+        "FeatureLine 150" & vbLf & "  Name = Ditch" & vbLf & "  Vertices = 10,50,10; 90,50,10" & vbLf & "  IsPI = True; True" & vbLf &
+        "CogoPoint 100" & vbLf & "  Location = 20,30,0" & vbLf &
+        "CogoPoint 101" & vbLf & "  Location = 35,55,0" & vbLf &
+        "PointLabelStyle 160" & vbLf & "  Name = Standard" & vbLf
+
+    Private Shared Function StartHost() As HostStart.Host
+        AcApp.DocumentManager.Add("")
+        Dim h As New HostStart.Host()
+        h.Load(GetType(CivilEssentials.ceRelationShip).Assembly)
+        Return h
+    End Function
+
+    Private Shared Function Open(Optional text As String = Drawing) As Database
+        Dim file As String = Path.Combine(Path.GetTempPath(), "relations_" & Guid.NewGuid.ToString("N") & ".dwg")
+        IO.File.WriteAllText(file, text)
+        Return AcApp.DocumentManager.Open(file).Database
+    End Function
+
+    Private Shared Function Lisp(expression As String) As String
+        Return HostStart.Lisp.Print(Host.CallLisp(expression))
+    End Function
+
+    ''' <summary>Runs a command with its prompt and dialog answers; returns what it printed.</summary>
+    Private Shared Function Command(name As String, ParamArray answers() As String) As String
+        Dim output As New StringWriter
+        StandIn.CommandLine.Output = output
+        StandIn.CommandLine.SetInput(New StringReader(String.Join(vbLf, answers) & vbLf))
+        Host.RunCommand(name)
+        StandIn.CommandLine.Output = Console.Out
+        Return output.ToString
+    End Function
+
+    Private Shared Function Item(Of T As DBObject)(db As Database, handle As Long) As T
+        Return DirectCast(db.TryGetObjectId(handle).GetObject(OpenMode.ForRead), T)
+    End Function
+
+    ''' <summary>A user's edit: the point's elevation changed in a transaction.</summary>
+    Private Shared Sub SetElevation(db As Database, handle As Long, elevation As Double)
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            DirectCast(tr.GetObject(db.TryGetObjectId(handle), OpenMode.ForWrite), CogoPoint).Elevation = elevation
+            tr.Commit()
+        End Using
+    End Sub
+
+    ''' <summary>Points the reactor tracker at a new, empty file of its own.</summary>
+    Private Shared Sub NewReactorFile()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "ReactorTracker_" & Guid.NewGuid.ToString("N") & ".xml")
+        IO.File.WriteAllText(file, "<ReactorInformation><Classifications /></ReactorInformation>")
+        CivilEssentials.ReactorTracker.XMLInformationFileLocation = file
+        CivilEssentials.ReactorTracker.ReactorInfo = New CivilEssentials.ReactorInformation
+        CivilEssentials.ReactorTracker.IsLoaded = True
+    End Sub
+
+    ' ---- one test per job ----
+
+    <Fact>
+    Public Sub RelationshipIsStoredInTheDrawingAndMovingItsReferenceUpdatesTheTarget()
+        Dim db As Database = Open()
+        Assert.Equal("""101-ELEV""", Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)"))
+        ' 100 + 50 x 0.02 + 0.5
+        Assert.Equal(101.5, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Dim saved As String = Path.Combine(Path.GetTempPath(), "relations_" & Guid.NewGuid.ToString("N") & ".dwg")
+        db.SaveAs(saved, DwgVersion.Current)
+
+        db = AcApp.DocumentManager.Open(saved).Database
+        Assert.Equal("(""101-ELEV"")", Lisp("(NETGetListOfRelationshipKeys ""reference"" #100)"))
+        SetElevation(db, &H100, 90)
+        Command("CEUpdateOneRelationshipObject", "100")
+        Assert.Equal(91.5, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
+
+    <Fact>
+    Public Sub WithAutoUpdateOnAnEditOfTheReferenceUpdatesTheTargetsInTurn()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
+        Lisp("(ceAddPointToBlockSlopeAndDeltaRelationship #101 #113 ""ELEV"" 0.01 1)")
+        Command("CE_Add_Event")
+        SetElevation(db, &H100, 80)
+        Command("CE_Restart_Event")
+        Assert.Equal(81.5, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        ' the block follows the point that followed: 81.5 + 100 x 0.01 + 1, at the drawing's precision of 2
+        Assert.Equal("83.50", Item(Of AttributeReference)(db, &H114).TextString)
+    End Sub
+
+    <Fact>
+    Public Sub ReactorTrackerDialogSwitchesTheClassificationsOnAndSavesThem()
+        NewReactorFile()
+        Assert.Equal("""InvertLabels Reactor Entry Added""", Lisp("(NET_AddReactorToTracker ""InvertLabels"" ""invert labels"" nil)"))
+        StandIn.CommandLine.SetInput(New StringReader("@click chkAll" & vbLf & "@click cmdOk" & vbLf))
+        Assert.Equal("""Success""", Lisp("(NET_ShowReactors)"))
+        Assert.Equal("(""InvertLabels"" ""invert labels"" T)", Lisp("(NET_GetReactorToTrack nil ""InvertLabels"")"))
+        Assert.Contains("<IsEnabled>true</IsEnabled>", File.ReadAllText(CivilEssentials.ReactorTracker.XMLInformationFileLocation))
+    End Sub
+
+    ' ---- the rules and error paths they rest on ----
+
+    <Fact>
+    Public Sub AnEntityOfTheWrongKindGivesNilAndStoresNothing()
+        Dim db As Database = Open()
+        Assert.Equal("nil", Lisp("(ceAddPointToBlockSlopeAndDeltaRelationship #100 #101 ""ELEV"" 0.01 1)"))
+        Assert.Equal("nil", Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02)"))
+        Assert.Equal(50, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""both"" #100)"))
+    End Sub
+
+    <Fact>
+    Public Sub SlopeLabelTextShowsDistanceAndGradeAlongTheLineWithALeaderDownhill()
+        Dim db As Database = Open()
+        Assert.Equal("""134-TEXT""", Lisp("(ceAddPointToPointSlopeLabel #100 #101 T T T T T nil 10.0 1.0 2.5 #102)"))
+        ' 50 apart along the line, 50 down: at the drawing's precisions of 2, centred on the midpoint
+        Dim label As DBText = Item(Of DBText)(db, &H134)
+        Assert.Equal("50m @ 100.00%", label.TextString)
+        Assert.Equal(15, label.Position.X, 6)
+        Assert.Equal(20, label.Position.Y, 6)
+        ' a leader of 10 centred on the 50, starting on the lower point's side
+        Dim leader As Leader = Item(Of Leader)(db, &H135)
+        Assert.Equal(0, leader.Vertices(0).DistanceTo(New Autodesk.AutoCAD.Geometry.Point3d(18, 24, 0)), 6)
+        Assert.Equal(0, leader.Vertices(1).DistanceTo(New Autodesk.AutoCAD.Geometry.Point3d(12, 16, 0)), 6)
+    End Sub
+
+    <Fact>
+    Public Sub SurfaceElevationGoesToThePointAndOnlyItsThreeItemsAreTaken()
+        Dim db As Database = Open(Ground)
+        Assert.Equal("""100-ELEV""", Lisp("(ceAddSurfaceToPointRelationship #140 #100 ""ELEV"")"))
+        Assert.Equal(102, Item(Of CogoPoint)(db, &H100).Elevation, 6)
+        Assert.Equal("nil", Lisp("(ceAddSurfaceToPointRelationship #140 #101 ""NORTH"")"))
+        Assert.Equal(0, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
+
+    <Fact>
+    Public Sub FeatureLineReferenceAppliesTheSlopeToTheOffsetFromItInPlan()
+        Dim db As Database = Open(Ground)
+        Assert.Equal("""101-ELEV""", Lisp("(ceAddFeatureLineToPointSlopeAndDeltaRelationship #150 #101 0.1 1)"))
+        ' 5 off the line at station 25: 10 + 5 x 0.1 + 1
+        Assert.Equal(11.5, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Assert.Contains("(""reference station"" 25.0)", Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
+    End Sub
+
+    <Fact>
+    Public Sub FeatureLineLabelsKeepTheirPointsAndAddOnesForNewFeaturePoints()
+        Dim db As Database = Open(Ground)
+        Assert.Equal("""150_FEATURELINELABEL""", Lisp("(ceAddFeatureLineLabelRelationship #150 """" """" ""FL"" ""ALLPOINT"" 0)"))
+        Dim labels = Function() db.AllObjects.OfType(Of CogoPoint)().Where(Function(p) Not p.IsErased AndAlso p.RawDescription = "FL").ToList()
+        Assert.Equal(2, labels().Count)
+        Dim first As ObjectId = labels()(0).ObjectId
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            DirectCast(tr.GetObject(db.TryGetObjectId(&H150), OpenMode.ForWrite), FeatureLine).InsertElevationPoint(New Autodesk.AutoCAD.Geometry.Point3d(50, 50, 12))
+            tr.Commit()
+        End Using
+        Lisp("(ceUpdateAllRelationships)")
+        Assert.Equal({10.0, 12.0, 10.0}, labels().OrderBy(Function(p) p.Location.X).Select(Function(p) p.Elevation).ToArray())
+        Assert.False(first.IsErased)
+    End Sub
+
+    <Fact>
+    Public Sub SuspendingDropsEditsButSuspendingProcessingOnlyKeepsThem()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0 1)")
+        Command("CE_Add_Event")
+        Command("CE_Suspend_Event")
+        SetElevation(db, &H100, 70)
+        Command("CE_Restart_Event")
+        Assert.Equal(101, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+
+        Command("CE_Suspend_Process_Event")
+        SetElevation(db, &H100, 60)
+        Assert.Equal(101, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Command("CE_Restart_Event")
+        Assert.Equal(61, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
+
+    <Fact>
+    Public Sub CircularRelationshipsStayQueuedUntilOneOfThemIsDeleted()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0 1)")
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #101 #100 0 -1)")
+        Command("CE_Add_Event")
+        SetElevation(db, &H100, 10)
+        Command("ce_Clear_Reactor_Queue")
+        Assert.Equal(101, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Assert.Equal(1, CivilEssentials.Global_Relationship.myReactorQueue.Count)
+
+        Lisp("(NETDeleteARelationship ""100-ELEV"")")
+        Command("ce_Clear_Reactor_Queue")
+        Assert.Equal(0, CivilEssentials.Global_Relationship.myReactorQueue.Count)
+        Assert.Equal(11, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
+
+    <Fact>
+    Public Sub ErasingTheReferenceDeletesItsRelationships()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
+        Command("CE_Add_Event")
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            tr.GetObject(db.TryGetObjectId(&H100), OpenMode.ForWrite).Erase()
+            tr.Commit()
+        End Using
+        Command("CE_Restart_Event")
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""update"" #101)"))
+        Assert.Equal("""Relationship is Broken / Doesn't Exist """, Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
+    End Sub
+
+    <Fact>
+    Public Sub ChangingSlopeAndDeltaRewritesTheDefinitionAndUpdatesTheTarget()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
+        Assert.Equal("nil", Lisp("(NETChangeRelationshipSlopeAndDelta ""101-ELEV"" 0.1 -1)"))
+        Assert.Equal(104, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Assert.Equal("nil", Lisp("(NETChangeRelationshipSlopeAndDelta ""NOKEY"" 0.1 -1)"))
+        Assert.Equal("nil", Lisp("(NETChangeRelationshipSlopeAndDelta ""101-ELEV"" 0.1)"))
+        Assert.Contains("(""slope"" 0.1) (""delta"" -1.0)", Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingAllRelationshipsRemovesTheirDictionaries()
+        Dim db As Database = Open()
+        Lisp("(ceAddBlockToBlockSlopeAndDeltaRelationship #111 ""ELEV"" #113 ""ELEV"" 0.01 1)")
+        Assert.Equal("""113-ELEV""", Lisp("(NETGetListOfRelationshipKeys ""both"" #111)").Trim("("c, ")"c))
+        Lisp("(ceDeleteAllRelationships)")
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""both"" #111)"))
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Dim nod As DBDictionary = DirectCast(tr.GetObject(db.NamedObjectsDictionaryId, OpenMode.ForRead), DBDictionary)
+            Assert.False(nod.Contains("ceRelationship") Or nod.Contains("ceUpdate") Or nod.Contains("ceReference"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DiagnoseDialogListsTheRelationshipsOfAPickAndDeletesOne()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
+        Dim shown As String = Command("CEShowRelationship", "101", "@show", "@click cmdDeleteUpdate", "@click cmdClose")
+        Assert.Contains("dvUpdate (DataGridView): 1 rows: 101-ELEV", shown)
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""both"" #101)"))
+    End Sub
+
+    <Fact>
+    Public Sub RelationshipManagerStopsAtTheLicenceButItsFormListsAPickedBlocksAttributes()
+        Open()
+        ' the licence stand-in refuses: the licence message is shown and the manager is not
+        Dim shown As String = Command("ce_RelationshipManager", "@show", "@click OK")
+        Assert.Contains("Civil Essentials License", shown)
+        Assert.DoesNotContain("frmRelationship", shown)
+        Using form As New CivilEssentials.frmRelationship
+            form.Show()
+            form.cboReference.SelectedIndex = 1
+            StandIn.CommandLine.SetInput(New StringReader("111" & vbLf))
+            form.cmdSelectBlock.PerformClick()
+            Assert.Equal({"ELEV"}, form.lstRefAttributes.Items.Cast(Of String)().ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReactorLookupTakesTheNameFromTheSecondArgumentAndAddsAnUnknownOneEnabled()
+        NewReactorFile()
+        Assert.Equal("(""NewReactor"" """" T)", Lisp("(NET_GetReactorToTrack ""ignored"" ""NewReactor"")"))
+        Assert.Equal("""Success""", Lisp("(NET_SetReactorsEnabledStatus ""NewReactor"" nil ""dangling"")"))
+        Assert.Equal("(""NewReactor"" """" nil)", Lisp("(NET_GetReactorToTrack nil ""NewReactor"")"))
+    End Sub
+End Class
