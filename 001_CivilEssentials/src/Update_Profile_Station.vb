@@ -225,7 +225,7 @@ Friend Class Update_Profile_Station
             ' Adds a PVI only when none is near the station. Its station is recorded so a later
             ' move or Delete can find it, and the link is marked dirty.
             If profilepvi Is Nothing Then
-                profilepvi = ReferenceProfile.PVIs.Add(dStation, value)
+                profilepvi = ReferenceProfile.PVIs.Add(dStation, value, AeccProfilePVICurveType.aeccProfileTangent)
                 dPVIStationAdded = dStation
                 _IsDirty = True
             Else
