@@ -11,12 +11,14 @@ Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
 Public Class RelationshipTests
     Private Shared ReadOnly Host As HostStart.Host = StartHost()
 
-    ' Point 100 at (0,0) elevation 100, point 101 at (30,40), 50 apart; a line between them; two SPOT blocks with an
-    ' ELEV attribute; the slope label blocks.
+    ' Point 100 at (0,0) elevation 100, point 101 at (30,40), 50 apart; points 107 and 108 as far apart with a line
+    ' between them; two SPOT blocks with an ELEV attribute; the slope label blocks.
     Private Const Drawing As String =
         "CogoPoint 100" & vbLf & "  Location = 0,0,100" & vbLf &
         "CogoPoint 101" & vbLf & "  Location = 30,40,50" & vbLf &
-        "Line 102" & vbLf & "  Start = 0,0,0" & vbLf & "  End = 30,40,0" & vbLf &
+        "CogoPoint 107" & vbLf & "  Location = 200,0,90" & vbLf &
+        "CogoPoint 108" & vbLf & "  Location = 230,40,40" & vbLf &
+        "Line 109" & vbLf & "  Start = 200,0,0" & vbLf & "  End = 230,40,0" & vbLf &
         "BlockTableRecord 110" & vbLf & "  Name = SPOT" & vbLf &
         "BlockReference 111" & vbLf & "  BlockTableRecord = #110" & vbLf & "  Position = 60,80,0" & vbLf &
         "AttributeReference 112" & vbLf & "  OwnerId = #111" & vbLf & "  Tag = ELEV" & vbLf & "  TextString = 12.5" & vbLf &
@@ -138,16 +140,16 @@ Public Class RelationshipTests
     <Fact>
     Public Sub SlopeLabelTextShowsDistanceAndGradeAlongTheLineWithALeaderDownhill()
         Dim db As Database = Open()
-        Assert.Equal("""134-TEXT""", Lisp("(ceAddPointToPointSlopeLabel #100 #101 T T T T T nil 10.0 1.0 2.5 #102)"))
+        Assert.Equal("""134-TEXT""", Lisp("(ceAddPointToPointSlopeLabel #107 #108 T T T T T nil 10.0 1.0 2.5 #109)"))
         ' 50 apart along the line, 50 down: at the drawing's precisions of 2, centred on the midpoint
         Dim label As DBText = Item(Of DBText)(db, &H134)
         Assert.Equal("50m @ 100.00%", label.TextString)
-        Assert.Equal(15, label.Position.X, 6)
+        Assert.Equal(215, label.Position.X, 6)
         Assert.Equal(20, label.Position.Y, 6)
         ' a leader of 10 centred on the 50, starting on the lower point's side
         Dim leader As Leader = Item(Of Leader)(db, &H135)
-        Assert.Equal(0, leader.Vertices(0).DistanceTo(New Autodesk.AutoCAD.Geometry.Point3d(18, 24, 0)), 6)
-        Assert.Equal(0, leader.Vertices(1).DistanceTo(New Autodesk.AutoCAD.Geometry.Point3d(12, 16, 0)), 6)
+        Assert.Equal(0, leader.Vertices(0).DistanceTo(New Autodesk.AutoCAD.Geometry.Point3d(218, 24, 0)), 6)
+        Assert.Equal(0, leader.Vertices(1).DistanceTo(New Autodesk.AutoCAD.Geometry.Point3d(212, 16, 0)), 6)
     End Sub
 
     <Fact>

@@ -102,6 +102,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
             }
             set => ComWrite(() =>
             {
+                // a left text justified otherwise stays where it is: its alignment point is where it stands
+                if (HorizontalMode == TextHorizontalMode.TextLeft && VerticalMode == TextVerticalMode.TextBase && value != AcAlignment.acAlignmentLeft) AlignmentPoint = Position;
                 int v = (int)value;
                 if (value == AcAlignment.acAlignmentLeft) { HorizontalMode = TextHorizontalMode.TextLeft; VerticalMode = TextVerticalMode.TextBase; }
                 else if (value == AcAlignment.acAlignmentBottomCenter) { HorizontalMode = TextHorizontalMode.TextCenter; VerticalMode = TextVerticalMode.TextBottom; }
