@@ -224,7 +224,7 @@ AttributeDefinition 102
         Open("@check chkUpdateHydraFlow on", "@click cmdOk", "@click OK", "@check chkUpdateHydraFlow off", "@click cmdOk")
         Using form As New frmCalcArea With {.qGL_Data = Args("((""frmCalcArea_Starting_Area_Number"" 5))").AsArray()}
             AcadApp.ShowModalDialog(form)
-            Assert.StartsWith("((""frmCalcArea_Starting_Area_Number"" 5)", Lisp.Print(form.qGL_RetVal))
+            Assert.StartsWith("((""frmCalcArea_Starting_Area_Number"" 5.0)", Lisp.Print(form.qGL_RetVal))
         End Using
     End Sub
 

@@ -105,10 +105,6 @@ namespace StandIn
         public object FeatureLineStyles => new ComFeatureLineStyles(db);
         AeccProfileStyles AeccDatabase.LandProfileStyles { get => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileStyle>(db); set => throw new NotSupportedException(); }
         public AcadModelSpace ModelSpace => (AcadModelSpace)db.ModelSpaceId.Target;
-        AeccAlignmentLabelStyles IAeccDatabase.AlignmentLabelStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        AeccAlignmentStyles IAeccDatabase.AlignmentStyles() => throw new NotImplementedException();
-        AeccParcelLabelStyles IAeccDatabase.ParcelLabelStyles() => throw new NotImplementedException();
-        AeccParcelStyles IAeccDatabase.ParcelStyles() => throw new NotImplementedException();
     }
 
     /// <summary>The block definitions of a drawing, by position or name.</summary>
