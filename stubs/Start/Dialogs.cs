@@ -65,8 +65,7 @@ namespace HostStart
                 switch (verb)
                 {
                     case "click":
-                        // posted, so that a dialog the click opens runs its own loop outside this timer tick and takes the next lines
-                        if (c is Button b) { form.BeginInvoke((Action)(() => b.PerformClick())); }
+                        if (c is Button b) b.PerformClick();
                         else if (c is RadioButton r) r.Checked = true;
                         else if (c is CheckBox cb) cb.Checked = !cb.Checked;
                         else typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(c, new object[] { EventArgs.Empty });

@@ -13,6 +13,7 @@ namespace Autodesk.Civil.DatabaseServices
     public partial class SurfaceElevationLabel : Label
     {
         public Point3d Location { get; set; }
+        internal override Point3d AnchorPoint => Location;
         public double AnchorMarkerRotationAngle { get; set; }
         public ObjectId AnchorMarkerStyleId { get; set; }
         public bool CanRotate => true;
