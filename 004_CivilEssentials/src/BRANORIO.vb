@@ -591,7 +591,7 @@ Public Class BRANORIO
                                 latInvert1 = tempPipe.GetLowestInvertElevation()
                                 ' Scaled by 12 to inches, the same way as the pipe size in
                                 ' WriteElementFile.
-                                dLatPipeSize1 = DirectCast(tempPipe.InnerDiameterOrWidth * 12, Double)
+                                dLatPipeSize1 = CType(tempPipe.InnerDiameterOrWidth * 12, Double)
                                 flowRateLat1 = tempPipe.GetFlowRate()
 
                                 deltaAngle = tempPipe.GetDeflectionAngleBetweenPipes(currentPipe)
@@ -603,7 +603,7 @@ Public Class BRANORIO
                                 tempPipe = latStructure(iCount)
                                 strLatName2 = tempPipe.Name
                                 latInvert2 = tempPipe.GetLowestInvertElevation()
-                                dLatPipeSize2 = DirectCast(tempPipe.InnerDiameterOrWidth * 12, Double)
+                                dLatPipeSize2 = CType(tempPipe.InnerDiameterOrWidth * 12, Double)
                                 flowRateLat2 = tempPipe.GetFlowRate()
 
                                 deltaAngle = tempPipe.GetDeflectionAngleBetweenPipes(currentPipe)
