@@ -195,8 +195,8 @@ Public NotInheritable Class GetEntityHelper
             Return TryCast(acadObj.GetType.InvokeMember("ObjectName", Reflection.BindingFlags.GetProperty, Nothing, acadObj, New Object() {}), String)
         Finally
             ' Finally releases the COM wrapper even if the property read throws, so no reference
-            ' is held per pick.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(acadObj)
+            ' is held per pick (a host whose objects are not COM wrappers has none to release).
+            If System.Runtime.InteropServices.Marshal.IsComObject(acadObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(acadObj)
         End Try
     End Function
     

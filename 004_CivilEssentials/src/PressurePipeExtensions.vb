@@ -135,6 +135,7 @@ Module PressurePipeExtensions
 	''' Returns True, and sets midPt, when the pipe's plan path crosses its chord's perpendicular
 	''' bisector away from the chord. midPt is left unchanged when this returns False.
 	''' </summary>
+	<Extension()>
 	Public Function IsCurvePipe(pressPipe As PressurePipe, ByRef midPt As Point3d) As Boolean
 		' The chord is flattened to Z = 0 so that the test works in plan only.
 		Dim LocLine As Line = New Line(New Point3d(pressPipe.StartPoint.X, pressPipe.StartPoint.Y, 0), New Point3d(pressPipe.EndPoint.X, pressPipe.EndPoint.Y, 0))

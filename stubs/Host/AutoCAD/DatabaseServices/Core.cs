@@ -160,6 +160,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
         /// <summary>The COM automation face of this object: the same object.</summary>
         public object AcadObject => this;
+        /// <summary>Stand-in only: the objects that draw this one elsewhere and change with it.</summary>
+        internal virtual IEnumerable<DBObject> DrawnBy() => Enumerable.Empty<DBObject>();
+        /// <summary>The COM ObjectName (the run-time class name), for late-bound reads of the COM face.</summary>
+        public string ObjectName => Autodesk.AutoCAD.Runtime.RXClass.GetClass(GetType()).Name;
         /// <summary>The id of the object behind a COM automation object.</summary>
         public static ObjectId FromAcadObject(object comObject) => comObject is DBObject o ? o.ObjectId : ObjectId.Null;
 

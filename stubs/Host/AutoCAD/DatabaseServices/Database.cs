@@ -118,7 +118,12 @@ namespace Autodesk.AutoCAD.DatabaseServices
             ObjectErased?.Invoke(this, new ObjectErasedEventArgs(o, erased));
         }
 
-        internal void RaiseModified(DBObject o) => ObjectModified?.Invoke(this, new ObjectEventArgs(o));
+        /// <summary>Reports a modified object, then the objects that draw it (they change with it).</summary>
+        internal void RaiseModified(DBObject o)
+        {
+            ObjectModified?.Invoke(this, new ObjectEventArgs(o));
+            foreach (var d in o.DrawnBy().Distinct().ToList()) ObjectModified?.Invoke(this, new ObjectEventArgs(d));
+        }
 
         /// <summary>The id of the object with a handle; Null (or a failure) when there is none.</summary>
         public ObjectId GetObjectId(bool createIfNotFound, Handle handle, int reserved)

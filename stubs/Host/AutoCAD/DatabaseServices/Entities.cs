@@ -118,7 +118,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             return Math.Max(0, Math.Min(1, (p - Start).DotProduct(d) / l2)) * Math.Sqrt(l2);
         }
         public override void TransformBy(Matrix3d m) { Start = m.Transform(Start); End = m.Transform(End); }
-            public void IntersectWith(Autodesk.AutoCAD.DatabaseServices.Line mylineB, object onBothOperands, Autodesk.AutoCAD.Geometry.Point3dCollection myIntersectionPoints, long arg3, long arg4) { throw new NotImplementedException(); }
     }
 
     public partial class Circle : Curve
@@ -174,7 +173,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public void SetPointAt(int i, Point2d p) => Vertices[i] = p;
         public double GetBulgeAt(int i) => Bulges[i];
         public void SetBulgeAt(int i, double b) => Bulges[i] = b;
-        private int Segments => Closed ? Vertices.Count : Math.Max(0, Vertices.Count - 1);
+        internal int Segments => Closed ? Vertices.Count : Math.Max(0, Vertices.Count - 1);
         public override double EndParam => Segments;
         private (Point2d a, Point2d b, double bulge) Seg(int i) => (Vertices[i], Vertices[(i + 1) % Vertices.Count], Bulges[i]);
         private static Point2d OnSeg(Point2d a, Point2d b, double bulge, double f)
@@ -244,7 +243,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Elevation = m.Transform(new Point3d(0, 0, Elevation)).Z;
         }
             public void ConvertFrom(Autodesk.AutoCAD.DatabaseServices.Polyline2d ply2D, bool arg1) { throw new NotImplementedException(); }
-        public void IntersectWith(Autodesk.AutoCAD.DatabaseServices.Line line, object onBothOperands, Autodesk.AutoCAD.Geometry.Point3dCollection point3dLst, System.IntPtr zero, System.IntPtr zero4) { throw new NotImplementedException(); }
     }
 
     public enum Poly3dType { SimplePoly = 0, QuadSplinePoly = 1, CubicSplinePoly = 2 }
@@ -282,8 +280,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
         public IEnumerator<ObjectId> GetEnumerator() => Vertices.Select(v => v.ObjectId).GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
-        private List<Point3d> Pts => Vertices.Select(v => v.Position).ToList();
-        private int Segments => Closed ? Pts.Count : Math.Max(0, Pts.Count - 1);
+        internal List<Point3d> Pts => Vertices.Select(v => v.Position).ToList();
+        internal int Segments => Closed ? Pts.Count : Math.Max(0, Pts.Count - 1);
         public override double EndParam => Segments;
         public override Point3d GetPointAtParameter(double t)
         {

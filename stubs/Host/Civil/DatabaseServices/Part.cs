@@ -84,7 +84,6 @@ namespace Autodesk.Civil.DatabaseServices
         protected virtual void OnResized() { }
         /// <summary>The stand-in's parts lists carry no design rules, so applying them changes nothing.</summary>
         public void ApplyRules() { }
-        public void AddToProfileView(ObjectId profileViewId) => throw new NotImplementedException("parts in profile views");
 
         internal Network Net => NetworkId.Target as Network;
         internal static string N(double d) => d.ToString("R", CultureInfo.InvariantCulture);

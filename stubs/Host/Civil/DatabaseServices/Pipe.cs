@@ -78,7 +78,7 @@ namespace Autodesk.Civil.DatabaseServices
         public override void TransformBy(Matrix3d m) { StartPoint = m.Transform(StartPoint); EndPoint = m.Transform(EndPoint); }
 
         public void AdjustEndpoint(ConnectorPositionType pipeEnd, PipeEndLocation location, double offset) => throw new NotImplementedException("pipe end adjustment");
-        public ObjectIdCollection GetProfileViewsDisplayingMe() => new ObjectIdCollection();
+        public ObjectIdCollection GetProfileViewsDisplayingMe() => new ObjectIdCollection(ProfileViewParts().Select(p => p.ProfileViewId).Distinct().ToArray());
         public Vector3d GetSecondDerivative(double param) => new Vector3d(0, 0, 0);
 
         // ---- the COM face (AeccPipe) ----

@@ -1,16 +1,17 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.PressureAppurtenance, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.PressureAppurtenance, part of the civil add-on: an appurtenance (valve,
+// hydrant...) of a pressure network at a point.
 using System;
+using System.Collections.Generic;
+using Autodesk.AutoCAD.Geometry;
 
 namespace Autodesk.Civil.DatabaseServices
 {
-    public partial class PressureAppurtenance : Entity
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbPressureAppurtenance", "AECC_PRESSURE_APPURTENANCE")]
+    public partial class PressureAppurtenance : PressurePart
     {
-        public object Description { get; set; }
-        public object Location { get; set; }
-        public object Name { get; set; }
-        public object NetworkName { get; set; }
-        public object PartDescription { get; set; }
-        public object Position { get; set; }
-        public object StyleName { get; set; }
+        public Point3d Location { get; set; }
+        public Point3d Position => Location;
+        protected override IEnumerable<Point3d> Points() { yield return Location; }
+        public override void TransformBy(Matrix3d m) { Location = m.Transform(Location); }
     }
 }

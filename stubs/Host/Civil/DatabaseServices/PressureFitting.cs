@@ -1,17 +1,17 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.PressureFitting, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.PressureFitting, part of the civil add-on: a fitting (elbow, tee...)
+// of a pressure network at a point.
 using System;
+using System.Collections.Generic;
+using Autodesk.AutoCAD.Geometry;
 
 namespace Autodesk.Civil.DatabaseServices
 {
-    public partial class PressureFitting : Entity
+    [Autodesk.AutoCAD.Runtime.RXName("AeccDbPressureFitting", "AECC_PRESSURE_FITTING")]
+    public partial class PressureFitting : PressurePart
     {
-        public object Description { get; set; }
-        public object Location { get; set; }
-        public object Material { get; set; }
-        public object Name() { throw new NotImplementedException(); }
-        public object NetworkName { get; set; }
-        public object PartDescription { get; set; }
-        public object Position { get; set; }
-        public object StyleName { get; set; }
+        public Point3d Location { get; set; }
+        public Point3d Position => Location;
+        protected override IEnumerable<Point3d> Points() { yield return Location; }
+        public override void TransformBy(Matrix3d m) { Location = m.Transform(Location); }
     }
 }

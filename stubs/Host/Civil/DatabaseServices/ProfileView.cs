@@ -41,18 +41,24 @@ namespace Autodesk.Civil.DatabaseServices
             elevation = ElevationMin + (y - Location.Y) / VerticalScale;
         }
 
-        /// <summary>The profiles of the view's alignment, each drawn.</summary>
+        /// <summary>The profiles of the view's alignment, each drawn, then the network parts drawn in the view (by name).</summary>
         public IEnumerable<GraphOverride> GraphOverrides =>
-            ((Alignment)AlignmentId.Target)?.ProfilesOf().Select(p => new GraphOverride(p)).ToList() ?? new List<GraphOverride>();
+            (((Alignment)AlignmentId.Target)?.ProfilesOf().Select(p => new GraphOverride(this, p.Name, p.ObjectId)) ?? Enumerable.Empty<GraphOverride>())
+            .Concat(Parts.Select(p => new GraphOverride(this, p.Name, ObjectId.Null))).ToList();
 
-        /// <summary>How the view draws one profile.</summary>
+        /// <summary>How the view draws one profile or network part; UseOverrideStyle is kept by the view.</summary>
         public sealed class GraphOverride
         {
-            internal GraphOverride(Profile p) { ProfileId = p.ObjectId; ProfileName = p.Name; }
+            private readonly ProfileView view;
+            internal GraphOverride(ProfileView v, string name, ObjectId profileId) { view = v; ProfileId = profileId; ProfileName = name; }
             public ObjectId ProfileId { get; }
             public string ProfileName { get; }
             public bool Draw { get; set; } = true;
-            public bool UseOverrideStyle { get; set; }
+            public bool UseOverrideStyle
+            {
+                get => view.OverrideStyleUsed.Contains(ProfileName);
+                set { view.UpgradeOpen(); if (value) view.OverrideStyleUsed.Add(ProfileName); else view.OverrideStyleUsed.Remove(ProfileName); }
+            }
         }
 
         protected override IEnumerable<Point3d> Points() { yield return Location; yield return new Point3d(Location.X + Width, Location.Y + (ElevationMax - ElevationMin) * VerticalScale, 0); }

@@ -1,12 +1,13 @@
-// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccStructureProfileLabel, part of the civil add-on's COM automation.
+// Host stand-in: Autodesk.AECC.Interop.Pipe.AeccStructureProfileLabel, part of the civil add-on's COM automation: a
+// structure's label in a profile view; served by Autodesk.Civil.DatabaseServices.StructureProfileLabel.
 using System;
 
 namespace Autodesk.AECC.Interop.Pipe
 {
     public partial interface AeccStructureProfileLabel
     {
-        void GetBoundingBox(object ptX, object ptY);
+        void GetBoundingBox(ref object minPoint, ref object maxPoint);
         string Layer { get; set; }
-        void Move(double[] arr_label, double[] arr_summpipesDest);
+        void Move(object fromPoint, object toPoint);
     }
 }
