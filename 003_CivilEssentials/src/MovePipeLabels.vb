@@ -78,7 +78,6 @@ Public Class MovePipeLabels
 
             Dim profSelResults As PromptSelectionResult
             profSelResults = MyEd.SelectCrossingWindow(ProfileViewMinPoint, ProfileViewMaxPoint, selFilter2)
-            profSelResults = MyEd.SelectCrossingWindow(ProfileViewMinPoint, ProfileViewMaxPoint)
 
             If profSelResults.Status = PromptStatus.Error Then
                 Return False

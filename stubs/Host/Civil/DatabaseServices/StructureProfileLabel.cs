@@ -35,7 +35,12 @@ namespace Autodesk.Civil.DatabaseServices
             var e = GeometricExtents;
             minPoint = ComPoint(e.MinPoint); maxPoint = ComPoint(e.MaxPoint);
         }
-        /// <summary>Moves the label's text by the vector from one point to another.</summary>
-        void AeccStructureProfileLabel.Move(object fromPoint, object toPoint) => ComWrite(() => TransformBy(Matrix3d.Displacement(ComPoint(toPoint) - ComPoint(fromPoint))));
+        /// <summary>Moves the label's text by the vector from one point to another. The automation object opens and
+        /// closes the label itself, so the move stays when a transaction that is open meanwhile is aborted.</summary>
+        void AeccStructureProfileLabel.Move(object fromPoint, object toPoint)
+        {
+            TransformBy(Matrix3d.Displacement(ComPoint(toPoint) - ComPoint(fromPoint)));
+            Database?.RaiseModified(this);
+        }
     }
 }

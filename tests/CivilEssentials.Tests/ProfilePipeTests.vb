@@ -1,0 +1,177 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports Autodesk.Civil.DatabaseServices
+Imports CivilEssentials
+Imports StandIn
+Imports Xunit
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
+
+''' <summary>
+''' Pipes in profile views: drop pipes, crossing and linked labels, reports, rim update, flow direction, 3D polylines,
+''' pressure pipes and the storm-sewer export, each run through the plug-in's own code on a hand-made drawing as the
+''' start program runs it (prompt answers and dialog actions on its command line).
+''' </summary>
+Public Class ProfilePipeTests
+    ''' <summary>
+    ''' Alignment Main (a 120 m line east) with a finished ground profile and a profile view (10x exaggerated, its
+    ''' lower left corner at 0,-200 showing elevation 90); network Storm: MH1, MH2, MH3 along it joined by P1 and P2;
+    ''' network Sanitary: S1 crossing P2 at station 85. Each part is drawn in the view (handles 180 to 185).
+    ''' </summary>
+    Private Const Drawing As String =
+"LayerTableRecord 100
+  Name = C-STRM
+ProfileStyle 103
+  Name = Standard
+ProfileViewStyle 104
+  Name = Standard
+Alignment 110
+  Name = Main
+AlignmentLine
+  Start = 0,0
+  End = 120,0
+Profile 130
+  Name = Main FG
+  AlignmentId = #110
+  StyleId = #103
+ProfilePVI
+  Station = 0
+  Elevation = 101
+ProfilePVI
+  Station = 120
+  Elevation = 99
+ProfileView 140
+  Name = Main PV
+  AlignmentId = #110
+  StyleId = #104
+  Location = 0,-200,0
+  StationStart = 0
+  StationEnd = 120
+  ElevationMin = 90
+  ElevationMax = 105
+  VerticalScale = 10
+Network 150
+  Name = Storm
+Structure 151
+  Name = MH1
+  NetworkId = #150
+  Location = 10,0,100
+  RimElevation = 100.5
+  SumpElevation = 96
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Structure 152
+  Name = MH2
+  NetworkId = #150
+  Location = 60,0,99
+  RimElevation = 100
+  SumpElevation = 95.5
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Structure 153
+  Name = MH3
+  NetworkId = #150
+  Location = 110,0,98
+  RimElevation = 99.2
+  SumpElevation = 94.5
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Pipe 160
+  Name = P1
+  NetworkId = #150
+  StartPoint = 10,0,97.15
+  EndPoint = 60,0,96.65
+  StartStructureId = #151
+  EndStructureId = #152
+  SizeName = 300 mm Concrete Pipe
+Pipe 161
+  Name = P2
+  NetworkId = #150
+  StartPoint = 60,0,96.55
+  EndPoint = 110,0,96.05
+  StartStructureId = #152
+  EndStructureId = #153
+  SizeName = 300 mm Concrete Pipe
+Network 170
+  Name = Sanitary
+Pipe 171
+  Name = S1
+  NetworkId = #170
+  StartPoint = 85,-20,95.2
+  EndPoint = 85,20,95.0
+  SizeName = 300 mm Concrete Pipe
+ProfileViewPart 180
+  ModelPartId = #160
+  ProfileViewId = #140
+ProfileViewPart 181
+  ModelPartId = #161
+  ProfileViewId = #140
+ProfileViewPart 182
+  ModelPartId = #171
+  ProfileViewId = #140
+ProfileViewPart 183
+  ModelPartId = #151
+  ProfileViewId = #140
+ProfileViewPart 184
+  ModelPartId = #152
+  ProfileViewId = #140
+ProfileViewPart 185
+  ModelPartId = #153
+  ProfileViewId = #140
+"
+
+    Private host As HostStart.Host
+    Private ReadOnly output As New StringWriter()
+
+    ''' <summary>Starts the host on the drawing (with extra objects) and queues the command line's input.</summary>
+    Private Function Start(extra As String, ParamArray input As String()) As Database
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "profilepipes-" & Guid.NewGuid().ToString("N") & ".dwg")
+        File.WriteAllText(path, Drawing & extra)
+        host = New HostStart.Host()
+        Assert.True(host.Start(path, GetType(DropPipe).Assembly.Location))
+        CommandLine.Output = output
+        CommandLine.SetInput(New StringReader(String.Join(vbLf, input) & vbLf))
+        Return AcApp.DocumentManager.MdiActiveDocument.Database
+    End Function
+
+    Private Shared Function Obj(Of T As DBObject)(db As Database, handle As Integer) As T
+        Return CType(db.GetObjectId(False, New Handle(handle), 0).GetObject(OpenMode.ForRead), T)
+    End Function
+
+    Private Shared Function Live(Of T As DBObject)(db As Database) As List(Of T)
+        Return db.AllObjects.OfType(Of T)().Where(Function(o) Not o.IsErased).ToList()
+    End Function
+
+    <Fact>
+    Public Sub DropPipeDrawsTheDropOutlineAtTheStructureInTheProfileView()
+        Dim db = Start("", "140", "184", "181", "@set txtDropSize 0.2", "@set txtDropOffset 2", "@click cmdOK", "*cancel*")
+        Call New DropPipe().MakeDropPipe()
+        Dim pl = Live(Of Polyline3d)(db).Single()
+        ' MH2 (1.45 m across) at station 60; P2 leaves it east at 96.55 (centre) falling 0.01; the lowest pipe end there
+        ' is P2's own, so the drop is 0; 2 m out, 0.2 m across.
+        Assert.Equal(5.0, pl.EndParam)
+        Dim structX = 60 + 0.725, structY = -200 + (96.55 - 0.15 - 0.01 * 0.725 - 90) * 10
+        Assert.True(New Point3d(structX + 2, structY - 0.02 * 10, 0).IsEqualTo(pl.GetPointAtParameter(0)), pl.GetPointAtParameter(0).ToString())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub MoveStructureLabelsHangsTheLabelsOfTheLayerFromTheBottomOfTheView()
+        Dim labels = "StructureProfileLabel 190
+  FeatureId = #183
+  LabelLocation = 10,-150,0
+  Layer = C-LBL
+StructureProfileLabel 191
+  FeatureId = #184
+  LabelLocation = 60,-120,0
+  Layer = C-LBL
+StructureProfileLabel 192
+  FeatureId = #185
+  LabelLocation = 110,-120,0
+"
+        Dim db = Start(labels, "191 61,-121")
+        Assert.True(New MovePipeLabels().Pick_From_Profile("Pick a sample label to move"))
+        ' the view's bottom is at -200: each label of the sample's layer is moved so its top is 1 unit above it
+        Assert.Equal(-199.0, Obj(Of StructureProfileLabel)(db, &H190).LabelLocation.Y, 6)
+        Assert.Equal(-199.0, Obj(Of StructureProfileLabel)(db, &H191).LabelLocation.Y, 6)
+        Assert.Equal(-120.0, Obj(Of StructureProfileLabel)(db, &H192).LabelLocation.Y, 6)
+        host.Stop()
+    End Sub
+End Class
