@@ -16,7 +16,8 @@ Public Class ProfilePipeTests
     ''' <summary>
     ''' Alignment Main (a 120 m line east) with a finished ground profile and a profile view (10x exaggerated, its
     ''' lower left corner at 0,-200 showing elevation 90); network Storm: MH1, MH2, MH3 along it joined by P1 and P2;
-    ''' network Sanitary: S1 crossing P2 at station 85. Each part is drawn in the view (handles 180 to 185).
+    ''' network Sanitary: S1 crossing P2 at station 85. Each part is drawn in the view (handles 180 to 185). P2 is set to
+    ''' flow uphill (end to start); MText 1B0 is an invert label at MH2.
     ''' </summary>
     Private Const Drawing As String =
 "LayerTableRecord 100
@@ -88,6 +89,7 @@ Pipe 161
   EndPoint = 110,0,96.05
   StartStructureId = #152
   EndStructureId = #153
+  FlowDirectionMethod = EndToStart
   SizeName = 300 mm Concrete Pipe
 Network 170
   Name = Sanitary
@@ -115,6 +117,9 @@ ProfileViewPart 184
 ProfileViewPart 185
   ModelPartId = #153
   ProfileViewId = #140
+MText 1B0
+  Contents = INV
+  Location = 58,-160,0
 "
 
     Private host As HostStart.Host
@@ -173,5 +178,79 @@ StructureProfileLabel 192
         Assert.Equal(-199.0, Obj(Of StructureProfileLabel)(db, &H191).LabelLocation.Y, 6)
         Assert.Equal(-120.0, Obj(Of StructureProfileLabel)(db, &H192).LabelLocation.Y, 6)
         host.Stop()
+    End Sub
+
+    ''' <summary>Alignment Side, 5 m north of Main, with a profile that has a 40 m curve at station 60; its profile
+    ''' superimposed on Main (drawn in Main's view); a station elevation label style and a marker style.</summary>
+    Private Const Superimposed As String = "Alignment 1D0
+  Name = Side
+AlignmentLine
+  Start = 0,5
+  End = 120,5
+Profile 1D1
+  Name = Side FG
+  AlignmentId = #1D0
+ProfilePVI
+  Station = 0
+  Elevation = 100
+ProfilePVI 1D3
+  Station = 60
+  Elevation = 103
+  CurveType = aeccParabola
+  CurveLength = 40
+ProfilePVI
+  Station = 120
+  Elevation = 101
+Profile 1D2
+  Name = Side FG superimposed
+  AlignmentId = #110
+  DataSourceId = #1D1
+LabelStyle 1C0
+  Name = Sta Elev
+  Kind = ProfileViewStationElevation
+MarkerStyle 1C1
+  Name = Cross
+"
+
+    <Fact>
+    Public Sub SuperimposedLabelsFollowTheSourceProfileAtTheEndOfACommand()
+        Dim db = Start(Superimposed, "160")
+        Dim cmd As New SuperimposedLabelsCommand
+        Dim values = New List(Of TypedValue) From {New TypedValue(5006, Obj(Of Profile)(db, &H1D2).ObjectId)}
+        values.AddRange(Enumerable.Repeat(New TypedValue(5005, "True"), 6))
+        For i = 1 To 6
+            values.Add(New TypedValue(5005, "Sta Elev"))
+            values.Add(New TypedValue(5005, "Cross"))
+        Next
+        cmd.FillCmdSettings(values)
+        Assert.Equal("Success", cmd.RunCommand())
+        ' two grade breaks (the ends) and the five points of the curve from 40 to 80
+        Dim labels = Live(Of StationElevationLabel)(db)
+        Assert.Equal(7, labels.Count)
+        Dim bvc = labels.Single(Function(l) Math.Abs(l.LabelLocation.X - 40) < 0.000001)
+        Assert.Equal(-200 + (102 - 90) * 10, bvc.LabelLocation.Y, 6)
+
+        ' the source profile's curve PVI rises 1 m; the next command moves the label to the new curve start
+        Using tr = db.TransactionManager.StartTransaction()
+            Obj(Of ProfilePVI)(db, &H1D3).UpgradeOpen()
+            Obj(Of ProfilePVI)(db, &H1D3).Elevation = 104
+            tr.Commit()
+        End Using
+        host.Execute("CorrectPipeFlowDirection")
+        Assert.Equal(-200 + (100 + 40 * 4 / 60 - 90) * 10, bvc.LabelLocation.Y, 6)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub InvertLabelLinkRewritesTheLabelWhenAPipeChangesAndIsSavedWithTheDrawing()
+        Dim db = Start("", "161")
+        host.Execute("(NET_InvertLabelAddLink #184 #1B0 #140 0 0 ""True"" ""1"" ""1"" ""False"" ""1"" ""INV "")")
+        host.Execute("CorrectPipeFlowDirection")
+        ' P2 turned to flow start to end: MH2 is redrawn, so its label lists the pipes' inverts there in station order
+        Assert.Equal("INV 96.50W 300mm" & Environment.NewLine & "INV 96.40E 300mm", Obj(Of MText)(db, &H1B0).Contents)
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "profilepipes-links-" & Guid.NewGuid().ToString("N") & ".dwg")
+        db.SaveAs(path, DwgVersion.Current)
+        host.Stop()
+        Assert.Contains("1:InvertLabel", File.ReadAllText(path))
     End Sub
 End Class

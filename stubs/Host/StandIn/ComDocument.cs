@@ -76,7 +76,8 @@ namespace StandIn
         AcadSelectionSets AcadDocument.SelectionSets => SelectionSets;
         object AcadDocument.TextStyles { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
         object AcadDocument.Utility { get => new ComUtility(); set => throw new NotSupportedException(); }
-        void AcadDocument.SendCommand(string cmd) => throw new NotImplementedException();
+        /// <summary>Sends text as if typed: it runs after the current command (a space or newline ends a line).</summary>
+        void AcadDocument.SendCommand(string cmd) => CommandLine.Queue(cmd.Replace(" ", "\n"));
         AcadSelectionSets IAeccDocument.SelectionSets => SelectionSets;
         AeccProfileViewStyles IAeccDocument.ProfileViewStyles => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.ProfileViewStyle>(Db);
         AeccAlignmentLabelStyleSets IAeccDocument.AlignmentLabelStyleSets => new ComStyles<Autodesk.Civil.DatabaseServices.Styles.AlignmentLabelSetStyle>(Db);

@@ -18,7 +18,7 @@ namespace Autodesk.Civil.DatabaseServices
         public ObjectId AlignmentId { get; set; }
         /// <summary>Stand-in only: the kind of profile (existing ground from a surface, finished ground by layout).</summary>
         public AeccProfileType ProfileType { get; set; } = AeccProfileType.aeccFinishedGround;
-        public object DataSourceId { get; set; }
+        public ObjectId DataSourceId { get; set; }
         public bool IsReferenceObject { get; set; }
 
         /// <summary>The PVIs in station order.</summary>
