@@ -253,4 +253,41 @@ MarkerStyle 1C1
         host.Stop()
         Assert.Contains("1:InvertLabel", File.ReadAllText(path))
     End Sub
+
+    <Fact>
+    Public Sub CrossingLabelShowsTheClearanceAndIsRebuiltFromEitherPipe()
+        Dim db = Start("", "140", "181", "182", "140", "182")
+        host.Execute("(NET_Label_Pipe_Crossing)")
+        ' at station 85 P2's centre is at 96.30 and S1's at 95.10; both are 0.4 m high outside
+        Dim label = Live(Of MText)(db).Single(Function(m) m.Contents.StartsWith("Difference"))
+        Assert.Equal("Difference is 0.80", label.Contents)
+        Assert.True(New Point3d(85, -200 + ((96.3 + 95.1) / 2 - 90) * 10, 0).IsEqualTo(label.Location))
+        ' S1 is lowered by 0.5 m: updating from S1 replaces the label
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim s1 = Obj(Of Pipe)(db, &H171)
+            s1.UpgradeOpen()
+            s1.TransformBy(Matrix3d.Displacement(New Vector3d(0, 0, -0.5)))
+            tr.Commit()
+        End Using
+        Call New LabelPipeCrossing().UpdateLabelPipeCrossing()
+        Assert.True(label.IsErased)
+        Assert.Equal("Difference is 1.30", Live(Of MText)(db).Single(Function(m) m.Contents.StartsWith("Difference")).Contents)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipeOverrideInAProfileViewIsKeptByTheViewForThatPipe()
+        Dim db = Start("")
+        ' NET_SeldadorPipeProfileView's work on a gravity pipe: the override of the pipe named in the view
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim pv = Obj(Of ProfileView)(db, &H140)
+            pv.UpgradeOpen()
+            pv.SetPipeOverride(ObjectId.Null, Obj(Of Pipe)(db, &H161).Name, True)
+            tr.Commit()
+        End Using
+        Dim drawn = Obj(Of ProfileView)(db, &H140).GraphOverrides.ToList()
+        Assert.True(drawn.Single(Function(o) o.ProfileName = "P2").UseOverrideStyle)
+        Assert.False(drawn.Single(Function(o) o.ProfileName = "P1").UseOverrideStyle)
+        host.Stop()
+    End Sub
 End Class

@@ -18,8 +18,8 @@ namespace Autodesk.Civil.DatabaseServices
         /// <summary>The network parts drawn in the view.</summary>
         internal IEnumerable<ProfileViewPart> Parts => Database == null ? Enumerable.Empty<ProfileViewPart>() : Database.Live<ProfileViewPart>().Where(p => p.ProfileViewId == ObjectId).ToList();
 
-        /// <summary>The drawing point of a station and elevation.</summary>
-        public Point3d GetPointAtStationElevation(double station, double elevation)
+        /// <summary>Stand-in only: the drawing point of a station and elevation.</summary>
+        internal Point3d PointAt(double station, double elevation)
         {
             double x = 0, y = 0;
             FindXYAtStationAndElevation(station, elevation, ref x, ref y);

@@ -27,15 +27,15 @@ namespace Autodesk.Civil.DatabaseServices
                 foreach (var c in new[] { p.StartPoint, p.EndPoint })
                 {
                     if (!pv.TryStation(c, out var sta)) continue;
-                    yield return pv.GetPointAtStationElevation(sta, c.Z + p.OuterHeight / 2);
-                    yield return pv.GetPointAtStationElevation(sta, c.Z - p.OuterHeight / 2);
+                    yield return pv.PointAt(sta, c.Z + p.OuterHeight / 2);
+                    yield return pv.PointAt(sta, c.Z - p.OuterHeight / 2);
                 }
             }
             else if (ModelPartId.Target is Structure s && pv.TryStation(s.Location, out var st))
             {
                 double half = (s.InnerDiameterOrWidth + 2 * s.WallThickness) / 2;
-                yield return pv.GetPointAtStationElevation(st - half, s.RimElevation);
-                yield return pv.GetPointAtStationElevation(st + half, s.SumpElevation);
+                yield return pv.PointAt(st - half, s.RimElevation);
+                yield return pv.PointAt(st + half, s.SumpElevation);
             }
         }
 

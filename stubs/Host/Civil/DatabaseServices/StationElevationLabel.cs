@@ -15,7 +15,7 @@ namespace Autodesk.Civil.DatabaseServices
         public static ObjectId Create(ObjectId profileViewId, ObjectId styleId, ObjectId markerStyleId, double station, double elevation)
         {
             if (!(profileViewId.Target is ProfileView pv)) throw new ArgumentException("not a profile view");
-            var at = pv.GetPointAtStationElevation(station, elevation);
+            var at = pv.PointAt(station, elevation);
             var l = new StationElevationLabel { FeatureId = profileViewId, StyleId = styleId, MarkerStyleId = markerStyleId, AnchorLocation = at, LabelLocation = at, Layer = pv.Layer };
             return pv.Database.AddObject(l, pv.OwnerId);
         }
