@@ -109,6 +109,7 @@ namespace HostStart
                     else lb.SelectedIndex = lb.FindStringExact(arg);
                     break;
                 case ComboBox cb: cb.SelectedIndex = numeric ? int.Parse(arg) : cb.FindStringExact(arg); break;
+                case TabControl tc: tc.SelectedIndex = numeric ? int.Parse(arg) : tc.TabPages.IndexOfKey(arg); break;
                 case ListView lv:
                     foreach (ListViewItem it in lv.Items) it.Selected = false;
                     if (numeric) foreach (var x in arg.Split(',')) { var it = lv.Items[int.Parse(x.Trim())]; it.Selected = true; if (lv.CheckBoxes) it.Checked = true; }

@@ -29,7 +29,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         ExtendedDataRegAppName = 1001,
     }
 
-    public partial struct Handle : IComparable<Handle>
+    public partial struct Handle : IComparable<Handle>, IConvertible
     {
         public Handle(long value) { Value = value; }
         public long Value { get; }
@@ -39,6 +39,25 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public override bool Equals(object o) => o is Handle h && h.Value == Value;
         public override int GetHashCode() => Value.GetHashCode();
         public override string ToString() => Value.ToString("X");
+        // A handle read late-bound where the COM face gives its text (the stand-in's objects are their own COM faces)
+        // converts to that text.
+        TypeCode IConvertible.GetTypeCode() => TypeCode.String;
+        string IConvertible.ToString(IFormatProvider provider) => ToString();
+        object IConvertible.ToType(Type conversionType, IFormatProvider provider) => conversionType == typeof(string) || conversionType == typeof(object) ? ToString() : throw new InvalidCastException();
+        bool IConvertible.ToBoolean(IFormatProvider provider) => throw new InvalidCastException();
+        byte IConvertible.ToByte(IFormatProvider provider) => throw new InvalidCastException();
+        char IConvertible.ToChar(IFormatProvider provider) => throw new InvalidCastException();
+        DateTime IConvertible.ToDateTime(IFormatProvider provider) => throw new InvalidCastException();
+        decimal IConvertible.ToDecimal(IFormatProvider provider) => throw new InvalidCastException();
+        double IConvertible.ToDouble(IFormatProvider provider) => throw new InvalidCastException();
+        short IConvertible.ToInt16(IFormatProvider provider) => throw new InvalidCastException();
+        int IConvertible.ToInt32(IFormatProvider provider) => throw new InvalidCastException();
+        long IConvertible.ToInt64(IFormatProvider provider) => throw new InvalidCastException();
+        sbyte IConvertible.ToSByte(IFormatProvider provider) => throw new InvalidCastException();
+        float IConvertible.ToSingle(IFormatProvider provider) => throw new InvalidCastException();
+        ushort IConvertible.ToUInt16(IFormatProvider provider) => throw new InvalidCastException();
+        uint IConvertible.ToUInt32(IFormatProvider provider) => throw new InvalidCastException();
+        ulong IConvertible.ToUInt64(IFormatProvider provider) => throw new InvalidCastException();
     }
 
     /// <summary>Identifies an object of a database: the database and the object's handle.</summary>

@@ -1,10 +1,19 @@
-// Host stand-in: Autodesk.Civil.DatabaseServices.NoteLabel, part of the civil add-on.
+// Host stand-in: Autodesk.Civil.DatabaseServices.NoteLabel, part of the civil add-on: a general note label placed at
+// a point of the current space, showing its style's text components.
 using System;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.AutoCAD.Geometry;
 
 namespace Autodesk.Civil.DatabaseServices
 {
     public partial class NoteLabel : Label
     {
-        public static Autodesk.AutoCAD.DatabaseServices.ObjectId Create(Autodesk.AutoCAD.Geometry.Point3d lblPt, Autodesk.AutoCAD.DatabaseServices.ObjectId genNoteLblStyleObjId, Autodesk.AutoCAD.DatabaseServices.ObjectId @null) { throw new NotImplementedException(); }
+        /// <summary>A note label at a point with a label style (and a marker style, Null for none).</summary>
+        public static ObjectId Create(Point3d location, ObjectId styleId, ObjectId markerStyleId)
+        {
+            var db = HostApplicationServices.WorkingDatabase;
+            var l = new NoteLabel { StyleId = styleId, AnchorLocation = location, LabelLocation = location };
+            return db.AddObject(l, db.CurrentSpaceId);
+        }
     }
 }

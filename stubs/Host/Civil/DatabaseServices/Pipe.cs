@@ -41,10 +41,11 @@ namespace Autodesk.Civil.DatabaseServices
         public double Slope => Length2D == 0 ? 0 : (EndPoint.Z - StartPoint.Z) / Length2D;
         public double StartInvert => StartPoint.Z - InnerHeight / 2;
         public double EndInvert => EndPoint.Z - InnerHeight / 2;
+        /// <summary>The centre line runs from parameter 0 at the start to 1 at the end.</summary>
         public double StartParam => 0;
-        public double EndParam => Length3DCenterToCenter;
-        public Point3d GetPointAtParam(double p) => EndParam == 0 ? StartPoint : StartPoint + (EndPoint - StartPoint) * (p / EndParam);
-        public double GetParamAtPoint(Point3d pt) => StartPoint.DistanceTo(GetClosestPointTo(pt));
+        public double EndParam => 1;
+        public Point3d GetPointAtParam(double p) => StartPoint + (EndPoint - StartPoint) * p;
+        public double GetParamAtPoint(Point3d pt) => Length3DCenterToCenter == 0 ? 0 : StartPoint.DistanceTo(GetClosestPointTo(pt)) / Length3DCenterToCenter;
         public Point3d GetClosestPointTo(Point3d pt)
         {
             var d = EndPoint - StartPoint; double l2 = d.DotProduct(d);

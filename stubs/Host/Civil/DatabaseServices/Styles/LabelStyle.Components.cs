@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.DatabaseServices;
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
     /// <summary>Stand-in only: which labels a label style is for (the style collection it is listed in).</summary>
-    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset, ProfileViewStationElevation }
+    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset, ProfileViewStationElevation, GeneralNote }
 
     public partial class LabelStyle
     {

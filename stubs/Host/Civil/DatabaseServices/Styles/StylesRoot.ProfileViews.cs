@@ -1,5 +1,6 @@
-// Host stand-in: the marker styles and the profile view label styles of a drawing (CivilDocument.Styles.MarkerStyles,
-// .LabelStyles.ProfileViewLabelStyles.StationElevationLabelStyles), part of the civil add-on.
+// Host stand-in: the marker styles, the profile view label styles and the general note label styles of a drawing
+// (CivilDocument.Styles.MarkerStyles, .LabelStyles.ProfileViewLabelStyles.StationElevationLabelStyles,
+// .LabelStyles.GeneralNoteLabelStyles), part of the civil add-on.
 using System;
 
 namespace Autodesk.Civil.DatabaseServices.Styles
@@ -13,6 +14,7 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         public sealed partial class LabelStylesRoot
         {
             public ProfileViewLabelStylesRoot ProfileViewLabelStyles => new ProfileViewLabelStylesRoot(r);
+            public StyleCollectionBase GeneralNoteLabelStyles => r.Of<LabelStyle>(s => s.Kind == LabelStyleKind.GeneralNote);
         }
 
         /// <summary>The label styles of profile views.</summary>
