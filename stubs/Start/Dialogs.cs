@@ -83,7 +83,11 @@ namespace HostStart
                     case "cell":
                         var g = (DataGridView)c; var p = arg.Split(new[] { ' ' }, 3);
                         var cell = g.Rows[int.Parse(p[0], CultureInfo.InvariantCulture)].Cells[p[1]];
-                        g.CurrentCell = cell; g.BeginEdit(false); cell.Value = p.Length > 2 ? p[2] : ""; g.EndEdit();
+                        var text = p.Length > 2 ? p[2] : "";
+                        g.CurrentCell = cell; g.BeginEdit(false);
+                        // typed into the cell's editor when it has one (ending the edit takes the editor's text)
+                        if (g.EditingControl != null) g.EditingControl.Text = text; else cell.Value = text;
+                        g.EndEdit();
                         break;
                     default: CommandLine.Write("; unknown dialog action " + verb + "\n"); break;
                 }
