@@ -8,5 +8,7 @@ namespace Autodesk.Civil.DatabaseServices.Styles
     public partial class PressurePipeStyleCollection : StyleCollectionBase
     {
         internal PressurePipeStyleCollection(Func<List<StyleBase>> list) : base(list) { }
+        /// <summary>The style of a name (any case); a missing name fails.</summary>
+        public Autodesk.AutoCAD.DatabaseServices.ObjectId Item(string styleName) => this[styleName];
     }
 }
