@@ -57,13 +57,20 @@ CatchmentLabel 151
   Layer = 0
   FeatureId = #150
   StyleId = #140
+Site 160
+  Name = Lots
+Parcel 161
+  Name = Lot 1
+  SiteId = #160
+  Vertices = 20,20; 60,20; 60,60; 20,60
 "
     Private host As HostStart.Host
     Private ReadOnly output As New StringWriter()
 
     ''' <summary>Opens the drawing in the plug-in's session, with the command line's next input lines.</summary>
     Private Function Start(ParamArray input As String()) As Database
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "surfaces-" & Guid.NewGuid().ToString("N") & ".dwg")
+        ' a folder of its own: the surface dialog keeps its parcel list beside the drawing
+        Dim path = IO.Path.Combine(Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "surfaces-" & Guid.NewGuid().ToString("N"))).FullName, "site.dwg")
         File.WriteAllText(path, Drawing)
         CommandLine.Output = output
         Answer(input)
@@ -162,6 +169,46 @@ CatchmentLabel 151
         ' the temporary surfaces are gone, the table stays
         Assert.Equal(2, db.AllObjects.OfType(Of Surface)().Count(Function(s) Not s.IsErased))
         Assert.Equal(5, db.AllObjects.OfType(Of Table)().Single().NumRows)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SurfaceDialogBuildsALoweredSurfaceUnderTheParcels()
+        Dim db = Start()
+        Dim f As New frmSurface
+        f.Show()
+        Assert.Equal({"EG", "FG"}, f.cboSurf.Items.Cast(Of String)().ToArray())
+        f.cboParcel.SelectedIndex = 0
+        f.txtDepth.Text = "-2"
+        f.cmdAppend.PerformClick()
+        f.txtOutputSurf.Text = "Pregrade"
+        f.cmdOK.PerformClick()
+        Dim pregrade = Named(Of TinSurface)(db, "Pregrade")
+        ' inside the parcel the new surface is EG lowered by 2, outside it is EG
+        Assert.Equal(Named(Of TinSurface)(db, "EG").FindElevationAtXY(40, 40) - 2, pregrade.FindElevationAtXY(40, 40), 3)
+        Assert.Equal(Named(Of TinSurface)(db, "EG").FindElevationAtXY(90, 10), pregrade.FindElevationAtXY(90, 10), 3)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ChangeStyleDialogSetsTheStyleAndTheElevationRegions()
+        Dim db = Start("@click OK", "@click OK")
+        Dim f As New frmChangeStyle
+        f.Show()
+        Assert.Equal("106", f.dgSurfaces.Rows(0).Cells(2).Value)
+        f.dgSurfaces.CurrentCell = f.dgSurfaces.Rows(0).Cells(0)
+        f.lstSurfStyles.Text = "Hide"
+        f.cmdChangeStyles.PerformClick()
+        Assert.Equal("Hide", Named(Of TinSurface)(db, "EG").Style)
+        f.txtIntervals.Text = "4"
+        f.txtIntDepth.Text = "1"
+        f.cmdReset.PerformClick()
+        f.cmdChange.PerformClick()
+        Dim regions = Named(Of TinSurface)(db, "EG").SurfaceAnalysis.ElevationAnalysis.ElevationRegions
+        Assert.Equal(20, regions(0).Color)
+        Assert.Equal(-1, regions(0).MinimumElevation)
         f.Dispose()
         host.Stop()
     End Sub

@@ -53,6 +53,8 @@ namespace StandIn
     public sealed class ComUtility : Autodesk.AutoCAD.Interop.AcadUtility
     {
         public double AngleFromXAxis(double[] from, double[] to) { var a = System.Math.Atan2(to[1] - from[1], to[0] - from[0]); return a < 0 ? a + 2 * System.Math.PI : a; }
+        /// <summary>Writes a message on the command line.</summary>
+        public void Prompt(string message) => CommandLine.Write(message);
         public double[] PolarPoint(double[] from, double angle, double distance) => new[] { from[0] + distance * System.Math.Cos(angle), from[1] + distance * System.Math.Sin(angle), from.Length > 2 ? from[2] : 0 };
     }
 }

@@ -96,7 +96,7 @@ namespace StandIn
         public ComPoints(Database database) : base(database.Live<CogoPoint>().OrderBy(p => p.PointNumber).Cast<AeccPoint>(), p => p.Name) { db = database; }
         public AeccPoint this[object index] => Find(index);
         public AeccPoint Find(int number) => items.FirstOrDefault(p => p.Number == number) ?? throw new ArgumentException("there is no point number " + number);
-        public AeccPoint Add(double[] coord) => CogoPointCollection.Add(db, new Autodesk.AutoCAD.Geometry.Point3d(coord[0], coord[1], 0), "");
+        public AeccPoint Add(double[] coord) => CogoPointCollection.Add(db, new Autodesk.AutoCAD.Geometry.Point3d(coord[0], coord[1], coord.Length > 2 ? coord[2] : 0), "");
     }
 
     public sealed class ComPointGroups : ComList<AeccPointGroup>, AeccPointGroups

@@ -51,7 +51,7 @@ namespace Autodesk.Civil.DatabaseServices
         object AeccParcel.AreaLabelStyle { get; set; } = "Standard";
         void AeccParcel.GetBoundingBox(ref object minPoint, ref object maxPoint) => ((Autodesk.AutoCAD.Interop.Common.AcadEntity)this).GetBoundingBox(ref minPoint, ref maxPoint);
         /// <summary>One loop: the boundary's sides as line and curve elements.</summary>
-        object AeccParcel.ParcelLoops => new[] { new StandIn.ComParcelLoop(Elements()) };
+        object AeccParcel.ParcelLoops => new StandIn.ComParcelLoops(new StandIn.ComParcelLoop(Elements()));
         AeccParcelStatistics AeccParcel.Statistics => this;
         string AeccParcel.StyleName => StyleName;
         object AeccParcelStatistics.Area { get => Area; set => throw new NotSupportedException("the area is computed"); }
@@ -91,6 +91,12 @@ namespace StandIn
     {
         internal ParcelCurveElement(Point2d s, Point2d e, double bulge, AeccParcelSegment seg) : base(s, e, seg) { Bulge = bulge; }
         public double Bulge { get; }
+    }
+
+    /// <summary>The loops of a parcel.</summary>
+    public class ComParcelLoops : ComList<AeccParcelLoop>, AeccParcelLoops
+    {
+        internal ComParcelLoops(params AeccParcelLoop[] loops) : base(loops) { }
     }
 
     public class ComParcelLoop : ComList<AeccParcelSegmentElement>, AeccParcelLoop
