@@ -2,6 +2,7 @@
 // user would (see README.md, "Dialogs in a script").
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
@@ -11,9 +12,20 @@ namespace HostStart
 {
     public static class Dialogs
     {
-        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
+        /// <summary>The newest open window; one whose result is set (a message box just answered) is on its way out.</summary>
+        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.DialogResult == DialogResult.None)
+            ?? Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
 
-        private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true);
+        private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true) ?? FindByType(parent, name);
+
+        /// <summary>"Type#n": the n-th control (from 0, in tree order) of a type, for unnamed controls such as a file dialog's.</summary>
+        private static Control FindByType(Control parent, string name)
+        {
+            var p = name.Split('#');
+            if (p.Length != 2 || !int.TryParse(p[1], out var n)) return null;
+            return All(parent).Where(c => c.GetType().Name.Equals(p[0], StringComparison.OrdinalIgnoreCase)).Skip(n).FirstOrDefault();
+        }
+        private static IEnumerable<Control> All(Control parent) => parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
 
         /// <summary>A control by name, or (for unnamed buttons such as a message box's) by its text.</summary>
         private static Control FindBy(Control parent, string name, bool byText)
@@ -28,7 +40,7 @@ namespace HostStart
         }
 
         /// <summary>
-        /// @forms | @show | @set NAME text | @check NAME on|off | @select NAME index[,index...]|text |
+        /// @forms | @show | @set NAME text | @key NAME Enter|Tab... | @check NAME on|off | @select NAME index[,index...]|text |
         /// @cell GRID row column text | @click NAME | @close [ok|cancel] | @shot file.png
         /// </summary>
         public static void Run(string line)
@@ -65,6 +77,7 @@ namespace HostStart
                 switch (verb)
                 {
                     case "click":
+                        // the action itself runs from the message queue (see Program), so a dialog the click opens takes the next lines
                         if (c is Button b) b.PerformClick();
                         else if (c is RadioButton r) r.Checked = true;
                         else if (c is CheckBox cb) cb.Checked = !cb.Checked;
@@ -75,6 +88,11 @@ namespace HostStart
                         else if (c is ComboBox combo && combo.DropDownStyle == ComboBoxStyle.DropDownList) combo.SelectedIndex = combo.FindStringExact(arg);
                         else c.Text = arg;
                         break;
+                    case "key":
+                        // a key pressed in the control, as its KeyDown handler sees it
+                        typeof(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                            .Invoke(c, new object[] { new KeyEventArgs((Keys)Enum.Parse(typeof(Keys), arg, true)) });
+                        break;
                     case "check":
                         var on = !arg.Equals("off", StringComparison.OrdinalIgnoreCase);
                         if (c is CheckBox chk) chk.Checked = on; else if (c is RadioButton rad) rad.Checked = on;
@@ -83,7 +101,10 @@ namespace HostStart
                     case "cell":
                         var g = (DataGridView)c; var p = arg.Split(new[] { ' ' }, 3);
                         var cell = g.Rows[int.Parse(p[0], CultureInfo.InvariantCulture)].Cells[p[1]];
-                        g.CurrentCell = cell; g.BeginEdit(false); cell.Value = p.Length > 2 ? p[2] : ""; g.EndEdit();
+                        g.CurrentCell = cell; g.BeginEdit(false);
+                        // typed into the editing box when the cell has one (committing the edit keeps that text), else set
+                        if (g.EditingControl != null) g.EditingControl.Text = p.Length > 2 ? p[2] : ""; else cell.Value = p.Length > 2 ? p[2] : "";
+                        g.EndEdit();
                         break;
                     default: CommandLine.Write("; unknown dialog action " + verb + "\n"); break;
                 }

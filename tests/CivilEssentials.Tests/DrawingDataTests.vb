@@ -202,4 +202,136 @@ Public Class DrawingDataTests
         frm.ShowDialog()
         Assert.Equal("2.5", result)
     End Sub
+
+    <Fact>
+    Public Sub PurgeStylesDeletesTheUnusedStylesOfEveryKindButStandard()
+        Const S = "Autodesk.Civil.DatabaseServices.Styles."
+        Dim db = Open("purge.dwg", S & "SurfaceStyle 100", "  Name = Contours", S & "SurfaceStyle 101", "  Name = Border", S & "SurfaceStyle 102", "  Name = standard",
+             "TinSurface 103", "  Name = EG", "  StyleId = #100",
+             S & "PointStyle 104", "  Name = Tree", S & "PointStyle 105", "  Name = Marker", S & "PointLabelStyle 106", "  Name = Elev", S & "PointLabelStyle 107", "  Name = Name Only",
+             "CogoPoint 108", "  PointNumber = 1", "  StyleId = #104", "  LabelStyleId = #106",
+             S & "AlignmentStyle 109", "  Name = Layout", S & "AlignmentStyle 10A", "  Name = Design",
+             S & "LabelStyle 10B", "  Name = Sta", "  Kind = AlignmentStationOffset", S & "LabelStyle 10C", "  Name = Sta Big", "  Kind = AlignmentStationOffset",
+             "Alignment 10D", "  Name = Main", "  StyleId = #109", "Label 10E", "  FeatureId = #10D", "  StyleId = #10B",
+             S & "ParcelStyle 10F", "  Name = Lot", S & "ParcelStyle 110", "  Name = Open Space",
+             "Site 111", "  Name = Lots", "Parcel 112", "  Name = Lot 1", "  SiteId = #111", "  StyleName = Lot",
+             S & "LabelStyle 115", "  Name = Area", "  Kind = ParcelArea", S & "LabelStyle 116", "  Name = Area Big", "  Kind = ParcelArea", "ParcelAreaLabel 117", "  FeatureId = #112", "  StyleId = #115",
+             S & "PipeStyle 113", "  Name = Standard", S & "PipeStyle 114", "  Name = Double Line")
+        Dim frm As New frmPurgeStyles
+        Dim log As String = Nothing
+        OnDialog(Of frmPurgeStyles)(Sub(f)
+                                        f.chkBox_SelectAll.Checked = True
+                                        f.btnOk.PerformClick()
+                                        log = f.txtProgress.Text
+                                        f.Close()
+                                    End Sub)
+        frm.ShowDialog()
+        Assert.Equal("Starting Purge|Surface Labels Styles are not purged in Civil 3d 2008|Deleted Surface Style Border|Deleted Point Style Marker|" &
+                     "Deleted Label Style Name Only|Deleted Alignment Style Design|Deleted Alignment Label Style Sta Big|Deleted Parcel Label Style Area Big|Deleted Parcel Style Open Space|" &
+                     "Deleted Pipe Style Double Line|Purge Finished ", log.Replace(vbCrLf, "|"))
+        Assert.Equal({"Contours", "standard", "Tree", "Elev", "Layout", "Sta", "Lot", "Standard", "Area"},
+                     db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.Styles.StyleBase).Where(Function(x) Not x.IsErased AndAlso Not TypeOf x Is Autodesk.Civil.DatabaseServices.Styles.StructureStyle).Select(Function(x) x.Name).ToArray())
+    End Sub
+
+    Private Function SelectionDrawing() As Autodesk.AutoCAD.EditorInput.Editor
+        Open("sel.dwg", "LayerTableRecord 100", "  Name = Roads", "Polyline 101", "  Layer = Roads", "  Elevation = 12",
+             "Polyline 102", "  Layer = Roads", "  Elevation = 30", "Line 103", "  Layer = Walks", "Circle 104", "  Layer = Roads")
+        SelectionSetHelper.CleanHelper()
+        Return AcApp.DocumentManager.MdiActiveDocument.Editor
+    End Function
+
+    ''' <summary>Runs the selection set dialog: the layer of a picked object, the elevation typed, Analyze, OK.</summary>
+    Private Function SelectByLayerAndElevation(elevation As String) As String
+        Dim ed = SelectionDrawing()
+        StandIn.CommandLine.SetInput(New StringReader("101" & vbLf))
+        Dim result As String = Nothing
+        OnDialog(Of frmSelectionSet)(Sub(f)
+                                         f.CheckBoxPickLayer.Checked = True
+                                         f.ButtonPickObjects.PerformClick()
+                                         f.CheckBoxPickElevation.Checked = True
+                                         f.TextBoxSearchElevations.Text = elevation
+                                         f.ButtonAnalyze.PerformClick()
+                                         result = f.TextBoxSearchLayers.Text & ": " & f.LabelResults.Text
+                                         f.cmdOK.PerformClick()
+                                     End Sub)
+        Assert.Equal(DialogResult.OK, New frmSelectionSet("help").ShowDialog())
+        Dim implied = ed.SelectImplied()
+        Return result & " " & If(implied.Value Is Nothing, "", String.Join(",", implied.Value.GetObjectIds().Select(Function(i) i.Handle.ToString())))
+    End Function
+
+    <Fact>
+    Public Sub SelectionSetSelectsTheObjectsOfThePickedLayerInTheElevationRange()
+        Assert.Equal("Roads: 1 objects selected! 101", SelectByLayerAndElevation("10-20"))
+    End Sub
+
+    <Fact>
+    Public Sub SelectionSetElevationBelowAValueComparesWithThatValue()
+        Assert.Equal("Roads: 1 objects selected! 101", SelectByLayerAndElevation("<20"))
+    End Sub
+
+    Private Shared host As HostStart.Host
+
+    ''' <summary>A LISP call through the start program's host (the plug-in loaded once), on the active drawing.</summary>
+    Private Shared Function Lisp(text As String) As String
+        If host Is Nothing Then
+            host = New HostStart.Host()
+            host.Load(GetType(FieldMappingToOBD).Assembly)
+        End If
+        Return HostStart.Lisp.Print(host.CallLisp(text))
+    End Function
+
+    <Fact>
+    Public Sub ExtendedDataTagsTheEntityUnderItsApplication()
+        Dim db = Open("xd.dwg", "RegAppTableRecord 100", "  Name = TAGS", "Line 101", "  End = 10,0,0", "Circle 102", "  Radius = 2")
+        Assert.Equal("nil", Lisp("(CE_ExtendedData #101 ""TAGS"" ""valve"")"))
+        Assert.Equal("nil", Lisp("(CE_ExtendedData2 #102 ""TAGS"" ""hydrant"")"))
+        Assert.Equal("nil", Lisp("(CE_ExtendedData #102 ""TAGS"")"))
+        Dim xd = Function(h As Integer) HostStart.Lisp.Print(db.GetObjectId(False, New Handle(h), 0).GetObject(OpenMode.ForRead).GetXDataForApplication("TAGS"))
+        Assert.Equal("(""TAGS"" ""valve"")", xd(&H101))
+        Assert.Equal("(""TAGS"" ""hydrant"")", xd(&H102))
+    End Sub
+
+    ''' <summary>A workbook of pipes (name, network, size, material) on a sheet "Pipes".</summary>
+    Private Function PipesWorkbook() As String
+        Dim file = Path.Combine(folder, "pipes.xlsx")
+        Dim wb = New Microsoft.Office.Interop.Excel.ApplicationClass().Workbooks.Add()
+        Dim ws = wb.ActiveSheet
+        ws.Name = "Pipes"
+        Dim rows = {"Name,Network,Size,Material", "P-1,Storm,300,PVC", "P-2,Storm,450,Concrete", "P-3,Sanitary,200,PVC"}
+        For r = 0 To rows.Length - 1
+            Dim cells = rows(r).Split(","c)
+            For c = 0 To cells.Length - 1
+                ws.Cells(r + 1, c + 1).Value = cells(c)
+            Next
+        Next
+        wb.SaveAs(file)
+        Return file.Replace("\", "/")
+    End Function
+
+    <Fact>
+    Public Sub ExcelBridgeWritesIntoTheFoundRowAndSavesTheWorkbook()
+        Dim file = PipesWorkbook()
+        Open("xl.dwg")
+        Assert.Equal("T", Lisp("(ce_ExcelOpen2 """ & file & """ ""Pipes"")"))
+        Assert.Equal("3", Lisp("(ce_ExcelWrite ""A"" ""P-2"" ""E"" (""checked"" 12.5))"))
+        Assert.Equal("T", Lisp("(ce_ExcelSaveClose)"))
+        Assert.Equal("T", Lisp("(ce_ExcelOpen """ & file & """)"))
+        Assert.Equal("((""E3"" ""checked"") (""F"" 3 ""12.5""))", Lisp("(ce_ExcelReadMulti ((""E3"") (""F"" 3)))"))
+        Assert.Equal("T", Lisp("(ce_ExcelClose)"))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelFindMultiMatchesWholeCellsOrPartsWithTheWildCard()
+        Dim file = PipesWorkbook()
+        Open("xl.dwg")
+        Lisp("(ce_ExcelOpen """ & file & """)")
+        Assert.Equal("3", Lisp("(ce_ExcelFindMulti 1 ((""B"" ""storm "") (""D"" ""Concrete"")))"))
+        Assert.Equal("0", Lisp("(ce_ExcelFindMulti 1 ((""D"" ""conc"")))"))
+        Assert.Equal("3", Lisp("(ce_ExcelFindMultiWildCard 1 ((""D"" ""conc"")))"))
+        Assert.Equal("0", Lisp("(ce_ExcelWriteAndAdd ""A"" ""P-9"" ""A"" (""P-9"" ""Storm""))"))
+        Assert.Equal("5", Lisp("(ce_ExcelFind ""A"" ""P-9"" ""B"" ""Storm"")"))
+        Lisp("(ce_ExcelClose)")
+        Assert.Equal("nil", Lisp("(ce_ExcelRead ""A1"")"))
+        Assert.Equal("0", Lisp("(ce_ExcelWrite ""A"" ""P-1"" ""E"" (""x""))"))
+    End Sub
 End Class

@@ -1,6 +1,6 @@
 // Host stand-in: the stored values of the civil add-on's command and tag settings of a drawing (Autodesk.Civil.Settings):
-// one object of the drawing holds them by path, e.g. "SettingsCmdAddSegmentLabel.Styles.CurveLabel"; a value not
-// stored yet reads as its default. SettingsRoot.GetSettings(Of T) gives the settings of one command.
+// one object of the drawing holds them by path, e.g. "TagSettings.Creation.LinesStartingNumber"; a value not stored
+// yet reads as its default. The label commands' settings are objects of their own (SettingsRoot.GetSettings(Of T)).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -30,6 +30,14 @@ namespace Autodesk.Civil.Settings
                 data.Values[path] = Convert.ToString(value, CultureInfo.InvariantCulture);
             }
         }
+    }
+
+    /// <summary>A setting of a command settings object, read and written through Value.</summary>
+    public sealed class SettingText
+    {
+        private readonly DBObject owner; private readonly Func<string> get; private readonly Action<string> set;
+        internal SettingText(DBObject o, Func<string> g, Action<string> s) { owner = o; get = g; set = s; }
+        public string Value { get => get(); set { owner.Database?.TransactionManager.TopTransaction?.Track(owner); set(value); } }
     }
 
     public partial class SettingsRoot

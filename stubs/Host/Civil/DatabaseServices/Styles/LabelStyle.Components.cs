@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.DatabaseServices;
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
     /// <summary>Stand-in only: which labels a label style is for (the style collection it is listed in).</summary>
-    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset }
+    public enum LabelStyleKind { General, SurfaceSpotElevation, SurfaceSlope, SurfaceContour, Catchment, GeneralLine, GeneralCurve, AlignmentStationOffset, GeneralNote, ProfileViewStationElevation, AlignmentCurve, AlignmentSpiral, AlignmentLine, AlignmentTangentIntersection, ParcelArea }
 
     public partial class LabelStyle
     {
@@ -62,8 +62,6 @@ namespace Autodesk.Civil.DatabaseServices.Styles
             private readonly LabelStyleTextComponent c;
             internal GeneralPart(LabelStyleTextComponent component) { c = component; }
             public string Name { get => c.Name; set => c.Name = value ?? ""; }
-            /// <summary>The kind of object a reference text component refers to ("" for plain text).</summary>
-            public string ReferenceTextObjectType => (c as LabelStyleReferenceTextComponent)?.ReferenceTextObjectType ?? "";
         }
     }
 }
