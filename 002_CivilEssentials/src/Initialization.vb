@@ -356,7 +356,7 @@ Public Class Initialization
 
                         Using ucfg_prop
                             Dim FilePath = DirectCast(ucfg_prop.ReadProperty(SharedPartPropString, ""), String)
-                            FilePath = FilePath & "\AeccPartParamCfg.xml"
+                            FilePath = IO.Path.Combine(FilePath, "AeccPartParamCfg.xml")
                             ReadXMLFile(FilePath)
                         End Using
                     End If

@@ -201,4 +201,14 @@ Pipe 111
         Assert.Equal("MH1", y.ExcelRead("C2"))
         Assert.Null(y.ExcelRead("C3"))
     End Sub
+    <Fact>
+    Public Sub PipeUdpFromThePartCatalogueIsAddedToThePipesData()
+        Dim db = Open(Storm)
+        Dim udp = Initialization.UDPValues.Single(Function(u) u.Desc = "Bedding Type")
+        Assert.True(udp.IsPipeUDP)
+        Assert.True(Initialization.UDPValues.Single(Function(u) u.Desc = "Cover Type").IsStructureUDP)
+        ModifyPipeNetworkUDP.ProcessPipeUDP(db.GetObjectId(False, New Handle(&H110), 0), "Bedding Type", "Gravel")
+        Dim p = Parts(Of Pipe)(db)(0)
+        Assert.Equal("Gravel", CStr(p.PartData.GetDataFieldBy("Bedding Type").Value))
+    End Sub
 End Class

@@ -43,17 +43,22 @@ namespace Autodesk.Civil.DatabaseServices
         public string PartFamilyName => Family?.Name ?? "";
         public string PartSizeName => Size?.Name ?? "";
 
-        /// <summary>The part's data: its size's fields with the part's own values, then the fields added to it.</summary>
+        /// <summary>The part's data: its size's fields with the part's own values, then the fields added to it. The same
+        /// record is handed out while the part's data stays the same, so a field added through COM shows in it.</summary>
+        private PartDataRecord live; private string liveKey;
+        private string DataKey => PartSizeId.ToString() + "|" + string.Join(";", DataValues.OrderBy(kv => kv.Key).Select(kv => kv.Key + "=" + kv.Value));
         public PartDataRecord PartData
         {
             get
             {
+                if (live != null && liveKey == DataKey) return live;
                 var fields = Size == null ? new List<PartDataField>() : PartsCatalogue.Fields(Size).ToList();
                 foreach (var f in fields) if (DataValues.TryGetValue(f.Name, out var v)) f.Value = Typed(v, f.Value);
                 foreach (var kv in DataValues.Where(kv => fields.All(f => !string.Equals(f.Name, kv.Key, StringComparison.OrdinalIgnoreCase))))
                     fields.Add(new PartDataField { Name = kv.Key, Description = kv.Key, Value = kv.Value, Context = 0 });
                 var rec = new PartDataRecord(fields);
-                rec.Changed = r => { UpgradeOpen(); PartData = r; };
+                rec.Changed = r => { UpgradeOpen(); PartData = r; live = r; liveKey = DataKey; };
+                live = rec; liveKey = DataKey;
                 return rec;
             }
             set
