@@ -211,4 +211,14 @@ Pipe 111
         Dim p = Parts(Of Pipe)(db)(0)
         Assert.Equal("Gravel", CStr(p.PartData.GetDataFieldBy("Bedding Type").Value))
     End Sub
+    <Fact>
+    Public Sub CatchBasinMakesAStructureAndALeadPipeToTheExistingStructure()
+        Dim db = Open(Storm, "@select ComboBoxPipePartFamily 0", "@select ComboBoxStructurePartFamily 0", "@click cmdOk")
+        Dim ids = CatchBasin.CreateCatchBasinAndStructure(New Point3d(20, 15, 99.5), New Point3d(50, 0, 99), db.GetObjectId(False, New Handle(&H102), 0), "")
+        Dim cb = Parts(Of [Structure])(db).Single(Function(x) x.Name.StartsWith("CB"))
+        Dim lead = db.AllObjects.OfType(Of Pipe)().Single(Function(x) x.StartStructureId = cb.ObjectId)
+        Assert.Equal(New Point3d(20, 15, 99.5), cb.Location)
+        Assert.Equal(db.GetObjectId(False, New Handle(&H102), 0), lead.EndStructureId)
+        Assert.Equal({lead.ObjectId, cb.ObjectId}, ids)
+    End Sub
 End Class

@@ -235,6 +235,8 @@ namespace Autodesk.AutoCAD.ApplicationServices
         internal void RaiseLispEnded() => LispEnded?.Invoke(this, EventArgs.Empty);
         internal void RaiseLispCancelled() => LispCancelled?.Invoke(this, EventArgs.Empty);
         public TransactionManager TransactionManager => Database.TransactionManager;
-        public object UnmanagedObject { get; set; }
+        private static long nextUnmanaged;
+        /// <summary>Stand-in: a number of its own for each open document.</summary>
+        public IntPtr UnmanagedObject { get; } = new IntPtr(System.Threading.Interlocked.Increment(ref nextUnmanaged));
     }
 }
