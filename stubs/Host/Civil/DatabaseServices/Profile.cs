@@ -12,7 +12,7 @@ namespace Autodesk.Civil.DatabaseServices
         public object Entities { get; set; }
         public bool IsReferenceObject { get; set; }
         public string Name { get; set; }
-        public object PVIs(int number) { throw new NotImplementedException(); }
+        public System.Collections.IEnumerable PVIs => throw new NotImplementedException("profile PVIs");
         public double StartingStation { get; set; }
     }
 }
