@@ -69,6 +69,7 @@ namespace Autodesk.Civil.DatabaseServices
         {
             CheckPart(familyId, sizeId, DomainType.Pipe);
             var p = new Pipe { NetworkId = ObjectId, PartFamilyId = familyId, PartSizeId = sizeId, StartPoint = line.StartPoint, EndPoint = line.EndPoint, Layer = Layer };
+            p.SizeName = ((PartSize)sizeId.Target).Name;
             p.Name = NextName(PipeNameTemplate, PipeList);
             newPipeId = Add(Database, p);
         }
@@ -77,6 +78,7 @@ namespace Autodesk.Civil.DatabaseServices
         {
             CheckPart(familyId, sizeId, DomainType.Structure);
             var s = new Structure { NetworkId = ObjectId, PartFamilyId = familyId, PartSizeId = sizeId, Location = location, Rotation = rotation, RimElevation = location.Z, SumpElevation = location.Z, Layer = Layer };
+            s.SizeName = ((PartSize)sizeId.Target).Name;
             s.Name = NextName(StructureNameTemplate, StructureList);
             newStructureId = Add(Database, s);
         }
