@@ -278,9 +278,9 @@ Public Class frmSetup
     End Sub
     Public Function FolderFromFileName(ByVal FileFullPath As String) As String
         dim ktr as integer
-        ' Only a backslash counts as a separator. With none present, LastIndexOfAny gives -1, so
+        ' A backslash or a slash counts as a separator. With none present, LastIndexOfAny gives -1, so
         ' ktr becomes 0 and the result is "". For example, "C:\jobs\site.auf" gives "C:\jobs\".
-        ktr = FileFullPath.LastIndexOfAny("\")
+        ktr = FileFullPath.LastIndexOfAny("\/")
         ktr = ktr + 1
         return FileFullPath.Substring(0, ktr)
     End Function

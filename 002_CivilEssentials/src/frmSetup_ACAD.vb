@@ -312,12 +312,12 @@ Public Class frmSetup_ACAD
     End Sub
 
     ''' <summary>
-    ''' Returns everything up to and including the last backslash, so "C:\jobs\site.auf" gives
-    ''' "C:\jobs\". With no backslash the index is -1, which becomes 0, so the result is "".
+    ''' Returns everything up to and including the last backslash or slash, so "C:\jobs\site.auf" gives
+    ''' "C:\jobs\". With neither the index is -1, which becomes 0, so the result is "".
     ''' </summary>
     Public Function FolderFromFileName(ByVal FileFullPath As String) As String
 
-        Dim i As Integer = FileFullPath.LastIndexOfAny("\")
+        Dim i As Integer = FileFullPath.LastIndexOfAny("\/")
         i = i + 1
         FolderFromFileName = FileFullPath.Substring(0, i)
     End Function

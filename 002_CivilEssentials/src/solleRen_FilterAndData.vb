@@ -243,7 +243,7 @@ Module solleRen_FilterAndData
     ''' <summary>
     ''' Takes an arraylist and nested lists and return a cleaner association based on the q_Pattern application name
     ''' </summary>
-    Function solleRen_AssocArrayList(q_ArrIn As ArrayList, q_Pattern) As ArrayList
+    Function solleRen_AssocArrayList(q_ArrIn As ArrayList, q_Pattern As Object) As ArrayList
 
         Dim q_ArrOut As New ArrayList
         For Each q_Value In q_ArrIn

@@ -542,7 +542,7 @@ Public Class frmConvert
         Dim oAcadBlockExisting As Autodesk.AutoCAD.Interop.Common.AcadBlock
         Dim oAcadBlock As Autodesk.AutoCAD.Interop.Common.AcadBlockReference
         Dim InsertPoint(2) As Double
-        FullPath = DrawingPath & "\" & DrawingName & ".dwg"
+        FullPath = System.IO.Path.Combine(DrawingPath, DrawingName & ".dwg")
         If File.Exists(FullPath) = False Then
             Return False
         End If

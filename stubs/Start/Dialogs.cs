@@ -109,6 +109,7 @@ namespace HostStart
                     if (numeric) foreach (var x in arg.Split(',')) { var it = lv.Items[int.Parse(x.Trim())]; it.Selected = true; if (lv.CheckBoxes) it.Checked = true; }
                     else { var it = lv.FindItemWithText(arg); if (it != null) { it.Selected = true; if (lv.CheckBoxes) it.Checked = true; } }
                     break;
+                case TabControl tc: tc.SelectedIndex = numeric ? int.Parse(arg) : tc.TabPages.IndexOfKey(arg); break;
                 case TreeView tv:
                     tv.SelectedNode = tv.Nodes.Cast<TreeNode>().FirstOrDefault(n => n.Text == arg);
                     break;

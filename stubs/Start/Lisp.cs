@@ -94,9 +94,9 @@ namespace HostStart
                     rb.Add(new TypedValue((int)LispDataType.Point3d, new Point3d(c[0], c[1], c.Length > 2 ? c[2] : 0)));
                     break;
                 case List<object> l:
-                    rb.Add(new TypedValue((int)LispDataType.ListBegin));
+                    rb.Add(new TypedValue((int)LispDataType.ListBegin, -1));
                     foreach (var x in l) Add(rb, x);
-                    rb.Add(new TypedValue((int)LispDataType.ListEnd));
+                    rb.Add(new TypedValue((int)LispDataType.ListEnd, -1));
                     break;
             }
         }

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.Civil.DatabaseServices
 Imports CivilEssentials
@@ -97,6 +98,159 @@ PointCreationSettings 1A0
     Private Shared Function Points(db As Database) As List(Of CogoPoint)
         Return db.AllObjects.OfType(Of CogoPoint)().Where(Function(p) Not p.IsErased).OrderBy(Function(p) p.PointNumber).ToList()
     End Function
+
+    ''' <summary>LISP-style arguments, as the start program builds them from "(NAME arg ...)".</summary>
+    Private Shared Function Args(text As String) As ResultBuffer
+        Return HostStart.Lisp.ToResultBuffer(HostStart.Lisp.Parse("(f " & text & ")").Skip(1))
+    End Function
+
+    Private Shared Sub ShowModal(frm As Form)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
+    End Sub
+
+    <Fact>
+    Public Sub ConvertCivil3dMakesDescriptionKeysStylesLayersAndSymbolBlocksFromACsvFile()
+        Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "keys_" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(IO.Path.Combine(dir, "Site Keys.csv"), "2" & vbLf & "MH*,MANHOLE $1,V-MH,MHSYM,V-SYM" & vbLf & "TR*,$*,V-TREE,," & vbLf & "short,line" & vbLf)
+        File.WriteAllText(IO.Path.Combine(dir, "MHSYM.dwg"), "Circle" & vbLf & "  Radius = 1.5" & vbLf)
+        Dim db = Open(Survey, "@select ComboBox1 1", "@set txtDatabase " & IO.Path.Combine(dir, "Site Keys.csv"), "@set txtDirectory " & dir,
+                      "@set txtPrefixLabelLayer P-", "@click cmdConvert", "@click cmdCancel")
+        Using frm As New frmConvert
+            ShowModal(frm)
+        End Using
+        Dim keys = db.AllObjects.OfType(Of PointDescriptionKeySet)().Single(Function(k) k.Name = "Site Keys")
+        Dim mh = CType(keys("MH*"), PointDescriptionKey)
+        Assert.Equal({"MH*", "TR*"}, keys.Keys.Select(Function(k) k.Code))
+        Assert.Equal("P-V-MH", mh.Layer)
+        Assert.Equal("Elevation Only", mh.PointLabelStyle)
+        Dim style = CType(mh.PointStyleId.Target, Autodesk.Civil.DatabaseServices.Styles.PointStyle)
+        Assert.Equal("MH*", style.Name)
+        Assert.Equal("MHSYM", style.MarkerSymbolName)
+        Assert.Equal("V-SYM", style.MarkerLayer)
+        Dim layers = db.AllObjects.OfType(Of LayerTableRecord)().Select(Function(l) l.Name).ToList()
+        Assert.Contains("P-V-TREE", layers)
+        Dim block = db.AllObjects.OfType(Of BlockTableRecord)().Single(Function(b) b.Name = "MHSYM")
+        Assert.Equal(1.5, db.AllObjects.OfType(Of Circle)().Single(Function(c) c.OwnerId = block.ObjectId).Radius)
+        Assert.False(db.AllObjects.OfType(Of BlockReference)().Any(Function(r) Not r.IsErased AndAlso r.BlockTableRecord = block.ObjectId))
+    End Sub
+
+    <Fact>
+    Public Sub PackPointsRenumbersThePointsFromTheStartNumberInOrder()
+        Dim db = Open(Survey & "CogoPoint 172" & vbLf & "  PointNumber = 9" & vbLf & "CogoPoint 173" & vbLf & "  PointNumber = 3" & vbLf,
+                      "@set txtStart 2", "@click cmdOk")
+        Using frm As New frmPackPoints
+            ShowModal(frm)
+        End Using
+        Assert.Equal({1UI, 2UI, 3UI, 4UI}, Points(db).Select(Function(p) p.PointNumber))
+        Assert.Equal({"P1", "", "", ""}, Points(db).Select(Function(p) p.PointName))
+        Assert.Equal("TREE OAK", Points(db)(2).RawDescription)
+    End Sub
+
+    <Fact>
+    Public Sub LandProjectRotateTurnsTheSelectedPointsAboutTheBasePoint()
+        Dim db = Open(Survey, "170 171", "100,0", "90")
+        Call New rotator().RotPoint()
+        Dim pts = Points(db)
+        Assert.Equal(100.0, pts(0).Easting, 6)
+        Assert.Equal(-100.0, pts(0).Northing, 6)
+        Assert.Equal(100.0, pts(0).Elevation)
+        Assert.Equal(100.0, pts(1).Easting, 6)
+        Assert.Equal(0.0, pts(1).Northing, 6)
+    End Sub
+
+    <Fact>
+    Public Sub RotatePointsDialogExplainsEachMethodAndShowsItsAngleBox()
+        Open(Survey, "@select cboMethod 2", "@show", "@close cancel")
+        Using frm As New frmRotatePoints
+            ShowModal(frm)
+        End Using
+        Assert.Contains("txtRotateAdditional (TextBox): ""0""", output.ToString())
+        Assert.Contains("lblRotateAdditional (Label, hidden)", output.ToString())
+        Assert.Contains("every point will be rotated 90 degrees", output.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub SurveyUdpListsEachPointPropertyWithItsValue()
+        Dim db = Open(Survey & "UDPClassification 1B0" & vbLf & "  Name = Survey" & vbLf & "UDPString 1B1" & vbLf & "  Name = Crew" & vbLf &
+                      "UDPDouble 1B2" & vbLf & "  Name = MM1" & vbLf & "  DefaultValue = 0.5" & vbLf & "UDPBoolean 1B3" & vbLf & "  Name = Found" & vbLf &
+                      "UDPClassification 1C0" & vbLf & "  Name = Lots" & vbLf & "  AppliesTo = Parcel" & vbLf & "UDPInteger 1C1" & vbLf & "  Name = LotNo" & vbLf &
+                      "CogoPoint 174" & vbLf & "  PointNumber = 7" & vbLf & "  UDPValues = Crew=B; Found=True" & vbLf)
+        Dim rb As ResultBuffer
+        Using tr = db.TransactionManager.StartTransaction()
+            rb = SurveyUDPClass.ProcessCogoPointsForUDP(db.GetObjectId(False, New Handle(&H174), 0))
+        End Using
+        Assert.Equal("((""Crew"" ""B"") (""MM1"" 0.5) (""Found"" ""True""))", HostStart.Lisp.Print(rb))
+    End Sub
+
+    <Fact>
+    Public Sub OutputSettingsDialogListsThePointGroupsAndHandsBackTheChoices()
+        Open(Survey & "PointGroup 181" & vbLf & "  Name = Topo" & vbLf, "@show", "@click rbSdr", "@set cboPointGroup Topo", "@close ok")
+        Using frm As New frmSetup
+            frm.ucs = True : frm.Filename = "/tmp/job.auf" : frm.LayoutDefaultFileExt = 0 : frm.chkMetric = False : frm.chkUsFeetProperty = True
+            Assert.Equal(DialogResult.OK, Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm))
+            Assert.Equal("/tmp/job.sdr", frm.Filename)
+            Assert.Equal(1, frm.LayoutDefaultFileExt)
+            Assert.Equal("Topo", frm.PointGroup)
+            Assert.True(frm.chkUsFeetProperty)
+        End Using
+        Assert.Contains("cboPointGroup (ComboBox): ""Manholes"" of [Manholes, Topo]", output.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub OutputSettingsForCadPointsKeepsTheFormatOptionsApart()
+        Open(Survey, "@click rbGsi8", "@click rbMeters", "@close ok")
+        Using frm As New frmSetup_ACAD
+            frm.Filename = "/tmp/job.sdr" : frm.LayoutDefaultFileExt = 1 : frm.chkMetric = True
+            ShowModal(frm)
+            Assert.Equal("/tmp/job.gsi", frm.Filename)
+            Assert.Equal(3, frm.LayoutDefaultFileExt)
+            Assert.Equal(1, frm.optlGSIopt)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SdrDialogFillsItsDefaultsFromTheDrawingAndReturnsTheChoicesOnOk()
+        Open(Survey, "@set txtPtNo 200", "@click cmdOK")
+        Using frm As New frmSDR
+            frm.qGL_Data = Args("((""ext"" ""in"") (""ext2"" ""sdr"") (""PtNo"" ""100"") (""chkMetric"" 1))").AsArray()
+            ShowModal(frm)
+            Dim name = IO.Path.GetFileNameWithoutExtension(AcApp.DocumentManager.MdiActiveDocument.Name)
+            Assert.Equal("((""txtFile"" """ & AcApp.GetSystemVariable("DWGPREFIX") & name & ".in"") (""txtOutFile"" """ & AcApp.GetSystemVariable("DWGPREFIX") & name & ".sdr"") (""txtPtNo"" ""200"") (""chkZ"" nil) (""chkMetric"" T) (""chkUSFeet"" nil))",
+                         HostStart.Lisp.Print(frm.qGL_RetVal))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PointToLayoutDialogReturnsTheNumbersOfTheChosenPointGroups()
+        Open(Survey, "@click optlOpt2", "@select lstPtGrp 0", "@click cmdOK")
+        Using frm As New frmP2L
+            frm.qGL_Data = Args("((""GetAllCoGoPtNos"" ""1""))").AsArray()
+            ShowModal(frm)
+            Assert.Equal("(2 ""1"" ((""Manholes"" ""1,"")) 0)", HostStart.Lisp.Print(frm.qGL_RetVal))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddFromToDialogHandsBackTheChosenSourcesAndDestinations()
+        Open(Survey, "@select lstSrcTables PIPES", "@click cmdSrcAdd", "@select TabControl1 1", "@click cmdDestSelectAll", "@click cmdOK")
+        Using frm As New frmAddFromTo
+            frm.Args = Args("((""tablesandcolumns"" ((""LOTS"" (""ID"" ""OWNER"")) (""PIPES"" (""TAG"")))) (""sourcetablescolumnsselected"" ((""LOTS"" ""OWNER""))) (""ATTRIBUTES"" ""BLOCKID""))")
+            ShowModal(frm)
+            Assert.Equal("((""sourcetablescolumnsselected"" ((""LOTS"" ""OWNER"") (""PIPES"" ""TAG""))) (""destinationtablesselected"" (""LOTS"" ""PIPES"")) (""ATTRIBUTES"" ""BLOCKID""))",
+                         HostStart.Lisp.Print(frm.Args))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SideshotDialogReturnsTheShotToPlace()
+        Open(Survey, "@set txtSlopeDistance 25.5", "@click cmdOk")
+        Using frm As New frmAddBySideshot
+            frm.Arguments = Args("((""hi"" 1.5) (""rodheight"" 2.0) (""horizontalangle"" ""45"") (""verticalangle"" 90.0) (""slopedistance"" 10.0) (""description"" ""TREE""))")
+            ShowModal(frm)
+            Assert.Equal("((""hi"" 1.5) (""rodheight"" 2) (""horizontalangle"" ""45"") (""verticalangle"" 90) (""slopedistance"" 25.5) (""description"" ""TREE"") (""returncode"" ""place""))",
+                         HostStart.Lisp.Print(frm.Arguments))
+        End Using
+    End Sub
 
     <Fact>
     Public Sub AcadConvertTurnsBlocksWithAnElevationAttributeIntoCogoPoints()

@@ -95,7 +95,7 @@ namespace StandIn
         private readonly Database db;
         public ComPoints(Database database) : base(database.Live<CogoPoint>().OrderBy(p => p.PointNumber).Cast<AeccPoint>(), p => p.Name) { db = database; }
         public AeccPoint this[object index] => Find(index);
-        public AeccPoint Find(int number) => items.FirstOrDefault(p => p.Number == number) ?? throw new ArgumentException("there is no point number " + number);
+        public AeccPoint Find(int number) => items.FirstOrDefault(p => p.Number == number);
         public AeccPoint Add(double[] coord) => CogoPointCollection.Add(db, new Autodesk.AutoCAD.Geometry.Point3d(coord[0], coord[1], 0), "");
     }
 

@@ -235,7 +235,14 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public ResultBuffer() { }
         public ResultBuffer(params TypedValue[] values) { items.AddRange(values); }
         public void Add(TypedValue value) => items.Add(value);
-        public void Add(object value) => items.Add(value is TypedValue tv ? tv : throw new ArgumentException("a ResultBuffer holds TypedValues"));
+        /// <summary>Adds a value, or the values of another buffer.</summary>
+        public void Add(object value)
+        {
+            if (value is ResultBuffer rb) items.AddRange(rb.items);
+            else items.Add(value is TypedValue tv ? tv : throw new ArgumentException("a ResultBuffer holds TypedValues"));
+        }
+        /// <summary>Frees the values: the buffer is empty afterwards.</summary>
+        public override void Dispose() { items.Clear(); IsDisposed = true; }
         public TypedValue[] AsArray() => items.ToArray();
         public IEnumerator<TypedValue> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();

@@ -8,7 +8,7 @@ namespace Autodesk.AECC.Interop.Land
         /// <summary>Adds a point at x, y (the z is not used) with the next free point number.</summary>
         Autodesk.AECC.Interop.Land.AeccPoint Add(double[] coord);
         int Count { get; }
-        /// <summary>The point with a number; a missing number fails.</summary>
+        /// <summary>The point with a number; Nothing when no point has it.</summary>
         Autodesk.AECC.Interop.Land.AeccPoint Find(int number);
         Autodesk.AECC.Interop.Land.AeccPoint this[object index] { get; }
     }
