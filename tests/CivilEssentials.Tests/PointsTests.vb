@@ -253,6 +253,31 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub LotStakeoutSetsAPointFromAGradingPointWithTheTextPickedAsSuffix()
+        Dim db = Open(Survey, "@set txtPointNumber 20", "@click optLotElev_AECCPoint", "@click cmdPickLotPts", "170", "", "140", "Y",
+                      "@set txtElevation 98.5", "@click cmdOk", "*cancel*")
+        Using frm As New frmLotStakeout
+            ShowModal(frm)
+            Assert.Equal("21", frm.txtPointNumber.Text)
+        End Using
+        Dim pt = Points(db).Single(Function(p) p.PointNumber = 20)
+        Assert.Equal({0.0, 0.0, 98.5}, {pt.Easting, pt.Northing, pt.Elevation})
+        Assert.Equal("LOTPTS__20", pt.PointName)
+        Assert.Equal("F100.5 FG", pt.RawDescription)
+        Assert.Equal("Standard", CType(pt.StyleId.Target, Autodesk.Civil.DatabaseServices.Styles.PointStyle).Name)
+        Assert.Equal(21, CInt(CType(ceApp.AeccCOMApp.ActiveDocument, Autodesk.AECC.Interop.UiLand.AeccDocument).Settings.PointSettings.CreationSettings.NextPointNumber.Value))
+    End Sub
+
+    <Fact>
+    Public Sub LotStakeoutRefusesAPointNumberInUse()
+        Dim db = Open(Survey, "@set txtPointNumber 5", "@click cmdPickLotPts", "@close ok", "@close cancel")
+        Using frm As New frmLotStakeout
+            ShowModal(frm)
+        End Using
+        Assert.Equal(2, Points(db).Count)
+    End Sub
+
+    <Fact>
     Public Sub AcadConvertTurnsBlocksWithAnElevationAttributeIntoCogoPoints()
         Dim db = Open(Survey, "@select lstAcadObjType 4", "@select lstBlocks MH", "@select lstAtts 0", "@set txtDesc MH", "@set txtName SMH",
                       "@check chkDelete on", "@click cmdConvert", "all", "@close ok", "@close cancel")
