@@ -46,7 +46,7 @@ Public Class netPhotoGPS
                         Dim secc As UInt32 = BitConverter.ToUInt32(pi.Value, 20)
                         ' The minutes numerator is read as hundredths of a minute, and no
                         ' denominator is read. For example, deg 45 and min 3075 give mind 30.75,
-                        ' minx "30" and minz 450, so the result is "45.30450", which is 45.3045.
+                        ' so the result is 45 + 30.75 / 60 = 45.5125 degrees.
                         Dim mind As Double = CDbl(min / 100)
                         Dim minl As Int32 = Convert.ToInt32(Math.Truncate(CDec(mind)))
                         Dim minx As String = minl.ToString("G10")
@@ -55,7 +55,7 @@ Public Class netPhotoGPS
                             minx = "0" + minl.ToString("G10")
                         End If
                         Dim minz As Double = (mind - minl) * 60.0 * 10.0
-                        lat = CDbl(deg.ToString("G10") & "." & minx & minz.ToString("G10"))
+                        lat = deg + mind / 60.0
                     End If
 
                     If pi.Id = CDbl("4") Then ' longitude = 4
@@ -69,7 +69,7 @@ Public Class netPhotoGPS
                             minx = "0" + minl.ToString
                         End If
                         Dim minz As Double = (mind - minl) * 60.0 * 10
-                        lon = CDbl(deg.ToString("G10") & "." & minx & minz.ToString("G10"))
+                        lon = deg + mind / 60.0
                     End If
 
                     If pi.Id = CDbl("1") Then 'lat ref = 1
@@ -105,10 +105,10 @@ Public Class netPhotoGPS
                         Next
 
                         If northsouth = "S" Then
-                            lon = 1 - lon
+                            lat = -lat
                         End If
                         If eastwest = "W" Then
-                            lat = 1 - lat
+                            lon = -lon
                         End If
 
                         canvas = New Autodesk.AutoCAD.Geometry.Point3d(lon, lat, 0)

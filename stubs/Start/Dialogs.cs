@@ -24,6 +24,18 @@ namespace HostStart
             return null;
         }
 
+        /// <summary>A control without a name (as in the file dialogs): "Type#n", the n-th of its type, or the one whose text is given.</summary>
+        private static Control Unnamed(Control form, string key)
+        {
+            var all = new System.Collections.Generic.List<Control>();
+            void Walk(Control p) { foreach (Control c in p.Controls) { all.Add(c); Walk(c); } }
+            Walk(form);
+            var hash = key.LastIndexOf('#');
+            if (hash > 0 && int.TryParse(key.Substring(hash + 1), out var n))
+                return all.Where(c => c.GetType().Name.Equals(key.Substring(0, hash), StringComparison.OrdinalIgnoreCase)).ElementAtOrDefault(n);
+            return all.FirstOrDefault(c => c.Name.Length == 0 && c.Text == key);
+        }
+
         /// <summary>
         /// @forms | @show | @set NAME text | @check NAME on|off | @select NAME index[,index...]|text |
         /// @cell GRID row column text | @click NAME | @close [ok|cancel] | @shot file.png
@@ -54,7 +66,7 @@ namespace HostStart
                         }
                         return;
                 }
-                var c = parts.Length > 1 ? Find(form, parts[1]) : null;
+                var c = parts.Length > 1 ? Find(form, parts[1]) ?? Unnamed(form, parts[1]) : null;
                 if (c == null) { CommandLine.Write("; no control " + (parts.Length > 1 ? parts[1] : "") + " on " + form.Name + "\n"); return; }
                 var arg = parts.Length > 2 ? parts[2] : "";
                 switch (verb)

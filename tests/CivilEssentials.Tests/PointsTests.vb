@@ -277,6 +277,55 @@ PointCreationSettings 1A0
         Assert.Equal(2, Points(db).Count)
     End Sub
 
+    ''' <summary>A small JPEG whose EXIF data holds a GPS position (degrees and hundredths of minutes) with its hemispheres.</summary>
+    Private Shared Function Photo(folder As String, name As String, ns As Char, latDeg As Integer, latMin100 As Integer, ew As Char, lonDeg As Integer, lonMin100 As Integer) As String
+        Dim t As New List(Of Byte)
+        Dim u16 = Sub(v As Integer) t.AddRange({CByte(v And &HFF), CByte((v >> 8) And &HFF)})
+        Dim u32 = Sub(v As Integer)
+                      u16(v And &HFFFF) : u16(v >> 16)
+                  End Sub
+        Dim entry = Sub(tag As Integer, type As Integer, count As Integer, value As Integer)
+                        u16(tag) : u16(type) : u32(count) : u32(value)
+                    End Sub
+        t.AddRange({&H49, &H49}) : u16(42) : u32(8)
+        u16(1) : entry(&H8825, 4, 1, 26) : u32(0)
+        u16(4) : entry(1, 2, 2, AscW(ns)) : entry(2, 5, 3, 80) : entry(3, 2, 2, AscW(ew)) : entry(4, 5, 3, 104) : u32(0)
+        For Each r In {latDeg, 1, latMin100, 100, 0, 1, lonDeg, 1, lonMin100, 100, 0, 1}
+            u32(r)
+        Next
+        Dim ms As New MemoryStream()
+        Using bmp As New Drawing.Bitmap(8, 8)
+            bmp.Save(ms, Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim jpg = ms.ToArray()
+        Dim app1 As New List(Of Byte) From {&HFF, &HE1, CByte((t.Count + 8) >> 8), CByte((t.Count + 8) And &HFF)}
+        app1.AddRange(Text.Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar)) : app1.AddRange(t)
+        Dim path As String = IO.Path.Combine(folder, name)
+        File.WriteAllBytes(path, jpg.Take(2).Concat(app1).Concat(jpg.Skip(2)).ToArray())
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub PhotoGpsPlacesABlockAtEachPhotosPositionInTheDrawingsCoordinateSystem()
+        Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "photos_" & Guid.NewGuid().ToString("N"))).FullName
+        Dim a = Photo(dir, "a.jpg", "N"c, 45, 3075, "W"c, 97, 1530)
+        Dim db = Open(Survey & "SettingsUnitZone 1D0" & vbLf & "  CoordinateSystemCode = UTM84-14N" & vbLf, "@set ComboBox#1 " & a, "@click Open", "MH")
+        Call New netPhotoGPS().PhotoBlocks()
+        Dim placed = db.AllObjects.OfType(Of BlockReference)().Where(Function(r) r.Handle.Value > &H1D0).ToList()
+        Assert.Equal(1, placed.Count)
+        Assert.Equal(636300.75, placed(0).Position.X, 0)
+        Assert.Equal(5041366.18, placed(0).Position.Y, 0)
+    End Sub
+
+    <Fact>
+    Public Sub PhotoGpsPlacesNothingInADrawingWithoutACoordinateSystem()
+        Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "photos_" & Guid.NewGuid().ToString("N"))).FullName
+        Dim a = Photo(dir, "a.jpg", "S"c, 33, 5200, "E"c, 151, 1250)
+        Dim db = Open(Survey, "@set ComboBox#1 " & a, "@click Open", "MH", "@close ok")
+        Call New netPhotoGPS().PhotoBlocks()
+        Assert.Equal(2, db.AllObjects.OfType(Of BlockReference)().Count())
+    End Sub
+
     <Fact>
     Public Sub AcadConvertTurnsBlocksWithAnElevationAttributeIntoCogoPoints()
         Dim db = Open(Survey, "@select lstAcadObjType 4", "@select lstBlocks MH", "@select lstAtts 0", "@set txtDesc MH", "@set txtName SMH",

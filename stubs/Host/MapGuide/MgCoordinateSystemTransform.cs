@@ -1,10 +1,19 @@
-// Host stand-in: OSGeo.MapGuide.MgCoordinateSystemTransform, part of the map add-on's coordinate systems.
+// Host stand-in: OSGeo.MapGuide.MgCoordinateSystemTransform, part of the map add-on's coordinate systems: the
+// conversion of x, y from one system to another (ProjNET); z passes through.
 using System;
+using ProjNet.CoordinateSystems.Transformations;
 
 namespace OSGeo.MapGuide
 {
     public partial class MgCoordinateSystemTransform
     {
-        public OSGeo.MapGuide.MgCoordinate Transform(double x, double y, double z = default) { throw new NotImplementedException(); }
+        private readonly MathTransform math;
+        internal MgCoordinateSystemTransform(MgCoordinateSystem source, MgCoordinateSystem target) =>
+            math = new CoordinateTransformationFactory().CreateFromCoordinateSystems(source.System, target.System).MathTransform;
+        public MgCoordinate Transform(double x, double y, double z = default)
+        {
+            var (tx, ty) = math.Transform(x, y);
+            return new MgCoordinate { X = tx, Y = ty, Z = z };
+        }
     }
 }
