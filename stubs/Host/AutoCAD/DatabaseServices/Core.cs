@@ -249,8 +249,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public IEnumerator<TypedValue> GetEnumerator() => items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
         public override string ToString() => string.Join(" ", items);
-        /// <summary>Frees the values; a later Add starts a new list.</summary>
-        public override void Dispose() { items.Clear(); IsDisposed = true; }
     }
 
     public partial class ObjectIdCollection : IEnumerable<ObjectId>
