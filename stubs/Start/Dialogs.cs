@@ -39,6 +39,18 @@ namespace HostStart
             return null;
         }
 
+        /// <summary>A control without a name (as in the file dialogs): "Type#n", the n-th of its type, or the one whose text is given.</summary>
+        private static Control Unnamed(Control form, string key)
+        {
+            var all = new System.Collections.Generic.List<Control>();
+            void Walk(Control p) { foreach (Control c in p.Controls) { all.Add(c); Walk(c); } }
+            Walk(form);
+            var hash = key.LastIndexOf('#');
+            if (hash > 0 && int.TryParse(key.Substring(hash + 1), out var n))
+                return all.Where(c => c.GetType().Name.Equals(key.Substring(0, hash), StringComparison.OrdinalIgnoreCase)).ElementAtOrDefault(n);
+            return all.FirstOrDefault(c => c.Name.Length == 0 && c.Text == key);
+        }
+
         /// <summary>
         /// @forms | @show | @set NAME text | @key NAME Enter|Tab... | @check NAME on|off | @select NAME index[,index...]|text |
         /// @cell GRID row column text | @click NAME | @close [ok|cancel] | @shot file.png
@@ -71,7 +83,7 @@ namespace HostStart
                         }
                         return;
                 }
-                var c = parts.Length > 1 ? Find(form, parts[1]) : null;
+                var c = parts.Length > 1 ? Find(form, parts[1]) ?? Unnamed(form, parts[1]) : null;
                 if (c == null) { CommandLine.Write("; no control " + (parts.Length > 1 ? parts[1] : "") + " on " + form.Name + "\n"); return; }
                 var arg = parts.Length > 2 ? parts[2] : "";
                 switch (verb)
@@ -135,6 +147,7 @@ namespace HostStart
                     if (numeric) foreach (var x in arg.Split(',')) { var it = lv.Items[int.Parse(x.Trim())]; it.Selected = true; if (lv.CheckBoxes) it.Checked = true; }
                     else { var it = lv.FindItemWithText(arg); if (it != null) { it.Selected = true; if (lv.CheckBoxes) it.Checked = true; } }
                     break;
+                case TabControl tc: tc.SelectedIndex = numeric ? int.Parse(arg) : tc.TabPages.IndexOfKey(arg); break;
                 case TreeView tv:
                     tv.SelectedNode = tv.Nodes.Cast<TreeNode>().FirstOrDefault(n => n.Text == arg);
                     break;

@@ -201,4 +201,24 @@ Pipe 111
         Assert.Equal("MH1", y.ExcelRead("C2"))
         Assert.Null(y.ExcelRead("C3"))
     End Sub
+    <Fact>
+    Public Sub PipeUdpFromThePartCatalogueIsAddedToThePipesData()
+        Dim db = Open(Storm)
+        Dim udp = Initialization.UDPValues.Single(Function(u) u.Desc = "Bedding Type")
+        Assert.True(udp.IsPipeUDP)
+        Assert.True(Initialization.UDPValues.Single(Function(u) u.Desc = "Cover Type").IsStructureUDP)
+        ModifyPipeNetworkUDP.ProcessPipeUDP(db.GetObjectId(False, New Handle(&H110), 0), "Bedding Type", "Gravel")
+        Dim p = Parts(Of Pipe)(db)(0)
+        Assert.Equal("Gravel", CStr(p.PartData.GetDataFieldBy("Bedding Type").Value))
+    End Sub
+    <Fact>
+    Public Sub CatchBasinMakesAStructureAndALeadPipeToTheExistingStructure()
+        Dim db = Open(Storm, "@select ComboBoxPipePartFamily 0", "@select ComboBoxStructurePartFamily 0", "@click cmdOk")
+        Dim ids = CatchBasin.CreateCatchBasinAndStructure(New Point3d(20, 15, 99.5), New Point3d(50, 0, 99), db.GetObjectId(False, New Handle(&H102), 0), "")
+        Dim cb = Parts(Of [Structure])(db).Single(Function(x) x.Name.StartsWith("CB"))
+        Dim lead = db.AllObjects.OfType(Of Pipe)().Single(Function(x) x.StartStructureId = cb.ObjectId)
+        Assert.Equal(New Point3d(20, 15, 99.5), cb.Location)
+        Assert.Equal(db.GetObjectId(False, New Handle(&H102), 0), lead.EndStructureId)
+        Assert.Equal({lead.ObjectId, cb.ObjectId}, ids)
+    End Sub
 End Class
