@@ -12,8 +12,8 @@ namespace OSGeo.MapGuide
             math = new CoordinateTransformationFactory().CreateFromCoordinateSystems(source.System, target.System).MathTransform;
         public MgCoordinate Transform(double x, double y, double z = default)
         {
-            var (tx, ty) = math.Transform(x, y);
-            return new MgCoordinate { X = tx, Y = ty, Z = z };
+            var t = math.Transform(new[] { x, y });
+            return new MgCoordinate { X = t[0], Y = t[1], Z = z };
         }
     }
 }
