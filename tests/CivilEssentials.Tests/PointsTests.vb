@@ -327,6 +327,17 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub RoadStakeoutListsTheSitesAndRefusesAPointNumberInUse()
+        Dim db = Open(Survey & "Site 1E0" & vbLf & "  Name = Phase 1" & vbLf, "@show", "@set txtPointNumber 1", "@click cmdPickLotPts", "@close ok", "@close cancel")
+        Using frm As New frmRoadStakeOut
+            ShowModal(frm)
+        End Using
+        Assert.Contains("lstSites (ComboBox): ""<Siteless>"" of [<Siteless>, Phase 1]", output.ToString())
+        Assert.Contains("cboPointStyle (ComboBox): ""Standard"" of [Standard, Manhole]", output.ToString())
+        Assert.Equal(2, Points(db).Count)
+    End Sub
+
+    <Fact>
     Public Sub AcadConvertTurnsBlocksWithAnElevationAttributeIntoCogoPoints()
         Dim db = Open(Survey, "@select lstAcadObjType 4", "@select lstBlocks MH", "@select lstAtts 0", "@set txtDesc MH", "@set txtName SMH",
                       "@check chkDelete on", "@click cmdConvert", "all", "@close ok", "@close cancel")
