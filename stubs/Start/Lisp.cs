@@ -127,7 +127,6 @@ namespace HostStart
                     case (short)LispDataType.ListEnd: var done = cur; cur = stack.Count > 0 ? stack.Pop() : new List<object>(); cur.Add(done); break;
                     case (short)LispDataType.Nil: cur.Add(null); break;
                     case (short)LispDataType.T_atom: cur.Add(true); break;
-                    case (short)LispDataType.Double: cur.Add(Convert.ToDouble(tv.Value, Inv)); break;
                     default: cur.Add(tv.Value); break;
                 }
             }

@@ -62,6 +62,8 @@ namespace Autodesk.Civil.DatabaseServices.Styles
             private readonly LabelStyleTextComponent c;
             internal GeneralPart(LabelStyleTextComponent component) { c = component; }
             public string Name { get => c.Name; set => c.Name = value ?? ""; }
+            /// <summary>The kind of object a reference text component refers to ("" for plain text).</summary>
+            public string ReferenceTextObjectType => (c as LabelStyleReferenceTextComponent)?.ReferenceTextObjectType ?? "";
         }
     }
 }
