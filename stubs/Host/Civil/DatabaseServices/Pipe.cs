@@ -32,6 +32,7 @@ namespace Autodesk.Civil.DatabaseServices
         public double InnerHeight => IsBox ? SizeMetres(402) : SizeMetres(407);
         public double WallThickness => SizeMetres(406);
         public double OuterDiameterOrWidth => InnerDiameterOrWidth + 2 * WallThickness;
+        object Autodesk.AECC.Interop.Pipe.AeccPipe.InnerDiameterOrWidth => InnerDiameterOrWidth;
         public double OuterHeight => InnerHeight + 2 * WallThickness;
         public double Radius => 0;
         public PartSubEntityType SubEntityType => PartSubEntityType.Line;

@@ -20,7 +20,8 @@ namespace Autodesk.AECC.Interop.Pipe
         AeccPipeFlowDirection FlowDirection { get; set; }
         void GetXData(string appName, out object xdataTypes, out object xdataValues);
         void SetXData(short[] xDataTypes, object[] xDataValues);
-        double InnerDiameterOrWidth { get; }
+        /// <summary>A Variant: the plug-in converts it (DirectCast) to a Double.</summary>
+        object InnerDiameterOrWidth { get; }
         double InnerHeight { get; }
         double OuterDiameterOrWidth { get; }
         double OuterHeight { get; }
