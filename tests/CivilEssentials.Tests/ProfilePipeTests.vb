@@ -17,7 +17,7 @@ Public Class ProfilePipeTests
     ''' Alignment Main (a 120 m line east) with a finished ground profile and a profile view (10x exaggerated, its
     ''' lower left corner at 0,-200 showing elevation 90); network Storm: MH1, MH2, MH3 along it joined by P1 and P2;
     ''' network Sanitary: S1 crossing P2 at station 85. Each part is drawn in the view (handles 180 to 185). P2 is set to
-    ''' flow uphill (end to start); MText 1B0 is an invert label at MH2.
+    ''' flow uphill (end to start); MText 1B0 is an invert label at MH2; surface EG falls east from 101 to 99.5.
     ''' </summary>
     Private Const Drawing As String =
 "LayerTableRecord 100
@@ -120,6 +120,15 @@ ProfileViewPart 185
 MText 1B0
   Contents = INV
   Location = 58,-160,0
+TinSurface 1A0
+  Name = EG
+  Vertices = -10,-30,101; 130,-30,99.5; 130,30,99.5; -10,30,101
+LabelStyle 1A1
+  Name = Depth Note
+  Kind = GeneralNote
+LabelStyleTextComponent
+  Name = Note
+  Contents = depth
 "
 
     Private host As HostStart.Host
@@ -288,6 +297,87 @@ MarkerStyle 1C1
         Dim drawn = Obj(Of ProfileView)(db, &H140).GraphOverrides.ToList()
         Assert.True(drawn.Single(Function(o) o.ProfileName = "P2").UseOverrideStyle)
         Assert.False(drawn.Single(Function(o) o.ProfileName = "P1").UseOverrideStyle)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub RimElevationUpdateSetsTheRimsFromTheRoadProfileAndCrossfall()
+        ' Road runs 5 m south of the manholes; its finished ground falls from 101 to 99.8
+        Dim road = "Alignment 1E0
+  Name = Road
+AlignmentLine
+  Start = 0,-5
+  End = 120,-5
+Profile 1E1
+  Name = Road FG
+  AlignmentId = #1E0
+ProfilePVI
+  Station = 0
+  Elevation = 101
+ProfilePVI
+  Station = 120
+  Elevation = 99.8
+"
+        Dim db = Start(road, "@select cboAlignment Road", "@select cboProfile Road FG", "@check chkSelectAll on", "@set txtCrossfall 2",
+                       "@click cmdOk", "@click cmdCancel")
+        Using frm As New frmRimElevationUpdate
+            AcApp.ShowModalDialog(frm)
+        End Using
+        ' 5 m left of the road at 2 % rises 0.1 m above the profile; the sumps stay
+        Assert.Equal(101 - 1.2 * 10 / 120 + 0.1, Obj(Of [Structure])(db, &H151).RimElevation, 6)
+        Assert.Equal(101 - 1.2 * 110 / 120 + 0.1, Obj(Of [Structure])(db, &H153).RimElevation, 6)
+        Assert.Equal(94.5, Obj(Of [Structure])(db, &H153).SumpElevation, 6)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorrectFlowDirectionTurnsTheUphillPipe()
+        Dim db = Start("", "160 161")
+        host.Execute("CorrectPipeFlowDirection")
+        Assert.Equal(FlowDirectionMethodType.StartToEnd, Obj(Of Pipe)(db, &H161).FlowDirectionMethod)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipeDepthReportWritesTheDepthsBelowTheSurface()
+        Dim csv = IO.Path.Combine(IO.Path.GetTempPath(), "profilepipes-depth-" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim db = Start("", "@select TabControl1 1", "@check chkSelectAll on", "@select lstSurface 0", "@set txtFileName " & csv,
+                       "@check chkOpenExcel off", "@check CheckBoxPlaceAvgDepthOnPlan on", "@click cmdOk")
+        host.Execute("(ce_pipedepthreport)")
+        Dim lines = File.ReadAllLines(csv)
+        ' P1's invert falls from 97.0 to 96.5 under a surface falling 1.5 m over 140 m from 101 at x = -10: about 3.8 deep
+        Assert.StartsWith("P1,0.3,MH1,MH2,", lines(1))
+        Assert.Equal(3.77, CDbl(lines(1).Split(","c)(6)), 2)
+        ' one average depth note per pipe, on the plan
+        Assert.Equal(2, Live(Of NoteLabel)(db).Count)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipeThicknessTableReturnsTheEditedRowsOnOkOnly()
+        Start("", "@cell dgvThickness 1 thickness 70", "@click cmdOK", "@click cmdCancel")
+        Dim table = CType(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"") (""0.3"" ""0.6"" ""65"")))"), ResultBuffer)
+        Assert.Equal({"0", "0.3", "50", "0.3", "0.6", "70"}, table.AsArray().Where(Function(v) v.TypeCode = 5005).Select(Function(v) CStr(v.Value)).ToArray())
+        Assert.Null(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"")))"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ManholesAndInvertsListsThePipeEndsAndRimsOfTheNetwork()
+        Start("", "@select lstNetworks 0", "@click rbSump", "@click cmdOk")
+        Dim values = CType(host.CallLisp("(CE_frmMhsAndInverts)"), ResultBuffer).AsArray().Select(Function(v) v.Value).ToList()
+        ' four pipe ends (inverts) then three manholes (sumps)
+        Dim elevations = Enumerable.Range(1, values.Count - 1).Where(Function(i) Equals(values(i - 1), "elev")).Select(Function(i) Math.Round(CDbl(values(i)), 6)).ToArray()
+        Assert.Equal({97.0, 96.5, 96.4, 95.9, 96.0, 95.5, 94.5}, elevations)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipePartExplorerDescribesTheDrawingsPipesAndPartsLists()
+        Start("", "@show", "@click Button1")
+        host.Execute("ce_pipepartexplorer")
+        Assert.Contains("Pipe Part Data Record has 6 records", output.ToString())
+        Assert.Contains("Parttype: 1", output.ToString())
         host.Stop()
     End Sub
 End Class
