@@ -380,4 +380,16 @@ ProfilePVI
         Assert.Contains("Parttype: 1", output.ToString())
         host.Stop()
     End Sub
+
+    <Fact>
+    Public Sub Pipe3DPolylinesFollowThePipeRun()
+        Dim db = Start("", "@check chkSelectAll on", "@click cmdRun")
+        Dim result = Pipe3DPoly.RunCommand()
+        Assert.Equal("", result)
+        ' one feature line along the run P1 to P2 through the structure centres at the pipes' inverts
+        Dim fl = Live(Of FeatureLine)(db).Single()
+        Dim points = Enumerable.Range(0, CInt(fl.EndParam) + 1).Select(Function(i) fl.GetPointAtParameter(i)).ToList()
+        Assert.Equal({New Point3d(10, 0, 97), New Point3d(60, 0, 96.5), New Point3d(60, 0, 96.4), New Point3d(110, 0, 95.9)}.Select(Function(p) p.ToString()), points.Select(Function(p) New Point3d(Math.Round(p.X, 6), Math.Round(p.Y, 6), Math.Round(p.Z, 6)).ToString()))
+        host.Stop()
+    End Sub
 End Class

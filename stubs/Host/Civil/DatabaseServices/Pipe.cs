@@ -78,7 +78,31 @@ namespace Autodesk.Civil.DatabaseServices
         protected override System.Collections.Generic.IEnumerable<Point3d> Points() { yield return StartPoint; yield return EndPoint; }
         public override void TransformBy(Matrix3d m) { StartPoint = m.Transform(StartPoint); EndPoint = m.Transform(EndPoint); }
 
-        public void AdjustEndpoint(ConnectorPositionType pipeEnd, PipeEndLocation location, double offset) => throw new NotImplementedException("pipe end adjustment");
+        /// <summary>
+        /// Moves one end along the pipe's line (keeping its grade) to the centre, inside or outside wall of the structure
+        /// there, or (OuterCrown) to where it is, pulled back by the offset into the pipe.
+        /// </summary>
+        public void AdjustEndpoint(ConnectorPositionType pipeEnd, PipeEndLocation location, double offset)
+        {
+            bool start = pipeEnd == ConnectorPositionType.Start;
+            Point3d end = start ? StartPoint : EndPoint, other = start ? EndPoint : StartPoint;
+            var dir = new Vector2d(other.X - end.X, other.Y - end.Y);
+            if (dir.Length == 0) return;
+            dir = dir.GetNormal();
+            var s = (start ? StartStructureId : EndStructureId).Target as Structure;
+            Point2d at;
+            if (location == PipeEndLocation.OuterCrown || s == null) at = new Point2d(end.X, end.Y) + dir * offset;
+            else
+            {
+                double r = location == PipeEndLocation.Center ? 0 : s.InnerDiameterOrWidth / 2 + (location == PipeEndLocation.Outside ? s.WallThickness : 0);
+                at = new Point2d(s.Location.X, s.Location.Y) + dir * r;
+            }
+            double along = (at - new Point2d(end.X, end.Y)).DotProduct(dir);
+            double grade = Length2D == 0 ? 0 : (other.Z - end.Z) / Length2D;
+            var moved = new Point3d(at.X, at.Y, end.Z + grade * along);
+            UpgradeOpen();
+            if (start) StartPoint = moved; else EndPoint = moved;
+        }
         public ObjectIdCollection GetProfileViewsDisplayingMe() => new ObjectIdCollection(ProfileViewParts().Select(p => p.ProfileViewId).Distinct().ToArray());
         public Vector3d GetSecondDerivative(double param) => new Vector3d(0, 0, 0);
 
