@@ -17,7 +17,8 @@ Public Class ProfilePipeTests
     ''' Alignment Main (a 120 m line east) with a finished ground profile and a profile view (10x exaggerated, its
     ''' lower left corner at 0,-200 showing elevation 90); network Storm: MH1, MH2, MH3 along it joined by P1 and P2;
     ''' network Sanitary: S1 crossing P2 at station 85. Each part is drawn in the view (handles 180 to 185). P2 is set to
-    ''' flow uphill (end to start); MText 1B0 is an invert label at MH2; surface EG falls east from 101 to 99.5.
+    ''' flow uphill (end to start); MText 1B0 is an invert label at MH2; surface EG falls east from 101 to 99.5;
+    ''' pressure network Water: pipes W1 and W2 joined by fitting Tee 1, fitting Elbow 1 at W1's start, a valve.
     ''' </summary>
     Private Const Drawing As String =
 "LayerTableRecord 100
@@ -129,6 +130,43 @@ LabelStyle 1A1
 LabelStyleTextComponent
   Name = Note
   Contents = depth
+PressurePipeNetwork 1F0
+  Name = Water
+PressureFitting 1F1
+  Name = Elbow 1
+  NetworkId = #1F0
+  Location = 0,20,99
+  PartDescription = 200 mm Elbow 90
+  Material = PVC
+PressurePipe 1F2
+  Name = W1
+  NetworkId = #1F0
+  StartPoint = 0,20,99
+  EndPoint = 40,20,98.6
+  StartPartId = #1F1
+  EndPartId = #1F3
+  InnerDiameter = 0.2
+  OuterDiameter = 0.22
+  Material = PVC
+  PartDescription = 200 mm PVC Pipe
+PressureFitting 1F3
+  Name = Tee 1
+  NetworkId = #1F0
+  Location = 40,20,98.6
+PressurePipe 1F4
+  Name = W2
+  NetworkId = #1F0
+  StartPoint = 40,20,98.6
+  EndPoint = 70,50,98.3
+  StartPartId = #1F3
+  InnerDiameter = 0.2
+  OuterDiameter = 0.22
+PressureAppurtenance 1F5
+  Name = Valve 1
+  NetworkId = #1F0
+  Location = 20,20,98.8
+PressurePipeStyle 1F6
+  Name = Standard
 "
 
     Private host As HostStart.Host
@@ -389,7 +427,27 @@ ProfilePVI
         ' one feature line along the run P1 to P2 through the structure centres at the pipes' inverts
         Dim fl = Live(Of FeatureLine)(db).Single()
         Dim points = Enumerable.Range(0, CInt(fl.EndParam) + 1).Select(Function(i) fl.GetPointAtParameter(i)).ToList()
-        Assert.Equal({New Point3d(10, 0, 97), New Point3d(60, 0, 96.5), New Point3d(60, 0, 96.4), New Point3d(110, 0, 95.9)}.Select(Function(p) p.ToString()), points.Select(Function(p) New Point3d(Math.Round(p.X, 6), Math.Round(p.Y, 6), Math.Round(p.Z, 6)).ToString()))
+        Assert.Equal({New Point3d(10, 0, 97), New Point3d(60, 0, 96.5), New Point3d(60, 0, 96.4), New Point3d(110, 0, 95.9)}.Select(Function(p) p.ToString()), points.Select(Function(p) Round(p).ToString()))
         host.Stop()
     End Sub
+
+    <Fact>
+    Public Sub PressurePipesGiveTheirPropertiesAndAFeatureLineAlongTheRun()
+        Dim db = Start("")
+        Dim props = CType(host.CallLisp("(NET_PipeDotNet #1F2)"), ResultBuffer).AsArray().Select(Function(v) v.Value).ToList()
+        Assert.Equal(40.0, CDbl(props(props.IndexOf("distance2d") + 1)), 6)
+        Assert.Equal("Tee 1", props(props.IndexOf("ConnectEndName") + 1))
+        Assert.DoesNotContain("radius", props)
+        ' W1 then W2 (its free end pulled back 1 mm) at the inverts, 0.1 m below the centre line
+        Dim ids = CType(host.CallLisp("(NET_PressurePipeToFeatureLine ""Water"" ""Invert"")"), ResultBuffer)
+        Dim fl = CType(CType(ids.AsArray().Single().Value, ObjectId).GetObject(OpenMode.ForRead), FeatureLine)
+        Assert.Equal(New Point3d(0, 20, 98.9).ToString(), Round(fl.StartPoint).ToString())
+        Assert.Equal(40 + Math.Sqrt(1800) - 0.001, fl.Length2D, 6)
+        Assert.Equal("Unable to find pressure network: Nope", CType(host.CallLisp("(NET_PressurePipeToFeatureLine ""Nope"" ""Invert"")"), ResultBuffer).AsArray()(0).Value)
+        host.Stop()
+    End Sub
+
+    Private Shared Function Round(p As Point3d) As Point3d
+        Return New Point3d(Math.Round(p.X, 6), Math.Round(p.Y, 6), Math.Round(p.Z, 6))
+    End Function
 End Class

@@ -1,6 +1,6 @@
 // Host stand-in: Entity.IntersectWith of the CAD host (Autodesk.AutoCAD.DatabaseServices): the points where two
-// entities cross in plan. Lines, polylines (arcs as 32 chords each), 3D polylines and pipes take part; each point
-// gets the elevation of this entity there. A single straight entity may be extended (Intersect.Extend...).
+// entities cross in plan, as plan points (Z 0). Lines, polylines (arcs as 32 chords each), 3D polylines and pressure
+// pipes take part. A single straight entity may be extended (Intersect.Extend...).
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -32,7 +32,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
                     const double tol = 1e-9;
                     if (!extA && (t < -tol || t > 1 + tol)) continue;
                     if (!extB && (u < -tol || u > 1 + tol)) continue;
-                    var hit = p + (q - p) * t;
+                    var hit = new Point3d(p.X + (q.X - p.X) * t, p.Y + (q.Y - p.Y) * t, 0);
                     if (!points.Cast<Point3d>().Any(x => x.DistanceTo(hit) < 1e-8)) points.Add(hit);
                 }
         }
