@@ -128,6 +128,9 @@ namespace HostStart
         private static void Show(Control parent, int depth)
         {
             if (depth == 1) CommandLine.Write($"{parent.Name} \"{parent.Text}\"\n");
+            // a message box draws its text itself: shown from its private field
+            var message = depth == 1 ? parent.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)?.GetValue(parent) : null;
+            if (message != null) CommandLine.Write($"  \"{message}\"\n");
             foreach (Control c in parent.Controls.Cast<Control>().OrderBy(x => x.TabIndex))
             {
                 var pad = new string(' ', depth * 2);

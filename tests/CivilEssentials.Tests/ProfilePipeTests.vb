@@ -450,4 +450,30 @@ ProfilePVI
     Private Shared Function Round(p As Point3d) As Point3d
         Return New Point3d(Math.Round(p.X, 6), Math.Round(p.Y, 6), Math.Round(p.Z, 6))
     End Function
+
+    <Fact>
+    Public Sub StormSewerExportWritesOneElementFilePerStormYear()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        Start("", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@check CheckBoxUse100Year on",
+              "@set TextBoxPipeRunName RUN A", "@click ButtonCreateFile", "@close ok", "@close ok")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Assert.False(File.Exists(f & ".D50"))
+        Dim d10 = File.ReadAllLines(f & ".D10")
+        Assert.Equal({"0", "T1  RUN A"}, d10.Take(2))
+        ' from the outlet (MH3, lowest) up: P2 then P1 reach MH1's invert 97.00, 0.30 m pipes (card 4)
+        Assert.StartsWith("T2  Q100", File.ReadAllLines(f & ".D100")(2))
+        Assert.Equal("R     102.90  97.00  4      .013", d10(7).TrimEnd())
+        Assert.Equal("CD   4  4              0.30", d10.Last().TrimEnd())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub GetPipesAndStructuresReturnsTheChosenPipes()
+        Start("", "@check chkSelectAll on", "@click ButtonOK")
+        ' ce_GetPipesAndStructures' work: the pipes chosen in the dialog, whose structures it then lists
+        Dim pipes = BRANORIO.GetPipes("help").Cast(Of Autodesk.AECC.Interop.Pipe.AeccPipe)().ToList()
+        Assert.Equal({"P1", "P2"}, pipes.Select(Function(p) p.Name))
+        Assert.Equal("MH2", pipes(0).EndStructure.Name)
+        host.Stop()
+    End Sub
 End Class
