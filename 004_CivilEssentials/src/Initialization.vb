@@ -207,7 +207,7 @@ Public Class Initialization
                         Dim RTXlst As List(Of LinkedItem) = m_linkManager.GetLinkedObjects(id)
                         For Each RItem In RTXlst
                             Select Case RItem.Type
-                                Case LinkedItem.LinkType.PipeInterference
+                                Case LinkedItem.LinkType.PipeInterferenceLabel
                                     'Update The Interference label
                                     PipeInterferenceLabels.UpdatePipeLabels(CType(RItem, PipeInterferenceLinkedItem))
                                 Case LinkedItem.LinkType.SuperimposedLabel

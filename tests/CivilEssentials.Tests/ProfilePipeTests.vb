@@ -476,4 +476,100 @@ ProfilePVI
         Assert.Equal("MH2", pipes(0).EndStructure.Name)
         host.Stop()
     End Sub
+
+    <Fact>
+    Public Sub LinksAreSavedReloadedAndDroppedWithTheirErasedParent()
+        Dim db = Start("")
+        host.Execute("(NET_InvertLabelAddLink #184 #1B0 #140 0 0 ""True"" ""1"" ""1"" ""False"" ""1"" ""INV "")")
+        host.Execute("(NET_PipeInterferenceAddLink #161 #171 #1B0)")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "profilepipes-links-" & Guid.NewGuid().ToString("N") & ".dwg")
+        db.SaveAs(path, DwgVersion.Current)
+        host.Stop()
+
+        host = New HostStart.Host()
+        Assert.True(host.Start(path, GetType(DropPipe).Assembly.Location))
+        db = AcApp.DocumentManager.MdiActiveDocument.Database
+        ' a drawing opened before the plug-in loads gets its links from C3DRLOADLINKS
+        Assert.Equal(0, Initialization.m_linkManager.Count())
+        host.Execute("C3DRLOADLINKS")
+        Assert.Equal(2, Initialization.m_linkManager.Count())
+        ' P2 changes: its interference label is remade by the (LISP) command sent when the command ends
+        Using tr = db.TransactionManager.StartTransaction()
+            Obj(Of Pipe)(db, &H161).UpgradeOpen()
+            tr.Commit()
+        End Using
+        CommandLine.SetInput(New StringReader("160" & vbLf))
+        host.Execute("CorrectPipeFlowDirection")
+        Assert.Equal("CreatePipeInterferenceLabel", CommandLine.ReadLine())
+        ' erasing MH2 in the view drops the invert label's link
+        Using tr = db.TransactionManager.StartTransaction()
+            Obj(Of ProfileViewPart)(db, &H184).UpgradeOpen()
+            Obj(Of ProfileViewPart)(db, &H184).Erase()
+            tr.Commit()
+        End Using
+        Assert.Equal(1, Initialization.m_linkManager.Count())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub InvertLabelTextFollowsTheOptionsAndTheSideThePipeLeavesTo()
+        Start("")
+        Dim north As New PipeInvertLabel With {.Invert = 99.254, .Radius = 0.25, .Angle = Math.PI / 2}
+        Assert.Equal("N", north.Direction)
+        north.FillLabelString(New InvertLabelInformation With {.SuffixText = "INV "})
+        Assert.Equal("NINV 99.25", north.LabelString)
+        Dim southWest As New PipeInvertLabel With {.Invert = 98.5, .Radius = 0.15, .Angle = Math.PI * 5 / 4}
+        Assert.Equal("SW", southWest.Direction)
+        southWest.FillLabelString(New InvertLabelInformation With {.UsePipeDirectionAsSuffix = True, .UseIncludePipeSize = True, .IncludeSpaces = True})
+        Assert.Equal("98.50SW 300mm", southWest.LabelString)
+        ' the options are kept as XML; unreadable text gives the defaults
+        Assert.Equal("INV ", InvertLabelInformation.GetInvertLabelInfo(New InvertLabelInformation With {.SuffixText = "INV "}.ToString()).SuffixText)
+        Assert.False(InvertLabelInformation.GetInvertLabelInfo("<broken").UseIncludePipeSize)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipesThatDoNotCrossInPlanGetNoLabel()
+        Dim db = Start("", "140", "180", "182")
+        host.Execute("(NET_Label_Pipe_Crossing)")
+        Assert.DoesNotContain(Live(Of MText)(db), Function(m) m.Contents.StartsWith("Difference"))
+        ' the LISP twin of the update takes exactly two pipe handles
+        Assert.Equal(0, host.CallLisp("(NET_Update_Label_Pipe_Crossing ""181"")"))
+        Assert.Contains("; error: too few arguments", output.ToString())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub DropPipeStopsWhenThePipeIsNotConnectedToTheStructure()
+        Dim db = Start("", "140", "183", "181", "@show", "@close ok")
+        Call New DropPipe().MakeDropPipe()
+        Assert.Contains("Pipe and structure must be connected.", output.ToString())
+        Assert.Empty(Live(Of Polyline3d)(db))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LevelPipesKeepTheirFlowDirection()
+        Dim db = Start("Pipe 1A5
+  Name = L1
+  NetworkId = #150
+  StartPoint = 0,10,97
+  EndPoint = 20,10,97
+  FlowDirectionMethod = EndToStart
+", "1A5 161")
+        host.Execute("CorrectPipeFlowDirection")
+        Assert.Equal(FlowDirectionMethodType.EndToStart, Obj(Of Pipe)(db, &H1A5).FlowDirectionMethod)
+        Assert.Equal(FlowDirectionMethodType.StartToEnd, Obj(Of Pipe)(db, &H161).FlowDirectionMethod)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub StormSewerExportAsksForAStormYearBeforeWritingAnything()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        Start("", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@click ButtonCreateFile", "@show", "@close ok", "@click ButtonCancel")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Assert.Contains("Please select a Rain Intensity.", output.ToString())
+        Assert.Empty(IO.Directory.GetFiles(IO.Path.GetTempPath(), IO.Path.GetFileName(f) & "*"))
+        host.Stop()
+    End Sub
 End Class
