@@ -79,7 +79,122 @@ ProfileView 140
   VerticalScale = 10
 "
 
+    ''' <summary>A corridor along Main and its FG profile: a 7 m road (codes CL, ETW) applied at stations 0, 50 and 100.</summary>
+    Friend Const CorridorDrawing As String =
+"Corridor 150
+  Name = Road
+  Layer = Roads
+Baseline 151
+  AlignmentId = #110
+  ProfileId = #130
+BaselineRegion
+  Name = Region 1
+  StartStation = 0
+  EndStation = 100
+AppliedAssembly
+  Station = 0
+  Points = ETW:-3.5,99.93; CL:0,100; ETW:3.5,99.93
+  Links = TOP:0,1; TOP:1,2
+AppliedAssembly
+  Station = 50
+  Points = ETW:-3.5,102.43; CL:0,102.5; ETW:3.5,102.43
+  Links = TOP:0,1; TOP:1,2
+AppliedAssembly
+  Station = 100
+  Points = ETW:-3.5,103.43; CL:0,103.5; ETW:3.5,103.43
+  Links = TOP:0,1; TOP:1,2
+SuperelevationCriticalStation 160
+  OwnerId = #110
+  Station = 100
+  StationType = BeginFullSuper
+  TransitionDescription = Full super
+  Slopes = LeftOutLane=0.04; LeftInLane=0.04; RightInLane=-0.04; RightOutLane=-0.04
+  SmoothingLengths = LeftOutLane=10
+  GradeBreaks = LeftOutShoulder
+"
+
+    ''' <summary>Label styles (station offset with a profile reference, general line and curve), labels, a label group, a surface, a section view.</summary>
+    Friend Const LabelDrawing As String =
+"LabelStyle 200
+  Name = Station Offset
+  Kind = AlignmentStationOffset
+LabelStyleTextComponent 201
+  Name = Station
+  Contents = STA <[Station Value(Uft|P2)]> OFF <[Offset Value(Uft|P2)]>
+LabelStyleReferenceTextComponent 202
+  Name = FG
+  Contents = FG
+  ReferenceTextObjectType = Profile
+LabelStyle 203
+  Name = Line Std
+  Kind = GeneralLine
+LabelStyleTextComponent 204
+  Name = Bearing
+  Contents = General Segment Start
+LabelStyle 205
+  Name = Curve Std
+  Kind = GeneralCurve
+Label 210
+  StyleId = #200
+  FeatureId = #110
+  AnchorLocation = 40,2,0
+  LabelLocation = 40,10,0
+  ReferenceTargets = 202=#130
+Polyline 220
+  Layer = Roads
+  Vertices = 0,100; 50,100; 100,150
+  Bulges = 0; 0.41421356; 0
+GeneralSegmentLabel 221
+  StyleId = #203
+  FeatureId = #220
+  Ratio = 0.5
+  AnchorLocation = 25,100,0
+  LabelLocation = 25,105,0
+GeneralSegmentLabel 222
+  StyleId = #205
+  FeatureId = #220
+  Ratio = 1.5
+  AnchorLocation = 85.36,114.64,0
+  LabelLocation = 85,120,0
+AlignmentVerticalGeometryPointLabelGroup 230
+  FeatureId = #110
+  LabelType = AlignmentVerticalGeometryPointLabelGroup
+  StyleId = #200
+  VerticalAlignment = #130
+LabelGroupSubEntity
+  AnchorLocation = 0,0,0
+  ReferenceTargets = 202=#130
+LabelGroupSubEntity
+  AnchorLocation = 80,0,0
+  ReferenceTargets = 202=#130
+TinSurface 240
+  Name = EG
+  Vertices = 0,-50,95; 200,-50,96; 0,200,97; 200,200,98
+SurfaceElevationLabel 241
+  FeatureId = #240
+  Location = 50,50,0
+  LabelLocation = 50,50,0
+StructureLabel 250
+  LabelLocation = 10,10,0
+SectionView 260
+  ElevationMin = 90
+  ElevationMax = 110
+  OffsetLeft = 20
+  OffsetRight = 20
+  IsElevationRangeAutomatic = True
+  IsOffsetRangeAutomatic = True
+Site 270
+  Name = Site 1
+Polyline 280
+  Vertices = 0,-100; 60,-100
+  Bulges = 0; 0
+"
+
     Private host As HostStart.Host
+
+    Private Function Lisp(text As String) As String
+        Return HostStart.Lisp.Print(host.CallLisp(text))
+    End Function
 
     ''' <summary>Starts the host on the drawing (with extra objects appended).</summary>
     Friend Shared Function Start(Optional extra As String = "") As HostStart.Host
@@ -178,6 +293,298 @@ ProfileView 140
         Assert.Equal(102, fg.ElevationAt(178), 6)
         Assert.Equal(103, fg.ElevationAt(129), 6)
         f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorridorFeatureLinePointsByCode()
+        host = Start(CorridorDrawing)
+        ' the LISP arguments are the corridor's name and its baseline's profile name
+        Assert.Equal("((""ETW"" ((0.0 0.0 3.5 99.93) (50.0 50.0 3.5 102.43) (100.0 100.0 3.5 103.43))) " &
+                     "(""ETW"" ((0.0 0.0 -3.5 99.93) (50.0 50.0 -3.5 102.43) (100.0 100.0 -3.5 103.43))) " &
+                     "(""CL"" ((0.0 0.0 0.0 100.0) (50.0 50.0 0.0 102.5) (100.0 100.0 0.0 103.5))))",
+                     HostStart.Lisp.Print(ceCorridor.GetCorridorFeatureLinePoints("road", "Main FG")))
+        Assert.Equal("(0.0 50.0 100.0)", HostStart.Lisp.Print(ceCorridor.GetCorridorStations("Road", "Main FG")))
+        Assert.Equal("((""ETW"" 50.0 3.5 102.43) (""ETW"" 50.0 -3.5 102.43) (""CL"" 50.0 0.0 102.5))", HostStart.Lisp.Print(ceCorridor.GetCorridorFeatureLinePointsByStation("Road", "Main FG", 50)))
+        ' another profile name matches no baseline: an empty list
+        Assert.Equal("()", HostStart.Lisp.Print(ceCorridor.GetCorridorStations("Road", "Branch FG")))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorridorReportListsCodesAndFeatureLines()
+        host = Start(CorridorDrawing)
+        Dim f As New frmCorridorReport
+        f.Show()
+        Assert.Equal({"ETW", "CL"}, f.lstFeatureLine.Items.Cast(Of String).ToArray())
+        f.cmdOk.PerformClick()
+        Assert.Contains("Baseline #0  Station 0 to 100", f.txtProgress.Text)
+        Assert.Contains("There are 2collection(s) of feature lines", f.txtProgress.Text)
+        Assert.Contains("Has 2 feature lines in this collection", f.txtProgress.Text)
+        Assert.Contains("3 points on the feature line", f.txtProgress.Text)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SelectCorridorFeatureLineGivesItsPoints()
+        host = Start(CorridorDrawing)
+        Dim f As New frmSelectCorridorFeatureLine
+        f.SetSelectMode("MULTI")
+        f.Show()
+        Assert.Equal({"ETW", "CL"}, f.lstFeatureline.Items.Cast(Of String).ToArray())
+        f.lstFeatureline.SetSelected(1, True)
+        f.cmdOk.PerformClick()
+        Assert.Equal("OK", f.ExitCondition)
+        Assert.Equal("((""Road"" ""CL"" ((0.0 0.0 0.0 100.0) (50.0 50.0 0.0 102.5) (100.0 100.0 0.0 103.5))))", HostStart.Lisp.Print(f.GetCorridorFeatureLinePoints()))
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub QuantityReportAddsTheDrawingsShortcutProjectToTheReport()
+        host = Start("SettingsCommandData
+  Values = AssociateShortcutProjectId=Highway 7_0c0a3e0e-5d4f-4a7e-9b1b-2f6d2c9e8a11
+")
+        Dim report = IO.Path.Combine(IO.Path.GetTempPath(), "QuantityReportTemp.xml")
+        IO.File.WriteAllText(report, "<AeccEarthworkXML><Volume>12</Volume><CustomInfo><UserName>old</UserName></CustomInfo></AeccEarthworkXML>")
+        ' the report opens in the browser stand-in (stubs/browser), which logs what it shows
+        Dim stubs = IO.Path.GetDirectoryName(GetType(AlignmentTests).Assembly.Location)
+        Do Until IO.Directory.Exists(IO.Path.Combine(stubs, "stubs", "browser")) : stubs = IO.Path.GetDirectoryName(stubs) : Loop
+        Dim log = IO.Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(stubs, "stubs", "browser") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("STANDIN_BROWSER_LOG", log)
+        QuantityReport.RunCommand()
+        Dim x = XDocument.Load(report)
+        Dim info = x.Root.Elements("CustomInfo").Single()
+        Assert.Equal("Highway 7_0c0a3e0e-5d4f-4a7e-9b1b-2f6d2c9e8a11", info.Element("DataShortcutProjectId").Value)
+        ' the project id less its last 37 characters (a separator and the id)
+        Assert.Equal("Highway 7", info.Element("DataShortcutName").Value)
+        Assert.Equal(Environment.UserName, info.Element("UserName").Value)
+        Assert.Equal("12", x.Root.Element("Volume").Value)
+        For i = 1 To 50
+            If IO.File.ReadAllText(log).Length > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal(report, IO.File.ReadAllText(log).Trim())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub AlignmentFromPolylineFollowsItsLineAndArc()
+        host = Start(LabelDrawing)
+        Dim id = host.CallLisp("(NET_CreateAlignmentFromPolyline #220 ""Road P"" """" ""Standard"" ""Standard"" ""Roads"")")
+        Dim al = CType(CType(id, ObjectId).GetObject(OpenMode.ForRead), Alignment)
+        ' 50 m line, then a quarter circle of radius 50
+        Assert.Equal(50 + Math.PI * 25, al.EndingStation, 6)
+        Dim x, y As Double
+        al.PointLocation(50 + Math.PI * 12.5, 0, x, y)
+        Assert.Equal(50 + 50 * Math.Sin(Math.PI / 4), x, 6)
+        Assert.Equal(150 - 50 * Math.Cos(Math.PI / 4), y, 6)
+        ' an unknown style makes no alignment
+        Assert.Equal("nil", Lisp("(NET_CreateAlignmentFromPolyline #220 ""Road Q"" """" ""Nope"" ""Standard"" ""Roads"")"))
+        Assert.Equal(3, Db.AllObjects.OfType(Of Alignment).Count(Function(a) Not a.IsErased))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LabelTextIsReadOverriddenAndItsProfileElevationFound()
+        host = Start(LabelDrawing)
+        Assert.Equal("((""Station"" ""STA <[Station Value(Uft|P2)]> OFF <[Offset Value(Uft|P2)]>"" ""STA 0+40.00 OFF -2.00"" nil nil) (""FG"" ""FG"" ""FG"" nil nil))", Lisp("(NET_Get_Label_Info #210)"))
+        Assert.Equal("""Success""", Lisp("(NET_Set_Label_Info #210 ""Station"" ""Begin here"")"))
+        Assert.Equal("""Component Not Found""", Lisp("(NET_Set_Label_Info #210 ""Nope"" ""x"")"))
+        Assert.Contains("(""Station"" ""STA <[Station Value(Uft|P2)]> OFF <[Offset Value(Uft|P2)]>"" ""Begin here"" T ""Begin here"")", Lisp("(NET_Get_Label_Info #210)"))
+        ' dragged 5 m on: the FG profile under the label at station 45
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorDragLabel #210 (0.0 0.0 0.0) (5.0 -3.0 0.0))"))
+        Assert.Equal("(""Main FG"" 102.25)", Lisp("(NET_GetLabelProfElev #210)"))
+        Assert.Equal("110", Lisp("(NET_Get_Label_Object #210)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LabelsAreRotatedAndLocated()
+        host = Start(LabelDrawing)
+        Lisp("(NET_SeldadorRotateLabel #210 0.5)")
+        Assert.Equal("""done""", Lisp("(NET_rotateDotNet #240 #241 0.25)"))
+        Assert.Equal("""done""", Lisp("(NET_rotateDotNetStructure #250 1.0)"))
+        Assert.Equal({0.5, 0.25, 1.0}, {"210", "241", "250"}.Select(Function(h) CType(Db.GetObjectId(False, New Handle(Convert.ToInt64(h, 16)), 0).GetObject(OpenMode.ForRead), Label).RotationAngle))
+        ' a general segment label gives where its segment starts, and whether it is a line or a curve
+        Assert.Equal("((25.0 100.0 0.0) ""StartPoint"" (0.0 100.0 0.0))", Lisp("(NET_SeldadorLabelLocation #221)"))
+        Assert.Equal("""Line""", Lisp("(ce_GetLineOrCurveLabelProperties #221)"))
+        Assert.Equal("""Curve""", Lisp("(ce_GetLineOrCurveLabelProperties #222)"))
+        Assert.StartsWith("""Error: ", Lisp("(ce_GetLineOrCurveLabelProperties #210)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub AlignmentLabelGroupBecomesPointsWithStationsAndProfileElevations()
+        host = Start(LabelDrawing)
+        Dim ids = CType(host.CallLisp("(NET_AlignmentLabelToPoint #230)"), ResultBuffer).AsArray().Select(Function(v) CType(CType(v.Value, ObjectId).GetObject(OpenMode.ForRead), CogoPoint)).ToList()
+        Assert.Equal({"0+00.00 Start", "0+80.00 PVI"}, ids.Select(Function(p) p.RawDescription))
+        ' at the first station the profile's end is no inner station, so the elevation is 0; at the PVI it is on the curve
+        Assert.Equal(0, ids(0).Location.Z)
+        Assert.Equal(104 + (-3 / 98 - 0.05) * 40 / 8, ids(1).Location.Z, 6)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LabelCommandSettingsTakeKnownStylesOnly()
+        host = Start(LabelDrawing)
+        Assert.Equal("nil", Lisp("(ce_UpdateAddSegmentCurveLabelCommandSettings ""Curve Std"")"))
+        Assert.Equal("""Curve label style not found!""", Lisp("(ce_UpdateAddSegmentCurveLabelCommandSettings ""Line Std"")"))
+        Assert.Equal("nil", Lisp("(ce_UpdateAddSegmentLineLabelsCommandSettings ""Line Std"")"))
+        Assert.Equal("nil", Lisp("(ce_UpdateAddStationOffsetLabelCommandSettings ""Station Offset"")"))
+        Dim settings = Db.AllObjects.OfType(Of Autodesk.Civil.Settings.SettingsCmdAddSegmentLabel).Single()
+        Assert.Equal("Curve Std", settings.CurveLabelStyle)
+        Assert.Equal("Line Std", Db.AllObjects.OfType(Of Autodesk.Civil.Settings.SettingsCmdAddSegmentLabels).Single().LineLabelStyle)
+        Assert.Equal("Station Offset", Db.AllObjects.OfType(Of Autodesk.Civil.Settings.SettingsCmdAddAlignmentOffLbl).Single().StationOffsetLabelStyle)
+        Assert.Equal("nil", Lisp("(ce_UpdateTagSettingsLineAndCurveStartingNumbers 10 20)"))
+        Assert.Equal("""Both line and curve numbers need to be provided.""", Lisp("(ce_UpdateTagSettingsLineAndCurveStartingNumbers 10)"))
+        Assert.Equal("(10.0 20.0)", Lisp("(ce_GetTagSettingsLineAndCurveStartingNumbers)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorridorLinksSuperelevationAndTableFromTheCorridorData()
+        host = Start(CorridorDrawing)
+        Assert.StartsWith("(""DatumList"" (((0.0 -3.5 99.93) (0.0 0.0 100.0)) ((0.0 0.0 100.0) (0.0 3.5 99.93)) ((50.0 -3.5 102.43)", Lisp("(NET_SeldadorGetCorridorStationOffsetElevationPoints #150 ""TOP"")"))
+        ' the slopes, smoothing lengths and grade breaks of the eight segments; a segment the station does not set gives -99999
+        Assert.Equal("(""SuperelevStaList"" ((""BeginFullSuper"" 100.0 ""Full super"" 0.04 0.04 -0.04 -0.04 -99999.0 -99999.0 -99999.0 -99999.0 " &
+                     "10.0 -99999.0 -99999.0 -99999.0 -99999.0 -99999.0 -99999.0 -99999.0 ""False"" ""False"" ""False"" ""False"" ""True"" ""False"" ""False"" ""False"")))",
+                     Lisp("(NET_SeldadorGetSuperelevationInfo #110)"))
+        Assert.Equal("nil", Lisp("(NET_SeldadorGetSuperelevationInfo #150)"))
+        Dim xlsx = IO.Path.Combine(IO.Path.GetTempPath(), "road-" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorTableFromCorridor #150 ""ETW"" """" """" """" """" """" ""TOP"" """ & xlsx & """)"))
+        Assert.True(IO.File.Exists(xlsx))
+        ' the sheet left open for the user: a station per two rows, left edge offset over elevation, left cross fall
+        Dim sheet = GetType(ceExcel).GetField("ExcelWorkSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(CorridorExportToExcel.oExcel)
+        Assert.Equal({"0+000.00", "0+050.00", "0+100.00"}, {14, 16, 18}.Select(Function(r) CStr(sheet.Cells(r, 1).Value)))
+        Assert.Equal("-3.50", CStr(sheet.Cells(16, 7).Value))
+        Assert.Equal("102.43", CStr(sheet.Cells(17, 7).Value))
+        Assert.Equal("-2.00%", CStr(sheet.Cells(16, 6).Value))
+        Assert.Equal("""Error Converting passed values.""", Lisp("(NET_SeldadorTableFromCorridor #150 ""ETW"")"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SectionViewRangesAreSetFromLisp()
+        host = Start(LabelDrawing)
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorChangeViewportOffsets #260 ""12.5"" ""17.5"")"))
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorChangeViewportElevations #260 ""95"" ""105.5"")"))
+        Dim sv = Db.AllObjects.OfType(Of SectionView).Single()
+        Assert.Equal({12.5, 17.5, 95, 105.5}, {sv.OffsetLeft, sv.OffsetRight, sv.ElevationMin, sv.ElevationMax})
+        Assert.False(sv.IsOffsetRangeAutomatic Or sv.IsElevationRangeAutomatic)
+        ' two values instead of three leave the view as it is; a label is no section view
+        Assert.Null(host.CallLisp("(NET_SeldadorChangeViewportOffsets #260 ""1"")"))
+        Assert.Equal("nil", Lisp("(NET_SeldadorChangeViewportElevations #210 ""90"" ""100"")"))
+        Assert.Equal(95, sv.ElevationMin)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PointsOfAGroupArePlottedInTheChosenProfileView()
+        host = Start("CogoPoint 300
+  PointNumber = 1
+  Location = 20,3,101
+  RawDescription = TREE
+CogoPoint 301
+  PointNumber = 2
+  Location = 70,-4,103
+  RawDescription = POST
+PointGroup 302
+  Name = Along Main
+  IncludeNumbers = 1-2
+")
+        ' the dialogs' answers, as the start program reads them: a missing block scale is refused first
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@select CePointGroupListBox1 0", "@click cmdOK", "@close ok",
+            "@set txtBlockScale 1", "@set txtTextHeight 2", "@click cmdOK", "@click cmdOK", "")))
+        host.RunCommand("CE_pts2profile")
+        ' station 20 at elevation 101 in the view whose corner (0,-200) shows station 0 at 95, ten times exaggerated
+        Dim marks = Db.AllObjects.OfType(Of DBPoint).Where(Function(p) Not p.IsErased).Select(Function(p) p.Position).ToList()
+        Assert.Equal({New Autodesk.AutoCAD.Geometry.Point3d(20, -140, 101), New Autodesk.AutoCAD.Geometry.Point3d(70, -120, 103)}, marks)
+        Dim texts = Db.AllObjects.OfType(Of DBText).Where(Function(t) Not t.IsErased).Select(Function(t) t.TextString.Trim()).ToList()
+        Assert.Equal({"0+20.00 3.00  LT 101.00 TREE", "0+70.00 4.00  RT 103.00 POST"}, texts)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub MultipleProfilesDialogListsTheDrawingsAlignmentsAndStyles()
+        host = Start("TinSurface 240
+  Name = EG
+")
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@check chkSelectAll on", "@set txtDistanceBetween 25", "@click cmdOk", "")))
+        Assert.Equal("((""returncode"" ""OK"") (""spacing"" ""25"") (""surface"" ""EG"") (""layout"" 0.0) (""alignments"" (""Branch"" ""Main"")) (""profilestyle"" ""Design"") (""profileviewstyle"" ""Standard""))",
+                     Lisp("(CE_CreateMultipleProfiles)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LandXmlGeometryRoundTripsWithItsElementTypes()
+        Dim geom As New LandXMLClass.CoordGeom With {.name = "Main",
+            .Items = {New LandXMLClass.Line With {.Start = New LandXMLClass.PointType, .End = New LandXMLClass.PointType}, New LandXMLClass.Spiral},
+            .Feature = {New LandXMLClass.Feature}}
+        Dim ser As New Xml.Serialization.XmlSerializer(GetType(LandXMLClass.CoordGeom))
+        Dim w As New IO.StringWriter
+        ser.Serialize(w, geom)
+        Dim x = XDocument.Parse(w.ToString())
+        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.2"
+        Assert.Equal({"Line", "Spiral", "Feature"}, x.Root.Elements().Select(Function(e) e.Name.LocalName))
+        Assert.Equal({"Start", "End"}, x.Root.Element(ns + "Line").Elements().Select(Function(e) e.Name.LocalName))
+        Dim back = CType(ser.Deserialize(New IO.StringReader(w.ToString())), LandXMLClass.CoordGeom)
+        Assert.IsType(Of LandXMLClass.Line)(back.Items(0))
+        Assert.IsType(Of LandXMLClass.Spiral)(back.Items(1))
+        Assert.Single(back.Feature)
+    End Sub
+
+    <Fact>
+    Public Sub ProfileStationsAreClassifiedAlongTangentsAndCurves()
+        host = Start()
+        Dim fg = Named(Of Profile)("Main FG")
+        ' the 40 m crest at 80: its high point where the 5 % grade has turned level
+        Dim crest = 60 + 0.05 * 40 / (0.05 + 3 / 98)
+        Assert.Equal({"0 Start", "60 TanCurve", "80 PVI", Math.Round(crest, 3).ToString("0.###") & " HighPoint", "100 CurveTan", "178 End"},
+                     fg.GetProfileStations().Select(Function(t) Math.Round(t.Item1, 3).ToString("0.###") & " " & t.Item2))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub StationChecksFailBeyondTheAlignmentsEndsButSnapRoundingAtThem()
+        host = Start()
+        Dim main = Named(Of Alignment)("Main")
+        Dim sta, off, x, y As Double
+        Assert.False(main.StationOffsetWithCheck(-5, 2, sta, off))
+        Assert.True(main.StationOffsetWithCheck(150 + 3, 50, sta, off))
+        Assert.Equal(main.EndingStation, sta, 9)
+        Assert.Equal(3, off, 9)
+        ' a station a hair past the end is taken as the end; one a metre past fails
+        Assert.True(main.PointLocationWithCheck(main.EndingStation + 0.0000005, 0, x, y))
+        Assert.Equal(150, x, 6)
+        Assert.False(main.PointLocationWithCheck(main.EndingStation + 1, 0, x, y))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LinkSlopeFallsAwayFromTheAxisOnEitherSide()
+        Dim left As New CorridorLinkData
+        left.LinkPointsSOE.AddRange({New Autodesk.AutoCAD.Geometry.Point3d(10, -2, 10), New Autodesk.AutoCAD.Geometry.Point3d(10, -5, 9.7)})
+        Assert.Equal(-0.1, left.LinkSlope, 9)
+        Dim right As New CorridorLinkData
+        right.LinkPointsSOE.AddRange({New Autodesk.AutoCAD.Geometry.Point3d(10, 5, 9.7), New Autodesk.AutoCAD.Geometry.Point3d(10, 2, 10)})
+        Assert.Equal(-0.1, right.LinkSlope, 9)
+        Assert.Equal(0, New CorridorLinkData().LinkSlope)
+    End Sub
+
+    <Fact>
+    Public Sub AlignmentSettingsDialogRefusesAnEmptyNameAndTheCurveFromArcTakesItsSite()
+        host = Start(LabelDrawing)
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@set txtAlnName ", "@click cmdOK", "@close ok", "@set txtAlnName Road B", "@click cmdOK", "")))
+        Assert.Equal("(""Road B"" ""0"" ""Standard"" ""Standard"")", Lisp("(CE_Create_Alignment_From_Pline)"))
+        ' the test alignment "test" from the polyline 280 (old id 640), in the first site; the polyline is used up
+        host.CallLisp("(CE_CreateProfileFromArc 640)")
+        Dim t = Named(Of Alignment)("test")
+        Assert.Equal(Named(Of Site)("Site 1").ObjectId, t.SiteId)
+        Assert.Equal(60, t.EndingStation, 9)
+        Assert.Null(host.CallLisp("(CE_CreateProfileFromArc 640)"))
         host.Stop()
     End Sub
 

@@ -44,7 +44,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         /// <summary>Adds the simpler entities this one is made of (not added to the drawing) to the collection.</summary>
         public void Explode(Autodesk.AutoCAD.DatabaseServices.DBObjectCollection dbObjsCol) => ExplodeTo(dbObjsCol);
         internal virtual void ExplodeTo(DBObjectCollection result) => throw new NotImplementedException("exploding a " + GetType().Name);
-        public object GetRXClass { get; set; }
     }
 
     public enum LineWeight { ByLayer = -1, ByBlock = -2, ByLineWeightDefault = -3, LineWeight000 = 0 }
@@ -178,6 +177,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         private (Point2d a, Point2d b, double bulge) Seg(int i) => (Vertices[i], Vertices[(i + 1) % Vertices.Count], Bulges[i]);
         private static Point2d OnSeg(Point2d a, Point2d b, double bulge, double f)
         {
+            if (f == 0) return a;
+            if (f == 1) return b;
             if (Math.Abs(bulge) < 1e-12) return new Point2d(a.X + (b.X - a.X) * f, a.Y + (b.Y - a.Y) * f);
             double chord = a.GetDistanceTo(b), theta = 4 * Math.Atan(bulge), r = chord / (2 * Math.Sin(theta / 2));
             double mx = (a.X + b.X) / 2, my = (a.Y + b.Y) / 2, ux = (b.X - a.X) / chord, uy = (b.Y - a.Y) / chord;
@@ -424,6 +425,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Position = blockTransform.Transform(definition.Position);
             AlignmentPoint = blockTransform.Transform(definition.AlignmentPoint);
         }
-            public object TextStyleName { get; set; }
+        /// <summary>The name of the text style (TextStyleId); Standard when none is set.</summary>
+        public string TextStyleName => (TextStyleId.IsNull ? null : (TextStyleId.Target as TextStyleTableRecord)?.Name) ?? "Standard";
     }
 }

@@ -1,6 +1,6 @@
 // Host stand-in: the network parts drawn in a profile view (Autodesk.Civil.DatabaseServices.ProfileView): the view's
 // points at stations and elevations, the stations of plan points along its alignment, and which drawn profiles and
-// parts use their override style.
+// parts use their override style; a changed PVI changes its profile.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -33,5 +33,11 @@ namespace Autodesk.Civil.DatabaseServices
             try { Alignment.StationOffset(p.X, p.Y, ref sta, ref off); } catch (ArgumentException) { return false; }
             station = sta; return true;
         }
+    }
+
+    public partial class ProfilePVI
+    {
+        /// <summary>A changed PVI changes its profile.</summary>
+        internal override IEnumerable<DBObject> DrawnBy() { if (OwnerId.Target is Profile p) yield return p; }
     }
 }

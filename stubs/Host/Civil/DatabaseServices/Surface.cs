@@ -17,7 +17,8 @@ namespace Autodesk.Civil.DatabaseServices
     {
         public string Name { get; set; } = "";
         public string Description { get; set; } = "";
-        public bool IsReferenceObject => false;
+        /// <summary>True for a data-shortcut reference to a surface of another drawing.</summary>
+        public bool IsReferenceObject { get; set; }
         /// <summary>Persisted: the elevation analysis regions (minimum, maximum, colour of each).</summary>
         [Persisted] internal List<double> RegionMinimums { get; set; } = new List<double>();
         [Persisted] internal List<double> RegionMaximums { get; set; } = new List<double>();
@@ -122,6 +123,8 @@ namespace Autodesk.Civil.DatabaseServices
             get => (StyleId.Target as StyleBase)?.Name ?? "";
             set => StyleId = (StyleBase.Named<SurfaceStyle>(Database, value) ?? throw new ArgumentException("there is no surface style " + value)).ObjectId;
         }
+        /// <summary>The name of the surface's style.</summary>
+        public string StyleName => Style;
         public object SurfaceAnalysis => new Analysis(this);
         public abstract AeccSurfaceType Type { get; }
 

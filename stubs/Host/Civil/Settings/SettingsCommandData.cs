@@ -1,6 +1,6 @@
 // Host stand-in: the stored values of the civil add-on's command and tag settings of a drawing (Autodesk.Civil.Settings):
-// one object of the drawing holds them by path, e.g. "SettingsCmdAddSegmentLabel.Styles.CurveLabel"; a value not
-// stored yet reads as its default. SettingsRoot.GetSettings(Of T) gives the settings of one command.
+// one object of the drawing holds them by path, e.g. "TagSettings.Creation.LinesStartingNumber"; a value not stored
+// yet reads as its default. The label commands' settings are objects of their own (SettingsRoot.GetSettings(Of T)).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -32,10 +32,20 @@ namespace Autodesk.Civil.Settings
         }
     }
 
+    /// <summary>A setting of a command settings object, read and written through Value.</summary>
+    public sealed class SettingText
+    {
+        private readonly DBObject owner; private readonly Func<string> get; private readonly Action<string> set;
+        internal SettingText(DBObject o, Func<string> g, Action<string> s) { owner = o; get = g; set = s; }
+        public string Value { get => get(); set { owner.Database?.TransactionManager.TopTransaction?.Track(owner); set(value); } }
+    }
+
     public partial class SettingsRoot
     {
-        /// <summary>The settings of one command (a class with a constructor taking the drawing), or the drawing's settings
-        /// object of a kind (a DBObject, one per drawing).</summary>
+        /// <summary>
+        /// The settings of one kind: the drawing's settings object when the kind is a drawing object, else the settings of one
+        /// command (a class with a constructor taking the drawing).
+        /// </summary>
         public T GetSettings<T>() where T : class =>
             typeof(DBObject).IsAssignableFrom(typeof(T))
                 ? (T)typeof(StandIn.CivilData).GetMethod("Of", BindingFlags.Static | BindingFlags.NonPublic).MakeGenericMethod(typeof(T)).Invoke(null, new object[] { db })
