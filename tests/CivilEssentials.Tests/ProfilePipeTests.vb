@@ -17,7 +17,8 @@ Public Class ProfilePipeTests
     ''' Alignment Main (a 120 m line east) with a finished ground profile and a profile view (10x exaggerated, its
     ''' lower left corner at 0,-200 showing elevation 90); network Storm: MH1, MH2, MH3 along it joined by P1 and P2;
     ''' network Sanitary: S1 crossing P2 at station 85. Each part is drawn in the view (handles 180 to 185). P2 is set to
-    ''' flow uphill (end to start); MText 1B0 is an invert label at MH2.
+    ''' flow uphill (end to start); MText 1B0 is an invert label at MH2; surface EG falls east from 101 to 99.5;
+    ''' pressure network Water: pipes W1 and W2 joined by fitting Tee 1, fitting Elbow 1 at W1's start, a valve.
     ''' </summary>
     Private Const Drawing As String =
 "LayerTableRecord 100
@@ -120,6 +121,52 @@ ProfileViewPart 185
 MText 1B0
   Contents = INV
   Location = 58,-160,0
+TinSurface 1A0
+  Name = EG
+  Vertices = -10,-30,101; 130,-30,99.5; 130,30,99.5; -10,30,101
+LabelStyle 1A1
+  Name = Depth Note
+  Kind = GeneralNote
+LabelStyleTextComponent
+  Name = Note
+  Contents = depth
+PressurePipeNetwork 1F0
+  Name = Water
+PressureFitting 1F1
+  Name = Elbow 1
+  NetworkId = #1F0
+  Location = 0,20,99
+  PartDescription = 200 mm Elbow 90
+  Material = PVC
+PressurePipe 1F2
+  Name = W1
+  NetworkId = #1F0
+  StartPoint = 0,20,99
+  EndPoint = 40,20,98.6
+  StartPartId = #1F1
+  EndPartId = #1F3
+  InnerDiameter = 0.2
+  OuterDiameter = 0.22
+  Material = PVC
+  PartDescription = 200 mm PVC Pipe
+PressureFitting 1F3
+  Name = Tee 1
+  NetworkId = #1F0
+  Location = 40,20,98.6
+PressurePipe 1F4
+  Name = W2
+  NetworkId = #1F0
+  StartPoint = 40,20,98.6
+  EndPoint = 70,50,98.3
+  StartPartId = #1F3
+  InnerDiameter = 0.2
+  OuterDiameter = 0.22
+PressureAppurtenance 1F5
+  Name = Valve 1
+  NetworkId = #1F0
+  Location = 20,20,98.8
+PressurePipeStyle 1F6
+  Name = Standard
 "
 
     Private host As HostStart.Host
@@ -288,6 +335,241 @@ MarkerStyle 1C1
         Dim drawn = Obj(Of ProfileView)(db, &H140).GraphOverrides.ToList()
         Assert.True(drawn.Single(Function(o) o.ProfileName = "P2").UseOverrideStyle)
         Assert.False(drawn.Single(Function(o) o.ProfileName = "P1").UseOverrideStyle)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub RimElevationUpdateSetsTheRimsFromTheRoadProfileAndCrossfall()
+        ' Road runs 5 m south of the manholes; its finished ground falls from 101 to 99.8
+        Dim road = "Alignment 1E0
+  Name = Road
+AlignmentLine
+  Start = 0,-5
+  End = 120,-5
+Profile 1E1
+  Name = Road FG
+  AlignmentId = #1E0
+ProfilePVI
+  Station = 0
+  Elevation = 101
+ProfilePVI
+  Station = 120
+  Elevation = 99.8
+"
+        Dim db = Start(road, "@select cboAlignment Road", "@select cboProfile Road FG", "@check chkSelectAll on", "@set txtCrossfall 2",
+                       "@click cmdOk", "@click cmdCancel")
+        Using frm As New frmRimElevationUpdate
+            AcApp.ShowModalDialog(frm)
+        End Using
+        ' 5 m left of the road at 2 % rises 0.1 m above the profile; the sumps stay
+        Assert.Equal(101 - 1.2 * 10 / 120 + 0.1, Obj(Of [Structure])(db, &H151).RimElevation, 6)
+        Assert.Equal(101 - 1.2 * 110 / 120 + 0.1, Obj(Of [Structure])(db, &H153).RimElevation, 6)
+        Assert.Equal(94.5, Obj(Of [Structure])(db, &H153).SumpElevation, 6)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CorrectFlowDirectionTurnsTheUphillPipe()
+        Dim db = Start("", "160 161")
+        host.Execute("CorrectPipeFlowDirection")
+        Assert.Equal(FlowDirectionMethodType.StartToEnd, Obj(Of Pipe)(db, &H161).FlowDirectionMethod)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipeDepthReportWritesTheDepthsBelowTheSurface()
+        Dim csv = IO.Path.Combine(IO.Path.GetTempPath(), "profilepipes-depth-" & Guid.NewGuid().ToString("N") & ".csv")
+        Dim db = Start("", "@select TabControl1 1", "@check chkSelectAll on", "@select lstSurface 0", "@set txtFileName " & csv,
+                       "@check chkOpenExcel off", "@check CheckBoxPlaceAvgDepthOnPlan on", "@click cmdOk")
+        host.Execute("(ce_pipedepthreport)")
+        Dim lines = File.ReadAllLines(csv)
+        ' P1's invert falls from 97.0 to 96.5 under a surface falling 1.5 m over 140 m from 101 at x = -10: about 3.8 deep
+        Assert.StartsWith("P1,0.3,MH1,MH2,", lines(1))
+        Assert.Equal(3.77, CDbl(lines(1).Split(","c)(6)), 2)
+        ' one average depth note per pipe, on the plan
+        Assert.Equal(2, Live(Of NoteLabel)(db).Count)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipeThicknessTableReturnsTheEditedRowsOnOkOnly()
+        Start("", "@cell dgvThickness 1 thickness 70", "@click cmdOK", "@click cmdCancel")
+        Dim table = CType(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"") (""0.3"" ""0.6"" ""65"")))"), ResultBuffer)
+        Assert.Equal({"0", "0.3", "50", "0.3", "0.6", "70"}, table.AsArray().Where(Function(v) v.TypeCode = 5005).Select(Function(v) CStr(v.Value)).ToArray())
+        Assert.Null(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"")))"))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ManholesAndInvertsListsThePipeEndsAndRimsOfTheNetwork()
+        Start("", "@select lstNetworks 0", "@click rbSump", "@click cmdOk")
+        Dim values = CType(host.CallLisp("(CE_frmMhsAndInverts)"), ResultBuffer).AsArray().Select(Function(v) v.Value).ToList()
+        ' four pipe ends (inverts) then three manholes (sumps)
+        Dim elevations = Enumerable.Range(1, values.Count - 1).Where(Function(i) Equals(values(i - 1), "elev")).Select(Function(i) Math.Round(CDbl(values(i)), 6)).ToArray()
+        Assert.Equal({97.0, 96.5, 96.4, 95.9, 96.0, 95.5, 94.5}, elevations)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipePartExplorerDescribesTheDrawingsPipesAndPartsLists()
+        Start("", "@show", "@click Button1")
+        host.Execute("ce_pipepartexplorer")
+        Assert.Contains("Pipe Part Data Record has 6 records", output.ToString())
+        Assert.Contains("Parttype: 1", output.ToString())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub Pipe3DPolylinesFollowThePipeRun()
+        Dim db = Start("", "@check chkSelectAll on", "@click cmdRun")
+        Dim result = Pipe3DPoly.RunCommand()
+        Assert.Equal("", result)
+        ' one feature line along the run P1 to P2 through the structure centres at the pipes' inverts
+        Dim fl = Live(Of FeatureLine)(db).Single()
+        Dim points = Enumerable.Range(0, CInt(fl.EndParam) + 1).Select(Function(i) fl.GetPointAtParameter(i)).ToList()
+        Assert.Equal({New Point3d(10, 0, 97), New Point3d(60, 0, 96.5), New Point3d(60, 0, 96.4), New Point3d(110, 0, 95.9)}.Select(Function(p) p.ToString()), points.Select(Function(p) Round(p).ToString()))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PressurePipesGiveTheirPropertiesAndAFeatureLineAlongTheRun()
+        Dim db = Start("")
+        Dim props = CType(host.CallLisp("(NET_PipeDotNet #1F2)"), ResultBuffer).AsArray().Select(Function(v) v.Value).ToList()
+        Assert.Equal(40.0, CDbl(props(props.IndexOf("distance2d") + 1)), 6)
+        Assert.Equal("Tee 1", props(props.IndexOf("ConnectEndName") + 1))
+        Assert.DoesNotContain("radius", props)
+        ' W1 then W2 (its free end pulled back 1 mm) at the inverts, 0.1 m below the centre line
+        Dim ids = CType(host.CallLisp("(NET_PressurePipeToFeatureLine ""Water"" ""Invert"")"), ResultBuffer)
+        Dim fl = CType(CType(ids.AsArray().Single().Value, ObjectId).GetObject(OpenMode.ForRead), FeatureLine)
+        Assert.Equal(New Point3d(0, 20, 98.9).ToString(), Round(fl.StartPoint).ToString())
+        Assert.Equal(40 + Math.Sqrt(1800) - 0.001, fl.Length2D, 6)
+        Assert.Equal("Unable to find pressure network: Nope", CType(host.CallLisp("(NET_PressurePipeToFeatureLine ""Nope"" ""Invert"")"), ResultBuffer).AsArray()(0).Value)
+        host.Stop()
+    End Sub
+
+    Private Shared Function Round(p As Point3d) As Point3d
+        Return New Point3d(Math.Round(p.X, 6), Math.Round(p.Y, 6), Math.Round(p.Z, 6))
+    End Function
+
+    <Fact>
+    Public Sub StormSewerExportWritesOneElementFilePerStormYear()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        Start("", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@check CheckBoxUse100Year on",
+              "@set TextBoxPipeRunName RUN A", "@click ButtonCreateFile", "@close ok", "@close ok")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Assert.False(File.Exists(f & ".D50"))
+        Dim d10 = File.ReadAllLines(f & ".D10")
+        Assert.Equal({"0", "T1  RUN A"}, d10.Take(2))
+        ' from the outlet (MH3, lowest) up: P2 then P1 reach MH1's invert 97.00, 0.30 m pipes (card 4)
+        Assert.StartsWith("T2  Q100", File.ReadAllLines(f & ".D100")(2))
+        Assert.Equal("R     102.90  97.00  4      .013", d10(7).TrimEnd())
+        Assert.Equal("CD   4  4              0.30", d10.Last().TrimEnd())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub GetPipesAndStructuresReturnsTheChosenPipes()
+        Start("", "@check chkSelectAll on", "@click ButtonOK")
+        ' ce_GetPipesAndStructures' work: the pipes chosen in the dialog, whose structures it then lists
+        Dim pipes = BRANORIO.GetPipes("help").Cast(Of Autodesk.AECC.Interop.Pipe.AeccPipe)().ToList()
+        Assert.Equal({"P1", "P2"}, pipes.Select(Function(p) p.Name))
+        Assert.Equal("MH2", pipes(0).EndStructure.Name)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LinksAreSavedReloadedAndDroppedWithTheirErasedParent()
+        Dim db = Start("")
+        host.Execute("(NET_InvertLabelAddLink #184 #1B0 #140 0 0 ""True"" ""1"" ""1"" ""False"" ""1"" ""INV "")")
+        host.Execute("(NET_PipeInterferenceAddLink #161 #171 #1B0)")
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "profilepipes-links-" & Guid.NewGuid().ToString("N") & ".dwg")
+        db.SaveAs(path, DwgVersion.Current)
+        host.Stop()
+
+        host = New HostStart.Host()
+        Assert.True(host.Start(path, GetType(DropPipe).Assembly.Location))
+        db = AcApp.DocumentManager.MdiActiveDocument.Database
+        ' a drawing opened before the plug-in loads gets its links from C3DRLOADLINKS
+        Assert.Equal(0, Initialization.m_linkManager.Count())
+        host.Execute("C3DRLOADLINKS")
+        Assert.Equal(2, Initialization.m_linkManager.Count())
+        ' P2 changes: its interference label is remade by the (LISP) command sent when the command ends
+        Using tr = db.TransactionManager.StartTransaction()
+            Obj(Of Pipe)(db, &H161).UpgradeOpen()
+            tr.Commit()
+        End Using
+        CommandLine.SetInput(New StringReader("160" & vbLf))
+        host.Execute("CorrectPipeFlowDirection")
+        Assert.Equal("CreatePipeInterferenceLabel", CommandLine.ReadLine())
+        ' erasing MH2 in the view drops the invert label's link
+        Using tr = db.TransactionManager.StartTransaction()
+            Obj(Of ProfileViewPart)(db, &H184).UpgradeOpen()
+            Obj(Of ProfileViewPart)(db, &H184).Erase()
+            tr.Commit()
+        End Using
+        Assert.Equal(1, Initialization.m_linkManager.Count())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub InvertLabelTextFollowsTheOptionsAndTheSideThePipeLeavesTo()
+        Start("")
+        Dim north As New PipeInvertLabel With {.Invert = 99.254, .Radius = 0.25, .Angle = Math.PI / 2}
+        Assert.Equal("N", north.Direction)
+        north.FillLabelString(New InvertLabelInformation With {.SuffixText = "INV "})
+        Assert.Equal("NINV 99.25", north.LabelString)
+        Dim southWest As New PipeInvertLabel With {.Invert = 98.5, .Radius = 0.15, .Angle = Math.PI * 5 / 4}
+        Assert.Equal("SW", southWest.Direction)
+        southWest.FillLabelString(New InvertLabelInformation With {.UsePipeDirectionAsSuffix = True, .UseIncludePipeSize = True, .IncludeSpaces = True})
+        Assert.Equal("98.50SW 300mm", southWest.LabelString)
+        ' the options are kept as XML; unreadable text gives the defaults
+        Assert.Equal("INV ", InvertLabelInformation.GetInvertLabelInfo(New InvertLabelInformation With {.SuffixText = "INV "}.ToString()).SuffixText)
+        Assert.False(InvertLabelInformation.GetInvertLabelInfo("<broken").UseIncludePipeSize)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PipesThatDoNotCrossInPlanGetNoLabel()
+        Dim db = Start("", "140", "180", "182")
+        host.Execute("(NET_Label_Pipe_Crossing)")
+        Assert.DoesNotContain(Live(Of MText)(db), Function(m) m.Contents.StartsWith("Difference"))
+        ' the LISP twin of the update takes exactly two pipe handles
+        Assert.Equal(0, host.CallLisp("(NET_Update_Label_Pipe_Crossing ""181"")"))
+        Assert.Contains("; error: too few arguments", output.ToString())
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub DropPipeStopsWhenThePipeIsNotConnectedToTheStructure()
+        Dim db = Start("", "140", "183", "181", "@show", "@close ok")
+        Call New DropPipe().MakeDropPipe()
+        Assert.Contains("Pipe and structure must be connected.", output.ToString())
+        Assert.Empty(Live(Of Polyline3d)(db))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LevelPipesKeepTheirFlowDirection()
+        Dim db = Start("Pipe 1A5
+  Name = L1
+  NetworkId = #150
+  StartPoint = 0,10,97
+  EndPoint = 20,10,97
+  FlowDirectionMethod = EndToStart
+", "1A5 161")
+        host.Execute("CorrectPipeFlowDirection")
+        Assert.Equal(FlowDirectionMethodType.EndToStart, Obj(Of Pipe)(db, &H1A5).FlowDirectionMethod)
+        Assert.Equal(FlowDirectionMethodType.StartToEnd, Obj(Of Pipe)(db, &H161).FlowDirectionMethod)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub StormSewerExportAsksForAStormYearBeforeWritingAnything()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        Start("", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@click ButtonCreateFile", "@show", "@close ok", "@click ButtonCancel")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Assert.Contains("Please select a Rain Intensity.", output.ToString())
+        Assert.Empty(IO.Directory.GetFiles(IO.Path.GetTempPath(), IO.Path.GetFileName(f) & "*"))
         host.Stop()
     End Sub
 End Class

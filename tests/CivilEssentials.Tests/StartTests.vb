@@ -1,0 +1,151 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.Civil.DatabaseServices
+Imports CivilEssentials
+Imports HostStart
+Imports StandIn
+Imports Xunit
+Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Core.Application
+
+''' <summary>
+''' The plug-in as the start program loads it: Initialize and the link commands, COGO points from LISP, and the file,
+''' INI, dialog and debug helpers for LISP, each called by name through the start program's host.
+''' </summary>
+Public Class StartTests
+    Private Shared host As Host
+    Private ReadOnly output As New StringWriter()
+
+    ''' <summary>A new empty drawing, the plug-in loaded once, and the next input lines for its prompts.</summary>
+    Private Function NewDrawing(ParamArray input As String()) As Database
+        CommandLine.Output = output
+        CommandLine.SetInput(New StringReader(String.Join(vbLf, input)))
+        AcApp.DocumentManager.Add("")
+        If host Is Nothing Then
+            host = New Host()
+            host.Load(GetType(Initialization).Assembly)
+        End If
+        Return AcApp.DocumentManager.MdiActiveDocument.Database
+    End Function
+
+    Private Function Lisp(text As String) As String
+        Return HostStart.Lisp.Print(host.CallLisp(text))
+    End Function
+
+    <Fact>
+    Public Sub Links_saved_with_the_drawing_are_loaded_and_a_changed_parent_is_queued()
+        Dim db = NewDrawing()
+        Dim parent, child As ObjectId
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim ms = CType(tr.GetObject(db.ModelSpaceId, OpenMode.ForWrite), BlockTableRecord)
+            parent = ms.AppendEntity(New Line(New Autodesk.AutoCAD.Geometry.Point3d(0, 0, 0), New Autodesk.AutoCAD.Geometry.Point3d(1, 0, 0)))
+            child = ms.AppendEntity(New MText())
+            tr.Commit()
+        End Using
+        Initialization.m_linkManager.CreateLink(New PipeInterferenceLinkedItem With {.Type = LinkedItem.LinkType.PipeInterferenceLabel, .ParentObjId = parent, .ChildObjId = child, .LabelObjectId = child})
+        ' saving writes the links of the plug-in's link manager into the drawing (BeginSave)
+        Dim drawingFile = Path.Combine(Path.GetTempPath(), "links_" & Guid.NewGuid().ToString("N") & ".dwg")
+        db.SaveAs(drawingFile, DwgVersion.Current)
+
+        AcApp.DocumentManager.Open(drawingFile)
+        host.RunCommand("C3DRLOADLINKS")
+        Dim reopened = AcApp.DocumentManager.MdiActiveDocument.Database
+        Dim parentAgain = reopened.TryGetObjectId(parent.Handle.Value)
+        Assert.True(Initialization.m_linkManager.Contains(parentAgain))
+
+        Touch(parentAgain)
+        Assert.True(Initialization.m_entitiesToUpdate.Contains(parentAgain))
+    End Sub
+
+    Private Shared Sub Touch(id As ObjectId)
+        Using tr = id.Database.TransactionManager.StartTransaction()
+            CType(tr.GetObject(id, OpenMode.ForWrite), Line).EndPoint = New Autodesk.AutoCAD.Geometry.Point3d(2, 0, 0)
+            tr.Commit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Points_from_LISP_land_in_their_group_with_description_and_elevation()
+        Dim db = NewDrawing()
+        Assert.Equal("1", Lisp("(CE_Create_AeccPoint2 10.0 20.0 ""Trees"" """" ""CivilEssentials"" 5.5 ""OAK"")"))
+        Assert.Equal("2", Lisp("(CE_Create_AeccPoint 30.0 40 ""Trees"" """" 7 ""ELM"")"))
+        Lisp("(CE_Create_Multiple_AeccPoint_Without_Description ""Shots"" ""Survey"" ((1.0 2.0 3.0) (4.0 5.0 6.0)))")
+        Dim points = db.AllObjects.OfType(Of CogoPoint)().OrderBy(Function(p) p.PointNumber).ToList()
+        Assert.Equal(4, points.Count)
+        Assert.Equal("OAK", points(0).RawDescription)
+        Assert.Equal(5.5, points(0).Location.Z)
+        Assert.Equal(40.0, points(1).Location.Y)
+        Dim groups = db.AllObjects.OfType(Of PointGroup)().ToDictionary(Function(g) g.Name)
+        Assert.Equal("1-2", groups("Trees").IncludeNumbers)
+        Assert.Equal("3-4", groups("Shots").IncludeNumbers)
+    End Sub
+
+    <Fact>
+    Public Sub A_point_argument_of_the_wrong_type_prints_the_error_and_returns_0()
+        NewDrawing()
+        Assert.Equal("0", Lisp("(CE_Create_AeccPoint2 ""ten"" 20.0 ""Trees"" """" ""CivilEssentials"" 5.5 ""OAK"")"))
+        Assert.Equal("0", Lisp("(CE_Create_AeccPoint2 10.0 20.0 ""Trees"")"))
+        Assert.Contains("; error: bad argument type: numberp: ten", output.ToString())
+        Assert.Contains("; error: too few arguments", output.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub INI_values_are_written_read_and_defaulted()
+        NewDrawing()
+        Dim ini = Path.Combine(Path.GetTempPath(), "ce_" & Guid.NewGuid().ToString("N") & ".ini")
+        Assert.Equal("""" & ini & """", Lisp($"(CE_SetIni ""Survey"" ""Crew"" ""B"" ""{ini}"")"))
+        Assert.Equal("""B""", Lisp($"(CE_GetIni ""Survey"" ""Crew"" ""{ini}"")"))
+        Assert.Equal("""none""", Lisp($"(CE_GetIni ""Survey"" ""Chief"" ""{ini}"" ""none"")"))
+        Assert.Equal("nil", Lisp($"(CE_SetIni ""Survey"" ""Crew"" ""{ini}"")"))
+    End Sub
+
+    <Fact>
+    Public Sub Folders_and_files_are_made_copied_and_deleted()
+        NewDrawing()
+        Dim dir = Path.Combine(Path.GetTempPath(), "ce_" & Guid.NewGuid().ToString("N"))
+        Assert.Equal("""" & dir & """", Lisp($"(CE_MkDir ""{dir}"")"))
+        Assert.Equal("nil", Lisp($"(CE_MkDir ""{dir}"")"))
+        File.WriteAllText(Path.Combine(dir, "a.txt"), "x")
+        Assert.Equal("T", Lisp($"(CE_Copy ""{Path.Combine(dir, "a.txt")}"" ""{Path.Combine(dir, "b.txt")}"")"))
+        Assert.True(File.Exists(Path.Combine(dir, "b.txt")))
+        Lisp($"(CE_Delete ""{Path.Combine(dir, "a.txt")}"")")
+        Assert.False(File.Exists(Path.Combine(dir, "a.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub A_3D_polyline_from_LISP_is_drawn_in_model_space()
+        Dim db = NewDrawing()
+        Lisp("(CE_Create_Pline 0.0 0.0 0.0 10.0 0.0 1.0 10.0 10.0 2.0)")
+        Dim pline = db.AllObjects.OfType(Of Polyline3d)().Single()
+        Assert.Equal(db.ModelSpaceId, pline.OwnerId)
+        Assert.Equal(2 * Math.Sqrt(101), pline.Length, 6)
+        Assert.Equal("0", Lisp("(CE_Create_Pline 0.0 1.0)"))
+    End Sub
+
+    <Fact>
+    Public Sub The_list_box_returns_the_picked_item()
+        NewDrawing("@select ListBox1 1", "@click cmdOK")
+        Assert.Equal("""B""", Lisp("(CE_ListBox ""Pick"" ""Items"" (""A"" ""B"" ""C"") ""A"")"))
+    End Sub
+
+    <Fact>
+    Public Sub Two_lines_intersect_at_their_crossing()
+        NewDrawing()
+        Assert.Equal("(5.0 5.0 0.0)", Lisp("(NET_Inters (0.0 0.0) (10.0 10.0) (0.0 10.0) (10.0 0.0))"))
+    End Sub
+
+    <Fact>
+    Public Sub Debug_messages_go_to_the_log_at_or_below_the_level()
+        NewDrawing()
+        Dim log = Path.Combine(Path.GetTempPath(), "ce_" & Guid.NewGuid().ToString("N") & ".log")
+        DebugProc.g_FileFullPath = log
+        Lisp("(DebugSettingsSilent 2 T ""Test"" T T T)")
+        DebugProc.g_FileWritePermit = True
+        Lisp("(dddebug 2 ""kept"")")
+        Lisp("(dddebug 3 ""dropped"")")
+        Dim text = File.ReadAllText(log)
+        Assert.Contains("Test: kept", text)
+        Assert.DoesNotContain("dropped", text)
+        DebugProc.g_FileWritePermit = False
+        DebugProc.g_LevelGlobal = 0
+    End Sub
+End Class
