@@ -127,6 +127,8 @@ namespace HostStart
                     case (short)LispDataType.ListEnd: var done = cur; cur = stack.Count > 0 ? stack.Pop() : new List<object>(); cur.Add(done); break;
                     case (short)LispDataType.Nil: cur.Add(null); break;
                     case (short)LispDataType.T_atom: cur.Add(true); break;
+                    // a value sent as a real reaches LISP as a real, whatever .NET type it was given in
+                    case (short)LispDataType.Double: cur.Add(double.TryParse(Convert.ToString(tv.Value, Inv), NumberStyles.Float, Inv, out var d) ? (object)d : tv.Value); break;
                     default: cur.Add(tv.Value); break;
                 }
             }

@@ -184,7 +184,7 @@ Public Class DrawingDataTests
                                       End Sub)
         frm.ShowDialog()
         Assert.Equal("Water main;2.5;True", shown)
-        Assert.Equal("((""frmEditUtilTable_var_Return"" ""OK"") (""txtDescription"" ""Water main"") (""txtWidth"" 2.5) (""txtRadii"" 4))", HostStart.Lisp.Print(frm.qGL_RetVal))
+        Assert.Equal("((""frmEditUtilTable_var_Return"" ""OK"") (""txtDescription"" ""Water main"") (""txtWidth"" 2.5) (""txtRadii"" 4.0))", HostStart.Lisp.Print(frm.qGL_RetVal))
     End Sub
 
     <Fact>

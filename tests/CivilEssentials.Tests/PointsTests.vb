@@ -247,7 +247,7 @@ PointCreationSettings 1A0
         Using frm As New frmAddBySideshot
             frm.Arguments = Args("((""hi"" 1.5) (""rodheight"" 2.0) (""horizontalangle"" ""45"") (""verticalangle"" 90.0) (""slopedistance"" 10.0) (""description"" ""TREE""))")
             ShowModal(frm)
-            Assert.Equal("((""hi"" 1.5) (""rodheight"" 2) (""horizontalangle"" ""45"") (""verticalangle"" 90) (""slopedistance"" 25.5) (""description"" ""TREE"") (""returncode"" ""place""))",
+            Assert.Equal("((""hi"" 1.5) (""rodheight"" 2.0) (""horizontalangle"" ""45"") (""verticalangle"" 90.0) (""slopedistance"" 25.5) (""description"" ""TREE"") (""returncode"" ""place""))",
                          HostStart.Lisp.Print(frm.Arguments))
         End Using
     End Sub
