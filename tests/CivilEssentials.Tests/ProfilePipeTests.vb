@@ -421,7 +421,7 @@ ProfilePVI
 
     <Fact>
     Public Sub Pipe3DPolylinesFollowThePipeRun()
-        Dim db = Start("", "@check chkSelectAll on", "@click cmdRun")
+        Dim db = Start("", "@check chkSelectAll on", "@check RadioButtonFeatureLine on", "@check RadioButtonInvert on", "@check RadioButtonShouldAddAtCenter on", "@check RadioButtonContinuous on", "@click cmdRun")
         Dim result = Pipe3DPoly.RunCommand()
         Assert.Equal("", result)
         ' one feature line along the run P1 to P2 through the structure centres at the pipes' inverts
