@@ -18,6 +18,7 @@ namespace Autodesk.Civil.DatabaseServices
         public ObjectId GetPointByPointNumber(uint number) =>
             db.Live<CogoPoint>().FirstOrDefault(p => p.PointNumber == number)?.ObjectId ?? throw new ArgumentException("there is no point number " + number);
         public ObjectId Add(Point3d location, string description, bool useNextPointNumber) => Add(db, location, description).ObjectId;
+        public ObjectId Add(Point3d location, bool useNextPointNumber) => Add(db, location, "").ObjectId;
 
         /// <summary>Adds a point at the next free number, at or after the drawing's next point number, which then moves past it.</summary>
         internal static CogoPoint Add(Database db, Point3d location, string description)

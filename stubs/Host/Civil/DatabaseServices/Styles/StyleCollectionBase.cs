@@ -7,7 +7,7 @@ using Autodesk.AutoCAD.DatabaseServices;
 
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
-    public partial class StyleCollectionBase : System.Collections.IEnumerable
+    public partial class StyleCollectionBase : IEnumerable<ObjectId>
     {
         private readonly Func<List<StyleBase>> styles;
         internal StyleCollectionBase(Func<List<StyleBase>> list) { styles = list; }
@@ -18,7 +18,8 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         public ObjectId this[string name] => (List.FirstOrDefault(s => string.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase)) ?? throw new ArgumentException("there is no style named " + name)).ObjectId;
         public bool Contains(string name) => List.Any(s => string.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase));
         public bool Contains(ObjectId id) => List.Any(s => s.ObjectId == id);
-        public System.Collections.IEnumerator GetEnumerator() => List.Select(s => s.ObjectId).ToList().GetEnumerator();
+        public IEnumerator<ObjectId> GetEnumerator() => List.Select(s => s.ObjectId).ToList().GetEnumerator();
+        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
     /// <summary>The styles of a drawing, by kind (CivilDocument.Styles).</summary>
