@@ -265,7 +265,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim ret = f.ReturnVal
         f.Dispose()
 
-        Return CType(ret, ResultBuffer)
+        Return If(ret Is Nothing, Nothing, New ResultBuffer(New TypedValue(RTSTR, ret)))
 
 
     End Function

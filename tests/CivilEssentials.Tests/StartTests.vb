@@ -123,8 +123,9 @@ Public Class StartTests
 
     <Fact>
     Public Sub The_list_box_returns_the_picked_item()
-        NewDrawing("@select ListBox1 1", "@click cmdOK")
+        NewDrawing("@select ListBox1 1", "@click cmdOK", "@select ListBox1 2", "@click cmdOK")
         Assert.Equal("""B""", Lisp("(CE_ListBox ""Pick"" ""Items"" (""A"" ""B"" ""C"") ""A"")"))
+        Assert.Equal("""C""", Lisp("(CE_ComboList ""Pick"" ""Items"" (""A"" ""B"" ""C"") ""A"")"))
     End Sub
 
     <Fact>
