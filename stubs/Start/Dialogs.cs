@@ -166,8 +166,9 @@ namespace HostStart
                 string value;
                 switch (c)
                 {
-                    case CheckBox cb: value = cb.Text + (cb.Checked ? " [x]" : " [ ]"); break;
+                    case CheckBox cb: value = cb.Text + (cb.CheckState == CheckState.Indeterminate ? " [-]" : cb.Checked ? " [x]" : " [ ]"); break;
                     case RadioButton rb: value = rb.Text + (rb.Checked ? " (o)" : " ( )"); break;
+                    case CheckedListBox clb: value = Items(clb.Items) + " checked " + string.Join(",", clb.CheckedIndices.Cast<int>()); break;
                     case ListBox lb: value = Items(lb.Items) + " selected " + string.Join(",", lb.SelectedIndices.Cast<int>()); break;
                     case ComboBox co: value = "\"" + co.Text + "\" of " + Items(co.Items); break;
                     case ListView lv: value = string.Join(" | ", lv.Items.Cast<ListViewItem>().Select(i => (i.Selected || i.Checked ? "*" : "") + string.Join(";", i.SubItems.Cast<ListViewItem.ListViewSubItem>().Select(s => s.Text)))); break;
