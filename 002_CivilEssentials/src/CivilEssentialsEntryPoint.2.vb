@@ -358,7 +358,8 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim TYPEDVALUEArgs_4 = args.AsArray()(4)
         strBlockName_s = TYPEDVALUEArgs_4.Value
         Dim TYPEDVALUEArgs_5 = args.AsArray()(5)
-        selobj = TYPEDVALUEArgs_5.Value
+        ' the boundary comes as an entity name; the COM side takes its old-style id, as the breakline function does
+        selobj = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(CType(TYPEDVALUEArgs_5.Value, ObjectId).OldIdPtr.ToInt64)
         Call SurfaceFunctions.AddTinSurface(strSurfaceName, strBaseName, strBlockName, strMinSrfcVertex, strBlockName_s, selobj)
         ' The caller gets an empty buffer whatever AddTinSurface did, so success cannot be read
         ' from the return value.

@@ -63,6 +63,10 @@ Parcel 161
   Name = Lot 1
   SiteId = #160
   Vertices = 20,20; 60,20; 60,60; 20,60
+Polyline 170
+  Layer = 0
+  Vertices = 10,10; 90,10; 90,90; 10,90; 10,10
+  Elevation = 103
 "
     Private host As HostStart.Host
     Private ReadOnly output As New StringWriter()
@@ -98,7 +102,7 @@ Parcel 161
         ' four triangles around the low point, three corners each
         Assert.Equal(12, Lisp("(NET_GetSurfaceTriangles ""EG"")").Split({"("c}).Length - 2)
         Dim contour = Lisp("(NET_ExtractSurfaceContoursAtElevation #110 103.0)")
-        Dim pl = db.AllObjects.OfType(Of Polyline).Single()
+        Dim pl = db.AllObjects.OfType(Of Polyline).Single(Function(p) p.Handle.Value <> &H170)
         Assert.Equal("<Entity name: " & pl.Handle.ToString() & ">", contour)
         Assert.Equal(103, pl.Elevation)
         ' the comparison surface FG against the base EG: fill where FG is above EG
@@ -108,6 +112,9 @@ Parcel 161
         Assert.Equal(13958.333333, CDbl(CallByName(vol.Statistics, "CutVolume", CallType.Get)), 5)
         Lisp("(NET_CopyPointsSurfaceToSurface ""EG"" ""FG"")")
         Assert.Equal(104, Named(Of TinSurface)(db, "FG").FindElevationAtXY(0, 100), 6)
+        ' a new surface bounded by (and broken along) the polyline given by its entity name
+        Lisp("(NET_AddTinSurface ""0"" ""from pline"" ""0"" ""S"" ""Standard"" #170)")
+        Assert.Equal(103, Named(Of TinSurface)(db, "Surface 1").FindElevationAtXY(50, 50), 6)
         host.Stop()
     End Sub
 
