@@ -198,6 +198,15 @@ Public Class SuperimposedLabelsCommand
     End Function
 
     ''' <summary>
+    ''' LISP start: the arguments are the values FillCmdSettings reads; returns RunCommand's text.
+    ''' </summary>
+    <Autodesk.AutoCAD.Runtime.LispFunction("NET_SuperimposedLabels")>
+    Public Function NET_SuperimposedLabels(args As ResultBuffer) As ResultBuffer
+        FillCmdSettings(args.AsArray.ToList)
+        Return New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, RunCommand()))
+    End Function
+
+    ''' <summary>
     ''' The link's parent is the profile whose PVIs are labelled, and its child is the profile the
     ''' labels were placed for. UpdateLabel reads them in that order.
     ''' </summary>

@@ -262,15 +262,8 @@ MarkerStyle 1C1
     <Fact>
     Public Sub SuperimposedLabelsFollowTheSourceProfileAtTheEndOfACommand()
         Dim db = Start(Superimposed, "160")
-        Dim cmd As New SuperimposedLabelsCommand
-        Dim values = New List(Of TypedValue) From {New TypedValue(5006, Obj(Of Profile)(db, &H1D2).ObjectId)}
-        values.AddRange(Enumerable.Repeat(New TypedValue(5005, "True"), 6))
-        For i = 1 To 6
-            values.Add(New TypedValue(5005, "Sta Elev"))
-            values.Add(New TypedValue(5005, "Cross"))
-        Next
-        cmd.FillCmdSettings(values)
-        Assert.Equal("Success", cmd.RunCommand())
+        Dim result = host.CallLisp("(NET_SuperimposedLabels #1D2" & String.Concat(Enumerable.Repeat(" ""True""", 6)) & String.Concat(Enumerable.Repeat(" ""Sta Elev"" ""Cross""", 6)) & ")")
+        Assert.Equal("Success", CType(result, ResultBuffer).AsArray()(0).Value)
         ' two grade breaks (the ends) and the five points of the curve from 40 to 80
         Dim labels = Live(Of StationElevationLabel)(db)
         Assert.Equal(7, labels.Count)
