@@ -58,13 +58,6 @@ namespace Autodesk.AutoCAD.Windows
         }
     }
 
-    public partial class SaveFileDialog
-    {
-            public SaveFileDialog(string arg0, string arg1, string arg2, string arg3, object arg4) { throw new NotImplementedException(); }
-        public string Filename { get; set; }
-        public static object SaveFileDialogFlags { get; set; }
-        public System.Windows.Forms.DialogResult ShowDialog() { throw new NotImplementedException(); }
-    }
 }
 
 namespace Autodesk.AutoCAD.Windows.Data
