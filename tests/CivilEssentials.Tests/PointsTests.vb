@@ -338,6 +338,21 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub RoadStakeoutSetsAPointAtThePickWithTheProfileElevationAndStationInItsDescription()
+        Dim db = Open(Survey & "Alignment 200" & vbLf & "  Name = Main" & vbLf & "AlignmentLine" & vbLf & "  Start = 0,0" & vbLf & "  End = 100,0" & vbLf &
+                      "Profile 210" & vbLf & "  Name = Main FG" & vbLf & "  AlignmentId = #200" & vbLf & "ProfilePVI" & vbLf & "  Station = 0" & vbLf & "  Elevation = 100" & vbLf &
+                      "ProfilePVI" & vbLf & "  Station = 100" & vbLf & "  Elevation = 105" & vbLf,
+                      "@set txtPointNumber 20", "@set txtDescriptionPrefix CL", "@set txtDescriptionSuffix EP", "@check chkAddStationDesc on", "@check chkAddOffset off",
+                      "@click cmdPickLotPts", "50,-10", "", "", "N", "*cancel*")
+        Using frm As New frmRoadStakeOut
+            ShowModal(frm)
+        End Using
+        Dim pt = Points(db).Single(Function(p) p.PointNumber = 20)
+        Assert.Equal({50.0, -10.0, 103.5}, {pt.Easting, pt.Northing, pt.Elevation})
+        Assert.Equal("CL_0+050.00_103.500_EP", pt.RawDescription)
+    End Sub
+
+    <Fact>
     Public Sub AcadConvertTurnsBlocksWithAnElevationAttributeIntoCogoPoints()
         Dim db = Open(Survey, "@select lstAcadObjType 4", "@select lstBlocks MH", "@select lstAtts 0", "@set txtDesc MH", "@set txtName SMH",
                       "@check chkDelete on", "@click cmdConvert", "all", "@close ok", "@close cancel")

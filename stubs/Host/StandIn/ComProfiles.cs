@@ -16,7 +16,7 @@ namespace StandIn
     {
         private readonly Alignment al;
         internal ComProfiles(Alignment a) : base(a.ProfilesOf().Cast<AeccProfile>(), p => p.Name) { al = a; }
-        public AeccProfile this[int index] => Find(index);
+        public AeccProfile this[object index] => Find(index);
         /// <summary>A new profile without PVIs; the style is a style object or a style name.</summary>
         public AeccProfile Add(string name, AeccProfileType type, object style)
         {
