@@ -527,7 +527,7 @@ Public Class frmLotStakeout
             Else
                 pt(0) = per.PickedPoint.X
                 pt(1) = per.PickedPoint.Y
-                pt(2) = UCase(ed.GetDouble("Enter elevation to be used: ").ToString)
+                pt(2) = UCase(ed.GetDouble("Enter elevation to be used: ").Value.ToString)
                 e1 = pt(2)
             End If
             myT.Commit()

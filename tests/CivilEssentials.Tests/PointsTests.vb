@@ -269,6 +269,17 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub LotStakeoutTakesTheTypedElevationForAPickedLine()
+        Dim db = Open(Survey & "Line 1F0" & vbLf & "  Start = 0,0,0" & vbLf & "  End = 20,0,0" & vbLf,
+                      "@set txtPointNumber 30", "@set txtElevationAdjustment -1", "@click optLotElev_PickOther", "@click cmdPickLotPts", "1F0 12,3", "105.25", "", "", "", "N", "*cancel*")
+        Using frm As New frmLotStakeout
+            ShowModal(frm)
+        End Using
+        Dim pt = Points(db).Single(Function(p) p.PointNumber = 30)
+        Assert.Equal({12.0, 3.0, 104.25}, {pt.Easting, pt.Northing, pt.Elevation})
+    End Sub
+
+    <Fact>
     Public Sub LotStakeoutRefusesAPointNumberInUse()
         Dim db = Open(Survey, "@set txtPointNumber 5", "@click cmdPickLotPts", "@close ok", "@close cancel")
         Using frm As New frmLotStakeout
