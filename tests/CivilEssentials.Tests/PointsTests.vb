@@ -269,6 +269,17 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub LotStakeoutTakesTheTypedElevationForAPickedLine()
+        Dim db = Open(Survey & "Line 1F0" & vbLf & "  Start = 0,0,0" & vbLf & "  End = 20,0,0" & vbLf,
+                      "@set txtPointNumber 30", "@set txtElevationAdjustment -1", "@click optLotElev_PickOther", "@click cmdPickLotPts", "1F0 12,3", "105.25", "", "", "", "N", "*cancel*")
+        Using frm As New frmLotStakeout
+            ShowModal(frm)
+        End Using
+        Dim pt = Points(db).Single(Function(p) p.PointNumber = 30)
+        Assert.Equal({12.0, 3.0, 104.25}, {pt.Easting, pt.Northing, pt.Elevation})
+    End Sub
+
+    <Fact>
     Public Sub LotStakeoutRefusesAPointNumberInUse()
         Dim db = Open(Survey, "@set txtPointNumber 5", "@click cmdPickLotPts", "@close ok", "@close cancel")
         Using frm As New frmLotStakeout
@@ -335,6 +346,21 @@ PointCreationSettings 1A0
         Assert.Contains("lstSites (ComboBox): ""<Siteless>"" of [<Siteless>, Phase 1]", output.ToString())
         Assert.Contains("cboPointStyle (ComboBox): ""Standard"" of [Standard, Manhole]", output.ToString())
         Assert.Equal(2, Points(db).Count)
+    End Sub
+
+    <Fact>
+    Public Sub RoadStakeoutSetsAPointAtThePickWithTheProfileElevationAndStationInItsDescription()
+        Dim db = Open(Survey & "Alignment 200" & vbLf & "  Name = Main" & vbLf & "AlignmentLine" & vbLf & "  Start = 0,0" & vbLf & "  End = 100,0" & vbLf &
+                      "Profile 210" & vbLf & "  Name = Main FG" & vbLf & "  AlignmentId = #200" & vbLf & "ProfilePVI" & vbLf & "  Station = 0" & vbLf & "  Elevation = 100" & vbLf &
+                      "ProfilePVI" & vbLf & "  Station = 100" & vbLf & "  Elevation = 105" & vbLf,
+                      "@set txtPointNumber 20", "@set txtDescriptionPrefix CL", "@set txtDescriptionSuffix EP", "@check chkAddStationDesc on", "@check chkAddOffset off",
+                      "@click cmdPickLotPts", "50,-10", "", "", "N", "*cancel*")
+        Using frm As New frmRoadStakeOut
+            ShowModal(frm)
+        End Using
+        Dim pt = Points(db).Single(Function(p) p.PointNumber = 20)
+        Assert.Equal({50.0, -10.0, 103.5}, {pt.Easting, pt.Northing, pt.Elevation})
+        Assert.Equal("CL_0+050.00_103.500_EP", pt.RawDescription)
     End Sub
 
     <Fact>
