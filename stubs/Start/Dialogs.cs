@@ -13,8 +13,12 @@ namespace HostStart
     public static class Dialogs
     {
         /// <summary>The newest open window; one whose result is set (a message box just answered) is on its way out.</summary>
-        private static Form Active => Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.DialogResult == DialogResult.None)
-            ?? Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) ?? Application.OpenForms.Cast<Form>().LastOrDefault();
+        private static Form Active => Live.LastOrDefault(f => f.Visible && f.DialogResult == DialogResult.None)
+            ?? Live.LastOrDefault(f => f.Visible) ?? Live.LastOrDefault();
+
+        /// <summary>The open forms less those disposed: under Mono a dialog whose Load threw stays among the open forms,
+        /// disposed but "visible", and would take the dialog lines meant for the next one.</summary>
+        internal static IEnumerable<Form> Live => Application.OpenForms.Cast<Form>().Where(f => !f.IsDisposed).ToList();
 
         private static Control Find(Control parent, string name) => FindBy(parent, name, false) ?? FindBy(parent, name, true) ?? FindByType(parent, name);
 

@@ -265,10 +265,11 @@ AttributeDefinition 102
         Assert.Empty(Live(Of Table)(db))
     End Sub
 
+    ''' <summary>After a dialog that fails in its Load (frmInput without its gutter flag), the next dialogs still open and take their lines.</summary>
     <Fact>
     Public Sub ListPickHandsBackThePickedTextOrNil()
-        Open("(net_frmLPick ""Lot 1"" ""Lot 2"")", "@select lstItems 1", "@click cmdOK", "(net_frmLPick ""Lot 1"")", "@click cmdCancel")
+        Open("(net_frmInput ((""qGL_FileIn"" """")))", "(net_frmLPick ""Lot 1"" ""Lot 2"")", "@select lstItems 1", "@click cmdOK", "(net_frmLPick ""Lot 1"")", "@click cmdCancel")
         Dim printed = Run().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        Assert.Equal({"""Lot 2""", "nil"}, printed.Where(Function(l) Not l.StartsWith("(") AndAlso Not l.StartsWith("@") AndAlso Not l.StartsWith("Loaded")))
+        Assert.Equal({"nil", """Lot 2""", "nil"}, printed.Where(Function(l) "(@;".IndexOf(l(0)) < 0 AndAlso Not l.StartsWith("Loaded") AndAlso Not l.StartsWith("Object name")))
     End Sub
 End Class

@@ -81,8 +81,8 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void ShowAlertDialog(string message) => Core.Application.ShowAlertDialog(message);
         public static DialogResult ShowModalDialog(Form form) => ShowModalDialog(null, form, true);
         public static DialogResult ShowModalDialog(IWin32Window owner, Form form) => ShowModalDialog(owner, form, true);
-        public static DialogResult ShowModalDialog(IWin32Window owner, Form form, bool persistSizeAndPosition) => owner == null ? StandIn.Dialogs.Activating(form).ShowDialog() : StandIn.Dialogs.Activating(form).ShowDialog(owner);
-        public static DialogResult ShowModalDialog(IntPtr owner, Form form, bool persistSizeAndPosition) => StandIn.Dialogs.Activating(form).ShowDialog();
+        public static DialogResult ShowModalDialog(IWin32Window owner, Form form, bool persistSizeAndPosition) => StandIn.Dialogs.Modal(form, () => owner == null ? form.ShowDialog() : form.ShowDialog(owner));
+        public static DialogResult ShowModalDialog(IntPtr owner, Form form, bool persistSizeAndPosition) => StandIn.Dialogs.Modal(form, form.ShowDialog);
         public static void ShowModelessDialog(Form form) => ShowModelessDialog(null, form, true);
         public static void ShowModelessDialog(IWin32Window owner, Form form) => ShowModelessDialog(owner, form, true);
         public static void ShowModelessDialog(IWin32Window owner, Form form, bool persistSizeAndPosition) { if (owner == null) form.Show(); else form.Show(owner); }

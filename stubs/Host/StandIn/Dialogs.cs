@@ -19,5 +19,16 @@ namespace StandIn
             form.Shown += shown;
             return form;
         }
+
+        /// <summary>
+        /// Shows a dialog modally. Under Mono a dialog whose Load throws is disposed inside ShowDialog, which then
+        /// throws and leaves a quit message queued: it is taken off here, or the next dialog would close at once.
+        /// </summary>
+        internal static DialogResult Modal(Form form, Func<DialogResult> show)
+        {
+            Activating(form);
+            try { return show(); }
+            catch (ObjectDisposedException) when (form.IsDisposed) { System.Windows.Forms.Application.DoEvents(); throw; }
+        }
     }
 }
