@@ -91,7 +91,7 @@ namespace HostStart
                 case Symbol sym: rb.Add(new TypedValue((int)LispDataType.Text, sym.Name)); break;
                 case List<object> l when (l.Count == 2 || l.Count == 3) && l.All(x => x is int || x is double) && l.Any(x => x is double):
                     var c = l.Select(x => Convert.ToDouble(x, Inv)).ToArray();
-                    rb.Add(new TypedValue((int)LispDataType.Point3d, new Point3d(c[0], c[1], c.Length > 2 ? c[2] : 0)));
+                    rb.Add(c.Length == 2 ? new TypedValue(5002, new Point2d(c[0], c[1])) : new TypedValue((int)LispDataType.Point3d, new Point3d(c[0], c[1], c[2])));
                     break;
                 case List<object> l:
                     // the host passes -1 as the value of the list brackets; the plug-in's list readers test for it

@@ -131,7 +131,7 @@ Public Class StartTests
     <Fact>
     Public Sub Two_lines_intersect_at_their_crossing()
         NewDrawing()
-        Assert.Equal("(5.0 5.0 0.0)", Lisp("(NET_Inters (0.0 0.0) (10.0 10.0) (0.0 10.0) (10.0 0.0))"))
+        Assert.Equal("(5.0 5.0 0.0)", Lisp("(NET_Inters (0.0 0.0 0.0) (10.0 10.0 0.0) (0.0 10.0 0.0) (10.0 0.0 0.0))"))
     End Sub
 
     <Fact>
