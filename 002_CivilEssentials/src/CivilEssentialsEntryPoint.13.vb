@@ -50,10 +50,10 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim result As Object
 
         result = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(i)
-        ' ToString is used on the typed values, so the text written is the string form of each
+        ' ToString is used on the values, so the text written is the string form of each
         ' value rather than a cast of it.
-        Dim RegAppName As String = args.AsArray(1).ToString
-        Dim DataString As String = args.AsArray(2).ToString
+        Dim RegAppName As String = args.AsArray(1).Value.ToString
+        Dim DataString As String = args.AsArray(2).Value.ToString
         Util.WriteXData(objId, RegAppName, DataString)
 
     End Function

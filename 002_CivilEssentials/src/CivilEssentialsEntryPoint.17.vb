@@ -196,7 +196,7 @@ Partial Public Class CivilEssentialsEntryPoint
         vT3 = args.AsArray(5)
         If vT3.TypeCode <> "5016" Then Return 0
         Dim v As New ResultBuffer
-        For i As Integer = 4 To UBound(args.AsArray) - 1 Step 1
+        For i As Integer = 6 To UBound(args.AsArray) - 1 Step 1
             v.Add(args.AsArray(i))
         Next
         Return o_excel.ExcelWrite(theKeyCol, theRowType, theOffset, theKeyNot, theStartCol, v)
@@ -230,7 +230,7 @@ Partial Public Class CivilEssentialsEntryPoint
         vT3 = args.AsArray(5)
         If vT3.TypeCode <> "5016" Then Return 0
         Dim v As New ResultBuffer
-        For i As Integer = 4 To UBound(args.AsArray) - 1 Step 1
+        For i As Integer = 6 To UBound(args.AsArray) - 1 Step 1
             v.Add(args.AsArray(i))
         Next
         Return o_excel.ExcelWrite(theKeyCol, theRowType, theOffset, theKeyNot, theStartCol, v, True)

@@ -288,9 +288,11 @@ Public Class DrawingDataTests
         Assert.Equal("nil", Lisp("(CE_ExtendedData #101 ""TAGS"" ""valve"")"))
         Assert.Equal("nil", Lisp("(CE_ExtendedData2 #102 ""TAGS"" ""hydrant"")"))
         Assert.Equal("nil", Lisp("(CE_ExtendedData #102 ""TAGS"")"))
-        Dim xd = Function(h As Integer) HostStart.Lisp.Print(db.GetObjectId(False, New Handle(h), 0).GetObject(OpenMode.ForRead).GetXDataForApplication("TAGS"))
-        Assert.Equal("(""TAGS"" ""valve"")", xd(&H101))
-        Assert.Equal("(""TAGS"" ""hydrant"")", xd(&H102))
+        Lisp("(ce_ldata_put #101 ""NOTES"" ""checked"")")
+        Dim xd = Function(h As Integer, app As String) HostStart.Lisp.Print(db.GetObjectId(False, New Handle(h), 0).GetObject(OpenMode.ForRead).GetXDataForApplication(app))
+        Assert.Equal("(""TAGS"" ""valve"")", xd(&H101, "TAGS"))
+        Assert.Equal("(""TAGS"" ""hydrant"")", xd(&H102, "TAGS"))
+        Assert.Equal("(""NOTES"" ""checked"")", xd(&H101, "NOTES"))
     End Sub
 
     ''' <summary>A workbook of pipes (name, network, size, material) on a sheet "Pipes".</summary>
@@ -316,9 +318,10 @@ Public Class DrawingDataTests
         Open("xl.dwg")
         Assert.Equal("T", Lisp("(ce_ExcelOpen2 """ & file & """ ""Pipes"")"))
         Assert.Equal("3", Lisp("(ce_ExcelWrite ""A"" ""P-2"" ""E"" (""checked"" 12.5))"))
+        Assert.Equal("4", Lisp("(ce_ExcelWrite2 ""B"" ""Sanitary"" ""D"" ""PVC"" ""F"" (""sewer""))"))
         Assert.Equal("T", Lisp("(ce_ExcelSaveClose)"))
         Assert.Equal("T", Lisp("(ce_ExcelOpen """ & file & """)"))
-        Assert.Equal("((""E3"" ""checked"") (""F"" 3 ""12.5""))", Lisp("(ce_ExcelReadMulti ((""E3"") (""F"" 3)))"))
+        Assert.Equal("((""E3"" ""checked"") (""F"" 3 ""12.5"") (""F4"" ""sewer""))", Lisp("(ce_ExcelReadMulti ((""E3"") (""F"" 3) (""F4"")))"))
         Assert.Equal("T", Lisp("(ce_ExcelClose)"))
     End Sub
 
