@@ -1141,6 +1141,7 @@ Public Class CatchBasin
         For Each pl As PartsListItem In partsListsObject
             For Each pf As PartFamilyItem In pl.StructureList
                 If pf.ObjId = structureFamilyId Then
+                    If pf.Sizes.Count = 0 Then CivilApplication.ActiveDocument.GetStructurePartSizes(pf.ObjId, pf)
                     ' For example, sizes of 1.2, 1.5 and 1.8 with a requested 1.6 give 1.5.
                     Dim structSizeIdList = (From s In pf.Sizes
                                      Where s.InnerDia <= structureDia
@@ -1212,6 +1213,7 @@ Public Class CatchBasin
         For Each pl As PartsListItem In partsListsObject
             For Each pf As PartFamilyItem In pl.PipeList
                 If pf.ObjId = pipeFamilyId Then
+                    If pf.Sizes.Count = 0 Then CivilApplication.ActiveDocument.GetPipePartSizes(pf.ObjId, pf)
                     Dim pipeSizeIdList = (From s In pf.Sizes
                                      Where s.InnerDia <= pipeDia
                                      Order By s.InnerDia Descending
