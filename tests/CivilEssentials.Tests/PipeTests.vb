@@ -221,4 +221,29 @@ Pipe 111
         Assert.Equal(db.GetObjectId(False, New Handle(&H102), 0), lead.EndStructureId)
         Assert.Equal({lead.ObjectId, cb.ObjectId}, ids)
     End Sub
+    <Fact>
+    Public Sub ExportToExcelFormWritesTheChosenPipesIntoTheWorksheet()
+        Open(Storm)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelSaveAndClose()
+        Lisp("(NET_SeldadorExportPipesToExcel)")
+        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
+        frm.rdbExport2Excel.Checked = True
+        frm.txtExcelFile.Text = file
+        frm.cmdTab1Next.PerformClick()
+        frm.txtStartRow.Text = "16"
+        frm.dgPipeData.Rows(0).Cells(1).Value = "a"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.cmdTab2Next.PerformClick()
+        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
+        frm.cmdExport.PerformClick()
+        Dim book As Object = GetType(frmExportToExcel).GetField("ExcelWorkBook", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
+        book.Save()
+        frm.Close()
+        Dim y As New ceExcel
+        Assert.True(y.ExcelOpen(file))
+        Assert.Equal({"Storm", "P1", "Storm", "P2"}, {y.ExcelRead("A16"), y.ExcelRead("B16"), y.ExcelRead("A17"), y.ExcelRead("B17")})
+    End Sub
 End Class
