@@ -246,4 +246,13 @@ Pipe 111
         Assert.True(y.ExcelOpen(file))
         Assert.Equal({"Storm", "P1", "Storm", "P2"}, {y.ExcelRead("A16"), y.ExcelRead("B16"), y.ExcelRead("A17"), y.ExcelRead("B17")})
     End Sub
+    <Fact>
+    Public Sub CreatePipeTakesTheLargestSizeOfTheFamilyNotAboveTheAskedDiameter()
+        Dim db = Open(Storm)
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim fam = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.GetPartsLists()(0).PipeList.First(Function(f) f.Name = "Concrete Pipe")
+            Dim id = CatchBasin.CreatePipe("Storm", fam.ObjId, New Point3d(0, 20, 98), New Point3d(50, 20, 97.5), 500, ObjectId.Null, ObjectId.Null)
+            Assert.Equal("450 mm Concrete Pipe", DirectCast(id.GetObject(OpenMode.ForRead), Pipe).PartSizeName)
+        End Using
+    End Sub
 End Class
