@@ -168,8 +168,8 @@ namespace HostStart
                 {
                     case CheckBox cb: value = cb.Text + (cb.Checked ? " [x]" : " [ ]"); break;
                     case RadioButton rb: value = rb.Text + (rb.Checked ? " (o)" : " ( )"); break;
-                    case ListBox lb: value = Items(lb.Items) + " selected " + string.Join(",", lb.SelectedIndices.Cast<int>()); break;
-                    case ComboBox co: value = "\"" + co.Text + "\" of " + Items(co.Items); break;
+                    case ListBox lb: value = Items(lb.Items, lb) + " selected " + string.Join(",", lb.SelectedIndices.Cast<int>()); break;
+                    case ComboBox co: value = "\"" + co.Text + "\" of " + Items(co.Items, co); break;
                     case ListView lv: value = string.Join(" | ", lv.Items.Cast<ListViewItem>().Select(i => (i.Selected || i.Checked ? "*" : "") + string.Join(";", i.SubItems.Cast<ListViewItem.ListViewSubItem>().Select(s => s.Text)))); break;
                     case DataGridView g: value = g.Rows.Count + " rows: " + string.Join(" | ", g.Rows.Cast<DataGridViewRow>().Take(20).Select(r => string.Join(";", r.Cells.Cast<DataGridViewCell>().Select(x => Convert.ToString(x.Value, CultureInfo.InvariantCulture))))); break;
                     default: value = "\"" + c.Text + "\""; break;
@@ -179,6 +179,7 @@ namespace HostStart
             }
         }
 
-        private static string Items(IList items) => "[" + string.Join(", ", items.Cast<object>().Take(30).Select(o => Convert.ToString(o, CultureInfo.InvariantCulture))) + (items.Count > 30 ? ", ..." : "") + "]";
+        // an item shows as the list shows it (its DisplayMember where one is set)
+        private static string Items(IList items, ListControl list) => "[" + string.Join(", ", items.Cast<object>().Take(30).Select(o => list.GetItemText(o))) + (items.Count > 30 ? ", ..." : "") + "]";
     }
 }
