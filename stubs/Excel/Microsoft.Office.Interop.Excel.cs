@@ -20,7 +20,7 @@ namespace Microsoft.Office.Interop.Excel
     [ProgId("Excel.Application")]
     public partial class Application
     {
-        public Application() { Workbooks = new Workbooks(this); sessions.Add(this); }
+        public Application() { Workbooks = new Workbooks(this); }
         public object AutomationSecurity { get; set; }
         public bool Visible { get; set; }
         public bool DisplayAlerts { get; set; } = true;
