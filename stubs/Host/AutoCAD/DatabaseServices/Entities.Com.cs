@@ -18,7 +18,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         /// <summary>The COM object with a handle written in hex, or Nothing.</summary>
         internal static object ByHandleText(Database db, string hex) =>
             long.TryParse(hex, System.Globalization.NumberStyles.HexNumber, null, out var h) ? db.TryGetObjectId(h).Target : null;
-        internal static double[] Xyz(Point3d p) => new[] { p.X, p.Y, p.Z };
     }
 
     public partial class LayerTable : AcadLayers
@@ -103,12 +102,12 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
     public partial class DBPoint : AcadPoint
     {
-        double AcadPoint.Coordinates(int i) => Xyz(Position)[i];
+        double AcadPoint.Coordinates(int i) => ComPoint(Position)[i];
     }
 
     public partial class MText : AcadMText
     {
-        double AcadMText.InsertionPoint(int i) => Xyz(Location)[i];
+        double AcadMText.InsertionPoint(int i) => ComPoint(Location)[i];
         object AcadMText.TextString { get => Text; set => Contents = Convert.ToString(value); }
         void AcadMText.Delete() => Erase();
     }
@@ -116,7 +115,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     public partial class AttributeReference : AcadAttributeReference
     {
         string AcadAttributeReference.TagString { get => Tag; set => Tag = value; }
-        double AcadAttributeReference.InsertionPoint(int i) => Xyz(Position)[i];
+        double AcadAttributeReference.InsertionPoint(int i) => ComPoint(Position)[i];
     }
 
     public partial class AttributeDefinition : AcadAttribute

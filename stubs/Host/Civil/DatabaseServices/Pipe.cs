@@ -151,7 +151,7 @@ namespace Autodesk.Civil.DatabaseServices
         AeccPartDataRecord AeccPipe.PartDataRecord => PartData;
         AeccPartFamily AeccPipe.PartFamily => Family;
         int AeccPipe.PartType => 1;
-        double[] AeccPipe.PointAtParam(double p) => DBObject.Xyz(GetPointAtParam(p));
+        double[] AeccPipe.PointAtParam(double p) => DBObject.ComPoint(GetPointAtParam(p));
         double AeccPipe.Slope
         {
             get => Slope;
