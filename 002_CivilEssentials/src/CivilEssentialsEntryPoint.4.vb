@@ -44,6 +44,10 @@ Partial Public Class CivilEssentialsEntryPoint
     <CommandMethod("CE_PipeEditor")>
     Public Sub CET_PipeEditor_By_SeldadorSoftware()
         'This sub is for testing using CAD Commands during development.
+        Dim intAccess As Integer = IsRegisteredNo30Day("PipeTools")
+        If intAccess <> 2 Then
+            Exit Sub
+        End If
 
         Dim DrawingNetwork As String = ""
         Dim FormEdit4SelectRun As New frmPipeEdit4SelectRun(DrawingNetwork)
