@@ -67,7 +67,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         Dim client As New WebClient()
         Try
-            Dim s As String = client.DownloadString(String.Format(CivilEssentialsLicense.ExchangeRegistrationCode.EntitlementService & "?userid={0}&appid={1}", Uri.EscapeUriString(online_id), Uri.EscapeUriString(appId)))
+            Dim s As String = client.DownloadString(String.Format("https://apps.autodesk.com/webservices/checkentitlement?userid={0}&appid={1}", Uri.EscapeUriString(online_id), Uri.EscapeUriString(appId)))
             ' The entitlement reply is matched as raw text, so only a body containing
             ' "IsValid":true with no space after the colon counts as valid; any other reply shows
             ' the expiry message and returns False.

@@ -10,12 +10,8 @@ Public Class ExchangeRegistrationCode
 
     Public Property ProductRequested As String = ""
 
-    ''' <summary>The store's entitlement service; the registry value EntitlementService under SettingsKey replaces it.</summary>
-    Public Shared ReadOnly Property EntitlementService As String
-        Get
-            Return CStr(If(Registry.GetValue(LicenseChecker.SettingsKey, "EntitlementService", Nothing), "https://apps.autodesk.com/webservices/checkentitlement"))
-        End Get
-    End Property
+    ''' <summary>The store's entitlement service; only the tests point it at their own listener.</summary>
+    Friend Shared EntitlementService As String = "https://apps.autodesk.com/webservices/checkentitlement"
 
     Public Function IsValid() As String
         Dim code As String = CStr(Registry.GetValue(LicenseChecker.SettingsKey & "\Exchange", ProductRequested, ""))

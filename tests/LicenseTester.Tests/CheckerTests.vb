@@ -56,8 +56,9 @@ Public Class CheckerTests
                                        ctx.Response.OutputStream.Write(body, 0, body.Length)
                                        ctx.Response.Close()
                                    End Sub, Nothing)
-            Using r8 As New RegistryValue(Registry.CurrentUser, SettingsPath, "EntitlementService", "http://localhost:" & port & "/checkentitlement"), _
-                  r9 As New RegistryValue(Registry.CurrentUser, SettingsPath & "\Exchange", "CE-PIPE", Nothing)
+            Dim store As String = ExchangeRegistrationCode.EntitlementService
+            ExchangeRegistrationCode.EntitlementService = "http://localhost:" & port & "/checkentitlement"
+            Using r9 As New RegistryValue(Registry.CurrentUser, SettingsPath & "\Exchange", "CE-PIPE", Nothing)
                 Assert.Equal("No registration code for CE-PIPE", New ExchangeRegistrationCode With {.ProductRequested = "CE-PIPE"}.IsValid())
                 Dim f As New frmExchangeRegistration With {.Product = "Pipe Tools", .ProductCode = "CE-PIPE"}
                 f.Show()
@@ -68,6 +69,7 @@ Public Class CheckerTests
                 Assert.NotEqual(DialogResult.OK, f.DialogResult)
                 f.Dispose()
             End Using
+            ExchangeRegistrationCode.EntitlementService = store
         End Using
     End Sub
 
