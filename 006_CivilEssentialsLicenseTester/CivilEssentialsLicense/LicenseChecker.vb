@@ -70,7 +70,7 @@ Public Class LicenseChecker
     End Function
 
     Private Function Checkout(ByVal Product As String, ByVal Version As String, ByVal Prompt As Boolean) As Short
-        Dim feature As String = Replace(Trim(Product), " ", "")
+        Dim feature As String = Trim(Product).Replace(" ", "")
         If Held.ContainsKey(feature) Then Return LicensedToUse.Registered
         Dim lpH As Integer
         Dim rc As Short = LM_CLIEN.LP_CHECKOUT(Policy, feature, CStr(Version), 1, strLicFile, lpH)

@@ -18,6 +18,10 @@ Public Class ScreenTests
             WithDialogs(Sub() f.cmdDiagnostics.PerformClick(), CloseBox(seen))
             Assert.Contains("PipeTools: -15 Cannot connect to license server system.", seen(1))
             Assert.Matches("^Host id: [0-9a-f]{12}\r\nLicense path: 27000@licence-server", seen(1))
+            f.cboLicense.Text = ""
+            WithDialogs(Sub() f._Checkout_1.PerformClick(), CloseBox(seen))
+            Assert.Equal("0", f.lblRetValue.Text)
+            Assert.StartsWith("No licence for  (version 1) could be obtained.", seen(2))
             WithDialogs(Sub() f.cmdEdit.PerformClick(), Sub(box)
                                                             box.Controls.OfType(Of TextBox).First().Text = "27001@other-server"
                                                             box.AcceptButton.PerformClick()
