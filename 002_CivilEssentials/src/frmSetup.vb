@@ -171,7 +171,7 @@ Public Class frmSetup
             End If
         End Get
         Set(ByVal value As Integer)
-            If value = 1 Then
+            If value = 0 Then
                 rbFeet.Checked = True
             Else
                 rbMeters.Checked = True
@@ -373,8 +373,8 @@ Public Class frmSetup
             ' Groups are listed in the database's collection order.
             cboPointGroup.Items.Add(Pgrps.Item(i).Name.ToString)
         Next
-        ' The first group is preselected. The combo stays editable, so PointGroup returns whatever
-        ' text is in the box, even a name that is not in the list.
-        cboPointGroup.Text = Pgrps.Item(0).Name.ToString
+        ' The first group is preselected when none was passed in. The combo stays editable, so
+        ' PointGroup returns whatever text is in the box, even a name that is not in the list.
+        If cboPointGroup.Text = "" Then cboPointGroup.Text = Pgrps.Item(0).Name.ToString
     End Sub
 End Class

@@ -190,7 +190,7 @@ Public Class frmSetup_ACAD
             End If
         End Get
         Set(ByVal value As Integer)
-            If value = 1 Then
+            If value = 0 Then
                 rbFeet.Checked = True
             Else
                 rbMeters.Checked = True

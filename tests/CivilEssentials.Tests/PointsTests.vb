@@ -209,6 +209,16 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub SetupEntryPointsHandBackTheGsiUnitAndPointGroupPassedIn()
+        Open(Survey & "PointGroup 181" & vbLf & "  Name = Topo" & vbLf, "@close ok", "@close ok")
+        ' GSI unit 0 = feet, 1 = meters; the group passed in stays chosen over the first one
+        Assert.Equal("(T nil 0 ""/tmp/job.gsi"" ""1"" ""0.1"" nil nil nil nil 3 0 ""MC"" ""Topo"" 1)",
+                     HostStart.Lisp.Print(host.CallLisp("(NET_frmSetup T nil 0 ""/tmp/job.gsi"" ""1"" ""0.1"" 0 nil nil nil 3 0 ""Topo"")")))
+        Assert.Equal("(T 0 0 ""/tmp/job.gsi"" ""1"" ""0.1"" nil 0 0 0 3 1 ""MC"" """" 1)",
+                     HostStart.Lisp.Print(host.CallLisp("(NET_frmSetup_Acad T nil 0 ""/tmp/job.gsi"" ""1"" ""0.1"" 0 nil nil nil 3 1)")))
+    End Sub
+
+    <Fact>
     Public Sub SdrDialogFillsItsDefaultsFromTheDrawingAndReturnsTheChoicesOnOk()
         Open(Survey, "@set txtPtNo 200", "@click cmdOK")
         Using frm As New frmSDR
