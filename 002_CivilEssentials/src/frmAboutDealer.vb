@@ -4,7 +4,7 @@ Public Class frmAboutDealer
         Dim myAssName As System.Reflection.AssemblyName
         myAssName = System.Reflection.Assembly.GetExecutingAssembly().GetName
         Dim AssmeblyName As String = myAssName.CodeBase
-        AssmeblyName = AssmeblyName.Substring(8)
+        AssmeblyName = New Uri(AssmeblyName).LocalPath
         Dim strInfo As String
         strInfo = "Filename: " & AssmeblyName & vbCrLf & "Version:" & myAssName.Version.ToString & vbCrLf & "Modified: " & System.IO.File.GetLastWriteTime(AssmeblyName)
     End Sub
@@ -51,7 +51,7 @@ Public Class frmAboutDealer
         Dim myAssName As System.Reflection.AssemblyName
         myAssName = System.Reflection.Assembly.GetExecutingAssembly().GetName
         Dim AssmeblyName As String = myAssName.CodeBase
-        AssmeblyName = AssmeblyName.Substring(8)
+        AssmeblyName = New Uri(AssmeblyName).LocalPath
         lvItem = New ListViewItem(AssmeblyName, 0)
         CopyText = CopyText & AssmeblyName & " "
         lvItem.SubItems.Add(System.IO.File.GetLastWriteTime(AssmeblyName))

@@ -29,7 +29,7 @@ Public Class frmAbout
     Private Sub frmAbout_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim assemblyname As System.Reflection.AssemblyName = System.Reflection.Assembly.GetExecutingAssembly.GetName
         Dim AssemblyLocation As String = assemblyname.CodeBase
-        AssemblyLocation = AssemblyLocation.Substring(8)
+        AssemblyLocation = New Uri(AssemblyLocation).LocalPath
         Dim output As String = "Filename: " & AssemblyLocation & vbCrLf _
         & "Version:" & assemblyname.Version.ToString & vbCrLf _
         & "Modified: " & System.IO.File.GetLastWriteTime(AssemblyLocation)
@@ -97,7 +97,7 @@ Public Class frmAbout
             Dim executing As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
             Dim assemblyname As System.Reflection.AssemblyName = executing.GetName
             Dim AssemblyLocation As String = assemblyname.CodeBase
-            AssemblyLocation = AssemblyLocation.Substring(8)
+            AssemblyLocation = New Uri(AssemblyLocation).LocalPath
 
             Dim lwia As New ListViewItem(AssemblyLocation, 0)
 

@@ -129,6 +129,18 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub About_boxes_list_the_plug_in_file_with_its_date()
+        NewDrawing("@show", "@close cancel", "@show", "@close cancel")
+        Dim dll = GetType(Initialization).Assembly.Location
+        Dim row = " | " & dll & ";" & CStr(File.GetLastWriteTime(dll))
+        Lisp("(CE_frmAbout ""Civil Essentials"" (""Menu.lsp"" ""05/05/2024""))")
+        Assert.Contains("Menu.lsp;05/05/2024" & row, output.ToString())
+        output.GetStringBuilder().Clear()
+        Lisp("(CE_frmAboutdealer ""Dealer"" (""Menu.lsp"" ""05/05/2024""))")
+        Assert.Contains("Menu.lsp;05/05/2024" & row, output.ToString())
+    End Sub
+
+    <Fact>
     Public Sub Two_lines_intersect_at_their_crossing()
         NewDrawing()
         Assert.Equal("(5.0 5.0 0.0)", Lisp("(NET_Inters (0.0 0.0 0.0) (10.0 10.0 0.0) (0.0 10.0 0.0) (10.0 0.0 0.0))"))
