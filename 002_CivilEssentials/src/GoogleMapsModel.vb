@@ -22,7 +22,7 @@ Imports System.Collections.Concurrent
 Public Class GoogleMapsModel
     Inherits BaseViewModel
 
-    Public Const BaseURL = "C:\Civil Essentials 3\GoogleMaps\GoogleMaps.html"
+    Public Const BaseURL = "GoogleMaps.html"
     Private _apiKey As String
     Private _url As String
     Private _lat As Double
@@ -45,7 +45,7 @@ Public Class GoogleMapsModel
     ''' ".html". Setting URL raises the change notice that lets the view load the page.
     ''' </summary>
     Private Sub CreateHTMLPage()
-        Dim output = File.ReadAllLines(BaseURL).Select(Function(x) x.Replace("{ lat }", Latitude.ToString()).Replace("{ long }", Longitude.ToString()).Replace("{APIKEY}", ApiKey)).ToList()
+        Dim output = File.ReadAllLines(Util.GetFileLocation(BaseURL)).Select(Function(x) x.Replace("{ lat }", Latitude.ToString()).Replace("{ long }", Longitude.ToString()).Replace("{APIKEY}", ApiKey)).ToList()
         Dim path = IO.Path.GetTempFileName() + ".html"
         File.WriteAllLines(path, output)
         URL = path
