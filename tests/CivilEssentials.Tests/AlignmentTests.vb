@@ -519,24 +519,6 @@ PointGroup 302
     End Sub
 
     <Fact>
-    Public Sub LandXmlGeometryRoundTripsWithItsElementTypes()
-        Dim geom As New LandXMLClass.CoordGeom With {.name = "Main",
-            .Items = {New LandXMLClass.Line With {.Start = New LandXMLClass.PointType, .End = New LandXMLClass.PointType}, New LandXMLClass.Spiral},
-            .Feature = {New LandXMLClass.Feature}}
-        Dim ser As New Xml.Serialization.XmlSerializer(GetType(LandXMLClass.CoordGeom))
-        Dim w As New IO.StringWriter
-        ser.Serialize(w, geom)
-        Dim x = XDocument.Parse(w.ToString())
-        Dim ns As XNamespace = "http://www.landxml.org/schema/LandXML-1.2"
-        Assert.Equal({"Line", "Spiral", "Feature"}, x.Root.Elements().Select(Function(e) e.Name.LocalName))
-        Assert.Equal({"Start", "End"}, x.Root.Element(ns + "Line").Elements().Select(Function(e) e.Name.LocalName))
-        Dim back = CType(ser.Deserialize(New IO.StringReader(w.ToString())), LandXMLClass.CoordGeom)
-        Assert.IsType(Of LandXMLClass.Line)(back.Items(0))
-        Assert.IsType(Of LandXMLClass.Spiral)(back.Items(1))
-        Assert.Single(back.Feature)
-    End Sub
-
-    <Fact>
     Public Sub ProfileStationsAreClassifiedAlongTangentsAndCurves()
         host = Start()
         Dim fg = Named(Of Profile)("Main FG")

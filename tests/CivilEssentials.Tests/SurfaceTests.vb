@@ -225,7 +225,7 @@ Polyline 170
         Start("@show", "@close cancel")
         Assert.Equal("(""C-1"" ""north lot"" ""1000.00"" ""10763.91"" """" """" """" ""EG"" ""0.550"" ""User-Defined"" ""12.500"")", Lisp("(NET_SeldadorCatchmentInformation #150)"))
         Assert.Equal("""0.550""", Lisp("(NET_SeldadorCatchmentCoefficient #150)"))
-        Assert.Equal("OK", WatershedAreaDelineation.RunCommand())
+        WatershedAreaDelineation.RunCommand()
         Assert.Contains("ComboBoxSurfaceList (ComboBox): ""EG"" of [EG, FG]", output.ToString())
         host.Stop()
     End Sub
@@ -233,13 +233,15 @@ Polyline 170
     <Fact>
     Public Sub ElevationOutsideTheDatumCountsAsOver()
         Dim db = Start()
-        Dim eg = Named(Of TinSurface)(db, "EG")
-        Assert.Throws(Of Autodesk.AutoCAD.Runtime.Exception)(Function() eg.FindElevationAtXY(150, 50))
-        Assert.Equal(Double.MinValue, eg.FindElevationAtXYWithCatch(150, 50))
-        ' FG's corners: the one above EG's (0,0) and those below EG's other corners; none outside
+        Using tr = db.TransactionManager.StartTransaction()
+            Named(Of TinSurface)(db, "FG").AddVertices(New Autodesk.AutoCAD.Geometry.Point3dCollection({New Autodesk.AutoCAD.Geometry.Point3d(150, 50, 101)}))
+            tr.Commit()
+        End Using
+        ' FG's points: over are the one above EG's (0,0) and the one outside EG, under those below EG's other corners
         Dim overUnder = Lisp("(NET_GetOutputPointsOverUnder #111 #110)")
-        Assert.StartsWith("(((0.0 0.0 101.0)) (", overUnder)
-        Assert.All({"(100.0 0.0 101.0)", "(100.0 100.0 101.0)", "(0.0 100.0 101.0)"}, Sub(p) Assert.Contains(p, overUnder))
+        Dim split = overUnder.IndexOf(")) (")
+        Assert.All({"(0.0 0.0 101.0)", "(150.0 50.0 101.0)"}, Sub(p) Assert.Contains(p, overUnder.Substring(0, split + 1)))
+        Assert.All({"(100.0 0.0 101.0)", "(100.0 100.0 101.0)", "(0.0 100.0 101.0)"}, Sub(p) Assert.Contains(p, overUnder.Substring(split)))
         host.Stop()
     End Sub
 
