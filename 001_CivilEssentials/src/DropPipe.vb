@@ -86,7 +86,7 @@ Public Class DropPipe
 
                 If (dropPipeOption = 1) Then       'if user set drop depth by the lowest connected pipe invert
                     Dim structPipe As AeccPipe
-                    Dim lowestPipeInvert As Double, lowestPipeDiameter As Integer
+                    Dim lowestPipeInvert As Double, lowestPipeDiameter As Double
                     ' Sentinel: any connected pipe with an end Z below 99999 replaces it.
                     lowestPipeInvert = 99999
                     lowestPipeDiameter = 0
@@ -117,7 +117,7 @@ Public Class DropPipe
 
                 ' Elevation change per unit station. Equal stations give an infinite or NaN Double
                 ' slope, not an exception.
-                slope = (ptPipeStart.Z - ptPipeEnd.Z) / (sta1 - sta2)
+                slope = (ptPipeEnd.Z - ptPipeStart.Z) / Math.Abs(sta1 - sta2)
                 structureWidth = theStructure.MyStructure.StructureDiameterOrWidth
 
                 'Get attachment point on structure
@@ -130,16 +130,16 @@ Public Class DropPipe
                 offsetAveStruc = dropPipeOffset * slope * theProfileView.ve
                 ' Only vertical distances are multiplied by the exaggeration, because profile Y is
                 ' exaggerated and X is not.
-                dropPipeDepth = dropPipeDepth * theProfileView.ve
+                Dim veDepth As Double = dropPipeDepth * theProfileView.ve
                 ptBend1 = New Point3d(ptStruc.X + IIf(isPtEndGreaterPtStart, -1, 1) * dropPipeOffset, ptStruc.Y + offsetAveStruc, ptStruc.Z)
-                ptBend2 = New Point3d(ptStruc.X + IIf(isPtEndGreaterPtStart, -1, 1) * dropPipeOffset, ptStruc.Y - dropPipeDepth, ptStruc.Z)
+                ptBend2 = New Point3d(ptStruc.X + IIf(isPtEndGreaterPtStart, -1, 1) * dropPipeOffset, ptStruc.Y - veDepth, ptStruc.Z)
 
                 'Calculate bend points at the structure
-                ptOffsetDropPipe1 = New Point3d(ptStruc.X, ptStruc.Y - dropPipeDepth, ptStruc.Z)
-                ptOffsetDropPipe2 = New Point3d(ptStruc.X, ptStruc.Y - dropPipeDepth - dropPipeDiameter * theProfileView.ve, ptStruc.Z)
+                ptOffsetDropPipe1 = New Point3d(ptStruc.X, ptStruc.Y - veDepth, ptStruc.Z)
+                ptOffsetDropPipe2 = New Point3d(ptStruc.X, ptStruc.Y - veDepth - dropPipeDiameter * theProfileView.ve, ptStruc.Z)
 
                 'Get end drop pipe attachement point
-                ptDropPipeEnd = New Point3d(ptStruc.X + IIf(isPtEndGreaterPtStart, -1, 1) * (dropPipeOffset + dropPipeDiameter), ptStruc.Y - dropPipeDepth - dropPipeDiameter * theProfileView.ve, ptStruc.Z)
+                ptDropPipeEnd = New Point3d(ptStruc.X + IIf(isPtEndGreaterPtStart, -1, 1) * (dropPipeOffset + dropPipeDiameter), ptStruc.Y - veDepth - dropPipeDiameter * theProfileView.ve, ptStruc.Z)
 
                 'Get move start point vertically where second bend occurs
                 offsetAveStruc = (dropPipeOffset + dropPipeDiameter) * slope * theProfileView.ve

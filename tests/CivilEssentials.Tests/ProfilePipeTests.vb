@@ -191,16 +191,53 @@ PressurePipeStyle 1F6
         Return db.AllObjects.OfType(Of T)().Where(Function(o) Not o.IsErased).ToList()
     End Function
 
+    ''' <summary>The drawn outline's vertices as "x,y" (6 decimals), in drawing order.</summary>
+    Private Shared Function Vertices(pl As Polyline3d) As String
+        Return String.Join(" ", Enumerable.Range(0, CInt(pl.EndParam) + 1).Select(Function(i) pl.GetPointAtParameter(i)).
+            Select(Function(p) FormattableString.Invariant($"{Math.Round(p.X, 6)},{Math.Round(p.Y, 6)}")))
+    End Function
+
     <Fact>
     Public Sub DropPipeDrawsTheDropOutlineAtTheStructureInTheProfileView()
-        Dim db = Start("", "140", "184", "181", "@set txtDropSize 0.2", "@set txtDropOffset 2", "@click cmdOK", "*cancel*")
+        ' Specify a Depth (1 m, drawn 10 units in the 10x view), 0.2 m drop 2 m out; two pairs in one run.
+        Dim db = Start("", "140", "184", "181", "@set txtDropSize 0.2", "@set txtDropOffset 2", "@check optSpecifyDepth on",
+                       "@click cmdOK", "185", "181", "*cancel*")
         Call New DropPipe().MakeDropPipe()
-        Dim pl = Live(Of Polyline3d)(db).Single()
-        ' MH2 (1.45 m across) at station 60; P2 leaves it east at 96.55 (centre) falling 0.01; the lowest pipe end there
-        ' is P2's own, so the drop is 0; 2 m out, 0.2 m across.
-        Assert.Equal(5.0, pl.EndParam)
-        Dim structX = 60 + 0.725, structY = -200 + (96.55 - 0.15 - 0.01 * 0.725 - 90) * 10
-        Assert.True(New Point3d(structX + 2, structY - 0.02 * 10, 0).IsEqualTo(pl.GetPointAtParameter(0)), pl.GetPointAtParameter(0).ToString())
+        Dim pls = Live(Of Polyline3d)(db)
+        ' MH2 (1.45 m across) at station 60; P2 leaves it east (downstream) from 96.55 (centre), falling 0.01 per m: its
+        ' invert at the wall (60.725) is 96.39275 (Y -136.0725), at 62.725 96.37275, at 62.925 96.37075; the drop's top
+        ' is 1 m below the wall point, its bottom 0.2 m lower.
+        Assert.Equal("62.725,-136.2725 62.725,-146.0725 60.725,-146.0725 60.725,-148.0725 62.925,-148.0725 62.925,-136.2925", Vertices(pls(0)))
+        ' MH3 at station 110; P2 comes in from the west (upstream), rising 0.01 per m away from MH3's 96.05: invert
+        ' 95.90725 at the wall (109.275), 95.92725 at 107.275, 95.92925 at 107.075; again 1 m deep.
+        Assert.Equal("107.275,-140.7275 107.275,-150.9275 109.275,-150.9275 109.275,-152.9275 107.075,-152.9275 107.075,-140.7075", Vertices(pls(1)))
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub DropPipeMatchesTheLowestObvertAtTheStructure()
+        ' P3 comes into MH2 from MH4 at station 40, from 98.3 down to 98.0 (centre): rising 0.015 per m away from MH2.
+        Dim db = Start("Structure 154
+  Name = MH4
+  NetworkId = #150
+  Location = 40,0,99.5
+Pipe 162
+  Name = P3
+  NetworkId = #150
+  StartPoint = 40,0,98.3
+  EndPoint = 60,0,98
+  StartStructureId = #154
+  EndStructureId = #152
+  SizeName = 300 mm Concrete Pipe
+ProfileViewPart 186
+  ModelPartId = #162
+  ProfileViewId = #140
+", "140", "184", "186", "@click cmdOK", "*cancel*")
+        Call New DropPipe().MakeDropPipe()
+        ' The lowest pipe end at MH2 is P2's (96.55, 0.3 m): obvert 96.7; P3's invert there is 97.85, so the depth is
+        ' 1.15 (11.5 units). Drop the size of P3 (0.3 m), 1 m out; P3's invert 97.860875 at the wall (59.275, Y
+        ' -121.39125), 97.875875 at 58.275 and 97.880375 at 57.975.
+        Assert.Equal("58.275,-121.24125 58.275,-132.89125 59.275,-132.89125 59.275,-135.89125 57.975,-135.89125 57.975,-121.19625", Vertices(Live(Of Polyline3d)(db).Single()))
         host.Stop()
     End Sub
 
