@@ -229,7 +229,7 @@ Public Class DrawingDataTests
         Assert.Equal("Starting Purge|Surface Labels Styles are not purged in Civil 3d 2008|Deleted Surface Style Border|Deleted Point Style Marker|" &
                      "Deleted Label Style Name Only|Deleted Alignment Style Design|Deleted Alignment Label Style Sta Big|Deleted Parcel Label Style Area Big|Deleted Parcel Style Open Space|" &
                      "Deleted Pipe Style Double Line|Purge Finished ", log.Replace(vbCrLf, "|"))
-        Assert.Equal({"Contours", "standard", "Tree", "Elev", "Layout", "Sta", "Lot", "Standard", "Area"},
+        Assert.Equal({"Standard", "Standard", "Contours", "standard", "Tree", "Elev", "Layout", "Sta", "Lot", "Standard", "Area"},
                      db.AllObjects.OfType(Of Autodesk.Civil.DatabaseServices.Styles.StyleBase).Where(Function(x) Not x.IsErased AndAlso Not TypeOf x Is Autodesk.Civil.DatabaseServices.Styles.StructureStyle).Select(Function(x) x.Name).ToArray())
     End Sub
 

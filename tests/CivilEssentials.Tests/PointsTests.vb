@@ -122,7 +122,7 @@ PointCreationSettings 1A0
         Dim mh = CType(keys("MH*"), PointDescriptionKey)
         Assert.Equal({"MH*", "TR*"}, keys.Keys.Select(Function(k) k.Code))
         Assert.Equal("P-V-MH", mh.Layer)
-        Assert.Equal("Elevation Only", mh.PointLabelStyle)
+        Assert.Equal("Standard", mh.PointLabelStyle)
         Dim style = CType(mh.PointStyleId.Target, Autodesk.Civil.DatabaseServices.Styles.PointStyle)
         Assert.Equal("MH*", style.Name)
         Assert.Equal("MHSYM", style.MarkerSymbolName)
@@ -193,7 +193,7 @@ PointCreationSettings 1A0
             Assert.Equal("Topo", frm.PointGroup)
             Assert.True(frm.chkUsFeetProperty)
         End Using
-        Assert.Contains("cboPointGroup (ComboBox): ""Manholes"" of [Manholes, Topo]", output.ToString())
+        Assert.Contains("cboPointGroup (ComboBox): ""Manholes"" of [Manholes, Topo, _All Points]", output.ToString())
     End Sub
 
     <Fact>

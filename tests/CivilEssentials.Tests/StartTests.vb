@@ -66,17 +66,18 @@ Public Class StartTests
     <Fact>
     Public Sub Points_from_LISP_land_in_their_group_with_description_and_elevation()
         Dim db = NewDrawing()
-        Assert.Equal("1", Lisp("(CE_Create_AeccPoint2 10.0 20.0 ""Trees"" """" ""CivilEssentials"" 5.5 ""OAK"")"))
-        Assert.Equal("2", Lisp("(CE_Create_AeccPoint 30.0 40 ""Trees"" """" 7 ""ELM"")"))
-        Lisp("(CE_Create_Multiple_AeccPoint_Without_Description ""Shots"" ""Survey"" ((1.0 2.0 3.0) (4.0 5.0 6.0)))")
+        ' on the empty drawing, no label style named: the first one, "Standard"
+        Lisp("(CE_Create_Multiple_AeccPoint_Without_Description ""Shots"" """" ((1.0 2.0 3.0) (4.0 5.0 6.0)))")
+        Assert.Equal("3", Lisp("(CE_Create_AeccPoint2 10.0 20.0 ""Trees"" """" ""CivilEssentials"" 5.5 ""OAK"")"))
+        Assert.Equal("4", Lisp("(CE_Create_AeccPoint 30.0 40 ""Trees"" """" 7 ""ELM"")"))
         Dim points = db.AllObjects.OfType(Of CogoPoint)().OrderBy(Function(p) p.PointNumber).ToList()
         Assert.Equal(4, points.Count)
-        Assert.Equal("OAK", points(0).RawDescription)
-        Assert.Equal(5.5, points(0).Location.Z)
-        Assert.Equal(40.0, points(1).Location.Y)
+        Assert.Equal("OAK", points(2).RawDescription)
+        Assert.Equal(5.5, points(2).Location.Z)
+        Assert.Equal(40.0, points(3).Location.Y)
         Dim groups = db.AllObjects.OfType(Of PointGroup)().ToDictionary(Function(g) g.Name)
-        Assert.Equal("1-2", groups("Trees").IncludeNumbers)
-        Assert.Equal("3-4", groups("Shots").IncludeNumbers)
+        Assert.Equal("3-4", groups("Trees").IncludeNumbers)
+        Assert.Equal("1-2", groups("Shots").IncludeNumbers)
     End Sub
 
     <Fact>

@@ -102,7 +102,7 @@ namespace StandIn
     public sealed class ComPointGroups : ComList<AeccPointGroup>, AeccPointGroups
     {
         private readonly Database db;
-        public ComPointGroups(Database database) : base(database.Live<PointGroup>().Cast<AeccPointGroup>(), g => g.Name) { db = database; }
+        public ComPointGroups(Database database) : base(PointGroup.Listed(database).Cast<AeccPointGroup>(), g => g.Name) { db = database; }
         public AeccPointGroup this[object index] => Find(index);
         public AeccPointGroup Add(string name) => PointGroupCollection.Add(db, name);
     }

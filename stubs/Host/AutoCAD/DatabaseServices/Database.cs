@@ -73,6 +73,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
             AddObject(new ViewportTableRecord { Name = "*Active" }, AddObject(new ViewportTable(), ObjectId.Null));
             var nod = AddObject(new DBDictionary(), ObjectId.Null);
             ((DBDictionary)nod.Target).SetAt("ACAD_GROUP", new DBDictionary());
+            // what a civil drawing always holds: the point group of every point and the Standard point styles
+            AddObject(new Autodesk.Civil.DatabaseServices.Styles.PointStyle { Name = "Standard" }, ObjectId.Null);
+            AddObject(new Autodesk.Civil.DatabaseServices.Styles.PointLabelStyle { Name = "Standard" }, ObjectId.Null);
+            AddObject(new Autodesk.Civil.DatabaseServices.PointGroup { Name = Autodesk.Civil.DatabaseServices.PointGroup.AllPoints, IncludeRawDescriptions = "*" }, ObjectId.Null);
         }
 
         internal DBObject Find(long handle) => objects.TryGetValue(handle, out var o) ? o : null;

@@ -265,7 +265,13 @@ namespace Autodesk.AutoCAD.DatabaseServices
             if (handMade)
             {
                 var fresh = new Database(true, true);
-                foreach (var o in fresh.AllObjects) { var copy = (DBObject)Activator.CreateInstance(o.GetType(), true); db.AddLoaded(copy, o.OwnerId.IsNull ? ObjectId.Null : new ObjectId(db, o.OwnerId.handle), o.Handle.Value); Restore(copy, Snapshot(o)); }
+                foreach (var o in fresh.AllObjects)
+                {
+                    // a drawing that holds its own "_All Points" group or "Standard" point style keeps that one
+                    var name = (o as Autodesk.Civil.DatabaseServices.PointGroup)?.Name ?? (o as Autodesk.Civil.DatabaseServices.Styles.StyleBase)?.Name;
+                    if (name != null && blocks.Any(b => b.type == o.GetType() && b.props.Any(p => p.name.Equals("Name", StringComparison.OrdinalIgnoreCase) && Unesc(p.value).Equals(name, StringComparison.OrdinalIgnoreCase)))) continue;
+                    var copy = (DBObject)Activator.CreateInstance(o.GetType(), true); db.AddLoaded(copy, o.OwnerId.IsNull ? ObjectId.Null : new ObjectId(db, o.OwnerId.handle), o.Handle.Value); Restore(copy, Snapshot(o));
+                }
                 db.Clayer = new ObjectId(db, fresh.Clayer.handle);
             }
             var lastOfType = new Dictionary<Type, DBObject>();
@@ -286,6 +292,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
                 db.AddLoaded(o, owner, b.handle);
                 for (var t = b.type; t != null && t != typeof(object); t = t.BaseType) lastOfType[t] = o;
             }
+            // a layer that names no linetype gets the one a new layer gets (Continuous)
+            foreach (var l in db.Live<LayerTableRecord>().Where(l => l.LinetypeObjectId.IsNull)) l.OnAdded();
         }
 
         private static ObjectId DefaultOwner(Database db, DBObject o, Dictionary<Type, DBObject> lastOfType)

@@ -12,6 +12,9 @@ namespace Autodesk.Civil.DatabaseServices
 {
     public partial class PointGroup : DBObject, Autodesk.AECC.Interop.Land.AeccPointGroup
     {
+        /// <summary>Stand-in only: the name of the group every drawing holds, of every point; it is listed last.</summary>
+        internal const string AllPoints = "_All Points";
+        internal static System.Collections.Generic.List<PointGroup> Listed(Database db) => db.Live<PointGroup>().OrderBy(g => g.Name == AllPoints).ToList();
         public string Name { get; set; } = "";
         public string IncludeNumbers { get; set; } = "";
         public string IncludeRawDescriptions { get; set; } = "";

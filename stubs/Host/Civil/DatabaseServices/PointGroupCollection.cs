@@ -13,7 +13,7 @@ namespace Autodesk.Civil.DatabaseServices
         internal PointGroupCollection(Database database) { db = database; }
         private PointGroup Named(string name) => db.Live<PointGroup>().FirstOrDefault(g => string.Equals(g.Name, name, StringComparison.OrdinalIgnoreCase));
         public int Count => db.Live<PointGroup>().Count();
-        public IEnumerator GetEnumerator() => db.Live<PointGroup>().Select(g => g.ObjectId).ToList().GetEnumerator();
+        public IEnumerator GetEnumerator() => PointGroup.Listed(db).Select(g => g.ObjectId).ToList().GetEnumerator();
         public bool Contains(string name) => Named(name) != null;
         public ObjectId Item(string name) => Named(name)?.ObjectId ?? throw new ArgumentException("there is no point group " + name);
         public ObjectId Add(string name) => Add(db, name).ObjectId;
