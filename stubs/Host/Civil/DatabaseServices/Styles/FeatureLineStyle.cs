@@ -5,8 +5,5 @@ using System;
 namespace Autodesk.Civil.DatabaseServices.Styles
 {
     [Autodesk.AutoCAD.Runtime.RXName("AeccDbFeatureLineStyle", "AECC_FEATURELINE_STYLE")]
-    public partial class FeatureLineStyle : Autodesk.AutoCAD.DatabaseServices.DBObject, Autodesk.AECC.Interop.Land.AeccFeatureLineStyle
-    {
-        public string Name { get; set; } = "";
-    }
+    public partial class FeatureLineStyle : StyleBase, Autodesk.AECC.Interop.Land.AeccFeatureLineStyle { }
 }

@@ -29,6 +29,12 @@ namespace Autodesk.Civil.DatabaseServices.Styles
         internal StylesRoot(Database database) { db = database; }
         private StyleCollectionBase Of<T>(Func<T, bool> test = null) where T : StyleBase => new StyleCollectionBase(() => db.Live<T>().Where(s => test == null || test(s)).Cast<StyleBase>().ToList());
         public StyleCollectionBase SurfaceStyles => Of<SurfaceStyle>();
+        public StyleCollectionBase PointStyles => Of<PointStyle>();
+        public StyleCollectionBase AlignmentStyles => Of<AlignmentStyle>();
+        public StyleCollectionBase ProfileStyles => Of<ProfileStyle>();
+        public StyleCollectionBase ProfileViewStyles => Of<ProfileViewStyle>();
+        public StyleCollectionBase ParcelStyles => Of<ParcelStyle>();
+        public StyleCollectionBase FeatureLineStyles => Of<FeatureLineStyle>();
         public LabelStylesRoot LabelStyles => new LabelStylesRoot(this);
 
         /// <summary>The label styles of a drawing, by the kind of label.</summary>
