@@ -373,8 +373,9 @@ Polyline 280
     <Fact>
     Public Sub AlignmentFromPolylineFollowsItsLineAndArc()
         host = Start(LabelDrawing)
-        Dim id = host.CallLisp("(NET_CreateAlignmentFromPolyline #220 ""Road P"" """" ""Standard"" ""Standard"" ""Roads"")")
+        Dim id = host.CallLisp("(NET_CreateAlignmentFromPolyline #220 ""Road P"" ""Site 1"" ""Roads"" ""Standard"" ""Standard"")")
         Dim al = CType(CType(id, ObjectId).GetObject(OpenMode.ForRead), Alignment)
+        Assert.Equal(Named(Of Site)("Site 1").ObjectId, al.SiteId)
         ' 50 m line, then a quarter circle of radius 50
         Assert.Equal(50 + Math.PI * 25, al.EndingStation, 6)
         Dim x, y As Double
@@ -382,7 +383,7 @@ Polyline 280
         Assert.Equal(50 + 50 * Math.Sin(Math.PI / 4), x, 6)
         Assert.Equal(150 - 50 * Math.Cos(Math.PI / 4), y, 6)
         ' an unknown style makes no alignment
-        Assert.Equal("nil", Lisp("(NET_CreateAlignmentFromPolyline #220 ""Road Q"" """" ""Nope"" ""Standard"" ""Roads"")"))
+        Assert.Equal("nil", Lisp("(NET_CreateAlignmentFromPolyline #220 ""Road Q"" """" ""Roads"" ""Nope"" ""Standard"")"))
         Assert.Equal(3, Db.AllObjects.OfType(Of Alignment).Count(Function(a) Not a.IsErased))
         host.Stop()
     End Sub

@@ -126,7 +126,7 @@ namespace StandIn
             var pl = db.TryGetObjectId(polylineId is IntPtr p ? p.ToInt64() : Convert.ToInt64(polylineId));
             if (!(pl.Target is Polyline) || pl.IsErased) throw new ArgumentException("the id is not a polyline's");
             var options = new PolylineOptions { PlineId = pl, AddCurvesBetweenTangents = addCurvesBetweenTangents, EraseExistingEntities = eraseExisting };
-            var al = (Alignment)Alignment.Create(Autodesk.Civil.ApplicationServices.CivilDocument.GetCivilDocument(db), options, name, null, style, labelStyleSet, layer).Target;
+            var al = (Alignment)Alignment.Create(Autodesk.Civil.ApplicationServices.CivilDocument.GetCivilDocument(db), options, name, null, layer, style, labelStyleSet).Target;
             al.SiteId = site;
             return al;
         }

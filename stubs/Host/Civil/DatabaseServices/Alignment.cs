@@ -78,12 +78,12 @@ namespace Autodesk.Civil.DatabaseServices
         /// <summary>The critical stations of the superelevation, in station order.</summary>
         public IEnumerable<SuperelevationCriticalStation> SuperelevationCriticalStations => Database.OwnedBy(ObjectId).OfType<SuperelevationCriticalStation>().OrderBy(s => s.Station).ToList();
 
-        /// <summary>Makes an alignment of the lines and arcs of a polyline, siteless, with the named style, label set and layer.</summary>
-        public static ObjectId Create(Autodesk.Civil.ApplicationServices.CivilDocument doc, PolylineOptions options, string name, string description, string styleName, string labelSetName, string layerName)
+        /// <summary>Makes an alignment of the lines and arcs of a polyline in the named site (siteless for an empty name), with the named layer, style and label set.</summary>
+        public static ObjectId Create(Autodesk.Civil.ApplicationServices.CivilDocument doc, PolylineOptions options, string name, string siteName, string layerName, string styleName, string labelSetName)
         {
             if (!(options.PlineId.GetObject(OpenMode.ForRead) is Polyline pl)) throw new ArgumentException("the entity is not a polyline");
-            var al = Add(doc.Database, ObjectId.Null, name, layerName, styleName, labelSetName);
-            al.Description = description;
+            var site = string.IsNullOrEmpty(siteName) ? null : doc.Database.Live<Site>().FirstOrDefault(s => string.Equals(s.Name, siteName, StringComparison.OrdinalIgnoreCase)) ?? throw new ArgumentException("there is no site " + siteName);
+            var al = Add(doc.Database, site?.ObjectId ?? ObjectId.Null, name, layerName, styleName, labelSetName);
             for (int i = 0; i < pl.NumberOfVertices - 1 || (pl.Closed && i < pl.NumberOfVertices); i++)
             {
                 var a = pl.GetPoint2dAt(i); var b = pl.GetPoint2dAt((i + 1) % pl.NumberOfVertices); var bulge = pl.GetBulgeAt(i);
