@@ -80,9 +80,14 @@ namespace HostStart
                         form.Close();
                         return;
                     case "shot":
-                        using (var bmp = new System.Drawing.Bitmap(Math.Max(1, form.Width), Math.Max(1, form.Height)))
+                        // the window's area of the screen (under Mono DrawToBitmap paints only the background); under
+                        // Xvfb without a window manager a window has no frame, so its client area is all of it
+                        var area = form.RectangleToScreen(form.ClientRectangle);
+                        using (var bmp = new System.Drawing.Bitmap(Math.Max(1, area.Width), Math.Max(1, area.Height)))
+                        using (var g = System.Drawing.Graphics.FromImage(bmp))
                         {
-                            form.DrawToBitmap(bmp, new System.Drawing.Rectangle(0, 0, bmp.Width, bmp.Height));
+                            form.Refresh();
+                            g.CopyFromScreen(area.Location, System.Drawing.Point.Empty, bmp.Size);
                             bmp.Save(parts[1]);
                         }
                         return;
