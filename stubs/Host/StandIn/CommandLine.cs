@@ -18,6 +18,8 @@ namespace StandIn
         public static TextWriter Output { get; set; } = Console.Out;
         /// <summary>Prints each prompt's answer after the prompt, as a typed line would show.</summary>
         public static bool Echo { get; set; } = true;
+        /// <summary>True when the input has ended and every line is taken.</summary>
+        public static bool Ended => ended;
         /// <summary>True while a prompt waits for its answer.</summary>
         public static bool Prompting { get; private set; }
 
