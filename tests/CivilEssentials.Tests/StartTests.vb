@@ -122,6 +122,19 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub The_READMEs_drawing_example_gives_its_3D_polyline_vertices_to_a_feature_line()
+        NewDrawing()
+        Dim file = Path.Combine(Path.GetTempPath(), "readme_" & Guid.NewGuid().ToString("N") & ".dwg")
+        IO.File.WriteAllText(file, "LayerTableRecord 100" & vbLf & "  Name = Roads" & vbLf & "Polyline3d 101" & vbLf & "  Layer = Roads" & vbLf &
+            "PolylineVertex3d" & vbLf & "  Position = 0,0,0" & vbLf & "PolylineVertex3d" & vbLf & "  Position = 10,0,1" & vbLf &
+            "Site 110" & vbLf & "  Name = Subdivision" & vbLf & "FeatureLineStyle 111" & vbLf & "  Name = Curb" & vbLf)
+        AcApp.DocumentManager.Open(file)
+        Lisp("(cet_addfrompolyline #101 ""Subdivision"" ""Curb"")")
+        Dim line = AcApp.DocumentManager.MdiActiveDocument.Database.AllObjects.OfType(Of FeatureLine)().Single()
+        Assert.Equal(Math.Sqrt(101), line.Length3D, 6)
+    End Sub
+
+    <Fact>
     Public Sub The_list_box_returns_the_picked_item()
         NewDrawing("@select ListBox1 1", "@click cmdOK", "@select ListBox1 2", "@click cmdOK")
         Assert.Equal("""B""", Lisp("(CE_ListBox ""Pick"" ""Items"" (""A"" ""B"" ""C"") ""A"")"))

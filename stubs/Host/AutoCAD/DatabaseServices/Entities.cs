@@ -306,6 +306,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public override void TransformBy(Matrix3d m) { foreach (var v in Vertices) v.Position = m.Transform(v.Position); }
     }
 
+    [OwnedBy(typeof(Polyline3d))]
     public partial class PolylineVertex3d : Entity
     {
         public PolylineVertex3d() { }
