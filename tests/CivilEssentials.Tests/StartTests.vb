@@ -135,6 +135,13 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub A_point_prompt_goes_on_while_a_tooltip_is_set()
+        Dim db = NewDrawing("(CE_SetTooltip ""Legend corner"")", "BlockLegendManual", "200,200", "(CE_ClearTooltip)")
+        host.Run()
+        Assert.Equal(New Autodesk.AutoCAD.Geometry.Point3d(200, 200, 0), db.AllObjects.OfType(Of Table)().Single().Position)
+    End Sub
+
+    <Fact>
     Public Sub The_list_box_returns_the_picked_item()
         NewDrawing("@select ListBox1 1", "@click cmdOK", "@select ListBox1 2", "@click cmdOK")
         Assert.Equal("""B""", Lisp("(CE_ListBox ""Pick"" ""Items"" (""A"" ""B"" ""C"") ""A"")"))

@@ -272,7 +272,8 @@ namespace Autodesk.AutoCAD.EditorInput
         internal InputPointContext(Point3d p) { ComputedPoint = p; RawPoint = p; }
         public Point3d ComputedPoint { get; }
         public Point3d RawPoint { get; }
-            public object DrawContext { get; set; }
+        /// <summary>The transient graphics drawn at the cursor while the prompt waits.</summary>
+        public Autodesk.AutoCAD.GraphicsInterface.ViewportDraw DrawContext { get; } = new Autodesk.AutoCAD.GraphicsInterface.ViewportDraw();
     }
 
     public delegate void PointMonitorEventHandler(object sender, PointMonitorEventArgs e);

@@ -84,7 +84,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     /// Every object of a drawing. Objects live in their database; a transaction hands out the live object,
     /// records what it opens for write and reports the modification when it commits.
     /// </summary>
-    public abstract partial class DBObject : RXObject
+    public abstract partial class DBObject : Autodesk.AutoCAD.GraphicsInterface.Drawable
     {
         private ObjectId id;
         public ObjectId ObjectId { get => id; internal set => id = value; }
