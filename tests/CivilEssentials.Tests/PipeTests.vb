@@ -138,13 +138,14 @@ Pipe 111
         Editor(db, Sub(frm)
                        names.AddRange(frm.DataGridViewPipes.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
                        Assert.Equal(97.0, Row(frm, 0).pipeEditStartInvert, 6)
+                       Assert.Equal(1.0, Row(frm, 0).pipeEditSlope, 6)
                        frm.DataGridViewPipes.Rows(0).Cells(2).Value = 97.2
                        frm.cmdOk.PerformClick()
                    End Sub)
         Assert.Equal({"P1", "P2"}, names)
         Dim p = Parts(Of Pipe)(db)
         Assert.Equal(97.2, p(0).StartInvert, 6)
-        Assert.Equal(-0.01, p(0).Slope, 6)
+        Assert.Equal(0.01, p(0).Slope, 6)
     End Sub
     <Fact>
     Public Sub PipeApiMovesAPipeEndSetsGradeLinesAndWalksTheRun()
@@ -236,6 +237,7 @@ Pipe 111
         frm.txtStartRow.Text = "16"
         frm.dgPipeData.Rows(0).Cells(1).Value = "a"
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(5).Cells(1).Value = "z"
         frm.cmdTab2Next.PerformClick()
         frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
         frm.cmdExport.PerformClick()
@@ -245,6 +247,7 @@ Pipe 111
         Dim y As New ceExcel
         Assert.True(y.ExcelOpen(file))
         Assert.Equal({"Storm", "P1", "Storm", "P2"}, {y.ExcelRead("A16"), y.ExcelRead("B16"), y.ExcelRead("A17"), y.ExcelRead("B17")})
+        Assert.Equal("1", CStr(y.ExcelRead("Z16")))
     End Sub
     <Fact>
     Public Sub CreatePipeTakesTheLargestSizeOfTheFamilyNotAboveTheAskedDiameter()

@@ -38,8 +38,8 @@ namespace Autodesk.Civil.DatabaseServices
         public PartSubEntityType SubEntityType => PartSubEntityType.Line;
         public double Length2D => new Point2d(StartPoint.X, StartPoint.Y).GetDistanceTo(new Point2d(EndPoint.X, EndPoint.Y));
         public double Length3DCenterToCenter => StartPoint.DistanceTo(EndPoint);
-        /// <summary>Rise over run from start to end (negative when the end is lower).</summary>
-        public double Slope => Length2D == 0 ? 0 : (EndPoint.Z - StartPoint.Z) / Length2D;
+        /// <summary>The slope in absolute value (rise or fall over run), as the host documents it.</summary>
+        public double Slope => Length2D == 0 ? 0 : Math.Abs(EndPoint.Z - StartPoint.Z) / Length2D;
         public double StartInvert => StartPoint.Z - InnerHeight / 2;
         public double EndInvert => EndPoint.Z - InnerHeight / 2;
         /// <summary>The centre line runs from parameter 0 at the start to 1 at the end.</summary>
