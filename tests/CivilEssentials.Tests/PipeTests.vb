@@ -134,6 +134,7 @@ Pipe 111
     <Fact>
     Public Sub PipeEditorShowsTheSelectedPipesAndSavesAGridEditToTheDrawing()
         Dim db = Open(Storm)
+        Lisp("(CE_UpdatePipeInfo #111 ""STARTPOINT"" (50.0 0.0 96.25))") ' P2 lowered by 0.3 at MH2 before the editor opens
         Dim names As New List(Of String)
         Editor(db, Sub(frm)
                        names.AddRange(frm.DataGridViewPipes.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
@@ -146,6 +147,7 @@ Pipe 111
         Dim p = Parts(Of Pipe)(db)
         Assert.Equal(97.2, p(0).StartInvert, 6)
         Assert.Equal(0.01, p(0).Slope, 6)
+        Assert.Equal(p(1).StartInvert - 0.9, Parts(Of [Structure])(db)(1).SumpElevation, 6) ' MH2 keeps its sump depth under P2
     End Sub
     <Fact>
     Public Sub PipeApiMovesAPipeEndSetsGradeLinesAndWalksTheRun()

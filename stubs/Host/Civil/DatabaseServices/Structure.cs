@@ -1,6 +1,6 @@
 // Host stand-in: Autodesk.Civil.DatabaseServices.Structure, part of the civil add-on: a manhole, catch basin or
-// null structure at a location, with its rim and sump; its pipes are the pipes of its network whose start or end
-// it is. The COM side (AeccStructure) is served by the same object.
+// null structure at a location, with its rim, sump and the sump depth it keeps; its pipes are the pipes of its network
+// whose start or end it is. The COM side (AeccStructure) is served by the same object.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -44,7 +44,11 @@ namespace Autodesk.Civil.DatabaseServices
         public bool IsConnectedPipeFlowingOut(int i) => !IsConnectedPipeFlowingIn(i);
         /// <summary>The lowest invert of the pipes here, or the rim when none is connected.</summary>
         internal double LowestInvert => Pipes.Select(p => p.StartStructureId == ObjectId ? p.StartInvert : p.EndInvert).DefaultIfEmpty(RimElevation).Min();
-        public double SumpDepth => LowestInvert - SumpElevation;
+        /// <summary>Persisted: the sump's depth below the lowest invert, which the structure keeps (set with the depth or by a new
+        /// sump elevation through the COM face; a drawing that gives none keeps the depth it is drawn with); until it has one it is
+        /// worked out from the pipes.</summary>
+        private double depth = double.NaN;
+        [Persisted] public double SumpDepth { get => double.IsNaN(depth) ? LowestInvert - SumpElevation : depth; set => depth = value; }
 
         protected override IEnumerable<Point3d> Points() { yield return Location; }
         public override void TransformBy(Matrix3d m) { Location = m.Transform(Location); }
@@ -70,17 +74,17 @@ namespace Autodesk.Civil.DatabaseServices
         AeccPartFamily AeccStructure.PartFamily => Family;
         int AeccStructure.PartType => IsNull ? 101 : 100;
         AeccGeoEntityPosition AeccStructure.Position => new StandIn.ComStructurePosition(this);
-        /// <summary>The stand-in's structures have no height of their own (it is rim minus sump), so there is nothing to resize.</summary>
-        void AeccStructure.ResizeByPipeDepths() { }
-        void AeccStructure.ResizeJunctionStructureByRimAndSumpElevations(string guid, double rim, double sump) { UpgradeOpen(); RimElevation = rim; SumpElevation = sump; }
+        /// <summary>A depth-controlled structure puts its sump at the lowest invert less its sump depth.</summary>
+        void AeccStructure.ResizeByPipeDepths() { if (ControlSumpBy == AeccStructureControlSumpBy.aeccDepth) { UpgradeOpen(); SumpElevation = LowestInvert - SumpDepth; } }
+        void AeccStructure.ResizeJunctionStructureByRimAndSumpElevations(string guid, double rim, double sump) { UpgradeOpen(); RimElevation = rim; SumpElevation = sump; SumpDepth = LowestInvert - sump; }
         double AeccStructure.RimElevation { get => RimElevation; set { UpgradeOpen(); RimElevation = value; } }
         double AeccStructure.Rotation { get => Rotation; set { UpgradeOpen(); Rotation = value; } }
         double AeccStructure.StructureDiameterOrWidth => InnerDiameterOrWidth + 2 * WallThickness;
         double AeccStructure.StructureInnerDiameterOrWidth => InnerDiameterOrWidth;
         double AeccStructure.StructureLength => InnerLength + 2 * WallThickness;
         double AeccStructure.StructureHeight => RimElevation - SumpElevation;
-        double AeccStructure.SumpDepth { get => SumpDepth; set { UpgradeOpen(); SumpElevation = LowestInvert - value; } }
-        double AeccStructure.SumpElevation { get => SumpElevation; set { UpgradeOpen(); SumpElevation = value; } }
+        double AeccStructure.SumpDepth { get => SumpDepth; set { UpgradeOpen(); SumpDepth = value; SumpElevation = LowestInvert - value; } }
+        double AeccStructure.SumpElevation { get => SumpElevation; set { UpgradeOpen(); SumpElevation = value; SumpDepth = LowestInvert - value; } }
         /// <summary>Sets the part data field of that description, adding it when the part has none.</summary>
         void AeccStructure.SetUdpProperty(string description, string value)
         {
