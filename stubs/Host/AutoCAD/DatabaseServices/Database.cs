@@ -158,7 +158,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             foreach (var h in objects.Keys.ToList()) RemoveObject(objects[h]);
             nextHandle = 1;
             DrawingFile.Read(this, path);
-            foreach (var s in Live<Autodesk.Civil.DatabaseServices.Structure>()) s.SumpDepth = s.SumpDepth; // a structure keeps the sump depth it is drawn with
             Filename = Path.GetFullPath(path);
             OriginalFileName = Filename;
         }

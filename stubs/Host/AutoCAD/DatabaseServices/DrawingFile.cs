@@ -294,6 +294,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
             }
             // a layer that names no linetype gets the one a new layer gets (Continuous)
             foreach (var l in db.Live<LayerTableRecord>().Where(l => l.LinetypeObjectId.IsNull)) l.OnAdded();
+            // a structure that names no sump depth keeps the one it is drawn with
+            foreach (var s in db.Live<Autodesk.Civil.DatabaseServices.Structure>()) s.SumpDepth = s.SumpDepth;
         }
 
         private static ObjectId DefaultOwner(Database db, DBObject o, Dictionary<Type, DBObject> lastOfType)
