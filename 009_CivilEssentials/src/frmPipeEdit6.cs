@@ -266,7 +266,7 @@ namespace CivilEssentials
                         PipeEnd = PipeEnd - TempPipe.InnerHeight / 2.0d;
                         PipeEndUnPro = PipeEndUnPro - TempPipe.InnerHeight / 2.0d;
 
-                        if (Operators.CompareString(TempPipe.StartStructure.Name, TempStructureName, false) == 0)
+                        if (Operators.CompareString(StartStructName, TempStructureName, false) == 0)
                         {
                             // Looking at start structure values
                             CheckForMinMaxValues(PipeStart, PipeStartUnPro, ref UprojectedMax, ref UprojectedMin, ref UMax, ref UMin);
