@@ -184,7 +184,7 @@ Partial Public Class frmPipeEdit6
                     StartElevProjected = StartElevProjected - TempPipe.InnerHeight / 2
                     EndElevAtCenter = EndElevAtCenter - TempPipe.InnerHeight / 2
                     EndElevProjected = EndElevProjected - TempPipe.InnerHeight / 2
-                    If TempPipe.StartStructure.Name = StructureName Then
+                    If StartStructName = StructureName Then
                         'the structure is at the start of the pipe
                         CheckForMinMaxValues(StartElevAtCenter, StartElevProjected,
                                    MaximumStructureProjectedInvertDrop, MinimumStructureProjectedInvertDrop, MaximumStructureCenterInvertDrop, MinimumStructureCenterInvertDrop)
