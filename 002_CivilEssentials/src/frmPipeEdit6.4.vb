@@ -210,7 +210,7 @@ Partial Public Class frmPipeEdit6
                     PipeStartElevProjected = PipeStartElevProjected - (ConnectedPipe.InnerHeight / 2)
                     PipeEndElevAtCenter = PipeEndElevAtCenter - (ConnectedPipe.InnerHeight / 2)
                     PipeEndElevProjected = PipeEndElevProjected - (ConnectedPipe.InnerHeight / 2)
-                    If ConnectedPipe.StartStructure IsNot Nothing AndAlso ConnectedPipe.StartStructure.Name = StructName Then
+                    If PipeStartStructName = StructName Then
                         CheckForMinMaxValues(PipeStartElevAtCenter,
                                              PipeStartElevProjected,
                                              MaxDropProjecte,
