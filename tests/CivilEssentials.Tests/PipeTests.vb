@@ -108,10 +108,10 @@ Pipe 111
         Assert.Equal(1.0, b.SumpDepth, 6)
     End Sub
 
-    ''' <summary>Opens the pipe editor on pipes P1 and P2 as NET_PipeEditor does (modal), runs an action in it once it is up, then hides it.</summary>
-    Private Shared Sub Editor(db As Database, action As Action(Of frmPipeEdit6))
+    ''' <summary>Opens the pipe editor on the given pipes as NET_PipeEditor does (modal), runs an action in it once it is up, then hides it.</summary>
+    Private Shared Sub Editor(db As Database, action As Action(Of frmPipeEdit6), ParamArray pipes As Integer())
         Using frm As New frmPipeEdit6("")
-            frm.SelectResultBuffer = New ResultBuffer(New TypedValue(5006, db.GetObjectId(False, New Handle(&H110), 0)), New TypedValue(5006, db.GetObjectId(False, New Handle(&H111), 0)))
+            frm.SelectResultBuffer = New ResultBuffer(pipes.Select(Function(h) New TypedValue(5006, db.GetObjectId(False, New Handle(h), 0))).ToArray())
             Dim loaded As Boolean
             AddHandler frm.Load, Sub() loaded = True
             Using t As New Timer With {.Interval = 50}
@@ -142,12 +142,23 @@ Pipe 111
                        Assert.Equal(1.0, Row(frm, 0).pipeEditSlope, 6)
                        frm.DataGridViewPipes.Rows(0).Cells(2).Value = 97.2
                        frm.cmdOk.PerformClick()
-                   End Sub)
+                   End Sub, &H110, &H111)
         Assert.Equal({"P1", "P2"}, names)
         Dim p = Parts(Of Pipe)(db)
         Assert.Equal(97.2, p(0).StartInvert, 6)
         Assert.Equal(0.01, p(0).Slope, 6)
         Assert.Equal(p(1).StartInvert - 0.9, Parts(Of [Structure])(db)(1).SumpElevation, 6) ' MH2 keeps its sump depth under P2
+    End Sub
+    <Fact>
+    Public Sub PipeEditorTakesTheStructuresEndOfARisingDrawingPipeForTheDrop()
+        Dim db = Open(Storm.Replace("EndPoint = 50,0,96.65", "EndPoint = 50,0,97.65")) ' P1 rises from MH1 to MH2
+        Dim drop As Object = Nothing
+        Editor(db, Sub(frm)
+                       frm.TabControl1.SelectedIndex = 1 ' the structures tab works out the drops; P1 is not in the table, so it is read from the drawing
+                       Dim mh2 = frm.DataGridViewStructures.Rows.Cast(Of DataGridViewRow)().First(Function(r) "MH2".Equals(r.Cells(frm.structureEditStartStructnameDGVTextBoxColumn.Index).Value))
+                       drop = mh2.Cells(frm.structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value
+                   End Sub, &H111)
+        Assert.Equal(1.1, CDbl(drop), 6) ' P1 ends at MH2 at 97.50, P2 starts there at 96.40
     End Sub
     <Fact>
     Public Sub PipeApiMovesAPipeEndSetsGradeLinesAndWalksTheRun()
