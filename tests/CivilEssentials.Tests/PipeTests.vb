@@ -111,7 +111,7 @@ Pipe 111
     ''' <summary>Opens the pipe editor on the given pipes as NET_PipeEditor does (modal), runs an action in it once it is up, then hides it.</summary>
     Private Shared Sub Editor(db As Database, action As Action(Of frmPipeEdit6), ParamArray pipes As Integer())
         Using frm As New frmPipeEdit6("")
-            frm.SelectResultBuffer = New ResultBuffer(pipes.Select(Function(h) New TypedValue(5006, db.GetObjectId(False, New Handle(h), 0))).ToArray())
+            frm.SelectResultBuffer = New ResultBuffer(pipes.Select(Function(h) New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ObjectId, db.GetObjectId(False, New Handle(h), 0))).ToArray())
             Dim loaded As Boolean
             AddHandler frm.Load, Sub() loaded = True
             Using t As New Timer With {.Interval = 50}

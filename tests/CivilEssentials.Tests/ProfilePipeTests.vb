@@ -425,7 +425,7 @@ ProfilePVI
     Public Sub PipeThicknessTableReturnsTheEditedRowsOnOkOnly()
         Start("", "@cell dgvThickness 1 thickness 70", "@click cmdOK", "@click cmdCancel")
         Dim table = CType(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"") (""0.3"" ""0.6"" ""65"")))"), ResultBuffer)
-        Assert.Equal({"0", "0.3", "50", "0.3", "0.6", "70"}, table.AsArray().Where(Function(v) v.TypeCode = 5005).Select(Function(v) CStr(v.Value)).ToArray())
+        Assert.Equal({"0", "0.3", "50", "0.3", "0.6", "70"}, table.AsArray().Where(Function(v) v.TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Text).Select(Function(v) CStr(v.Value)).ToArray())
         Assert.Null(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"")))"))
         host.Stop()
     End Sub
