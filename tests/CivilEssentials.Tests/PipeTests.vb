@@ -71,8 +71,7 @@ Pipe 111
             host = New HostStart.Host()
             host.Load(GetType(CreateNetworks).Assembly)
         End If
-        Dim db = AcApp.DocumentManager.MdiActiveDocument.Database
-        Return db
+        Return AcApp.DocumentManager.MdiActiveDocument.Database
     End Function
 
     ''' <summary>Calls a LISP function as the start program does for "(NAME arg ...)" and prints its result.</summary>
