@@ -48,13 +48,6 @@ Public Class netPhotoGPS
                         ' denominator is read. For example, deg 45 and min 3075 give mind 30.75,
                         ' so the result is 45 + 30.75 / 60 = 45.5125 degrees.
                         Dim mind As Double = CDbl(min / 100)
-                        Dim minl As Int32 = Convert.ToInt32(Math.Truncate(CDec(mind)))
-                        Dim minx As String = minl.ToString("G10")
-                        ' Minutes under 10 are padded to two digits, so 5 becomes "05".
-                        If minl < 10 Then
-                            minx = "0" + minl.ToString("G10")
-                        End If
-                        Dim minz As Double = (mind - minl) * 60.0 * 10.0
                         lat = deg + mind / 60.0
                     End If
 
@@ -63,12 +56,6 @@ Public Class netPhotoGPS
                         Dim deg As UInt32 = BitConverter.ToUInt32(pi.Value, 0)
                         Dim min As UInt32 = BitConverter.ToUInt32(pi.Value, 8)
                         Dim mind As Double = CDbl(min / 100)
-                        Dim minl As Int32 = Convert.ToInt32(Math.Truncate(CDec(mind)))
-                        Dim minx As String = minl.ToString("G10")
-                        If minl < 10 Then
-                            minx = "0" + minl.ToString
-                        End If
-                        Dim minz As Double = (mind - minl) * 60.0 * 10
                         lon = deg + mind / 60.0
                     End If
 
