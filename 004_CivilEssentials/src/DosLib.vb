@@ -96,12 +96,12 @@ Public Class DosLib
         If Not System.IO.File.Exists(filename) Then
             Return result
         End If
-        Dim file__1 As IO.StreamReader = System.IO.File.OpenText(filename)
+        Dim reader As IO.StreamReader = System.IO.File.OpenText(filename)
         Dim line As String = ""
         Dim secName As String = ""
         Dim subDic As Dictionary(Of String, String) = Nothing
-        While file__1.Peek >= 0
-            line = file__1.ReadLine.Trim
+        While reader.Peek >= 0
+            line = reader.ReadLine.Trim
             If line = "" OrElse line.Substring(0, 1) = ";" Then
                 'comment.. Igrnore
             Else
@@ -132,7 +132,7 @@ Public Class DosLib
                 End If
             End If
         End While
-        file__1.Close()
+        reader.Close()
         If secName <> "" And subDic IsNot Nothing Then
             result.Add(secName, subDic)
         End If
@@ -146,15 +146,15 @@ Public Class DosLib
         'Save an INI to file
         'Delete File if it exist
         Dim fs As New System.IO.FileStream(filename, IO.FileMode.Create)
-        Dim file__1 As New IO.StreamWriter(fs)
+        Dim writer As New IO.StreamWriter(fs)
         For Each sec As KeyValuePair(Of String, Dictionary(Of String, String)) In ini
-            file__1.WriteLine(String.Format("[{0}]", sec.Key))
+            writer.WriteLine(String.Format("[{0}]", sec.Key))
             For Each entry As KeyValuePair(Of String, String) In sec.Value
-                file__1.WriteLine(String.Format("{0}={1}", entry.Key, entry.Value))
+                writer.WriteLine(String.Format("{0}={1}", entry.Key, entry.Value))
             Next
         Next
-        file__1.Close()
-        file__1 = Nothing
+        writer.Close()
+        writer = Nothing
         fs.Close()
 
     End Function
