@@ -129,12 +129,12 @@ Partial Friend Class frmSubsiteManager
     Private Sub HighlightSubs(ByRef mode As Boolean)
         Dim currentobj As AcadEntity
         Dim i As Integer = 1
-        Dim handle_Renamed As String
+        Dim handle As String
 
         For i = 0 To dgSubsites.Rows.Count - 1
-            handle_Renamed = dgSubsites.Rows(i).Cells(8).Value
+            handle = dgSubsites.Rows(i).Cells(8).Value
             On Error Resume Next
-            currentobj = doc.HandleToObject(handle_Renamed)
+            currentobj = doc.HandleToObject(handle)
 
             If Err.Number = 0 Then
                 currentobj.Highlight(mode)
@@ -330,7 +330,7 @@ Partial Friend Class frmSubsiteManager
     ''' </summary>
     Private Sub Load_An_ASC_File(FileName As String)
         Dim isub As String
-        Dim handle_Renamed As String
+        Dim handle As String
         Dim asub As Double
         Dim i As Integer
         Dim sarray As String() = Nothing
@@ -371,23 +371,23 @@ Partial Friend Class frmSubsiteManager
         i = 1
         For i = 0 To dgSubsites.RowCount - 1
             isub = dgSubsites.Rows(i).Cells(0).Value
-            handle_Renamed = dgSubsites.Rows(i).Cells(8).Value
+            handle = dgSubsites.Rows(i).Cells(8).Value
 
             Try
                 ' The area is reread from the drawing. The area stored in the file stays only when
                 ' neither the handle nor the name lookup finds the polyline.
-                asub = CDbl(doc.HandleToObject(handle_Renamed).Area)
+                asub = CDbl(doc.HandleToObject(handle).Area)
                 dgSubsites.Rows(i).Cells(1).Value = Math.Round(asub, 1)
             Catch ex As System.Exception
 
 
                 ' When the stored handle no longer resolves, the polyline is looked up by its
                 ' subsite name in extended data, and the handle found replaces the one in the row.
-                handle_Renamed = Get_SubHandle(isub)
+                handle = Get_SubHandle(isub)
 
-                If handle_Renamed <> "" Then
-                    dgSubsites.Rows(i).Cells(8).Value = handle_Renamed
-                    asub = CDbl(doc.HandleToObject(handle_Renamed).Area)
+                If handle <> "" Then
+                    dgSubsites.Rows(i).Cells(8).Value = handle
+                    asub = CDbl(doc.HandleToObject(handle).Area)
                     dgSubsites.Rows(i).Cells(1).Value = Math.Round(asub, 1)
                 Else
 
@@ -620,7 +620,7 @@ Partial Friend Class frmSubsiteManager
     Private Sub SaveForm()
         Dim i As Integer
         Dim asub As String
-        Dim handle_Renamed As String
+        Dim handle As String
 
         Dim xcode2(2) As Short
         Dim xdata2(2) As Object
@@ -629,17 +629,17 @@ Partial Friend Class frmSubsiteManager
 
         For i = 0 To dgSubsites.RowCount - 1
             asub = dgSubsites.Rows(i).Cells(0).Value
-            handle_Renamed = dgSubsites.Rows(i).Cells(8).Value
+            handle = dgSubsites.Rows(i).Cells(8).Value
 
             xcode2(1) = 1000
             xdata2(1) = asub
 
             xcode2(2) = 1000
-            xdata2(2) = handle_Renamed
+            xdata2(2) = handle
 
             Try
                 ' Errors are ignored per row, so one missing polyline does not stop the others.
-                Call doc.HandleToObject(handle_Renamed).SetXData(xcode2, xdata2)
+                Call doc.HandleToObject(handle).SetXData(xcode2, xdata2)
             Catch ex As System.Exception
             End Try
 
@@ -721,7 +721,7 @@ Partial Friend Class frmSubsiteManager
 
         Dim mypoly As AcadEntity
 
-        Dim handle_Renamed As String
+        Dim handle As String
 
         Dim boxmodelSize As Object = Nothing
         Dim modelBox2 As Object = Nothing
@@ -750,14 +750,14 @@ Partial Friend Class frmSubsiteManager
 
         i = 1
         For i = 0 To dgSubsites.RowCount - 1
-            handle_Renamed = dgSubsites.Rows(i).Cells(8).Value
+            handle = dgSubsites.Rows(i).Cells(8).Value
 
             ' Any failure on a row, such as an unresolved handle or a block file that cannot be
             ' found, skips that row's label, and the loop goes on.
             Try
 
                 'scan for delete subsites
-                mypoly = doc.HandleToObject(handle_Renamed)
+                mypoly = doc.HandleToObject(handle)
                 Dim xdata_SubTagging1 As Object = Nothing
                 Dim model_SubTagging1 As Object = Nothing
 
@@ -861,7 +861,7 @@ Partial Friend Class frmSubsiteManager
 
         Dim mysub As AcadEntity
         Dim i As Integer
-        Dim handle_Renamed As String
+        Dim handle As String
         Dim asub As Double
         Dim aname As String
         Dim agroup As String
@@ -914,7 +914,7 @@ Partial Friend Class frmSubsiteManager
                 If TypeOf mysub Is AcadLWPolyline Then
                     With CType(mysub, AcadLWPolyline)
                         asub = .Area
-                        handle_Renamed = .Handle
+                        handle = .Handle
                         addit = True
                         closed = .Closed
                     End With
@@ -922,7 +922,7 @@ Partial Friend Class frmSubsiteManager
                 If TypeOf mysub Is AcadPolyline Then
                     With CType(mysub, AcadPolyline)
                         asub = .Area
-                        handle_Renamed = .Handle
+                        handle = .Handle
                         addit = True
                         closed = .Closed
                     End With
@@ -931,7 +931,7 @@ Partial Friend Class frmSubsiteManager
                 If TypeOf mysub Is Acad3DPolyline Then
                     With CType(mysub, Acad3DPolyline)
                         asub = 0
-                        handle_Renamed = .Handle
+                        handle = .Handle
                         addit = True
                         closed = .Closed
                     End With
@@ -941,7 +941,7 @@ Partial Friend Class frmSubsiteManager
                     ' Area is shown with two decimals, topsoil and pregrade with three.
                     dgSubsites.Rows.Add(newName, Format(asub, "0.00"), agroup,
                         Format(aGFS, "0.00"), Format(afactor, "0.00"), Format(afillfactor, "0.00"),
-                        Format(aTopsoil, "0.000"), Format(aPregrade, "0.000"), handle_Renamed)
+                        Format(aTopsoil, "0.000"), Format(aPregrade, "0.000"), handle)
                     Dim newRow As DataGridViewRow = dgSubsites.Rows(dgSubsites.Rows.Count - 1)
                     AddHandle(newRow)
                     AddName(newRow)
@@ -1107,7 +1107,7 @@ Partial Friend Class frmSubsiteManager
         End Try
 
     End Sub
-    Private Sub Zoom_Subsite(ByRef handle_Renamed As String)
+    Private Sub Zoom_Subsite(ByRef handle As String)
         Dim corner1 As Object
         Dim corner2 As Object
         Dim asub As AcadEntity
@@ -1116,7 +1116,7 @@ Partial Friend Class frmSubsiteManager
         corner2 = Nothing
 
         On Error Resume Next
-        asub = doc.HandleToObject(handle_Renamed)
+        asub = doc.HandleToObject(handle)
         If Err.Number = 0 Then
             asub.GetBoundingBox(corner1, corner2)
             asub.Highlight(True)
