@@ -177,10 +177,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
         private static Type TypeOfCode(int code, string text)
         {
             if ((code >= 10 && code <= 39) || (code >= 1010 && code <= 1013)) return typeof(Point3d);
-            if ((code >= 40 && code <= 59) || (code >= 140 && code <= 149) || (code >= 1040 && code <= 1042) || code == 5001) return typeof(double);
-            if ((code >= 60 && code <= 79) || (code >= 170 && code <= 179) || code == 1070 || code == 5003) return typeof(short);
+            if ((code >= 40 && code <= 59) || (code >= 140 && code <= 149) || (code >= 1040 && code <= 1042) || code == (int)Runtime.LispDataType.Double) return typeof(double);
+            if ((code >= 60 && code <= 79) || (code >= 170 && code <= 179) || code == 1070 || code == (int)Runtime.LispDataType.Int16) return typeof(short);
             if ((code >= 90 && code <= 99) || code == 1071 || code == 5010) return typeof(int);
-            if ((code >= 330 && code <= 369) || code == 5006) return typeof(ObjectId);
+            if ((code >= 330 && code <= 369) || code == (int)Runtime.LispDataType.ObjectId) return typeof(ObjectId);
             if (code == 290) return typeof(bool);
             return typeof(string);
         }
