@@ -219,15 +219,15 @@ namespace Autodesk.AutoCAD.EditorInput
             var v = Convert.ToString(tv.Value, CultureInfo.InvariantCulture);
             switch (tv.TypeCode)
             {
-                case 0: return Wild(v, o.ObjectId.IsNull ? RXClass.GetClass(o.GetType()).DxfName : o.ObjectId.ObjectClass.DxfName);
-                case 8: return o is Entity e && Wild(v, e.Layer);
-                case 2: return o is BlockReference b && Wild(v, b.Name);
-                case 6: return o is Entity l && Wild(v, l.Linetype);
-                case 7: return TextStyle(o) is string ts && Wild(v, ts);
-                case 3: return false;
-                case 62: return o is Entity c && c.ColorIndex.ToString(CultureInfo.InvariantCulture) == v;
-                case 38: return Compare(o, "=", tv);
-                case 1001: return o.XDataByApp.ContainsKey(v);
+                case (short)DxfCode.Start: return Wild(v, o.ObjectId.IsNull ? RXClass.GetClass(o.GetType()).DxfName : o.ObjectId.ObjectClass.DxfName);
+                case (short)DxfCode.LayerName: return o is Entity e && Wild(v, e.Layer);
+                case (short)DxfCode.BlockName: return o is BlockReference b && Wild(v, b.Name);
+                case (short)DxfCode.LinetypeName: return o is Entity l && Wild(v, l.Linetype);
+                case (short)DxfCode.TextStyleName: return TextStyle(o) is string ts && Wild(v, ts);
+                case (short)DxfCode.DimStyleName: return false;
+                case (short)DxfCode.Color: return o is Entity c && c.ColorIndex.ToString(CultureInfo.InvariantCulture) == v;
+                case (short)DxfCode.Elevation: return Compare(o, "=", tv);
+                case (short)DxfCode.ExtendedDataRegAppName: return o.XDataByApp.ContainsKey(v);
                 default: return true;
             }
         }
@@ -242,8 +242,8 @@ namespace Autodesk.AutoCAD.EditorInput
         private static bool Compare(DBObject o, string op, TypedValue tv)
         {
             double value;
-            if (tv.TypeCode == 38 && o.GetType().GetProperty("Elevation")?.GetValue(o) is double z) value = z;
-            else if (tv.TypeCode == 62 && o is Entity e) value = e.ColorIndex;
+            if (tv.TypeCode == (short)DxfCode.Elevation && o.GetType().GetProperty("Elevation")?.GetValue(o) is double z) value = z;
+            else if (tv.TypeCode == (short)DxfCode.Color && o is Entity e) value = e.ColorIndex;
             else return false;
             double x = Convert.ToDouble(tv.Value, CultureInfo.InvariantCulture);
             switch (op)
