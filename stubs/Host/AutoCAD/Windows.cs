@@ -20,8 +20,7 @@ namespace Autodesk.AutoCAD.Windows
         {
             var text = Color == null ? "" : Color.IsByLayer ? "ByLayer" : Color.IsByBlock ? "ByBlock" : Color.ColorMethod == Autodesk.AutoCAD.Colors.ColorMethod.ByColor ? $"rgb {Color.Red},{Color.Green},{Color.Blue}" : Color.ColorIndex.ToString();
             var box = new System.Windows.Forms.TextBox { Name = "txtColor", Text = text, Left = 10, Top = 10, Width = 200 };
-            var r = HostDialog.Show("Select Color", box, () => Color = (Autodesk.AutoCAD.Colors.Color)Autodesk.AutoCAD.DatabaseServices.DrawingFile.FromText(box.Text, typeof(Autodesk.AutoCAD.Colors.Color), null));
-            return r;
+            return HostDialog.Show("Select Color", box, () => Color = (Autodesk.AutoCAD.Colors.Color)Autodesk.AutoCAD.DatabaseServices.DrawingFile.FromText(box.Text, typeof(Autodesk.AutoCAD.Colors.Color), null));
         }
     }
 
