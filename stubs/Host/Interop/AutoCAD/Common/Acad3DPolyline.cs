@@ -7,6 +7,6 @@ namespace Autodesk.AutoCAD.Interop.Common
     {
         bool Closed { get; set; }
         object Coordinates { get; set; }
-        void Move(double[] oT1Point, double[] oT2Point);
+        void Move(double[] fromPoint, double[] toPoint);
     }
 }

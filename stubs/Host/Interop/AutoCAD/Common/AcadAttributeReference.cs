@@ -5,7 +5,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadAttributeReference
     {
-        double InsertionPoint(int arg0);
+        double InsertionPoint(int i);
         string TagString { get; set; }
         string TextString { get; set; }
     }

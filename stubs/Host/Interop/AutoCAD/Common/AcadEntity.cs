@@ -11,7 +11,7 @@ namespace Autodesk.AutoCAD.Interop.Common
         string Handle { get; }
         void Highlight(bool mode);
         string ObjectName { get; set; }
-        void SetXData(short[] xcode3, object xdata3);
+        void SetXData(short[] codes, object values);
         void Update();
     }
 }

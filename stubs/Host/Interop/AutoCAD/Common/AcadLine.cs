@@ -6,7 +6,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     public partial interface AcadLine : AcadEntity
     {
         void Delete();
-        double EndPoint(int arg0);
-        double StartPoint(int arg0);
+        double EndPoint(int i);
+        double StartPoint(int i);
     }
 }

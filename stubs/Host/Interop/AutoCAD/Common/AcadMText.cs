@@ -6,7 +6,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     public partial interface AcadMText
     {
         void Delete();
-        double InsertionPoint(int arg0);
+        double InsertionPoint(int i);
         object TextString { get; set; }
     }
 }

@@ -9,6 +9,6 @@ namespace Autodesk.AutoCAD.Interop.Common
         Autodesk.AutoCAD.Interop.Common.Acad3DPolyline Add3DPoly(double[] pts);
         Autodesk.AutoCAD.Interop.Common.AcadLWPolyline AddLightWeightPolyline(object plpt);
         Autodesk.AutoCAD.Interop.Common.AcadLine AddLine(object startPoint, object endPoint);
-        Autodesk.AutoCAD.Interop.Common.AcadBlockReference InsertBlock(double[] mylist, string subtagLoc, int arg2, int arg3, int arg4, int arg5);
+        Autodesk.AutoCAD.Interop.Common.AcadBlockReference InsertBlock(double[] at, string name, int xs, int ys, int zs, int rotation);
     }
 }

@@ -5,7 +5,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadPoint
     {
-        double Coordinates(int arg0);
+        double Coordinates(int i);
         string Layer { get; set; }
     }
 }
