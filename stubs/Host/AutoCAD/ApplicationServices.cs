@@ -88,7 +88,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void ShowModelessDialog(IWin32Window owner, Form form, bool persistSizeAndPosition) { if (owner == null) form.Show(); else form.Show(owner); }
         public static void ShowModelessDialog(IntPtr owner, Form form, bool persistSizeAndPosition) => form.Show();
         public static Autodesk.AutoCAD.Runtime.UserConfigurationManager UserConfigurationManager { get; } = new Autodesk.AutoCAD.Runtime.UserConfigurationManager();
-            public static void ShowModelessWindow(System.Uri arg0) { throw new NotImplementedException(); }
+            public static void ShowModelessWindow(System.Uri uri) { throw new NotImplementedException(); }
     }
 
     public enum DocumentLockMode { NotLocked = 0, Read = 1, ProtectedAutoWrite = 2, AutoWrite = 4, Write = 8, ExclusiveWrite = 16 }

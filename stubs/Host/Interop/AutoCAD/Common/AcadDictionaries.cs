@@ -5,6 +5,6 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadDictionaries
     {
-        Autodesk.AutoCAD.Interop.Common.AcadDictionary this[string arg0] { get; }
+        Autodesk.AutoCAD.Interop.Common.AcadDictionary this[string name] { get; }
     }
 }

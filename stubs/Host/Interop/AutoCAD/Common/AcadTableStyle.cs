@@ -10,8 +10,8 @@ namespace Autodesk.AutoCAD.Interop.Common
         object FlowDirection { get; set; }
         int HorzCellMargin { get; set; }
         string Name { get; set; }
-        void SetAlignment(int arg0, object acMiddleCenter);
-        void SetTextStyle(int arg0, string arg1);
+        void SetAlignment(int rowTypes, object cellAlignment);
+        void SetTextStyle(int rowTypes, string name);
         int VertCellMargin { get; set; }
     }
 }
