@@ -5,7 +5,7 @@ namespace Autodesk.AutoCAD.Interop
 {
     public partial interface AcadUtility
     {
-        double AngleFromXAxis(double[] tP, double[] fP);
-        double[] PolarPoint(double[] tP, double angle, double leaderStartEnd);
+        double AngleFromXAxis(double[] from, double[] to);
+        double[] PolarPoint(double[] from, double angle, double distance);
     }
 }

@@ -5,7 +5,7 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadLayers : System.Collections.IEnumerable
     {
-        AcadLayer Add(string tSymbolLayer);
+        AcadLayer Add(string name);
         int Count { get; }
         /// <summary>The layer with a name; a missing one fails.</summary>
         AcadLayer Item(object index);
