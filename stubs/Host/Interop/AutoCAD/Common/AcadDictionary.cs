@@ -5,6 +5,6 @@ namespace Autodesk.AutoCAD.Interop.Common
 {
     public partial interface AcadDictionary
     {
-        Autodesk.AutoCAD.Interop.Common.AcadTableStyle AddObject(string keyname, string myTableStyleClass);
+        Autodesk.AutoCAD.Interop.Common.AcadTableStyle AddObject(string keyname, string className);
     }
 }

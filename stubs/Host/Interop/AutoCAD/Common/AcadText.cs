@@ -9,7 +9,7 @@ namespace Autodesk.AutoCAD.Interop.Common
         void Delete();
         string Handle { get; set; }
         object InsertionPoint { get; set; }
-        void Move(object textAlignmentPoint, double[] newLocation);
+        void Move(object fromPoint, double[] toPoint);
         double Rotation { get; set; }
         object TextAlignmentPoint { get; set; }
         string TextString { get; set; }
