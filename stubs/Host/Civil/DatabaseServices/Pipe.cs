@@ -28,8 +28,8 @@ namespace Autodesk.Civil.DatabaseServices
 
         /// <summary>Round pipes have an inner diameter; box sections an inner width and height (all in metres).</summary>
         public bool IsBox => Family?.Shape == "Rectangular";
-        public double InnerDiameterOrWidth => IsBox ? SizeMetres(403) : SizeMetres(407);
-        public double InnerHeight => IsBox ? SizeMetres(402) : SizeMetres(407);
+        public double InnerDiameterOrWidth => IsBox ? SizeMetres((int)PartContextType.PipeInnerWidth) : SizeMetres((int)PartContextType.PipeInnerDiameter);
+        public double InnerHeight => IsBox ? SizeMetres((int)PartContextType.PipeInnerHeight) : SizeMetres((int)PartContextType.PipeInnerDiameter);
         public double WallThickness => SizeMetres(406);
         public double OuterDiameterOrWidth => InnerDiameterOrWidth + 2 * WallThickness;
         object Autodesk.AECC.Interop.Pipe.AeccPipe.InnerDiameterOrWidth => InnerDiameterOrWidth;
@@ -172,7 +172,7 @@ namespace Autodesk.Civil.DatabaseServices
         void AeccPipe.ResizeByInnerDiaOrWidth(string guid, double inner, bool useClosest)
         {
             var fam = PartsCatalogue.Lists(Database).SelectMany(l => l.Families).FirstOrDefault(f => f.Guid == guid) ?? throw new ArgumentException("no part family " + guid);
-            var sizes = fam.Sizes.Select(s => (s, w: (fam.Shape == "Rectangular" ? s.SizeDataRecord.Number(403) : s.SizeDataRecord.Number(407)) / 1000)).ToList();
+            var sizes = fam.Sizes.Select(s => (s, w: (fam.Shape == "Rectangular" ? s.SizeDataRecord.Number((int)PartContextType.PipeInnerWidth) : s.SizeDataRecord.Number((int)PartContextType.PipeInnerDiameter)) / 1000)).ToList();
             var pick = useClosest ? sizes.OrderBy(x => Math.Abs(x.w - inner)).FirstOrDefault() : sizes.Where(x => x.w >= inner - 1e-9).OrderBy(x => x.w).FirstOrDefault();
             if (pick.s == null) throw new ArgumentException("no size of " + fam.Name + " fits " + inner);
             SwapPartFamilyAndSize(fam.ObjectId, pick.s.ObjectId);

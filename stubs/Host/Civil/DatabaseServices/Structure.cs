@@ -30,8 +30,8 @@ namespace Autodesk.Civil.DatabaseServices
         }
         public bool IsNull => PartType == PartType.StructNull || PartType == PartType.NullStructure;
         public BoundingShapeType BoundingShape => IsNull ? BoundingShapeType.Undefined : Family?.Shape == "Rectangular" ? BoundingShapeType.Box : BoundingShapeType.Cylinder;
-        public double InnerDiameterOrWidth => Family?.Shape == "Rectangular" ? SizeMetres(413) : SizeMetres(411);
-        public double InnerLength => Family?.Shape == "Rectangular" ? SizeMetres(412) : SizeMetres(411);
+        public double InnerDiameterOrWidth => Family?.Shape == "Rectangular" ? SizeMetres((int)PartContextType.StructInnerWidth) : SizeMetres((int)PartContextType.StructInnerDiameter);
+        public double InnerLength => Family?.Shape == "Rectangular" ? SizeMetres((int)PartContextType.StructInnerLength) : SizeMetres((int)PartContextType.StructInnerDiameter);
         public double WallThickness => SizeMetres(406);
 
         /// <summary>The network's pipes that start or end here, in the order they were added.</summary>
