@@ -169,9 +169,9 @@ namespace Autodesk.Civil.DatabaseServices
             foreach (var d in defs)
             {
                 object v;
-                if (d.ctx == 300) v = fam?.Guid ?? "";
-                else if (d.ctx == 208) v = size.Name;
-                else if (d.ctx == 209) v = fam?.Material ?? "";
+                if (d.ctx == (int)AeccPartDataContext.aeccPartFamilyId) v = fam?.Guid ?? "";
+                else if (d.ctx == (int)AeccPartDataContext.aeccDescription) v = size.Name;
+                else if (d.ctx == (int)AeccPartDataContext.aeccMaterial) v = fam?.Material ?? "";
                 else if (size.Data.TryGetValue(d.ctx.ToString(CultureInfo.InvariantCulture), out var s)) v = double.Parse(s, CultureInfo.InvariantCulture);
                 else continue;
                 yield return new PartDataField { Context = d.ctx, Name = d.name, Description = d.desc, Units = d.units, Value = v, DataType = v is double ? "Double" : "String" };
