@@ -124,7 +124,9 @@ Class Block_XYZ
             Return blk.InsertionPoint(0)
         End Get
         Set(ByVal value As Double)
-            blk.InsertionPoint(0) = value
+            Dim p() As Double = blk.InsertionPoint
+            p(0) = value
+            blk.InsertionPoint = p
         End Set
     End Property
 
@@ -133,7 +135,9 @@ Class Block_XYZ
             Return blk.InsertionPoint(1)
         End Get
         Set(ByVal value As Double)
-            blk.InsertionPoint(1) = value
+            Dim p() As Double = blk.InsertionPoint
+            p(1) = value
+            blk.InsertionPoint = p
         End Set
     End Property
     ''' <summary>
@@ -163,8 +167,15 @@ Class Block_XYZ
             End If
         End Get
         Set(ByVal value As Double)
-            ' The setter does not check Elevation_Method. It writes to every attribute whose tag
-            ' equals Attribute_Name, while the getter returns the first match only.
+            ' With any method other than ATTRIBUTE the insertion point Z is set. Otherwise it writes
+            ' to every attribute whose tag equals Attribute_Name, while the getter returns the first
+            ' match only.
+            If Elevation_Method.ToUpper <> "ATTRIBUTE" Then
+                Dim p() As Double = blk.InsertionPoint
+                p(2) = value
+                blk.InsertionPoint = p
+                Exit Property
+            End If
             Dim objs As Object = blk.GetAttributes
             If objs IsNot Nothing AndAlso TypeOf objs Is Array Then
                 Dim i As Integer
@@ -375,7 +386,9 @@ Class Text_XYZ
                 arr(2) = TextEntity.TextAlignmentPoint(2)
                 TextEntity.Move(TextEntity.TextAlignmentPoint, arr)
             Else
-                TextEntity.InsertionPoint(0) = value
+                Dim p() As Double = TextEntity.InsertionPoint
+                p(0) = value
+                TextEntity.InsertionPoint = p
             End If
         End Set
     End Property
@@ -393,7 +406,9 @@ Class Text_XYZ
                 arr(2) = TextEntity.TextAlignmentPoint(2)
                 TextEntity.Move(TextEntity.TextAlignmentPoint, arr)
             Else
-                TextEntity.InsertionPoint(1) = value
+                Dim p() As Double = TextEntity.InsertionPoint
+                p(1) = value
+                TextEntity.InsertionPoint = p
             End If
 
         End Set
@@ -428,13 +443,15 @@ Class Text_XYZ
                     value = Math.Round(value, CEUtil.ElevationPrecision)
                     TextEntity.TextString = FormatNumber(value, CEUtil.ElevationPrecision, TriState.True)
                 Case "Z"
+                    Dim basePt() As Double = TextEntity.TextAlignmentPoint
+                    If TextEntity.Alignment = 0 Then basePt = TextEntity.InsertionPoint
                     Dim arr(2) As Double
-                    arr(0) = TextEntity.TextAlignmentPoint(0)
-                    arr(1) = TextEntity.TextAlignmentPoint(1)
+                    arr(0) = basePt(0)
+                    arr(1) = basePt(1)
                     arr(2) = value
                     ' Move shifts the whole entity by the difference between the two points. Only
                     ' Z differs, so X and Y stay put.
-                    TextEntity.Move(TextEntity.TextAlignmentPoint, arr)
+                    TextEntity.Move(basePt, arr)
                 Case Else
                     Throw New ArgumentException("Invalid XML Definition")
             End Select

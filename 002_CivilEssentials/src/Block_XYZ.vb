@@ -187,8 +187,14 @@ Friend Class Block_XYZ
         End Get
         Set(value As Double)
 
-            ' The setter writes the named attribute and does not move the insertion point,
-            ' whatever the method. Every attribute with a matching tag is updated.
+            ' With the Z method the insertion point Z is set. Otherwise the named attribute is
+            ' written; every attribute with a matching tag is updated.
+            If Elevation_Method.ToUpper <> "ATTRIBUTE" Then
+                Dim pt As Double() = blk.InsertionPoint
+                pt(2) = value
+                blk.InsertionPoint = pt
+                Return
+            End If
             Dim tmp As Object = blk.GetAttributes
             If tmp Is Nothing Then Return
             If TypeOf (tmp) Is Array Then

@@ -109,7 +109,9 @@ Friend Class Text_XYZ
             If TextEntity.Alignment <> Autodesk.AutoCAD.Interop.Common.AcAlignment.acAlignmentLeft Then
                 TextEntity.Move(TextEntity.TextAlignmentPoint, New Double() {value, TextEntity.TextAlignmentPoint(1), TextEntity.TextAlignmentPoint(2)})
             Else
-                TextEntity.InsertionPoint(0) = value
+                Dim pt As Double() = TextEntity.InsertionPoint
+                pt(0) = value
+                TextEntity.InsertionPoint = pt
             End If
         End Set
     End Property
@@ -121,7 +123,9 @@ Friend Class Text_XYZ
             If TextEntity.Alignment <> Autodesk.AutoCAD.Interop.Common.AcAlignment.acAlignmentLeft Then
                 TextEntity.Move(TextEntity.TextAlignmentPoint, New Double() {TextEntity.TextAlignmentPoint(0), value, TextEntity.TextAlignmentPoint(2)})
             Else
-                TextEntity.InsertionPoint(1) = value
+                Dim pt As Double() = TextEntity.InsertionPoint
+                pt(1) = value
+                TextEntity.InsertionPoint = pt
             End If
         End Set
     End Property
@@ -153,9 +157,11 @@ Friend Class Text_XYZ
                     value = Round(value, CEUtil.ElevationPrecision)
                     TextEntity.TextString = FormatNumber(value, CEUtil.ElevationPrecision, TriState.True, TriState.UseDefault, TriState.UseDefault)
                 Case "Z"
-                    ' Moves the entity by its alignment point so that X and Y stay unchanged and
-                    ' only Z changes.
-                    TextEntity.Move(TextEntity.TextAlignmentPoint, New Double() {TextEntity.TextAlignmentPoint(0), TextEntity.TextAlignmentPoint(1), value})
+                    ' Moves the entity by its alignment point (the insertion point for left-aligned
+                    ' text) so that X and Y stay unchanged and only Z changes.
+                    Dim basePt As Double() = TextEntity.TextAlignmentPoint
+                    If TextEntity.Alignment = Autodesk.AutoCAD.Interop.Common.AcAlignment.acAlignmentLeft Then basePt = TextEntity.InsertionPoint
+                    TextEntity.Move(basePt, New Double() {basePt(0), basePt(1), value})
                 Case Else
                     Throw New ArgumentException("Invalid XML Definition")
             End Select

@@ -161,6 +161,13 @@ Class Block_XYZ
             End If
         End Get
         Set(ByVal value As Double)
+            ' With the Z method the insertion point Z is set instead of an attribute.
+            If Elevation_Method.ToUpper <> "ATTRIBUTE" Then
+                Dim NewLocation() As Double = blk.InsertionPoint
+                NewLocation(2) = value
+                blk.InsertionPoint = NewLocation
+                Exit Property
+            End If
             For Each attr In blk.GetAttributes
                 If TypeOf attr Is Autodesk.AutoCAD.Interop.Common.AcadAttributeReference Then
                     Dim Target As Autodesk.AutoCAD.Interop.Common.AcadAttributeReference = attr

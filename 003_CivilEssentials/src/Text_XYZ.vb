@@ -156,13 +156,17 @@ Class Text_XYZ
                     value = Math.Round(value, CEUtil.ElevationPrecision)
                     TextEntity.TextString = FormatNumber(value, CEUtil.ElevationPrecision, TriState.True, TriState.UseDefault, TriState.UseDefault)
                 Case "Z"
+                    ' Left-aligned text is placed by its insertion point, other text by its
+                    ' alignment point.
+                    Dim BasePoint() As Double = TextEntity.TextAlignmentPoint
+                    If TextEntity.Alignment = 0 Then BasePoint = TextEntity.InsertionPoint
                     Dim NewLocation(2) As Double
-                    NewLocation(0) = TextEntity.TextAlignmentPoint(0)
-                    NewLocation(1) = TextEntity.TextAlignmentPoint(1)
+                    NewLocation(0) = BasePoint(0)
+                    NewLocation(1) = BasePoint(1)
                     NewLocation(2) = value
                     ' Moving the whole entity changes only the elevation and leaves X and Y where
-                    ' the alignment point was.
-                    TextEntity.Move(TextEntity.TextAlignmentPoint, NewLocation)
+                    ' the base point was.
+                    TextEntity.Move(BasePoint, NewLocation)
                 Case Else
                     Throw New ArgumentException("Invalid XML Definition")
             End Select

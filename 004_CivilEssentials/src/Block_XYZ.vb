@@ -164,8 +164,14 @@ Class Block_XYZ
             End If
         End Get
         Set(value As Double)
-            ' Writes every attribute whose tag matches, not just the first, and never moves the
-            ' insertion point.
+            ' With the Z method the insertion point Z is set. Otherwise it writes every attribute
+            ' whose tag matches, not just the first.
+            If Elevation_Method.ToUpper <> "ATTRIBUTE" Then
+                Dim InsPoint As Object = blk.InsertionPoint
+                InsPoint(2) = value
+                blk.InsertionPoint = InsPoint
+                Exit Property
+            End If
             Dim theAttributes As Object = blk.GetAttributes()
             If Not theAttributes Is Nothing Then
                 If TypeOf theAttributes Is Array Then

@@ -125,7 +125,9 @@ Friend Class Text_XYZ
                 vCoordinate(2) = TextEntity.TextAlignmentPoint(2)
                 TextEntity.Move(TextEntity.TextAlignmentPoint, vCoordinate)
             Else
-                TextEntity.InsertionPoint(0) = Value
+                Dim InsPoint As Object = TextEntity.InsertionPoint
+                InsPoint(0) = Value
+                TextEntity.InsertionPoint = InsPoint
             End If
         End Set
     End Property
@@ -145,7 +147,9 @@ Friend Class Text_XYZ
                 vCoordinate(2) = TextEntity.TextAlignmentPoint(2)
                 TextEntity.Move(TextEntity.TextAlignmentPoint, vCoordinate)
             Else
-                TextEntity.InsertionPoint(1) = Value
+                Dim InsPoint As Object = TextEntity.InsertionPoint
+                InsPoint(1) = Value
+                TextEntity.InsertionPoint = InsPoint
             End If
         End Set
     End Property
@@ -175,13 +179,15 @@ Friend Class Text_XYZ
                     value = Math.Round(value, CEUtil.ElevationPrecision)
                     TextEntity.TextString = FormatNumber(value, CEUtil.ElevationPrecision, TriState.True, , TriState.UseDefault)
                 Case "Z"
-                    ' The text moves by the difference between its alignment point and the same
-                    ' point at the new Z.
+                    ' The text moves by the difference between its alignment point (its insertion
+                    ' point when left-aligned) and the same point at the new Z.
+                    Dim vBase As Object = TextEntity.TextAlignmentPoint
+                    If TextEntity.Alignment = 0 Then vBase = TextEntity.InsertionPoint
                     Dim vCoordinate(2) As Double
-                    vCoordinate(0) = TextEntity.TextAlignmentPoint(0)
-                    vCoordinate(1) = TextEntity.TextAlignmentPoint(1)
+                    vCoordinate(0) = vBase(0)
+                    vCoordinate(1) = vBase(1)
                     vCoordinate(2) = value
-                    TextEntity.Move(TextEntity.TextAlignmentPoint, vCoordinate)
+                    TextEntity.Move(vBase, vCoordinate)
                 Case Else
                     Throw New ArgumentException("Invalid XML Definition")
             End Select
