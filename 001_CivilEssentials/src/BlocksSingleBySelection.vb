@@ -27,6 +27,8 @@ Public Class BlocksSingleBySelection
         ' Message is set to the same text as the constructor argument, so the prompt shows the
         ' caller's string as given.
         _singleselprompt.Message = prompt
+        _singleselprompt.SetRejectMessage(vbLf & "Select a block reference.")
+        _singleselprompt.AddAllowedClass(GetType(BlockReference), True)
         Dim _objprompt As PromptEntityResult = Nothing
         ' A failed GetEntity is reported on the command line instead of being passed up to the
         ' caller.
@@ -36,7 +38,7 @@ Public Class BlocksSingleBySelection
             ed.WriteMessage("You did not select a valid entity")
         End Try
 
-        If Not _objprompt.Status = PromptStatus.Error Then
+        If _objprompt.Status = PromptStatus.OK Then
             Dim blockR As New BlockRef(_objprompt.ObjectId, m_UseFirstAttOnly)
             BlockList.Add(blockR)
         End If

@@ -261,6 +261,8 @@ Public Class BlocksSingleBySelection
         typedValue.SetValue(New TypedValue(DxfCode.Start, "INSERT"), 0)
         Dim per As New PromptEntityOptions(prompt)
         per.Message = prompt
+        per.SetRejectMessage(vbLf & "Select a block reference.")
+        per.AddAllowedClass(GetType(BlockReference), True)
         Dim Objres As PromptEntityResult = Nothing
 
         Try
@@ -269,7 +271,7 @@ Public Class BlocksSingleBySelection
             ed.WriteMessage("You did not select a valid entity")
         End Try
 
-        If Objres.Status <> PromptStatus.Cancel Then
+        If Objres.Status = PromptStatus.OK Then
             Dim blk As New BlockRef(Objres.ObjectId, m_UseFirstAttOnly)
             Me.BlockList.Add(blk)
         End If
