@@ -85,7 +85,7 @@ Friend Class FeatureLine_XYZ
             Exit Sub
         End If
 
-        If Not TheEntity.ObjectName = "AeccDbLandFeatureLine" Then
+        If TheEntity.ObjectName = "AeccDbFeatureLine" Then
             FeatureLineEntity = TheEntity
 
             SetInternalVariables()
@@ -160,7 +160,7 @@ Friend Class FeatureLine_XYZ
 
     ''' <summary>
     ''' Resolves the feature line as a database Curve to find the point's location. Any failure in
-    ''' the Try block is caught silently, so _LocationPoint keeps its earlier value, which is the
+    ''' the Try block marks the link broken, and _LocationPoint keeps its earlier value, which is the
     ''' origin for a new object.
     ''' </summary>
     Private Sub SetInternalVariables()
@@ -175,7 +175,7 @@ Friend Class FeatureLine_XYZ
 
             Dim DbManager As Autodesk.AutoCAD.DatabaseServices.TransactionManager = CurrentDatabase.TransactionManager
 
-            Dim ActiveTransaction As Autodesk.AutoCAD.DatabaseServices.Transaction = DbManager.StartTransaction
+            Using ActiveTransaction As Autodesk.AutoCAD.DatabaseServices.Transaction = DbManager.StartTransaction
 
             Dim acCurve As Autodesk.AutoCAD.DatabaseServices.Curve = DbManager.GetObject(objectId, OpenMode.ForRead)
 
@@ -186,14 +186,17 @@ Friend Class FeatureLine_XYZ
 
             ElseIf _Method = "XY" Then
                 Dim LocationPoint As New Geometry.Point3d(_XValue, _YValue, 0)
-                acCurve.GetClosestPointTo(LocationPoint, False)
+                LocationPoint = acCurve.GetClosestPointTo(LocationPoint, False)
                 _XYStation = acCurve.GetDistAtPoint(LocationPoint)
+                _LocationPoint = LocationPoint
             End If
 
             ActiveTransaction.Commit()
-            ActiveTransaction.Dispose()
+            End Using
 
         Catch
+            _IsRelationshipBroken = True
+            _IsRelationshipBrokenReason &= " || Location not found on feature line"
         End Try
 
         Dim PointRaw(2) As Double

@@ -93,7 +93,7 @@ Friend Class FeatureLine_XYZ
 			_IsRelationshipBrokenReason += " || Handle is not Entity"
 		End Try
 
-		If AcadEntity.ObjectName <> "AeccDbLandFeatureLine" Then
+		If AcadEntity.ObjectName = "AeccDbFeatureLine" Then
 			FeatureLineEntity = AcadEntity
 			SetInternalVariables()
 		Else
@@ -177,27 +177,29 @@ Friend Class FeatureLine_XYZ
 			Dim AutoCADEntityHandle As Handle = New Handle(ObjectHandle)
 			Dim AutoCADEntityID As ObjectId = db.GetObjectId(False, AutoCADEntityHandle, 0)
 			Dim tm As TransactionManager = db.TransactionManager
-			Dim myT As Transaction = tm.StartTransaction
+			Using myT As Transaction = tm.StartTransaction
 
 			AutoCADCurveEntity = tm.GetObject(AutoCADEntityID, OpenMode.ForRead)
 			If _Method = "XYSTATION" Then
-				' Any failure in this block, such as a distance past the end of the curve, is
-				' swallowed and leaves _LocationPoint unchanged.
+				' Any failure in this block, such as a distance past the end of the curve, marks
+				' the link broken and leaves _LocationPoint unchanged.
 				_LocationPoint = AutoCADCurveEntity.GetPointAtDist(_XYStation)
 			ElseIf _Method = "XY" Then
 
 				Dim OrigPoint As Point3d
 				OrigPoint = New Point3d(_XValue, _YValue, 0.0)
 
-				AutoCADCurveEntity.GetClosestPointTo(OrigPoint, False)
+				OrigPoint = AutoCADCurveEntity.GetClosestPointTo(OrigPoint, False)
 				_XYStation = AutoCADCurveEntity.GetDistAtPoint(OrigPoint)
+				_LocationPoint = OrigPoint
 
 			End If
 
 			myT.Commit()
-			myT.Dispose()
+			End Using
 		Catch
-
+			_IsRelationshipBroken = True
+			_IsRelationshipBrokenReason += " || Location not found on feature line"
 		End Try
 
 		Dim CoordsIn(2) As Double

@@ -114,7 +114,7 @@ Class FeatureLine_XYZ
             _IsRelationshipBroken = True
             _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || Handle is not Entity"
         End Try
-        If targetObject.ObjectName = "AeccDbLandFeatureLine" Then
+        If targetObject.ObjectName = "AeccDbFeatureLine" Then
             FeatureLineEntity = targetObject
             SetInternalVariables()
         Else
@@ -196,7 +196,7 @@ Class FeatureLine_XYZ
             targetObjectId = db.GetObjectId(False, hd, 0)
 
             Dim transMgr As TransactionManager = db.TransactionManager
-            Dim myT As Transaction = transMgr.StartTransaction
+            Using myT As Transaction = transMgr.StartTransaction
 
             Dim tmpObj As DBObject = transMgr.GetObject(targetObjectId, OpenMode.ForRead)
             Dim myFeatureline As Curve = tmpObj
@@ -209,10 +209,13 @@ Class FeatureLine_XYZ
                 ' Passing False keeps the projection on the curve instead of on its extension.
                 Dim ClosestPointToCoordinate = myFeatureline.GetClosestPointTo(CoordinateToCheck, False)
                 _XYStation = myFeatureline.GetDistAtPoint(ClosestPointToCoordinate)
+                _LocationPoint = ClosestPointToCoordinate
             End If
             myT.Commit()
-            myT.Dispose()
+            End Using
         Catch ex As System.Exception
+            _IsRelationshipBroken = True
+            _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || Location not found on feature line"
         End Try
         Dim MyInsertionPoint(2) As Double
         MyInsertionPoint(0) = _LocationPoint.X
