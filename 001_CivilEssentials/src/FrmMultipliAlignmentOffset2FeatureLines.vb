@@ -31,7 +31,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
     End Class
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        Civil3DObtained()
+        If Not Civil3DObtained() Then Return
         ' The hex form is the same one qF_ImpAlingment2AeccDbAlignment compares against the COM
         ' Handle property.
         qGL_2XML.Hanlder = Hex(qGL_Obj.Handle.Value)
@@ -45,6 +45,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
             ' offset is the band's own width, not the cumulative distance.
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft1.Value, LayerLeft1.Items(LayerLeft1.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetLeft1.Value, GradeLeft1.Value, DeltaLeft1.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Left1")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -62,6 +63,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
             ' own width.
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft2.Value + OffsetLeft1.Value, LayerLeft2.Items(LayerLeft2.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetLeft2.Value, GradeLeft2.Value, DeltaLeft2.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Left2")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -76,6 +78,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         If chBoxLeft3.Checked = True And OffsetLeft3.Value <> 0 Then
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft3.Value + OffsetLeft2.Value + OffsetLeft1.Value, LayerLeft3.Items(LayerLeft3.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetLeft3.Value, GradeLeft3.Value, DeltaLeft3.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Left3")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -89,6 +92,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         If chBoxLeft4.Checked = True And OffsetLeft4.Value <> 0 Then
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft4.Value + OffsetLeft3.Value + OffsetLeft2.Value + OffsetLeft1.Value, LayerLeft4.Items(LayerLeft4.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetLeft4.Value, GradeLeft4.Value, DeltaLeft4.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Left4")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -103,6 +107,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         If chBoxCenter.Checked = True And OffsetCenter.Value <> 0 Then
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, OffsetCenter.Value, LayerCenter.Items(LayerCenter.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetCenter.Value, GradeCenter.Value, DeltaCenter.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Center")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -119,6 +124,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
             ' side. The offset boxes have a minimum of 0, so the side comes only from this sign.
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, -1 * OffsetRight1.Value, LayerRight1.Items(LayerRight1.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetRight1.Value, GradeRight1.Value, DeltaRight1.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Right1")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -133,6 +139,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         If chBoxRight2.Checked = True And OffsetRight2.Value <> 0 Then
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, -1 * (OffsetRight2.Value + OffsetRight1.Value), LayerRight2.Items(LayerRight2.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetRight2.Value, GradeRight2.Value, DeltaRight2.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Right2")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -147,6 +154,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         If chBoxRight3.Checked = True And OffsetRight3.Value <> 0 Then
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, -1 * (OffsetRight3.Value + OffsetRight2.Value + OffsetRight1.Value), LayerRight3.Items(LayerRight3.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetRight3.Value, GradeRight3.Value, DeltaRight3.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Right3")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)
@@ -160,6 +168,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         If chBoxRight4.Checked = True And OffsetRight4.Value <> 0 Then
             qL_offsetL.Add(qF_OffsetAlignment(qGL_Obj, -1 * (OffsetRight4.Value + OffsetRight3.Value + OffsetRight2.Value + OffsetRight1.Value), LayerRight4.Items(LayerRight4.SelectedIndex),
                                               qF_GradeAndDeltaZ(OffsetRight4.Value, GradeRight4.Value, DeltaRight4.Value)))
+            If qL_offsetL.Item(qL_offsetL.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qL_Array.Clear()
             qL_Array.Add("Right4")
             qL_Array.Add(qL_offsetL.Item(qL_offsetL.Count - 1).Handle)

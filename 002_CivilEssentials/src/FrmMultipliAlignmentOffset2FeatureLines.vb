@@ -5,7 +5,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
     Public qGL_Obj As Autodesk.AutoCAD.DatabaseServices.DBObject
     Public qGL_2XML As New qCl_AligmentOffset
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        Civil3DObtained()
+        If Not Civil3DObtained() Then Return
         ' The alignment handle is kept in hex, next to the per-row records.
         qGL_2XML.Hanlder = Hex(Me.qGL_Obj.Handle.Value)
         Dim q_Fg As New List(Of Autodesk.AECC.Interop.Land.AeccLandFeatureLine)
@@ -19,6 +19,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
             ' width. Example: Left1 = 3.5 and Left2 = 2.0 place Left2 at 5.5, but its grade acts
             ' over 2.0. The record keeps the row value, not the running total.
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, Convert.ToDouble(Me.OffsetLeft1.Value), CStr(Me.LayerLeft1.Items(Me.LayerLeft1.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetLeft1.Value), Convert.ToDouble(Me.GradeLeft1.Value), Convert.ToDouble(Me.DeltaLeft1.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Left1")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -31,6 +32,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If Me.chBoxLeft2.Checked And Me.OffsetLeft2.Value <> 0 Then
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, Convert.ToDouble(Me.OffsetLeft2.Value + Me.OffsetLeft1.Value), CStr(Me.LayerLeft2.Items(Me.LayerLeft2.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetLeft2.Value), Convert.ToDouble(Me.GradeLeft2.Value), Convert.ToDouble(Me.DeltaLeft2.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Left2")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -43,6 +45,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If Me.chBoxLeft3.Checked And Me.OffsetLeft3.Value <> 0 Then
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, Convert.ToDouble(Me.OffsetLeft3.Value + Me.OffsetLeft2.Value + Me.OffsetLeft1.Value), CStr(Me.LayerLeft3.Items(Me.LayerLeft3.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetLeft3.Value), Convert.ToDouble(Me.GradeLeft3.Value), Convert.ToDouble(Me.DeltaLeft3.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Left3")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -55,6 +58,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If Me.chBoxLeft4.Checked And Me.OffsetLeft4.Value <> 0 Then
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, Convert.ToDouble(Me.OffsetLeft4.Value + Me.OffsetLeft3.Value + Me.OffsetLeft2.Value + Me.OffsetLeft1.Value), CStr(Me.LayerLeft4.Items(Me.LayerLeft4.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetLeft4.Value), Convert.ToDouble(Me.GradeLeft4.Value), Convert.ToDouble(Me.DeltaLeft4.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Left4")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -67,6 +71,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If Me.chBoxCenter.Checked And Me.OffsetCenter.Value <> 0 Then
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, Convert.ToDouble(Me.OffsetCenter.Value), CStr(Me.LayerCenter.Items(Me.LayerCenter.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetCenter.Value), Convert.ToDouble(Me.GradeCenter.Value), Convert.ToDouble(Me.DeltaCenter.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Center")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -82,6 +87,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
             ' The offset spinners set no Minimum, so they only hold 0 to 1,000,000, and the side
             ' comes from the sign applied here. The grade step still gets the positive row width.
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, -1 * Convert.ToDouble(Me.OffsetRight1.Value), CStr(Me.LayerRight1.Items(Me.LayerRight1.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetRight1.Value), Convert.ToDouble(Me.GradeRight1.Value), Convert.ToDouble(Me.DeltaRight1.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Right1")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -94,6 +100,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If Me.chBoxRight2.Checked And Me.OffsetRight2.Value <> 0 Then
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, -1 * Convert.ToDouble(Me.OffsetRight2.Value + Me.OffsetRight1.Value), CStr(Me.LayerRight2.Items(Me.LayerRight2.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetRight2.Value), Convert.ToDouble(Me.GradeRight2.Value), Convert.ToDouble(Me.DeltaRight2.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Right2")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -106,6 +113,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If Me.chBoxRight3.Checked And Me.OffsetRight3.Value <> 0 Then
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, -1 * Convert.ToDouble(Me.OffsetRight3.Value + Me.OffsetRight2.Value + Me.OffsetRight1.Value), CStr(Me.LayerRight3.Items(Me.LayerRight3.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetRight3.Value), Convert.ToDouble(Me.GradeRight3.Value), Convert.ToDouble(Me.DeltaRight3.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Right3")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)
@@ -118,6 +126,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If Me.chBoxRight4.Checked And Me.OffsetRight4.Value <> 0 Then
             q_Fg.Add(qF_OffsetAlignment(qGL_Obj, -1 * Convert.ToDouble(Me.OffsetRight4.Value + Me.OffsetRight3.Value + Me.OffsetRight2.Value + Me.OffsetRight1.Value), CStr(Me.LayerRight4.Items(Me.LayerRight4.SelectedIndex)), qF_GradeAndDeltaZ(Convert.ToDouble(Me.OffsetRight4.Value), Convert.ToDouble(Me.GradeRight4.Value), Convert.ToDouble(Me.DeltaRight4.Value))))
+            If q_Fg.Item(q_Fg.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             qGL_Arr.Clear()
             qGL_Arr.Add("Right4")
             qGL_Arr.Add(q_Fg.Item(q_Fg.Count - 1).Handle)

@@ -25,7 +25,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         ' This must run first. It sets g_oCivil3DDb and g_oCivil3DDoc, which the alignment lookup
         ' and the feature line creation read.
-        Civil3DObtained()
+        If Not Civil3DObtained() Then Return
         qGL_2XML.Hanlder = Hex(qGL_Obj.Handle.Value)
         Dim MyNewLine As New List(Of aecc.AeccLandFeatureLine) 'List newly created feature lines
         Dim arrLine As New ArrayList
@@ -34,6 +34,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         ' skips it silently.
         If chBoxLeft1.Checked And OffsetLeft1.Value <> 0 Then
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft1.Value, LayerLeft1.Items.Item(LayerLeft1.SelectedIndex), qF_GradeAndDeltaZ(OffsetLeft1.Value, GradeLeft1.Value, DeltaLeft1.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Left1")
             ' The handle is read from the last item added. This relies on qF_OffsetAlignment
@@ -54,6 +55,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
             ' only. The checkbox handlers keep every earlier station checked so that this sum is
             ' meaningful.
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft2.Value + OffsetLeft1.Value, LayerLeft2.Items.Item(LayerLeft2.SelectedIndex), qF_GradeAndDeltaZ(OffsetLeft2.Value, GradeLeft2.Value, DeltaLeft2.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Left2")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
@@ -66,6 +68,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If chBoxLeft3.Checked And OffsetLeft3.Value <> 0 Then
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft3.Value + OffsetLeft2.Value + OffsetLeft1.Value, LayerLeft3.Items.Item(LayerLeft3.SelectedIndex), qF_GradeAndDeltaZ(OffsetLeft3.Value, GradeLeft3.Value, DeltaLeft3.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Left3")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
@@ -78,6 +81,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If chBoxLeft4.Checked And OffsetLeft4.Value <> 0 Then
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, OffsetLeft4.Value + OffsetLeft3.Value + OffsetLeft2.Value + OffsetLeft1.Value, LayerLeft4.Items.Item(LayerLeft4.SelectedIndex), qF_GradeAndDeltaZ(OffsetLeft4.Value, GradeLeft4.Value, DeltaLeft4.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Left4")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
@@ -92,6 +96,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         ' creates nothing.
         If chBoxCenter.Checked And OffsetCenter.Value <> 0 Then
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, OffsetCenter.Value, LayerCenter.Items.Item(LayerCenter.SelectedIndex), qF_GradeAndDeltaZ(OffsetCenter.Value, GradeCenter.Value, DeltaCenter.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Center")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
@@ -106,6 +111,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
             ' The designer gives offsets a minimum of 0, so the side comes only from this sign:
             ' negative for the right and positive for the left.
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, -1 * OffsetRight1.Value, LayerRight1.Items.Item(LayerRight1.SelectedIndex), qF_GradeAndDeltaZ(OffsetRight1.Value, GradeRight1.Value, DeltaRight1.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Right1")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
@@ -118,6 +124,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If chBoxRight2.Checked And OffsetRight2.Value <> 0 Then
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, -1 * (OffsetRight2.Value + OffsetRight1.Value), LayerRight2.Items.Item(LayerRight2.SelectedIndex), qF_GradeAndDeltaZ(OffsetRight2.Value, GradeRight2.Value, DeltaRight2.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Right2")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
@@ -130,6 +137,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If chBoxRight3.Checked And OffsetRight3.Value <> 0 Then
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, -1 * (OffsetRight3.Value + OffsetRight2.Value + OffsetRight1.Value), LayerRight3.Items.Item(LayerRight3.SelectedIndex), qF_GradeAndDeltaZ(OffsetRight3.Value, GradeRight3.Value, DeltaRight3.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Right3")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
@@ -142,6 +150,7 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
 
         If chBoxRight4.Checked And OffsetRight4.Value <> 0 Then
             MyNewLine.Add(qF_OffsetAlignment(qGL_Obj, -1 * (OffsetRight4.Value + OffsetRight3.Value + OffsetRight2.Value + OffsetRight1.Value), LayerRight4.Items.Item(LayerRight4.SelectedIndex), qF_GradeAndDeltaZ(OffsetRight4.Value, GradeRight4.Value, DeltaRight4.Value)))
+            If MyNewLine.Item(MyNewLine.Count - 1) Is Nothing Then MsgBox("Feature line could not be created.") : Return
             arrLine.Clear()
             arrLine.Add("Right4")
             arrLine.Add(MyNewLine.Item(MyNewLine.Count - 1).Handle)
