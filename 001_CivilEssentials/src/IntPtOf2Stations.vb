@@ -103,9 +103,11 @@ Public Class IntPtOf2Stations
 
         Dim q_ptTemp As New PointF(Convert.ToDouble(numCtrlStInt.Value), Convert.ToDouble(numCtrlElevInt.Value))
 
-        ' Only coincidence with either end is rejected here.
+        ' Coincidence with either end and stations outside the two are rejected here.
         If Math.Abs(q_ptTemp.X - qGL_StB.X) <= qGL_Precision _
-                Or Math.Abs(q_ptTemp.X - qGL_StE.X) <= qGL_Precision Then
+                Or Math.Abs(q_ptTemp.X - qGL_StE.X) <= qGL_Precision _
+                Or q_ptTemp.X < Math.Min(qGL_StB.X, qGL_StE.X) _
+                Or q_ptTemp.X > Math.Max(qGL_StB.X, qGL_StE.X) Then
             qGL_ErrorMessage = "Station should be between Start and End Stations"
             btnOK.Enabled = False
         Else
@@ -184,7 +186,9 @@ Public Class IntPtOf2Stations
             btnOK.Enabled = False
         Else
             If Math.Abs(q_ptTemp.X - qGL_StB.X) <= qGL_Precision _
-                    Or Math.Abs(q_ptTemp.X - qGL_StE.X) <= qGL_Precision Then
+                    Or Math.Abs(q_ptTemp.X - qGL_StE.X) <= qGL_Precision _
+                    Or q_ptTemp.X < Math.Min(qGL_StB.X, qGL_StE.X) _
+                    Or q_ptTemp.X > Math.Max(qGL_StB.X, qGL_StE.X) Then
                 qGL_ErrorMessage = "New Station should be between Start and End Stations"
                 btnOK.Enabled = False
             Else

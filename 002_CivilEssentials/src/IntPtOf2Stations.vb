@@ -93,8 +93,9 @@ Public Class IntPtOf2Stations
         qGL_InitOver = False
         Dim q_pt As PointF = New PointF(Convert.ToDouble(Me.numCtrlStInt.Value), Convert.ToDouble(Me.numCtrlElevInt.Value))
         ' Both grades divide by the station difference, so a station within qGL_Precision of
-        ' either end is rejected rather than recomputed.
-        If Math.Abs(q_pt.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(q_pt.X - qGL_StE.X) <= qGL_Precision Then
+        ' either end is rejected rather than recomputed, and so is one outside the two.
+        If Math.Abs(q_pt.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(q_pt.X - qGL_StE.X) <= qGL_Precision _
+                Or q_pt.X < Math.Min(qGL_StB.X, qGL_StE.X) Or q_pt.X > Math.Max(qGL_StB.X, qGL_StE.X) Then
             qGL_ErrorMessage = "Station should be between Start and End Stations"
             btnOK.Enabled = False
         Else
@@ -167,7 +168,8 @@ Public Class IntPtOf2Stations
             qGL_ErrorMessage = "Lines are parallel"
             btnOK.Enabled = False
         Else
-            If Math.Abs(q_ptInt.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(q_ptInt.X - qGL_StE.X) <= qGL_Precision Then
+            If Math.Abs(q_ptInt.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(q_ptInt.X - qGL_StE.X) <= qGL_Precision _
+                    Or q_ptInt.X < Math.Min(qGL_StB.X, qGL_StE.X) Or q_ptInt.X > Math.Max(qGL_StB.X, qGL_StE.X) Then
                 qGL_ErrorMessage = "New Station should be between Start and End Stations"
                 btnOK.Enabled = False
             Else

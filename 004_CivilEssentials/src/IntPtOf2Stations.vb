@@ -101,7 +101,8 @@ Public Class IntPtOf2Stations
 
         Dim l_MyPoint As New PointF(numCtrlStInt.Value, numCtrlElevInt.Value)
         'Ensure that the intersection called is within the Start and End stations
-        If Math.Abs(l_MyPoint.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(l_MyPoint.X - qGL_StE.X) <= qGL_Precision Then
+        If Math.Abs(l_MyPoint.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(l_MyPoint.X - qGL_StE.X) <= qGL_Precision _
+                Or l_MyPoint.X < Math.Min(qGL_StB.X, qGL_StE.X) Or l_MyPoint.X > Math.Max(qGL_StB.X, qGL_StE.X) Then
 
             qGL_ErrorMessage = "Station should be between Start and End Stations"
             btnOK.Enabled = False
@@ -202,7 +203,8 @@ Public Class IntPtOf2Stations
             btnOK.Enabled = False
         Else
             'If new intersection point is outside of the boundaries the station should be between Start and End Stations
-            If Math.Abs(l_IntPt.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(l_IntPt.X - qGL_StE.X) <= qGL_Precision Then
+            If Math.Abs(l_IntPt.X - qGL_StB.X) <= qGL_Precision Or Math.Abs(l_IntPt.X - qGL_StE.X) <= qGL_Precision _
+                    Or l_IntPt.X < Math.Min(qGL_StB.X, qGL_StE.X) Or l_IntPt.X > Math.Max(qGL_StB.X, qGL_StE.X) Then
                 qGL_ErrorMessage = "New Station should be between Start and End Stations"
                 btnOK.Enabled = False
             Else
