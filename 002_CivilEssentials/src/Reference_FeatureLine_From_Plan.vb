@@ -4,8 +4,8 @@ Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Imports System.Xml
 ''' <summary>
-''' Links a plan point to a feature line. The station is the distance along the curve to the closest
-''' point, the offset is the plan distance to that point, and the elevation is that point's Z.
+''' Links a plan point to a feature line. The station is the plan distance along the curve to the
+''' closest point in plan, the offset is the plan distance to that point, and the elevation is that point's Z.
 ''' </summary>
 Friend Class Reference_FeatureLine_From_Plan
     Inherits Reference_Line_From_Plan_Abstract
@@ -68,6 +68,7 @@ Friend Class Reference_FeatureLine_From_Plan
         UpdateX = X
         UpdateY = Y
         CreateXMLDefinition()
+        CaclulateStationOffsetElevation()
     End Sub
 
     ''' <summary>
@@ -97,8 +98,8 @@ Friend Class Reference_FeatureLine_From_Plan
     End Sub
 
     ''' <summary>
-    ''' Any failure in here is swallowed and does not set the broken flag. Station, offset and
-    ''' elevation keep whatever values were assigned before the failure.
+    ''' Any failure in here marks the link broken. Station, offset and elevation keep whatever
+    ''' values were assigned before the failure.
     ''' </summary>
     Private Sub CaclulateStationOffsetElevation()
 
@@ -114,7 +115,6 @@ Friend Class Reference_FeatureLine_From_Plan
             Dim ItemCurve As Autodesk.AutoCAD.DatabaseServices.Curve
             Dim CurrentDB As Autodesk.AutoCAD.DatabaseServices.Database
             Dim DatabaseTransactionManager As Autodesk.AutoCAD.DatabaseServices.TransactionManager
-            Dim currentTransaction As Autodesk.AutoCAD.DatabaseServices.Transaction
 
             CurrentDB = Autodesk.AutoCAD.ApplicationServices.
                         Core.Application.DocumentManager.MdiActiveDocument.Database
@@ -128,7 +128,7 @@ Friend Class Reference_FeatureLine_From_Plan
             Dim itemObjectID As Autodesk.AutoCAD.DatabaseServices.ObjectId = CurrentDB.GetObjectId(False, itemHandle, 0)
 
             DatabaseTransactionManager = CurrentDB.TransactionManager
-            currentTransaction = DatabaseTransactionManager.StartTransaction
+            Using currentTransaction As Autodesk.AutoCAD.DatabaseServices.Transaction = DatabaseTransactionManager.StartTransaction
 
             ' The object must be a Curve. Any other type fails the implicit cast, and that failure
             ' is caught below.
@@ -136,24 +136,26 @@ Friend Class Reference_FeatureLine_From_Plan
 
             Dim SreachPoint As New Autodesk.AutoCAD.Geometry.Point3d(UpdateX, UpdateY, 0.0)
 
-            ' With extend False the closest point stays on the real curve, so a point beyond
-            ' either end maps onto that end.
-            Dim LineIntersecitonPoint As Autodesk.AutoCAD.Geometry.Point3d = ItemCurve.GetClosestPointTo(SreachPoint, False)
+            ' The closest point is found in plan, looking along Z. With extend False it stays on
+            ' the real curve, so a point beyond either end maps onto that end.
+            Dim LineIntersecitonPoint As Autodesk.AutoCAD.Geometry.Point3d = ItemCurve.GetClosestPointTo(SreachPoint, Autodesk.AutoCAD.Geometry.Vector3d.ZAxis, False)
             ' The Z is flattened so that the offset is measured in plan. Closest point (10,0,5)
             ' and search point (10,3,0) give an offset of 3, not the square root of 34.
             Dim LineIntersecitonPoint2d As New Autodesk.AutoCAD.Geometry.Point3d(LineIntersecitonPoint.X, LineIntersecitonPoint.Y, 0.0)
 
-            ' The distance is measured along the curve from its start.
-            dStation = ItemCurve.GetDistAtPoint(LineIntersecitonPoint)
+            ' The station is the plan distance along the curve from its start.
+            dStation = ReferenceFeatureline.Get2dDistanceAtPoint(New Double() {LineIntersecitonPoint.X, LineIntersecitonPoint.Y, 0.0})
             dOffset = LineIntersecitonPoint2d.DistanceTo(SreachPoint)
             dElevation = LineIntersecitonPoint.Z
 
             ' Committing ends the read-only transaction, and Dispose closes the object opened in
             ' it.
             currentTransaction.Commit()
-            currentTransaction.Dispose()
+            End Using
 
-        Catch
+        Catch ex As System.Exception
+            _IsRelationshipBroken = True
+            _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || Station, offset and elevation could not be calculated (" & ex.Message & ")"
         End Try
 
     End Sub
@@ -217,13 +219,13 @@ Friend Class Reference_FeatureLine_From_Plan
     End Function
 
     Overrides Function ToString() As String
-        Return "Reference=Profile::FeaturelineName=" & ReferenceFeatureline.DisplayName & ",Station=" & Math.Round(dStation, 2).ToString & ",Elevation=" & Math.Round(dElevation, 2).ToString
+        Return "Reference=Profile::FeaturelineName=" & If(ReferenceFeatureline Is Nothing, "", ReferenceFeatureline.DisplayName) & ",Station=" & Math.Round(dStation, 2).ToString & ",Elevation=" & Math.Round(dElevation, 2).ToString
     End Function
 
     Public Overrides Function ToList() As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim ReturnList As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
 
-        ceResultBuffer.AddStringToResult(ReturnList, "reference featureline", ReferenceFeatureline.DisplayName)
+        ceResultBuffer.AddStringToResult(ReturnList, "reference featureline", If(ReferenceFeatureline Is Nothing, "", ReferenceFeatureline.DisplayName))
         ceResultBuffer.AddDecimalToResult(ReturnList, "reference station", dStation)
         ceResultBuffer.AddDecimalToResult(ReturnList, "reference alignment", dElevation)
         ceResultBuffer.AddDecimalToResult(ReturnList, "reference distance", dOffset)

@@ -9,9 +9,8 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.Internal
 ''' <summary>
-''' Gives station, offset and elevation on a feature line at a plan location. These are computed
-''' only in the XML constructor. The constructor that takes a feature line only builds the XML, so
-''' its values stay 0.
+''' Gives station, offset and elevation on a feature line at a plan location. Both constructors
+''' compute them.
 ''' </summary>
 Class Reference_FeatureLine_From_Plan
     Inherits Reference_Line_From_Plan_Abstract
@@ -64,6 +63,7 @@ Class Reference_FeatureLine_From_Plan
         UpdateX = X
         UpdateY = Y
         CreateXMLDefinition()
+        CaclulateStationOffsetElevation()
     End Sub
 
     ''' <summary>
@@ -84,8 +84,7 @@ Class Reference_FeatureLine_From_Plan
     End Sub
 
     ''' <summary>
-    ''' Any failure leaves the values as set before it, 0 by default, and does not mark the link
-    ''' broken.
+    ''' Any failure leaves the values as set before it, 0 by default, and marks the link broken.
     ''' </summary>
     Private Sub CaclulateStationOffsetElevation()
         Try
@@ -104,29 +103,29 @@ Class Reference_FeatureLine_From_Plan
             Dim h As Autodesk.AutoCAD.DatabaseServices.Handle = New Autodesk.AutoCAD.DatabaseServices.Handle(HandleLong)
             Dim idC As ObjectId = DB.GetObjectId(False, h, 0)
             TM = DB.TransactionManager
-            Dim myT As Transaction = TM.StartTransaction()
+            Using myT As Transaction = TM.StartTransaction()
             TheCurve = TM.GetObject(idC, OpenMode.ForRead)
 
             Dim PointOnFeatureLine As Point3d
             Dim ClosestPoint As New Point3d(UpdateX, UpdateY, 0.0)
-            ' Passing False keeps the result on the curve between its ends rather than on its
-            ' extension.
-            PointOnFeatureLine = TheCurve.GetClosestPointTo(ClosestPoint, False)
+            ' The closest point is found in plan, looking along Z. Passing False keeps the result
+            ' on the curve between its ends rather than on its extension.
+            PointOnFeatureLine = TheCurve.GetClosestPointTo(ClosestPoint, Vector3d.ZAxis, False)
 
             ' Offset is measured from the input point to the curve point dropped to Z 0, and
             ' carries no sign for side. E.g. input (10, 5) with closest point (10, 0, 12) gives
             ' offset 5 and elevation 12.
             Dim PointForOffset As New Point3d(PointOnFeatureLine.X, PointOnFeatureLine.Y, 0.0)
-            ' Station is the length along the curve from its start to that point.
-            dStation = TheCurve.GetDistAtPoint(PointOnFeatureLine)
+            ' Station is the plan length along the curve from its start to that point.
+            dStation = ReferenceFeatureline.Get2dDistanceAtPoint(New Double() {PointOnFeatureLine.X, PointOnFeatureLine.Y, 0.0})
             dOffset = PointForOffset.DistanceTo(ClosestPoint)
             dElevation = PointOnFeatureLine.Z
             myT.Commit()
-            myT.Dispose()
+            End Using
 
         Catch ex As Exception
-            ' it is possible that the featureline is empty, there is not an error; AutoCAD will return the origin
-            Exit Sub
+            _IsRelationshipBroken = True
+            _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || Station, offset and elevation could not be calculated (" & ex.Message & ")"
         End Try
 
     End Sub
@@ -184,12 +183,12 @@ Class Reference_FeatureLine_From_Plan
     End Function
 
     Public Overrides Function ToString() As String
-        ToString = "Reference=Profile::FeaturelineName=" & ReferenceFeatureline.DisplayName & ",Station=" & Math.Round(dStation, 2).ToString & ",Elevation=" & Math.Round(dElevation, 2).ToString
+        ToString = "Reference=Profile::FeaturelineName=" & If(ReferenceFeatureline Is Nothing, "", ReferenceFeatureline.DisplayName) & ",Station=" & Math.Round(dStation, 2).ToString & ",Elevation=" & Math.Round(dElevation, 2).ToString
     End Function
 
     Public Overrides Function ToList() As ResultBuffer
         Dim TheList As New ResultBuffer()
-        ceResultBuffer.AddStringToResult(TheList, "reference featureline", ReferenceFeatureline.DisplayName)
+        ceResultBuffer.AddStringToResult(TheList, "reference featureline", If(ReferenceFeatureline Is Nothing, "", ReferenceFeatureline.DisplayName))
         ceResultBuffer.AddDecimalToResult(TheList, "reference station", dStation)
         ' Entries go name, station, elevation, offset. The "reference alignment" entry carries the
         ' elevation and "reference distance" carries the offset.

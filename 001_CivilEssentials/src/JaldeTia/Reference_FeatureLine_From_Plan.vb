@@ -54,9 +54,9 @@ Friend Class Reference_FeatureLine_From_Plan
         _Handle = ReferenceFeatureline.Handle
         UpdateX = X
         UpdateY = Y
-        ' Station, offset and elevation are not calculated by this constructor, so they stay 0 for
-        ' an instance built from a feature line object.
+        ' Station, offset and elevation are calculated after the XML definition is created.
         CreateXMLDefinition()
+        CaclulateStationOffsetElevation()
     End Sub
 
     Private Sub CreateXMLDefinition()
@@ -79,7 +79,7 @@ Friend Class Reference_FeatureLine_From_Plan
     End Sub
 
     Private Sub CaclulateStationOffsetElevation()
-        ' A failure at any step is swallowed, and the values set before it remain.
+        ' A failure at any step marks the link broken, and the values set before it remain.
         Try
             Dim SearchPoint(2) As Double
             SearchPoint(0) = UpdateX
@@ -97,16 +97,16 @@ Friend Class Reference_FeatureLine_From_Plan
             ' created here.
             Dim ThisEntityObjectId As ObjectId = ThisDatabase.GetObjectId(False, FromHandle, 0)
             Dim trans As TransactionManager = ThisDatabase.TransactionManager()
-            Dim tr As Transaction = trans.StartTransaction()
+            Using tr As Transaction = trans.StartTransaction()
             Dim ThisCurve As Curve = CType(trans.GetObject(ThisEntityObjectId, OpenMode.ForRead), Curve)
             Dim SearchPoint3d As New Point3d(UpdateX, UpdateY, 0.0)
 
             'Finding the station, corresponding offset and corresponding elevation
-            Dim PointOnCurve As Point3d = ThisCurve.GetClosestPointTo(SearchPoint3d, False)
+            Dim PointOnCurve As Point3d = ThisCurve.GetClosestPointTo(SearchPoint3d, Vector3d.ZAxis, False)
             Dim PointOnCurveXY As Point3d = New Point3d(PointOnCurve.X, PointOnCurve.Y, 0.0)
 
-            ' The station is the distance along the curve from its start to the snapped point.
-            dStation = ThisCurve.GetDistAtPoint(PointOnCurve)
+            ' The station is the plan distance along the curve from its start to the snapped point.
+            dStation = ReferenceFeatureline.Get2dDistanceAtPoint(New Double() {PointOnCurve.X, PointOnCurve.Y, 0.0})
             ' The offset is measured in plan because both points sit at Z 0. For example, a curve
             ' point (10,5,120) and a search point (13,9,0) give an offset of 5 and an elevation of
             ' 120.
@@ -114,8 +114,10 @@ Friend Class Reference_FeatureLine_From_Plan
             dElevation = PointOnCurve.Z
 
             tr.Commit()
-            tr.Dispose()
-        Catch
+            End Using
+        Catch ex As System.Exception
+            _IsRelationshipBroken = True
+            _IsRelationshipBrokenReason &= " || Station, offset and elevation could not be calculated (" & ex.Message & ")"
         End Try
     End Sub
 
@@ -190,11 +192,11 @@ Friend Class Reference_FeatureLine_From_Plan
     Public Overrides Function ToString() As String
         ' This needs a resolved feature line. ReferenceFeatureline is Nothing when the handle
         ' lookup failed.
-        Return "Reference=Profile::FeaturelineName=" & ReferenceFeatureline.DisplayName & ",Station=" & Math.Round(dStation, 2).ToString & ",Elevation=" & Math.Round(dElevation, 2).ToString
+        Return "Reference=Profile::FeaturelineName=" & If(ReferenceFeatureline Is Nothing, "", ReferenceFeatureline.DisplayName) & ",Station=" & Math.Round(dStation, 2).ToString & ",Elevation=" & Math.Round(dElevation, 2).ToString
     End Function
     Public Overrides Function ToList() As ResultBuffer
         Dim Results As New ResultBuffer
-        Call AddStringToResult(Results, "reference featureline", ReferenceFeatureline.DisplayName)
+        Call AddStringToResult(Results, "reference featureline", If(ReferenceFeatureline Is Nothing, "", ReferenceFeatureline.DisplayName))
         Call AddDecimalToResult(Results, "reference station", dStation)
         Call AddDecimalToResult(Results, "reference alignment", dElevation)
         Call AddDecimalToResult(Results, "reference distance", dOffset)
