@@ -67,8 +67,8 @@ Friend Class Reference_Profile_From_Plan
     End Sub
 
     ''' <summary>
-    ''' Builds a link from a live profile and writes its XML. Unlike the XML constructor, this one
-    ''' does not call CaclulateStationOffsetElevation.
+    ''' Builds a link from a live profile, writes its XML and calculates station, offset and
+    ''' elevation from the given point.
     ''' </summary>
     Sub New(ByVal TheProfile As Land.AeccProfile, ByVal X As Double, ByVal Y As Double)
         ReferenceProfile = TheProfile
@@ -76,6 +76,7 @@ Friend Class Reference_Profile_From_Plan
         UpdateX = X
         UpdateY = Y
         CreateXMLDefinition()
+        CaclulateStationOffsetElevation()
     End Sub
 
     ''' <summary>
@@ -185,6 +186,7 @@ Friend Class Reference_Profile_From_Plan
     End Function
 
     Overrides Function ToString() As String
+        If ReferenceProfile Is Nothing Then Return "Reference=Profile::Handle=" & _Handle
         Return "Reference=Profile::AlignName=" & ReferenceProfile.Alignment.Name & ",Profile=" & ReferenceProfile.Name & ",Station=" & Math.Round(dStation, 2).ToString
     End Function
 
@@ -193,7 +195,7 @@ Friend Class Reference_Profile_From_Plan
 
         ceResultBuffer.AddStringToResult(ReturnList, "reference alignment", ReferenceProfile.Alignment.Name)
         ceResultBuffer.AddStringToResult(ReturnList, "reference profile", ReferenceProfile.Name)
-        ceResultBuffer.AddDecimalToResult(ReturnList, "reference alignment", dStation)
+        ceResultBuffer.AddDecimalToResult(ReturnList, "reference station", dStation)
 
         Return ReturnList
     End Function

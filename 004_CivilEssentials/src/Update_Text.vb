@@ -745,6 +745,7 @@ Class Reference_Profile_From_Plan
         UpdateY = Y
         '----- create XMLDefinition
         Call CreateXMLDefinition()
+        CaclulateStationOffsetElevation()
     End Sub
     Private Sub CreateXMLDefinition()
 
@@ -840,9 +841,10 @@ Class Reference_Profile_From_Plan
     End Function
 
     ''' <summary>
-    ''' Requires a resolved profile. For a broken link, use ToDescription.
+    ''' A broken link, whose profile did not resolve, gives only its handle.
     ''' </summary>
     Public Overrides Function ToString() As String
+        If ReferenceProfile Is Nothing Then Return "Reference=Profile::Handle=" & _Handle
         ToString = "Reference=Profile::AlignName=" & ReferenceProfile.Alignment.Name & ",Profile=" & ReferenceProfile.Name & ",Station=" & Math.Round(dStation, 2).ToString
     End Function
     ''' <summary>
@@ -852,7 +854,7 @@ Class Reference_Profile_From_Plan
         Dim rbList As ResultBuffer = New ResultBuffer
         Call ceResultBuffer.AddStringToResult(rbList, "reference alignment", ReferenceProfile.Alignment.Name)
         Call ceResultBuffer.AddStringToResult(rbList, "reference profile", ReferenceProfile.Name)
-        Call ceResultBuffer.AddDecimalToResult(rbList, "reference alignment", CDec(dStation))
+        Call ceResultBuffer.AddDecimalToResult(rbList, "reference station", CDec(dStation))
         Return rbList
     End Function
 End Class

@@ -54,9 +54,9 @@ Friend Class Reference_Profile_From_Plan
         _Handle = ReferenceProfile.Handle
         UpdateX = X
         UpdateY = Y
-        ' Station, offset and elevation are not calculated by this constructor, so they stay 0 for
-        ' an instance built from a profile object.
+        ' Station, offset and elevation are calculated from the given point.
         CreateXMLDefinition()
+        CaclulateStationOffsetElevation()
     End Sub
 
     Private Sub CreateXMLDefinition()
@@ -163,8 +163,9 @@ Friend Class Reference_Profile_From_Plan
         Return Results
     End Function
     Public Overrides Function ToString() As String
-        ' This needs a resolved profile. ReferenceProfile is Nothing when the handle lookup
-        ' failed.
+        ' ReferenceProfile is Nothing when the handle lookup failed, so only the handle is given
+        ' then.
+        If ReferenceProfile Is Nothing Then Return "Reference=Profile::Handle=" & _Handle
         Return "Reference=Profile::AlignName=" & ReferenceProfile.Alignment.Name & ",Profile=" & ReferenceProfile.Name & ",Station=" & Math.Round(dStation, 2).ToString
     End Function
     Public Overrides Function ToList() As ResultBuffer
@@ -172,7 +173,7 @@ Friend Class Reference_Profile_From_Plan
 
         Call AddStringToResult(Results, "reference alignment", ReferenceProfile.Alignment.Name)
         Call AddStringToResult(Results, "reference profile", ReferenceProfile.Name)
-        Call AddDecimalToResult(Results, "reference alignment", dStation)
+        Call AddDecimalToResult(Results, "reference station", dStation)
 
         Return Results
     End Function
