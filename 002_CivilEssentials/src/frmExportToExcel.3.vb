@@ -242,10 +242,10 @@ Partial Public Class frmExportToExcel
             SetExcelCell(CellAddress, currentpipe.WallThickness.ToString)
         End If
 
-        ' Reset to the raw inner width, because the branches above may have skipped reading it.
-        ' The invert is the centre-line Z less half of this, e.g. Z 100.50 with width 0.60 gives
-        ' 100.20.
-        pipeWidth = currentpipe.InnerDiameterOrWidth
+        ' Reset to the raw inner height of a rectangular pipe or diameter of a circular one,
+        ' because the branches above may have skipped reading it. The invert is the centre-line
+        ' Z less half of this, e.g. Z 100.50 with diameter 0.60 gives 100.20.
+        pipeWidth = If(shapeType = "rectangular", currentpipe.InnerHeight, currentpipe.InnerDiameterOrWidth)
 
         'START INVERT
         If Check_Column(txtStartInvert) = True Then

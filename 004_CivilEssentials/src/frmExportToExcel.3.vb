@@ -279,10 +279,10 @@ Partial Public Class frmExportToExcel
 
         If Check_Column(txtStartInvert) Then
             ColumnName = txtStartInvert & CStr(NeedToPutInPipeData)
-            ' This uses PipeInnerDiameter as assigned, unconverted, in the diameter or width block
-            ' above, so that block must stay before this one. For example, a centre Z of 100.45
-            ' with a diameter of 0.3 gives an invert of 100.30.
-            Dim PipeInvert As Double = currentpipe.StartPoint.Z - PipeInnerDiameter / 2
+            ' The offset is half the inner height for a rectangular pipe and half the inner
+            ' diameter otherwise, in drawing units. For example, a centre Z of 100.45 with a
+            ' diameter of 0.3 gives an invert of 100.30.
+            Dim PipeInvert As Double = currentpipe.StartPoint.Z - If(ShapeType = "rectangular", currentpipe.InnerHeight, currentpipe.InnerDiameterOrWidth) / 2
             SetExcelCell(ColumnName, PipeInvert.ToString)
         End If
 
@@ -290,7 +290,7 @@ Partial Public Class frmExportToExcel
 
         If Check_Column(txtEndInvert) Then
             ColumnName = txtEndInvert & CStr(NeedToPutInPipeData)
-            Dim PipeInvert As Double = currentpipe.EndPoint.Z - PipeInnerDiameter / 2
+            Dim PipeInvert As Double = currentpipe.EndPoint.Z - If(ShapeType = "rectangular", currentpipe.InnerHeight, currentpipe.InnerDiameterOrWidth) / 2
             SetExcelCell(ColumnName, PipeInvert.ToString)
         End If
 

@@ -295,15 +295,15 @@ Partial Public Class frmExportToExcel
 
         If Check_Column(txtStartInvert) Then
             DataToPutIn = txtStartInvert & EndRowToCopyTemplate
-            ' PipeDiameter is assigned above only when a diameter or width column is mapped;
-            ' otherwise it is 0 here. It is in drawing units, not converted. For example, a centre
+            ' The offset is half the inner height for a rectangular pipe and half the inner
+            ' diameter otherwise. It is in drawing units, not converted. For example, a centre
             ' Z of 100.45 with a 0.3 diameter gives 100.30.
-            SetExcelCell(DataToPutIn, (currentpipe.StartPoint.Z - (PipeDiameter / 2)).ToString)
+            SetExcelCell(DataToPutIn, (currentpipe.StartPoint.Z - (If(PipeRectangularOrCircular = "rectangular", currentpipe.InnerHeight, currentpipe.InnerDiameterOrWidth) / 2)).ToString)
         End If
 
         If Check_Column(txtEndInvert) Then
             DataToPutIn = txtEndInvert & EndRowToCopyTemplate
-            SetExcelCell(DataToPutIn, (currentpipe.EndPoint.Z - (PipeDiameter / 2)).ToString)
+            SetExcelCell(DataToPutIn, (currentpipe.EndPoint.Z - (If(PipeRectangularOrCircular = "rectangular", currentpipe.InnerHeight, currentpipe.InnerDiameterOrWidth) / 2)).ToString)
         End If
 
         If Check_Column(txtHGLUp) Then
