@@ -71,10 +71,10 @@ Public Class frmPipeDepthReport
         Public Sub New(ByVal MyReportIncrement As Double, SampleDistance As Double, MaxNumberPipes As Integer)
             Me.ReportIncrement = MyReportIncrement
             Me.SamplingDistance = SampleDistance
-            ' -1 means no row or column has been counted yet. Column 0 nevertheless exists from
-            ' the start with the range 0 to ReportIncrement.
+            ' -1 means no row has been counted yet. Column 0 exists from the start with the range
+            ' 0 to ReportIncrement.
             LastRowUsed = -1
-            MaxColumnIndex = -1
+            MaxColumnIndex = 0
             PipeSummaryLastRowUsed = -1
             PipeSummaryMaxColumnIndex = -1
 
@@ -324,6 +324,7 @@ Public Class frmPipeDepthReport
                     If CountList(RowIndex, ColumnIndex).Number <> 0 And FirstColumn = -1 Then FirstColumn = ColumnIndex
                 Next
             Next
+            If FirstColumn = -1 Then FirstColumn = 0
             Try
                 MyStreamWriter = New System.IO.StreamWriter(Filename)
             Catch ErrorMsg
@@ -383,6 +384,7 @@ Public Class frmPipeDepthReport
                     Next
                 Next
             End If
+            If FirstColumn = -1 Then FirstColumn = 0
             Try
                 ' Append mode adds this table below the sections already written.
                 MyStreamWriter = New System.IO.StreamWriter(Filename, True)
@@ -748,8 +750,8 @@ Public Class frmPipeDepthReport
             MsgBox("The Report Increment must be a valid numeric value")
             Exit Sub
         End If
-        If SampleDistance.Text = "" Or IsNumeric(SampleDistance.Text) = False Then
-            MsgBox("The Sample Distance must be a valid numeric value")
+        If SampleDistance.Text = "" OrElse IsNumeric(SampleDistance.Text) = False OrElse CDbl(SampleDistance.Text) <= 0 Then
+            MsgBox("The Sample Distance must be a valid numeric value greater than zero")
             Exit Sub
         End If
 
@@ -771,16 +773,19 @@ Public Class frmPipeDepthReport
         GeneralNoteLabelStyleNameOverrideForMinCover = ComboBoxGeneralNoteLabelsMinCover.Text
         ' Labels and X text are created inside this transaction and committed together once all
         ' pipes and the CSV file are done.
+        Try
         Using currentTrans As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
             PipeDepthReport(mypipename, myPipeHandle, txtFileName.Text, CDbl(ReportIncrement.Text), TopOrBottom, chkOpenExcel.Checked, CDbl(SampleDistance.Text), lstSurface.SelectedItem.ToString, CheckBoxPlaceAvgDepthOnPlan.Checked, GeneralNoteLabelStyleName, CheckBoxShowMinCoverNotMet.Checked, GeneralNoteLabelStyleNameOverrideForMinCover, TextBoxMinCover.Text.ToDouble, CheckBoxUseMinCoverGeneralNoteLabel.Checked, CheckBoxUseMinCoverX.Checked)
             currentTrans.Commit()
         End Using
+        Finally
 
         lblStatus.Text = ""
         Application.DoEvents()
         cmdOk.Enabled = True
         cmdCancel.Enabled = True
         cmdHelp.Enabled = True
+        End Try
 
         Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbCrLf & "Report File Created - " & txtFileName.Text & vbCrLf)
         If chkOpenExcel.Checked = True Then
@@ -1042,6 +1047,7 @@ Public Class frmPipeDepthReport
         For Each ImpExpGroupPipe As PipeRunPipe In CurrentPipe.ExportPipeGroup
             'set location increment to 1
             step1 = SteppingIncrement / ImpExpGroupPipe.pipeAeccObj.Length3D
+            loc = 0.0
 
             'used to compute the object coordinate of the end grid that I do not have
             Dim Coord(2) As Double
@@ -1121,13 +1127,17 @@ Public Class frmPipeDepthReport
             End While
         Next ImpExpGroupPipe
 
-        ' If no sample hit the surface, SampleCount is 0 and this floating-point quotient is NaN.
-        ' In that case MinDepth keeps its 9999999 seed and MaxDepth stays 0.
-        Dim temp As String = Format(AveragePipeDepth / SampleCount, "0.000")
+        ' If no sample hit the surface, the average is left empty and min and max are both 0.
+        Dim temp As String = ""
+        If SampleCount > 0 Then
+            temp = Format(AveragePipeDepth / SampleCount, "0.000")
+        Else
+            MinDepth = 0
+        End If
         PipeDepthReportData.UpdatePipeStatistics(CurrentPipe.Name, temp, MinDepth, MaxDepth)
         'create general note label for the average depth
 
-        If shouldAddPlanLabel Then
+        If shouldAddPlanLabel And SampleCount > 0 Then
             ' Parameter 0.5 of the first pipe in the group places the average-depth label midway
             ' along that pipe.
             CreateGeneralNoteLabel(CurrentPipe, genNoteLblStyleObjId, 0.5, temp)

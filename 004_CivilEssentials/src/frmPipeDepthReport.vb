@@ -64,8 +64,8 @@ Public Class frmPipeDepthReport
         ElseIf ReportIncrement.Text = "" Or IsNumeric(ReportIncrement.Text) = False Then
             MsgBox("The Report Increment must be a valid numeric value")
             Exit Sub
-        ElseIf SampleDistance.Text = "" Or IsNumeric(SampleDistance.Text) = False Then
-            MsgBox("The Sample Distance must be a valid numeric value")
+        ElseIf SampleDistance.Text = "" OrElse IsNumeric(SampleDistance.Text) = False OrElse CDbl(SampleDistance.Text) <= 0 Then
+            MsgBox("The Sample Distance must be a valid numeric value greater than zero")
             Exit Sub
         End If
 
@@ -92,7 +92,8 @@ Public Class frmPipeDepthReport
 
         ' Note labels are opened through this transaction and are kept only if PipeDepthReport
         ' returns normally. An exception disposes the transaction without Commit, which aborts
-        ' those changes and skips the re-enabling of the buttons below.
+        ' those changes; the buttons below are re-enabled either way.
+        Try
         Using tran As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
 
             PipeDepthReport(ListOfPipeNames, ListOfPipeHandles, txtFileName.Text, CDbl(ReportIncrement.Text), _
@@ -104,6 +105,7 @@ Public Class frmPipeDepthReport
             tran.Commit()
 
         End Using
+        Finally
 
 
         lblStatus.Text = ""
@@ -113,6 +115,7 @@ Public Class frmPipeDepthReport
         cmdOk.Enabled = True
         cmdCancel.Enabled = True
         cmdHelp.Enabled = True
+        End Try
 
         Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbCrLf & "Report File Created - " & txtFileName.Text & vbCrLf)
 
@@ -295,7 +298,7 @@ Public Class frmPipeDepthReport
         For Each pipeExportGroup In exportPipeGroups
 
             'status box - update progress report on form
-            lblStatus.Text = "Working... please wait..." & current.ToString & " of " & UBound(ListOfPipeNames).ToString & "..." & pipeExportGroup.Name
+            lblStatus.Text = "Working... please wait..." & current.ToString & " of " & (UBound(ListOfPipeNames) + 1).ToString & "..." & pipeExportGroup.Name
             System.Windows.Forms.Application.DoEvents()
 
             'call the pipeexportgroup code here
@@ -349,7 +352,7 @@ Public Class frmPipeDepthReport
                         pipeExportGroup.GetConnectedPipes(combinedConnectedExportedPipeGroups, True, allConnectedPipeList)
 
                         'status box - update progress report on form
-                        lblStatus.Text = "Working... please wait..." & current.ToString & " of " & UBound(ListOfPipeNames).ToString & "..." & pipeExportGroup.Name
+                        lblStatus.Text = "Working... please wait..." & current.ToString & " of " & (UBound(ListOfPipeNames) + 1).ToString & "..." & pipeExportGroup.Name
                         System.Windows.Forms.Application.DoEvents()
 
                         'call the pipeexportgroup code here
@@ -431,7 +434,7 @@ Public Class frmPipeDepthReport
                                         endManholeName, GetPipePartDataMaterial(CurrentPipe.ExportPipeGroup(0).pipeAeccObj), CStr(CurrentPipe.Length3D))
 
         ' These start values are replaced by the first counted sample. If no sample is counted,
-        ' they reach UpdatePipeStatistics as they are.
+        ' both are reported as 0.
         Dim tmpMinD As Double = 9999999
         Dim tmpMaxD As Double = 0.0
 
@@ -440,6 +443,7 @@ Public Class frmPipeDepthReport
             ' The pipe is walked by curve parameter, on the rule that parameter 0..1 spans its 3D
             ' length. A 1.0 step on a 40.0 pipe gives an increment of 0.025.
             IncrementParam = SteppingIncrement / cnctdPp.pipeAeccObj.Length3D
+            CurrentParameter = 0
 
             Dim coords(2) As Double
 
@@ -518,12 +522,17 @@ Public Class frmPipeDepthReport
 
         ' The average is taken over counted samples only, so off-surface points do not pull it
         ' toward zero.
-        Dim AverageDepth As String = Format((TotalDepth / NumberOfPoints), "0.000")
+        Dim AverageDepth As String = ""
+        If NumberOfPoints > 0 Then
+            AverageDepth = Format((TotalDepth / NumberOfPoints), "0.000")
+        Else
+            tmpMinD = 0.0
+        End If
 
 
         PipeDepthReportData.UpdatePipeStatistics(CurrentPipe.Name, AverageDepth, tmpMinD, tmpMaxD)
 
-        If shouldAddPlanLabel Then
+        If shouldAddPlanLabel And NumberOfPoints > 0 Then
             ' The label sits at parameter 0.5, the midpoint of the group's first pipe, and shows
             ' the three-decimal average.
             CreateGeneralNoteLabel(CurrentPipe, genNoteLblStyleObjId, 0.5, AverageDepth)
@@ -737,9 +746,9 @@ Public Class frmPipeDepthReport
             SamplingDistance = SampleDistance
 
             ' -1 marks the tables as empty, so the scan loops over 0 To LastRowUsed do nothing at
-            ' first.
+            ' first. Column 0 exists from the start.
             LastRowUsed = -1
-            MaxColumnIndex = -1
+            MaxColumnIndex = 0
 
             PipeSummaryLastRowUsed = -1
             PipeSummaryMaxColumnIndex = -1
@@ -1024,6 +1033,7 @@ Public Class frmPipeDepthReport
                 Next
 
             Next
+            If StartingColumn = -1 Then StartingColumn = 0
 
 
             'open file for overwrite
@@ -1108,6 +1118,7 @@ Public Class frmPipeDepthReport
 
                 Next
             End If
+            If StartingColumn = -1 Then StartingColumn = 0
 
             'open file for append
 

@@ -80,8 +80,8 @@ Public Class frmPipeDepthReport
 
 
         'verify that the Sample Distance is a valid numeric value
-        If SampleDistance.Text = "" Or Not IsNumeric(SampleDistance.Text) Then
-            MsgBox("The Sample Distance must be a valid numeric value")
+        If SampleDistance.Text = "" OrElse Not IsNumeric(SampleDistance.Text) OrElse CDbl(SampleDistance.Text) <= 0 Then
+            MsgBox("The Sample Distance must be a valid numeric value greater than zero")
             Return
         End If
 
@@ -111,6 +111,7 @@ Public Class frmPipeDepthReport
         ' Commit makes the labels permanent. If anything throws first, leaving the Using block
         ' disposes the transaction uncommitted and the labels are rolled back, while the CSV file
         ' may already be partly written.
+        Try
         Using trans As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction
             Call PipeDepthReport(ListOfPipeNames,
                                  ListOfPipeHandles,
@@ -129,6 +130,7 @@ Public Class frmPipeDepthReport
                                  CheckBoxUseMinCoverX.Checked)
             trans.Commit()
         End Using
+        Finally
 
         lblStatus.Text = ""
         System.Windows.Forms.Application.DoEvents()
@@ -136,6 +138,7 @@ Public Class frmPipeDepthReport
         cmdOk.Enabled = True
         cmdCancel.Enabled = True
         cmdHelp.Enabled = True
+        End Try
         Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbCrLf & "Report File Created - " & txtFileName.Text & vbCrLf)
         ' UseShellExecute must be True under .NET for a file path to open in its associated
         ' program. Without it, Process.Start tries to run the .csv file itself.
@@ -353,7 +356,7 @@ Public Class frmPipeDepthReport
 
             Me.lblStatus.Text = "Working... please wait..." & _
                                           i.ToString & " of " & _
-                                          UBound(ListOfPipeNames).ToString & "..." & _
+                                          (UBound(ListOfPipeNames) + 1).ToString & "..." & _
                                           Pipe.Name
             System.Windows.Forms.Application.DoEvents()
 
@@ -424,7 +427,7 @@ Public Class frmPipeDepthReport
 
                         Me.lblStatus.Text = "Working... please wait..." &
                                   i.ToString & " of " &
-                                  UBound(ListOfPipeNames).ToString & "..." &
+                                  (UBound(ListOfPipeNames) + 1).ToString & "..." &
                                   Pipe.Name
                         System.Windows.Forms.Application.DoEvents()
 
@@ -542,6 +545,7 @@ Public Class frmPipeDepthReport
             ' and a pipe 40 long it is 0.025, giving samples at 0, 0.025, ... 0.975. The end at
             ' parameter 1 is not sampled because the loop stops before reaching 1.
             SteppingDistance = SteppingIncrement / CurrentNetworkPipe.pipeAeccObj.Length3D
+            CurrentStation = 0
             Dim pt(2) As Double
             Dim netPipe As Autodesk.Civil.DatabaseServices.Pipe = CurrentNetworkPipe.pipeAeccObj.GetNETPipe()
             ' The loop treats the pipe parameter as running from 0 at the start of the pipe to 1
@@ -619,8 +623,8 @@ Public Class frmPipeDepthReport
                     End If
 
                     ' Min starts at 9999999 and max at 0. A negative depth therefore never raises
-                    ' the max, and a pipe with no sample on the surface keeps these starting
-                    ' values.
+                    ' the max, and a pipe with no sample on the surface reports 0 for both after
+                    ' the loop.
                     If Depth < CurrentMinDepth Then CurrentMinDepth = Depth
                     If Depth > CurrentMaxDepth Then CurrentMaxDepth = Depth
                 Else
@@ -633,13 +637,18 @@ Public Class frmPipeDepthReport
 
         ' The average of the sampled depths, kept as a three-decimal string for both the report
         ' and the plan label.
-        Dim avgPipeDepth = Format(TotalDepth / TotalCount, "0.000")
+        Dim avgPipeDepth As String = ""
+        If TotalCount > 0 Then
+            avgPipeDepth = Format(TotalDepth / TotalCount, "0.000")
+        Else
+            CurrentMinDepth = 0.0
+        End If
 
         PipeDepthReportData.UpdatePipeStatistics(CurrentPipe.Name,
                                                  avgPipeDepth,
                                                  CurrentMinDepth, CurrentMaxDepth)
 
-        If (shouldAddPlanLabel) Then
+        If (shouldAddPlanLabel) And TotalCount > 0 Then
             ' The label goes at parameter 0.5 on the first pipe of the group, the middle by
             ' parameter.
             CreateGeneralNoteLabel(CurrentPipe, genNoteLblStyleObjId, 0.5, avgPipeDepth)
@@ -879,7 +888,7 @@ Public Class frmPipeDepthReport
             SamplingDistance = SampleDistance
             'Set last row used to 1 - 1
             LastRowUsed = -1
-            MaxColumnIndex = -1
+            MaxColumnIndex = 0
 
             PipeSummaryLastRowUsed = -1
             PipeSummaryMaxColumnIndex = -1
@@ -1170,6 +1179,10 @@ Public Class frmPipeDepthReport
                 Next RowIndex
             Next ColumnIndex
 
+            If FirstCount = -1 Then
+                FirstCount = 0
+            End If
+
             'create the report text
             Try
                 ' This writer opens without append and replaces any existing file. On an
@@ -1269,6 +1282,9 @@ Public Class frmPipeDepthReport
                 Next ColumnIndex
             End If
 
+            If FirstCount = -1 Then
+                FirstCount = 0
+            End If
 
             'create the report text
             Try
