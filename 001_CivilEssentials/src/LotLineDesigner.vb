@@ -109,26 +109,26 @@ Public Class LotLineDesigner
     ParameterGroup = ceResultBuffer.GetGroup(args, "FrontOfLot")
     If ParameterGroup IsNot Nothing Then
       If ceResultBuffer.GetGroup(ParameterGroup, "Offset") IsNot Nothing Then
-        FrontOfLotOffsetFromCL = ParameterGroup.AsArray(0).Value
+        FrontOfLotOffsetFromCL = ceResultBuffer.GetGroup(ParameterGroup, "Offset").AsArray(0).Value
       End If
       If ceResultBuffer.GetGroup(ParameterGroup, "Elevation") IsNot Nothing Then
-        FrontOfLotExistingElev = ParameterGroup.AsArray(0).Value
+        FrontOfLotExistingElev = ceResultBuffer.GetGroup(ParameterGroup, "Elevation").AsArray(0).Value
       End If
       If ceResultBuffer.GetGroup(ParameterGroup, "Point") IsNot Nothing Then
-        FrontOfLotPoint2d = ParameterGroup.AsArray(0).Value
+        FrontOfLotPoint2d = ceResultBuffer.GetGroup(ParameterGroup, "Point").AsArray(0).Value
       End If
     End If
 
     ParameterGroup = ceResultBuffer.GetGroup(args, "BackOfLot")
     If ParameterGroup IsNot Nothing Then
       If ceResultBuffer.GetGroup(ParameterGroup, "Offset") IsNot Nothing Then
-        BackOfLotOffsetFromCL = ParameterGroup.AsArray(0).Value
+        BackOfLotOffsetFromCL = ceResultBuffer.GetGroup(ParameterGroup, "Offset").AsArray(0).Value
       End If
       If ceResultBuffer.GetGroup(ParameterGroup, "Elevation") IsNot Nothing Then
-        BackOfLotExistingElev = ParameterGroup.AsArray(0).Value
+        BackOfLotExistingElev = ceResultBuffer.GetGroup(ParameterGroup, "Elevation").AsArray(0).Value
       End If
       If ceResultBuffer.GetGroup(ParameterGroup, "Point") IsNot Nothing Then
-        BackOfLotPoint2d = ParameterGroup.AsArray(0).Value
+        BackOfLotPoint2d = ceResultBuffer.GetGroup(ParameterGroup, "Point").AsArray(0).Value
       End If
     End If
 
@@ -139,6 +139,7 @@ Public Class LotLineDesigner
     ParameterGroup = ceResultBuffer.GetGroup(args, "TemplateToApply")
     If ParameterGroup IsNot Nothing Then
       CurrentTemplate = ParameterGroup.AsArray(0).Value
+      SettingsView.RowFilter = "SettingName = '" & CStr(CurrentTemplate).Replace("'", "''") & "'"
     End If
 
     ParameterGroup = ceResultBuffer.GetGroup(args, "LotPoints")
@@ -203,11 +204,11 @@ Public Class LotLineDesigner
           If FrontOfLotRow = -1 Then
           End If
         ElseIf DataViewRow.Item("Anchor") = "Previous Point" Then
-          DataViewRow.Item("Dependancy1") = RowCount - 1
+          DataViewRow.Item("Dependancy1") = RowCount
           If RowCount < 2 Then
           End If
         ElseIf DataViewRow.Item("Anchor") = "Next Point (backwards)" Then
-          DataViewRow.Item("Dependancy1") = RowCount + 1
+          DataViewRow.Item("Dependancy1") = If(RowCount + 2 > SettingsView.Count, -1, RowCount + 2)
           If RowCount > SettingsView.Count - 1 Then
           End If
         ElseIf DataViewRow.Item("Anchor") = "Back of Lot (backwards)" Then
@@ -215,8 +216,8 @@ Public Class LotLineDesigner
           If BackOfLotRow = -1 Then
           End If
         ElseIf DataViewRow.Item("Anchor") = "Calculate by Intersect by Grade" Then
-          DataViewRow.Item("Dependancy1") = RowCount - 1
-          DataViewRow.Item("Dependancy1") = RowCount + 1
+          DataViewRow.Item("Dependancy1") = RowCount
+          DataViewRow.Item("Dependancy2") = If(RowCount + 2 > SettingsView.Count, -1, RowCount + 2)
           If RowCount < 2 Or RowCount > SettingsView.Count - 1 Then
 
           End If
@@ -232,11 +233,11 @@ Public Class LotLineDesigner
           If FrontOfLotRow = -1 Then
           End If
         ElseIf DataViewRow.Item("RefType") = "Slope/Delta from Previous" Then
-          DataViewRow.Item("Dependancy2") = RowCount - 1
+          DataViewRow.Item("Dependancy2") = RowCount
           If RowCount < 2 Then
           End If
         ElseIf DataViewRow.Item("RefType") = "Slope/Delta to Next Point" Then
-          DataViewRow.Item("Dependancy2") = RowCount + 1
+          DataViewRow.Item("Dependancy2") = If(RowCount + 2 > SettingsView.Count, -1, RowCount + 2)
           If RowCount > SettingsView.Count - 1 Then
           End If
         ElseIf DataViewRow.Item("RefType") = "Slope/Delta to Back of Lot" Then
@@ -274,7 +275,7 @@ Public Class LotLineDesigner
       For PointCount = 0 To SettingsView.Count - 1
         If SettingsView.Item(PointCount).Item("ProcessOrder") = -1 Then
           GoodToProcess = True
-          If SettingsView.Item(PointCount).Item("Dependancy1") > 0 Then
+          If Not IsDBNull(SettingsView.Item(PointCount).Item("Dependancy1")) AndAlso SettingsView.Item(PointCount).Item("Dependancy1") > 0 Then
             ' Converts the 1-based dependency number to a view index.
             ProcessPointNumber = CInt(SettingsView.Item(PointCount).Item("Dependancy1")) - 1
             If SettingsView.Item(ProcessPointNumber).Item("ProcessOrder") = -1 Then
@@ -282,7 +283,7 @@ Public Class LotLineDesigner
             End If
 
           End If
-          If SettingsView.Item(PointCount).Item("Dependancy2") > 0 Then
+          If Not IsDBNull(SettingsView.Item(PointCount).Item("Dependancy2")) AndAlso SettingsView.Item(PointCount).Item("Dependancy2") > 0 Then
             ProcessPointNumber = CInt(SettingsView.Item(PointCount).Item("Dependancy2")) - 1
             If SettingsView.Item(ProcessPointNumber).Item("ProcessOrder") = -1 Then
               GoodToProcess = False

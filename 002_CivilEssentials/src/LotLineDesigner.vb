@@ -105,17 +105,17 @@ Public Class LotLineDesigner
             'Offset
             tagroup = ceResultBuffer.GetGroup(igroup, "Offset")
             If tagroup IsNot Nothing Then
-                FrontOfLotOffsetFromCL = CType(igroup.AsArray()(0).Value, Double)
+                FrontOfLotOffsetFromCL = CType(tagroup.AsArray()(0).Value, Double)
             End If
             'Elevation
             tagroup = ceResultBuffer.GetGroup(igroup, "Elevation")
             If tagroup IsNot Nothing Then
-                FrontOfLotExistingElev = CType(igroup.AsArray()(0).Value, Double)
+                FrontOfLotExistingElev = CType(tagroup.AsArray()(0).Value, Double)
             End If
             'Point
             tagroup = ceResultBuffer.GetGroup(igroup, "Point")
             If tagroup IsNot Nothing Then
-                FrontOfLotPoint2d = DirectCast(igroup.AsArray()(0).Value, Point2d)
+                FrontOfLotPoint2d = DirectCast(tagroup.AsArray()(0).Value, Point2d)
             End If
         End If
 
@@ -124,17 +124,17 @@ Public Class LotLineDesigner
             'Offset
             tagroup = ceResultBuffer.GetGroup(igroup, "Offset")
             If tagroup IsNot Nothing Then
-                BackOfLotOffsetFromCL = CType(igroup.AsArray()(0).Value, Double)
+                BackOfLotOffsetFromCL = CType(tagroup.AsArray()(0).Value, Double)
             End If
             'Elevation
             tagroup = ceResultBuffer.GetGroup(igroup, "Elevation")
             If tagroup IsNot Nothing Then
-                BackOfLotExistingElev = CType(igroup.AsArray()(0).Value, Double)
+                BackOfLotExistingElev = CType(tagroup.AsArray()(0).Value, Double)
             End If
             'Point
             tagroup = ceResultBuffer.GetGroup(igroup, "Point")
             If tagroup IsNot Nothing Then
-                BackOfLotPoint2d = DirectCast(igroup.AsArray()(0).Value, Point2d)
+                BackOfLotPoint2d = DirectCast(tagroup.AsArray()(0).Value, Point2d)
             End If
 
         End If
@@ -145,6 +145,7 @@ Public Class LotLineDesigner
         igroup = ceResultBuffer.GetGroup(args, "TemplateToApply")
         If igroup IsNot Nothing Then
             templatetoapply = CStr(igroup.AsArray()(0).Value)
+            SettingsView.RowFilter = "SettingName = '" & templatetoapply.Replace("'", "''") & "'"
         End If
 
         'get the point group
@@ -196,17 +197,18 @@ Public Class LotLineDesigner
         Next
 
         For i = 0 To SettingsView.Count - 1
+            CurrentTemplate = SettingsView(i)
             If CurrentTemplate("Anchor") = "Alignment / Profile" Then
             ElseIf CurrentTemplate("Anchor") = "Front of Lot" Then
                 CurrentTemplate("Dependancy1") = FrontOfLot
                 If FrontOfLot = -1 Then
                 End If
             ElseIf CurrentTemplate("Anchor") = "Previous Point" Then
-                CurrentTemplate("Dependancy1") = i - 1
+                CurrentTemplate("Dependancy1") = i
                 If i < 2 Then
                 End If
             ElseIf CurrentTemplate("Anchor") = "Next Point (backwards)" Then
-                CurrentTemplate("Dependancy1") = i + 1
+                CurrentTemplate("Dependancy1") = If(i + 2 > SettingsView.Count, -1, i + 2)
                 If i > SettingsView.Count - 1 Then
                 End If
             ElseIf CurrentTemplate("Anchor") = "Back of Lot (backwards)" Then
@@ -214,8 +216,8 @@ Public Class LotLineDesigner
                 If BackOfLot = -1 Then
                 End If
             ElseIf CurrentTemplate("Anchor") = "Calculate by Intersect by Grade" Then
-                CurrentTemplate("Dependancy1") = i - 1
-                CurrentTemplate("Dependancy1") = i + 1
+                CurrentTemplate("Dependancy1") = i
+                CurrentTemplate("Dependancy2") = If(i + 2 > SettingsView.Count, -1, i + 2)
 
                 If i < 2 Or i > SettingsView.Count - 1 Then
                 End If
@@ -228,11 +230,11 @@ Public Class LotLineDesigner
                 If FrontOfLot = -1 Then
                 End If
             ElseIf CurrentTemplate("RefType") = "Slope/Delta from Previous" Then
-                CurrentTemplate("Dependancy2") = i - 1
+                CurrentTemplate("Dependancy2") = i
                 If i < 2 Then
                 End If
             ElseIf CurrentTemplate("RefType") = "Slope/Delta to Next Point" Then
-                CurrentTemplate("Dependancy2") = i + 1
+                CurrentTemplate("Dependancy2") = If(i + 2 > SettingsView.Count, -1, i + 2)
                 If i > SettingsView.Count - 1 Then
                 End If
             ElseIf CurrentTemplate("RefType") = "Slope/Delta to Back of Lot" Then
@@ -274,13 +276,13 @@ Public Class LotLineDesigner
                     Dim DependancyIndex As Integer
                     ' Only values above zero count as dependencies. Because they are 1-based
                     ' positions, 1 is subtracted to get the view index.
-                    If SettingsView(i)("Dependancy1") > 0 Then
+                    If Not IsDBNull(SettingsView(i)("Dependancy1")) AndAlso SettingsView(i)("Dependancy1") > 0 Then
                         DependancyIndex = CInt(SettingsView(i)("Dependancy1")) - 1
                         If SettingsView(DependancyIndex)("ProcessOrder") = -1 Then
                             OK = False
                         End If
                     End If
-                    If SettingsView(i)("Dependancy2") > 0 Then
+                    If Not IsDBNull(SettingsView(i)("Dependancy2")) AndAlso SettingsView(i)("Dependancy2") > 0 Then
                         DependancyIndex = CInt(SettingsView(i)("Dependancy2")) - 1
                         If SettingsView(DependancyIndex)("ProcessOrder") = -1 Then
                             OK = False

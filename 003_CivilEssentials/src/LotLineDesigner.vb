@@ -92,25 +92,25 @@ Public Class LotLineDesigner
         SubRb = ceResultBuffer.GetGroup(args, "FrontOfLot")
         If Not SubRb Is Nothing Then
             If Not ceResultBuffer.GetGroup(SubRb, "Offset") Is Nothing Then
-                FrontOfLotOffsetFromCL = SubRb.AsArray()(0).Value
+                FrontOfLotOffsetFromCL = ceResultBuffer.GetGroup(SubRb, "Offset").AsArray()(0).Value
             End If
             If Not ceResultBuffer.GetGroup(SubRb, "Elevation") Is Nothing Then
-                FrontOfLotExistingElev = SubRb.AsArray()(0).Value
+                FrontOfLotExistingElev = ceResultBuffer.GetGroup(SubRb, "Elevation").AsArray()(0).Value
             End If
             If Not ceResultBuffer.GetGroup(SubRb, "Point") Is Nothing Then
-                FrontOfLotPoint2d = SubRb.AsArray()(0).Value
+                FrontOfLotPoint2d = ceResultBuffer.GetGroup(SubRb, "Point").AsArray()(0).Value
             End If
         End If
         SubRb = ceResultBuffer.GetGroup(args, "BackOfLot")
         If Not SubRb Is Nothing Then
             If Not ceResultBuffer.GetGroup(SubRb, "Offset") Is Nothing Then
-                BackOfLotOffsetFromCL = SubRb.AsArray()(0).Value
+                BackOfLotOffsetFromCL = ceResultBuffer.GetGroup(SubRb, "Offset").AsArray()(0).Value
             End If
             If Not ceResultBuffer.GetGroup(SubRb, "Elevation") Is Nothing Then
-                BackOfLotExistingElev = SubRb.AsArray()(0).Value
+                BackOfLotExistingElev = ceResultBuffer.GetGroup(SubRb, "Elevation").AsArray()(0).Value
             End If
             If Not ceResultBuffer.GetGroup(SubRb, "Point") Is Nothing Then
-                BackOfLotPoint2d = SubRb.AsArray()(0).Value
+                BackOfLotPoint2d = ceResultBuffer.GetGroup(SubRb, "Point").AsArray()(0).Value
             End If
         End If
         SubRb = ceResultBuffer.GetGroup(args, "SurfaceName")
@@ -118,6 +118,7 @@ Public Class LotLineDesigner
         SubRb = ceResultBuffer.GetGroup(args, "TemplateToApply")
         If Not SubRb Is Nothing Then
             Dim TemplateToFind As String = SubRb.AsArray()(0).Value
+            SettingsView.RowFilter = "SettingName = '" & TemplateToFind.Replace("'", "''") & "'"
         End If
 
         SubRb = ceResultBuffer.GetGroup(args, "LotPoints")
@@ -159,18 +160,19 @@ Public Class LotLineDesigner
         Next
 
         For SettingsIndex = 0 To SettingsView.Count - 1
+            CurrentRow = SettingsView.Item(SettingsIndex)
             If CurrentRow.Item("Anchor") <> "Alignment / Profile" Then
                 If CurrentRow.Item("Anchor") = "Front of Lot" Then
                     CurrentRow.Item("Dependancy1") = FrontOfLotRow
                 ElseIf CurrentRow.Item("Anchor") = "Previous Point" Then
-                    CurrentRow.Item("Dependancy1") = SettingsIndex - 1
+                    CurrentRow.Item("Dependancy1") = SettingsIndex
                 ElseIf CurrentRow.Item("Anchor") = "Next Point (backwards)" Then
-                    CurrentRow.Item("Dependancy1") = SettingsIndex + 1
+                    CurrentRow.Item("Dependancy1") = If(SettingsIndex + 2 > SettingsView.Count, -1, SettingsIndex + 2)
                 ElseIf CurrentRow.Item("Anchor") = "Back of Lot (backwards)" Then
                     CurrentRow.Item("Dependancy1") = BackOfLotRow
                 ElseIf CurrentRow.Item("Anchor") = "Calculate by Intersect by Grade" Then
-                    CurrentRow.Item("Dependancy1") = SettingsIndex - 1
-                    CurrentRow.Item("Dependancy1") = SettingsIndex + 1
+                    CurrentRow.Item("Dependancy1") = SettingsIndex
+                    CurrentRow.Item("Dependancy2") = If(SettingsIndex + 2 > SettingsView.Count, -1, SettingsIndex + 2)
                 End If
             End If
             ' Rows measured from the profile or centerline depend on no other row, so Dependancy2
@@ -179,9 +181,9 @@ Public Class LotLineDesigner
                 If CurrentRow.Item("RefType") = "Slope/Delta from Front of Lot" Then
                     CurrentRow.Item("Dependancy2") = FrontOfLotRow
                 ElseIf CurrentRow.Item("RefType") = "Slope/Delta from Previous" Then
-                    CurrentRow.Item("Dependancy2") = SettingsIndex - 1
+                    CurrentRow.Item("Dependancy2") = SettingsIndex
                 ElseIf CurrentRow.Item("RefType") = "Slope/Delta to Next Point" Then
-                    CurrentRow.Item("Dependancy2") = SettingsIndex + 1
+                    CurrentRow.Item("Dependancy2") = If(SettingsIndex + 2 > SettingsView.Count, -1, SettingsIndex + 2)
                 ElseIf CurrentRow.Item("RefType") = "Slope/Delta to Back of Lot" Then
                     CurrentRow.Item("Dependancy2") = BackOfLotRow
                 End If
@@ -215,14 +217,14 @@ Public Class LotLineDesigner
             For SettingsIndex = 0 To SettingsView.Count - 1
                 If SettingsView.Item(SettingsIndex).Item("ProcessOrder") = -1 Then
                     ProcessedThisOne = True
-                    If SettingsView.Item(SettingsIndex).Item("Dependancy1") > 0 Then
+                    If Not IsDBNull(SettingsView.Item(SettingsIndex).Item("Dependancy1")) AndAlso SettingsView.Item(SettingsIndex).Item("Dependancy1") > 0 Then
                         ' Converts the stored 1-based row number to the view's 0-based index.
                         SettingsRowIndex = CInt(SettingsView.Item(SettingsIndex).Item("Dependancy1")) - 1
                         If SettingsView.Item(SettingsRowIndex).Item("ProcessOrder") = -1 Then
                             ProcessedThisOne = False
                         End If
                     End If
-                    If SettingsView.Item(SettingsIndex).Item("Dependancy2") > 0 Then
+                    If Not IsDBNull(SettingsView.Item(SettingsIndex).Item("Dependancy2")) AndAlso SettingsView.Item(SettingsIndex).Item("Dependancy2") > 0 Then
                         SettingsRowIndex = CInt(SettingsView.Item(SettingsIndex).Item("Dependancy2")) - 1
                         If SettingsView.Item(SettingsRowIndex).Item("ProcessOrder") = -1 Then
                             ProcessedThisOne = False

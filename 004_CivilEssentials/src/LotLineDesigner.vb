@@ -113,20 +113,20 @@ Public Class LotLineDesigner
 
         If arg IsNot Nothing Then
             Dim KeyOffset As ResultBuffer = ceResultBuffer.GetGroup(arg, "Offset")
-            If KeyOffset IsNot Nothing Then FrontOfLotOffsetFromCL = CDbl(arg.AsArray(0).Value)
+            If KeyOffset IsNot Nothing Then FrontOfLotOffsetFromCL = CDbl(KeyOffset.AsArray(0).Value)
             KeyOffset = ceResultBuffer.GetGroup(arg, "Elevation")
-            If KeyOffset IsNot Nothing Then FrontOfLotExistingElev = CDbl(arg.AsArray(0).Value)
+            If KeyOffset IsNot Nothing Then FrontOfLotExistingElev = CDbl(KeyOffset.AsArray(0).Value)
             KeyOffset = ceResultBuffer.GetGroup(arg, "Point")
-            If KeyOffset IsNot Nothing Then FrontOfLotPoint2d = arg.AsArray(0).Value
+            If KeyOffset IsNot Nothing Then FrontOfLotPoint2d = KeyOffset.AsArray(0).Value
         End If
         arg = ceResultBuffer.GetGroup(args, "BackOfLot")
         If arg IsNot Nothing Then
             Dim KeyOffset As ResultBuffer = ceResultBuffer.GetGroup(arg, "Offset")
-            If KeyOffset IsNot Nothing Then BackOfLotOffsetFromCL = CDbl(arg.AsArray(0).Value)
+            If KeyOffset IsNot Nothing Then BackOfLotOffsetFromCL = CDbl(KeyOffset.AsArray(0).Value)
             KeyOffset = ceResultBuffer.GetGroup(arg, "Elevation")
-            If KeyOffset IsNot Nothing Then BackOfLotExistingElev = CDbl(arg.AsArray(0).Value)
+            If KeyOffset IsNot Nothing Then BackOfLotExistingElev = CDbl(KeyOffset.AsArray(0).Value)
             KeyOffset = ceResultBuffer.GetGroup(arg, "Point")
-            If KeyOffset IsNot Nothing Then BackOfLotPoint2d = arg.AsArray(0).Value
+            If KeyOffset IsNot Nothing Then BackOfLotPoint2d = KeyOffset.AsArray(0).Value
 
         End If
         Dim SurfaceName As String
@@ -135,6 +135,7 @@ Public Class LotLineDesigner
         arg = ceResultBuffer.GetGroup(args, "TemplateToApply")
         If arg IsNot Nothing Then
             SurfaceName = CStr(arg.AsArray(0).Value)
+            SettingsView.RowFilter = "SettingName = '" & SurfaceName.Replace("'", "''") & "'"
         End If
         arg = ceResultBuffer.GetGroup(args, "LotPoints")
 
@@ -174,6 +175,7 @@ Public Class LotLineDesigner
             End If
         Next
         For IRows = 0 To SettingsView.Count - 1
+            Currentdatarowview = SettingsView.Item(IRows)
 
             ' Dependancy1 holds the row this row's anchor position is taken from. Alignment /
             ' Profile anchors depend on no row.
@@ -183,11 +185,11 @@ Public Class LotLineDesigner
                     If FOLIndex = -1 Then
                     End If
                 ElseIf Currentdatarowview.Item("Anchor") = "Previous Point" Then
-                    Currentdatarowview.Item("Dependancy1") = IRows - 1
+                    Currentdatarowview.Item("Dependancy1") = IRows
                     If IRows < 2 Then
                     End If
                 ElseIf Currentdatarowview.Item("Anchor") = "Next Point (backwards)" Then
-                    Currentdatarowview.Item("Dependancy1") = IRows + 1
+                    Currentdatarowview.Item("Dependancy1") = If(IRows + 2 > SettingsView.Count, -1, IRows + 2)
                     If IRows > SettingsView.Count - 1 Then
                     End If
                 ElseIf Currentdatarowview.Item("Anchor") = "Back of Lot (backwards)" Then
@@ -196,8 +198,8 @@ Public Class LotLineDesigner
                     End If
 
                 ElseIf Currentdatarowview.Item("Anchor") = "Calculate by Intersect by Grade" Then
-                    Currentdatarowview.Item("Dependancy1") = IRows - 1
-                    Currentdatarowview.Item("Dependancy1") = IRows + 1
+                    Currentdatarowview.Item("Dependancy1") = IRows
+                    Currentdatarowview.Item("Dependancy2") = If(IRows + 2 > SettingsView.Count, -1, IRows + 2)
                     If IRows < 2 Or IRows > SettingsView.Count - 1 Then
                     End If
                 End If
@@ -213,11 +215,11 @@ Public Class LotLineDesigner
                     If FOLIndex = -1 Then
                     End If
                 ElseIf Currentdatarowview.Item("RefType") = "Slope/Delta from Previous" Then
-                    Currentdatarowview.Item("Dependancy2") = IRows - 1
+                    Currentdatarowview.Item("Dependancy2") = IRows
                     If IRows < 2 Then
                     End If
                 ElseIf Currentdatarowview.Item("RefType") = "Slope/Delta to Next Point" Then
-                    Currentdatarowview.Item("Dependancy2") = IRows + 1
+                    Currentdatarowview.Item("Dependancy2") = If(IRows + 2 > SettingsView.Count, -1, IRows + 2)
                     If IRows > SettingsView.Count - 1 Then
                     End If
                 ElseIf Currentdatarowview.Item("RefType") = "Slope/Delta to Back of Lot" Then
@@ -259,7 +261,7 @@ Public Class LotLineDesigner
                 If SettingsView.Item(IRows).Item("ProcessOrder") = -1 Then
                     CanProcessRow = True
 
-                    If SettingsView.Item(IRows).Item("Dependancy1") > 0 Then
+                    If Not IsDBNull(SettingsView.Item(IRows).Item("Dependancy1")) AndAlso SettingsView.Item(IRows).Item("Dependancy1") > 0 Then
                         ' Dependencies are 1-based positions, and values of 0 or less mean no
                         ' dependency. A position beyond the view's Count throws in the indexer.
                         LookupRow = CInt(SettingsView.Item(IRows).Item("Dependancy1")) - 1
@@ -268,7 +270,7 @@ Public Class LotLineDesigner
                             CanProcessRow = False
                         End If
                     End If
-                    If SettingsView.Item(IRows).Item("Dependancy2") > 0 Then
+                    If Not IsDBNull(SettingsView.Item(IRows).Item("Dependancy2")) AndAlso SettingsView.Item(IRows).Item("Dependancy2") > 0 Then
                         LookupRow = CInt(SettingsView.Item(IRows).Item("Dependancy2")) - 1
                         If SettingsView.Item(LookupRow).Item("ProcessOrder") = -1 Then
                             'This row can't be worked on until the dependand rows have been processed
