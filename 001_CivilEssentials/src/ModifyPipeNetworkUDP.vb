@@ -37,7 +37,7 @@ Public Class ModifyPipeNetworkUDP
             Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
 
                 'Display dialog to get user input
-                Dim frmUDP = New frmEnterUDP(idSelectedObject.ObjectClass.DxfName = "AECC_PIPE", idSelectedObject)
+                Using frmUDP = New frmEnterUDP(idSelectedObject.ObjectClass.DxfName = "AECC_PIPE", idSelectedObject)
 
                 If Application.ShowModalDialog(frmUDP) = Windows.Forms.DialogResult.OK Then
                     Dim listObjectsToProcess = New List(Of ObjectId)
@@ -71,6 +71,7 @@ Public Class ModifyPipeNetworkUDP
                     End While
 
                 End If
+                End Using
 
                 ' Commit runs whether or not the dialog returned OK.
                 tr.Commit()

@@ -55,7 +55,7 @@ Public Class ModifyPipeNetworkUDP
             'modify the v2 (civil) structures.  They are all a subclass of an entity
             Using tr As Transaction = currDb.TransactionManager.StartTransaction
                 'open the dialog to get the UDP values and pipe/structure
-                Dim frmUDP As New CivilEssentials.frmEnterUDP(PipeId.ObjectClass.DxfName = "AECC_PIPE", PipeId)
+                Using frmUDP As New CivilEssentials.frmEnterUDP(PipeId.ObjectClass.DxfName = "AECC_PIPE", PipeId)
 
                 ' Blocks until the form closes, with the AutoCAD main window as its owner.
                 Dim dlgRes As DialogResult = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frmUDP)
@@ -89,6 +89,7 @@ Public Class ModifyPipeNetworkUDP
                         UserDone = (SelectedIDs.Count = 0)
                     End While
                 End If
+                End Using
                 'Commit any structure changes
                 tr.Commit()
             End Using

@@ -40,7 +40,7 @@ Public Class ModifyPipeNetworkUDP
             Using Trans As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
                 ' True puts the dialog in pipe mode. Anything else the prompt accepted is a
                 ' structure.
-                Dim frm As New frmEnterUDP(objId.ObjectClass.DxfName = "AECC_PIPE", objId)
+                Using frm As New frmEnterUDP(objId.ObjectClass.DxfName = "AECC_PIPE", objId)
                 Dim formResult As System.Windows.Forms.DialogResult
                 formResult = Application.ShowModalDialog(frm)
                 If formResult = System.Windows.Forms.DialogResult.OK Then
@@ -69,6 +69,7 @@ Public Class ModifyPipeNetworkUDP
                         End If
                     End While
                 End If
+                End Using
                 ' Commit runs even when the dialog is cancelled. The UDP edits go through the COM
                 ' objects, not through Trans.
                 Trans.Commit()

@@ -44,7 +44,7 @@ Public Class ModifyPipeNetworkUDP
 
                 ' The dialog is told whether the first pick is a pipe. It supplies UDPPipe and
                 ' UDPStructure, and either one may be Nothing.
-                Dim frm As frmEnterUDP = New frmEnterUDP((selectedObject.ObjectClass.DxfName = "AECC_PIPE"), selectedObject)
+                Using frm As frmEnterUDP = New frmEnterUDP((selectedObject.ObjectClass.DxfName = "AECC_PIPE"), selectedObject)
                 Dim dlgResult As System.Windows.Forms.DialogResult = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
                 If (dlgResult = System.Windows.Forms.DialogResult.OK) Then
 
@@ -76,6 +76,7 @@ Public Class ModifyPipeNetworkUDP
 
                     Loop
                 End If
+                End Using
 
                 tx.Commit()
             End Using
