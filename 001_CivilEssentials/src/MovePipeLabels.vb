@@ -70,7 +70,7 @@ Public Class MovePipeLabels
                 Dim PickPromptResult As PromptSelectionResult = ed.SelectCrossingWindow(bbLowProfileView, bbHighProfileView, filter)
 
                 'add some code just in case there are no labels in the profile to move
-                PickPromptResult = ed.SelectCrossingWindow(bbLowProfileView, bbHighProfileView)
+                PickPromptResult = ed.SelectCrossingWindow(bbLowProfileView, bbHighProfileView, filter)
                 If PickPromptResult.Status = PromptStatus.Error Then
                     Return False
                 End If
@@ -108,6 +108,7 @@ Public Class MovePipeLabels
                         End Try
 
                     Next
+                    acTrans.Commit()
                 Finally
                     acTrans.Dispose()
                 End Try

@@ -70,7 +70,7 @@ Public Class MovePipeLabels
             myMovePoint(0) = 0.0 : myMovePoint(1) = 0.0 : myMovePoint(2) = 0.0
 
             Dim ProfileCrossingWindowResult As PromptSelectionResult = acCurEd.SelectCrossingWindow(ProfViewRectLowerLeft, ProfViewRectUpperRight, MyFilter)
-            ProfileCrossingWindowResult = acCurEd.SelectCrossingWindow(ProfViewRectLowerLeft, ProfViewRectUpperRight)
+            ProfileCrossingWindowResult = acCurEd.SelectCrossingWindow(ProfViewRectLowerLeft, ProfViewRectUpperRight, MyFilter)
 
             If ProfileCrossingWindowResult.Status = PromptStatus.Error Then
                 Return False
@@ -102,6 +102,7 @@ Public Class MovePipeLabels
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     End Try
                 Next
+                NewTrans.Commit()
             End Using
 
             If Not found Then

@@ -109,6 +109,7 @@ Public Class MovePipeLabels
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     End Try
                 Next
+                profTrans.Commit()
             End Using
             If SelectAgain = False Then
                 Util.Print_To_Command_Line(vbLf & "Invalid response: Requires a pipe in the profile.")

@@ -64,7 +64,7 @@ Public Class MovePipeLabels
 
             Dim psr As PromptSelectionResult = ed.SelectCrossingWindow(ProfileViewMinPoint, ProfileViewMaxPoint, filter)
 
-            psr = ed.SelectCrossingWindow(ProfileViewMinPoint, ProfileViewMaxPoint)
+            psr = ed.SelectCrossingWindow(ProfileViewMinPoint, ProfileViewMaxPoint, filter)
             If psr.Status = PromptStatus.Error Then
                 Finished = True
                 Return False
@@ -98,6 +98,7 @@ Public Class MovePipeLabels
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     End Try
                 Next
+                myT.Commit()
 
 
             End Using
