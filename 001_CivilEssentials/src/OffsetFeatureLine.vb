@@ -84,7 +84,7 @@ Public Class OffsetFeatureLine
 
             flList = qF_GetAllFeatureLines()
 
-            If flList.Count > 0 Then
+            If flList IsNot Nothing AndAlso flList.Count > 0 Then
                 For x = 0 To flList.Count - 1
                     ' Handles are unique in a drawing, so at most one line matches; if none
                     ' does, fl stays Nothing.
@@ -169,6 +169,7 @@ Public Class OffsetFeatureLine
 
         ' Types are matched by name because the interop class and the managed wrapper share no
         ' common type to test with TypeOf.
+        If para Is Nothing Then Return Nothing
         If para.GetType.Name = "AeccLandFeatureLineClass" Then
             q_PointList = para
         ElseIf para.GetType.Name = "ImpCurve" Then
@@ -178,6 +179,8 @@ Public Class OffsetFeatureLine
                 q_PointList = qF_ConvertImpCurveOfFeatureLine2FeatureLine(para)
             End If
         End If
+
+        If q_PointList Is Nothing Then Return Nothing
 
         ' GetPoints returns a flat x,y,z array, hence the step of 3 below.
         oVertice = q_PointList.GetPoints(AecLand.AeccLandFeatureLinePointType.aeccLandFeatureLinePointAll)
@@ -265,9 +268,9 @@ Public Class OffsetFeatureLine
             Next
 
             'Create offset feature line
-            Dim x As AecLand.AeccLandFeatureLines = g_oCivil3DDb.Sites.Item(0).FeatureLines
+            Dim x As AecLand.AeccLandFeatureLines = g_oCivil3DDb.Sites.Item(qF_GetNoSiteByFeatureLine(q_PointList)).FeatureLines
 
-            Dim oPL As ObjectId = curves.Item(qF_GetNoSiteByFeatureLine(q_PointList)).ObjectId
+            Dim oPL As ObjectId = curves.Item(0).ObjectId
 
             ' The COM call takes the polyline's ObjectId as a raw integer, hence OldIdPtr.
             new_feature_line = x.AddFromPolyline(CType(oPL.OldIdPtr, IntPtr), q_FeatureLineStyle)
@@ -363,6 +366,7 @@ Public Class OffsetFeatureLine
             End If
         End If
 
+        If tr Is Nothing Then Return
         tr.Dispose()
 
         qF_OffsetFeatureLine(oImpCurve, 100, "Standard")
@@ -384,7 +388,7 @@ Public Class OffsetFeatureLine
         End If
 
         qF_OffsetFeatureLine(q_FL, 200, "Standard")
-        qF_OffsetFeatureLine(q_FL, -200, q_FL)
+        qF_OffsetFeatureLine(q_FL, -200, "Standard")
 
     End Sub
 End Class

@@ -88,7 +88,7 @@ Public Class OffsetFeatureLine
                     ' "2A7". Option Compare Text makes the comparison below case-insensitive.
                     Dim q_ObjHandle As String = Hex(obj.Handle.Value)
                     Dim q_FeatureLines As List(Of AeccLandFeatureLine) = qF_GetAllFeatureLines()
-                    If q_FeatureLines.Count > 0 Then
+                    If q_FeatureLines IsNot Nothing AndAlso q_FeatureLines.Count > 0 Then
                         For q_no As Integer = 0 To q_FeatureLines.Count - 1
                             If q_FeatureLines(q_no).Handle = q_ObjHandle Then
                                 myCivilLine = q_FeatureLines(q_no)
@@ -154,7 +154,7 @@ Public Class OffsetFeatureLine
 
     ''' <summary>
     ''' Accepts either a COM feature line or a picked feature-line database object. The sign of the
-    ''' offset picks the side. The result is always added to the first site.
+    ''' offset picks the side. The result is added to the site of the source line.
     ''' </summary>
     Public Function qF_OffsetFeatureLine(ByVal para As Object, ByVal q_offsetValue As Double, ByVal q_FeatureLineStyle As Object) As AeccLandFeatureLine
 
@@ -163,6 +163,7 @@ Public Class OffsetFeatureLine
         Dim myCivilFeatureLine As AeccLandFeatureLine = Nothing
         ' The argument is late-bound, so the type is told apart by runtime class name. Any other
         ' type leaves myCivilFeatureLine as Nothing.
+        If para Is Nothing Then Return Nothing
         If para.GetType.Name = "AeccLandFeatureLineClass" Then
             myCivilFeatureLine = CType(para, AeccLandFeatureLine)
         ElseIf (para.GetType.Name = "ImpCurve") Then
@@ -170,6 +171,8 @@ Public Class OffsetFeatureLine
                 myCivilFeatureLine = Me.qF_ConvertImpCurveOfFeatureLine2FeatureLine(CType(para, DBObject))
             End If
         End If
+
+        If myCivilFeatureLine Is Nothing Then Return Nothing
 
         ' Returns a flat array with three coordinates per vertex. For example, two vertices give
         ' six doubles, which is why the loop steps by 3.
@@ -230,7 +233,7 @@ Public Class OffsetFeatureLine
 
             ' OldIdPtr hands the native object id to the COM method.
             Dim q_newFeatureLine As Autodesk.AECC.Interop.Land.AeccLandFeatureLine =
-                g_oCivil3DDb.Sites.Item(0).FeatureLines.AddFromPolyline(shpPoly_offset(Me.qF_GetNoSiteByFeatureLine(myCivilFeatureLine)).ObjectId.OldIdPtr,
+                g_oCivil3DDb.Sites.Item(Me.qF_GetNoSiteByFeatureLine(myCivilFeatureLine)).FeatureLines.AddFromPolyline(shpPoly_offset(0).ObjectId.OldIdPtr,
                                                                         q_FeatureLineStyle)
             ' This must follow creation. It copies elevations from the original line onto the flat
             ' offset geometry.
@@ -329,7 +332,7 @@ Public Class OffsetFeatureLine
         End If
 
         Dim NewCurves3 As AeccLandFeatureLine = Me.qF_OffsetFeatureLine(myOperFeatureLine, 200, "Standard")
-        Dim NewCurves4 As AeccLandFeatureLine = Me.qF_OffsetFeatureLine(myOperFeatureLine, -200, myOperFeatureLine)
+        Dim NewCurves4 As AeccLandFeatureLine = Me.qF_OffsetFeatureLine(myOperFeatureLine, -200, "Standard")
     End Sub
 
 End Class
