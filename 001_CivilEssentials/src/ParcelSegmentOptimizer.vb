@@ -91,9 +91,10 @@ Public Class ParcelSegmentOptimizer
                             site.ParcelSegments.AddFromEntity(ent2, True)
                             ' The original segment is erased only after a cleaned copy has been
                             ' added.
-                            poly.Erase()
+                            If Not poly.IsErased Then poly.Erase()
                         End If
                     End If
+                    If Not isDirty Then ent.Dispose()
                 Next
             Else
                 rb.Add(New TypedValue(5005, "Parcel segement not selected."))
@@ -169,7 +170,7 @@ Public Class ParcelSegmentOptimizer
                 segInfo.IsCurve = False
                 segInfo.Vector = CType(parcEl, AeccParcelSegmentLine).GetVector2d
             Else
-                segInfo.IsCurve = False
+                segInfo.IsCurve = True
                 segInfo.Bulge = CType(parcEl, AeccParcelSegmentCurve).Bulge
             End If
             If parcelSegmentInfos.Contains(segInfo) = False Then

@@ -109,9 +109,10 @@ Public Class ParcelSegmentOptimizer
                             siteToUseCOM.ParcelSegments.AddFromEntity(plineCom, True)
 
                             'Erase original
-                            parcSeg.Erase()
+                            If Not parcSeg.IsErased Then parcSeg.Erase()
                         End If
                     End If
+                    If Not segAdded Then ent.Dispose()
                 Next
             Else
                 rBuffer.Add(New TypedValue(LispDataType.Text, "Parcel segement not selected."))
@@ -214,7 +215,7 @@ Public Class ParcelSegmentOptimizer
                 newInfo.IsCurve = False
                 newInfo.Vector = CType(parcSeg, AeccParcelSegmentLine).GetVector2d
             Else
-                newInfo.IsCurve = False
+                newInfo.IsCurve = True
                 newInfo.Bulge = CType(parcSeg, AeccParcelSegmentCurve).Bulge
             End If
 

@@ -90,9 +90,10 @@ Public Class ParcelSegmentOptimizer
                             siteCom.ParcelSegments.AddFromEntity(comSeg, True)
                             ' The original segment is erased only after its replacement has been
                             ' added to the site.
-                            PSeg.Erase()
+                            If Not PSeg.IsErased Then PSeg.Erase()
                         End If
                     End If
+                    If Not AddedVertex Then ent.Dispose()
                 Next
             Else
                 rBuff.Add(New TypedValue(5005, "Parcel segement not selected."))
@@ -175,7 +176,7 @@ Public Class ParcelSegmentOptimizer
                 parcSegInfo.IsCurve = False
                 parcSegInfo.Vector = CType(parcSeg, AeccParcelSegmentLine).GetVector2d
             Else
-                parcSegInfo.IsCurve = False ' In the end we aren't gunna let parcelSegments be curves
+                parcSegInfo.IsCurve = True
                 parcSegInfo.Bulge = CType(parcSeg, AeccParcelSegmentCurve).Bulge
             End If
             If Not parcelSegmentInfos.Contains(parcSegInfo) Then
