@@ -25,7 +25,6 @@ Module PipeFunctions
         ' The sump is only ever lowered. A sump at or below the pipe bottom is kept as it is, even
         ' when it is less than 0.15 below.
         If CurrentPipe.StartStructure.SumpElevation > StartOfLowestPipe Then
-            CurrentPipe.StartStructure.SumpElevation = SumpHeight
             Try
                 Dim PartFID As String = CurrentPipe.StartStructure.PartFamily.Guid
                 ' The structure is resized so the rim stays where it is and the new sump is

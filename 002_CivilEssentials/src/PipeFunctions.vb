@@ -34,7 +34,6 @@ Module PipeFunctions
 
         If Not CurrentPipe.StartStructure Is Nothing Then
             If CurrentPipe.StartStructure.SumpElevation > dblSumpElevation Then
-                CurrentPipe.StartStructure.SumpElevation = dblSumpElevation - 0.15
                 Try
                     strFamilyguid = CurrentPipe.StartStructure.PartFamily.Guid
                     ' Resizing keeps the rim and sets the new sump.

@@ -27,7 +27,6 @@ Module PipeFunctions
                 If CurrentPipe.StartStructure.SumpElevation > DepthAllowed Then
                     '---the sump at this pipe end is deeper that the pipe.
                     '---set the sump to a shallower elevation
-                    CurrentPipe.StartStructure.SumpElevation = DepthAllowed - 0.15
                     ' The structure is first resized within its own part family; if that throws,
                     ' the sump elevation is set directly instead.
                     Try
@@ -99,7 +98,6 @@ Module PipeFunctions
 
         If Not CurrentPipe.StartStructure Is Nothing Then
             If CurrentPipe.StartStructure.SumpElevation > dblSumpElevation Then
-                CurrentPipe.StartStructure.SumpElevation = dblSumpElevation - 0.15
                 Try
                     strFamilyguid = CurrentPipe.StartStructure.PartFamily.Guid
                     ' Resizing keeps the rim and sets the new sump.
