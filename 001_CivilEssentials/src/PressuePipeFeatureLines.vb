@@ -140,7 +140,7 @@ Public Class PressuePipeFeatureLines
 
                     If pipe.PressPipe.StartPartId.IsNull Or pipe.PressPipe.EndPartId.IsNull Then
                         Using flpl As New Polyline
-                            flpl.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, arcBulge, 0, 0)
+                            flpl.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, If(pipe.IsStartToEnd, arcBulge, -arcBulge), 0, 0)
                             flpl.AddVertexAt(1, pipe.PressPipe.EndPoint.ToPoint2d, 0, 0, 0)
                             ' The temporary polyline is flat, so GetPointAtDist gives no usable Z.
                             ' Grade is Z change per unit of 2D arc length, and the shifted ends
@@ -205,8 +205,8 @@ Public Class PressuePipeFeatureLines
                         ' EndPoint to StartPoint. EndParam minus a segment parameter measures from
                         ' StartPoint. Example: with EndParam 1 and StartParameter 0.25, the point
                         ' is at parameter 0.75, a quarter of the way from StartPoint.
-                        plvs.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, pipe.PressPipe.Bulge, 0, 0)
-                        plvs.AddVertexAt(0, pipe.PressPipe.EndPoint.ToPoint2d, 0, 0, 0)
+                        plvs.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, 0, 0, 0)
+                        plvs.AddVertexAt(0, pipe.PressPipe.EndPoint.ToPoint2d, -pipe.PressPipe.Bulge, 0, 0)
                         For Each vs In pipe.PressPipe.GetVerticalSegments
                             Dim pt1 = plvs.GetPointAtParameter(plvs.EndParam - vs.StartParameter).ToPoint3d(vs.StartElevation + elevDist)
                             allPts.Add(pt1)
@@ -313,7 +313,7 @@ Public Class PressuePipeFeatureLines
                     'Check for downstream pipes.
                     Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(Environment.NewLine & "CurrentPipe: " & currentPressPipe.Name)
 
-                    Dim nextPipeinfo = GetNextPipe(endFittingObjId, currentPressPipe.EndPoint, pressPipes, processedPipeObjIds)
+                    Dim nextPipeinfo = GetNextPipe(endFittingObjId, endPipeConnectionPt, pressPipes, processedPipeObjIds)
                     If nextPipeinfo Is Nothing Then
                         'No further pipes.
                         Exit While
@@ -367,10 +367,10 @@ Public Class PressuePipeFeatureLines
                         End If
                         If nextRunPipeinfo.IsStartToEnd Then
                             endFittingObjId = nextPipeinfo.StartPartId
-                            endPipeConnectionPt = currentPressPipe.StartPoint
+                            endPipeConnectionPt = nextPipeinfo.StartPoint
                         Else
                             endFittingObjId = nextPipeinfo.EndPartId
-                            endPipeConnectionPt = currentPressPipe.EndPoint
+                            endPipeConnectionPt = nextPipeinfo.EndPoint
                         End If
                         pipeInRun.StartFittingObjId = endFittingObjId
                         ' Prepending keeps Pipes in order from the run start to the run end.

@@ -123,7 +123,7 @@ Public Class PressuePipeFeatureLines
 
                     If pipe.PressPipe.StartFittingId.IsNull Or pipe.PressPipe.EndFittingId.IsNull Then
                         Using ln As New Polyline
-                            ln.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, pipeBulge, 0, 0)
+                            ln.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, If(pipe.IsStartToEnd, pipeBulge, -pipeBulge), 0, 0)
                             ln.AddVertexAt(1, pipe.PressPipe.EndPoint.ToPoint2d, 0, 0, 0)
                             ' The helper polyline is flat, so Z at the trimmed points is
                             ' interpolated by slope over its 2D length. A rise of 0.5 over length

@@ -135,7 +135,7 @@ Public Class PressuePipeFeatureLines
 
                             ' Set the start, end points
                             'create polyline in place of CircularArc2d
-                            archpline.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, arcBulge, 0, 0)
+                            archpline.AddVertexAt(0, pipe.PressPipe.StartPoint.ToPoint2d, If(pipe.IsStartToEnd, arcBulge, -arcBulge), 0, 0)
                             archpline.AddVertexAt(1, pipe.PressPipe.EndPoint.ToPoint2d, 0, 0, 0)
 
                             ' calculate "unit slope"

@@ -116,7 +116,7 @@ Public Class PressuePipeFeatureLines
                     If runPipe.PressPipe.StartPartId.IsNull Or runPipe.PressPipe.EndPartId.IsNull Then
 
                         Using l As New Polyline
-                            l.AddVertexAt(0, runPipe.PressPipe.StartPoint.ToPoint2d, bulgeUnadjusted, 0, 0)
+                            l.AddVertexAt(0, runPipe.PressPipe.StartPoint.ToPoint2d, If(runPipe.IsStartToEnd, bulgeUnadjusted, -bulgeUnadjusted), 0, 0)
                             l.AddVertexAt(1, runPipe.PressPipe.EndPoint.ToPoint2d, 0, 0, 0)
                             ' This is the rise over the 2D arc length. For example, Z 100 to 101
                             ' over 50 units gives 0.02, so an inset start sits at Z 100.00002.
@@ -165,8 +165,8 @@ Public Class PressuePipeFeatureLines
                         ' Because the second vertex is also inserted at index 0, this polyline
                         ' runs from end to start. A pipe parameter p is therefore read at EndParam
                         ' - p.
-                        vertSegPline.AddVertexAt(0, runPipe.PressPipe.StartPoint.ToPoint2d, runPipe.PressPipe.Bulge, 0, 0)
-                        vertSegPline.AddVertexAt(0, runPipe.PressPipe.EndPoint.ToPoint2d, 0, 0, 0)
+                        vertSegPline.AddVertexAt(0, runPipe.PressPipe.StartPoint.ToPoint2d, 0, 0, 0)
+                        vertSegPline.AddVertexAt(0, runPipe.PressPipe.EndPoint.ToPoint2d, -runPipe.PressPipe.Bulge, 0, 0)
                         For Each vertSeg As PipeVerticalSegment In runPipe.PressPipe.GetVerticalSegments
                             Dim pt1FromEnd As Point3d = vertSegPline.GetPointAtParameter(vertSegPline.EndParam - vertSeg.StartParameter).ToPoint3d(vertSeg.StartElevation + elevationOffset)
 
@@ -269,7 +269,7 @@ Public Class PressuePipeFeatureLines
                     ' This writes a trace line to the command line on every step of the walk.
                     Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(System.Environment.NewLine + "CurrentPipe: " + pipe.Name)
 
-                    Dim nextPipe As PressurePipe = GetNextPipe(nextFittingObjId, pipe.EndPoint, pressPipes, processedPipeObjIds)
+                    Dim nextPipe As PressurePipe = GetNextPipe(nextFittingObjId, nextPointAtComp, pressPipes, processedPipeObjIds)
                     If nextPipe Is Nothing Then
                         Exit Do 'already processed this pipe and returned it
                     Else
@@ -323,10 +323,10 @@ Public Class PressuePipeFeatureLines
                         End If
                         If newPipe.IsStartToEnd Then
                             previousFittingObjId = nextPipe.StartPartId
-                            previousPointAtComp = pipe.StartPoint
+                            previousPointAtComp = nextPipe.StartPoint
                         Else
                             previousFittingObjId = nextPipe.EndPartId
-                            previousPointAtComp = pipe.EndPoint
+                            previousPointAtComp = nextPipe.EndPoint
                         End If
                         newRun.StartFittingObjId = previousFittingObjId
                         ' Inserting at index 0 keeps Pipes ordered from the run's start fitting to
