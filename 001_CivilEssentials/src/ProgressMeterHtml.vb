@@ -101,8 +101,8 @@ Public Class ProgressMeterHtml
     Private Sub SendProperty(name As String, val As Object)
         Dim isstring As Boolean = val.GetType() = GetType(String)
         ' Example: SendProperty("limit", 10) sends {"propName":"limit","propValue":10}. String
-        ' values are wrapped in quotes.
-        Dim json As String = "{""propName"":""" & name & """," & """propValue"":" & (If(isstring, """", "")) & val.ToString() & (If(isstring, """", "")) & "}"
+        ' values are quoted, with their quotes, backslashes and control characters escaped.
+        Dim json As String = "{""propName"":""" & name & """," & """propValue"":" & If(isstring, Newtonsoft.Json.JsonConvert.ToString(CStr(val)), val.ToString()) & "}"
         AcjsInvokeAsync("updval", json)
     End Sub
 
