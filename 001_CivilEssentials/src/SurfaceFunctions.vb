@@ -15,6 +15,7 @@ Module SurfaceFunctions
         Dim oTinCreationData As Autodesk.AECC.Interop.Land.AeccTinCreationData
         oTinCreationData = New Autodesk.AECC.Interop.Land.AeccTinCreationData()
         oTinCreationData.BaseLayer = BaseLayer
+        oTinCreationData.Name = Name
         oTinCreationData.Description = Description
         oTinCreationData.Layer = Layer
         oTinCreationData.Style = Style
@@ -159,7 +160,7 @@ Module SurfaceFunctions
         Dim tb As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer()
         Dim i As Integer = 0
         Dim tris_uBound As Integer = UBound(tris)
-        While ((i + 2) < tris_uBound)
+        While ((i + 2) <= tris_uBound)
             tb.Add(startTT)
             tb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, tris(i)))
             tb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5001, tris(i + 1)))
@@ -176,7 +177,7 @@ Module SurfaceFunctions
         Dim oTRISC As Object
         Dim myTris As Double() = DirectCast(DirectCast(DirectCast(ceApp.AeccCOMApp.ActiveDocument, Autodesk.AECC.Interop.UiLand.IAeccDocument).Surfaces.Item(OriginalSurfaceName), Autodesk.AECC.Interop.Land.AeccTinSurface).OutputTriangles(), Double())
         Dim aPoint(2) As Double
-        Dim PointList As List(Of Double())
+        Dim PointList As New List(Of Double())
         Dim x As Integer = 0
         While (x + 2) < UBound(myTris)
             aPoint(0) = myTris(x)

@@ -39,6 +39,7 @@ Module SurfaceFunctions
 		Dim m_oAeccTopoCreation As Autodesk.AECC.Interop.Land.AeccTinCreationData
 		m_oAeccTopoCreation = New Autodesk.AECC.Interop.Land.AeccTinCreationData
 		m_oAeccTopoCreation.BaseLayer = BaseLayer
+		m_oAeccTopoCreation.Name = Name
 		m_oAeccTopoCreation.Description = Description
 		m_oAeccTopoCreation.Layer = Layer
 		m_oAeccTopoCreation.Style = Style

@@ -41,6 +41,7 @@ Module SurfaceFunctions
         'Create the TIN Surface Creation Data
         MySurfacecreationdata = New AeccLand.AeccTinCreationData
         MySurfacecreationdata.BaseLayer = BaseLayer
+        MySurfacecreationdata.Name = Name
         MySurfacecreationdata.Description = Description
         MySurfacecreationdata.Layer = Layer
         MySurfacecreationdata.Style = Style

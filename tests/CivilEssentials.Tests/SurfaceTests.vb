@@ -114,7 +114,7 @@ Polyline 170
         Assert.Equal(104, Named(Of TinSurface)(db, "FG").FindElevationAtXY(0, 100), 6)
         ' a new surface bounded by (and broken along) the polyline given by its entity name
         Lisp("(NET_AddTinSurface ""0"" ""from pline"" ""0"" ""S"" ""Standard"" #170)")
-        Assert.Equal(103, Named(Of TinSurface)(db, "Surface 1").FindElevationAtXY(50, 50), 6)
+        Assert.Equal(103, Named(Of TinSurface)(db, "S").FindElevationAtXY(50, 50), 6)
         host.Stop()
     End Sub
 
