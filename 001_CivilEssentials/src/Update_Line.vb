@@ -23,7 +23,7 @@ Class Update_Line
         _3dpoly = UpdateLine
 
         For i = 0 To UBound(_3dpoly.Coordinates)
-            Dim ThePoint() As Double = _3dpoly.Coordinates(i)
+            Dim ThePoint As Double = _3dpoly.Coordinates(i)
         Next
 
     End Sub

@@ -23,7 +23,7 @@ Friend Class Update_Line
 		_3dpoly = UpdateLine
 
 		For i As Integer = 0 To UBound(_3dpoly.Coordinates)
-			Dim MyPoint() As Double
+			Dim MyPoint As Double
 			MyPoint = _3dpoly.Coordinates(i)
 
 		Next
