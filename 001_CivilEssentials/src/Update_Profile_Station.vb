@@ -122,6 +122,7 @@ Friend Class Update_Profile_Station
         BaseXMLNode.AppendChild(ReferenceItemTypeNode)
         BaseXMLNode.AppendChild(HandleNode)
         BaseXMLNode.AppendChild(StationNode)
+        BaseXMLNode.AppendChild(AddedPVINode)
         XMLDefinition = BaseXMLNode
 
     End Sub
@@ -228,6 +229,7 @@ Friend Class Update_Profile_Station
                 profilepvi = ReferenceProfile.PVIs.Add(dStation, value, AeccProfilePVICurveType.aeccProfileTangent)
                 dPVIStationAdded = dStation
                 _IsDirty = True
+                CreateXMLDefinition()
             Else
                 profilepvi.Elevation = value
             End If
@@ -270,12 +272,12 @@ Friend Class Update_Profile_Station
         End Get
     End Property
     ''' <summary>
-    ''' The handle and station are joined with no separator. Handle "2A" at station 150 gives
-    ''' "2A150".
+    ''' The handle and station are joined with a "|" separator. Handle "2A" at station 150 gives
+    ''' "2A|150".
     ''' </summary>
     Public ReadOnly Property Key() As String
         Get
-            Return Handle & dStation.ToString
+            Return Handle & "|" & dStation.ToString
         End Get
     End Property
 

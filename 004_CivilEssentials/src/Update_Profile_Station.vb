@@ -123,6 +123,7 @@ Friend Class Update_Profile_Station
         ProfileItem.AppendChild(ItemType)
         ProfileItem.AppendChild(HandleItem)
         ProfileItem.AppendChild(StationItem)
+        ProfileItem.AppendChild(PVIStationAddedItem)
 
         XMLDefinition = ProfileItem
     End Sub
@@ -225,6 +226,7 @@ Friend Class Update_Profile_Station
                 PVIItem = Me.ReferenceProfile.PVIs.Add(Me.dStation, value)
                 Me.dPVIStationAdded = Me.dStation
                 Me._IsDirty = True
+                CreateXMLDefinition()
             Else
                 PVIItem.Elevation = value
             End If
@@ -269,8 +271,8 @@ Friend Class Update_Profile_Station
 
     ReadOnly Property Key() As String
         Get
-            ' Handle and station text are joined without a separator.
-            Return Handle & dStation.ToString
+            ' Handle and station text are joined with a "|" separator.
+            Return Handle & "|" & dStation.ToString
         End Get
     End Property
 
