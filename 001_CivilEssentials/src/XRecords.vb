@@ -37,7 +37,9 @@ Friend Module XRecords
         End Using
 
         ' Reached only after the transaction committed with rbres set.
-        Return rbres.AsArray
+        Dim ret() As TypedValue = rbres.AsArray
+        rbres.Dispose()
+        Return ret
 
     End Function
 
@@ -102,7 +104,7 @@ Friend Module XRecords
                     Dim Xrec As Xrecord = curTrans.GetObject(NOD.GetAt(DictName), OpenMode.ForWrite)
                     Xrec.Erase()
                     curTrans.Commit()
-                    Return False
+                    Return True
                 Catch ex As System.Exception
                     MsgBox(ex.ToString)
                     Return False

@@ -53,7 +53,9 @@ Module XRecords
             db.Dispose()
             myT.Dispose()
         End Try
-        Return q_dictRB.AsArray
+        Dim ret() As TypedValue = q_dictRB.AsArray
+        q_dictRB.Dispose()
+        Return ret
     End Function
 
     ''' <summary>
