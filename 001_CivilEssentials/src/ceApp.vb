@@ -83,9 +83,9 @@ Public Class ceApp
     Public Property ActiveAlignment As ceAlignment
         Get
             If _ActiveAlignment Is Nothing Then
-                ' Reads the field, not ActiveSite, so ActiveSite must have been read or assigned
-                ' before the first read here.
-                Dim AlnmtCollection As ArrayList = _ActiveSite.Alignments
+                ' Reads ActiveSite, so the first site is picked when none has been read or
+                ' assigned yet.
+                Dim AlnmtCollection As ArrayList = ActiveSite.Alignments
                 If AlnmtCollection.Count <> 0 Then
                     _ActiveAlignment = AlnmtCollection(0)
                 End If

@@ -76,9 +76,9 @@ Public Class ceApp
     Public Property ActiveAlignment As ceAlignment
         Get
             If _ActiveAlignment Is Nothing Then
-                ' This reads the backing field rather than ActiveSite, so ActiveSite must be read
-                ' or set first. Otherwise this line throws on Nothing.
-                Dim thealignments As ArrayList = _ActiveSite.Alignments
+                ' Reads ActiveSite, so the first site is picked when none has been read or
+                ' assigned yet.
+                Dim thealignments As ArrayList = ActiveSite.Alignments
                 ' An empty alignment list leaves the field Nothing, so the lookup repeats on every
                 ' read.
                 If thealignments.Count <> 0 Then _ActiveAlignment = thealignments.Item(0)

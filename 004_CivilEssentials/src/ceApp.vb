@@ -78,9 +78,9 @@ Public Class ceApp
     Public Property ActiveAlignment() As ceAlignment
         Get
             If _ActiveAlignment Is Nothing Then
-                ' This reads the field, not ActiveSite, so ActiveSite must be read or set first.
-                ' Otherwise _ActiveSite is Nothing here.
-                Dim actsitealignments As ArrayList = _ActiveSite.Alignments
+                ' Reads ActiveSite, so the first site is picked when none has been read or
+                ' assigned yet.
+                Dim actsitealignments As ArrayList = ActiveSite.Alignments
                 If actsitealignments.Count Then
                     _ActiveAlignment = actsitealignments.Item(0)
                 End If
