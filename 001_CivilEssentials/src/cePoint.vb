@@ -161,6 +161,7 @@ Partial Public Class cePoint
 							MergedNextArrayIfNeeded = True
 							NewPointAdded = True
 						ElseIf rangeStartNumber = (NewPointNumber + 1) Then
+							rangeStartNumber = NewPointNumber
 							ValuesArray(Counter) = NewPointNumber & "-" & rangeEndNumber
 							MergedNextArrayIfNeeded = True
 							NewPointAdded = True
@@ -204,10 +205,11 @@ Partial Public Class cePoint
 					ReDim Preserve newValuesArray(ArrayPointer)
 					newValuesArray(ArrayPointer) = NewPointNumber
 					ArrayPointer += 1
+					NewPointAdded = True
 				End If
 				' After growing, the entry may now meet the next one. For example, "1-6" followed
 				' by "7" becomes "1-7".
-				If MergedNextArrayIfNeeded AndAlso Counter < UBound(ValuesArray) Then
+				If MergedNextArrayIfNeeded AndAlso Counter < UBound(ValuesArray) AndAlso Not ValuesArray(Counter + 1).Contains(">") AndAlso Not ValuesArray(Counter + 1).Contains("<") Then
 					'See if we can merge the next element
 					Dim SplitArray() As String = Split(ValuesArray(Counter + 1), "-", , CompareMethod.Binary)
 					If UBound(SplitArray) = 0 Then

@@ -193,6 +193,7 @@ Partial Public Class cePoint
                             BreakFromOtherCycle = True
                             BreakCode = True
                         ElseIf itemBegin = NewPointNumber + 1 Then
+                            itemBegin = NewPointNumber
                             myArray(i) = NewPointNumber & "-" & itemEnd
                             BreakFromOtherCycle = True
                             BreakCode = True
@@ -242,12 +243,13 @@ Partial Public Class cePoint
                     ReDim Preserve MyArrayofConvertedRanges(itemNo)
                     MyArrayofConvertedRanges(itemNo) = NewPointNumber
                     itemNo = itemNo + 1
+                    BreakCode = True
                 End If
                 ' Joins the widened item with the next item when they now touch. For example,
                 ' "1-5,7" with 6 first gives "1-6", then becomes "1-7". i is advanced so the
                 ' next item is consumed and not emitted a second time.
                 If BreakFromOtherCycle Then
-                    If i < UBound(myArray) Then
+                    If i < UBound(myArray) AndAlso Not myArray(i + 1).Contains(">") AndAlso Not myArray(i + 1).Contains("<") Then
                         Dim mySubElements() As String = Split(myArray(i + 1), "-")
                         If UBound(mySubElements) = 0 Then
                             rangeBegin = CLng(mySubElements(0))

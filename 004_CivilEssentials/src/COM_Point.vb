@@ -188,6 +188,7 @@ Partial Public Class cePoint
                         FoundSpot = True
                     ElseIf Icurrentvalue = NewPointNumber + 1 Then
                         ' replace the single value (first number) with a range
+                        Icurrentvalue = NewPointNumber
                         ListValues(i) = NewPointNumber & "-" & Iincrementalvalue
                         FoundDash = True
                         FoundSpot = True
@@ -260,7 +261,7 @@ Partial Public Class cePoint
                 End If
                 ' A merge is tried only with the entry directly after the changed one, and only
                 ' when its upper end grew. The bound on i keeps the i + 1 index inside the array.
-                If FoundDash AndAlso i < UBound(ListValues) Then
+                If FoundDash AndAlso i < UBound(ListValues) AndAlso Not ListValues(i + 1).Contains(">") AndAlso Not ListValues(i + 1).Contains("<") Then
 
                     Dim splitvalues2() As String = Split(ListValues(i + 1), "-")
                     If UBound(splitvalues2) = 0 Then
