@@ -14,6 +14,8 @@ Public Class ceProfileUserControl
             ' This fills the inner list with plain name strings, so the typed selection properties
             ' below do not apply to it.
             Me._ProfileViews = value
+            Me.ProfileViewListBox.DataSource = Nothing
+            Me.ProfileViewListBox.Items.Clear()
             If Not Me._ProfileViews Is Nothing Then
                 If Me._ProfileViews.Count <> 0 Then
                     For Each _pview As Autodesk.AECC.Interop.Land.AeccProfileView In Me._ProfileViews
@@ -64,6 +66,9 @@ Public Class ceProfileUserControl
         Get
             ' Each read wraps the selected COM view in a new ceProfileView, so two reads never
             ' return the same instance.
+            If Me.ProfileViewListBox.SelectedValue Is Nothing Then
+                Return Nothing
+            End If
             Return New ceProfileView(CType(Me.ProfileViewListBox.SelectedValue, Autodesk.AECC.Interop.Land.AeccProfileView))
         End Get
         Set(value As ceProfileView)

@@ -6,6 +6,8 @@ Public Class ceProfileUserControl
         End Get
         Set(value As Autodesk.AECC.Interop.Land.AeccProfileViews)
             _ProfileViews = value
+            ProfileViewListBox.DataSource = Nothing
+            ProfileViewListBox.Items.Clear()
             If _ProfileViews Is Nothing Then Return
             If _ProfileViews.Count = 0 Then Return
             For Each pv As Autodesk.AECC.Interop.Land.AeccProfileView In _ProfileViews
@@ -52,6 +54,7 @@ Public Class ceProfileUserControl
         Get
             ' Each read builds a new ceProfileView around the bound COM object, so two reads never
             ' return the same instance.
+            If ProfileViewListBox.SelectedValue Is Nothing Then Return Nothing
             Return New ceProfileView(CType(ProfileViewListBox.SelectedValue, Autodesk.AECC.Interop.Land.AeccProfileView))
         End Get
         Set(value As ceProfileView)

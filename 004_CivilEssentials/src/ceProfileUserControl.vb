@@ -16,9 +16,9 @@ Public Class ceProfileUserControl
         Set(ByVal value As AeccProfileViews)
 
             _ProfileViews = value
-            ' Names are appended to the existing items without clearing, and Items cannot be
-            ' changed once ProfileViewCollection has set a DataSource, so use only one way of
-            ' filling the list.
+            ' The list is emptied and unbound first, so it holds only these names.
+            Me.ProfileViewListBox.DataSource = Nothing
+            Me.ProfileViewListBox.Items.Clear()
             If Not (_ProfileViews Is Nothing) Then
                 If Not (_ProfileViews.Count = 0) Then
                     Dim pv As AeccProfileView
@@ -87,6 +87,7 @@ Public Class ceProfileUserControl
 
         End Set
         Get
+            If Me.ProfileViewListBox.SelectedValue Is Nothing Then Return Nothing
             SelectedValue = New ceProfileView(Me.ProfileViewListBox.SelectedValue)
         End Get
     End Property
