@@ -99,14 +99,14 @@ Class ceRelationshipFeatureLineLabel
             Dim ptIndex As Integer
             Dim NewPoint As AECC.Interop.Land.AeccPoint
 
-            ' Starts at 1 to skip the XML. A handle that fails to resolve ends the loop, so later
-            ' points are not loaded. A handle to anything other than a COGO point throws.
+            ' Starts at 1 to skip the XML. A handle that fails to resolve is skipped, and the
+            ' later points are still loaded. A handle to anything other than a COGO point throws.
             For ptIndex = 1 To UBound(dataBufferArray)
                 _Handle_Text = CStr(dataBufferArray(ptIndex).Value)
                 Try
                     objAcadEntity = ceApp.AeccCOMApp.ActiveDocument.HandleToObject(_Handle_Text)
                 Catch
-                    Exit For
+                    Continue For
                 End Try
                 If objAcadEntity.ObjectName = "AeccDbCogoPoint" Then
                     NewPoint = objAcadEntity
@@ -234,7 +234,7 @@ Class ceRelationshipFeatureLineLabel
 
         If _PlaceMethod.ToUpper = "INTERVAL" Then
             Dim linkDoc As AcadDb.Database
-            Dim acTrans As AcadDb.Transaction
+            Dim acTrans As AcadDb.Transaction = Nothing
             Dim acHandle As Long
             Dim acObjId As AcadDb.ObjectId
             Dim tmpHandle As AcadDb.Handle
@@ -270,6 +270,9 @@ Class ceRelationshipFeatureLineLabel
                 End With
 
             Catch
+                Exit Sub
+            Finally
+                If acTrans IsNot Nothing AndAlso Not acTrans.IsDisposed Then acTrans.Dispose()
             End Try
 
 

@@ -110,14 +110,14 @@ Class ceRelationshipFeatureLineLabel
             Exit Sub
         End If
 
-        ' A handle that no longer resolves stops loading the remaining handles. A handle that
-        ' resolves to anything but a survey point throws instead.
+        ' A handle that no longer resolves is skipped, and the remaining handles are still loaded.
+        ' A handle that resolves to anything but a survey point throws instead.
         For i As Integer = 1 To UBound(arrTypeValue)
             _Handle_Text = arrTypeValue(i).Value
             Try
                 _acadEntity = CType(ceApp.AeccCOMApp.ActiveDocument.HandleToObject(_Handle_Text), AcadEntity)
             Catch ex As Exception
-                Exit For
+                Continue For
             End Try
 
             If _acadEntity.ObjectName = "AeccDbCogoPoint" Then
@@ -244,7 +244,7 @@ Class ceRelationshipFeatureLineLabel
                 Dim myHandle As New Handle(stringAddress)
                 Dim myObjectID As ObjectId = acCurDb.GetObjectId(False, myHandle, 0)
                 Dim tm As TransactionManager = acCurDb.TransactionManager
-                Dim myT As Transaction = tm.StartTransaction()
+                Using myT As Transaction = tm.StartTransaction()
                 Dim myCurve As Curve = CType(tm.GetObject(myObjectID, OpenMode.ForRead), Curve)
                 Dim currntDist As Double = 0
                 Pt3d = myCurve.EndPoint
@@ -255,8 +255,9 @@ Class ceRelationshipFeatureLineLabel
                     currntDist += _Interval
                 Loop
                 myT.Commit()
-                myT.Dispose()
+                End Using
             Catch
+                Exit Sub
             End Try
         Else
             ' GetPoints returns a flat x, y, z sequence, so 6 values make 2 points.

@@ -136,9 +136,9 @@ Friend Class ceRelationshipFeatureLineLabel
                 Try
                     en = ceApp.AeccCOMApp.ActiveDocument.HandleToObject(_Handle_Text)
                 Catch ex As System.Exception
-                    ' Stops at the first handle that no longer resolves, so the handles after it
-                    ' are not loaded.
-                    Exit For
+                    ' A handle that no longer resolves is skipped, and the handles after it are
+                    ' still loaded.
+                    Continue For
                 End Try
 
                 If en.ObjectName = "AeccDbCogoPoint" Then
@@ -292,10 +292,9 @@ Friend Class ceRelationshipFeatureLineLabel
                 Dim FLObj As Civil3DCSIm.FeatureLine
 
                 Dim tm As TransactionManager
-                Dim myT As Transaction
 
                 tm = db.TransactionManager
-                myT = tm.StartTransaction()
+                Using myT As Transaction = tm.StartTransaction()
                 FLObj = tm.GetObject(ObjectID1, OpenMode.ForRead)
 
                 Dim rdst As Double = 0.0#
@@ -310,8 +309,9 @@ Friend Class ceRelationshipFeatureLineLabel
                     rdst = rdst + _Interval
                 End While
                 myT.Commit()
-                myT.Dispose()
+                End Using
             Catch
+                Exit Sub
             End Try
         ElseIf _PlaceMethod.ToUpper = "PIPOINT" Then
             Dim PIPointsCollection As Double()

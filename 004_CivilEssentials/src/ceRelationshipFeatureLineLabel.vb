@@ -118,9 +118,9 @@ Friend Class ceRelationshipFeatureLineLabel
                 Try
                     mydbObject = ceApp.AeccCOMApp.ActiveDocument.HandleToObject(_Handle_Text)
                 Catch
-                    ' Stops at the first point handle that no longer resolves, so that point and
-                    ' every handle after it are dropped.
-                    Exit For
+                    ' A point handle that no longer resolves is skipped, and the handles after it
+                    ' are still loaded.
+                    Continue For
                 End Try
                 If mydbObject.ObjectName = "AeccDbCogoPoint" Then
                     Dim myCogoPoint As AeccPoint = mydbObject
@@ -266,9 +266,8 @@ Friend Class ceRelationshipFeatureLineLabel
                 Dim hdlVar As New Autodesk.AutoCAD.DatabaseServices.Handle(lngHandle)
                 Dim objLineID As Autodesk.AutoCAD.DatabaseServices.ObjectId = mydb.GetObjectId(False, hdlVar, 0)
                 Dim AcTrans As Autodesk.AutoCAD.DatabaseServices.TransactionManager = mydb.TransactionManager
-                Dim myT As Autodesk.AutoCAD.DatabaseServices.Transaction = AcTrans.StartTransaction
-                ' Any failure in this block is swallowed. If no locations were collected, every
-                ' existing point is deleted further down.
+                Using myT As Autodesk.AutoCAD.DatabaseServices.Transaction = AcTrans.StartTransaction
+                ' Any failure in this block ends the update before any point is deleted.
                 Dim myCurve As Autodesk.AutoCAD.DatabaseServices.Curve = AcTrans.GetObject(objLineID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                 Dim d As Double = 0
                 PointLocation = myCurve.EndPoint
@@ -280,8 +279,9 @@ Friend Class ceRelationshipFeatureLineLabel
                     d += _Interval
                 End While
                 myT.Commit()
-                myT.Dispose()
+                End Using
             Catch
+                Exit Sub
             End Try
         ElseIf _PlaceMethod.ToUpper = "PIPOINT" Then
             'IF INTERVAL METHOD ISNT SPECIFIED
