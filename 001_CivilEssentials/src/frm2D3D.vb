@@ -66,12 +66,13 @@ Public Class frm2D3D
 
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' Builds one list of key/value pairs, such as (("txtTolerance" 0.5) ("chkErasePt" ...)).
         ' The keys must match the names Load looks up.
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtTolerance"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtTolerance.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtTolerance.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "chkErasePt"))
