@@ -173,6 +173,7 @@ Public Class frmACADConvert
         ' appears.
         Me.Hide()
         System.Windows.Forms.Application.DoEvents()
+        Try
 
         ' gets point or block
         Dim pso As New Autodesk.AutoCAD.EditorInput.PromptSelectionOptions()
@@ -265,13 +266,16 @@ Public Class frmACADConvert
                 MsgBox("Nothing has been selected", MsgBoxStyle.ApplicationModal)
             End If
         End If
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
 
         Me.Show()
     End Sub
     Private Sub ProcessByBlockName(ByRef ablk As AcadBlockReference, ByRef cntr As Long, ByRef acadobj As AcadObject, ByVal acadtype As String)
-        ' The name must match the combo text exactly. Other blocks are skipped without a point or
-        ' a count.
-        If ablk.Name = Me.lstBlocks.Text Then
+        ' The name, or for a dynamic block the name of its definition, must match the combo text.
+        ' Other blocks are skipped without a point or a count.
+        If ablk.Name = Me.lstBlocks.Text OrElse ablk.EffectiveName = Me.lstBlocks.Text Then
             Dim point_ary(2) As Double
             point_ary(0) = ablk.InsertionPoint(0)
             point_ary(1) = ablk.InsertionPoint(1)

@@ -335,7 +335,7 @@ Public Class frmACADConvert
         Dim z As Double
         Dim PtLoc(2) As Double
         ' References to other blocks are skipped and not added to cntr.
-        If ablk.Name = lstBlocks.Text Then
+        If ablk.Name = lstBlocks.Text OrElse ablk.EffectiveName = lstBlocks.Text Then
 
             PtLoc(0) = ablk.InsertionPoint(0)
             PtLoc(1) = ablk.InsertionPoint(1)

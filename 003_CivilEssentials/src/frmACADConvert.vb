@@ -344,7 +344,7 @@ Public Class frmACADConvert
     ''' </summary>
     Private Sub ProcessByBlockName(ByRef ablk As AcadBlockReference, ByRef cntr As Long, ByRef acadobj As _
             AcadObject, ByVal acadtype As String)
-        If ablk.Name = lstBlocks.Text Then
+        If ablk.Name = lstBlocks.Text OrElse ablk.EffectiveName = lstBlocks.Text Then
             Dim NewElev, rotAng As Double
             Dim sDesc, sLayer, sName, sAtt As String
             Dim i As Long

@@ -191,6 +191,7 @@ Public Class frmACADConvert
         Hide()
         ' DoEvents lets the hidden form repaint away before GetSelection takes over the editor.
         System.Windows.Forms.Application.DoEvents()
+        Try
         Dim pointOpts As New PromptSelectionOptions()
         Dim pointRes As PromptSelectionResult = acadApp.DocumentManager.MdiActiveDocument.Editor.GetSelection(pointOpts, pntFilt)
 
@@ -293,6 +294,9 @@ Public Class frmACADConvert
                 MsgBox("Nothing has been selected")
             End If
         End If
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
         Show()
     End Sub
 
@@ -315,7 +319,7 @@ Public Class frmACADConvert
         Dim newPt(2) As Double
 
         ' Because of Option Compare Text, a block named "MH" matches "mh" in the box.
-        If ablk.Name <> lstBlocks.Text Then Exit Sub
+        If ablk.Name <> lstBlocks.Text AndAlso ablk.EffectiveName <> lstBlocks.Text Then Exit Sub
 
         newPt(0) = ablk.InsertionPoint(0)
         newPt(1) = ablk.InsertionPoint(1)
