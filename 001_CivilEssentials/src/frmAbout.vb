@@ -103,7 +103,7 @@ Public Class frmAbout
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Clipboard.SetText(CopyText)
+        If Not String.IsNullOrEmpty(CopyText) Then Clipboard.SetText(CopyText)
     End Sub
 
     Private Sub cmdDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDownload.Click

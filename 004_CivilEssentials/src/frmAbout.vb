@@ -114,7 +114,7 @@ Public Class frmAbout
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         ' CopyText is built only by Info.
-        Clipboard.SetText(CopyText)
+        If Not String.IsNullOrEmpty(CopyText) Then Clipboard.SetText(CopyText)
     End Sub
 
     Private Sub cmdDownload_Click(sender As System.Object, e As System.EventArgs) Handles cmdDownload.Click
