@@ -32,7 +32,7 @@ Public Class frmAboutDealer
         For i = 0 To args.AsArray.Length - 1
             Dim tv As TypedValue = args.AsArray(i)
             If tv.TypeCode = 5005 Then
-                CopyText = tv.Value & vbCrLf
+                CopyText = CopyText & tv.Value & vbCrLf
                 Me.cboDetails.Items.Add(tv.Value.ToString)
             End If
             If tv.TypeCode = 5016 Then
@@ -68,6 +68,6 @@ Public Class frmAboutDealer
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Clipboard.SetText(CopyText)
+        If Not String.IsNullOrEmpty(CopyText) Then Clipboard.SetText(CopyText)
     End Sub
 End Class

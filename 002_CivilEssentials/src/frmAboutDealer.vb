@@ -23,7 +23,7 @@ Public Class frmAboutDealer
             ' 5005 is the LISP text code. A text outside any list becomes a row with only a Module
             ' column.
             If rByte.TypeCode = 5005 Then
-                CopyText = rByte.Value & vbCrLf
+                CopyText = CopyText & rByte.Value & vbCrLf
                 cboDetails.Items.Add(rByte.Value.ToString)
             End If
             ' 5016 and 5017 are the AutoCAD LISP list-begin and list-end codes. Inside a list, the
@@ -60,6 +60,6 @@ Public Class frmAboutDealer
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        System.Windows.Forms.Clipboard.SetText(CopyText)
+        If Not String.IsNullOrEmpty(CopyText) Then System.Windows.Forms.Clipboard.SetText(CopyText)
     End Sub
 End Class

@@ -70,6 +70,6 @@ Public Class frmAboutDealer
     End Sub
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
-        System.Windows.Forms.Clipboard.SetText(CopyText)
+        If Not String.IsNullOrEmpty(CopyText) Then System.Windows.Forms.Clipboard.SetText(CopyText)
     End Sub
 End Class
