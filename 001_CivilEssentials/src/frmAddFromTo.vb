@@ -329,9 +329,11 @@ Public Class frmAddFromTo
         If lstToSearch.SelectedIndex >= 0 Then
             Dim TempStr As String
             TempStr = lstToSearch.SelectedItem
-            ' Recovers the table name, which is the Collection key, from the "Table - Column"
-            ' display text.
-            TempStr = TempStr.Split("-")(0).Trim
+            ' Recovers the table name, which is the Collection key, from the entry whose
+            ' "Table - Column" text is selected (the list is sorted, so its index is no guide).
+            For Each Temp As SelectedItem In SourceTablesColumnsSelected
+                If Temp.TableName & " - " & Temp.ColumnName = lstToSearch.SelectedItem Then TempStr = Temp.TableName
+            Next
 
             SourceTablesColumnsSelected.Remove(TempStr)
 

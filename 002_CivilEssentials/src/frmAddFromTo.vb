@@ -334,11 +334,11 @@ Public Class frmAddFromTo
         If lstToSearch.SelectedIndex >= 0 Then
             Dim tmp As String
             tmp = lstToSearch.SelectedItem
-            Dim table As String()
-            ' Entries read "table - column", so the text before the first hyphen, trimmed, is used
-            ' as the collection key.
-            table = tmp.Split("-"c)
-            tmp = table(0).Trim
+            ' Entries read "table - column"; the collection key is the table of the entry with
+            ' that text (a table name may hold a hyphen).
+            For Each id As SelectedItem In SourceTablesColumnsSelected
+                If id.TableName & " - " & id.ColumnName = lstToSearch.SelectedItem Then tmp = id.TableName
+            Next
             SourceTablesColumnsSelected.Remove(tmp)
             FillLists()
         End If

@@ -301,9 +301,11 @@ Public Class frmAddFromTo
     Private Sub cmdSrcRemove_Click(sender As System.Object, e As System.EventArgs) Handles cmdSrcRemove.Click
         If lstToSearch.SelectedIndex >= 0 Then
             Dim Entry As String = lstToSearch.SelectedItem
-            ' This relies on the "Table - Column" text built in FillLists. The part before the
-            ' first hyphen, trimmed, must equal the collection key.
-            Entry = Entry.Split("-")(0).Trim
+            ' The collection key is the table of the entry whose "Table - Column" text (built in
+            ' FillLists) is selected; a table name may hold a hyphen.
+            For Each Item As SelectedItem In Me.SourceTablesColumnsSelected
+                If Item.TableName & " - " & Item.ColumnName = lstToSearch.SelectedItem Then Entry = Item.TableName
+            Next
             Me.SourceTablesColumnsSelected.Remove(Entry)
             FillLists()
         End If
