@@ -32,8 +32,7 @@ Public Class frmAddProf
             ceResultBuffer.AddIntegerToResult(ReturnValue, "chkimpaln", 0)
         End If
 
-        ' Checked writes 0 and unchecked writes 1; LoadData reads the value back straight into
-        ' Checked.
+        ' Checked writes 0 and unchecked writes 1; LoadData maps 0 back to checked.
         If chkImpProf.Checked = True Then
             ceResultBuffer.AddIntegerToResult(ReturnValue, "chkimpprof", 0)
         Else
@@ -98,9 +97,11 @@ Public Class frmAddProf
             If rb IsNot Nothing Then txtAlnDesc.Text = rb.AsArray(0).Value
 
             rb = ceResultBuffer.GetGroup(ReturnValue, "txtalnsta")
-            ' The stored text must convert to a number. Math.Round rounds half to even, so 1.125
+            ' Stored text that is not a number is shown as is. Math.Round rounds half to even, so 1.125
             ' shows as "1.12" and 12.3456 as "12.35".
-            If rb IsNot Nothing Then txtAlnSta.Text = Math.Round(rb.AsArray(0).Value, 2)
+            If rb IsNot Nothing Then
+                If IsNumeric(rb.AsArray(0).Value) Then txtAlnSta.Text = Math.Round(CDbl(rb.AsArray(0).Value), 2) Else txtAlnSta.Text = rb.AsArray(0).Value
+            End If
 
             rb = ceResultBuffer.GetGroup(ReturnValue, "cboaln")
             ' Items are only added in Load, so a saved name can be matched only after the form has
@@ -114,7 +115,7 @@ Public Class frmAddProf
             If rb IsNot Nothing Then chkImpAln.Checked = rb.AsArray(0).Value
 
             rb = ceResultBuffer.GetGroup(ReturnValue, "chkimpprof")
-            If rb IsNot Nothing Then chkImpProf.Checked = rb.AsArray(0).Value
+            If rb IsNot Nothing Then chkImpProf.Checked = (rb.AsArray(0).Value = 0)
 
             rb = ceResultBuffer.GetGroup(ReturnValue, "optlprof")
             If rb IsNot Nothing Then

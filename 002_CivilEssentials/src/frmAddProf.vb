@@ -88,16 +88,19 @@ Public Class frmAddProf
             tmpTogLst = ceResultBuffer.GetGroup(ReturnValue, "txtalndesc")
             If Not tmpTogLst Is Nothing Then txtAlnDesc.Text = tmpTogLst.AsArray()(0).Value
             tmpTogLst = ceResultBuffer.GetGroup(ReturnValue, "txtalnsta")
-            ' The station was stored as text and is converted to a number here, rounded to two
-            ' decimals, e.g. 100.456 shows as 100.46.
-            If Not tmpTogLst Is Nothing Then txtAlnSta.Text = Math.Round(tmpTogLst.AsArray()(0).Value, 2)
+            ' The station was stored as text; a number shows rounded to two decimals, e.g. 100.456
+            ' as 100.46, and other text shows as is.
+            If Not tmpTogLst Is Nothing Then
+                If IsNumeric(tmpTogLst.AsArray()(0).Value) Then txtAlnSta.Text = Math.Round(CDbl(tmpTogLst.AsArray()(0).Value), 2) Else txtAlnSta.Text = tmpTogLst.AsArray()(0).Value
+            End If
             tmpTogLst = ceResultBuffer.GetGroup(ReturnValue, "cboaln")
             If Not tmpTogLst Is Nothing Then cboAln.SelectedItem = tmpTogLst.AsArray()(0).Value
             tmpTogLst = ceResultBuffer.GetGroup(ReturnValue, "chkimpaln")
             ' Stored as 1 or 0; any nonzero value checks the box.
             If Not tmpTogLst Is Nothing Then chkImpAln.Checked = tmpTogLst.AsArray()(0).Value
             tmpTogLst = ceResultBuffer.GetGroup(ReturnValue, "chkimpprof")
-            If Not tmpTogLst Is Nothing Then chkImpProf.Checked = tmpTogLst.AsArray()(0).Value
+            ' OK writes 0 for checked.
+            If Not tmpTogLst Is Nothing Then chkImpProf.Checked = (tmpTogLst.AsArray()(0).Value = 0)
 
             tmpTogLst = ceResultBuffer.GetGroup(ReturnValue, "optlprof")
             If Not tmpTogLst Is Nothing Then

@@ -96,15 +96,18 @@ Public Class frmAddProf
             rb = ceResultBuffer.GetGroup(ReturnValue, "txtalndesc")
             If IsNothing(rb) = False Then txtAlnDesc.Text = rb.AsArray()(0).Value
             rb = ceResultBuffer.GetGroup(ReturnValue, "txtalnsta")
-            ' The stored start must be numeric; 100.456 shows as 100.46.
-            If IsNothing(rb) = False Then txtAlnSta.Text = Math.Round(rb.AsArray()(0).Value, 2)
+            ' A numeric start shows rounded, 100.456 as 100.46; other stored text shows as is.
+            If IsNothing(rb) = False Then
+                If IsNumeric(rb.AsArray()(0).Value) Then txtAlnSta.Text = Math.Round(CDbl(rb.AsArray()(0).Value), 2) Else txtAlnSta.Text = rb.AsArray()(0).Value
+            End If
             rb = ceResultBuffer.GetGroup(ReturnValue, "cboaln")
             If IsNothing(rb) = False Then cboAln.SelectedItem = rb.AsArray()(0).Value
             rb = ceResultBuffer.GetGroup(ReturnValue, "chkimpaln")
             ' Stored integers map 1 to checked and 0 to unchecked.
             If IsNothing(rb) = False Then chkImpAln.Checked = CBool(rb.AsArray()(0).Value)
             rb = ceResultBuffer.GetGroup(ReturnValue, "chkimpprof")
-            If IsNothing(rb) = False Then chkImpProf.Checked = CBool(rb.AsArray()(0).Value)
+            ' OK writes 0 for checked.
+            If IsNothing(rb) = False Then chkImpProf.Checked = (rb.AsArray()(0).Value = 0)
             rb = ceResultBuffer.GetGroup(ReturnValue, "optlprof")
             If IsNothing(rb) = False Then
                 If rb.AsArray()(0).Value = 0 Then
