@@ -361,15 +361,14 @@ Public Class frmAtt
         LayerNames.Clear()
         ' This transaction only reads tags. Disposing it without Commit aborts it, so nothing
         ' opened here is changed in the drawing.
-        Dim myTrans As Transaction = Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction
-        ' Tags are listed in the block's attribute order, and duplicates are added as they are. If
-        ' tags repeat, IndexOf selects the first match.
-        For Each id As ObjectId In qGL_Block.AttributeCollection
-            Dim BAttr As AttributeReference = myTrans.GetObject(id, OpenMode.ForWrite)
-            LayerNames.Add(BAttr.Tag)
-        Next
-
-        myTrans.Dispose()
+        Using myTrans As Transaction = Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction
+            ' Tags are listed in the block's attribute order, and duplicates are added as they are. If
+            ' tags repeat, IndexOf selects the first match.
+            For Each id As ObjectId In qGL_Block.AttributeCollection
+                Dim BAttr As AttributeReference = myTrans.GetObject(id, OpenMode.ForRead)
+                LayerNames.Add(BAttr.Tag)
+            Next
+        End Using
 
         Dim strTags() As String = LayerNames.ToArray
         cboTags.Items.AddRange(strTags)
@@ -384,7 +383,6 @@ Public Class frmAtt
         'Save the state
         qF_SystemForm.solleRen_GetStateOfForm(Me)
         qGL_RetVal = New ResultBuffer
-        qGL_RetVal.Dispose()
         ' The result is one outer list of (name value) pairs. This line opens the outer list, the
         ' next opens the first pair, and the ListEnd at the end of the method closes the outer
         ' list. Every pair below must keep its own ListBegin and ListEnd, or the caller gets an
@@ -665,10 +663,8 @@ Public Class frmAtt
         Dim ColorDlg As New Autodesk.AutoCAD.Windows.ColorDialog
 
         ColorDlg.IncludeByBlockByLayer = True
-        ' The dialog result is not checked, so the colour is read back even after Cancel.
-        ColorDlg.ShowDialog()
-
-        If Not ColorDlg.Color Is Nothing Then
+        ' The colour is read back only when the dialog is closed with OK.
+        If ColorDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso Not ColorDlg.Color Is Nothing Then
             ' ByLayer is colour index 256 and ByBlock is 0. Both fit within the 0 to 1000000 range
             ' of txtColor.
             txtColor.Value = ColorDlg.Color.ColorIndex

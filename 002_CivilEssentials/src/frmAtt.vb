@@ -435,15 +435,15 @@ Public Class frmAtt
         ' unsorted. If two attributes share a tag, IndexOf below selects the first one.
         qStringCollect.Clear()
         doc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
-        Dim trans As Transaction = doc.TransactionManager.StartTransaction()
-        For Each objID As ObjectId In Me.qGL_Block.AttributeCollection
-            Dim obj As AttributeReference
-            obj = DirectCast(trans.GetObject(objID, OpenMode.ForWrite), AttributeReference)
-            qStringCollect.Add(obj.Tag)
-        Next
         ' The transaction is disposed without Commit, so nothing opened in the loop is written
         ' back to the drawing.
-        trans.Dispose()
+        Using trans As Transaction = doc.TransactionManager.StartTransaction()
+            For Each objID As ObjectId In Me.qGL_Block.AttributeCollection
+                Dim obj As AttributeReference
+                obj = DirectCast(trans.GetObject(objID, OpenMode.ForRead), AttributeReference)
+                qStringCollect.Add(obj.Tag)
+            Next
+        End Using
 
         qStrArray = qStringCollect.ToArray
 
@@ -464,7 +464,6 @@ Public Class frmAtt
         ' anywhere in this form, so the caller tells OK from Cancel only by whether qGL_RetVal is
         ' Nothing.
         Me.qGL_RetVal = New ResultBuffer
-        qGL_RetVal.Dispose()
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
@@ -722,7 +721,7 @@ Public Class frmAtt
         ' This allows ByLayer (index 256) and ByBlock (index 0) to be picked. Both fit in
         ' txtColor's range of 0 to 1000000.
         colorOptions.IncludeByBlockByLayer = True
-        colorOptions.ShowDialog()
+        If colorOptions.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         Dim qColor As Object = 1
 

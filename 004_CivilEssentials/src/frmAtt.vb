@@ -272,17 +272,17 @@ Partial Public Class frmAtt
 		All_Layers.Clear()
 		
 		''use for each loop create an list and add on it
-		Dim Trans3 As Autodesk.AutoCAD.DatabaseServices.Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction
-		' Collects the tag of every attribute on the block, in the block's own order, to fill
-		' cboTags.
-		For Each AttId As ObjectId In qGL_Block.AttributeCollection
-			Dim Attby As AttributeReference = CType(Trans3.GetObject(AttId, OpenMode.ForWrite), AttributeReference)
-			Dim Tag As String = Attby.Tag
-			All_Layers.Add(Tag)
-		Next
 		' Disposing without Commit aborts the transaction. Only tags are read here, so nothing in
 		' the drawing changes.
-		Trans3.Dispose()
+		Using Trans3 As Autodesk.AutoCAD.DatabaseServices.Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction
+			' Collects the tag of every attribute on the block, in the block's own order, to fill
+			' cboTags.
+			For Each AttId As ObjectId In qGL_Block.AttributeCollection
+				Dim Attby As AttributeReference = CType(Trans3.GetObject(AttId, OpenMode.ForRead), AttributeReference)
+				Dim Tag As String = Attby.Tag
+				All_Layers.Add(Tag)
+			Next
+		End Using
 		
 		Dim All_Tags() As String
 		All_Tags = All_Layers.ToArray
@@ -301,7 +301,6 @@ Partial Public Class frmAtt
 		qF_SystemForm.solleRen_GetStateOfForm(Me)
 		
 		qGL_RetVal = New ResultBuffer
-		qGL_RetVal.Dispose()
 		
 		' The reply is one outer LISP list of (name value) sublists. This first ListBegin opens
 		' the outer list, the next one opens the first pair, and the ListEnd at 1312 closes the
@@ -552,7 +551,7 @@ Partial Public Class frmAtt
 		Dialog1.IncludeByBlockByLayer = True
 		' IncludeByBlockByLayer lets the user pick ByBlock or ByLayer. Both map to color indexes
 		' (0 and 256) that fit txtColor's range.
-		Dialog1.ShowDialog()
+		If Dialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 		' Color is checked against Nothing before its ColorIndex is read.
 		If Not Dialog1.Color Is Nothing Then
 			
