@@ -55,13 +55,14 @@ Public Class frmAttributeTool
     ''' Every early exit leaves prbRet untouched, so RbRet is Nothing unless it was set earlier.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
+        Dim dblRoundCheck As Double
         If optPointGroup.Checked And cboPointGroup.SelectedIndex < 0 Then
             Util.MessageBoxError("Please select point group")
             Exit Sub
         ElseIf optPointStyle.Checked And cboPointStyle.SelectedIndex < 0 Then
             Util.MessageBoxError("Please select point label style")
             Exit Sub
-        ElseIf optRoundSet.Checked And txtRoundDecimal.Text.Length = 0 Then
+        ElseIf Not Double.TryParse(txtRoundDecimal.Text, dblRoundCheck) Then
             Util.MessageBoxError("Please enter round decimal value")
             Exit Sub
 

@@ -47,7 +47,8 @@ Public Class frmAttributeTool
             Util.MessageBoxError("Please select point label style")
             Exit Sub
         End If
-        If optRoundSet.Checked = True And txtRoundDecimal.Text.Length = 0 Then
+        Dim RoundCheck As Double
+        If Not Double.TryParse(txtRoundDecimal.Text, RoundCheck) Then
             Util.MessageBoxError("Please enter round decimal value")
             Exit Sub
         End If

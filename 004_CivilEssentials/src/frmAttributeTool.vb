@@ -53,7 +53,8 @@ Public Class frmAttributeTool
             Exit Sub
         End If
 
-        If optRoundSet.Checked And txtRoundDecimal.Text.Length = 0 Then
+        Dim RoundCheck As Double
+        If Not Double.TryParse(txtRoundDecimal.Text, RoundCheck) Then
             Util.MessageBoxError("Please enter round decimal value")
             Me.DialogResult = DialogResult.None
             Exit Sub
