@@ -33,8 +33,8 @@ Public Class frmBlocksAtLotEndpoints_Parcels
             For Each Parcel As Land.AeccParcel In Site.Parcels
                 ' Pads the site name to 25 characters so parcel names line up in the fixed-width
                 ' font. For example, "North" gets 20 spaces. A site name longer than 25 characters
-                ' gives Space a negative count, which throws.
-                SiteName = Space(25 - Site.Name.Length)
+                ' gets no padding.
+                SiteName = Space(Math.Max(0, 25 - Site.Name.Length))
                 lstParcels.Items.Add(Site.Name & SiteName & Parcel.Name)
                 NumberSitesAndParcels = NumberSitesAndParcels + 1
                 ReDim Preserve SitesAndParcels(NumberSitesAndParcels)

@@ -43,7 +43,7 @@ Public Class frmBlocksAtLotEndpoints_Parcels
             For Each parcel In site.Parcels
                 ' Pads site names to 25 characters so parcel names line up in the fixed-width
                 ' Courier New list.
-                Number = 25 - site.Name.Length
+                Number = Math.Max(0, 25 - site.Name.Length)
                 Space = Strings.Space(Number)
                 lstParcels.Items.Add(site.Name & Space & parcel.Name)
                 NumberSitesAndParcels = NumberSitesAndParcels + 1
