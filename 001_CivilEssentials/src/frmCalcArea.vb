@@ -164,6 +164,7 @@ Public Class frmCalcArea
 
         ' Clean the resultbuffer if used
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' AutoCAD requires that data be sent back TYPED in resultbuffers
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         ' The result is one outer list of (key value) pairs; every ListBegin here must be matched

@@ -154,6 +154,7 @@ Public Class frmCalcArea
         End If
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
 
 
         ' The first ListBegin opens the outer list and the second opens the first pair, so the

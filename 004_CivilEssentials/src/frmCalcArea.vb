@@ -148,6 +148,7 @@ Public Class frmCalcArea
         End If
         'dispose of return variable from previous usage
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         'build the return list for Area
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         ' Each setting is a (key value) pair inside the outer list, matching the keys read on
