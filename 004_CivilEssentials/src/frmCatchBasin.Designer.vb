@@ -291,7 +291,7 @@ Partial Class frmCatchBasin
         'cmdHelp
         '
         Me.cmdHelp.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmdHelp.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.cmdHelp.DialogResult = System.Windows.Forms.DialogResult.None
         Me.cmdHelp.Location = New System.Drawing.Point(278, 641)
         Me.cmdHelp.Name = "cmdHelp"
         Me.cmdHelp.Size = New System.Drawing.Size(72, 34)
