@@ -222,10 +222,9 @@ Public Class frmCatchBasin
             cboSurface.SelectedIndex = 0
         End If
 
-        ' FindString matches the first item that starts with the text, ignoring case. A saved name
-        ' that is a prefix of another surface name can therefore select that other surface.
+        ' FindStringExact matches the first item whose whole text equals the name, ignoring case.
         ' DefaultSurfaceName must be set before the form loads to have any effect.
-        Dim i As Integer = cboSurface.FindString(DefaultSurfaceName)
+        Dim i As Integer = cboSurface.FindStringExact(DefaultSurfaceName)
         If i > -1 Then
             cboSurface.SelectedIndex = i
         End If

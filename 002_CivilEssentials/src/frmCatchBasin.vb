@@ -259,10 +259,9 @@ Public Class frmCatchBasin
             cboSurface.Items.Add(outersurf.Name)
         Next
         If cboSurface.Items.Count > 0 Then cboSurface.SelectedIndex = 0
-        ' FindString matches by case-insensitive prefix, so a name that starts another surface's
-        ' name selects the first match. DefaultSurfaceName must be set before the form is shown;
-        ' if it is not found, the first surface stays selected.
-        Dim ind As Integer = cboSurface.FindString(DefaultSurfaceName)
+        ' FindStringExact matches the whole name, ignoring case. DefaultSurfaceName must be set
+        ' before the form is shown; if it is not found, the first surface stays selected.
+        Dim ind As Integer = cboSurface.FindStringExact(DefaultSurfaceName)
         If ind > -1 Then cboSurface.SelectedIndex = ind
 
         'set the break pipe checkbox control

@@ -248,7 +248,7 @@ Public Class frmCatchBasin
         End If
 
         'Load existing value if it exists
-        Dim numSurf As Integer = cboSurface.FindString(DefaultSurfaceName)
+        Dim numSurf As Integer = cboSurface.FindStringExact(DefaultSurfaceName)
         If numSurf > -1 Then
             cboSurface.SelectedIndex = numSurf
         End If
