@@ -22,16 +22,16 @@ Partial Public Class frmChangeStyle
         ' colour.
         Dim cnt As Long, elevname As Integer = 10 'This variable was necessary to align the default names of the ranges with the correct name. It presently uses a default of 10 (may need to be changed)
         'send values for negative numbers to grid
-        For cnt = 1 To numints * 0.5
+        For cnt = 1 To numints \ 2
             Dim nRow() As String = {Format(maxNum, "0.00"), Format(maxNum + intDist, "0.00"), elevname}
             vsInts.Rows.Add(nRow)
             maxNum = maxNum + intDist
             elevname = elevname + 10
         Next
-        ' Positive bands always start at zero, whatever value curNum held before.
-        curNum = 0
+        ' Positive bands continue from the last negative band, which ends at zero when the count is even.
+        curNum = maxNum
         'send values for positive numbers to grid
-        For cnt = 1 To numints * 0.5
+        For cnt = 1 To numints - numints \ 2
             Dim nRow() As String = {Format(curNum, "0.00"), Format(curNum + intDist, "0.00"), elevname}
             vsInts.Rows.Add(nRow)
             curNum = curNum + intDist
@@ -71,14 +71,22 @@ Partial Public Class frmChangeStyle
         Dim tempval As Double
         Dim divnumreal1 As Long
         ' The grid does not allow user-added rows, so Rows.Count is the number of data rows. One
-        ' fewer region than rows is requested because the loops below start at grid row 1. An
-        ' empty grid throws at Rows(0) before the error handler is active.
-        divnumvis = vsInts.Rows.Count() - 1
+        ' region is requested per row, and the loops below start at grid row 0. An
+        ' empty grid is reported before Rows(0) is read.
+        If vsInts.Rows.Count() = 0 Then
+            MsgBox("You must build the intervals first with Reset")
+            Exit Sub
+        End If
+        divnumvis = vsInts.Rows.Count()
         divnumreal = divnumvis
         divnumreal1 = divnumreal - 1
         tempval = Math.Abs(vsInts.Rows(0).Cells(0).Value - vsInts.Rows(0).Cells(1).Value)
         Dim surfname As String
         ' CurrentRow is Nothing when no surface row is selected.
+        If dgSurfaces.CurrentRow Is Nothing Then
+            MsgBox("You must pick a surface first")
+            Exit Sub
+        End If
         surfname = dgSurfaces.CurrentRow.Cells(0).Value
         Dim osurf As AeccSurface
         osurf = CType(oSurfs.Item(surfname), AeccSurface)
@@ -96,17 +104,17 @@ Partial Public Class frmChangeStyle
         ' All minima are written before any maxima or colours, and the whole sequence runs six
         ' times.
         For thecount = 0 To 5 'Necessary because Autodesk sucks at programming
-            Dim tempcnt As Long = 1
+            Dim tempcnt As Long = 0
             For Each elev In elevs
                 elev.MinimumElevation = CDbl(vsInts.Rows(tempcnt).Cells(0).Value)
                 tempcnt = tempcnt + 1
             Next
-            tempcnt = 1
+            tempcnt = 0
             For Each elev In elevs
                 elev.MaximumElevation = CDbl(vsInts.Rows(tempcnt).Cells(1).Value)
                 tempcnt = tempcnt + 1
             Next
-            tempcnt = 1
+            tempcnt = 0
             For Each elev In elevs
                 elev.Color = CInt(vsInts.Rows(tempcnt).Cells(2).Value)
                 tempcnt = tempcnt + 1
@@ -177,6 +185,10 @@ Partial Public Class frmChangeStyle
         StylName = lstSurfStyles.Text
         If StylName = "" Then
             MsgBox("You must pick a surface style first")
+            Exit Sub
+        End If
+        If dgSurfaces.CurrentRow Is Nothing Then
+            MsgBox("You must pick a surface first")
             Exit Sub
         End If
         Dim surfname As String

@@ -38,18 +38,17 @@ Public Class frmChangeStyle
         Dim MaxVal As Double
         MaxVal = MIV * 0.5
 
-        ' The limit is converted to a whole count, so only an even interval count yields exactly
-        ' that many rows.
-        For i = 1 To (Intvl * 0.5)
+        ' Half the count, rounded down, gives the cut bands; the rest are fill bands.
+        For i = 1 To Intvl \ 2
             vsInts.Rows.Add({Format(MinVal, "0.00"), Format(MinVal + Stp, "0.00"), CStr(Colour)})
             MinVal = MinVal + Stp
             Colour = Colour + 10
         Next
 
         'positive stuff
-        MaxVal = 0.0#
-        ' Restarts at zero so the fill bands begin where the cut bands end.
-        For i = 1 To (Intvl * 0.5)
+        MaxVal = MinVal
+        ' Starts where the cut bands end, at zero when the count is even.
+        For i = 1 To Intvl - Intvl \ 2
             vsInts.Rows.Add({Format(MaxVal, "0.00"), Format(MaxVal + Stp, "0.00"), CStr(Colour)})
             MaxVal = MaxVal + Stp
             Colour = Colour + 10
@@ -134,14 +133,20 @@ Public Class frmChangeStyle
         oBuildLandDoc = g_oDocument
         oSurfaces = oBuildLandDoc.Surfaces
 
-        ' One region per row after the first; the loops below start at row 1, so row 0 never
-        ' reaches a region. Example: 10 rows give 9 regions.
-        nSteps = vsInts.Rows.Count - 1
+        ' One region per row; the loops below start at row 0. Example: 10 rows give 10 regions.
+        If vsInts.Rows.Count = 0 Then
+            MsgBox("You must build the intervals first with Reset")
+            Exit Sub
+        End If
+        nSteps = vsInts.Rows.Count
 
         Dim StepSize As Double
         StepSize = Math.Abs(vsInts.Rows.Item(0).Cells.Item(0).Value - (vsInts.Rows.Item(0).Cells.Item(1).Value))
 
-        ' Throws when the grid has no current row; this runs before errors are suppressed.
+        If dgSurfaces.CurrentRow Is Nothing Then
+            MsgBox("You must pick a surface first")
+            Exit Sub
+        End If
         sTinName = dgSurfaces.CurrentRow.Cells.Item(0).Value  'We only want the one surface down for elev analysis
 
         oSurf = oSurfaces.Item(sTinName)
@@ -163,19 +168,19 @@ Public Class frmChangeStyle
         ' again after the other limits have moved.
         For i = 0 To 5
 
-            Dim Cnt As Long = 1
+            Dim Cnt As Long = 0
             For Each oRegion In oRegions
                 oRegion.MinimumElevation = CDbl(vsInts.Rows.Item(Cnt).Cells.Item(0).Value)
                 Cnt = Cnt + 1
             Next
 
-            Cnt = 1
+            Cnt = 0
             For Each oRegion In oRegions
                 oRegion.MaximumElevation = CDbl(vsInts.Rows.Item(Cnt).Cells.Item(1).Value)
                 Cnt = Cnt + 1
             Next
 
-            Cnt = 1
+            Cnt = 0
             For Each oRegion In oRegions
                 oRegion.Color = CInt(vsInts.Rows.Item(Cnt).Cells.Item(2).Value)
                 Cnt = Cnt + 1
@@ -220,6 +225,10 @@ Public Class frmChangeStyle
         sNewSurfStyleName = lstSurfStyles.Text
         If sNewSurfStyleName = "" Then
             MsgBox("You must pick a surface style first")
+            Exit Sub
+        End If
+        If dgSurfaces.CurrentRow Is Nothing Then
+            MsgBox("You must pick a surface first")
             Exit Sub
         End If
 

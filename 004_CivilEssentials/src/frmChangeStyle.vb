@@ -33,16 +33,16 @@ Public Class frmChangeStyle
         ' The colour rises by 10 per row across both loops, so the fill rows carry on from the
         ' last cut colour.
         iMinColor = 10
-        For lCnt = 1 To (nIntervals * 0.5)
+        For lCnt = 1 To nIntervals \ 2
             vsInts.Rows.Add(New String() {Format(dMinDepth, "0.00"), Format(dMinDepth + dIntDepth, "0.00"), CStr(iMinColor)})
             dMinDepth = dMinDepth + dIntDepth
             iMinColor = iMinColor + 10
         Next lCnt
 
-        ' The fill bands always start at zero, whatever the cut loop left behind.
-        dMaxDepth = 0.0
+        ' The fill bands start where the cut bands end, at zero when the count is even.
+        dMaxDepth = dMinDepth
 
-        For lCnt = 1 To (nIntervals * 0.5)
+        For lCnt = 1 To nIntervals - nIntervals \ 2
             vsInts.Rows.Add(New String() {Format(dMaxDepth, "0.00"), Format(dMaxDepth + dIntDepth, "0.00"), CStr(iMinColor)})
             dMaxDepth = dMaxDepth + dIntDepth
             iMinColor = iMinColor + 10
@@ -105,12 +105,20 @@ Public Class frmChangeStyle
 
         odata = g_odocument
         osurfs = odata.Surfaces
-        ' Region k takes values from row k+1, so there is one region fewer than there are rows.
-        iNumberOfRegions = vsInts.Rows.Count - 1
+        ' Region k takes values from row k, so there is one region per row.
+        If vsInts.Rows.Count = 0 Then
+            MsgBox("You must build the intervals first with Reset")
+            Exit Sub
+        End If
+        iNumberOfRegions = vsInts.Rows.Count
 
         dMinElev = Math.Abs(vsInts.Rows(0).Cells.Item(0).Value - vsInts.Rows(0).Cells.Item(1).Value)
 
         ' A surface row must be current, or CurrentRow is Nothing.
+        If dgSurfaces.CurrentRow Is Nothing Then
+            MsgBox("You must pick a surface first")
+            Exit Sub
+        End If
         sName = dgSurfaces.CurrentRow.Cells.Item(0).Value
         osurf = osurfs(sName)
 
@@ -126,21 +134,21 @@ Public Class frmChangeStyle
         dMaxElev = oregions.Item(iNumberOfRegions - 1).MaximumElevation
 
         For lCnt = 0 To 5
-            Dim lRowIdx As Long = 1
+            Dim lRowIdx As Long = 0
 
             For Each oregion In oregions
                 oregion.MinimumElevation = vsInts.Rows(lRowIdx).Cells.Item(0).Value
                 lRowIdx = lRowIdx + 1
             Next
 
-            lRowIdx = 1
+            lRowIdx = 0
 
             For Each oregion In oregions
                 oregion.MaximumElevation = vsInts.Rows(lRowIdx).Cells.Item(1).Value
                 lRowIdx = lRowIdx + 1
             Next
 
-            lRowIdx = 1
+            lRowIdx = 0
 
             For Each oregion In oregions
                 oregion.Color = vsInts.Rows(lRowIdx).Cells.Item(2).Value
@@ -180,6 +188,10 @@ Public Class frmChangeStyle
             Exit Sub
         End If
 
+        If dgSurfaces.CurrentRow Is Nothing Then
+            MsgBox("You must pick a surface first")
+            Exit Sub
+        End If
         sSetName = dgSurfaces.CurrentRow.Cells.Item(0).Value
         osurfs(sSetName).Style = sStyle
 
