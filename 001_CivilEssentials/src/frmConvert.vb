@@ -74,7 +74,7 @@ Public Class frmConvert
 
 
         Dim DBConnection As OleDbConnection
-        Dim reader As OleDbDataReader
+        Dim reader As OleDbDataReader = Nothing
         Dim DBNumberOfRecordsCommand As OleDbCommand
         Dim CountOfRecordsReader As OleDbDataReader
         Dim max As Integer
@@ -82,6 +82,7 @@ Public Class frmConvert
         DBConnection = New OleDbConnection()
         DBConnection.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DatabaseFileName & ";"
         DBConnection.Open()
+        Try
         DBNumberOfRecordsCommand = New OleDbCommand("select count (*) from desckeys", DBConnection)
 
 
@@ -229,10 +230,12 @@ Public Class frmConvert
 
 
         lblProgress.Text = ""
-        reader.Close()
-        reader = Nothing
-        DBConnection.Close()
-        DBConnection = Nothing
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            reader = Nothing
+            DBConnection.Close()
+            DBConnection = Nothing
+        End Try
 
 
         SaveSettings()
@@ -305,6 +308,7 @@ Public Class frmConvert
 
         Path = txtDatabase.Text
         Dim sr As StreamReader = New StreamReader(Path)
+        Try
 
 
         Dim DLayer As String
@@ -455,7 +459,9 @@ Public Class frmConvert
 
         AddMessage("Complete !")
 
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
 
         lblProgress.Text = ""

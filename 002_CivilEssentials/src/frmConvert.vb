@@ -67,7 +67,7 @@ Public Class frmConvert
 
         Dim cnn As System.Data.OleDb.OleDbConnection
         Dim cmd As System.Data.OleDb.OleDbCommand
-        Dim rdr As System.Data.OleDb.OleDbDataReader
+        Dim rdr As System.Data.OleDb.OleDbDataReader = Nothing
         Dim myField As String
 
         Dim strFormat As String
@@ -82,6 +82,7 @@ Public Class frmConvert
         cnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + DatabaseFileName + ";"
         ' The Jet 4.0 provider reads .mdb files and is available only to 32-bit processes.
         cnn.Open()
+        Try
 
         'get the count
         cmd = New System.Data.OleDb.OleDbCommand("select count (*) from desckeys", cnn)
@@ -259,10 +260,12 @@ Public Class frmConvert
         Loop
         lblProgress.Text = ""
 
-        rdr.Close()
-        rdr = Nothing
-        cnn.Close()
-        cnn = Nothing
+        Finally
+            If rdr IsNot Nothing Then rdr.Close()
+            rdr = Nothing
+            cnn.Close()
+            cnn = Nothing
+        End Try
 
 
         ' Settings are saved only after a run finishes. The early exits for a missing file or
@@ -346,6 +349,7 @@ Public Class frmConvert
         ' DatabaseFileName.
         strFileName = txtDatabase.Text
         objFSO = New System.IO.StreamReader(strFileName)
+        Try
 
 
 
@@ -495,7 +499,9 @@ Public Class frmConvert
         Loop
 
         AddMessage("Complete !")
-        objFSO.Close()
+        Finally
+            objFSO.Close()
+        End Try
         lblProgress.Text = ""
         SaveSettings()
         oAeccPointStyle = Nothing

@@ -76,13 +76,14 @@ Public Class frmConvert
         Dim cn As System.Data.OleDb.OleDbConnection
         Dim sCon As String
         Dim cm As System.Data.OleDb.OleDbCommand
-        Dim dr As System.Data.OleDb.OleDbDataReader
+        Dim dr As System.Data.OleDb.OleDbDataReader = Nothing
 
         cn = New System.Data.OleDb.OleDbConnection
         ' The Jet 4.0 provider is registered only for 32-bit processes.
         sCon = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DatabaseFileName & ";"
         cn.ConnectionString = sCon
         cn.Open()
+        Try
 
         ' The count is read first only to size the progress bar.
         cm = New OleDb.OleDbCommand("select count (*) from desckeys", cn)
@@ -246,10 +247,12 @@ Public Class frmConvert
 
         End While
         Me.lblProgress.Text = ""
-        dr.Close()
-        dr = Nothing
-        cn.Close()
-        cn = Nothing
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            dr = Nothing
+            cn.Close()
+            cn = Nothing
+        End Try
         ' Settings are saved only when a run gets this far. The early exits above leave the stored
         ' values untouched.
         SaveSettings()
@@ -318,6 +321,7 @@ Public Class frmConvert
         sFileName = Me.txtDatabase.Text
 
         Dim sr As StreamReader = New StreamReader(sFileName)
+        Try
         ' The first line is a record count used only for the progress bar. If it isn't numeric,
         ' 100 is assumed, and the line is still consumed rather than read as a record.
         Dim InLine As String = sr.ReadLine()
@@ -449,8 +453,10 @@ Public Class frmConvert
             InLine = sr.ReadLine()
         End While
         AddMessage("Complete !")
-        sr.Close()
-        sr = Nothing
+        Finally
+            sr.Close()
+            sr = Nothing
+        End Try
 
         Me.lblProgress.Text = ""
         SaveSettings()
