@@ -18,13 +18,17 @@ Public Class frmCorridorReport
 
         If cboCorridor.Items.Count > 0 Then
             cboCorridor.SelectedIndex = 0
-            ' Nothing here handles a cboCorridor selection event, so setting SelectedIndex does
-            ' not fill the code list; it is filled by this direct call.
+            ' Setting SelectedIndex also fills the code list through the cboCorridor selection
+            ' handler; this direct call fills it as well.
             CorridorSelected()
         End If
 
     End Sub
 
+
+    Private Sub cboCorridor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboCorridor.SelectedIndexChanged
+        CorridorSelected()
+    End Sub
 
     Private Sub CorridorSelected()
 

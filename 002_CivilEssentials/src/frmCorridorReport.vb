@@ -28,6 +28,10 @@ Public Class frmCorridorReport
         End If
     End Sub
 
+    Private Sub cboCorridor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboCorridor.SelectedIndexChanged
+        CorridorSelected()
+    End Sub
+
     Private Sub CorridorSelected()
 
         Dim crd As AECC.Interop.Roadway.AeccCorridor

@@ -23,6 +23,10 @@ Public Class frmCorridorReport
         End If
     End Sub
 
+    Private Sub cboCorridor_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboCorridor.SelectedIndexChanged
+        Call CorridorSelected()
+    End Sub
+
     Private Sub CorridorSelected()
         Dim myAeccCorridor As AeccCorridor
         Dim myCorridor As AeccCorridor = Nothing
