@@ -32,7 +32,7 @@ Public Class frmCreateMultipleProfiles
         ' Sorting clears and refills the list, so it has to run before anything is selected.
         SortCombo(lstAlignments)
         cboProfileLayout.SelectedIndex = 0
-        cboSurface.SelectedIndex = 0
+        If cboSurface.Items.Count > 0 Then cboSurface.SelectedIndex = 0
 
         ' populate profile styles
         For Each obj As ceProfileStyle In ceProfileStyle.Get_All_ProfileStyle
@@ -75,7 +75,7 @@ Public Class frmCreateMultipleProfiles
             If chkSetDistanceInDrawing.Checked = False Then
                 ceResultBuffer.AddStringToResult(rbReturn, "spacing", txtDistanceBetween.Text)
             End If
-            ceResultBuffer.AddStringToResult(rbReturn, "surface", cboSurface.SelectedItem.ToString)
+            ceResultBuffer.AddStringToResult(rbReturn, "surface", Convert.ToString(cboSurface.SelectedItem))
             ' The index follows the designer item order: 0 above, 1 below, 2 right, 3 left.
             ' Reordering those items changes what the caller receives.
             ceResultBuffer.AddDecimalToResult(rbReturn, "layout", cboProfileLayout.SelectedIndex)
@@ -93,8 +93,8 @@ Public Class frmCreateMultipleProfiles
             rbReturn.Add(New TypedValue(LispDataType.ListEnd, -1))
 
             ' profile styles
-            ceResultBuffer.AddStringToResult(rbReturn, "profilestyle", cboProfileStyle.SelectedItem.ToString)
-            ceResultBuffer.AddStringToResult(rbReturn, "profileviewstyle", cboProfileViewStyle.SelectedItem.ToString)
+            ceResultBuffer.AddStringToResult(rbReturn, "profilestyle", Convert.ToString(cboProfileStyle.SelectedItem))
+            ceResultBuffer.AddStringToResult(rbReturn, "profileviewstyle", Convert.ToString(cboProfileViewStyle.SelectedItem))
 
         End If
 

@@ -51,8 +51,7 @@ Public Class frmCreateMultipleProfiles
 
         ' Set other form controls to their default settings
         cboProfileLayout.SelectedIndex = 0
-        ' This needs at least one surface in the drawing, since index 0 of an empty list throws.
-        cboSurface.SelectedIndex = 0
+        If cboSurface.Items.Count > 0 Then cboSurface.SelectedIndex = 0
 
         For Each objectProfileStyles As ceProfileStyle In ceProfileStyle.Get_All_ProfileStyle
             cboProfileStyle.Items.Add(objectProfileStyles.Name)
@@ -116,7 +115,7 @@ Public Class frmCreateMultipleProfiles
             End If
 
             ' Add the surface to the rb
-            ceResultBuffer.AddStringToResult(rb, "surface", cboSurface.SelectedItem.ToString)
+            ceResultBuffer.AddStringToResult(rb, "surface", Convert.ToString(cboSurface.SelectedItem))
 
             ' add the layout to the rb
             ceResultBuffer.AddDecimalToResult(rb, "layout", CDec(cboProfileLayout.SelectedIndex))
@@ -136,10 +135,10 @@ Public Class frmCreateMultipleProfiles
             rb.Add(New TypedValue(5017, -1))            ' 5017     END of List
 
             ' Add the profilestyle to the rb
-            ceResultBuffer.AddStringToResult(rb, "profilestyle", cboProfileStyle.SelectedItem.ToString)
+            ceResultBuffer.AddStringToResult(rb, "profilestyle", Convert.ToString(cboProfileStyle.SelectedItem))
 
             ' Add the profileViewstyle to the rb
-            ceResultBuffer.AddStringToResult(rb, "profileviewstyle", cboProfileViewStyle.SelectedItem.ToString)
+            ceResultBuffer.AddStringToResult(rb, "profileviewstyle", Convert.ToString(cboProfileViewStyle.SelectedItem))
 
         End If
 

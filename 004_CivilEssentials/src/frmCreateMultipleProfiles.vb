@@ -35,8 +35,7 @@ Public Class frmCreateMultipleProfiles
         SortCombo(lstAlignments)
 
         cboProfileLayout.SelectedIndex = 0
-        ' Needs at least one surface in the drawing, since index 0 on an empty list throws.
-        cboSurface.SelectedIndex = 0
+        If cboSurface.Items.Count > 0 Then cboSurface.SelectedIndex = 0
 
         ' Populate profile style combo
         For Each ps As ceProfileStyle In ceProfileStyle.Get_All_ProfileStyle
@@ -79,7 +78,7 @@ Public Class frmCreateMultipleProfiles
             End If
 
             'Add surface choice to result object
-            ceResultBuffer.AddStringToResult(resultBuf, "surface", cboSurface.SelectedItem.tostring())
+            ceResultBuffer.AddStringToResult(resultBuf, "surface", Convert.ToString(cboSurface.SelectedItem))
 
             'Add profile layout choice to result object
             ceResultBuffer.AddDecimalToResult(resultBuf, "layout", cboProfileLayout.SelectedIndex)
@@ -104,10 +103,10 @@ Public Class frmCreateMultipleProfiles
             resultBuf.Add(New TypedValue(5017, -1))
 
             'Add profile style choice to result object
-            ceResultBuffer.AddStringToResult(resultBuf, "profilestyle", cboProfileStyle.SelectedItem.tostring())
+            ceResultBuffer.AddStringToResult(resultBuf, "profilestyle", Convert.ToString(cboProfileStyle.SelectedItem))
 
             'Add profile view style choice to result object
-            ceResultBuffer.AddStringToResult(resultBuf, "profileviewstyle", cboProfileViewStyle.SelectedItem.tostring())
+            ceResultBuffer.AddStringToResult(resultBuf, "profileviewstyle", Convert.ToString(cboProfileViewStyle.SelectedItem))
         End If
 
         Return resultBuf
