@@ -89,10 +89,32 @@ Public Class frmDropPipe
             Util.MessageBoxError("Please enter Elevation")
             Exit Sub
         End If
-        ' Only emptiness is checked above, so non-numeric text fails in this implicit
-        ' string-to-Double conversion.
-        _dropSize = txtDropSize.Text
-        _dropOffset = txtDropOffset.Text
+        ' Each value is parsed before any field is changed, so a box with text that is not a
+        ' number leaves the stored values as they were.
+        Dim newDropSize As Double
+        Dim newDropOffset As Double
+        Dim newDepth As Double
+        Dim newElevation As Double
+        If Not Double.TryParse(txtDropSize.Text, newDropSize) Then
+            Util.MessageBoxError("Please enter a number for DropSize")
+            Exit Sub
+        End If
+        If Not Double.TryParse(txtDropOffset.Text, newDropOffset) Then
+            Util.MessageBoxError("Please enter a number for DropOffset")
+            Exit Sub
+        End If
+        Dim depthOk As Boolean = Double.TryParse(txtDepth.Text, newDepth)
+        Dim elevationOk As Boolean = Double.TryParse(txtElevation.Text, newElevation)
+        If optSpecifyDepth.Checked And Not depthOk Then
+            Util.MessageBoxError("Please enter a number for Depth")
+            Exit Sub
+        End If
+        If optElevation.Checked And Not elevationOk Then
+            Util.MessageBoxError("Please enter a number for Elevation")
+            Exit Sub
+        End If
+        _dropSize = newDropSize
+        _dropOffset = newDropOffset
         If optSpecifyDepth.Checked = True Then
             _opt = 0
         ElseIf optMatchLowest.Checked = True Then
@@ -100,10 +122,10 @@ Public Class frmDropPipe
         ElseIf optElevation.Checked = True Then
             _opt = 2
         End If
-        ' Depth and elevation are stored whenever their box has text, even when another option is
+        ' Depth and elevation are stored whenever their box holds a number, even when another option is
         ' chosen.
-        If txtDepth.Text.Length > 0 Then _depth = txtDepth.Text
-        If txtElevation.Text.Length > 0 Then _elevation = txtElevation.Text
+        If depthOk Then _depth = newDepth
+        If elevationOk Then _elevation = newElevation
         ' Hiding leaves the form alive so the caller can read the properties afterwards.
         Me.Hide()
     End Sub

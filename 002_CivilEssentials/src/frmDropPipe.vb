@@ -89,8 +89,32 @@ Public Class frmDropPipe
                 If Me.optSpecifyDepth.Checked = True And Me.txtDepth.Text.Length = 0 Then
                     CivilEssentials.Util.MessageBoxError("Please enter Depth")
                 Else
-                    _dropSize = CDbl(Me.txtDropSize.Text)
-                    _dropOffset = CDbl(Me.txtDropOffset.Text)
+                    ' Each value is parsed before any field is changed, so a box with text that
+                    ' is not a number leaves the stored values as they were.
+                    Dim newDropSize As Double
+                    Dim newDropOffset As Double
+                    Dim newDepth As Double
+                    Dim newElevation As Double
+                    If Not Double.TryParse(Me.txtDropSize.Text, newDropSize) Then
+                        CivilEssentials.Util.MessageBoxError("Please enter a number for DropSize")
+                        Exit Sub
+                    End If
+                    If Not Double.TryParse(Me.txtDropOffset.Text, newDropOffset) Then
+                        CivilEssentials.Util.MessageBoxError("Please enter a number for DropOffset")
+                        Exit Sub
+                    End If
+                    Dim depthOk As Boolean = Double.TryParse(Me.txtDepth.Text, newDepth)
+                    Dim elevationOk As Boolean = Double.TryParse(Me.txtElevation.Text, newElevation)
+                    If Me.optSpecifyDepth.Checked And Not depthOk Then
+                        CivilEssentials.Util.MessageBoxError("Please enter a number for Depth")
+                        Exit Sub
+                    End If
+                    If Me.optElevation.Checked And Not elevationOk Then
+                        CivilEssentials.Util.MessageBoxError("Please enter a number for Elevation")
+                        Exit Sub
+                    End If
+                    _dropSize = newDropSize
+                    _dropOffset = newDropOffset
                     If Me.optSpecifyDepth.Checked = True Then
                         _opt = 0
                     ElseIf Me.optMatchLowest.Checked = True Then
@@ -98,11 +122,10 @@ Public Class frmDropPipe
                     ElseIf Me.optElevation.Checked = True Then
                         _opt = 2
                     End If
-                    ' Both are parsed whichever option is checked; CDbl throws
-                    ' InvalidCastException on empty or non-numeric text, e.g. the elevation box
-                    ' left blank.
-                    _depth = CDbl(Me.txtDepth.Text)
-                    _elevation = CDbl(Me.txtElevation.Text)
+                    ' Both are stored whichever option is checked, when their box holds a
+                    ' number.
+                    If depthOk Then _depth = newDepth
+                    If elevationOk Then _elevation = newElevation
                     Me.Hide()
                 End If
             End If

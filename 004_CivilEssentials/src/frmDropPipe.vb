@@ -87,10 +87,32 @@ Public Class frmDropPipe
             Util.MessageBoxError("Please enter Elevation")
             Exit Sub
         End If
-        ' Text converts to Double implicitly. Only empty text is checked above, so non-numeric
-        ' text raises an exception here.
-        _dropSize = txtDropSize.Text
-        _dropOffset = txtDropOffset.Text
+        ' Each value is parsed before any field is changed, so a box with text that is not a
+        ' number leaves the stored values as they were.
+        Dim newDropSize As Double
+        Dim newDropOffset As Double
+        Dim newDepth As Double
+        Dim newElevation As Double
+        If Not Double.TryParse(txtDropSize.Text, newDropSize) Then
+            Util.MessageBoxError("Please enter a number for DropSize")
+            Exit Sub
+        End If
+        If Not Double.TryParse(txtDropOffset.Text, newDropOffset) Then
+            Util.MessageBoxError("Please enter a number for DropOffset")
+            Exit Sub
+        End If
+        Dim depthOk As Boolean = Double.TryParse(txtDepth.Text, newDepth)
+        Dim elevationOk As Boolean = Double.TryParse(txtElevation.Text, newElevation)
+        If optSpecifyDepth.Checked And Not depthOk Then
+            Util.MessageBoxError("Please enter a number for Depth")
+            Exit Sub
+        End If
+        If optElevation.Checked And Not elevationOk Then
+            Util.MessageBoxError("Please enter a number for Elevation")
+            Exit Sub
+        End If
+        _dropSize = newDropSize
+        _dropOffset = newDropOffset
         If optSpecifyDepth.Checked = True Then
             _opt = 0
         ElseIf optMatchLowest.Checked = True Then
@@ -98,9 +120,9 @@ Public Class frmDropPipe
         ElseIf optElevation.Checked = True Then
             _opt = 2
         End If
-        ' Both values are stored whichever option is chosen.
-        _depth = txtDepth.Text
-        _elevation = txtElevation.Text
+        ' Both values are stored whichever option is chosen, when their box holds a number.
+        If depthOk Then _depth = newDepth
+        If elevationOk Then _elevation = newElevation
         Me.Hide()
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
