@@ -66,18 +66,22 @@ Public Class frmEnterUDP
         Dim rkCurrentUserKey As RegistryKey = Registry.CurrentUser
         ' OpenSubKey returns Nothing when the key is absent, as on first use; then the data-bound
         ' default selections stay.
-        If rkCurrentUserKey.OpenSubKey("Software").OpenSubKey("Civil Essentials") IsNot Nothing Then
+        Using rkSoftwareKey As RegistryKey = rkCurrentUserKey.OpenSubKey("Software")
+        Using rkSettingsKey As RegistryKey = rkSoftwareKey.OpenSubKey("Civil Essentials")
+        If rkSettingsKey IsNot Nothing Then
 
-            Dim pipeUDP As String = rkCurrentUserKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPPipeSettingName, "").ToString()
+            Dim pipeUDP As String = rkSettingsKey.GetValue(UDPPipeSettingName, "").ToString()
             ' FindString gives -1 when the saved name matches no entry, which leaves the list with
             ' no selection.
             Me.txtPipeUDP.SelectedIndex = Me.txtPipeUDP.FindString(pipeUDP)
-            Dim structureUDP As String = rkCurrentUserKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPStructureSettingName, "").ToString()
+            Dim structureUDP As String = rkSettingsKey.GetValue(UDPStructureSettingName, "").ToString()
             Me.txtStructureUDP.SelectedIndex = Me.txtStructureUDP.FindString(structureUDP)
 
-            Dim useSameSizeAsPipeOrStructure As String = rkCurrentUserKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPApplySameUDPValueSettingName, "").ToString()
+            Dim useSameSizeAsPipeOrStructure As String = rkSettingsKey.GetValue(UDPApplySameUDPValueSettingName, "").ToString()
 
         End If
+        End Using
+        End Using
 
         Me._WasPipeSelected = IsPipeSelected
 
@@ -89,8 +93,16 @@ Public Class frmEnterUDP
 
         Dim rkCurrentUserKey As RegistryKey = Registry.CurrentUser
         ' CreateSubKey opens the key or creates it if missing.
-        rkCurrentUserKey.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(UDPPipeSettingName, Me.txtPipeUDP.SelectedItem.ToString())
-        rkCurrentUserKey.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(UDPStructureSettingName, Me.txtStructureUDP.SelectedItem.ToString())
+        Using rkSoftwareKey As RegistryKey = rkCurrentUserKey.CreateSubKey("Software")
+            Using rkSettingsKey As RegistryKey = rkSoftwareKey.CreateSubKey("Civil Essentials")
+                If Me.txtPipeUDP.SelectedItem IsNot Nothing Then
+                    rkSettingsKey.SetValue(UDPPipeSettingName, Me.txtPipeUDP.SelectedItem.ToString())
+                End If
+                If Me.txtStructureUDP.SelectedItem IsNot Nothing Then
+                    rkSettingsKey.SetValue(UDPStructureSettingName, Me.txtStructureUDP.SelectedItem.ToString())
+                End If
+            End Using
+        End Using
     End Sub
 
 End Class

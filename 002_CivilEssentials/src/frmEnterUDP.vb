@@ -80,16 +80,20 @@ Public Class frmEnterUDP
         ' Preselects the last saved choices from HKCU\Software\Civil Essentials. This is skipped
         ' when the key does not exist yet. A saved name not in the list gives index -1, which
         ' clears the selection.
-        If regKey.OpenSubKey("Software").OpenSubKey("Civil Essentials") IsNot Nothing Then
+        Using SoftwareKey As Microsoft.Win32.RegistryKey = regKey.OpenSubKey("Software")
+        Using SettingsKey As Microsoft.Win32.RegistryKey = SoftwareKey.OpenSubKey("Civil Essentials")
+        If SettingsKey IsNot Nothing Then
             'Pipe
-            Dim PipeRegValue As String = regKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPPipeSettingName, "").ToString 'return string
+            Dim PipeRegValue As String = SettingsKey.GetValue(UDPPipeSettingName, "").ToString 'return string
             txtPipeUDP.SelectedIndex = txtPipeUDP.FindString(PipeRegValue)
             'Structure
-            Dim StructureRegValue As String = regKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPStructureSettingName, "").ToString 'return string
+            Dim StructureRegValue As String = SettingsKey.GetValue(UDPStructureSettingName, "").ToString 'return string
             txtStructureUDP.SelectedIndex = txtStructureUDP.FindString(StructureRegValue)
             'Apply Same
-            Dim ApplySameRegValue As String = regKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPApplySameUDPValueSettingName, "").ToString 'return string
+            Dim ApplySameRegValue As String = SettingsKey.GetValue(UDPApplySameUDPValueSettingName, "").ToString 'return string
         End If
+        End Using
+        End Using
 
 
         _WasPipeSelected = IsPipeSelected
@@ -98,14 +102,18 @@ Public Class frmEnterUDP
     End Sub
 
     ''' <summary>
-    ''' Saves both combo texts, creating the key if needed, so the next dialog preselects them. The
+    ''' Saves each combo text that has a selection, creating the key if needed, so the next dialog preselects it. The
     ''' button's DialogResult closes the form after this runs.
     ''' </summary>
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         'Registry
         Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-        regKey.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(UDPPipeSettingName, txtPipeUDP.SelectedItem.ToString) 'needs a string
-        regKey.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(UDPStructureSettingName, txtStructureUDP.SelectedItem.ToString) 'needs a string
+        Using SoftwareKey As Microsoft.Win32.RegistryKey = regKey.CreateSubKey("Software")
+            Using SettingsKey As Microsoft.Win32.RegistryKey = SoftwareKey.CreateSubKey("Civil Essentials")
+                If txtPipeUDP.SelectedItem IsNot Nothing Then SettingsKey.SetValue(UDPPipeSettingName, txtPipeUDP.SelectedItem.ToString) 'needs a string
+                If txtStructureUDP.SelectedItem IsNot Nothing Then SettingsKey.SetValue(UDPStructureSettingName, txtStructureUDP.SelectedItem.ToString) 'needs a string
+            End Using
+        End Using
 
     End Sub
 

@@ -65,16 +65,20 @@ Public Class frmEnterUDP
         Dim currentUserRegKey As RegistryKey = Registry.CurrentUser
         ' Saved choices are preselected only if the Civil Essentials key exists. When a saved name
         ' is not found, FindString gives -1 and that combo is left with no selection.
-        If currentUserRegKey.OpenSubKey("Software").OpenSubKey("Civil Essentials") IsNot Nothing Then
-            Dim registeredValueOfPipeUDPDesc = currentUserRegKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPPipeSettingName, "").ToString()
+        Using softwareRegKey As RegistryKey = currentUserRegKey.OpenSubKey("Software")
+        Using settingsRegKey As RegistryKey = softwareRegKey.OpenSubKey("Civil Essentials")
+        If settingsRegKey IsNot Nothing Then
+            Dim registeredValueOfPipeUDPDesc = settingsRegKey.GetValue(UDPPipeSettingName, "").ToString()
             ' automatically select the registry value in the combobox
             txtPipeUDP.SelectedIndex = txtPipeUDP.FindString(registeredValueOfPipeUDPDesc)
-            Dim registeredValueOfStructureUDPDesc = currentUserRegKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPStructureSettingName, "").ToString()
+            Dim registeredValueOfStructureUDPDesc = settingsRegKey.GetValue(UDPStructureSettingName, "").ToString()
             ' automatically select the registry value in the combobox
             txtStructureUDP.SelectedIndex = txtStructureUDP.FindString(registeredValueOfStructureUDPDesc)
             ' get applytosame value from registry
-            Dim registeredValueOfApplySameUDPValue = currentUserRegKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(UDPApplySameUDPValueSettingName, "").ToString()
+            Dim registeredValueOfApplySameUDPValue = settingsRegKey.GetValue(UDPApplySameUDPValueSettingName, "").ToString()
         End If
+        End Using
+        End Using
         ' This is set through the property's backing field.
         _WasPipeSelected = IsPipeSelected
 
@@ -84,14 +88,18 @@ Public Class frmEnterUDP
     End Sub
 
     ''' <summary>
-    ''' Both descriptions are stored, so both combos need a selection here. The form then closes
+    ''' Each description that has a selection is stored. The form then closes
     ''' through cmdOK's DialogResult.
     ''' </summary>
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         ' save à la registry
         Dim currentUserRegKey As RegistryKey = Registry.CurrentUser
-        currentUserRegKey.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(UDPPipeSettingName, txtPipeUDP.SelectedItem.ToString())
-        currentUserRegKey.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(UDPStructureSettingName, txtStructureUDP.SelectedItem.ToString())
+        Using softwareRegKey As RegistryKey = currentUserRegKey.CreateSubKey("Software")
+            Using settingsRegKey As RegistryKey = softwareRegKey.CreateSubKey("Civil Essentials")
+                If txtPipeUDP.SelectedItem IsNot Nothing Then settingsRegKey.SetValue(UDPPipeSettingName, txtPipeUDP.SelectedItem.ToString())
+                If txtStructureUDP.SelectedItem IsNot Nothing Then settingsRegKey.SetValue(UDPStructureSettingName, txtStructureUDP.SelectedItem.ToString())
+            End Using
+        End Using
     End Sub
 
 End Class
