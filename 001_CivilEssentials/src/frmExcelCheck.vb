@@ -55,7 +55,11 @@ Public Class frmExcelCheck
                 ExcelApplication.Visible = True
 
                 'Open the workbook
-                ExcelWorkBook = ExcelApplication.Workbooks.Open(fileName, 0, True, 5, , , False, XlPlatform.xlWindows, , True, False, , False)
+                Try
+                    ExcelWorkBook = ExcelApplication.Workbooks.Open(fileName, 0, True, 5, , , False, XlPlatform.xlWindows, , True, False, , False)
+                Catch ex As Exception
+                    ExcelWorkBook = Nothing
+                End Try
                 ' The workbook is opened read-only (third argument True), so the test never
                 ' changes the file.
                 If ExcelWorkBook Is Nothing Then
@@ -72,7 +76,7 @@ Public Class frmExcelCheck
                     ' code falls back to sheet 1, as Excel sheet indices start at 1.
                     ExcelWorkSheet = CType(ExcelSheets("Cultec Calculation Sheet"), Worksheet)
                 Catch ex As Exception
-                    ExcelWorkSheet = CType(ExcelSheets(1), Worksheet)
+                    ExcelWorkSheet = TryCast(ExcelSheets(1), Worksheet)
                 End Try
 
                 If ExcelWorkSheet Is Nothing Then

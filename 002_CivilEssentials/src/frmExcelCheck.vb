@@ -92,10 +92,14 @@ Public Class frmExcelCheck
                     End If
                 Else
                     'Get new worksheet
-                    ExcelWorkBook = ExcelApplication.Workbooks.Open(strExcelFileName, _
-                                                                        0, _
-                                                                        True, _
-                                                                        5)
+                    Try
+                        ExcelWorkBook = ExcelApplication.Workbooks.Open(strExcelFileName, _
+                                                                            0, _
+                                                                            True, _
+                                                                            5)
+                    Catch ex As Exception
+                        ExcelWorkBook = Nothing
+                    End Try
 
                     ' The third argument opens the workbook read-only, so the test cannot save
                     ' changes to the chosen file.
@@ -115,7 +119,7 @@ Public Class frmExcelCheck
                         ExcelWorkSheet = ExcelSheets.Item("Cultec Calculation Sheet")
 
                     Catch ex As Exception
-                        ExcelWorkSheet = ExcelSheets.Item(1)
+                        ExcelWorkSheet = TryCast(ExcelSheets.Item(1), Excel.Worksheet)
                     End Try
 
                     If ExcelWorkSheet Is Nothing Then

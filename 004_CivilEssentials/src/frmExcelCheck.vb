@@ -46,7 +46,11 @@ Public Class frmExcelCheck
 
                 ' Opens the file read-only with links not updated and keeps it off the
                 ' recent-files list. Missing.Value leaves the other arguments at Excel defaults.
-                ExcelWorkBook = ExcelApplication.Workbooks.Open(strFileName, 0, True, 5, System.Reflection.Missing.Value, System.Reflection.Missing.Value, False, System.Reflection.Missing.Value, System.Reflection.Missing.Value, True, False, System.Reflection.Missing.Value, False, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
+                Try
+                    ExcelWorkBook = ExcelApplication.Workbooks.Open(strFileName, 0, True, 5, System.Reflection.Missing.Value, System.Reflection.Missing.Value, False, System.Reflection.Missing.Value, System.Reflection.Missing.Value, True, False, System.Reflection.Missing.Value, False, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
+                Catch ex As Exception
+                    ExcelWorkBook = Nothing
+                End Try
 
                 If ExcelWorkBook Is Nothing Then
                     lstStatus.Items.Add("ERROR: Could not open selected Excel Workbook")
@@ -63,7 +67,7 @@ Public Class frmExcelCheck
                 Try
                     ExcelWorkSheet = CType(ExcelSheets("Cultec Calculation Sheet"), Excel.Worksheet)
                 Catch ex As Exception
-                    ExcelWorkSheet = CType(ExcelSheets(1), Excel.Worksheet)
+                    ExcelWorkSheet = TryCast(ExcelSheets(1), Excel.Worksheet)
                 End Try
 
                 If ExcelWorkSheet Is Nothing Then
