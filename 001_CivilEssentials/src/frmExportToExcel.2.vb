@@ -279,9 +279,6 @@ Partial Public Class frmExportToExcel
                             ' allExportPipes.
                             If allExportPipes.Contains(clump.ExportPipeGroup(0)) Then
                                 GetConnectedPipes(clump, allExportPipes, allConnectorPipes, False)
-                                If CheckBoxInsertEmptyLineBetweenRuns.Checked And FirstPipeRunIteration = True Then
-                                    CurrentExcelRow += 1
-                                End If
                                 ExportASinglePipe_Step2(clump, FirstPipeRunIteration, uniquePipeList)
                                 FirstPipeRunIteration = False
 

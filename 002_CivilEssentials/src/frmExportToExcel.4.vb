@@ -256,13 +256,6 @@ Partial Public Class frmExportToExcel
                                 ' Adds Extra Pipes, remaining on the same pipegroup line
                                 GetConnectedPipes(eachPipeGroup, validPipeGroupsList, ExportList, False)
 
-                                ' On this path the first group of a run adds one more row after
-                                ' the row added at the end of the previous run, so runs end up two
-                                ' rows apart.
-                                If CheckBoxInsertEmptyLineBetweenRuns.Checked And TwoLinesHaveBeenInserted = True Then
-                                    CurrentExcelRow += 1
-                                End If
-
                                 ExportASinglePipe_Step2(eachPipeGroup, TwoLinesHaveBeenInserted, FinalPipeList)
                                 TwoLinesHaveBeenInserted = False
                             End If

@@ -191,8 +191,6 @@ Partial Public Class frmExportToExcel
                             If allUniquePipeList.Contains(pipeImportExportItem.ExportPipeGroup(0)) Then
                                 GetConnectedPipes(pipeImportExportItem, allUniquePipeList, allConnectedPipesList, False)
 
-                                If CheckBoxInsertEmptyLineBetweenRuns.Checked = True And NeedToInsertALine = True Then CurrentExcelRow += 1
-
                                 ExportASinglePipe_Step2(pipeImportExportItem, NeedToInsertALine, networkList)
 
                                 NeedToInsertALine = False
