@@ -180,6 +180,7 @@ Partial Public Class frmExportToExcel
             ' Without size columns for this shape, the current inner size is kept in drawing
             ' units, with the multiplier left at 1.
             newPipeDia = currentpipe.InnerDiameterOrWidth
+            currentPipeHeight = currentpipe.InnerHeight
         End If
 
 
@@ -325,9 +326,9 @@ Partial Public Class frmExportToExcel
             If IsNumeric(ExcelWorkSheet.Range(cellname).Value) Then
                 ' The sheet holds the invert, but the pipe's Z is set half the inner height
                 ' above it. For example, an invert of 100.00 with an inner height of 0.60
-                ' gives Z 100.30. currentPipeHeight is in drawing units and is read only in
-                ' the size block, after any resize, so the new height is used. With no size
-                ' columns it stays 0, and Z equals the cell value.
+                ' gives Z 100.30. currentPipeHeight is in drawing units. With size columns it
+                ' is read after any resize, so the new height is used. With no size columns
+                ' it is the pipe's current inner height.
                 If currentpipe.StartPoint.Z <> CDbl(ExcelWorkSheet.Range(cellname).Value) + currentPipeHeight / 2 Then
                     currentpipe.SetStartPointZ(CDbl(ExcelWorkSheet.Range(cellname).Value) + currentPipeHeight / 2)
                 End If

@@ -156,6 +156,7 @@ Partial Public Class frmExportToExcel
             ' Without size columns the width stays at the drawing value and pheight stays 0. Both
             ' are still passed on if a family change set updatepipe.
             pdiawidth = CDec(currentpipe.InnerDiameterOrWidth)
+            drawingheight = currentpipe.InnerHeight
         End If
 
 
@@ -289,8 +290,8 @@ Partial Public Class frmExportToExcel
 
                 ' The sheet holds the invert but the pipe point is set at invert plus half the
                 ' inner height. For example, invert 100.00 and inner height 1.5 give Z 100.75.
-                ' drawingheight is only read when a size column applies, and is re-read after a
-                ' resize. Otherwise it stays 0 and the invert is used as Z directly.
+                ' drawingheight is the pipe's inner height; with size columns it is re-read after
+                ' a resize.
                 If currentpipe.StartPoint.Z <> CDbl(Me.ExcelWorkSheet.Range(currentcell).Value) + drawingheight / 2 Then
                     currentpipe.SetStartPointZ(CDbl(Me.ExcelWorkSheet.Range(currentcell).Value) + drawingheight / 2)
                 End If
