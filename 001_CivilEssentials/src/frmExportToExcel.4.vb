@@ -33,9 +33,8 @@ Partial Public Class frmExportToExcel
                 pipeLoaded.PipeName = PipeNetwork.Pipes.Item(nPipes).Name
                 pipeLoaded.NetworkName = PipeNetwork.Name
                 pipeLoaded.IsLoaded = False
-                ' Index is the position within its own network and restarts at 0 for each network,
-                ' so the same Index can occur in more than one network.
-                pipeLoaded.Index = nPipes
+                ' Index is the position in the whole list, so it does not repeat across networks.
+                pipeLoaded.Index = PipeIsLoaded.Items().Count
                 ' Items are appended; entries from an earlier call are kept.
                 PipeIsLoaded.Items().Add(pipeLoaded)
             Next
@@ -64,7 +63,7 @@ Partial Public Class frmExportToExcel
 
         If Not PipeIsLoaded.HasIndex(StartingIndex) Then
             ' An index that is not in the list gives 0, which is also the index of the first pipe
-            ' of every network.
+            ' in the list.
             Return 0
         End If
         AEIECurrentPipe = Me.GetPipeFromIndex(StartingIndex)
@@ -116,7 +115,7 @@ Partial Public Class frmExportToExcel
 
                 ' A pipe is upstream when its end structure is this pipe's start structure. The
                 ' ObjectId test keeps the current pipe from being taken as its own upstream pipe.
-                If AEIEConnectingPipe.EndStructure.ObjectID = CurrentPipeStartStructure.ObjectID And Not AEIEConnectingPipe.ObjectId = AEIECurrentPipe.ObjectId Then
+                If AEIEConnectingPipe.EndStructure IsNot Nothing AndAlso AEIEConnectingPipe.EndStructure.ObjectID = CurrentPipeStartStructure.ObjectID AndAlso Not AEIEConnectingPipe.ObjectId = AEIECurrentPipe.ObjectId Then
 
                     If chkDebug.Checked Then DebugProc.ddebug(1, "        This is an upstream pipe of " & AEIECurrentPipe.Name)
 
@@ -234,6 +233,10 @@ Partial Public Class frmExportToExcel
         For intIndex As Integer = 0 To endStruct.ConnectedPipesCount - 1
 
             Dim connectedPipe As New PipeRunPipe(endStruct.ConnectedPipe(intIndex))
+
+            ' A pipe whose high end is this structure is not upstream of it.
+            Dim connectedHighEnd As AeccStructure = connectedPipe.pipeAeccObj.GetHighEndStructure
+            If connectedHighEnd IsNot Nothing AndAlso connectedHighEnd.ObjectID = endStruct.ObjectID Then Continue For
 
             ' Check conditions
             If listOfPipesSelected.Contains(connectedPipe) And listOfAlreadyAddedPipes.Contains(connectedPipe) = False Then

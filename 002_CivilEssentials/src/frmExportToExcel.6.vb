@@ -27,7 +27,7 @@ Partial Public Class frmExportToExcel
                 NewItem.PipeName = PipeNetwork.Pipes.Item(iPipeCounter).Name
                 NewItem.NetworkName = PipeNetwork.Name
                 NewItem.IsLoaded = False
-                NewItem.Index = iPipeCounter
+                NewItem.Index = PipeIsLoaded.Items.Count
                 PipeIsLoaded.Items.Add(NewItem)
             Next
         Next
@@ -79,7 +79,7 @@ Partial Public Class frmExportToExcel
                 Dim GrabStructurenamefromPipe As PipeImportExportProcessItem = FindPipeProcessItem(currentpipeinstruct.Name)
                 ' A neighbour is upstream when it ends at this pipe's start structure and is not
                 ' this pipe itself.
-                If currentpipeinstruct.EndStructure.ObjectID = curstartstructure.ObjectID And currentpipeinstruct.ObjectId <> CurrentPipe.ObjectId Then
+                If currentpipeinstruct.EndStructure IsNot Nothing AndAlso currentpipeinstruct.EndStructure.ObjectID = curstartstructure.ObjectID AndAlso currentpipeinstruct.ObjectId <> CurrentPipe.ObjectId Then
                     If chkDebug.Checked Then ddebug(1, "        This is an upstream pipe of " & CurrentPipe.Name)
                     If GrabStructurenamefromPipe.IsLoaded = False Then
                         ' If several unexported upstream pipes exist, the last one found is the
@@ -163,6 +163,9 @@ Partial Public Class frmExportToExcel
         If endStruct Is Nothing Then Exit Sub
         For currPipeNo = 0 To endStruct.ConnectedPipesCount - 1
             Dim currentConnectedPipe As New PipeRunPipe(endStruct(currPipeNo))
+            ' A pipe whose high end is this structure is not upstream of it.
+            Dim connectedHighEnd As AeccStructure = currentConnectedPipe.pipeAeccObj.GetHighEndStructure()
+            If connectedHighEnd IsNot Nothing AndAlso connectedHighEnd.ObjectID = endStruct.ObjectID Then Continue For
             ' Unselected pipes stop the walk; the already-added list keeps the pipe that led here
             ' from being counted again and ends the recursion when the walk turns back.
             If listOfPipesSelected.Contains(currentConnectedPipe) And Not listOfAlreadyAddedPipes.Contains(currentConnectedPipe) Then

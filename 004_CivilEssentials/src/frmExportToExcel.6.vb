@@ -24,8 +24,8 @@ Partial Public Class frmExportToExcel
                     ' Every pipe starts as not exported; the upstream search reads this flag to
                     ' decide which pipes it may still move to.
                     .IsLoaded = False
-                    ' Index is the pipe's position within its own network, starting at 0.
-                    .Index = CurrentPipe
+                    ' Index is the position in the whole list, so it does not repeat across networks.
+                    .Index = PipeIsLoaded.Items.Count
                 End With
 
                 ' # Save pipe item
@@ -109,7 +109,7 @@ Partial Public Class frmExportToExcel
                 Dim AttachedPipeProcessItem As PipeImportExportProcessItem = FindPipeProcessItem(AttachedPipe.Name)
 
                 ' # The attached pipe flows into this structure, so it is upstream of the current pipe
-                If AttachedPipe.EndStructure.ObjectID = TheStructure.ObjectID And Not (AttachedPipe.ObjectId = ThePipe.ObjectId) Then
+                If AttachedPipe.EndStructure IsNot Nothing AndAlso AttachedPipe.EndStructure.ObjectID = TheStructure.ObjectID AndAlso Not (AttachedPipe.ObjectId = ThePipe.ObjectId) Then
                     If chkDebug.Checked = True Then
                         DebugProc.ddebug(1, "        This is an upstream pipe of " & ThePipe.Name)
                     End If
@@ -208,6 +208,10 @@ Partial Public Class frmExportToExcel
 
         For currentPipeIdx As Integer = 0 To endStruct.ConnectedPipesCount - 1
             Dim currentPipe As New PipeRunPipe(endStruct(currentPipeIdx))
+
+            ' A pipe whose high end is this structure is not upstream of it.
+            Dim connectedHighEnd As AeccStructure = currentPipe.pipeAeccObj.GetHighEndStructure
+            If connectedHighEnd IsNot Nothing AndAlso connectedHighEnd.ObjectID = endStruct.ObjectID Then Continue For
 
             ' Only pipes in the selected run are totalled. The pipe joins the done list before
             ' recursing, so a pipe reached again through another structure is not added twice, and
