@@ -130,6 +130,10 @@ Partial Public Class frmExportToExcel
         Call XMLUtil.Add_Settings_Node("EndManholeUDP2", txtEMUDP2, root, xmlDoc)
         Call XMLUtil.Add_Settings_Node("EndManholeUDP3", txtEMUDP3, root, xmlDoc)
         Call XMLUtil.Add_Settings_Node("EndManholeUDP4", txtEMUDP4, root, xmlDoc)
+        Call XMLUtil.Add_Settings_Node("StartManholeUDPTotal1", txtSMUDPTotal1, root, xmlDoc)
+        Call XMLUtil.Add_Settings_Node("StartManholeUDPTotal2", txtSMUDPTotal2, root, xmlDoc)
+        Call XMLUtil.Add_Settings_Node("StartManholeUDPTotal3", txtSMUDPTotal3, root, xmlDoc)
+        Call XMLUtil.Add_Settings_Node("StartManholeUDPTotal4", txtSMUDPTotal4, root, xmlDoc)
         Call XMLUtil.Add_Settings_Node("EndManholeUDPTotal1", txtEMUDPTotal1, root, xmlDoc)
         Call XMLUtil.Add_Settings_Node("EndManholeUDPTotal2", txtEMUDPTotal2, root, xmlDoc)
         Call XMLUtil.Add_Settings_Node("EndManholeUDPTotal3", txtEMUDPTotal3, root, xmlDoc)
@@ -272,15 +276,14 @@ Partial Public Class frmExportToExcel
         rb = New ResultBuffer(New TypedValue(CInt(LispDataType.Text), txtExcelFile.Text))
         Util.Write_To_Dictionary("Civil Essentials", "ExcelFileName", rb)
 
-        ' The drawing dictionary gets SelectedItem, while the registry and the XML file get Text.
-        ' If the user types a sheet name that is not in the list, SelectedItem is Nothing, so the
-        ' dictionary and the other two stores can hold different sheet names.
-        rb = New ResultBuffer(New TypedValue(CInt(LispDataType.Text), cboWorksheetName.SelectedItem))
+        ' The drawing dictionary gets Text, as the registry and the XML file do, so a sheet name
+        ' the user types that is not in the list is stored the same way in all three.
+        rb = New ResultBuffer(New TypedValue(CInt(LispDataType.Text), cboWorksheetName.Text))
         Util.Write_To_Dictionary("Civil Essentials", "WorksheetName", rb)
 
-        ' This has the same rule as WorksheetName above: SelectedItem is written here, not the
-        ' typed Text, so a name that is not in the list is not stored as typed.
-        rb = New ResultBuffer(New TypedValue(CInt(LispDataType.Text), cboWorkSheetNameFamilies.SelectedItem))
+        ' This has the same rule as WorksheetName above: the typed Text is written here, so a
+        ' name that is not in the list is stored as typed.
+        rb = New ResultBuffer(New TypedValue(CInt(LispDataType.Text), cboWorkSheetNameFamilies.Text))
         Util.Write_To_Dictionary("Civil Essentials", "WorkSheetNameFamilies", rb)
 
         ' This goes in the same "Civil Essentials" dictionary as the workbook entries, under the

@@ -120,6 +120,10 @@ Partial Public Class frmExportToExcel
         XMLUtil.Add_Settings_Node("EndManholeUDP2", Me.txtEMUDP2, prof_node, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDP3", Me.txtEMUDP3, prof_node, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDP4", Me.txtEMUDP4, prof_node, xmlDoc)
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal1", Me.txtSMUDPTotal1, prof_node, xmlDoc)
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal2", Me.txtSMUDPTotal2, prof_node, xmlDoc)
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal3", Me.txtSMUDPTotal3, prof_node, xmlDoc)
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal4", Me.txtSMUDPTotal4, prof_node, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDPTotal1", Me.txtEMUDPTotal1, prof_node, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDPTotal2", Me.txtEMUDPTotal2, prof_node, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDPTotal3", Me.txtEMUDPTotal3, prof_node, xmlDoc)
@@ -340,10 +344,9 @@ Partial Public Class frmExportToExcel
         ' Save ExcelFile
         Util.Write_To_Dictionary("Civil Essentials", "ExcelFileName", New ResultBuffer(New TypedValue(CInt(LispDataType.Text), Me.txtExcelFile.Text)))
         ' Save Worksheet Name
-        Util.Write_To_Dictionary("Civil Essentials", "WorksheetName", New ResultBuffer(New TypedValue(CInt(LispDataType.Text), Me.cboWorksheetName.SelectedItem)))
-        ' The sheet names written here come from SelectedItem, while the registry values above
-        ' were taken from the combo's Text.
-        Util.Write_To_Dictionary("Civil Essentials", "WorkSheetNameFamilies", New ResultBuffer(New TypedValue(CInt(LispDataType.Text), Me.cboWorkSheetNameFamilies.SelectedItem)))
+        Util.Write_To_Dictionary("Civil Essentials", "WorksheetName", New ResultBuffer(New TypedValue(CInt(LispDataType.Text), Me.cboWorksheetName.Text)))
+        ' The sheet names written here come from the combo's Text, as the registry values above do.
+        Util.Write_To_Dictionary("Civil Essentials", "WorkSheetNameFamilies", New ResultBuffer(New TypedValue(CInt(LispDataType.Text), Me.cboWorkSheetNameFamilies.Text)))
         'Save selected network
         Util.Write_To_Dictionary("Civil Essentials", "SelectedNetwork", New ResultBuffer(New TypedValue(CInt(LispDataType.Text), Me.SelectPipe.SelectedNetwork)))
     End Sub

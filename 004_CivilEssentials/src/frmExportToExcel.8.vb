@@ -132,6 +132,10 @@ Partial Public Class frmExportToExcel
         XMLUtil.Add_Settings_Node("EndManholeUDP3", txtEMUDP3, settingsnode, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDP4", txtEMUDP4, settingsnode, xmlDoc)
 
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal1", txtSMUDPTotal1, settingsnode, xmlDoc)
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal2", txtSMUDPTotal2, settingsnode, xmlDoc)
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal3", txtSMUDPTotal3, settingsnode, xmlDoc)
+        XMLUtil.Add_Settings_Node("StartManholeUDPTotal4", txtSMUDPTotal4, settingsnode, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDPTotal1", txtEMUDPTotal1, settingsnode, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDPTotal2", txtEMUDPTotal2, settingsnode, xmlDoc)
         XMLUtil.Add_Settings_Node("EndManholeUDPTotal3", txtEMUDPTotal3, settingsnode, xmlDoc)
@@ -299,12 +303,12 @@ Partial Public Class frmExportToExcel
 
         Util.Write_To_Dictionary("Civil Essentials", "ExcelFileName", New ResultBuffer(New TypedValue(CInt(Autodesk.AutoCAD.Runtime.LispDataType.Text), txtExcelFile.Text)))
 
-        ' This stores SelectedItem, while the registry and XML store Text. A sheet name typed into
-        ' the box but not picked from the list is therefore not what lands in the drawing.
-        Util.Write_To_Dictionary("Civil Essentials", "WorksheetName", New ResultBuffer(New TypedValue(CInt(Autodesk.AutoCAD.Runtime.LispDataType.Text), cboWorksheetName.SelectedItem)))
+        ' This stores Text, as the registry and XML do, so a sheet name typed into the box but not
+        ' picked from the list lands in the drawing as typed.
+        Util.Write_To_Dictionary("Civil Essentials", "WorksheetName", New ResultBuffer(New TypedValue(CInt(Autodesk.AutoCAD.Runtime.LispDataType.Text), cboWorksheetName.Text)))
 
-        ' The families sheet follows the same SelectedItem rule as the main worksheet above.
-        Util.Write_To_Dictionary("Civil Essentials", "WorkSheetNameFamilies", New ResultBuffer(New TypedValue(CInt(Autodesk.AutoCAD.Runtime.LispDataType.Text), cboWorkSheetNameFamilies.SelectedItem)))
+        ' The families sheet follows the same rule as the main worksheet above.
+        Util.Write_To_Dictionary("Civil Essentials", "WorkSheetNameFamilies", New ResultBuffer(New TypedValue(CInt(Autodesk.AutoCAD.Runtime.LispDataType.Text), cboWorkSheetNameFamilies.Text)))
 
         ' The network comes from SelectPipe, not from this dialog's own controls, so it reflects
         ' whatever that control currently has selected.
