@@ -78,11 +78,14 @@ Partial Public Class frmExportToExcel
         If FirstTimeExport Then
             Dim registryKey As Microsoft.Win32.RegistryKey
             Dim registrySetting As String
-            registryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software").CreateSubKey("Civil Essentials")
+            Using softwareKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software")
+                registryKey = softwareKey.CreateSubKey("Civil Essentials")
+            End Using
             registrySetting = CheckBoxIgnoreNullStructures.Checked.ToString
             ' The value name is stored with this exact spelling, so any code reading the setting
             ' must use the same name.
             registryKey.SetValue("ShouldIngoreNullStructures", registrySetting)
+            registryKey.Close()
             FirstTimeExport = False
         End If
         SetLastTab()
@@ -498,7 +501,7 @@ Partial Public Class frmExportToExcel
         '--------------------------------------------------------------------------------
         ' Save the index value of the destination tab page
         '--------------------------------------------------------------------------------
-        Dim tabindex As Integer = TabControl1.SelectedIndex
+        Dim tabindex As Integer = e.TabPageIndex
 
         '--------------------------------------------------------------------------------
         ' Cancel the TabControl1.Selecting event when intercepted
@@ -511,9 +514,9 @@ Partial Public Class frmExportToExcel
         ' Switch back to the CurrentTabIndex to see if it is the UserControl
         '--------------------------------------------------------------------------------
         If (currentSelectedTab <> tabindex) Then
-            ' Any tab change made without first updating currentSelectedTab is reverted here, so
+            ' Any tab change made without first updating currentSelectedTab is cancelled here, so
             ' code that moves between pages must set currentSelectedTab before calling SelectTab.
-            TabControl1.SelectTab(currentSelectedTab)
+            e.Cancel = True
         End If
 
     End Sub

@@ -98,7 +98,11 @@ Partial Public Class frmExportToExcel
         If FirstTimeExport Then
             Dim RegKy As RegistryKey
             RegKy = Registry.CurrentUser
-            RegKy.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue("ShouldIngoreNullStructures", CheckBoxIgnoreNullStructures.Checked.ToString)
+            Using softwareKey As RegistryKey = RegKy.CreateSubKey("Software")
+                Using settingsKey As RegistryKey = softwareKey.CreateSubKey("Civil Essentials")
+                    settingsKey.SetValue("ShouldIngoreNullStructures", CheckBoxIgnoreNullStructures.Checked.ToString)
+                End Using
+            End Using
             FirstTimeExport = False
         End If
 
@@ -558,16 +562,16 @@ Partial Public Class frmExportToExcel
     End Sub
 
     ''' <summary>
-    ''' When qGL_StayOnLastTab is set, every tab change is cancelled. Otherwise the control is
-    ''' pulled back to currentSelectedTab. Any code that switches tabs must set currentSelectedTab
+    ''' When qGL_StayOnLastTab is set, every tab change is cancelled. Otherwise a change to any
+    ''' tab other than currentSelectedTab is cancelled. Any code that switches tabs must set currentSelectedTab
     ''' first.
     ''' </summary>
     Private Sub TabControl1_Selecting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles TabControl1.Selecting
 
-        Dim index As Integer = TabControl1.SelectedIndex
+        Dim index As Integer = e.TabPageIndex
         If qGL_StayOnLastTab Then e.Cancel = True
         If currentSelectedTab <> index Then
-            TabControl1.SelectTab(currentSelectedTab)
+            e.Cancel = True
         End If
 
     End Sub

@@ -84,8 +84,11 @@ Partial Public Class frmExportToExcel
         If FirstTimeExport = True Then
             ' The value name is spelled as written and stored as "True" or "False", so any reader
             ' must use that same spelling.
-            Registry.CurrentUser.CreateSubKey("Software").CreateSubKey("Civil Essentials") _
-                                                .SetValue("ShouldIngoreNullStructures", CheckBoxIgnoreNullStructures.Checked.ToString)
+            Using softwareKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software")
+                Using settingsKey As RegistryKey = softwareKey.CreateSubKey("Civil Essentials")
+                    settingsKey.SetValue("ShouldIngoreNullStructures", CheckBoxIgnoreNullStructures.Checked.ToString)
+                End Using
+            End Using
             FirstTimeExport = False
         End If
 
@@ -503,15 +506,15 @@ Partial Public Class frmExportToExcel
     End Sub
 
     Private Sub TabControl1_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles TabControl1.Selecting
-        Dim nd As Integer = TabControl1.SelectedIndex
+        Dim nd As Integer = e.TabPageIndex
         ' While qGL_StayOnLastTab is set, every tab change is cancelled.
         If qGL_StayOnLastTab = True Then
             e.Cancel = True
         End If
 
-        ' Any selection other than CurrentSelectedTab is redirected back to it.
+        ' Any selection other than CurrentSelectedTab is cancelled.
         If CurrentSelectedTab <> nd Then
-            TabControl1.SelectTab(CurrentSelectedTab)
+            e.Cancel = True
         End If
 
     End Sub
