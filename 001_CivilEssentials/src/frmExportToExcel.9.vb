@@ -63,6 +63,10 @@ Partial Public Class frmExportToExcel
     Private Sub FillPipeListView(ByRef NumberOfStraightRuns As Integer)
         Try
             lstPipe.Items.Clear()
+            LastPipesInRun.Clear()
+            PipeNames.Clear()
+            SelectedPipesList.Clear()
+            qGL_SelectedPipes.Clear()
             ShouldHideCheckBox = False
             For Each currentrun In qGL_ListOfPipeRuns
                 If currentrun.IncludeAsDownStreamPipeRun Then
@@ -76,7 +80,8 @@ Partial Public Class frmExportToExcel
                     NumberOfStraightRuns = NumberOfStraightRuns + 1
                 End If
             Next
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
         ' This sits outside the Try, so the handler is re-armed even if filling fails partway.
         ShouldHideCheckBox = True
@@ -129,7 +134,11 @@ Partial Public Class frmExportToExcel
 
 
             If Application.ShowModalDialog(RenamePipeForm) = System.Windows.Forms.DialogResult.OK Then
-                ' Text that is not numeric raises InvalidCastException here.
+                ' Text that is not numeric is reported and the rename is not run.
+                If Not IsNumeric(RenamePipeForm.txtIndex.Text) Then
+                    MsgBox("The start index must be a number")
+                    Exit Sub
+                End If
                 Dim renameindex As Integer = RenamePipeForm.txtIndex.Text
                 ' The offset is never reset between rows, so pipes are numbered one after another
                 ' in list order. Names held by other pipes are skipped. For example, with a start

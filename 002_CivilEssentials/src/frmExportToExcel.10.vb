@@ -717,13 +717,17 @@ Partial Public Class frmExportToExcel
 
     ''' <summary>
     ''' Only runs marked IncludeAsDownStreamPipeRun become top-level items. NumberOfStraightRuns
-    ''' counts only those runs. Any error stops filling without a message, and ShouldHideCheckBox is
+    ''' counts only those runs. Any error stops filling with a message, and ShouldHideCheckBox is
     ''' set back to True either way.
     ''' </summary>
     Private Sub FillPipeListView(ByRef NumberOfStraightRuns As Integer)
         Try
 
             lstPipe.Items.Clear()
+            LastPipesInRun.Clear()
+            PipeNames.Clear()
+            SelectedPipesList.Clear()
+            qGL_SelectedPipes.Clear()
             ShouldHideCheckBox = False
             For Each Run In qGL_ListOfPipeRuns
                 If Run.IncludeAsDownStreamPipeRun = True Then
@@ -739,8 +743,8 @@ Partial Public Class frmExportToExcel
                     NumberOfStraightRuns = NumberOfStraightRuns + 1
                 End If
             Next
-        Catch
-
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
         ShouldHideCheckBox = True
     End Sub

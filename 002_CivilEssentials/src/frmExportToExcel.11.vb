@@ -61,7 +61,11 @@ Partial Public Class frmExportToExcel
         ReturnVal = (Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frmRename))
 
         If ReturnVal = Windows.Forms.DialogResult.OK Then
-            ' CInt throws on a blank or non-numeric index, and nothing here catches it.
+            ' A blank or non-numeric index is reported and the rename is not run.
+            If Not IsNumeric(frmRename.txtIndex.Text) Then
+                MsgBox("The start index must be a number")
+                Exit Sub
+            End If
             Dim TagCounter As Integer = CInt(frmRename.txtIndex.Text)
             Dim ActualIndex As Integer
 

@@ -637,13 +637,15 @@ Partial Public Class frmExportToExcel
 
         Try
             lstPipe.Items.Clear()
+            LastPipesInRun.Clear()
+            PipeNames.Clear()
+            SelectedPipesList.Clear()
+            qGL_SelectedPipes.Clear()
             ShouldHideCheckBox = False
 
             For Each oPipeRun In qGL_ListOfPipeRuns
 
                 If oPipeRun.IncludeAsDownStreamPipeRun Then
-                    ' LastPipesInRun is appended to and never cleared here, so repeated fills add
-                    ' the same pipes again.
                     LastPipesInRun.Add(oPipeRun.GetLastPipe)
                     oPipeRun.SetPipeRunNameByRangeOfPipes()
                     Dim strList As ListViewItem = lstPipe.Items.Add(oPipeRun.PipeRunName)
@@ -656,7 +658,7 @@ Partial Public Class frmExportToExcel
                 End If
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ShouldHideCheckBox = True
 
@@ -667,7 +669,6 @@ Partial Public Class frmExportToExcel
         'Add Pipes from PipeListView.
         For Each oPipeRunPipe In currentPipeRun.PipeRunPipeList
 
-            ' PipeNames is likewise only appended to here.
             PipeNames.Add(oPipeRunPipe.PipeName)
             Dim strList As ListViewItem = lstPipe.Items.Add("     " + oPipeRunPipe.PipeName)
 

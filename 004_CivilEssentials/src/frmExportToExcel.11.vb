@@ -36,8 +36,11 @@ Partial Public Class frmExportToExcel
         End If
 
         If Application.ShowModalDialog(mfrmPipeEdit4RenmPpes) = DialogResult.OK Then
-            ' The text is converted implicitly, so text that is not a whole number throws
-            ' InvalidCastException.
+            ' Text that is not numeric is reported and the rename is not run.
+            If Not IsNumeric(mfrmPipeEdit4RenmPpes.txtIndex.Text) Then
+                MsgBox("The start index must be a number")
+                Exit Sub
+            End If
             Dim lv As Integer = mfrmPipeEdit4RenmPpes.txtIndex.Text
             ' loopindex is not reset for each pipe, so numbering carries on down the list. For
             ' example, with index 5 the first pipe gets "Run - (5)", and the next pipe starts
