@@ -148,6 +148,7 @@ Public Class frmFromDesc
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer()
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, txtFile.Text))
 
         Dim qType As String = Nothing
