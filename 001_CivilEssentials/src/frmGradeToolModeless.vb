@@ -61,6 +61,7 @@ Public Class frmGradeToolModeless
         If regKey2 IsNot Nothing Then
             regKey2.SetValue("x", Me.Left, Microsoft.Win32.RegistryValueKind.DWord)
             regKey2.SetValue("y", Me.Top, Microsoft.Win32.RegistryValueKind.DWord)
+            regKey2.Close()
         End If
 
         Me.Hide()
@@ -333,7 +334,7 @@ Public Class frmGradeToolModeless
         txtElev3.Visible = True
         lblElev3.Visible = True
         cmdPick3.Visible = True
-        txtElev3.Text = txtElev2.Text
+        txtElev3.Text = Math.Round(GradeToolCmd.Block_3.Elevation, GradeToolCmd.ElevRounding).ToString
         txtDist2_3.Enabled = False
         If GradeToolCmd.Block_2.IsFixed = True Then
             txtDist1_2.Enabled = False

@@ -66,6 +66,7 @@ Public Class frmGradeToolModeless
         If Not CESettings Is Nothing Then
             CESettings.SetValue("x", Me.Left, Microsoft.Win32.RegistryValueKind.DWord)
             CESettings.SetValue("y", Me.Top, Microsoft.Win32.RegistryValueKind.DWord)
+            CESettings.Close()
         End If
 
         Me.Hide()
@@ -346,9 +347,8 @@ Public Class frmGradeToolModeless
         lblElev3.Visible = True
         cmdPick3.Visible = True
 
-        ' Block 3 starts at the current block 2 elevation, giving the interpolation a defined end
-        ' point. This must run before anything overwrites txtElev2.
-        txtElev3.Text = txtElev2.Text
+        ' Block 3 shows the end elevation the interpolation kept.
+        txtElev3.Text = System.Math.Round(GradeToolCmd.Block_3.Elevation, GradeToolCmd.ElevRounding).ToString
 
         txtDist2_3.Enabled = False
         If GradeToolCmd.Block_2.IsFixed Then

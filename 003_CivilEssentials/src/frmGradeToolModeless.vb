@@ -68,6 +68,7 @@ Public Class frmGradeToolModeless
         If (Not k Is Nothing) Then
             k.SetValue("x", Me.Left, Microsoft.Win32.RegistryValueKind.DWord)
             k.SetValue("y", Me.Top, Microsoft.Win32.RegistryValueKind.DWord)
+            k.Close()
         End If
         Me.Hide()
     End Sub
@@ -359,7 +360,7 @@ Public Class frmGradeToolModeless
         txtElev3.Visible = True
         lblElev3.Visible = True
         cmdPick3.Visible = True
-        txtElev3.Text = txtElev2.Text
+        txtElev3.Text = Math.Round(GradeToolCmd.Block_3.Elevation, GradeToolCmd.ElevRounding).ToString()
         txtDist2_3.Enabled = False
         If (GradeToolCmd.Block_2.IsFixed) Then
             txtDist1_2.Enabled = False

@@ -62,6 +62,7 @@ Public Class frmGradeToolModeless
             ' The position is stored as DWORDs under the current user.
             gradeToolKey.SetValue("x", Me.Left, Microsoft.Win32.RegistryValueKind.DWord)  'Left
             gradeToolKey.SetValue("y", Me.Top, Microsoft.Win32.RegistryValueKind.DWord)    'Top
+            gradeToolKey.Close()
         End If
         ' The form is hidden rather than closed, so this modeless form and its GradeTool reference
         ' survive until it is shown again.
@@ -349,7 +350,7 @@ Public Class frmGradeToolModeless
         txtElev3.Visible = True
         lblElev3.Visible = True
         cmdPick3.Visible = True
-        txtElev3.Text = txtElev2.Text
+        txtElev3.Text = Math.Round(GradeToolCmd.Block_3.Elevation, GradeToolCmd.ElevRounding).ToString
         txtDist2_3.Enabled = False
         If GradeToolCmd.Block_2.IsFixed Then
             txtDist1_2.Enabled = False
