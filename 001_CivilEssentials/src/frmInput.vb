@@ -752,10 +752,10 @@ Public Class frmInput
         End If
 
         If qstr = "" Then
-            qstr = Application.GetSystemVariable("DWGPREFIX").ToString & System.IO.Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) & ".g3d"
+            qstr = Application.GetSystemVariable("DWGPREFIX").ToString & System.IO.Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) & "." & qStrType
         Else
-            If System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(qstr)) Then
-                qstr = Application.GetSystemVariable("DWGPREFIX").ToString & System.IO.Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) & ".g3d"
+            If Not System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(qstr)) Then
+                qstr = Application.GetSystemVariable("DWGPREFIX").ToString & System.IO.Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) & "." & qStrType
             End If
         End If
 

@@ -724,17 +724,17 @@ Public Class frmInput
         End If
 
         ' With no output name, or a name whose folder does not exist, the default is the drawing's
-        ' folder and name with ".g3d".
+        ' folder and name with the mode's extension.
         If FileName = "" Then
             FileName = Application.GetSystemVariable("DWGPREFIX").ToString +
         Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) _
-         & ".g3d"
+         & ext
         Else
             'check file directory
             If IO.Directory.Exists(Path.GetDirectoryName(FileName)) = False Then
                 FileName = Application.GetSystemVariable("DWGPREFIX").ToString +
            Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) _
-          & ".g3d"
+          & ext
             End If
 
         End If

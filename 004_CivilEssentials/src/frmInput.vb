@@ -982,11 +982,11 @@ Public Class frmInput
         End If
 
         If sFile = "" Then
-            sFile = GetSystemVariable("DWGPREFIX").ToString + System.IO.Path.GetFileNameWithoutExtension(GetSystemVariable("DWGNAME").ToString) + ".g3d"
+            sFile = GetSystemVariable("DWGPREFIX").ToString + System.IO.Path.GetFileNameWithoutExtension(GetSystemVariable("DWGNAME").ToString) + "." + stype
         Else
             Dim f As String = Path.GetDirectoryName(sFile)
-            If Directory.Exists(f) = True Then
-                sFile = GetSystemVariable("DWGPREFIX").ToString + System.IO.Path.GetFileNameWithoutExtension(GetSystemVariable("DWGNAME").ToString) + ".g3d"
+            If Directory.Exists(f) = False Then
+                sFile = GetSystemVariable("DWGPREFIX").ToString + System.IO.Path.GetFileNameWithoutExtension(GetSystemVariable("DWGNAME").ToString) + "." + stype
             End If
         End If
 
