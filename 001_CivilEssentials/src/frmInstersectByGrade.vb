@@ -44,6 +44,7 @@ Public Class frmInstersectByGrade
             Return False
 
         End If
+        If PauseRecalculate = True Then Return True
         lblLockFieldsError.Visible = False
         cmdOk.Enabled = True
         RecalcGrades()
@@ -125,7 +126,7 @@ Public Class frmInstersectByGrade
             ' Equal slopes give parallel lines, and the division would be by zero.
             If Slope1Local = Slope2Local Then
                 'no solution
-                lblDoesNotExist.Visible = True
+                DataIsValid(False)
 
             Else
                 'solve for station and elevation.
@@ -146,7 +147,7 @@ Public Class frmInstersectByGrade
             Slope2Local = (EndElevationLocal - MidElevationLocal) / (EndStationLocal - MidStationLocal)
             MidElevation = MidElevationLocal 'replace MidElevation from localization
             Slope2 = Slope2Local * 100
-            MidStation = Math.Round(MidStation, DistancePrecsion)
+            MidElevation = Math.Round(MidElevation, ElevationPrecision)
             Slope2 = Math.Round(Slope2, SlopePrecision)
             txtElevationMid.Text = MidElevation
             txtSlope2.Text = Slope2
@@ -184,7 +185,7 @@ Public Class frmInstersectByGrade
             Slope1Local = (MidElevationLocal - StartStationLocal) / MidStationLocal
             MidElevation = MidElevationLocal 'replace MidElevation from localization
             Slope1 = Slope1Local * 100
-            MidStation = Math.Round(MidStation, DistancePrecsion)
+            MidElevation = Math.Round(MidElevation, ElevationPrecision)
             Slope1 = Math.Round(Slope1, SlopePrecision)
             txtElevationMid.Text = MidElevation
             txtSlope1.Text = Slope1
@@ -289,6 +290,7 @@ Public Class frmInstersectByGrade
             CheckValidityOfEnabledFields()
 
         End If
+        PauseRecalculate = False
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
@@ -318,8 +320,8 @@ Public Class frmInstersectByGrade
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Slope precision is kept below both distance and elevation precision. Example: distance 2,
-    ''' elevation 3, slope 4 gives slope 1, and the warning label is shown.
+    ''' Slope precision is kept below both distance and elevation precision, but not below zero.
+    ''' Example: distance 2, elevation 3, slope 4 gives slope 1, and the warning label is shown.
     ''' </summary>
     Private Sub GetPrecision()
         ElevationPrecision = CEUtil.ElevationPrecision
@@ -327,11 +329,11 @@ Public Class frmInstersectByGrade
         DistancePrecsion = CEUtil.DistancePrecision
 
         If SlopePrecision >= DistancePrecsion Then
-            SlopePrecision = DistancePrecsion - 1
+            SlopePrecision = Math.Max(0, DistancePrecsion - 1)
             lblSlopePrecision.Visible = True
         End If
         If SlopePrecision >= ElevationPrecision Then
-            SlopePrecision = ElevationPrecision - 1
+            SlopePrecision = Math.Max(0, ElevationPrecision - 1)
             lblSlopePrecision.Visible = True
 
         End If

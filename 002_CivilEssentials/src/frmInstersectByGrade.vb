@@ -38,6 +38,7 @@ Public Class frmInstersectByGrade
             cmdOk.Enabled = False
             Return False
         Else
+            If PauseRecalculate Then Return True
             lblLockFieldsError.Visible = False
             cmdOk.Enabled = True
             RecalcGrades()
@@ -148,7 +149,7 @@ Public Class frmInstersectByGrade
             ' Equal grades are parallel lines that never cross, so there is no intersection and
             ' the division below would be by zero.
             If Grade1 = Grade2 Then
-                lblDoesNotExist.Visible = True
+                DataIsValid(False)
             Else
 
                 ' Solves Ele1 + x*Grade1 = Ele2 - (Sta2 - x)*Grade2 for x, the offset from the
@@ -180,7 +181,7 @@ Public Class frmInstersectByGrade
             MidElevation = EleMid
             Slope2 = Grade2 * 100
 
-            MidStation = Math.Round(MidStation, DistancePrecsion)
+            MidElevation = Math.Round(MidElevation, ElevationPrecision)
             Slope2 = Math.Round(Slope2, SlopePrecision)
 
             txtElevationMid.Text = MidElevation
@@ -237,7 +238,7 @@ Public Class frmInstersectByGrade
             MidElevation = EleMid
             Slope1 = Grade1 * 100
 
-            MidStation = Math.Round(MidStation, DistancePrecsion)
+            MidElevation = Math.Round(MidElevation, ElevationPrecision)
             Slope1 = Math.Round(Slope1, SlopePrecision)
 
             txtElevationMid.Text = MidElevation
@@ -287,7 +288,10 @@ Public Class frmInstersectByGrade
         ' compute with values that are only partly loaded.
         PauseRecalculate = True
         GetPrecision()
-        If _FormData Is Nothing Then Exit Sub
+        If _FormData Is Nothing Then
+            PauseRecalculate = False
+            Exit Sub
+        End If
 
 
         'its time to populate the text fields.  This makes our life a little easier for storing information and makes it less tempting to do 
@@ -407,16 +411,17 @@ Public Class frmInstersectByGrade
         SlopePrecision = CEUtil.SlopePrecision
         DistancePrecsion = CEUtil.DistancePrecision
 
-        ' Slope precision is kept at least one digit below both distance and elevation precision.
+        ' Slope precision is kept at least one digit below both distance and elevation precision,
+        ' but not below zero.
         ' Example: distance 3, elevation 2, slope 4 first becomes 2, then 1, and the notice is
         ' shown.
         If SlopePrecision >= DistancePrecsion Then
-            SlopePrecision = DistancePrecsion - 1
+            SlopePrecision = Math.Max(0, DistancePrecsion - 1)
             lblSlopePrecision.Visible = True
         End If
 
         If SlopePrecision >= ElevationPrecision Then
-            SlopePrecision = ElevationPrecision - 1
+            SlopePrecision = Math.Max(0, ElevationPrecision - 1)
             lblSlopePrecision.Visible = True
         End If
 

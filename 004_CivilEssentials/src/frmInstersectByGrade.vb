@@ -49,6 +49,7 @@ Public Class frmInstersectByGrade
             lblLockFieldsError.Visible = True
             cmdOk.Enabled = False
         Else
+            If PauseRecalculate = True Then Return True
             lblLockFieldsError.Visible = False
             cmdOk.Enabled = True
             RecalcGrades()
@@ -136,7 +137,7 @@ Public Class frmInstersectByGrade
             'These lines DO NOT EXIST
             If S1 = S2 Then
                 ' Equal slopes give parallel lines with no single meeting point.
-                lblDoesNotExist.Visible = True
+                DataIsValid(False)
             Else
                 ' Solves StartElevation + x*S1 = EndElevation - (RunOpp - x)*S2 for the run x from
                 ' the start. With start station 0 at elevation 100, end station 100 at 100, S1
@@ -164,7 +165,7 @@ Public Class frmInstersectByGrade
             MidElevation = RiseSlope
             Slope2 = S2 * 100
             'make sure the outputs match the intput
-            MidStation = Math.Round(MidStation, DistancePrecsion)
+            MidElevation = Math.Round(MidElevation, ElevationPrecision)
             Slope2 = Math.Round(Slope2, SlopePrecision)
 
             txtElevationMid.Text = CStr(MidElevation)
@@ -223,7 +224,7 @@ Public Class frmInstersectByGrade
             MidElevation = RiseSlope
             Slope1 = S1 * 100
             'make sure the outputs match the intput
-            MidStation = Math.Round(MidStation, DistancePrecsion)
+            MidElevation = Math.Round(MidElevation, ElevationPrecision)
             Slope1 = Math.Round(Slope1, SlopePrecision)
 
             txtElevationMid.Text = CStr(MidElevation)
@@ -380,13 +381,13 @@ Public Class frmInstersectByGrade
         'special provision.  On this dialog, slope must be capped at one less than Elevation
         If SlopePrecision >= DistancePrecsion Then
             ' Slope precision ends at the smallest of itself, distance precision minus one and
-            ' elevation precision minus one. With slope 4, distance 3 and elevation 2, it becomes
-            ' 2 and then 1.
-            SlopePrecision = DistancePrecsion - 1
+            ' elevation precision minus one, but not below zero. With slope 4, distance 3 and
+            ' elevation 2, it becomes 2 and then 1.
+            SlopePrecision = Math.Max(0, DistancePrecsion - 1)
             lblSlopePrecision.Visible = True
         End If
         If SlopePrecision >= ElevationPrecision Then
-            SlopePrecision = ElevationPrecision - 1
+            SlopePrecision = Math.Max(0, ElevationPrecision - 1)
             lblSlopePrecision.Visible = True
         End If
 
