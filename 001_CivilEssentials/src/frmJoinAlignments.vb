@@ -170,8 +170,9 @@ Public Class frmJoinAlignments
 
         ' The second alignment's geometry is appended after the first alignment and any bridging
         ' line; the returned value is the smallest destination starting station among the appended
-        ' entities, and it becomes the station shift for the second alignment's profile.
-        Align2Shift = CopyEntities(Align2, Align3)
+        ' entities, and less the second alignment's starting station it becomes the station shift
+        ' for the second alignment's profile.
+        Align2Shift = CopyEntities(Align2, Align3) - Align2.StartingStation
         ' MustExist is True, so the destination must already hold exactly one finished profile or
         ' the copy stops with a message.
         Call CopyProfile1(Align2, Align3, True, Align2Shift)
@@ -255,7 +256,7 @@ Public Class frmJoinAlignments
                         [Type] = False
                     End If
 
-                    Spiral2 = DestinationAlign.Entities.AddFixedSpiral2(Spiral1.EntityBefore, StartPoint, PIPoint, Spiral1.RadiusIn, Spiral1.RadiusOut, Spiral1.Length, [Type], Spiral1.SpiralType)
+                    Spiral2 = DestinationAlign.Entities.AddFixedSpiral2(LastEntity, StartPoint, PIPoint, Spiral1.RadiusIn, Spiral1.RadiusOut, Spiral1.Length, [Type], Spiral1.SpiralType)
 
                     CurrentStation = Spiral2.StartingStation
                     LastEntity = Spiral2.Id
@@ -388,7 +389,7 @@ Public Class frmJoinAlignments
 
             End Select
             i = i + 1
-            CurrentEntity = SourceProfile.Entities.EntityAtId(CurrentEntity).EntityBefore
+            CurrentEntity = SourceProfile.Entities.EntityAtId(CurrentEntity).EntityAfter
         Loop
         ' FINALLY AND COMPLETED, NOW GO THROUGH AND ADD ANY CURVE PVI's
         i = 0
@@ -398,11 +399,7 @@ Public Class frmJoinAlignments
 
 
             Select Case SourceProfile.Entities.EntityAtId(CurrentEntity).Type
-                Case AeccProfileEntityType.aeccProfCircVertical
-                    Dim ProfileVerticalArc As AeccProfileCurveAsymmetric
-                    ProfileVerticalArc = SourceProfile.Entities.EntityAtId(CurrentEntity)
-
-                Case AeccProfileEntityType.aeccProfVerticalArc
+                Case AeccProfileEntityType.aeccProfCircVertical, AeccProfileEntityType.aeccProfVerticalArc
                     Dim ProfileVerticalArc As aeccProfileCurveCircular
                     ProfileVerticalArc = SourceProfile.Entities.EntityAtId(CurrentEntity)
 
@@ -445,7 +442,7 @@ Public Class frmJoinAlignments
                     DestProfile.PVIs.Add(DestStation, DestElevation, AeccProfilePVICurveType.aeccLength, ProfileCurveParabolic.Length)
             End Select
             i = i + 1
-            CurrentEntity = SourceProfile.Entities.EntityAtId(CurrentEntity).EntityAfter
+            CurrentEntity = SourceProfile.Entities.EntityAtId(CurrentEntity).EntityBefore
         Loop
 
     End Sub

@@ -163,9 +163,10 @@ Public Class frmJoinAlignments
         End If
 
         ' The return value is the first station at which the second alignment's entities sit
-        ' inside the target. Its profile stations are shifted by this amount, so a PVI at 50 with
-        ' an offset of 1200 lands at 1250.
-        Entity2Station = CopyEntities(aecAlign2, TargetAlign)
+        ' inside the target. Less the second alignment's starting station, it shifts its profile
+        ' stations, so a PVI at 50 on an alignment starting at 0 with an offset of 1200 lands at
+        ' 1250.
+        Entity2Station = CopyEntities(aecAlign2, TargetAlign) - aecAlign2.StartingStation
         CopyProfile1(aecAlign2, TargetAlign, True, Entity2Station)
 
     End Sub
@@ -223,7 +224,7 @@ Public Class frmJoinAlignments
                     Dim spiralpt2() As Double = New Double(2) {SourceSpiral.SPIEasting, SourceSpiral.SPINorthing, 0}
                     Dim rev As Boolean
                     If SourceSpiral.Direction = AeccAlignmentSpiralDirectionType.aeccAlignmentSpiralDirectionRight Then rev = True Else rev = False
-                    Dim TargetSpiral As AeccAlignmentSpiral = DestinationAlign.Entities.AddFixedSpiral2(SourceSpiral.EntityBefore, spiralpt1, spiralpt2, SourceSpiral.RadiusIn, SourceSpiral.RadiusOut, SourceSpiral.Length, rev, SourceSpiral.SpiralType)
+                    Dim TargetSpiral As AeccAlignmentSpiral = DestinationAlign.Entities.AddFixedSpiral2(CurrentSourceEntity, spiralpt1, spiralpt2, SourceSpiral.RadiusIn, SourceSpiral.RadiusOut, SourceSpiral.Length, rev, SourceSpiral.SpiralType)
                     CurrentEntityStation = TargetSpiral.StartingStation
                     CurrentSourceEntity = TargetSpiral.Id
 

@@ -160,10 +160,10 @@ Public Class frmJoinAlignments
         End If
 
 
-        ' The lowest starting station among the copied entities becomes the offset for the source
-        ' profile. If the copied geometry starts at station 1250 and the source profile has a PVI
-        ' at station 50, that PVI lands at 1300 on the destination.
-        ConnectionStation = CopyEntities(AeccSourceAlign, AeccDestinationAlign)
+        ' The lowest starting station among the copied entities, less the source's starting
+        ' station, becomes the offset for the source profile. If the copied geometry starts at
+        ' station 1250 and the source starts at 0 with a PVI at station 50, that PVI lands at 1300.
+        ConnectionStation = CopyEntities(AeccSourceAlign, AeccDestinationAlign) - AeccSourceAlign.StartingStation
 
         Call CopyProfile1(AeccSourceAlign, AeccDestinationAlign, True, ConnectionStation)
 
@@ -249,7 +249,7 @@ Public Class frmJoinAlignments
                         ArcClockwise = False
                     End If
 
-                    DestSpiral = DestinationAlign.Entities.AddFixedSpiral2(SourceSpiral.EntityBefore, StartSpiralLocation, PISpiralLocation, SourceSpiral.RadiusIn, SourceSpiral.RadiusOut, SourceSpiral.Length, ArcClockwise, SourceSpiral.SpiralType)
+                    DestSpiral = DestinationAlign.Entities.AddFixedSpiral2(LastEntityAdded, StartSpiralLocation, PISpiralLocation, SourceSpiral.RadiusIn, SourceSpiral.RadiusOut, SourceSpiral.Length, ArcClockwise, SourceSpiral.SpiralType)
                     ArcStart = DestSpiral.StartingStation
                     LastEntityAdded = DestSpiral.Id
                 Case AECC.Interop.Land.AeccAlignmentEntityType.aeccTangent
