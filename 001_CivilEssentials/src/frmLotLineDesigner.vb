@@ -131,13 +131,23 @@ Public Class frmLotLineDesigner
         ' columns breaks this. In the edited column only the live combo holds the new choice, so
         ' it is read from the combo instead of the cell.
         If Me.DataGridView1.CurrentCell.ColumnIndex = 2 Then
-            selbox = CStr(box.Items(box.SelectedIndex))
+            If box.SelectedIndex > -1 Then
+                selbox = CStr(box.Items(box.SelectedIndex))
+            Else
+                selbox = CType(Me.DataGridView1.CurrentRow.Cells("Anchor").Value, String)
+                If selbox Is Nothing Then selbox = ""
+            End If
             selrefbox = CType(Me.DataGridView1.CurrentRow.Cells("RefType").Value, String)
             If selrefbox Is Nothing Then selrefbox = ""
         ElseIf Me.DataGridView1.CurrentCell.ColumnIndex = 4 Then
             selbox = CType(Me.DataGridView1.CurrentRow.Cells("Anchor").Value, String)
             If selbox Is Nothing Then selbox = ""
-            selrefbox = CStr(box.Items(box.SelectedIndex))
+            If box.SelectedIndex > -1 Then
+                selrefbox = CStr(box.Items(box.SelectedIndex))
+            Else
+                selrefbox = CType(Me.DataGridView1.CurrentRow.Cells("RefType").Value, String)
+                If selrefbox Is Nothing Then selrefbox = ""
+            End If
         Else
             selbox = CType(Me.DataGridView1.CurrentRow.Cells("Anchor").Value, String)
             If selbox Is Nothing Then selbox = ""
@@ -262,6 +272,8 @@ Public Class frmLotLineDesigner
         ' written.
         SettingsTable.AcceptChanges()
         SaveSettingsToFile(CivilEssentialsXMLFile)
+        Me.lstSelectedTemplate.Items.Remove(Me.lstSelectedTemplate.Text)
+        Me.DataGridView1.Rows.Clear()
     End Sub
 
     Private Sub LoadSettingsFromFile()

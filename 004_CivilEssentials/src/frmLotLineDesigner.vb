@@ -150,7 +150,14 @@ Public Class frmLotLineDesigner
         If DataGridView1.CurrentCell.ColumnIndex = 2 Then
             ' While the combobox is being edited the cell value is not yet committed, so the new
             ' choice is read from the editing control.
-            anchorValue = (combo.Items(combo.SelectedIndex))
+            If combo.SelectedIndex > -1 Then
+                anchorValue = (combo.Items(combo.SelectedIndex))
+            Else
+                anchorValue = DataGridView1.CurrentRow.Cells("Anchor").Value
+                If anchorValue Is Nothing Then
+                    anchorValue = ""
+                End If
+            End If
             refTypeValue = DataGridView1.CurrentRow.Cells("RefType").Value
             If refTypeValue Is Nothing Then
                 refTypeValue = ""
@@ -162,7 +169,14 @@ Public Class frmLotLineDesigner
             If anchorValue Is Nothing Then
                 anchorValue = ""
             End If
-            refTypeValue = combo.Items(combo.SelectedIndex)
+            If combo.SelectedIndex > -1 Then
+                refTypeValue = combo.Items(combo.SelectedIndex)
+            Else
+                refTypeValue = DataGridView1.CurrentRow.Cells("RefType").Value
+                If refTypeValue Is Nothing Then
+                    refTypeValue = ""
+                End If
+            End If
 
             ' otherwise both values are read from the current row
         Else
@@ -336,6 +350,8 @@ Public Class frmLotLineDesigner
             End If
         Next
         Call SaveSettingsToFile(CivilEssentialsXMLFile)
+        lstSelectedTemplate.Items.Remove(lstSelectedTemplate.Text)
+        DataGridView1.Rows.Clear()
 
 
     End Sub
