@@ -68,9 +68,8 @@ Public Class frmMenuSettings
 
 
         Dim NewLocation As String = DWGPath & "\menusettings.ini"
-        ' Throws if a menusettings.ini already exists in the drawing folder, because overwrite is
-        ' not requested.
-        IO.File.Copy(INIFile, NewLocation)
+        ' Replaces any menusettings.ini that already exists in the drawing folder.
+        IO.File.Copy(INIFile, NewLocation, True)
         ' Only the field is set, not INIFileName, so the lists are not reloaded and the grid keeps
         ' its modified rows; the new reader below must exist before Save so those edits go into
         ' the local copy.
@@ -87,6 +86,7 @@ Public Class frmMenuSettings
 
 
     Private Sub UpdateCategoriesListfromDatainFile()
+        lstCategory.Items.Clear()
         Dim Tempstr As String = ""
         ' Each list is a comma-separated value in the orginization section, e.g. "A, ,B" gives
         ' items A and B; blank entries are skipped.

@@ -74,9 +74,8 @@ Public Class frmMenuSettings
             MsgBox("It is local already")
         Else
             Dim NewCopy As String = Drawingdirectory & "\menusettings.ini"
-            ' Without the overwrite flag this throws if a menusettings.ini already exists in the
-            ' drawing directory.
-            System.IO.File.Copy(strfilename, NewCopy)
+            ' Replaces any menusettings.ini that already exists in the drawing directory.
+            System.IO.File.Copy(strfilename, NewCopy, True)
             _INIFileName = NewCopy
             lblSettingsFile.Text = "Using local settings file (In directory " & Drawingdirectory & ")"
             cmdSaveLocal.Visible = False

@@ -67,9 +67,8 @@ Public Class frmMenuSettings
         End If
 
         lclFullName = lclDirectory & "\menusettings.ini"
-        ' Without an overwrite flag this throws if menusettings.ini already exists in the drawing
-        ' folder.
-        System.IO.File.Copy(acadSupportPath, lclFullName)
+        ' Replaces any menusettings.ini that already exists in the drawing folder.
+        System.IO.File.Copy(acadSupportPath, lclFullName, True)
         _INIFileName = lclFullName
         lblSettingsFile.Text = "Using local settings file (In directory " & lclDirectory & ")"
         cmdSaveLocal.Visible = False
