@@ -182,7 +182,7 @@ Public Class frmO3P
         qGL_RetVal.Add(New TypedValue(CInt(LispDataType.Text), "txtOffset"))
         ' NumericUpDown.Value is a Decimal limited by the designer to ±10,000,000 with two
         ' decimals. It is sent as a Lisp real.
-        qGL_RetVal.Add(New TypedValue(CInt(LispDataType.Double), Me.txtOffset.Value))
+        qGL_RetVal.Add(New TypedValue(CInt(LispDataType.Double), CDbl(Me.txtOffset.Value)))
         qGL_RetVal.Add(New TypedValue(CInt(LispDataType.ListEnd), -1))
 
 

@@ -158,7 +158,7 @@ Public Class frmO3P
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtOffset"))
         ' The offset is limited to ±10,000,000 with two decimal places by the designer settings of
         ' txtOffset.
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtOffset.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtOffset.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         ' The grade basis is written as two separate flags, while Load reads it from the single

@@ -186,7 +186,7 @@ Public Class frmO3P
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtOffset"))
         ' The value lies between -10,000,000 and 10,000,000 with two decimal places, as the
         ' NumericUpDown bounds set.
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtOffset.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtOffset.Value)))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
