@@ -48,6 +48,7 @@ Public Class frmOpt
         qGL_ES = q_ES
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' Builds ((qGL_StartSt SS) (qGL_EndSt ES) (txtPVS spacing)) inside one outer list; the
         ' caller reads the values by these keys.
         qGL_RetVal.Add(New TypedValue(CShort(LispDataType.ListBegin), -1))

@@ -41,6 +41,7 @@ Public Class frmOpt
         qGL_ES = vQ_EP_Station
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         ' Builds (("qGL_StartSt" ss) ("qGL_EndSt" es) ("txtPVS" spacing)), an outer list of three
         ' two-item lists.
         qGL_RetVal.Add(New TypedValue(CInt(LispDataType.ListBegin), -1))
