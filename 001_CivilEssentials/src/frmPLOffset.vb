@@ -140,6 +140,7 @@ Public Class frmPLOffset
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
 
         ' The 5016 and 5017 markers must stay balanced. Two are opened here, each entry below
         ' closes one and opens the next, and the last entry closes both (six of each).
@@ -149,17 +150,17 @@ Public Class frmPLOffset
         ' These key names must match the ones looked up in frmPLOffset_Load, or saved values will
         ' not be restored.
         qGL_RetVal.Add(New TypedValue(5005, "txtMAXDIST"))
-        qGL_RetVal.Add(New TypedValue(5001, txtMAXDIST.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtMAXDIST.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
         qGL_RetVal.Add(New TypedValue(5016, -1))
 
         qGL_RetVal.Add(New TypedValue(5005, "txtDist"))
-        qGL_RetVal.Add(New TypedValue(5001, txtDist.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtDist.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
         qGL_RetVal.Add(New TypedValue(5016, -1))
 
         qGL_RetVal.Add(New TypedValue(5005, "txtDelta"))
-        qGL_RetVal.Add(New TypedValue(5001, txtDelta.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtDelta.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
         qGL_RetVal.Add(New TypedValue(5016, -1))
 

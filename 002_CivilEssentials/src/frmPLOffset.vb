@@ -149,24 +149,25 @@ Public Class frmPLOffset
     '--------------------------COLLECT DATA, RETURN VALUES------------------------------
     '-----------------------------------------------------------------------------------
     qGL_RetVal.Dispose()
+    qGL_RetVal = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
     ' The outer list wraps one two-item list per setting, e.g. (("txtMAXDIST" 100.0) ("txtDist"
     ' 5.0) ... ("chkIgnoreVertices" T)). The Load code reads it back by these same key strings.
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))
     '------------------------------------------------------------------------------------
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, "txtMAXDIST"))
-    ' The Decimal from NumericUpDown is stored under the Lisp Double type code.
-    qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, txtMAXDIST.Value))
+    ' The Decimal from NumericUpDown is converted to Double for the Lisp Double type code.
+    qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, CDbl(txtMAXDIST.Value)))
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListEnd, -1))
     '------------------------------------------------------------------------------------
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, "txtDist"))
-    qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, txtDist.Value))
+    qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, CDbl(txtDist.Value)))
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListEnd, -1))
     '------------------------------------------------------------------------------------
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, "txtDelta"))
-    qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, txtDelta.Value))
+    qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, CDbl(txtDelta.Value)))
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListEnd, -1))
     '------------------------------------------------------------------------------------
     qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))

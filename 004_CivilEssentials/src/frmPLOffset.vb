@@ -126,19 +126,20 @@ Public Class frmPLOffset
     ''' </summary>
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListBegin, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListBegin, Integer), -1))
 
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.Text, Integer), "txtMAXDIST"))
-        qGL_RetVal.Add(New TypedValue(CType(LispDataType.Double, Integer), txtMAXDIST.Value))
+        qGL_RetVal.Add(New TypedValue(CType(LispDataType.Double, Integer), CDbl(txtMAXDIST.Value)))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListEnd, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListBegin, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.Text, Integer), "txtDist"))
-        qGL_RetVal.Add(New TypedValue(CType(LispDataType.Double, Integer), txtDist.Value))
+        qGL_RetVal.Add(New TypedValue(CType(LispDataType.Double, Integer), CDbl(txtDist.Value)))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListEnd, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListBegin, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.Text, Integer), "txtDelta"))
-        qGL_RetVal.Add(New TypedValue(CType(LispDataType.Double, Integer), txtDelta.Value))
+        qGL_RetVal.Add(New TypedValue(CType(LispDataType.Double, Integer), CDbl(txtDelta.Value)))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListEnd, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListBegin, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.Text, Integer), "optlLoc"))
