@@ -11,7 +11,12 @@ Public Class frmPackPoints
 
     Private Sub PackPoints()
         Dim start As Long
-        start = CLng(txtStart.Text)
+        Try
+            start = CLng(txtStart.Text)
+        Catch ex As Exception
+            MsgBox("Please enter a valid starting point number.", , )
+            Exit Sub
+        End Try
         Dim ptobj As AeccPoint
         Dim PackptNum As Long = 32000
         Dim ExistCounter As Long = 0

@@ -30,7 +30,12 @@ Public Class frmPackPoints
         Dim mPoint As Autodesk.AECC.Interop.Land.AeccPoint
 
 
-        lszStart = CLng(txtStart.Text)
+        Try
+            lszStart = CLng(txtStart.Text)
+        Catch ex As System.Exception
+            MsgBox("Please enter a valid starting point number.")
+            Exit Sub
+        End Try
 
         lszSort = 0
         lszPoint = 0

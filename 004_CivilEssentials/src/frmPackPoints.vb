@@ -27,6 +27,14 @@ Public Class frmPackPoints
 
     Private Sub PackPoints()
 
+        Dim p_startNumberCounter As Long
+        Try
+            p_startNumberCounter = CType(Me.txtStart.Text, Long)
+        Catch ex As System.Exception
+            MsgBox("Please enter a valid starting point number.")
+            Exit Sub
+        End Try
+
         Dim l_PointsSorted() As Long
 
         Dim l_PointIndex As Long
@@ -60,8 +68,6 @@ Public Class frmPackPoints
         ' Ascending order keeps the points in their existing sequence: with start 10 and points
         ' 12, 15 and 20, the new numbers are 10, 11 and 12.
         Array.Sort(Of Long)(l_PointsSorted)
-
-        Dim p_startNumberCounter As Long = CType(Me.txtStart.Text, Long)
 
         l_nonCounted = 0
         For l_PointIndex = 0 To l_existingPointCount - 1
