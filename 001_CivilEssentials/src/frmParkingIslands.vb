@@ -254,9 +254,9 @@ Public Class frmParkingIslands
 
         If rtn = Windows.Forms.DialogResult.OK Then
             Dim Filename As String = openFileDialog1.FileName
-            ' The check ignores case, and a different extension is kept with ".ini" appended, e.g.
-            ' "a.txt" becomes "a.txt.ini".
-            If Not System.IO.Path.GetExtension(Filename).ToLower = ".ini" Then Filename &= ".ini"
+            ' The check ignores case, and an existing file is read as chosen. Otherwise ".ini" is
+            ' appended, e.g. "a.txt" becomes "a.txt.ini".
+            If Not System.IO.File.Exists(Filename) AndAlso Not System.IO.Path.GetExtension(Filename).ToLower = ".ini" Then Filename &= ".ini"
 
             Dim ini As New IniReader(Filename)
 

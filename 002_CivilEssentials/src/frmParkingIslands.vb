@@ -264,9 +264,9 @@ Public Class frmParkingIslands
 
             Dim selectedFile As String = dlg.FileName
 
-            ' The comparison is lowercased, so ".INI" is accepted. A name such as "Island" becomes
-            ' "Island.ini".
-            If IO.Path.GetExtension(selectedFile).ToLower() <> ".ini" Then
+            ' The comparison is lowercased, so ".INI" is accepted, and an existing file is read as
+            ' chosen. Otherwise a name such as "Island" becomes "Island.ini".
+            If Not IO.File.Exists(selectedFile) AndAlso IO.Path.GetExtension(selectedFile).ToLower() <> ".ini" Then
                 selectedFile = selectedFile + ".ini"
             End If
 

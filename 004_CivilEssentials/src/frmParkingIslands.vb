@@ -215,9 +215,9 @@ Public Class frmParkingIslands
         If objload.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim filename_in As String
             filename_in = objload.FileName
-            ' Any other extension gets ".ini" appended. For example, "x.txt" becomes "x.txt.ini",
-            ' while ".INI" is accepted as is.
-            If System.IO.Path.GetExtension(filename_in).ToLower <> ".ini" Then filename_in = filename_in & ".ini"
+            ' An existing file is read as chosen. Otherwise any other extension gets ".ini" appended.
+            ' For example, "x.txt" becomes "x.txt.ini", while ".INI" is accepted as is.
+            If Not System.IO.File.Exists(filename_in) AndAlso System.IO.Path.GetExtension(filename_in).ToLower <> ".ini" Then filename_in = filename_in & ".ini"
             Dim inireader As New Org.Mentalis.Files.IniReader(filename_in)
             ' Only offsets, deltas and layers are stored. The surface and both checkboxes keep
             ' their current values. Missing layer keys fall back to the current layer.
