@@ -128,9 +128,9 @@ Public Class frmPartSizes
             For Each pipe As PartFamilyItem In thisPartList.PipeList
                 ComboBoxPipePartFamily.Items.Add(pipe)
             Next
-            ' If the new part list has no pipe families, nothing is selected and PipeFamilyToUse
-            ' keeps the family from the previous part list.
-            If ComboBoxPipePartFamily.Items.Count > 0 Then ComboBoxPipePartFamily.SelectedIndex = 0
+            ' If the new part list has no pipe families, nothing is selected. Clearing the list
+            ' raises no event, so the handler is run to leave PipeFamilyToUse empty.
+            If ComboBoxPipePartFamily.Items.Count > 0 Then ComboBoxPipePartFamily.SelectedIndex = 0 Else ComboBoxPipePartFamily_SelectedIndexChanged(ComboBoxPipePartFamily, EventArgs.Empty)
 
             'Repopulate Structure Family ComboBox
             ComboBoxStructurePartFamily.Items.Clear()
@@ -145,9 +145,10 @@ Public Class frmPartSizes
     Private Sub ComboBoxPipePartFamily_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxPipePartFamily.SelectedIndexChanged
         Dim thisPartFamily As PartFamilyItem = TryCast(ComboBoxPipePartFamily.SelectedItem, PartFamilyItem)
 
+        PipeFamilyToUse = thisPartFamily
+        PipeSizeToUse = Nothing
+        ComboBoxPipePartSize.Items.Clear()
         If thisPartFamily IsNot Nothing Then
-            PipeFamilyToUse = thisPartFamily
-            ComboBoxPipePartSize.Items.Clear()
             For Each size As PartSizeItem In thisPartFamily.Sizes
                 ComboBoxPipePartSize.Items.Add(size)
             Next
@@ -167,10 +168,12 @@ Public Class frmPartSizes
         StructureFamilyToUse = thisPartFamily
         ComboBoxStructurePartSize.Items.Clear()
 
-        For Each size As PartSizeItem In thisPartFamily.Sizes
-            ComboBoxStructurePartSize.Items.Add(size)
-        Next
-        If ComboBoxStructurePartSize.Items.Count > 0 Then ComboBoxStructurePartSize.SelectedIndex = 0
+        If thisPartFamily IsNot Nothing Then
+            For Each size As PartSizeItem In thisPartFamily.Sizes
+                ComboBoxStructurePartSize.Items.Add(size)
+            Next
+            If ComboBoxStructurePartSize.Items.Count > 0 Then ComboBoxStructurePartSize.SelectedIndex = 0
+        End If
     End Sub
 
     Private Sub ComboBoxStructurePartSize_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxStructurePartSize.SelectedIndexChanged

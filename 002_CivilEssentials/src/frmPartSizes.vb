@@ -133,6 +133,9 @@ Public Class frmPartSizes
         Next
         If Me.ComboBoxPipePartFamily.Items.Count > 0 Then
             Me.ComboBoxPipePartFamily.SelectedIndex = 0
+        Else
+            ' Clearing the list raises no event, so the handler is run to empty the pipe choice.
+            ComboBoxPipePartFamily_SelectedIndexChanged(Me.ComboBoxPipePartFamily, EventArgs.Empty)
         End If
 
         Me.ComboBoxStructurePartFamily.Items.Clear()
@@ -147,11 +150,11 @@ Public Class frmPartSizes
 
     Private Sub ComboBoxPipePartFamily_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxPipePartFamily.SelectedIndexChanged
         Dim SelectedItem As PartFamilyItem = TryCast(Me.ComboBoxPipePartFamily.SelectedItem, PartFamilyItem)
-        ' A Nothing selection is ignored, so PipeFamilyToUse and the pipe size list keep their
-        ' earlier values.
+        ' A Nothing selection leaves PipeFamilyToUse, PipeSizeToUse and the pipe size list empty.
+        PipeFamilyToUse = SelectedItem
+        PipeSizeToUse = Nothing
+        Me.ComboBoxPipePartSize.Items.Clear()
         If SelectedItem IsNot Nothing Then
-            PipeFamilyToUse = SelectedItem
-            Me.ComboBoxPipePartSize.Items.Clear()
             For Each item In SelectedItem.Sizes
                 Me.ComboBoxPipePartSize.Items.Add(item)
             Next

@@ -161,6 +161,9 @@ Public Class frmPartSizes
                 'Set this to first item - this triggers the 
                 ''SelectedIndexChanged event Which calls the code To update the data
                 ComboBoxPipePartFamily.SelectedIndex = 0
+            Else
+                ' Clearing the list raises no event, so the handler is run to empty the pipe choice.
+                ComboBoxPipePartFamily_SelectedIndexChanged(ComboBoxPipePartFamily, EventArgs.Empty)
             End If
             ComboBoxStructurePartFamily.Items.Clear()
             For Each mF As PartFamilyItem In mParts.StructureList
@@ -176,15 +179,15 @@ Public Class frmPartSizes
 
     Private Sub ComboBoxPipePartFamily_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxPipePartFamily.SelectedIndexChanged
         Dim mPrt As PartFamilyItem = TryCast(ComboBoxPipePartFamily.SelectedItem, PartFamilyItem)
-        ' A null selection is ignored. PipeFamilyToUse keeps its previous value and the size list
-        ' is left as it was.
+        ' A null selection leaves PipeFamilyToUse and the size list empty. An empty size list
+        ' selects nothing, so PipeSizeToUse stays empty.
+        PipeFamilyToUse = mPrt
+        PipeSizeToUse = Nothing
+        ComboBoxPipePartSize.Items.Clear()
         If Not mPrt Is Nothing Then
-            PipeFamilyToUse = mPrt
-            ComboBoxPipePartSize.Items.Clear()
             For Each mSize As PartSizeItem In mPrt.Sizes
                 ComboBoxPipePartSize.Items.Add(mSize)
             Next
-            ' An empty size list selects nothing, so PipeSizeToUse is not updated here.
             If ComboBoxPipePartSize.Items.Count > 0 Then
                 'Set this to first item - this triggers the 
                 ''SelectedIndexChanged event Which calls the code To update the data
