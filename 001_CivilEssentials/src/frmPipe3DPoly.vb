@@ -63,6 +63,8 @@ Public Class frmPipe3DPoly
     ''' </summary>
     Sub ListSelectedPipes() Handles SelectPipe.SelectionChanged
         SelectedPipesList.Clear()
+        LastPipesInRun.Clear()
+        PipeNames.Clear()
         Dim NewNetworkName As String = SelectPipe.SelectedNetwork
         ' The network only changes when a non-empty name differs from the current one, so a blank
         ' name keeps the previous network.
@@ -80,8 +82,8 @@ Public Class frmPipe3DPoly
         End If
         Dim PipeRunsFoundCount As Integer = 0
         If SelectPipe.Count > 0 Then
-            SelectedPipesList = SelectPipe.ArrayOfPipes.Select(Function(p) New PipeRunPipe(p)).ToList
-            PipeRunsFound = PipeRun.SortProvidedAeccPipesIntoRuns(SelectedPipesList)
+            Dim FoundPipes As List(Of PipeRunPipe) = SelectPipe.ArrayOfPipes.Select(Function(p) New PipeRunPipe(p)).ToList
+            PipeRunsFound = PipeRun.SortProvidedAeccPipesIntoRuns(FoundPipes)
 
             For Each PipeRunFound In PipeRunsFound
 
@@ -280,13 +282,21 @@ Public Class frmPipe3DPoly
     Private Sub SaveRegistryValue(ByRef RegUser As Microsoft.Win32.RegistryKey, ByVal name As String, ByVal value As String)
         ' CreateSubKey opens each level, creating it if it is absent, so saving works on first
         ' use.
-        RegUser.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(name, value)
+        Using SoftwareKey As RegistryKey = RegUser.CreateSubKey("Software")
+            Using CompanyKey As RegistryKey = SoftwareKey.CreateSubKey("Civil Essentials")
+                CompanyKey.SetValue(name, value)
+            End Using
+        End Using
     End Sub
 
     Private Function GetRegistryvalue(ByRef RegUser As RegistryKey, ByVal name As String) As String
         ' A missing value returns an empty string. A missing subkey makes OpenSubKey return
         ' Nothing, and the following call throws.
-        Return RegUser.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(name, "").ToString
+        Using SoftwareKey As RegistryKey = RegUser.OpenSubKey("Software")
+            Using CompanyKey As RegistryKey = SoftwareKey.OpenSubKey("Civil Essentials")
+                Return CompanyKey.GetValue(name, "").ToString
+            End Using
+        End Using
     End Function
 
     ''' <summary>

@@ -85,6 +85,8 @@ Public Class frmPipe3DPoly
         '-------------------------------------------------------------------------------
 
         SelectedPipesList.Clear()
+        LastPipesInRun.Clear()
+        PipeNames.Clear()
         Dim tempNetwork As String = SelectPipe.SelectedNetwork
         ' The current network is replaced only when a non-empty name different from the current
         ' one is selected.
@@ -108,10 +110,10 @@ Public Class frmPipe3DPoly
         Dim numPipeRuns As Integer = 0
         If SelectPipe.Count > 0 Then
 
-            SelectedPipesList = SelectPipe.ArrayOfPipes.Select(Function(p) New PipeRunPipe(p)).ToList
+            Dim FoundPipes As List(Of PipeRunPipe) = SelectPipe.ArrayOfPipes.Select(Function(p) New PipeRunPipe(p)).ToList
 
 
-            PipeRunsFound = PipeRun.SortProvidedAeccPipesIntoRuns(SelectedPipesList)
+            PipeRunsFound = PipeRun.SortProvidedAeccPipesIntoRuns(FoundPipes)
 
 
             'We now proceed to list all the pipes in the list view
@@ -367,13 +369,21 @@ Public Class frmPipe3DPoly
     Private Sub SaveRegistryValue(ByRef RegUser As RegistryKey, name As String, value As String)
         ' CreateSubKey opens the key or creates it, so saving works on a first run. Every value is
         ' stored as a string under HKCU\Software\Civil Essentials.
-        RegUser.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(name, value)
+        Using SoftwareKey As RegistryKey = RegUser.CreateSubKey("Software")
+            Using CompanyKey As RegistryKey = SoftwareKey.CreateSubKey("Civil Essentials")
+                CompanyKey.SetValue(name, value)
+            End Using
+        End Using
     End Sub
 
     Private Function GetRegistryvalue(ByRef RegUser As RegistryKey, name As String) As String
         ' Returns "" for a missing value but throws when the key itself is missing. Callers rely
         ' on the Try in LoadSettings.
-        Return RegUser.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(name, "").ToString
+        Using SoftwareKey As RegistryKey = RegUser.OpenSubKey("Software")
+            Using CompanyKey As RegistryKey = SoftwareKey.OpenSubKey("Civil Essentials")
+                Return CompanyKey.GetValue(name, "").ToString
+            End Using
+        End Using
     End Function
 
     Private Sub TextBoxCurveIncrement_Validated(sender As Object, e As EventArgs) Handles TextBoxCurveIncrement.Validated

@@ -56,6 +56,8 @@ Public Class frmPipe3DPoly
     End Sub
     Public Sub ListSelectedPipes() Handles SelectPipe.SelectionChanged
         SelectedPipesList.Clear()
+        LastPipesInRun.Clear()
+        PipeNames.Clear()
         Dim NetworkName As String
         Dim PipeRunLocalCount As Integer
         Dim SelectedItemIndex As Integer
@@ -83,9 +85,9 @@ Public Class frmPipe3DPoly
         End If
         PipeRunLocalCount = 0
         If SelectPipe.Count > 0 Then
-            SelectedPipesList = (From p In SelectPipe.ArrayOfPipes
-                                 Select New PipeRunPipe(p)).ToList()
-            PipeRunsFound = PipeRun.SortProvidedAeccPipesIntoRuns(SelectedPipesList)
+            Dim FoundPipes As List(Of PipeRunPipe) = (From p In SelectPipe.ArrayOfPipes
+                                                      Select New PipeRunPipe(p)).ToList()
+            PipeRunsFound = PipeRun.SortProvidedAeccPipesIntoRuns(FoundPipes)
             For Each Run As PipeRun In PipeRunsFound 'start by iterating through all the pipe runs found'
 
                 LastPipesInRun.Add(Run.GetLastPipe())
@@ -332,13 +334,21 @@ Public Class frmPipe3DPoly
 
     Private Sub SaveRegistryValue(ByRef RegUser As RegistryKey, ByVal name As String, ByVal value As String)
         ' CreateSubKey opens the key or creates it. Every value is stored as a string.
-        RegUser.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue(name, value)
+        Using SoftwareKey As RegistryKey = RegUser.CreateSubKey("Software")
+            Using CompanyKey As RegistryKey = SoftwareKey.CreateSubKey("Civil Essentials")
+                CompanyKey.SetValue(name, value)
+            End Using
+        End Using
     End Sub
 
     Private Function GetRegistryvalue(ByRef RegUser As RegistryKey, ByVal name As String) As String
         ' OpenSubKey returns Nothing when the key is absent, which makes this call throw. A
         ' missing value returns "".
-        Return RegUser.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue(name, "").ToString()
+        Using SoftwareKey As RegistryKey = RegUser.OpenSubKey("Software")
+            Using CompanyKey As RegistryKey = SoftwareKey.OpenSubKey("Civil Essentials")
+                Return CompanyKey.GetValue(name, "").ToString()
+            End Using
+        End Using
     End Function
 #End Region
 
