@@ -192,7 +192,7 @@ Public Class frmPipePartExplorer
 
             If Not pipe.StartStructure Is Nothing Then
                 AddToTextbox(pipe.StartStructure.Name, 2)
-                AddToTextbox("Start Structure Parttype: " & pipe.PartType.ToString, 2)
+                AddToTextbox("Start Structure Parttype: " & pipe.StartStructure.PartType.ToString, 2)
 
                 aPartDataRecord2 = pipe.StartStructure.PartDataRecord
                 AddToTextbox("Structure Part Data Record has " & aPartDataRecord2.Count & " records", 4)
@@ -237,6 +237,7 @@ Public Class frmPipePartExplorer
 
 
         string2 = ""
+        TreeView2.Nodes.Clear()
 
         Dim partlists As Autodesk.AECC.Interop.Pipe.AeccPartLists
         Dim partlist As Autodesk.AECC.Interop.Pipe.AeccPartList

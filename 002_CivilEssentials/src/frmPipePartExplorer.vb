@@ -245,7 +245,7 @@ Public Class frmPipePartExplorer
         If Not IsNothing(pipe.StartStructure) Then
             AddToTextbox("------------------------", 1)
             AddToTextbox(pipe.StartStructure.Name, 2)
-            AddToTextbox("Start Structure Parttype: " & pipe.PartType.ToString, 2)
+            AddToTextbox("Start Structure Parttype: " & pipe.StartStructure.PartType.ToString, 2)
 
             ' Get the partdatarecord
             pdr = pipe.StartStructure.PartDataRecord
@@ -301,6 +301,7 @@ Public Class frmPipePartExplorer
         ' Populates my textbox and treeview    
 
         string2 = ""
+        TreeView2.Nodes.Clear()
 
         ' Get a pointer to the Pipe Network Settings
         ' get the autocad document object

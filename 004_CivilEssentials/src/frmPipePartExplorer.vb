@@ -154,7 +154,7 @@ Public Class frmPipePartExplorer
             If SelectedEntityType.StartStructure IsNot Nothing Then
                 AddToTextbox("------------------------", 1)
                 AddToTextbox(SelectedEntityType.StartStructure.Name, 2)
-                AddToTextbox("Start Structure Parttype: " & SelectedEntityType.PartType.ToString, 2)
+                AddToTextbox("Start Structure Parttype: " & SelectedEntityType.StartStructure.PartType.ToString, 2)
                 CurrentPipePartDataRecord = SelectedEntityType.StartStructure.PartDataRecord
                 AddToTextbox("Structure Part Data Record has " & CurrentPipePartDataRecord.Count & " records", 4)
                 For i = 0 To CurrentPipePartDataRecord.Count - 1
@@ -206,6 +206,7 @@ Public Class frmPipePartExplorer
         Dim ST As String
 
         string2 = ""
+        TreeView2.Nodes.Clear()
         PartListsRoot = ceApp.PipeCOMApp.ActiveDocument.Settings
         XPartsLists = PartListsRoot.PartLists
         partlistcount = XPartsLists.Count
