@@ -74,7 +74,7 @@ Public Class frmPipeThcknessTable
         If dgvThickness.CurrentRow Is Nothing Then Exit Sub
         Dim index As Integer = dgvThickness.CurrentRow.Index
         dgvThickness.Rows.Remove(dgvThickness.CurrentRow)
-        If index > 1 Then
+        If index > 0 Then
             index -= 1
             dgvThickness.Rows(index).Selected = True
         End If

@@ -77,7 +77,7 @@ Public Class frmPipeThcknessTable
         If dgvThickness.CurrentRow Is Nothing Then Exit Sub
         Dim NewRowIndex As Integer = dgvThickness.CurrentRow.Index 'remember where we are
         dgvThickness.Rows.Remove(dgvThickness.CurrentRow)
-        If NewRowIndex > 1 Then
+        If NewRowIndex > 0 Then
             NewRowIndex = NewRowIndex - 1
             dgvThickness.Rows(NewRowIndex).Selected = True
         End If

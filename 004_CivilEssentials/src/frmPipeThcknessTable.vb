@@ -97,7 +97,7 @@ Public Class frmPipeThcknessTable
         currentrow = Me.dgvThickness.CurrentRow.Index
         Me.dgvThickness.Rows.Remove(Me.dgvThickness.CurrentRow)
 
-        If currentrow > 1 Then
+        If currentrow > 0 Then
             currentrow = currentrow - 1
             Me.dgvThickness.Rows(currentrow).Selected = True
         End If
