@@ -192,6 +192,7 @@ Public Class frmPlaceBlock
             Else
                 rbDistanceLinear.Checked = True
             End If
+            ReturnMethod = "EXIT"
         End If
 
 

@@ -202,6 +202,8 @@ Public Class frmPlaceBlock
                 rbDistanceLinear.Checked = True
 
             End If
+            ' Restoring the stored choice is no user action, so the form still returns EXIT.
+            ReturnMethod = "EXIT"
         End If
 
         ResBuffItem2 = ceResultBuffer.GetGroup(MyResBuff, "UseBlock")

@@ -100,6 +100,8 @@ Public Class frmPlaceBlock
                 ' and hides the form.
                 rbDistanceLinear.Checked = True
             End If
+            ' Restoring the stored choice is no user action, so the form still returns EXIT.
+            ReturnMethod = "EXIT"
         End If
 
         tempRes = ceResultBuffer.GetGroup(MyResBuff, "UseBlock")
