@@ -228,6 +228,7 @@ Partial Public Class frmPondStageStorage
         Try
             tmpTINSurface.Boundaries.Item(0).BoundaryEntity.Delete()
         Catch
+            o3DPolyline.Delete()
 
         End Try
 
@@ -332,10 +333,11 @@ Partial Public Class frmPondStageStorage
         g_odocument = ceApp.AeccCOMApp.ActiveDocument.Database
         Dim oTinSurface As AECCLAND.AeccTinSurface
         For Each mySurface As AECCLAND.AeccSurface In g_odocument.Surfaces
-            If mySurface.Name = cboSurface.Text Then
+            If mySurface.Name = cboSurface2.Text Then
                 oTinSurface = CType(mySurface, AECCLAND.AeccTinSurface)
             End If
         Next
+        If oTinSurface Is Nothing Then Return Nothing
 
         Dim byvalue As Object()
         byvalue = oTinSurface.ExtractBorder(1)
@@ -655,8 +657,8 @@ Partial Public Class frmPondStageStorage
             Exit Sub
         End If
 
-        If Not IsNumeric(txtIncrement.Text) Then
-            MsgBox("The Increment must be a valid number")
+        If Not IsNumeric(txtIncrement.Text) OrElse CDbl(txtIncrement.Text) = 0 Then
+            MsgBox("The Increment must be a valid nonzero number")
             Exit Sub
         End If
 

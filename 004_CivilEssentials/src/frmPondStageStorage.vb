@@ -216,11 +216,12 @@ Public Class frmPondStageStorage
             AddEntry(CStr(Stop_), Area, FillVolumeFig)
         End If
 
-        ' A failure deleting the boundary entity is ignored so the two temporary surfaces are
-        ' still deleted. All rows are collected before this point.
+        ' Without a boundary entity to delete, the breakline polyline is deleted instead, and the
+        ' two temporary surfaces are still deleted. All rows are collected before this point.
         Try
             TempSurface.Boundaries.Item(0).BoundaryEntity.Delete()
         Catch
+            oBreakline.Delete()
         End Try
 
         TempSurface.Delete()
@@ -325,10 +326,11 @@ Public Class frmPondStageStorage
         For Each surface As Land.AeccSurface In g_odocument.Surfaces
             ' With Option Compare Text, name matching ignores case. If several names match, the
             ' last one wins.
-            If surface.Name = cboSurface.Text Then
+            If surface.Name = cboSurface2.Text Then
                 TempSurface = surface
             End If
         Next
+        If TempSurface Is Nothing Then Return Nothing
 
         Dim BoundaryEdges() As Object
         BoundaryEdges = TempSurface.ExtractBorder(Autodesk.AECC.Interop.Land.AeccDisplayOrientation.aeccDisplayOrientationPlan)
@@ -644,8 +646,8 @@ Public Class frmPondStageStorage
             MsgBox("The End elevation must be a valid number")
             Exit Sub
         End If
-        If IsNumeric(txtIncrement.Text) = False Then
-            MsgBox("The Increment must be a valid number")
+        If IsNumeric(txtIncrement.Text) = False OrElse CDbl(txtIncrement.Text) = 0 Then
+            MsgBox("The Increment must be a valid nonzero number")
             Exit Sub
         End If
 
