@@ -60,6 +60,9 @@ Public Class frmProfileEdit
     Sub q_GridInit()
         qF_VarInit()
         qF_FullUp_qGL_LsPVI()
+        If qGL_Profile Is Nothing Then
+            Exit Sub
+        End If
         qGL_ProfileView = qF_GetProfileViewByProfileAndPoint(qGL_Profile, qGL_PickedPoint)
     End Sub
 
@@ -102,6 +105,9 @@ Public Class frmProfileEdit
                     qLocal_StEditOut = qLocal_StEditOut.Replace("'", "")
                     qLocal_StEditOut = qLocal_StEditOut.Replace("+", "")
                     qLocal_StEditOut = qLocal_StEditOut.Replace("%", "")
+                    If qLocal_StEditInit = "EMPTY" Then
+                        qLocal_StEditInit = "0"
+                    End If
                     Dim qTest As String = (CType(qLocal_StEditOut, Double) - CType(qLocal_StEditInit.Replace("%", ""), Double))
                     ' Index 0 gets the base value sent to the PVI, so a grade typed as 2.5 is
                     ' stored as 0.025. Both entries are thrown away when the list is rebuilt at
@@ -1543,10 +1549,8 @@ NextError_withOutChanging:
         Dim qF_MoveStations_i As Integer
         Dim q_Direction As New Integer
         Dim qF_MoveStations_b As Integer
-        ' The shifts are held as Integer, so the Double from the dialog is rounded by VB
-        ' conversion: 2.5 becomes 2, 3.5 becomes 4, and anything under 0.5 becomes 0 and moves
-        ' nothing in that direction.
-        Dim q_HorShift, q_VerShift As Integer
+        ' The shifts are held as Double, so fractional values from the dialog are kept.
+        Dim q_HorShift, q_VerShift As Double
         q_HorShift = q_shift(0)
         q_VerShift = q_shift(1)
         If q_HorShift > 0 Then
@@ -1583,9 +1587,9 @@ NextError_withOutChanging:
                     For Each q_WindSt As Object In qF_WindCut(q_StationIntArr, q_Wind)
                         qF_MoveStations_i = CType(q_WindSt, Integer)
                         qF_MoveStations_b = qF_MoveStations_i + q_Direction
-                        ' Only rightward shifts reach the overlap test. The test is passed over
-                        ' for station 1, for the last station and for a shift of exactly 1.
-                        If qF_MoveStations_i > 1 And q_Direction <> -1 And qF_MoveStations_i <> (qGL_MaxNoStaion + 1) And q_HorShift <> 1 Then
+                        ' The test is passed over only where no neighbour lies in the shift
+                        ' direction: station 1 moving left and the last station moving right.
+                        If Not (qF_MoveStations_i = 1 And q_Direction = -1) And Not (qF_MoveStations_i = (qGL_MaxNoStaion + 1) And q_Direction = 1) Then
                             ' A station overlaps when its shifted station passes the neighbouring
                             ' station in the shift direction.
                             If qGL_LsPVI_E(qF_MoveStations_i - 1).StObj.Station + q_HorShift > qGL_LsPVI_E(qF_MoveStations_i - 1 + q_Direction).StObj.Station And q_HorShift > 0 _

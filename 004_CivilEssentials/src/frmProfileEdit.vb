@@ -960,6 +960,9 @@ Public Class frmProfileEdit
         ' their display text.
         qF_VarInit()
         qF_FullUp_qGL_LsPVI()
+        If qGL_Profile Is Nothing Then
+            Exit Sub
+        End If
         qGL_ProfileView = qF_GetProfileViewByProfileAndPoint(qGL_Profile, qGL_PickedPoint)
 
     End Sub
@@ -1018,6 +1021,9 @@ Public Class frmProfileEdit
                     qLt_new = qLt_new.Replace("'", "")
                     qLt_new = qLt_new.Replace("+", "")
                     qLt_new = qLt_new.Replace("%", "")
+                    If qLt_old = "EMPTY" Then
+                        qLt_old = "0"
+                    End If
 
                     Dim qLt_difference As String = qLt_new - qLt_old.Replace("%", "")
 
@@ -2012,10 +2018,9 @@ QuitForLoop:
         Dim qLt_Element As Integer
         Dim q_Message As String = ""
         Dim q_Fl As Boolean = True
-        ' CType to Integer rounds to the nearest whole number, with ties going to the even number:
-        ' 2.5 gives 2 and 0.4 gives 0. So a shift below 0.5 moves nothing in that direction.
-        Dim q_shift_X As Integer = CType(q_shift(0), Integer)
-        Dim q_shift_Y As Integer = CType(q_shift(1), Integer)
+        ' The shifts are held as Double, so fractional values from the dialog are kept.
+        Dim q_shift_X As Double = q_shift(0)
+        Dim q_shift_Y As Double = q_shift(1)
         Dim q_shift_Sign As Integer
 
         If q_shift_X > 0 Then
@@ -2063,8 +2068,10 @@ QuitForLoop:
                         qLt_Element = q_WindCutArr.GetValue(i)
 
                         Dim q_Temp As Integer = qLt_Element + q_shift_Sign
-                        If qLt_Element > 1 And q_shift_Sign <> -1 Then
-                            If qLt_Element <> qGL_MaxNoStaion + 1 And q_shift_X <> 1 Then
+                        ' Only station 1 moving left and the last station moving right have no
+                        ' neighbour to test.
+                        If Not (qLt_Element = 1 And q_shift_Sign = -1) Then
+                            If Not (qLt_Element = qGL_MaxNoStaion + 1 And q_shift_Sign = 1) Then
                                 ' qLt_Element - 1 is the zero-based index of the leading PVI.
                                 ' Adding q_shift_Sign gives its neighbour on the side it moves
                                 ' toward.
