@@ -18,6 +18,12 @@ Public Class frmPtGroups2Profile_DCL
         Hide()
     End Sub
 
+    Private Sub frmPtGroups2Profile_DCL_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Closing from the window's close button counts as a cancel. OK and Cancel hide the form
+        ' first, so their closing finds it no longer visible.
+        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing AndAlso Me.Visible Then qGl_Arguments = Nothing
+    End Sub
+
     Private Sub frmPointGroupsToProfile_DCL_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Group As ResultBuffer
 

@@ -23,6 +23,12 @@ Public Class frmPtGroups2Profile_DCL
         Return
     End Sub
 
+    Private Sub frmPtGroups2Profile_DCL_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Closing from the window's close button counts as a cancel. OK and Cancel hide the form
+        ' first, so their closing finds it no longer visible.
+        If e.CloseReason = CloseReason.UserClosing AndAlso Me.Visible Then qGl_Arguments = Nothing
+    End Sub
+
     Private Sub frmPointGroupsToProfile_DCL_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim rb As ResultBuffer
         Dim sVal As String
