@@ -93,7 +93,7 @@ Public Class frmPts2Profile
     Private Sub cmdFile_Click(sender As Object, e As EventArgs) Handles cmdFile.Click
 
         ' The chosen path, not a block name, is written into txtBlockName.
-        Dim dwgDlg As New SaveFileDialog
+        Dim dwgDlg As New OpenFileDialog
         dwgDlg.Filter = "Drawing File(*.dwg)|*.dwg"
         dwgDlg.Title = "Please pick your block file:"
         dwgDlg.DefaultExt = ".dwg"

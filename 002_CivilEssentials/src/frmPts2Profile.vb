@@ -99,7 +99,7 @@ Public Class frmPts2Profile
     End Sub
 
     Private Sub cmdFile_Click(sender As Object, e As EventArgs) Handles cmdFile.Click
-        Dim fileD As New SaveFileDialog()
+        Dim fileD As New OpenFileDialog()
         fileD.Filter = "Drawing File(*.dwg)|*.dwg"
         fileD.Title = "Please pick your block file:"
         fileD.DefaultExt = ".dwg"

@@ -109,7 +109,7 @@ Public Class frmPts2Profile
     End Sub
 
     Private Sub cmdFile_Click(sender As Object, e As System.EventArgs) Handles cmdFile.Click
-        Dim fileDialog As New SaveFileDialog
+        Dim fileDialog As New OpenFileDialog
         fileDialog.Filter = "Drawing File(*.dwg)|*.dwg"
         fileDialog.Title = "Please pick your block file:"
         fileDialog.DefaultExt = ".dwg"
