@@ -56,6 +56,7 @@ Public Class frmPurgeStyles
         ' CancelButton, and stops a second purge from starting mid-run.
         btnCancel.Enabled = False
         btnOk.Enabled = False
+        Try
 
         txtProgress.Text = "Starting Purge"
 
@@ -106,7 +107,7 @@ Public Class frmPurgeStyles
                             oSurfaceStyle.Delete()
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oSurfaceStyle.Name)
                     End Try
 
@@ -177,7 +178,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbCrLf & "Deleted Point Style " & oPointStyle.Name
                             oPointStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oPointStyle.Name)
                     End Try
 
@@ -248,7 +249,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbCrLf & "Deleted Label Style " & oPointStyle.Name
                             oPointStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oPointStyle.Name)
                     End Try
 
@@ -290,7 +291,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbCrLf & "Deleted Alignment Style " & oAlignmentStyle.Name
                             oAlignmentStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oAlignmentStyle.Name)
                     End Try
 
@@ -352,7 +353,7 @@ Public Class frmPurgeStyles
                                     lAlignmentPIType.Add(oAlignmentLabels.Item(i).LabelStyle.Name)
                                 End If
 
-                            Case True
+                            Case Else
                                 MsgBox("Unkown type of Alignment Label Style Object " & oAlignmentLabels.Item(i).ObjectName.ToString)
                         End Select
 
@@ -373,7 +374,7 @@ Public Class frmPurgeStyles
                             oAlignmentLabelStyles.StationOffsetLabelStyles.Item(i).Delete()
 
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.StationOffsetLabelStyles.Item(i).Name)
                         End Try
                     End If
@@ -387,7 +388,7 @@ Public Class frmPurgeStyles
                             oAlignmentLabelStyles.CurveLabelStyles.Item(i).Delete()
 
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.CurveLabelStyles.Item(i).Name)
                         End Try
                     End If
@@ -401,7 +402,7 @@ Public Class frmPurgeStyles
                             oAlignmentLabelStyles.SpiralLabelStyles.Item(i).Delete()
 
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style" & oAlignmentLabelStyles.SpiralLabelStyles.Item(i).Name)
                         End Try
                     End If
@@ -415,7 +416,7 @@ Public Class frmPurgeStyles
                             oAlignmentLabelStyles.LineLabelStyles.Item(i).Delete()
 
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.LineLabelStyles.Item(i).Name)
                         End Try
                     End If
@@ -431,7 +432,7 @@ Public Class frmPurgeStyles
                             oAlignmentLabelStyles.TangentIntersectionLabelStyles.Item(i).Delete()
 
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.TangentIntersectionLabelStyles.Item(i).Name)
                         End Try
                     End If
@@ -476,7 +477,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbCrLf & "Deleted Parcel Label Style " & oParcelLabelStyle.Name
                             oParcelLabelStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oParcelLabelStyle.Name)
                     End Try
 
@@ -519,7 +520,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbCrLf & "Deleted Parcel Style " & oParcelStyle.Name
                             oParcelStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oParcelStyle.Name)
                     End Try
 
@@ -563,7 +564,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbCrLf & "Deleted Pipe Style " & oPipeStyle.Name
                             oPipeStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oPipeStyle.Name)
                     End Try
 
@@ -608,7 +609,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbCrLf & "Deleted Structure Style " & oPipeStyle.Name
                             oPipeStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oPipeStyle.Name)
                     End Try
 
@@ -623,8 +624,10 @@ Public Class frmPurgeStyles
         txtProgress.SelectionLength = 0 ' Ensure no text is selected
         txtProgress.ScrollToCaret() ' Scroll to show the end of the text
 
+        Finally
         btnCancel.Enabled = True
         btnOk.Enabled = True
+        End Try
 
         ddebug(1, "Purge Style Finished")
     End Sub

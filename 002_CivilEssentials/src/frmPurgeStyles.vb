@@ -52,7 +52,7 @@ Public Class frmPurgeStyles
         ' disabling it turns Escape off as well.
         btnCancel.Enabled = False
         btnOk.Enabled = False
-
+        Try
 
         txtProgress.Text = "Starting Purge"
 
@@ -119,7 +119,7 @@ Public Class frmPurgeStyles
                             ' still appears as deleted in the progress box.
                             Style.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & Style.Name)
                     End Try
                 Next
@@ -205,7 +205,7 @@ Public Class frmPurgeStyles
                         End If
 
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
 
                         MsgBox("Can't Purge " & Style.Name)
 
@@ -296,7 +296,7 @@ Public Class frmPurgeStyles
                         End If
 
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
 
                         MsgBox("Can't Purge " & Style.Name)
 
@@ -348,7 +348,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Alignment Style " & Style.Name
                             Style.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
 
                         MsgBox("Can't Purge " & Style.Name)
 
@@ -414,10 +414,7 @@ Public Class frmPurgeStyles
                                     ListOfTangentIntersectionStyles.Add(aecLabels.Item(I).LabelStyle.Name)
                                 End If
 
-                            ' Select Case compares the ObjectName string with True. Which strings
-                            ' reach this branch depends on how Visual Basic converts between the
-                            ' string and the Boolean.
-                            Case True
+                            Case Else
                                 MsgBox("Unkown type of Alignment Label Style Object " & aecLabels.Item(I).ObjectName.ToString)
                         End Select
                     Next
@@ -437,7 +434,7 @@ Public Class frmPurgeStyles
                             aecLabelStyles.StationOffsetLabelStyles.Item(I).Delete()
 
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & aecLabelStyles.StationOffsetLabelStyles.Item(I).Name)
                         End Try
                     End If
@@ -448,7 +445,7 @@ Public Class frmPurgeStyles
                         Try
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Alignment Label Style " & aecLabelStyles.CurveLabelStyles.Item(I).Name
                             aecLabelStyles.CurveLabelStyles.Item(I).Delete()
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & aecLabelStyles.CurveLabelStyles.Item(I).Name)
                         End Try
                     End If
@@ -459,7 +456,7 @@ Public Class frmPurgeStyles
                         Try
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Alignment Label Style " & aecLabelStyles.SpiralLabelStyles.Item(I).Name
                             aecLabelStyles.SpiralLabelStyles.Item(I).Delete()
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style" & aecLabelStyles.SpiralLabelStyles.Item(I).Name)
                         End Try
                     End If
@@ -470,7 +467,7 @@ Public Class frmPurgeStyles
                         Try
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Alignment Label Style " & aecLabelStyles.LineLabelStyles.Item(I).Name
                             aecLabelStyles.LineLabelStyles.Item(I).Delete()
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & aecLabelStyles.LineLabelStyles.Item(I).Name)
                         End Try
                     End If
@@ -481,7 +478,7 @@ Public Class frmPurgeStyles
                         Try
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Alignment Label Style " & aecLabelStyles.TangentIntersectionLabelStyles.Item(I).Name
                             aecLabelStyles.TangentIntersectionLabelStyles.Item(I).Delete()
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & aecLabelStyles.TangentIntersectionLabelStyles.Item(I).Name)
                         End Try
                     End If
@@ -533,7 +530,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Parcel Label Style " & Style.Name
                             Style.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
 
                         MsgBox("Can't Purge " & Style.Name)
 
@@ -580,7 +577,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Parcel Style " & Style.Name
                             Style.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & Style.Name)
                     End Try
                 Next
@@ -630,7 +627,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Pipe Style " & Style.Name
                             Style.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & Style.Name)
                     End Try
                 Next
@@ -676,7 +673,7 @@ Public Class frmPurgeStyles
                             txtProgress.Text = txtProgress.Text & vbNewLine & "Deleted Structure Style " & theStyle.Name
                             theStyle.Delete()
                         End If
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & theStyle.Name)
                     End Try
                 Next
@@ -698,9 +695,10 @@ Public Class frmPurgeStyles
         txtProgress.ScrollToCaret()
 
 
-        ' The buttons are enabled again only when every pass ends without an uncaught exception.
+        Finally
         btnCancel.Enabled = True
         btnOk.Enabled = True
+        End Try
 
         ddebug(1, "Purge Style Finished")
 

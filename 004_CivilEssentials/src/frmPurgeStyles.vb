@@ -48,11 +48,10 @@ Public Class frmPurgeStyles
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         DebugProc.ddebug(1, "Purge Style Started")
-        ' Both buttons are disabled until the end of this handler. They come back only if the
-        ' handler runs through to the end.
+        ' Both buttons are disabled until the end of this handler.
         btnCancel.Enabled = False
         btnOk.Enabled = False
-
+        Try
 
         txtProgress.Text = "Starting Purge"
 
@@ -114,9 +113,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                        ' Only Autodesk.AutoCAD.Runtime.Exception is caught. Any other exception
-                        ' type leaves the click handler.
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oSurfaceStyle.Name)
                     End Try
                 Next
@@ -177,7 +174,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oPointStyle.Name)
                     End Try
                 Next
@@ -238,7 +235,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oPointLabelStyle.Name)
                     End Try
                 Next
@@ -283,7 +280,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oAlignmentStyle.Name)
                     End Try
                 Next
@@ -351,7 +348,7 @@ Public Class frmPurgeStyles
                                     arrUsedTangentIntersectionLabelStyle.Add(oAlignmentLabels.Item(j).LabelStyle.Name)
 
                                 End If
-                            Case True
+                            Case Else
                                 MsgBox("Unkown type of Alignment Label Style Object " & oAlignmentLabels.Item(j).ObjectName.ToString())
                         End Select
 
@@ -371,7 +368,7 @@ Public Class frmPurgeStyles
 
                             oAlignmentLabelStyles.StationOffsetLabelStyles.Item(iLabelStyleCounter).Delete()
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             ' The message re-reads Item(iLabelStyleCounter) after the failed
                             ' Delete, so it shows whatever is at that index at that moment.
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.StationOffsetLabelStyles.Item(iLabelStyleCounter).Name)
@@ -389,7 +386,7 @@ Public Class frmPurgeStyles
 
                             oAlignmentLabelStyles.CurveLabelStyles.Item(iLabelStyleCounter).Delete()
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.CurveLabelStyles.Item(iLabelStyleCounter).Name)
                         End Try
 
@@ -404,7 +401,7 @@ Public Class frmPurgeStyles
 
                             oAlignmentLabelStyles.SpiralLabelStyles.Item(iLabelStyleCounter).Delete()
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style" & oAlignmentLabelStyles.SpiralLabelStyles.Item(iLabelStyleCounter).Name)
                         End Try
 
@@ -419,7 +416,7 @@ Public Class frmPurgeStyles
 
                             oAlignmentLabelStyles.LineLabelStyles.Item(iLabelStyleCounter).Delete()
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.LineLabelStyles.Item(iLabelStyleCounter).Name)
                         End Try
 
@@ -434,7 +431,7 @@ Public Class frmPurgeStyles
 
                             oAlignmentLabelStyles.TangentIntersectionLabelStyles.Item(iLabelStyleCounter).Delete()
 
-                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        Catch ex As System.Runtime.InteropServices.COMException
                             MsgBox("Can't Delete Alignment Label Style " & oAlignmentLabelStyles.TangentIntersectionLabelStyles.Item(iLabelStyleCounter).Name)
                         End Try
 
@@ -484,7 +481,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oParcelAreaLabelStyle.Name)
                     End Try
                 Next
@@ -528,7 +525,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oParcelStyle.Name)
                     End Try
                 Next
@@ -581,7 +578,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oPipeStyle.Name)
                     End Try
                 Next
@@ -628,7 +625,7 @@ Public Class frmPurgeStyles
 
                         End If
 
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                    Catch ex As System.Runtime.InteropServices.COMException
                         MsgBox("Can't Purge " & oStructureStyle.Name)
                     End Try
                 Next
@@ -645,8 +642,10 @@ Public Class frmPurgeStyles
         txtProgress.SelectionStart = txtProgress.TextLength
         txtProgress.SelectionLength = 0
         txtProgress.ScrollToCaret()
+        Finally
         btnCancel.Enabled = True
         btnOk.Enabled = True
+        End Try
         DebugProc.ddebug(1, "Purge Style Finished")
     End Sub
     ''' <summary>
