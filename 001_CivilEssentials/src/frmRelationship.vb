@@ -245,7 +245,7 @@ Public Class frmRelationship
         Dim Document As Document = Core.Application.DocumentManager.MdiActiveDocument
         Dim Database As Database = Document.Database
         Dim Editor As Editor = Document.Editor
-        Dim SelectedBlock As AcadBlockReference = Nothing
+        Dim SelectedBlock As String = Nothing
 
         ' Set the filter for the selection set
         Dim selectOptions As New PromptEntityOptions(vbLf & "Select a Block: ")
@@ -280,8 +280,12 @@ Public Class frmRelationship
                 ' Get the selected object's ObjectId
                 SelectedTextObjectId = selectedObj.ObjectId
 
-                ' Get the COM object
-                SelectedBlock = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(SelectedTextObjectId.OldIdPtr)
+                ' Get the text string
+                If TypeOf selectedObj Is MText Then
+                    SelectedBlock = CType(selectedObj, MText).Contents
+                Else
+                    SelectedBlock = CType(selectedObj, DBText).TextString
+                End If
                 ' Commit the transaction
                 TRex.Commit()
 

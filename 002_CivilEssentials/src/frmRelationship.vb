@@ -217,7 +217,7 @@ Public Class frmRelationship
         Dim acBd As Database = acDoc.Database
         Dim acEditor As Editor = acDoc.Editor
         Dim ent As Entity
-        Dim Block As AcadBlockReference = Nothing
+        Dim Block As String = Nothing
 
         Dim options As PromptEntityOptions =
             New PromptEntityOptions(vbCrLf & "Select a Block: ")
@@ -237,7 +237,11 @@ Public Class frmRelationship
             Try
                 ent = acTrans.GetObject(tsId, OpenMode.ForRead, False)
                 Dim TextStyleId = ent.ObjectId
-                Block = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(CLng(TextStyleId.OldIdPtr))
+                If TypeOf ent Is MText Then
+                    Block = CType(ent, MText).Contents
+                Else
+                    Block = CType(ent, DBText).TextString
+                End If
                 acTrans.Commit()
 
             Catch exception As System.Exception

@@ -212,7 +212,7 @@ Public Class frmRelationship
         Dim AcCurDB As Database = AcDoc.Database
         Dim AcEditor As Editor = AcDoc.Editor
 
-        Dim AcadBlock As BlkRef = Nothing
+        Dim AcadBlock As String = Nothing
 
         Dim Options As PromptEntityOptions
         Options = New PromptEntityOptions(vbCrLf & "Select a Block: ")
@@ -232,7 +232,11 @@ Public Class frmRelationship
                 Dim acEnt As Entity = trans.GetObject(ResultId, OpenMode.ForRead, False)
                 Dim objId As ObjectId = acEnt.ObjectId
 
-                AcadBlock = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(objId.OldIdPtr)
+                If TypeOf acEnt Is MText Then
+                    AcadBlock = CType(acEnt, MText).Contents
+                Else
+                    AcadBlock = CType(acEnt, DBText).TextString
+                End If
 
                 trans.Commit()
             Catch ex As Exception
