@@ -9,7 +9,7 @@ Public Class frmRelationshipEdit
 
     Public Sub LoadRelationship(RelationshipKey As String)
         _RelationShipKey = RelationshipKey
-        Dim MyResultBuffer As ResultBuffer = Util.Read_From_Dictionary("ceRelationship", RelationshipKey)
+        Using MyResultBuffer As ResultBuffer = Util.Read_From_Dictionary("ceRelationship", RelationshipKey)
         If Not MyResultBuffer = Nothing Then
             Dim MyXMLDefinition As String = MyResultBuffer.AsArray()(0).Value
 
@@ -33,6 +33,7 @@ Public Class frmRelationshipEdit
                 Throw New ArgumentException("Invalid XML Definition")
             End Try
         End If
+        End Using
 
 
     End Sub

@@ -19,6 +19,7 @@ Public Class frmRelationshipEdit
         ' With no stored entry the method stays empty, so Ok writes nothing.
         If rb Is Nothing Then Exit Sub
         Dim data() As TypedValue = rb.AsArray()
+        rb.Dispose()
         Dim strXTD As String = data(0).Value
         xmlDoc = New Xml.XmlDocument
         xmlDoc.LoadXml(strXTD)

@@ -24,6 +24,7 @@ Public Class frmRelationshipEdit
         End If
 
         Dim xval As String = xRB.AsArray()(0).Value
+        xRB.Dispose()
         xmlDoc = New XmlDocument
         xmlDoc.LoadXml(xval)
         xmlDefinition = xmlDoc.FirstChild
