@@ -123,6 +123,7 @@ Public Class frmRiver
     End Sub
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer()
         ' The caller reads this list by position, so the order of the entries below must not
         ' change.
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))      'Add or Update ?

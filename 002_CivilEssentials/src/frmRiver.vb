@@ -110,6 +110,7 @@ Public Class frmRiver
 
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer()
 
         ' The entries carry no keys, so their order is the contract with the caller: input file,
         ' output file, output flag, then fixed values.

@@ -111,6 +111,7 @@ Public Class frmRiver
 
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer()
         ' The caller reads this list by position: input path, output path, output flag, then
         ' constants. Reordering or inserting entries shifts every later field.
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
