@@ -451,7 +451,7 @@ Public Class frmRoadStakeOut
             End If
 
             ' A zero offset, meaning a point exactly on the centerline, is labelled "L".
-            If Off_Dist >= 0.0 Then
+            If Off_Dist <= 0.0 Then
                 sitedest = "L"
             Else
                 sitedest = "R"
@@ -646,6 +646,8 @@ Public Class frmRoadStakeOut
             filename = HostApplicationServices.Current.FindFile("menusettings.ini", db, FindFileHint.Default)
         Catch ex As Exception 'Do Nothing
             filename = ""
+            MsgBox("Settings file menusettings.ini could not be found. Settings were not saved.", vbCritical, "Error")
+            Exit Sub
         End Try
 
         Dim ini As Org.Mentalis.Files.IniReader

@@ -370,7 +370,7 @@ Public Class frmRoadStakeOut
                 elev = 0
             End If
             ' A zero offset counts as left.
-            If o >= 0 Then
+            If o <= 0 Then
                 lineradialdir = "L"
             Else
                 lineradialdir = "R"
@@ -532,6 +532,8 @@ Public Class frmRoadStakeOut
             MenuSettingsFile = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.FindFile("menusettings.ini", curdwg, Autodesk.AutoCAD.DatabaseServices.FindFileHint.Default)
         Catch ex As Exception
             MenuSettingsFile = ""
+            MsgBox("Settings file menusettings.ini could not be found. Settings were not saved.", vbCritical, "Error")
+            Exit Sub
         End Try
         Dim menureader As New Org.Mentalis.Files.IniReader(MenuSettingsFile)
         menureader.Write("Road Stake Out", "Description Prefix", txtDescriptionPrefix.Text)

@@ -397,7 +397,7 @@ Public Class frmRoadStakeOut
             End If
 
             ' A zero offset is labelled "L".
-            If offset >= 0 Then
+            If offset <= 0 Then
                 sideoffset = "L"
             Else
                 sideoffset = "R"
@@ -573,6 +573,8 @@ Public Class frmRoadStakeOut
             SettingsFile = adh.Current.FindFile("menusettings.ini", ThisDrawing, Autodesk.AutoCAD.DatabaseServices.FindFileHint.Default)
         Catch ex As Exception
             SettingsFile = ""
+            MsgBox("Settings file menusettings.ini could not be found. Settings were not saved.", vbCritical, "Error")
+            Exit Sub
         End Try
 
 
