@@ -65,7 +65,7 @@ Public Class frmSelectProfileDrawTangent
     Private Sub EnableDisableFields()
         Dim TestValue As Boolean = chkAddToDatabase.Checked
         rb_AddNew.Enabled = TestValue
-        rb_replace.Enabled = TestValue
+        rb_replace.Enabled = TestValue AndAlso ListBox1.Items.Count > 0
 
         ' The name box can only be edited when adding a new profile.
         If rb_AddNew.Checked And TestValue = True Then

@@ -92,7 +92,7 @@ Public Class frmSelectProfileDrawTangent
 
         bln_AddToDB = chkAddToDatabase.Checked
         rb_AddNew.Enabled = bln_AddToDB
-        rb_replace.Enabled = bln_AddToDB
+        rb_replace.Enabled = bln_AddToDB AndAlso ListBox1.Items.Count > 0
 
         Dim bln_AddNew As Boolean
         bln_AddNew = rb_AddNew.Checked
