@@ -204,7 +204,7 @@ Public Class frmSetup
         End Get
         Set(value As Integer)
 
-            If value = 1 Then
+            If value = 0 Then
                 rbFeet.Checked = True
             Else
                 rbMeters.Checked = True
@@ -398,6 +398,13 @@ Public Class frmSetup
             Else
                 cboTxtH.Enabled = False
             End If
+
+        Else
+
+            rbPoint.Enabled = False
+            rbText.Enabled = False
+            rbAeccPoint.Enabled = False
+            cboTxtH.Enabled = False
 
         End If
 

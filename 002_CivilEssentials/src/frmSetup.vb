@@ -305,7 +305,7 @@ Public Class frmSetup
         WritePTNoOptions()
     End Sub
     ''' <summary>
-    ''' This only acts while the box is checked. Justification applies only to Text labels.
+    ''' Unchecking the box disables the choices. Justification applies only to Text labels.
     ''' </summary>
     Private Sub WritePTNoOptions()
         If chkWritePtNo.Checked Then
@@ -317,6 +317,11 @@ Public Class frmSetup
             Else
                 cboTxtH.Enabled = False
             End If
+        Else
+            rbPoint.Enabled = False
+            rbText.Enabled = False
+            rbAeccPoint.Enabled = False
+            cboTxtH.Enabled = False
         End If
     End Sub
     Private Sub cmdFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFile.Click
