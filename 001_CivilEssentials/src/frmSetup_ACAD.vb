@@ -170,7 +170,7 @@ Public Class frmSetup_ACAD
             End If
         End Get
         Set(ByVal Value As Integer)
-            If Value = 1 Then
+            If Value = 0 Then
                 rbFeet.Checked = True
             Else
                 rbMeters.Checked = True
@@ -306,6 +306,11 @@ Public Class frmSetup_ACAD
             Else
                 cboTxtH.Enabled = False
             End If
+        Else
+            rbPoint.Enabled = False
+            rbText.Enabled = False
+            rbAeccPoint.Enabled = False
+            cboTxtH.Enabled = False
         End If
     End Sub
 

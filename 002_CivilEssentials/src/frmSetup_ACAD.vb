@@ -360,6 +360,11 @@ Public Class frmSetup_ACAD
             Else
                 cboTxtH.Enabled = False
             End If
+        Else
+            rbPoint.Enabled = False
+            rbText.Enabled = False
+            rbAeccPoint.Enabled = False
+            cboTxtH.Enabled = False
         End If
     End Sub
 

@@ -182,7 +182,7 @@ Public Class frmSetup_ACAD
             End If
         End Get
         Set(ByVal Value As Integer)
-            If Value = 1 Then
+            If Value = 0 Then
                 rbFeet.Checked = True
             Else
                 rbMeters.Checked = True
@@ -400,6 +400,11 @@ Public Class frmSetup_ACAD
                 cboTxtH.Enabled = False
 
             End If
+        Else
+            rbPoint.Enabled = False
+            rbText.Enabled = False
+            rbAeccPoint.Enabled = False
+            cboTxtH.Enabled = False
         End If
     End Sub
 
