@@ -74,6 +74,7 @@ Public Class frmSlopeLine
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
 
         ' Builds (("txtDist" d) ("txtLength" l) ("txtNo" n)) with the same keys that Load reads,
         ' so the script can pass the result straight back next time.

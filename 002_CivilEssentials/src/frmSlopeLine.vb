@@ -76,6 +76,7 @@ Public Class frmSlopeLine
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' Builds (("txtDist" d) ("txtLength" l) ("txtNo" n)), one key-value pair per control.
         qGL_RetVal.Add(New TypedValue(CLng(LispDataType.ListBegin), -1))  'list begin
 

@@ -93,6 +93,7 @@ Public Class frmSlopeLine
                             e As EventArgs) Handles cmdOK.Click
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
 
         ' This builds (("txtDist" d) ("txtLength" l) ("txtNo" n)). The outer list wraps the three
         ' pairs.
