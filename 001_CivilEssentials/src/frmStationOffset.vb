@@ -66,7 +66,8 @@ Public Class frmStationOffset
             Dim ResItem As ResultBuffer = ceResultBuffer.GetGroup(ReturnValue, "dist")
             If ResItem IsNot Nothing Then
                 ' Rounded to two places for display, e.g. 2.456 shows as 2.46.
-                txtDist.Text = Math.Round(ResItem.AsArray(0).Value, 2)
+                Dim dist As Double
+                If Double.TryParse(CStr(ResItem.AsArray(0).Value), dist) Then txtDist.Text = Math.Round(dist, 2) Else txtDist.Text = CStr(ResItem.AsArray(0).Value)
             End If
             ResItem = ceResultBuffer.GetGroup(ReturnValue, "optloffsetfrom")
             If ResItem IsNot Nothing Then
@@ -101,7 +102,8 @@ Public Class frmStationOffset
             End If
             ResItem = ceResultBuffer.GetGroup(ReturnValue, "txth")
             If ResItem IsNot Nothing Then
-                txtHeight.Text = Math.Round(ResItem.AsArray(0).Value, 2)
+                Dim height As Double
+                If Double.TryParse(CStr(ResItem.AsArray(0).Value), height) Then txtHeight.Text = Math.Round(height, 2) Else txtHeight.Text = CStr(ResItem.AsArray(0).Value)
             End If
             ResItem = ceResultBuffer.GetGroup(ReturnValue, "chkblk")
             If ResItem IsNot Nothing Then

@@ -63,7 +63,8 @@ Public Class frmStationOffset
 
 			rbData = ceResultBuffer.GetGroup(ReturnValue, "dist")
 			' Rounded to two decimals on reload, so "12.3456" comes back as 12.35.
-			If Not rbData Is Nothing Then txtDist.text = System.Math.Round(rbData.AsArray()(0).Value, 2)
+			Dim dist As Double
+			If Not rbData Is Nothing Then txtDist.text = If(Double.TryParse(CStr(rbData.AsArray()(0).Value), dist), CStr(System.Math.Round(dist, 2)), CStr(rbData.AsArray()(0).Value))
 
 			rbData = ceResultBuffer.GetGroup(ReturnValue, "optloffsetfrom")
 			If Not rbData Is Nothing Then
@@ -95,7 +96,8 @@ Public Class frmStationOffset
 			rbData = ceResultBuffer.GetGroup(ReturnValue, "txth")
 			' Text height is also rounded to two decimals, so 0.125 reloads as 0.12 or 0.13,
 			' depending on rounding mode.
-			If Not rbData Is Nothing Then txtHeight.Text = System.Math.Round(rbData.AsArray()(0).Value, 2)
+			Dim height As Double
+			If Not rbData Is Nothing Then txtHeight.Text = If(Double.TryParse(CStr(rbData.AsArray()(0).Value), height), CStr(System.Math.Round(height, 2)), CStr(rbData.AsArray()(0).Value))
 
 			rbData = ceResultBuffer.GetGroup(ReturnValue, "chkblk")
 			If Not rbData Is Nothing Then chkBlk.Checked = CType(rbData.AsArray()(0).Value, Boolean)

@@ -88,7 +88,8 @@ Public Class frmStationOffset
             If rb IsNot Nothing Then
                 ' The text box gets the stored value rounded to two places, so 12.3456 shows as
                 ' 12.35.
-                Me.txtDist.Text = Math.Round(rb.AsArray(0).Value, 2)
+                Dim dist As Double
+                If Double.TryParse(CStr(rb.AsArray(0).Value), dist) Then Me.txtDist.Text = Math.Round(dist, 2) Else Me.txtDist.Text = CStr(rb.AsArray(0).Value)
             End If
 
             rb = ceResultBuffer.GetGroup(Me.ReturnValue, "optloffsetfrom")
@@ -132,7 +133,8 @@ Public Class frmStationOffset
 
             rb = ceResultBuffer.GetGroup(Me.ReturnValue, "txth")
             If rb IsNot Nothing Then
-                Me.txtHeight.Text = Math.Round(rb.AsArray(0).Value, 2)
+                Dim height As Double
+                If Double.TryParse(CStr(rb.AsArray(0).Value), height) Then Me.txtHeight.Text = Math.Round(height, 2) Else Me.txtHeight.Text = CStr(rb.AsArray(0).Value)
             End If
 
             rb = ceResultBuffer.GetGroup(Me.ReturnValue, "chkblk")
