@@ -148,7 +148,7 @@ Partial Friend Class frmSubsiteManager
     End Sub
 
     ''' <summary>
-    ''' Scans every polyline in the drawing for "Subsite_Manager" extended data whose name item
+    ''' Scans every polyline in the drawing for "DirtDemon" extended data whose name item
     ''' equals mysubname. The first match wins, and "" means no match. The cost grows with the
     ''' number of polylines in the drawing.
     ''' </summary>
@@ -179,7 +179,7 @@ Partial Friend Class frmSubsiteManager
         dxfCodes(1) = 0
         dxfData(1) = "LWPOLYLINE,POLYLINE"
         xcode3(0) = 1001
-        xdata3(0) = "Subsite_Manager"
+        xdata3(0) = "DirtDemon"
 
         On Error Resume Next
         Call doc.SelectionSets.Item("subsites").Delete()
@@ -196,7 +196,7 @@ Partial Friend Class frmSubsiteManager
             For Each mysub In mSelectionSet
                 ' xData comes back Nothing when the entity has no data for this application.
                 ' Otherwise item 1 is the subsite name and item 2 the stored handle.
-                mysub.GetXData("Subsite_Manager", modelSize, xData)
+                mysub.GetXData("DirtDemon", modelSize, xData)
                 If IsNothing(xData) = False Then
                     Dim myname As String = xData(1)
                     If myname = mysubname Then
@@ -210,7 +210,7 @@ Partial Friend Class frmSubsiteManager
     End Function
 
     ''' <summary>
-    ''' Rewrites the stored handle in each polyline's "Subsite_Manager" data when it differs from
+    ''' Rewrites the stored handle in each polyline's "DirtDemon" data when it differs from
     ''' the entity's current handle. The name item is kept, so a later lookup by name in
     ''' Get_SubHandle still matches.
     ''' </summary>
@@ -239,7 +239,7 @@ Partial Friend Class frmSubsiteManager
         dxfCodes(1) = 0
         dxfData(1) = "LWPOLYLINE,POLYLINE"
         xcode3(0) = 1001
-        xdata3(0) = "Subsite_Manager"
+        xdata3(0) = "DirtDemon"
 
         On Error Resume Next
         Call doc.SelectionSets.Item("subsites").Delete()
@@ -252,7 +252,7 @@ Partial Friend Class frmSubsiteManager
         Call mSelectionSet.Select(AcSelect.acSelectionSetAll, , , dxfCodes, dxfData)
         If mSelectionSet.Count > 0 Then
             For Each mysub In mSelectionSet
-                mysub.GetXData("Subsite_Manager", modelSize, xData)
+                mysub.GetXData("DirtDemon", modelSize, xData)
                 If IsNothing(xData) = False Then
 
                     'if the subsite handle is wrong we need to fix it - can use both the subsitename and handle to identify
@@ -320,6 +320,7 @@ Partial Friend Class frmSubsiteManager
                 Load_An_ASC_File(cd1Save.FileName)
             End If
         Catch ex As System.Exception
+            MsgBox("Error loading subsite list" & vbCrLf & ex.Message)
             Exit Sub
         End Try
     End Sub
@@ -677,6 +678,8 @@ Partial Friend Class frmSubsiteManager
             End If
 
         Catch ex As System.Exception
+            MsgBox("Error saving subsite list" & vbCrLf & ex.Message)
+            Exit Sub
 
 
         End Try
@@ -764,7 +767,10 @@ Partial Friend Class frmSubsiteManager
                 mypoly.GetXData("Subsite_Labelling", model_SubTagging1, xdata_SubTagging1)
 
                 If IsNothing(xdata_SubTagging1) = False Then
-                    doc.HandleToObject(xdata_SubTagging1(1)).Delete()
+                    Try
+                        doc.HandleToObject(xdata_SubTagging1(1)).Delete()
+                    Catch exLabel As System.Exception
+                    End Try
                 End If
 
                 mypoly.GetBoundingBox(boxmodelSize, modelBox2)
@@ -793,8 +799,8 @@ Partial Friend Class frmSubsiteManager
                 ' Attributes are filled by position: 0 gets the name, 1 the topsoil value (column
                 ' 6) and 2 the pregrade value (column 7).
                 mBlkAtt(0).TextString = dgSubsites.Rows(i).Cells(0).Value
-                mBlkAtt(1).TextString = String.Format(dgSubsites.Rows(i).Cells(6).Value, "0.00")
-                mBlkAtt(2).TextString = String.Format(dgSubsites.Rows(i).Cells(7).Value, "0.00")
+                mBlkAtt(1).TextString = Format(CDbl(dgSubsites.Rows(i).Cells(6).Value), "0.00")
+                mBlkAtt(2).TextString = Format(CDbl(dgSubsites.Rows(i).Cells(7).Value), "0.00")
 
                 Call mBlkRef.Update()
                 'attach xdata to the subsite so we can delete the label if it moves
@@ -806,7 +812,7 @@ Partial Friend Class frmSubsiteManager
                 xcode2(1) = 1000
                 xdata2(1) = mBlkRef.Handle
                 ' The label handle is stored under its own application name, so the polyline's
-                ' "Subsite_Manager" data is left as it is.
+                ' "DirtDemon" data is left as it is.
                 Call mypoly.SetXData(xcode2, xdata2)
                 Call mypoly.Update()
 

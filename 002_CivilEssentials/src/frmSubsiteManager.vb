@@ -157,7 +157,7 @@ Friend Class frmSubsiteManager
     End Sub
     ''' <summary>
     ''' Scans every polyline on every layer and returns the handle of the first one whose
-    ''' Subsite_Manager xdata carries this name, or "" when none does. Index 0 of the xdata is the
+    ''' DirtDemon xdata carries this name, or "" when none does. Index 0 of the xdata is the
     ''' application name, so the subsite name is at index 1.
     ''' </summary>
     Private Function Get_SubHandle(ByRef mysubname As String) As String
@@ -179,7 +179,7 @@ Friend Class frmSubsiteManager
         filterValue(1) = "LWPOLYLINE,POLYLINE"
 
         xdataGroupCodes(0) = 1001
-        xdataValues(0) = "Subsite_Manager"
+        xdataValues(0) = "DirtDemon"
 
         On Error Resume Next
         doc.SelectionSets.Item("subsites").Delete()
@@ -193,7 +193,7 @@ Friend Class frmSubsiteManager
 
         If sset.Count > 0 Then
             For Each AcadEnt In sset
-                AcadEnt.GetXData("Subsite_Manager", appName, data)
+                AcadEnt.GetXData("DirtDemon", appName, data)
                 If Not IsNothing(data) Then
                     Dim tempname As String = data(1)
                     If tempname = mysubname Then
@@ -229,7 +229,7 @@ Friend Class frmSubsiteManager
         filterValue(1) = "LWPOLYLINE,POLYLINE"
 
         xdataGroupCodes(0) = 1001
-        xdataValues(0) = "Subsite_Manager"
+        xdataValues(0) = "DirtDemon"
 
         On Error Resume Next
         doc.SelectionSets.Item("subsites").Delete()
@@ -243,7 +243,7 @@ Friend Class frmSubsiteManager
 
         If sset.Count > 0 Then
             For Each AcadEnt In sset
-                AcadEnt.GetXData("Subsite_Manager", appName, data)
+                AcadEnt.GetXData("DirtDemon", appName, data)
                 If Not IsNothing(data) Then
                     If AcadEnt.Handle <> data(2) Then
                         xdataGroupCodes(1) = 1000
@@ -308,6 +308,7 @@ Friend Class frmSubsiteManager
                 Load_An_ASC_File(cd1Save.FileName)
             End If
         Catch ex As Exception
+            MsgBox("Error loading subsite list" & vbCrLf & ex.Message)
         End Try
 
     End Sub
@@ -636,6 +637,8 @@ Friend Class frmSubsiteManager
                 _StatusBar1_Panel2.Text = cd1Open.FileName
             End If
         Catch ex As Exception
+            MsgBox("Error saving subsite list" & vbCrLf & ex.Message)
+            Exit Sub
         End Try
 
         IsDirty = False
@@ -715,8 +718,11 @@ Friend Class frmSubsiteManager
                 If Not IsNothing(oXdata) Then
                     ' A label block placed earlier is found through the handle stored at xdata
                     ' index 1 and deleted, so relabeling replaces rather than stacks labels.
-                    Dim oldentity As AcadEntity = doc.HandleToObject(oXdata(1))
-                    oldentity.Delete()
+                    Try
+                        Dim oldentity As AcadEntity = doc.HandleToObject(oXdata(1))
+                        oldentity.Delete()
+                    Catch exLabel As Exception
+                    End Try
                 End If
 
                 myent.GetBoundingBox(lowerleft, topright)
@@ -735,8 +741,8 @@ Friend Class frmSubsiteManager
                 ' Attribute positions 0, 1 and 2 are taken as name, topsoil and pregrade, in the
                 ' order GetAttributes returns them from subtag.dwg.
                 attributes(0).TextString = Me.dgSubsites.Rows(i).Cells(NAME_COL).Value
-                attributes(1).TextString = String.Format(Me.dgSubsites.Rows(i).Cells(TOPSOIL_COL).Value, "0.00")
-                attributes(2).TextString = String.Format(Me.dgSubsites.Rows(i).Cells(PREGRADE_COL).Value, "0.00")
+                attributes(1).TextString = Format(CDbl(Me.dgSubsites.Rows(i).Cells(TOPSOIL_COL).Value), "0.00")
+                attributes(2).TextString = Format(CDbl(Me.dgSubsites.Rows(i).Cells(PREGRADE_COL).Value), "0.00")
                 acadBlkRef.Update()
 
                 Dim sgCode(1) As Short

@@ -151,7 +151,7 @@ Partial Friend Class frmSubsiteManager
 		filter_args(1) = "LWPOLYLINE,POLYLINE"
 		
 		filter_code2(0) = 1001
-		filter_args2(0) = "Subsite_Manager"
+		filter_args2(0) = "ZenteTor"
 		
 		On Error Resume Next
 		doc.SelectionSets.Item("subsites").Delete()
@@ -165,7 +165,7 @@ Partial Friend Class frmSubsiteManager
 		If ss1.Count > 0 Then
 			
 			For Each obj In ss1
-				obj.GetXData("Subsite_Manager", xdata_type_array, xdata_val_array)
+				obj.GetXData("ZenteTor", xdata_type_array, xdata_val_array)
 				If Not IsNothing(xdata_val_array) Then
 					
 					' Index 0 of the xdata values is the application name, and index 1 is the
@@ -208,7 +208,7 @@ Partial Friend Class frmSubsiteManager
 		filter_args(1) = "LWPOLYLINE,POLYLINE"
 		
 		filter_code2(0) = 1001
-		filter_args2(0) = "Subsite_Manager"
+		filter_args2(0) = "ZenteTor"
 		
 		On Error Resume Next
 		doc.SelectionSets.Item("subsites").Delete()
@@ -222,7 +222,7 @@ Partial Friend Class frmSubsiteManager
 		If ss1.Count > 0 Then
 			
 			For Each obj In ss1
-				obj.GetXData("Subsite_Manager", xdata_type_array, xdata_val_array)
+				obj.GetXData("ZenteTor", xdata_type_array, xdata_val_array)
 				If Not IsNothing(xdata_val_array) Then
 					' This rewrites the third xdata string to the entity's own handle whenever
 					' they differ, for example after a copy, and keeps the stored name. Entities
@@ -294,7 +294,7 @@ Partial Friend Class frmSubsiteManager
 			End If
 			
 		Catch ex As Exception
-			
+			MsgBox("Error loading subsite list" & vbCrLf & ex.Message)
 		End Try
 		
 	End Sub
@@ -617,6 +617,8 @@ Partial Friend Class frmSubsiteManager
 				_StatusBar1_Panel2.Text = cd1Open.FileName ''Set file name in status box
 			End If
 		Catch ex As Exception
+			MsgBox("Error saving subsite list" & vbCrLf & ex.Message)
+			Exit Sub
 		End Try
 		IsDirty = False
 	End Sub
@@ -681,7 +683,10 @@ Partial Friend Class frmSubsiteManager
 				' them.
 				obj.GetXData("Subsite_Labelling", xdata_type_array, xdata_val_array)
 				If Not IsNothing(xdata_val_array) Then
-					CType(doc.HandleToObject(CStr(xdata_val_array(1))), AcadEntity).Delete()
+					Try
+						CType(doc.HandleToObject(CStr(xdata_val_array(1))), AcadEntity).Delete()
+					Catch exLabel As Exception
+					End Try
 				End If
 				
 				obj.GetBoundingBox(pt1, pt2)
@@ -701,8 +706,8 @@ Partial Friend Class frmSubsiteManager
 				
 				' The block's attributes are filled by position: 0 name, 1 topsoil, 2 pregrade.
 				atts(0).TextString = dgSubsites.Rows.Item(i).Cells.Item(0).Value
-				atts(1).TextString = String.Format(dgSubsites.Rows.Item(i).Cells.Item(6).Value, "0.00")
-				atts(2).TextString = String.Format(dgSubsites.Rows.Item(i).Cells.Item(7).Value, "0.00")
+				atts(1).TextString = Format(CDbl(dgSubsites.Rows.Item(i).Cells.Item(6).Value), "0.00")
+				atts(2).TextString = Format(CDbl(dgSubsites.Rows.Item(i).Cells.Item(7).Value), "0.00")
 				block.Update()
 				'Store label block handle as xdata in subsite polyline
 				Dim filter_code(1) As Short
