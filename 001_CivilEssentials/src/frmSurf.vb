@@ -35,6 +35,7 @@ Public Class frmSurf
         Dim strName As String = ""
         ' SurfObjId is set only when a row is selected; otherwise it keeps its prior value.
         If Me.lstSurf.SelectedIndex >= 0 Then
+            strName = Me.lstSurf.SelectedItem.ToString
             Dim qmySurf As Autodesk.AECC.Interop.Land.AeccSurface = solleRen_GetSurfaceByName(Me.lstSurf.SelectedItem.ToString)
             SurfObjId = DBObject.FromAcadObject(qmySurf)
         End If

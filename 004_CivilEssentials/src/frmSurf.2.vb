@@ -37,6 +37,7 @@ Public Class frmSurf
         Dim retstr = ""
         ' With no surfaces nothing is selected, and SurfObjId keeps whatever it held before.
         If lstSurf.SelectedIndex >= 0 Then
+            retstr = lstSurf.SelectedItem.ToString
             Dim SelSurf As Autodesk.AECC.Interop.Land.AeccSurface
             SelSurf = qM_PickAndConvert.solleRen_GetSurfaceByName(lstSurf.SelectedItem.ToString)
             SurfObjId = DBObject.FromAcadObject(SelSurf)               'Get the ObjectID of the selected Surface
