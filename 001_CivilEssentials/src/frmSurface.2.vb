@@ -22,7 +22,7 @@ Partial Public Class frmSurface
         LoadParcelBySiteName(cboParcel, strSite)
 
         ' Makes the first parcel of the newly chosen site the current one.
-        cboParcel.SelectedIndex = 0
+        If cboParcel.Items.Count > 0 Then cboParcel.SelectedIndex = 0
 
     End Sub
 
@@ -124,12 +124,17 @@ Partial Public Class frmSurface
         ' This relies on the parcel ID never containing "|".
         Dim astrTemp As String() = lstParcel.Items(lstParcel.SelectedIndex).ToString.Split({"|"}, StringSplitOptions.None)
         Dim strParcelID As String = astrTemp(0)
+        Dim dNew As Double
+        If Not Double.TryParse(txtDepth.Text, dNew) Then
+            MsgBox("You should enter a numeric depth")
+            Exit Sub
+        End If
         d = Convert.ToDouble(Trim(astrTemp(1)))
 
         j = lstParcel.SelectedIndex
         ' An entry is replaced only when it belongs to the parcel selected in the combo box and
         ' its depth is actually different. Otherwise the click does nothing and shows no message.
-        If Trim(strParcelID) = cboParcel.Items(cboParcel.SelectedIndex).ToString And d <> Convert.ToDouble(txtDepth.Text) Then
+        If Trim(strParcelID) = cboParcel.Items(cboParcel.SelectedIndex).ToString And d <> dNew Then
 
             lstParcel.Items.RemoveAt(j)
             ' The padded ID is reused, so the column layout stays the same. The changed entry

@@ -57,7 +57,7 @@ Public Class frmSurface
         cboParcel.Items.Clear()
         Dim SiteName As String = cboSite.Text()
         LoadParcelBySiteName(cboParcel, SiteName)
-        cboParcel.SelectedIndex = 0
+        If cboParcel.Items.Count > 0 Then cboParcel.SelectedIndex = 0
     End Sub
 
     Private Sub chkProcessOverallParcel_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkProcessOverallParcel.CheckedChanged
@@ -151,9 +151,14 @@ Public Class frmSurface
         End If
         Dim mx() As String = lstParcel.Items.Item(lstParcel.SelectedIndex).ToString.Split("|"c)
         Dim lsttxt As String = mx(0)
+        Dim newDepth As Double
+        If Not Double.TryParse(txtDepth.Text, newDepth) Then
+            MsgBox("You should enter a numeric depth")
+            Exit Sub
+        End If
         Dim lstparce As Object = Convert.ToDouble(Trim(mx(1)))
         Dim crIndex2 As Integer = lstParcel.SelectedIndex
-        If Trim(lsttxt) = cboParcel.Items.Item(cboParcel.SelectedIndex).ToString And lstparce <> Convert.ToDouble(txtDepth.Text) Then
+        If Trim(lsttxt) = cboParcel.Items.Item(cboParcel.SelectedIndex).ToString And lstparce <> newDepth Then
             lstParcel.Items.RemoveAt(crIndex2)
             ' lsttxt still carries the 27-column padding, so the rebuilt row keeps the layout that
             ' the list readers expect.
