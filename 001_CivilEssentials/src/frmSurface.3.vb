@@ -24,8 +24,13 @@ Partial Public Class frmSurface
             FileLoc.Dispose()
             FileLoc = Nothing
             If Not (MyFileName Is Nothing) Then
-                ParcelSurfFileName = MyFileName
+                Err.Clear()
                 ReadDefaultPF(MyFileName, lstParcel)
+                If Err.Number = 0 Then
+                    ParcelSurfFileName = MyFileName
+                Else
+                    MsgBox(Err.Description)
+                End If
             End If
             Enable_Del_Change()
         End If
@@ -162,6 +167,7 @@ Partial Public Class frmSurface
                 Dim lngcnt As Long
                 Dim pc As ParcelInfo
                 Dim ParcelCount As Long
+                If ExistingPt Is Nothing Then GoTo SufaceNotBuildAsNoPoints
                 ' Progress runs over array indexes, and lngcnt advances by 3 per point.
                 maxlngcnt = UBound(ExistingPt)
                 objcls.Maximum = maxlngcnt
@@ -211,7 +217,11 @@ Partial Public Class frmSurface
                     ' The point file sits beside the drawing and is named after the output
                     ' surface.
                     FileName = gDocument.Path.ToString & "\" & txtOutputSurf.Text & ".txt"
-                    WritePointsToFile(ExistingPt, FileName)
+                    Try
+                        WritePointsToFile(ExistingPt, FileName)
+                    Catch ex As Exception
+                        GoTo skipend
+                    End Try
                 End If
                 If rbCreateAeccPoints.Checked Then
                     CreateTinPointsFromArray(ExistingPt, SurfOutName, SurfOutName)
@@ -286,6 +296,7 @@ Partial Public Class frmSurface
                     Dim ii As Integer
                     If Not newpline Is Nothing Then
                         For ii = 0 To UBound(newpline)
+                            If ii > 0 Then pline.Delete()
                             pline = newpline(ii)
                             Dim Pts() As Double = CreateAdjustedPoints(pline, pc.Depth, SurfTin)
 
@@ -303,6 +314,7 @@ Partial Public Class frmSurface
                         newpline = OffsetInside(pline, ((CDbl(txtGridFactor.Text) / 10) - 0.01))
                         If Not newpline Is Nothing Then
                             For ii = 0 To UBound(newpline)
+                                If ii > 0 Then pline.Delete()
                                 pline = newpline(ii)
                                 Dim Pts() As Double = CreateAdjustedPoints(pline, pc.Depth, SurfTin)
 
@@ -428,9 +440,11 @@ skipend:
     ''' </summary>
     Private Sub WritePointsToFile(ByVal PointList() As Double, ByVal FileName As String)
 
+        Dim fs As System.IO.FileStream = Nothing
+        Dim sr As System.IO.StreamWriter = Nothing
         Try
-            Dim fs As New System.IO.FileStream(FileName, IO.FileMode.Create)
-            Dim sr As New System.IO.StreamWriter(fs)
+            fs = New System.IO.FileStream(FileName, IO.FileMode.Create)
+            sr = New System.IO.StreamWriter(fs)
             Dim MyLong As Long
             Do While MyLong <= UBound(PointList)
                 ' Str puts a leading space before non-negative numbers, so each line begins with a
@@ -446,7 +460,10 @@ skipend:
             fs.Dispose()
         Catch ex As Exception
             MsgBox(Err.Description)
-            Exit Sub
+            Throw
+        Finally
+            If sr IsNot Nothing Then sr.Dispose()
+            If fs IsNot Nothing Then fs.Dispose()
         End Try
     End Sub
 End Class

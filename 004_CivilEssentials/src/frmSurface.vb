@@ -187,8 +187,13 @@ Public Class frmSurface
             OpenFileDialog.Dispose()
             OpenFileDialog = Nothing
             If s3 <> Nothing Then
-                ParcelSurfFileName = s3
+                Err.Clear()
                 ReadDefaultPF(s3, lstParcel)
+                If Err.Number = 0 Then
+                    ParcelSurfFileName = s3
+                Else
+                    MsgBox(Err.Description)
+                End If
             End If
             Enable_Del_Change()
         End If
@@ -351,6 +356,10 @@ Public Class frmSurface
                 End If
             End If
 jump1:
+            If sfInputPts Is Nothing Then
+                MsgBox("We were unable to find any points to use to create the new surface. Please check you advanced settings")
+                Exit Sub
+            End If
 
             objcls.Visible = True
             objclsLabel.Visible = True
@@ -405,7 +414,11 @@ jump1:
 
                 If rbCreatePointFile.Checked = True Then
                     AcPath = gDocument.Path.ToString & "\" & txtOutputSurf.Text & ".txt"
-                    WritePointsToFile(sfInputPts, AcPath)
+                    Try
+                        WritePointsToFile(sfInputPts, AcPath)
+                    Catch ex As Exception
+                        Exit Sub
+                    End Try
                 End If
 
                 If rbCreateAeccPoints.Checked = True Then
@@ -496,6 +509,7 @@ jump1:
                     PL = OffsetInside(pAcBnPL, 0.01)
                     If PL Is Nothing = False Then
                         For pLCurOfset As Integer = 0 To UBound(PL)
+                            If pLCurOfset > 0 Then pAcBnPL.Delete()
                             pAcBnPL = PL(pLCurOfset)
                             pSurfaceXYZAdjusted = CreateAdjustedPoints(pAcBnPL, pItem.Depth, AeccSurfaceinput)
                             phase3DObject = acDoc.ModelSpace.Add3DPoly(pSurfaceXYZAdjusted)
@@ -512,6 +526,7 @@ jump1:
                         PL = OffsetInside(pAcBnPL, txtGridFactor.Text / 10 - 0.01)
                         If PL Is Nothing = False Then
                             For pLCurOfset As Integer = 0 To UBound(PL)
+                                If pLCurOfset > 0 Then pAcBnPL.Delete()
                                 pAcBnPL = PL(pLCurOfset)
                                 pSurfaceXYZAdjusted = CreateAdjustedPoints(pAcBnPL, pItem.Depth, AeccSurfaceinput)
                                 phase3DObject = acDoc.ModelSpace.Add3DPoly(pSurfaceXYZAdjusted)
@@ -627,10 +642,12 @@ jump1:
 
     Private Sub WritePointsToFile(ByVal PointList As Double(), ByVal FileName As String)
         Dim NextPoint As Long
+        Dim t As System.IO.FileStream = Nothing
+        Dim s As System.IO.StreamWriter = Nothing
 
         Try
-            Dim t As New System.IO.FileStream(FileName, System.IO.FileMode.Create)
-            Dim s As New System.IO.StreamWriter(t)
+            t = New System.IO.FileStream(FileName, System.IO.FileMode.Create)
+            s = New System.IO.StreamWriter(t)
 
             While NextPoint <= UBound(PointList)
                 ' The point number is the array index of the x value, so points are numbered 0, 3,
@@ -645,6 +662,10 @@ jump1:
             t.Dispose()
         Catch ex As Exception
             MsgBox(Err.Description)
+            Throw
+        Finally
+            If s IsNot Nothing Then s.Dispose()
+            If t IsNot Nothing Then t.Dispose()
         End Try
     End Sub
 
