@@ -33,7 +33,7 @@ Partial Public Class frmSurface
             isDup = False
 
             '   check if point exist in new list
-            For itexistx = 0 To NewListCount Step 3
+            For itexistx = 0 To NewListCount - 1 Step 3
                 ' Points from the first list count as the same when every coordinate differs by
                 ' less than 0.01.
                 If Math.Abs(NewList(itexistx) - PointList1(ib1)) < 0.01 AndAlso _
@@ -63,7 +63,7 @@ Partial Public Class frmSurface
             isDup = False
 
             '   check if point exist in new list
-            For itexistx = 0 To NewListCount Step 3
+            For itexistx = 0 To NewListCount - 1 Step 3
                 ' Points from the second list are dropped only on an exact match of all three
                 ' coordinates.
                 If NewList(itexistx) = PointList2(ib1) AndAlso _
@@ -185,7 +185,9 @@ Partial Public Class frmSurface
                 End Try
             End If
             ' The group's query then takes in points whose raw description matches RawDesc.
-            PointsgroupItem.QueryBuilder.IncludeRawDescriptions = RawDesc
+            If Not PointsgroupItem Is Nothing Then
+                PointsgroupItem.QueryBuilder.IncludeRawDescriptions = RawDesc
+            End If
         End If
         pggroup = Nothing
         PointsgroupItem = Nothing

@@ -695,7 +695,7 @@ jump1:
         objcls.Value = 0
         For pstep = 0 To UBound(PointList1) Step 3
             MatchFound = False
-            For NextPoint2 = 0 To NextPoint Step 3
+            For NextPoint2 = 0 To NextPoint - 1 Step 3
                 If Math.Abs(Combined(NextPoint2) - PointList1(pstep)) < 0.01 AndAlso Math.Abs(Combined(NextPoint2 + 1) - PointList1(pstep + 1)) < 0.01 AndAlso Math.Abs(Combined(NextPoint2 + 2) - PointList1(pstep + 2)) < 0.01 Then
                     MatchFound = True
                 End If
@@ -710,7 +710,7 @@ jump1:
         Next
         For pstep = 0 To UBound(PointList2) Step 3
             MatchFound = False
-            For NextPoint2 = 0 To NextPoint Step 3
+            For NextPoint2 = 0 To NextPoint - 1 Step 3
                 If Combined(NextPoint2) = PointList2(pstep) AndAlso Combined(NextPoint2 + 1) = PointList2(pstep + 1) AndAlso Combined(NextPoint2 + 2) = PointList2(pstep + 2) Then
                     MatchFound = True
                 End If
@@ -798,7 +798,9 @@ jump1:
                     MsgBox("Add Point Groups. " & "Reason:" & Err.Description)
                 End Try
             End If
-            PointGroup.QueryBuilder.IncludeRawDescriptions = RawDesc
+            If Not PointGroup Is Nothing Then
+                PointGroup.QueryBuilder.IncludeRawDescriptions = RawDesc
+            End If
         End If
         PtGrps = Nothing
         PointGroup = Nothing
