@@ -63,11 +63,12 @@ Partial Public Class frmSurface
         Ints2 = acadPoly.IntersectWith(acadLn2, AcExtendOption.acExtendNone)
         Ints3 = acadPoly.IntersectWith(acadLn3, AcExtendOption.acExtendNone)
         Err.Clear()
-        ' From here on, failing calls are skipped. If FindElevationAtXY fails outside the surface,
+        ' Only the elevation lookups skip a failing call. If FindElevationAtXY fails outside the surface,
         ' El1 and El2 stay at 0, so the point counts as off the surface. So does any real
         ' elevation at or below zero.
         On Error Resume Next
         El1 = sfInput.FindElevationAtXY(p1(0), p1(1))
+        On Error GoTo 0
         If El1 <= 0.0 Then
             acadDoc.Utility.Prompt("The border of parcel " & pInfo.Name & " has been moved to Surface extents." & vbCrLf)
 
@@ -94,7 +95,9 @@ Partial Public Class frmSurface
             End If
 
         End If
+        On Error Resume Next
         El2 = sfInput.FindElevationAtXY(p2(0), p2(1))
+        On Error GoTo 0
         If El2 <= 0.0 Then
             If IsEmptyA(Ints1) And IsEmptyA(Ints3) Then
                 Intsecp2 = FindClosestPoint(sfInputPts, p2, 0)

@@ -1224,6 +1224,7 @@ jump1:
 
         On Error Resume Next
         sfElevation1 = sfInput.FindElevationAtXY(Ptest1(0), Ptest1(1))
+        On Error GoTo 0
         ' An elevation of 0 or less counts as off the surface. Under On Error Resume Next a failed
         ' lookup leaves 0, so it counts as off the surface too. The vertex then moves to the
         ' nearest crossing with the sfInputPts polyline, or to that polyline's nearest vertex when
@@ -1258,7 +1259,9 @@ jump1:
             End If
 
         End If
+        On Error Resume Next
         sfElevation2 = sfInput.FindElevationAtXY(Ptest2(0), Ptest2(1))
+        On Error GoTo 0
 
         If sfElevation2 <= 0 Then
             If IsEmptyA(test1) And IsEmptyA(test3) Then
