@@ -75,7 +75,7 @@ Partial Public Class frmSurface
         'Find the boundary of the input pline
         Dim r1 As Double = -999999
         Dim r2 As Double = -999999
-        For i = 0 To UBound(plpt) - 1 Step 3
+        For i = 0 To UBound(plpt) - 1 Step 2
             If plpt(i) > r1 Then
                 r1 = plpt(i)
             End If
@@ -196,6 +196,7 @@ extract:
             ' drawing.
             oPl.Delete()
             oPl = r2(0)
+            r = r2
         Else
             oPl.Delete()
             oPl = r(0)
@@ -265,7 +266,7 @@ extract:
     End Function
     Function FindClosestPoint(ByVal bdPts As Object, ByVal pt1 As Object, Optional ByVal Mode As Integer = 0) As Object
         'Find the closest point between pt and bdpts
-        Dim mindist As Double = 10000
+        Dim mindist As Double = Double.MaxValue
         Dim p2(2) As Double
         Dim minPoint
         Dim mydist As Double

@@ -1586,7 +1586,7 @@ jump1:
         Dim pData2(2) As Double
         ' Takes the largest x and y among the scanned values so that both rays end beyond the
         ' boundary. The + 1000 is margin.
-        For segcount = 0 To UBound(plpt) - 1 Step 3
+        For segcount = 0 To UBound(plpt) - 1 Step 2
             If (plpt(segcount) > MinDistanceX) Then
                 MinDistanceX = plpt(segcount)
             End If
@@ -1715,6 +1715,7 @@ xp2:
             Dim pls2 As Object = oPl.Offset(-Value)
             oPl.Delete()
             oPl = pls2(0)
+            pls = pls2
         Else
             oPl.Delete()
             oPl = pls(0)
@@ -1803,12 +1804,10 @@ xp2:
 
     ''' <summary>
     ''' Mode 0 reads bdPts as x, y pairs, and Mode 1 reads them as x, y, z triples like those
-    ''' IntersectWith returns. A candidate 10000 or more away is never chosen, and when no candidate
-    ''' is closer the result is Nothing. The Clone keeps the result from changing as ptCandidateT is
-    ''' reused.
+    ''' IntersectWith returns. The Clone keeps the result from changing as ptCandidateT is reused.
     ''' </summary>
     Public Function FindClosestPoint(ByVal bdPts As Object, ByVal pt1 As Object, Optional ByVal Mode As Integer = 0) As Object
-        Dim DistanceMin As Double = 10000
+        Dim DistanceMin As Double = Double.MaxValue
         Dim DistanceO As Double
         Dim Count As Long
         Dim ptCandidateT(2) As Double
