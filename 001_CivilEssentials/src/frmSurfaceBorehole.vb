@@ -182,7 +182,7 @@ Public Class frmSurfaceBorehole
         PA = p1(Y) * (p2(Z) - p3(Z)) + p2(Y) * (p3(Z) - p1(Z)) + p3(Y) * (p1(Z) - p2(Z))
         PB = p1(Z) * (p2(X) - p3(X)) + p2(Z) * (p3(X) - p1(X)) + p3(Z) * (p1(X) - p2(X))
         PC = p1(X) * (p2(Y) - p3(Y)) + p2(X) * (p3(Y) - p1(Y)) + p3(X) * (p1(Y) - p2(Y))
-        ND = p1(X) * (p2(Y) * p3(Z) - p3(Y) * p2(Z)) + p2(X) * (p3(Y) * p1(Z) - p1(Y) * p3(Z)) + p3(X) * (p1(Y) * p2(Z) - p2(Y) * p1(Z))
+        ND = -(p1(X) * (p2(Y) * p3(Z) - p3(Y) * p2(Z)) + p2(X) * (p3(Y) * p1(Z) - p1(Y) * p3(Z)) + p3(X) * (p1(Y) * p2(Z) - p2(Y) * p1(Z)))
         ' PA, PB and PC are the components of the normal (p2 - p1) x (p3 - p1). Collinear points
         ' make all three zero, and the division then gives NaN or infinity rather than an
         ' exception.

@@ -179,7 +179,7 @@ Public Class frmSurfaceBorehole
         Dim a As Double = p1(1) * (p2(2) - p3(2)) + p2(1) * (p3(2) - p1(2)) + p3(1) * (p1(2) - p2(2))
         Dim b As Double = p1(2) * (p2(0) - p3(0)) + p2(2) * (p3(0) - p1(0)) + p3(2) * (p1(0) - p2(0))
         Dim c As Double = p1(0) * (p2(1) - p3(1)) + p2(0) * (p3(1) - p1(1)) + p3(0) * (p1(1) - p2(1))
-        Dim d As Double = p1(0) * (p2(1) * p3(2) - p3(1) * p2(2)) + p2(0) * (p3(1) * p1(2) - p1(1) * p3(2)) + p3(0) * (p1(1) * p2(2) - p2(1) * p1(2))
+        Dim d As Double = -(p1(0) * (p2(1) * p3(2) - p3(1) * p2(2)) + p2(0) * (p3(1) * p1(2) - p1(1) * p3(2)) + p3(0) * (p1(1) * p2(2) - p2(1) * p1(2)))
         Dim Distance As Double = (a * DP(0) + b * DP(1) + c * DP(2) + d) / Math.Sqrt(a * a + b * b + c * c)
         Return Distance
     End Function
