@@ -298,9 +298,9 @@ Public Class frmSurfaceBorehole
         p2v(X) = pt3(X) + v2(X) * d1
         p2v(Y) = pt3(Y) + v2(Y) * d1
         p2v(Z) = pt3(Z) + v2(Z) * d1
-        ' Both parametric points must match exactly, Z included, so lines that cross in plan but
-        ' pass at different heights return Nothing.
-        If p1v(X) = p2v(X) And p1v(Y) = p2v(Y) And p1v(Z) = p2v(Z) Then
+        ' Both parametric points must match within the global tolerance, Z included, so lines that
+        ' cross in plan but pass at different heights return Nothing.
+        If (New Point3d(p1v(X), p1v(Y), p1v(Z))).IsEqualTo(New Point3d(p2v(X), p2v(Y), p2v(Z))) Then
             'This is a point of intersection
             If Extend = True Then Return p1v
             ' if it is not a extend function, then the point should be within the bounds of the two points that define the line

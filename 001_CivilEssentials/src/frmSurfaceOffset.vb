@@ -142,10 +142,10 @@ Public Class frmSurfaceOffset
     End Function
     Private Function DistanceToPlane(ByVal p1() As Double, ByVal p2() As Double, ByVal p3() As Double, ByVal DP() As Double) As Double
 
-        Dim A As Double = p1(Y) * (p2(Z) - p3(Z)) + p2(Y) * (p3(Z) - p1(Z)) + p3(Y) * (p1(Z) - p3(Z))
+        Dim A As Double = p1(Y) * (p2(Z) - p3(Z)) + p2(Y) * (p3(Z) - p1(Z)) + p3(Y) * (p1(Z) - p2(Z))
         Dim B As Double = p1(Z) * (p2(X) - p3(X)) + p2(Z) * (p3(X) - p1(X)) + p3(Z) * (p1(X) - p2(X))
         Dim c As Double = p1(X) * (p2(Y) - p3(Y)) + p2(X) * (p3(Y) - p1(Y)) + p3(X) * (p1(Y) - p2(Y))
-        Dim D As Double = p1(X) * (p2(Y) * p3(Z) - p3(Y) * p2(Z)) + p2(X) * (p3(Y) * p1(Z) - p1(Y) * p3(Z)) + p3(X) * (p1(Y) * p2(Z) - p2(Y) * p1(Z))
+        Dim D As Double = -(p1(X) * (p2(Y) * p3(Z) - p3(Y) * p2(Z)) + p2(X) * (p3(Y) * p1(Z) - p1(Y) * p3(Z)) + p3(X) * (p1(Y) * p2(Z) - p2(Y) * p1(Z)))
 
         ' The result is signed, because it is not wrapped in Abs. Which side counts as positive
         ' follows the point order.
@@ -164,7 +164,7 @@ Public Class frmSurfaceOffset
 
         ' These must stay identical to DistanceToPlane's A, B and c. Otherwise the point is moved
         ' along a different direction from the one its distance was measured on.
-        B = p1(Y) * (p2(Z) - p3(Z)) + p2(Y) * (p3(Z) - p1(Z)) + p3(Y) * (p1(Z) - p3(Z))
+        B = p1(Y) * (p2(Z) - p3(Z)) + p2(Y) * (p3(Z) - p1(Z)) + p3(Y) * (p1(Z) - p2(Z))
         c = p1(Z) * (p2(X) - p3(X)) + p2(Z) * (p3(X) - p1(X)) + p3(Z) * (p1(X) - p2(X))
         D = p1(X) * (p2(Y) - p3(Y)) + p2(X) * (p3(Y) - p1(Y)) + p3(X) * (p1(Y) - p2(Y))
 
@@ -256,9 +256,9 @@ Public Class frmSurfaceOffset
         pt23d(Y) = pt3(Y) + (v2(Y) * dX)
         pt23d(Z) = pt3(Z) + (v2(Z) * dX)
 
-        ' A point is returned only when both lines reach exactly the same X, Y and Z. Lines that
-        ' cross in plan but at different heights give Nothing.
-        If pt13d(X) = pt23d(X) And pt13d(Y) = pt23d(Y) And pt13d(Z) = pt23d(Z) Then
+        ' A point is returned only when both lines reach the same X, Y and Z within the global
+        ' tolerance. Lines that cross in plan but at different heights give Nothing.
+        If (New Point3d(pt13d(X), pt13d(Y), pt13d(Z))).IsEqualTo(New Point3d(pt23d(X), pt23d(Y), pt23d(Z))) Then
             If (Extend) Then
                 Intersection3D = pt13d
             Else

@@ -274,10 +274,9 @@ Public Class frmSurfaceBorehole
         IntersectPt2(X) = pt3(X) + Vector2(0) * Crs1
         IntersectPt2(Y) = pt3(Y) + Vector2(1) * Crs1
         IntersectPt2(Z) = pt3(Z) + Vector2(2) * Crs1
-        ' The comparison is exact, so lines that do not meet in Z, or that differ only by
-        ' rounding, return Nothing.
-        If IntersectPt1(X) = IntersectPt2(X) And IntersectPt1(Y) = IntersectPt2(Y) _
-            And IntersectPt1(Z) = IntersectPt2(Z) Then
+        ' The comparison is within the global tolerance, so lines that do not meet in Z return
+        ' Nothing.
+        If (New Point3d(IntersectPt1(X), IntersectPt1(Y), IntersectPt1(Z))).IsEqualTo(New Point3d(IntersectPt2(X), IntersectPt2(Y), IntersectPt2(Z))) Then
             If Extend = True Then
                 Return IntersectPt1
             ElseIf Extend = False Then

@@ -118,7 +118,7 @@ Public Class frmSurfaceOffset
         Dim A As Double = p1(1) * (p2(2) - p3(2)) + p2(1) * (p3(2) - p1(2)) + p3(1) * (p1(2) - p2(2))
         Dim B As Double = p1(2) * (p2(0) - p3(0)) + p2(2) * (p3(0) - p1(0)) + p3(2) * (p1(0) - p2(0))
         Dim C As Double = p1(0) * (p2(1) - p3(1)) + p2(0) * (p3(1) - p1(1)) + p3(0) * (p1(1) - p2(1))
-        Dim d As Double = p1(0) * (p2(1) * p3(2) - p3(1) * p2(2)) + p2(0) * (p3(1) * p1(2) - p1(1) * p3(2)) + p3(0) * (p1(1) * p2(2) - p2(1) * p1(2))
+        Dim d As Double = -(p1(0) * (p2(1) * p3(2) - p3(1) * p2(2)) + p2(0) * (p3(1) * p1(2) - p1(1) * p3(2)) + p3(0) * (p1(1) * p2(2) - p2(1) * p1(2)))
         Dim del As Double = (A * DP(0) + B * DP(1) + C * DP(2) + d) / Math.Sqrt(A * A + B * B + C * C)
         Return del
     End Function
@@ -192,7 +192,7 @@ Public Class frmSurfaceOffset
         pointA(0) = pt1(0) + (dirA(0) * beta) : pointA(1) = pt1(1) + (dirA(1) * beta) : pointA(2) = pt1(2) + (dirA(2) * beta)
         PointB(0) = pt3(0) + (dirB(0) * alpha) : PointB(1) = pt3(1) + (dirB(1) * alpha) : PointB(2) = pt3(2) + (dirB(2) * alpha)
 
-        If (pointA(0) = PointB(0)) And (pointA(1) = PointB(1)) And (pointA(2) = PointB(2)) Then
+        If (New Point3d(pointA(0), pointA(1), pointA(2))).IsEqualTo(New Point3d(PointB(0), PointB(1), PointB(2))) Then
 
             'OK, they crossed or there at least crossing extensions of segments.  Do they cross within each
             'segment's defined range?

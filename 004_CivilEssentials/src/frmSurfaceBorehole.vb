@@ -238,7 +238,7 @@ Public Class frmSurfaceBorehole
 
         A = p1(1) * (p2(2) - p3(2)) + _
             p2(1) * (p3(2) - p1(2)) + _
-            p3(1) * (p1(2) - p3(2))
+            p3(1) * (p1(2) - p2(2))
 
         B = p1(2) * (p2(0) - p3(0)) + _
             p2(2) * (p3(0) - p1(0)) + _
@@ -281,7 +281,7 @@ Public Class frmSurfaceBorehole
         ' Get a normal for the triangle.
         A = p1(1) * (p2(2) - p3(2)) + _
             p2(1) * (p3(2) - p1(2)) + _
-            p3(1) * (p1(2) - p3(2))
+            p3(1) * (p1(2) - p2(2))
 
         B = p1(2) * (p2(0) - p3(0)) + _
             p2(2) * (p3(0) - p1(0)) + _
@@ -435,7 +435,7 @@ Public Class frmSurfaceBorehole
         pt6(2) = pt3(2) + dir_vec2(2) * s
 
         ' If the lines cross each other Then return the intersection.
-        If (pt5(0) = pt6(0)) And (pt5(1) = pt6(1)) And (pt5(2) = pt6(2)) Then
+        If (New Point3d(pt5(0), pt5(1), pt5(2))).IsEqualTo(New Point3d(pt6(0), pt6(1), pt6(2))) Then
             ' Make sure the intersection is on the correct line segment
 
             If (Extend = True) Then

@@ -163,7 +163,7 @@ Public Class frmSurfaceOffset
         A = p1(Y) * (p2(Z) - p3(Z)) + p2(Y) * (p3(Z) - p1(Z)) + p3(Y) * (p1(Z) - p2(Z))
         B = p1(Z) * (p2(X) - p3(X)) + p2(Z) * (p3(X) - p1(X)) + p3(Z) * (p1(X) - p2(X))
         c = p1(X) * (p2(Y) - p3(Y)) + p2(X) * (p3(Y) - p1(Y)) + p3(X) * (p1(Y) - p2(Y))
-        d = p1(X) * (p2(Y) * p3(2) - p3(Y) * p2(2)) + p2(X) * (p3(Y) * p1(Z) - p1(Y) * p3(Z)) + p3(X) * (p1(Y) * p2(Z) - p2(Y) * p1(Z))
+        d = -(p1(X) * (p2(Y) * p3(2) - p3(Y) * p2(2)) + p2(X) * (p3(Y) * p1(Z) - p1(Y) * p3(Z)) + p3(X) * (p1(Y) * p2(Z) - p2(Y) * p1(Z)))
 
         DistanceToPlane = (A * DP(X) + B * DP(Y) + c * DP(Z) + d) / Math.Sqrt(A * A + B * B + c * c)
 
@@ -321,9 +321,9 @@ Public Class frmSurfaceOffset
         I2(Y) = pt3(Y) + p2(Y) * xP
         I2(Z) = pt3(Z) + p2(Z) * xP
 
-        ' Exact Double equality, so two 3D lines that pass near each other but not through one
-        ' point return Nothing.
-        If I1(X) = I2(X) And I1(Y) = I2(Y) And I1(Z) = I2(Z) Then
+        ' Equality within the global tolerance, so two 3D lines that pass near each other but not
+        ' through one point return Nothing.
+        If (New Autodesk.AutoCAD.Geometry.Point3d(I1(X), I1(Y), I1(Z))).IsEqualTo(New Autodesk.AutoCAD.Geometry.Point3d(I2(X), I2(Y), I2(Z))) Then
             If Extend Then
                 'No bounds check on Intersection Point
                 pInter = I1
