@@ -211,9 +211,9 @@ Public Class frmTaper
                 Dim qL_ListLs As New List(Of String())
                 For Each sLine In qL_FileAllLines
                     ' Splits on single spaces to match the saved format. A blank line gives one
-                    ' empty field, which CDbl in the sort cannot convert.
+                    ' empty field, so rows with fewer than two fields are skipped.
                     Dim sArr As String() = sLine.Split(" ", StringSplitOptions.None)
-                    qL_ListLs.Add(sArr)
+                    If sArr.Length > 1 Then qL_ListLs.Add(sArr)
                 Next
                 ' An empty file leaves the current list unchanged.
                 If qL_ListLs.Count > 0 Then
@@ -314,7 +314,7 @@ Public Class frmTaper
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "frmTaperIncrement"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, Me.txtTaperIncrement2.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(Me.txtTaperIncrement2.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "frmTaperList"))

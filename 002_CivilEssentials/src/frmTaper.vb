@@ -186,13 +186,13 @@ Public Class frmTaper
         If qLL_LoadFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             lblFileName.Text = qLL_LoadFileDialog1.FileName
             qLL_TmpStr = qLL_LoadFileDialog1.FileName
-            ' A blank line or a non-numeric first field makes CDbl throw during the sort.
-            ' Duplicate stations from the file are not checked.
+            ' A non-numeric first field makes CDbl throw during the sort; a blank line or a row
+            ' with only one field is skipped. Duplicate stations from the file are not checked.
             Dim strArr() As String = System.IO.File.ReadAllLines(qLL_TmpStr)
             Dim qLL_Rez As New List(Of String())
             For Each qLL_str As String In strArr
                 Dim qSL_Array() As String = qLL_str.Split(" "c)
-                qLL_Rez.Add(qSL_Array)
+                If qSL_Array.Length > 1 Then qLL_Rez.Add(qSL_Array)
             Next
             ' An empty file leaves the current table as it was.
             If qLL_Rez.Count > 0 Then
@@ -301,7 +301,7 @@ Public Class frmTaper
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'open main list
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'open list of increment
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "frmTaperIncrement"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtTaperIncrement2.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtTaperIncrement2.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'open list of stations
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "frmTaperList"))

@@ -188,11 +188,12 @@ Public Class frmTaper
             Dim fileContent() As String = File.ReadAllLines(name)
             Dim lsa_content As New List(Of String())
             For Each Line As String In fileContent
-                ' Every line becomes a row with as many values as there are spaces plus one.
+                ' Every line with at least two values becomes a row with as many values as there
+                ' are spaces plus one.
                 ' Sorting converts the first value to Double, so non-numeric text there raises an
                 ' exception.
                 Dim lsa_new() As String = Line.Split(" ")
-                lsa_content.Add(lsa_new)
+                If lsa_new.Length > 1 Then lsa_content.Add(lsa_new)
             Next
             If lsa_content.Count > 0 Then
                 qF_SortLsOfStrBy1membAsdigit(lsa_content)
@@ -277,7 +278,7 @@ Public Class frmTaper
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "frmTaperIncrement"))
-        qGL_RetVal.Add(New TypedValue(5001, txtTaperIncrement2.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtTaperIncrement2.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "frmTaperList"))
