@@ -157,7 +157,7 @@ Public Class frmVolGridTic3d
                 Me.cmdSaveAs.Visible = False
             Else
                 'parcel settings
-                Dim qLLS_IniValues As List(Of String()) = ReadGridVolTics3DSettings(qGL_FileNameIn)
+                Dim qLLS_IniValues As List(Of String()) = If(System.IO.File.Exists(qGL_FileNameIn), ReadGridVolTics3DSettings(qGL_FileNameIn), New List(Of String()))
 
                 If qLLS_IniValues.Count > 1 Then
                     qLLS_IniValues.RemoveAt(0)
@@ -247,10 +247,17 @@ Public Class frmVolGridTic3d
             Exit Sub
         End If
 
+        ' In parcel mode this also rewrites the settings file from the grid (see ReturnList).
+        Dim qD_NewRetVal As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
+        Try
+            qD_NewRetVal = ReturnList()
+        Catch ex As System.InvalidCastException
+            MsgBox("Numeric fields must contain numbers.")
+            Exit Sub
+        End Try
         ' Releases the initial Nil buffer before it is replaced.
         qGL_RetVal.Dispose()
-        ' In parcel mode this also rewrites the settings file from the grid (see ReturnList).
-        qGL_RetVal = ReturnList()
+        qGL_RetVal = qD_NewRetVal
 
         Dim qS_dictName As String = "frmVolGridTic3d"
         Dim qS_RegAppName As String = "*}"
@@ -315,6 +322,7 @@ Public Class frmVolGridTic3d
                 ' cboSite_SelectedIndexChanged, which may write qGL_FileNameIn into the label.
                 Me.cboSite.SelectedItem = qS_SiteName
                 Me.lblSettingsFile.Text = qS_Filename
+                qGL_FileNameIn = qS_Filename
                 Dim qLLS_IniValues As List(Of String()) = ReadGridVolTics3DSettings(qS_Filename)
 
                 If qLLS_IniValues.Count > 1 Then
@@ -366,11 +374,13 @@ Public Class frmVolGridTic3d
         qD_dialog.Filter = qS_Path & " files(asc)|*" & qS_Path
         qD_dialog.FilterIndex = 2
         qD_dialog.RestoreDirectory = True
-        ' If the dialog is cancelled, qS_FileName keeps the default name built above, and the
-        ' write below still goes there.
+        ' If the dialog is cancelled, nothing is written.
         If qD_dialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Me.lblSettingsFile.Text = qD_dialog.FileName
             qS_FileName = qD_dialog.FileName
+        Else
+            qD_dialog.Dispose()
+            Exit Sub
         End If
         qD_dialog.Dispose()
 
@@ -475,21 +485,23 @@ Public Class frmVolGridTic3d
 
             Dim sw As System.IO.TextWriter = System.IO.File.CreateText(q_FileName)
 
-            sw.WriteLine(Me.cboSite.Text)
+            Try
+                sw.WriteLine(Me.cboSite.Text)
 
-            For qI_Index As Integer = 0 To Me.dgParcel.Rows.Count - 1
+                For qI_Index As Integer = 0 To Me.dgParcel.Rows.Count - 1
 
-                Dim qS_dummy As String = Me.dgParcel.Rows(qI_Index).Cells(0).Value.ToString() _
-                    & qS_SplitCol & Me.dgParcel.Rows(qI_Index).Cells(1).Value.ToString() _
-                    & qS_SplitCol & Me.dgParcel.Rows(qI_Index).Cells(2).Value.ToString()
-                sw.WriteLine(qS_dummy)
+                    Dim qS_dummy As String = Me.dgParcel.Rows(qI_Index).Cells(0).Value.ToString() _
+                        & qS_SplitCol & Me.dgParcel.Rows(qI_Index).Cells(1).Value.ToString() _
+                        & qS_SplitCol & Me.dgParcel.Rows(qI_Index).Cells(2).Value.ToString()
+                    sw.WriteLine(qS_dummy)
 
-            Next
+                Next
 
 
-            sw.Flush()
-
-            sw.Close()
+                sw.Flush()
+            Finally
+                sw.Close()
+            End Try
             Return True
         Else
             Return False

@@ -134,7 +134,7 @@ Public Class frmVolGridTic3d
                 Me.cmdSaveAs.Visible = False
             Else
                 Dim q_SettingsList As Generic.List(Of String())
-                q_SettingsList = ReadGridVolTics3DSettings(qGL_FileNameIn)
+                q_SettingsList = If(System.IO.File.Exists(qGL_FileNameIn), ReadGridVolTics3DSettings(qGL_FileNameIn), New Generic.List(Of String()))
                 ' The first line holds the site name written by WriteGridVolTicSettings. It is
                 ' dropped here without selecting it in cboSite. A file with only that line adds no
                 ' rows.
@@ -221,11 +221,18 @@ Public Class frmVolGridTic3d
             MsgBox("Settings file does not exist. Please select a settings file.")
             Exit Sub
         End If
-        ' The nil placeholder buffer is disposed before being replaced by the full result.
-        qGL_RetVal.Dispose()
         ' In .csv or .in mode this also overwrites the settings file with the grid contents,
         ' before the form state is saved.
-        qGL_RetVal = ReturnList()
+        Dim q_NewRetVal As ResultBuffer
+        Try
+            q_NewRetVal = ReturnList()
+        Catch ex As System.InvalidCastException
+            MsgBox("Numeric fields must contain numbers.")
+            Exit Sub
+        End Try
+        ' The nil placeholder buffer is disposed before being replaced by the full result.
+        qGL_RetVal.Dispose()
+        qGL_RetVal = q_NewRetVal
         Dim q_DictionaryId As ObjectId = qM_WinAcad.solleRen_SaveFormStateToAutoCADDictionary(Me, "frmVolGridTic3d", {"cboFirstSurface", "cboSecondSurface", "txtGridSpacing",
                                                "txtFillDepth", "chkOutputReport", "txtOutputReportFile", "chkDraftTableInDrawing",
                                                "txtTableHeight", "chkCreateSurface", "txtSurfaceToCreate",
@@ -301,6 +308,7 @@ Public Class frmVolGridTic3d
                     ' resets lblSettingsFile.
                     Me.cboSite.SelectedItem = q_Sitefirstrow
                     Me.lblSettingsFile.Text = q_FileNameIn
+                    qGL_FileNameIn = q_FileNameIn
                     Dim q_SettingsList As Generic.List(Of String())
                     q_SettingsList = ReadGridVolTics3DSettings(q_FileNameIn)
                     If q_SettingsList.Count > 1 Then
@@ -358,6 +366,9 @@ Public Class frmVolGridTic3d
         If (saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
             Me.lblSettingsFile.Text = saveFileDialog1.FileName
             q_outputfile = saveFileDialog1.FileName
+        Else
+            saveFileDialog1.Dispose()
+            Exit Sub
         End If
         If saveFileDialog1 IsNot Nothing Then saveFileDialog1.Dispose()
 
@@ -451,21 +462,24 @@ Public Class frmVolGridTic3d
 
                 ' CreateText replaces any existing file.
                 Dim writer As System.IO.TextWriter = System.IO.File.CreateText(q_FileName)
-                writer.WriteLine(Me.cboSite.Text)
-                Dim q_RowCount As Integer = Me.dgParcel.Rows.Count - 1
-                For q_Count = 0 To q_RowCount
-                    ' One line per row. For example, a .csv row gives "Lot1;0.3;0.1" and an .in
-                    ' row gives "Lot1 0.3 0.1".
-                    Dim q_OutLine As String = Me.dgParcel.Rows(q_Count).Cells(0).Value.ToString & q_Delimeter & _
-                                              Me.dgParcel.Rows(q_Count).Cells(1).Value.ToString & q_Delimeter & _
-                                              Me.dgParcel.Rows(q_Count).Cells(2).Value.ToString
+                Try
+                    writer.WriteLine(Me.cboSite.Text)
+                    Dim q_RowCount As Integer = Me.dgParcel.Rows.Count - 1
+                    For q_Count = 0 To q_RowCount
+                        ' One line per row. For example, a .csv row gives "Lot1;0.3;0.1" and an .in
+                        ' row gives "Lot1 0.3 0.1".
+                        Dim q_OutLine As String = Me.dgParcel.Rows(q_Count).Cells(0).Value.ToString & q_Delimeter & _
+                                                  Me.dgParcel.Rows(q_Count).Cells(1).Value.ToString & q_Delimeter & _
+                                                  Me.dgParcel.Rows(q_Count).Cells(2).Value.ToString
 
-                    writer.WriteLine(q_OutLine)
+                        writer.WriteLine(q_OutLine)
 
-                Next
-                writer.Flush()
+                    Next
+                    writer.Flush()
 
-                writer.Close()
+                Finally
+                    writer.Close()
+                End Try
                 Return True
             Else
                 Return False

@@ -109,7 +109,7 @@ Public Class frmVolGridTic3d
             Else
                 ' The first line of the file is the site name and is dropped. Each later line must
                 ' split into at least three fields, or strarray(2) throws.
-                Dim gridvolTicSettingslist As Generic.List(Of String()) = ReadGridVolTics3DSettings(qGL_FileNameIn)
+                Dim gridvolTicSettingslist As Generic.List(Of String()) = If(File.Exists(qGL_FileNameIn), ReadGridVolTics3DSettings(qGL_FileNameIn), New Generic.List(Of String()))
                 If gridvolTicSettingslist.Count > 1 Then
                     gridvolTicSettingslist.RemoveAt(0)
                     For Each strarray As String() In gridvolTicSettingslist
@@ -180,9 +180,16 @@ Public Class frmVolGridTic3d
             MsgBox("Settings file does not exist. Please select a settings file.")
             Return
         End If
-        qGL_RetVal.Dispose()
         ' ReturnList also rewrites the settings file from the grid when not in .asc mode.
-        qGL_RetVal = ReturnList()
+        Dim qFL_RetVal As ResultBuffer
+        Try
+            qFL_RetVal = ReturnList()
+        Catch ex As System.InvalidCastException
+            MsgBox("Numeric fields must contain numbers.")
+            Return
+        End Try
+        qGL_RetVal.Dispose()
+        qGL_RetVal = qFL_RetVal
 
         Dim qFL_SC As String = "frmVolGridTic3d"
         Dim qFL_SM As String = "*}"
@@ -243,6 +250,7 @@ Public Class frmVolGridTic3d
                     ' caller's file. The assignment below must therefore come after it.
                     cboSite.SelectedItem = qFL_SiteLIne
                     lblSettingsFile.Text = sTmp
+                    qGL_FileNameIn = sTmp
                     Dim gridvolTicSettingslist As Generic.List(Of String()) = ReadGridVolTics3DSettings(sTmp)
                     If gridvolTicSettingslist.Count > 1 Then
                         gridvolTicSettingslist.RemoveAt(0)
@@ -285,11 +293,12 @@ Public Class frmVolGridTic3d
         If (saveFileDialog1.ShowDialog() = DialogResult.OK) Then
             lblSettingsFile.Text = saveFileDialog1.FileName
             qqFD = saveFileDialog1.FileName
+        Else
+            saveFileDialog1.Dispose()
+            Exit Sub
         End If
         If saveFileDialog1 IsNot Nothing Then saveFileDialog1.Dispose()
 
-        ' This runs even if the dialog was cancelled, writing to the proposed default path built
-        ' above.
         If WriteGridVolTicSettings(qqFD) = False Then
             MsgBox("Saveas didn't succeed." + vbCr + "Please check filename or if site is has been selected")
         End If
@@ -365,14 +374,17 @@ Public Class frmVolGridTic3d
                 Dim templateFile As TextWriter = File.CreateText(q_FileName)
 
                 ' Put some text in the template file. 
-                templateFile.WriteLine(cboSite.Text)
-                For i As Integer = 0 To dgParcel.Rows.Count - 1
-                    Dim qFL_Line As String = dgParcel.Rows(i).Cells(0).Value.ToString + qFL_SO + dgParcel.Rows(i).Cells(1).Value.ToString + qFL_SO + dgParcel.Rows(i).Cells(2).Value.ToString
-                    templateFile.WriteLine(qFL_Line)
-                Next
-                ' Close the stream.
-                templateFile.Flush()
-                templateFile.Close()
+                Try
+                    templateFile.WriteLine(cboSite.Text)
+                    For i As Integer = 0 To dgParcel.Rows.Count - 1
+                        Dim qFL_Line As String = dgParcel.Rows(i).Cells(0).Value.ToString + qFL_SO + dgParcel.Rows(i).Cells(1).Value.ToString + qFL_SO + dgParcel.Rows(i).Cells(2).Value.ToString
+                        templateFile.WriteLine(qFL_Line)
+                    Next
+                    templateFile.Flush()
+                Finally
+                    ' Close the stream.
+                    templateFile.Close()
+                End Try
                 Return True
             Else
                 Return False
