@@ -117,6 +117,13 @@ Public Class frmVolprism3d
             Else
                 qL_ReadGridVolTics3DSettings = ReadGridVolTics3DSettings(qGL_FileNameIn)
 
+                If qL_ReadGridVolTics3DSettings.Count > 0 Then
+                    Dim qL_FileSite As String = File.ReadAllLines(qGL_FileNameIn)(0)
+                    If cboSite.Items.Contains(qL_FileSite) Then
+                        cboSite.SelectedItem = qL_FileSite
+                        frmVolGridTic3dSite = qL_FileSite
+                    End If
+                End If
                 If qL_ReadGridVolTics3DSettings.Count > 1 Then
                     qL_ReadGridVolTics3DSettings.RemoveAt(0)
                     For Each qL_ReadLine As String() In qL_ReadGridVolTics3DSettings
@@ -192,8 +199,15 @@ Public Class frmVolprism3d
     End Function
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         ' The nil placeholder is released before the full reply replaces it.
+        Dim qL_Reply As ResultBuffer
+        Try
+            qL_Reply = ReturnList()
+        Catch ex As System.InvalidCastException
+            MsgBox("Numeric fields must contain numbers.")
+            Exit Sub
+        End Try
         qGL_RetVal.Dispose()
-        qGL_RetVal = ReturnList()
+        qGL_RetVal = qL_Reply
         Me.Close()
     End Sub
 
@@ -235,50 +249,54 @@ Public Class frmVolprism3d
             Dim qL_Open As New OpenFileDialog
             qL_Open.InitialDirectory = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("DWGPREFIX").ToString
             qL_Open.Filter = "mvol files(csv)|*.csv"
-            If qL_Open.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                qL_FileNameIn = qL_Open.FileName
-                ' The first line must be a site name; an empty file makes the index below throw.
-                qL_Data = File.ReadAllLines(qL_FileNameIn)
-                qL_Open.Dispose()
+            Try
+                If qL_Open.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                    qL_FileNameIn = qL_Open.FileName
+                    ' The first line must be a site name; an empty file makes the index below throw.
+                    qL_Data = File.ReadAllLines(qL_FileNameIn)
+                    qL_Open.Dispose()
 
-                '
-                'check if first line match an existing site
-                qL_SiteName = qL_Data(0)
-                qL_AeccSites = CObj(ceApp.AeccCOMApp.ActiveDocument.Database).Sites
-                qL_SitesNames = New List(Of String)
+                    '
+                    'check if first line match an existing site
+                    qL_SiteName = qL_Data(0)
+                    qL_AeccSites = CObj(ceApp.AeccCOMApp.ActiveDocument.Database).Sites
+                    qL_SitesNames = New List(Of String)
 
-                For Each ListishSites As AeccSite In qL_AeccSites
-                    qL_SitesNames.Add(ListishSites.Name)
-                Next
+                    For Each ListishSites As AeccSite In qL_AeccSites
+                        qL_SitesNames.Add(ListishSites.Name)
+                    Next
 
-                ' The grid is cleared before the site check, so a file naming an unknown site
-                ' leaves an empty grid and no site selected.
-                dgParcel.Rows.Clear()
+                    ' The grid is cleared before the site check, so a file naming an unknown site
+                    ' leaves an empty grid and no site selected.
+                    dgParcel.Rows.Clear()
 
-                If qL_SitesNames.Contains(qL_SiteName) Then
-                    ' Setting SelectedItem fires cboSite_SelectedIndexChanged, which refills
-                    ' lstParcel and resets lblSettingsFile to qGL_FileNameIn. The label must
-                    ' therefore be assigned after this line to show the loaded file.
-                    cboSite.SelectedItem = qL_SiteName
-                    lblSettingsFile.Text = qL_FileNameIn
-                    ' Start to read parcels from file and populate datagrid
-                    qL_ReadGridVolTics3DSettings = ReadGridVolTics3DSettings(qL_FileNameIn)
-                    If qL_ReadGridVolTics3DSettings.Count > 1 Then
-                        qL_ReadGridVolTics3DSettings.RemoveAt(0)
-                        For Each qL_ReadLine As String() In qL_ReadGridVolTics3DSettings
-                            Dim qL_Row As Integer = dgParcel.Rows.Add
-                            With dgParcel.Rows(qL_Row)
-                                .Cells(0).Value = qL_ReadLine(0)
-                                .Cells(1).Value = qL_ReadLine(1)
-                                .Cells(2).Value = qL_ReadLine(2)
-                            End With
-                        Next
+                    If qL_SitesNames.Contains(qL_SiteName) Then
+                        ' Setting SelectedItem fires cboSite_SelectedIndexChanged, which refills
+                        ' lstParcel and resets lblSettingsFile to qGL_FileNameIn. The label must
+                        ' therefore be assigned after this line to show the loaded file.
+                        cboSite.SelectedItem = qL_SiteName
+                        lblSettingsFile.Text = qL_FileNameIn
+                        ' Start to read parcels from file and populate datagrid
+                        qL_ReadGridVolTics3DSettings = ReadGridVolTics3DSettings(qL_FileNameIn)
+                        If qL_ReadGridVolTics3DSettings.Count > 1 Then
+                            qL_ReadGridVolTics3DSettings.RemoveAt(0)
+                            For Each qL_ReadLine As String() In qL_ReadGridVolTics3DSettings
+                                Dim qL_Row As Integer = dgParcel.Rows.Add
+                                With dgParcel.Rows(qL_Row)
+                                    .Cells(0).Value = qL_ReadLine(0)
+                                    .Cells(1).Value = qL_ReadLine(1)
+                                    .Cells(2).Value = qL_ReadLine(2)
+                                End With
+                            Next
+                        End If
+                    Else
+                        cboSite.SelectedIndex = -1
                     End If
-                Else
-                    cboSite.SelectedIndex = -1
-                End If
 
-            End If
+                End If
+            Finally
+                qL_Open.Dispose()
+            End Try
         End If
 
     End Sub
@@ -311,6 +329,9 @@ Public Class frmVolprism3d
         If qL_Open.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             lblSettingsFile.Text = qL_Open.FileName
             qL_FileNameWout = qL_Open.FileName
+        Else
+            qL_Open.Dispose()
+            Exit Sub
         End If
         qL_Open.Dispose()
 

@@ -126,11 +126,19 @@ Public Class frmVolprism3d
                 cmdSaveAs.Visible = False
 
             Else
-                ' The first line is the site name written by WriteGridVolTicSettings and is
-                ' dropped here. Every later line must split into at least three fields, or
-                ' indexing the row throws. A file with only the site line, or a missing file, adds
-                ' no rows.
+                ' The first line is the site name written by WriteGridVolTicSettings. It selects
+                ' that site when the drawing has it and is then dropped. Every later line must
+                ' split into at least three fields, or indexing the row throws. A file with only
+                ' the site line, or a missing file, adds no rows.
                 Dim listOfLists As List(Of String()) = ReadGridVolTics3DSettings(qGL_FileNameIn) ' Each string and String array is just a line in the text file
+
+                If listOfLists.Count > 0 Then
+                    Dim q_FileSite As String = System.IO.File.ReadAllLines(qGL_FileNameIn)(0)
+                    If cboSite.Items.Contains(q_FileSite) Then
+                        cboSite.SelectedItem = q_FileSite
+                        frmVolGridTic3dSite = q_FileSite
+                    End If
+                End If
 
                 If listOfLists.Count > 1 Then
                     listOfLists.RemoveAt(0)
@@ -223,10 +231,17 @@ Public Class frmVolprism3d
     End Function
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
 
+        Dim q_Reply As ResultBuffer
+        Try
+            q_Reply = ReturnList()
+        Catch ex As System.InvalidCastException
+            MsgBox("Numeric fields must contain numbers.")
+            Exit Sub
+        End Try
         ' The Nil placeholder from Load is released before the real result replaces it.
         qGL_RetVal.Dispose()
 
-        qGL_RetVal = ReturnList()
+        qGL_RetVal = q_Reply
 
         Me.Close()
 
@@ -268,57 +283,61 @@ Public Class frmVolprism3d
             openFileDialog1.InitialDirectory = CStr(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("DWGPREFIX")).ToString
             openFileDialog1.Filter = "mvol files(csv)|*.csv"
 
-            If openFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim q_FileNameIn As String = openFileDialog1.FileName
-                Dim q_AllLinesArray As String() = System.IO.File.ReadAllLines(q_FileNameIn)
+            Try
+                If openFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Dim q_FileNameIn As String = openFileDialog1.FileName
+                    Dim q_AllLinesArray As String() = System.IO.File.ReadAllLines(q_FileNameIn)
 
-                openFileDialog1.Dispose()
-
-
-                Dim qL_SiteFromFile As Object = 1
-
-                ' The first line must name a site of the drawing, compared case-sensitively; an
-                ' empty file throws here.
-                Dim qL_ParcelsLine As String = q_AllLinesArray(0)
-                Dim oAeccSite As AeccSite
-                Dim oAeccSites As AeccSites
-                oAeccSites = ceApp.AeccCOMApp.ActiveDocument.Database.Sites
-                Dim sParcelNames As New List(Of String)
-                For Each oAeccSite In oAeccSites
-                    sParcelNames.Add(oAeccSite.Name)
-                Next
-                ' The grid is cleared before the site check, so a file whose site is not found
-                ' leaves the grid empty and the site combo unselected.
-                dgParcel.Rows.Clear()
-
-                If sParcelNames.Contains(qL_ParcelsLine) Then
-
-                    ' Selecting the site raises cboSite_SelectedIndexChanged, which reloads
-                    ' lstParcel for that site.
-                    cboSite.SelectedItem = qL_ParcelsLine
-
-                    lblSettingsFile.Text = q_FileNameIn
-                    Dim q_readgrids As List(Of String()) = ReadGridVolTics3DSettings(q_FileNameIn)
+                    openFileDialog1.Dispose()
 
 
-                    If q_readgrids.Count > 1 Then
-                        q_readgrids.RemoveAt(0)
-                        For Each row As String() In q_readgrids
-                            Dim q_number As Integer
-                            q_number = dgParcel.Rows.Add
-                            Dim gridrow As DataGridViewRow
-                            gridrow = dgParcel.Rows(q_number)
-                            gridrow.Cells(0).Value = row(0)
-                            gridrow.Cells(1).Value = row(1)
-                            gridrow.Cells(2).Value = row(2)
-                        Next
+                    Dim qL_SiteFromFile As Object = 1
+
+                    ' The first line must name a site of the drawing, compared case-sensitively; an
+                    ' empty file throws here.
+                    Dim qL_ParcelsLine As String = q_AllLinesArray(0)
+                    Dim oAeccSite As AeccSite
+                    Dim oAeccSites As AeccSites
+                    oAeccSites = ceApp.AeccCOMApp.ActiveDocument.Database.Sites
+                    Dim sParcelNames As New List(Of String)
+                    For Each oAeccSite In oAeccSites
+                        sParcelNames.Add(oAeccSite.Name)
+                    Next
+                    ' The grid is cleared before the site check, so a file whose site is not found
+                    ' leaves the grid empty and the site combo unselected.
+                    dgParcel.Rows.Clear()
+
+                    If sParcelNames.Contains(qL_ParcelsLine) Then
+
+                        ' Selecting the site raises cboSite_SelectedIndexChanged, which reloads
+                        ' lstParcel for that site.
+                        cboSite.SelectedItem = qL_ParcelsLine
+
+                        lblSettingsFile.Text = q_FileNameIn
+                        Dim q_readgrids As List(Of String()) = ReadGridVolTics3DSettings(q_FileNameIn)
+
+
+                        If q_readgrids.Count > 1 Then
+                            q_readgrids.RemoveAt(0)
+                            For Each row As String() In q_readgrids
+                                Dim q_number As Integer
+                                q_number = dgParcel.Rows.Add
+                                Dim gridrow As DataGridViewRow
+                                gridrow = dgParcel.Rows(q_number)
+                                gridrow.Cells(0).Value = row(0)
+                                gridrow.Cells(1).Value = row(1)
+                                gridrow.Cells(2).Value = row(2)
+                            Next
+                        End If
+
+                    Else
+                        cboSite.SelectedIndex = -1
                     End If
 
-                Else
-                    cboSite.SelectedIndex = -1
                 End If
-
-            End If
+            Finally
+                openFileDialog1.Dispose()
+            End Try
         End If
 
     End Sub
@@ -352,7 +371,9 @@ Public Class frmVolprism3d
         If saveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             lblSettingsFile.Text = saveFileDialog1.FileName
             q_DefaultExportFileName = saveFileDialog1.FileName
-
+        Else
+            saveFileDialog1.Dispose()
+            Exit Sub
         End If
 
         saveFileDialog1.Dispose()

@@ -111,8 +111,16 @@ Public Class frmVolprism3d
                 cmdSaveAs.Visible = False
             Else
                 Dim qTest = ReadGridVolTics3DSettings(qGL_FileNameIn)
-                ' Line one of the file holds the site name. More than one line means there is at
-                ' least one parcel row. Every later line must split into at least three fields.
+                ' Line one of the file holds the site name, which is selected when the drawing has
+                ' it. More than one line means there is at least one parcel row. Every later line
+                ' must split into at least three fields.
+                If (qTest.Count > 0) Then
+                    Dim qFileSite As String = File.ReadAllLines(qGL_FileNameIn)(0)
+                    If cboSite.Items.Contains(qFileSite) Then
+                        cboSite.SelectedItem = qFileSite
+                        frmVolGridTic3dSite = qFileSite
+                    End If
+                End If
                 If (qTest.Count > 1) Then
                     qTest.RemoveAt(0)
                     For Each r In qTest
@@ -186,10 +194,17 @@ Public Class frmVolprism3d
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
+        ' ReturnList also rewrites the settings file unless in ASC mode.
+        Dim qReply As ResultBuffer
+        Try
+            qReply = Me.ReturnList()
+        Catch ex As System.InvalidCastException
+            MsgBox("Numeric fields must contain numbers.")
+            Exit Sub
+        End Try
         ' Disposes the nil buffer created on Load before the reference is replaced.
         qGL_RetVal.Dispose() 'found while testing with Zdispose
-        ' ReturnList also rewrites the settings file unless in ASC mode.
-        qGL_RetVal = Me.ReturnList()
+        qGL_RetVal = qReply
         Me.Close()
 
     End Sub
@@ -231,46 +246,50 @@ Public Class frmVolprism3d
         Dim openSurveyFileDialog As New OpenFileDialog()
         openSurveyFileDialog.InitialDirectory = Application.GetSystemVariable("DWGPREFIX").ToString()
         openSurveyFileDialog.Filter = surveyFilter
-        If (openSurveyFileDialog.ShowDialog() = DialogResult.OK) Then
-            Dim qFileNameWPath As String = openSurveyFileDialog.FileName
-            Dim qFileContent() As String = System.IO.File.ReadAllLines(qFileNameWPath)
-            If (openSurveyFileDialog IsNot Nothing) Then
-                openSurveyFileDialog.Dispose()
-            End If
-
-            ' The file must have at least one line. That first line must equal a site name in the
-            ' drawing exactly, since List.Contains ignores Option Compare Text.
-            Dim qTitle As String = qFileContent(0)
-            Dim sites As AeccSites = ceApp.AeccCOMApp.ActiveDocument.Database.Sites
-            Dim site As AeccSite
-            Dim qSiteNamesList As New List(Of String)
-            For Each site In sites
-                qSiteNamesList.Add(site.Name)
-            Next
-            ' The grid is cleared before the site check, so a file naming an unknown site leaves
-            ' an empty grid and no site selected.
-            dgParcel.Rows.Clear()
-
-            If qSiteNamesList.Contains(qTitle) Then
-                ' If the site changes, this refills the parcel list through
-                ' cboSite_SelectedIndexChanged.
-                cboSite.SelectedItem = qTitle
-                lblSettingsFile.Text = qFileNameWPath
-                Dim qTest = ReadGridVolTics3DSettings(qFileNameWPath)
-                If (qTest.Count > 1) Then
-                    qTest.RemoveAt(0)
-                    For Each r In qTest
-                        Dim ro As Integer = dgParcel.Rows.Add
-                        Dim aRow As DataGridViewRow = dgParcel.Rows(ro)
-                        aRow.Cells(0).Value = r(0)
-                        aRow.Cells(1).Value = r(1)
-                        aRow.Cells(2).Value = r(2)
-                    Next
+        Try
+            If (openSurveyFileDialog.ShowDialog() = DialogResult.OK) Then
+                Dim qFileNameWPath As String = openSurveyFileDialog.FileName
+                Dim qFileContent() As String = System.IO.File.ReadAllLines(qFileNameWPath)
+                If (openSurveyFileDialog IsNot Nothing) Then
+                    openSurveyFileDialog.Dispose()
                 End If
-            Else
-                cboSite.SelectedIndex = -1
+
+                ' The file must have at least one line. That first line must equal a site name in the
+                ' drawing exactly, since List.Contains ignores Option Compare Text.
+                Dim qTitle As String = qFileContent(0)
+                Dim sites As AeccSites = ceApp.AeccCOMApp.ActiveDocument.Database.Sites
+                Dim site As AeccSite
+                Dim qSiteNamesList As New List(Of String)
+                For Each site In sites
+                    qSiteNamesList.Add(site.Name)
+                Next
+                ' The grid is cleared before the site check, so a file naming an unknown site leaves
+                ' an empty grid and no site selected.
+                dgParcel.Rows.Clear()
+
+                If qSiteNamesList.Contains(qTitle) Then
+                    ' If the site changes, this refills the parcel list through
+                    ' cboSite_SelectedIndexChanged.
+                    cboSite.SelectedItem = qTitle
+                    lblSettingsFile.Text = qFileNameWPath
+                    Dim qTest = ReadGridVolTics3DSettings(qFileNameWPath)
+                    If (qTest.Count > 1) Then
+                        qTest.RemoveAt(0)
+                        For Each r In qTest
+                            Dim ro As Integer = dgParcel.Rows.Add
+                            Dim aRow As DataGridViewRow = dgParcel.Rows(ro)
+                            aRow.Cells(0).Value = r(0)
+                            aRow.Cells(1).Value = r(1)
+                            aRow.Cells(2).Value = r(2)
+                        Next
+                    End If
+                Else
+                    cboSite.SelectedIndex = -1
+                End If
             End If
-        End If
+        Finally
+            openSurveyFileDialog.Dispose()
+        End Try
     End Sub
 
     Private Sub cmdSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSaveAs.Click
@@ -300,11 +319,13 @@ Public Class frmVolprism3d
         If (saveSurveyFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
             lblSettingsFile.Text = saveSurveyFileDialog.FileName
             surveyfile = saveSurveyFileDialog.FileName
+        Else
+            saveSurveyFileDialog.Dispose()
+            Exit Sub
         End If
         If (saveSurveyFileDialog Is Nothing = False) Then
             saveSurveyFileDialog.Dispose()
         End If
-        ' This runs even when the dialog is cancelled, writing to the default path built above.
         If Me.WriteGridVolTicSettings(surveyfile) = False Then
             MsgBox("Saveas didn't succeed." & Chr(13) & "Please check filename or if site is has been selected")
         End If
