@@ -83,9 +83,9 @@ Public Class frmWatershed
     Private Sub ComboBoxSurfaceList_SelectedIndexChanged(sender As Object, e As EventArgs) _
         Handles ComboBoxSurfaceList.SelectedIndexChanged
         ' Binding the list in the constructor selects index 0 before CurrentWatershed is set.
-        ' Testing for > 0 keeps that event away from it, so the first entry never writes
-        ' SurfObjId.
-        If ComboBoxSurfaceList.SelectedIndex > 0 Then
+        ' Testing for a watershed keeps that event away from it, so any entry may write
+        ' SurfObjId once a watershed is selected.
+        If ComboBoxSurfaceList.SelectedIndex >= 0 AndAlso CurrentWatershed IsNot Nothing Then
             CurrentWatershed.SurfObjId = TryCast(ComboBoxSurfaceList.SelectedItem, AcadListItem).ObjId
         End If
     End Sub

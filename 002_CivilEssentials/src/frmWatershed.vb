@@ -89,7 +89,7 @@ Public Class frmWatershed
     Private Sub ComboBoxSurfaceList_SelectedIndexChanged(ByVal sender As System.Object, _
                                                          ByVal e As System.EventArgs) _
                                                          Handles ComboBoxSurfaceList.SelectedIndexChanged
-        If ComboBoxSurfaceList.SelectedIndex > 0 Then _
+        If ComboBoxSurfaceList.SelectedIndex >= 0 AndAlso CurrentWatershed IsNot Nothing Then _
             CurrentWatershed.SurfObjId = (TryCast(ComboBoxSurfaceList.SelectedItem, AcadListItem)).ObjId
     End Sub
 

@@ -111,9 +111,9 @@ Public Class frmWatershed
     ''' <param name="sender">unused</param>
     ''' <param name="e">unused</param>
     Private Sub ComboBoxSurfaceList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxSurfaceList.SelectedIndexChanged
-        ' Index 0 never writes SurfObjId. Binding the DataSource in the constructor selects index
-        ' 0 before any watershed is current.
-        If Me.ComboBoxSurfaceList.SelectedIndex > 0 Then
+        ' Nothing is written while no watershed is current, as when binding the DataSource in the
+        ' constructor selects index 0.
+        If Me.ComboBoxSurfaceList.SelectedIndex >= 0 AndAlso Me.CurrentWatershed IsNot Nothing Then
             Me.CurrentWatershed.SurfObjId = TryCast(Me.ComboBoxSurfaceList.SelectedItem, AcadListItem).ObjId
         End If
     End Sub
