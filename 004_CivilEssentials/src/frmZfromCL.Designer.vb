@@ -141,7 +141,7 @@ Partial Class frmZfromCL
         Me.rbPlacePoint.Size = New System.Drawing.Size(171, 21)
         Me.rbPlacePoint.TabIndex = 8
         Me.rbPlacePoint.TabStop = True
-        Me.rbPlacePoint.Text = "Place PointPlace Point"
+        Me.rbPlacePoint.Text = "Place Point"
         Me.rbPlacePoint.UseVisualStyleBackColor = True
         '
         'rbPlaceBlock
