@@ -38,12 +38,14 @@ Public Class frmZfromCL
             If rbPlaceBlock.Checked Then
                 txtBlockFile.Enabled = True
                 cmdFileSelect.Enabled = True
+                txtScaleFactor.Enabled = True
             End If
         Else
             rbPlacePoint.Enabled = False
             rbPlaceBlock.Enabled = False
             txtBlockFile.Enabled = False
             cmdFileSelect.Enabled = False
+            txtScaleFactor.Enabled = False
         End If
     End Sub
 
@@ -53,24 +55,25 @@ Public Class frmZfromCL
     ''' </summary>
     Private Function BlockExists(BlockName As String) As Boolean
         Dim db As Database = HostApplicationServices.WorkingDatabase
-        Dim tr As Transaction = db.TransactionManager.StartTransaction
-        Dim bt As BlockTable = CType(tr.GetObject(db.BlockTableId, OpenMode.ForRead), BlockTable)
-        Dim InDwg As Boolean = bt.Has(BlockName)
-        Dim InSupportPath As Boolean
-        Dim doc As Autodesk.AutoCAD.ApplicationServices.Document
-        doc = Application.DocumentManager.MdiActiveDocument
-        Try
-            ' Only success matters, so the returned path is not used. A failed search raises and
-            ' is caught as not found.
-            HostApplicationServices.Current.FindFile(BlockName, doc.Database, FindFileHint.Default)
-            InSupportPath = True
-        Catch
-            InSupportPath = False
-        Finally
-            ' The table is only read. Committing in Finally ends the transaction on both outcomes.
-            tr.Commit()
-        End Try
-        Return InSupportPath Or InDwg
+        Using tr As Transaction = db.TransactionManager.StartTransaction
+            Dim bt As BlockTable = CType(tr.GetObject(db.BlockTableId, OpenMode.ForRead), BlockTable)
+            Dim InDwg As Boolean = bt.Has(BlockName)
+            Dim InSupportPath As Boolean
+            Dim doc As Autodesk.AutoCAD.ApplicationServices.Document
+            doc = Application.DocumentManager.MdiActiveDocument
+            Try
+                ' Only success matters, so the returned path is not used. A failed search raises and
+                ' is caught as not found.
+                HostApplicationServices.Current.FindFile(BlockName, doc.Database, FindFileHint.Default)
+                InSupportPath = True
+            Catch
+                InSupportPath = False
+            Finally
+                ' The table is only read. Committing in Finally ends the transaction on both outcomes.
+                tr.Commit()
+            End Try
+            Return InSupportPath Or InDwg
+        End Using
     End Function
 
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
@@ -85,6 +88,7 @@ Public Class frmZfromCL
 
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' Layout is one outer list. It starts with ("frmZFromC_Return_Code" T) and is followed by
         ' one (key value) pair per control, and the caller reads the values by these keys.
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) '<FilterStart>

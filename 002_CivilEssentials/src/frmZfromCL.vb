@@ -42,12 +42,14 @@ Public Class frmZfromCL
             If rbPlaceBlock.Checked Then
                 txtBlockFile.Enabled = True
                 cmdFileSelect.Enabled = True
+                txtScaleFactor.Enabled = True
             End If
         Else
             rbPlacePoint.Enabled = False
             rbPlaceBlock.Enabled = False
             txtBlockFile.Enabled = False
             cmdFileSelect.Enabled = False
+            txtScaleFactor.Enabled = False
         End If
     End Sub
     ''' <summary>
@@ -58,23 +60,24 @@ Public Class frmZfromCL
         Dim qGL_acDoc As Document = acadApp.DocumentManager.MdiActiveDocument
         Dim qGL_acCurDb As Database
         qGL_acCurDb = HostApplicationServices.WorkingDatabase
-        Dim qGL_acTrans As Transaction = qGL_acCurDb.TransactionManager.StartTransaction()
-        ' Open the Block table record Properties table for read
-        Dim qGL_acBlkTbl As BlockTable
-        qGL_acBlkTbl = DirectCast(qGL_acTrans.GetObject(qGL_acCurDb.BlockTableId, OpenMode.ForRead), BlockTable)
-        Dim qGL_BlockDefRecord = qGL_acBlkTbl.Has(BlockName)
-        Dim qGL_FileExists As Boolean
-        Try
-            Dim qGL_FoundFile As String
-            ' A failed lookup throws, so the catch reports the file as absent. The found path
-            ' itself is not used.
-            qGL_FoundFile = HostApplicationServices.Current.FindFile(BlockName, qGL_acDoc.Database, FindFileHint.Default)
-            qGL_FileExists = True
-        Catch
-            qGL_FileExists = False
-        End Try
-        qGL_acTrans.Commit()
-        BlockExists = qGL_FileExists Or qGL_BlockDefRecord
+        Using qGL_acTrans As Transaction = qGL_acCurDb.TransactionManager.StartTransaction()
+            ' Open the Block table record Properties table for read
+            Dim qGL_acBlkTbl As BlockTable
+            qGL_acBlkTbl = DirectCast(qGL_acTrans.GetObject(qGL_acCurDb.BlockTableId, OpenMode.ForRead), BlockTable)
+            Dim qGL_BlockDefRecord = qGL_acBlkTbl.Has(BlockName)
+            Dim qGL_FileExists As Boolean
+            Try
+                Dim qGL_FoundFile As String
+                ' A failed lookup throws, so the catch reports the file as absent. The found path
+                ' itself is not used.
+                qGL_FoundFile = HostApplicationServices.Current.FindFile(BlockName, qGL_acDoc.Database, FindFileHint.Default)
+                qGL_FileExists = True
+            Catch
+                qGL_FileExists = False
+            End Try
+            qGL_acTrans.Commit()
+            BlockExists = qGL_FileExists Or qGL_BlockDefRecord
+        End Using
     End Function
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
         ' Validates only when block placement is active. On failure the form stays open and
@@ -83,6 +86,7 @@ Public Class frmZfromCL
             MsgBox("Block doesn't exists." + vbLf + "Please check the blockname ")
         Else
             qGL_RetVal.Dispose()
+            qGL_RetVal = New ResultBuffer
             ' Layout is one outer list holding (frmZFromC_Return_Code T), then one (name value)
             ' pair per control. The name strings are the keys the LISP routine reads, so renaming
             ' a control does not change them.

@@ -36,12 +36,14 @@ Public Class frmZfromCL
             If rbPlaceBlock.Checked = True Then
                 txtBlockFile.Enabled = True
                 cmdFileSelect.Enabled = True
+                txtScaleFactor.Enabled = True
             End If
         Else
             rbPlacePoint.Enabled = False
             rbPlaceBlock.Enabled = False
             txtBlockFile.Enabled = False
             cmdFileSelect.Enabled = False
+            txtScaleFactor.Enabled = False
         End If
     End Sub
     'check blockname
@@ -49,26 +51,27 @@ Public Class frmZfromCL
         ' Two sources count: a block definition already in the working drawing, or a file the host
         ' can locate by this name.
         Dim CurrentDB As Database = HostApplicationServices.WorkingDatabase
-        Dim tmpTrans As Transaction = CurrentDB.TransactionManager.StartTransaction
+        Using tmpTrans As Transaction = CurrentDB.TransactionManager.StartTransaction
 
-        Dim InDatabase As Boolean = CType(tmpTrans.GetObject _
-           (CurrentDB.BlockTableId, OpenMode.ForRead), _
-           BlockTable).Has(BlockName)
+            Dim InDatabase As Boolean = CType(tmpTrans.GetObject _
+               (CurrentDB.BlockTableId, OpenMode.ForRead), _
+               BlockTable).Has(BlockName)
 
-        Dim InPath As Boolean
-        Dim ThisDrawing As Document = Core.Application.DocumentManager.MdiActiveDocument
+            Dim InPath As Boolean
+            Dim ThisDrawing As Document = Core.Application.DocumentManager.MdiActiveDocument
 
-        Try
-            ' FindFile throws when the name cannot be resolved, so the exception is what marks the
-            ' name as not found.
-            HostApplicationServices.Current.FindFile(BlockName, ThisDrawing.Database, FindFileHint.Default)
-            InPath = True
-        Catch
-            InPath = False
-        End Try
-        ' The transaction only reads the block table. Committing it just ends it.
-        tmpTrans.Commit()
-        Return InPath Or InDatabase
+            Try
+                ' FindFile throws when the name cannot be resolved, so the exception is what marks the
+                ' name as not found.
+                HostApplicationServices.Current.FindFile(BlockName, ThisDrawing.Database, FindFileHint.Default)
+                InPath = True
+            Catch
+                InPath = False
+            End Try
+            ' The transaction only reads the block table. Committing it just ends it.
+            tmpTrans.Commit()
+            Return InPath Or InDatabase
+        End Using
     End Function
     ''' <summary>
     ''' The block is checked only while the block option is both selected and enabled. Point
@@ -83,6 +86,7 @@ Public Class frmZfromCL
             Exit Sub
         End If
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         'Place command name on stack
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListBegin, Integer), -1))
         qGL_RetVal.Add(New TypedValue(CType(LispDataType.ListBegin, Integer), -1)) 'flag this retbuf as multiple item type
