@@ -94,21 +94,25 @@ Public Class pts2Profile
                                         DebugProc.ddebug(1, "Util.Insert", ex)
                                     End Try
 
-                                    Dim dbBlock As New Database(False, True)
-                                    dbBlock.ReadDwgFile(filename, IO.FileShare.Read, True, "")
-                                    blockId = curdwg.Insert(BlockName, dbBlock, False)
-                                    dbBlock.Dispose()
+                                    If filename.Length > 0 Then
+                                        Using dbBlock As New Database(False, True)
+                                            dbBlock.ReadDwgFile(filename, IO.FileShare.Read, True, "")
+                                            blockId = curdwg.Insert(BlockName, dbBlock, False)
+                                        End Using
+                                    End If
                                 Else
 
                                     blockId = ceSymTbl.GetSymbolTableRecId(GetType(BlockTableRecord), BlockName, curdwg)
 
                                 End If
 
-                                Dim insObj As New BlockReference(textLocPnt3, blockId)
+                                If Not blockId.IsNull Then
+                                    Dim insObj As New BlockReference(textLocPnt3, blockId)
 
-                                insObj.ScaleFactors = New Scale3d(BlockScale, BlockScale, BlockScale)
+                                    insObj.ScaleFactors = New Scale3d(BlockScale, BlockScale, BlockScale)
 
-                                BlockRefSpace.AddToDb(insObj)
+                                    BlockRefSpace.AddToDb(insObj)
+                                End If
 
                                 BlockRefSpace.Commit()
 

@@ -106,23 +106,28 @@ Public Class pts2Profile
 
                                     ' The source database is created without a default drawing and
                                     ' without a document, read with shared read access and an
-                                    ' empty password, then disposed once inserted.
-                                    Dim acSourceDb As New Database(False, True)
-                                    acSourceDb.ReadDwgFile(fName, _
-                                                           IO.FileShare.Read, True, "")
-                                    ' Copies the source drawing into this drawing as a block
-                                    ' definition named blockname.
-                                    objId = db.Insert(blockname, acSourceDb, False)
-                                    acSourceDb.Dispose()
+                                    ' empty password, then disposed once inserted. A block file
+                                    ' that was not found places no block.
+                                    If fName.Length > 0 Then
+                                        Using acSourceDb As New Database(False, True)
+                                            acSourceDb.ReadDwgFile(fName, _
+                                                                   IO.FileShare.Read, True, "")
+                                            ' Copies the source drawing into this drawing as a block
+                                            ' definition named blockname.
+                                            objId = db.Insert(blockname, acSourceDb, False)
+                                        End Using
+                                    End If
                                 Else
                                     objId = ceSymTbl.GetSymbolTableRecId( _
                                         GetType(BlockTableRecord), blockname, db)
                                 End If
-                                ' The block scale is applied uniformly on all three axes.
-                                Dim myInsertPt As New BlockReference(origOnCrvPt, objId)
-                                myInsertPt.ScaleFactors = New Scale3d( _
-                                    blockScale, blockScale, blockScale)
-                                bldr.AddToDb(myInsertPt)
+                                If Not objId.IsNull Then
+                                    ' The block scale is applied uniformly on all three axes.
+                                    Dim myInsertPt As New BlockReference(origOnCrvPt, objId)
+                                    myInsertPt.ScaleFactors = New Scale3d( _
+                                        blockScale, blockScale, blockScale)
+                                    bldr.AddToDb(myInsertPt)
+                                End If
                                 bldr.Commit()
                             End Using
                         End If

@@ -100,18 +100,23 @@ Public Class pts2Profile
                             DebugProc.ddebug(1, "Util.Insert", ex)
                         End Try
                         ' A side database with no default objects and no document is used only to
-                        ' read the block drawing, then disposed once it is inserted.
-                        Dim acSideDb As New Database(False, True)
-                        acSideDb.ReadDwgFile(strPath, System.IO.FileShare.Read, True, "")
-                        blkId = cdDb.Insert(strBlockname, acSideDb, False)
-                        acSideDb.Dispose()
+                        ' read the block drawing, then disposed once it is inserted. A block file
+                        ' that was not found places no block.
+                        If strPath.Length > 0 Then
+                            Using acSideDb As New Database(False, True)
+                                acSideDb.ReadDwgFile(strPath, System.IO.FileShare.Read, True, "")
+                                blkId = cdDb.Insert(strBlockname, acSideDb, False)
+                            End Using
+                        End If
                     Else
                         blkId = ceSymTbl.GetSymbolTableRecId(GetType(BlockTableRecord), strBlockname, cdDb)
                     End If
 
-                    Dim newRef As New BlockReference(ptLoc, blkId)
-                    newRef.ScaleFactors = New Scale3d(dblBlockScale, dblBlockScale, dblBlockScale)
-                    acTrans.AddToDb(newRef)
+                    If Not blkId.IsNull Then
+                        Dim newRef As New BlockReference(ptLoc, blkId)
+                        newRef.ScaleFactors = New Scale3d(dblBlockScale, dblBlockScale, dblBlockScale)
+                        acTrans.AddToDb(newRef)
+                    End If
                     acTrans.Commit()
                 End Using
             End If
