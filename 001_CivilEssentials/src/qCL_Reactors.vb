@@ -63,7 +63,9 @@ Public Class qCL_Reactors
 
             ' ObjectClosed is hooked on the point as opened in this transaction, so
             ' qF_ObjectClosed runs when that open is closed.
-            AddHandler qA_Trans.GetObject(qObjDBObj.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead).ObjectClosed, AddressOf qF_ObjectClosed
+            Dim qA_OpenObj As Autodesk.AutoCAD.DatabaseServices.DBObject = qA_Trans.GetObject(qObjDBObj.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+            RemoveHandler qA_OpenObj.ObjectClosed, AddressOf qF_ObjectClosed
+            AddHandler qA_OpenObj.ObjectClosed, AddressOf qF_ObjectClosed
 
             'start a transaction, then exit it and check if modified false has been fired
             qC3D_Point.Update()
@@ -71,6 +73,7 @@ Public Class qCL_Reactors
             qA_Trans.Dispose()
 
         Catch ex As Exception
+            MsgBox("Error creating point reactor: " & ex.Message)
             qObjDBObj = Nothing
             If Not qA_Trans.IsDisposed Then
                 qA_Trans.Dispose()

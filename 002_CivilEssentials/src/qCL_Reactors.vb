@@ -83,6 +83,7 @@ Public Class qCL_Reactors
             dbObjectForWrite = transactionWrite.GetObject(dbObject.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
             'NOTE: This must be done within the transaction that modifies the object.
+            RemoveHandler dbObjectForWrite.ObjectClosed, AddressOf qF_ObjectClosed
             AddHandler dbObjectForWrite.ObjectClosed, AddressOf qF_ObjectClosed
 
             'Do an update to the point
@@ -96,6 +97,7 @@ Public Class qCL_Reactors
             transactionWrite.Dispose()
 
         Catch oEx As Exception
+            MsgBox("Error creating point reactor: " & oEx.Message)
             dbObject = Nothing
             If Not transactionWrite.IsDisposed Then
                 transactionWrite.Dispose()

@@ -70,7 +70,9 @@ Public Class qCL_Reactors
             tr = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction
             ' The handler goes on the object opened in this transaction, and the Update below
             ' changes the point so that the closed event fires.
-            AddHandler tr.GetObject(myDBObject.ObjectId, OpenMode.ForRead).ObjectClosed, AddressOf qF_ObjectClosed
+            Dim OpenObject As DBObject = tr.GetObject(myDBObject.ObjectId, OpenMode.ForRead)
+            RemoveHandler OpenObject.ObjectClosed, AddressOf qF_ObjectClosed
+            AddHandler OpenObject.ObjectClosed, AddressOf qF_ObjectClosed
 
             ' Do something with the Interop objects - force a change on the Point 
             ' To trigger the Closed event 
@@ -81,6 +83,7 @@ Public Class qCL_Reactors
             tr.Commit()
             tr.Dispose()
         Catch ex As System.Exception
+            MsgBox("Error creating point reactor: " & ex.Message)
             myDBObject = Nothing
             If Not tr.IsDisposed Then
                 tr.Dispose()
