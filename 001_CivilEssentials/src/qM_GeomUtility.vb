@@ -81,8 +81,8 @@ Module qM_GeomUtility
             Dim currSpaceBlkTblRcd As BlockTableRecord = docTr.GetObject(blkTbl(BlockTableRecord.ModelSpace),
                                 OpenMode.ForWrite)
             Dim dbPoint As DBPoint = New DBPoint(q_pt)
-            dbPoint.ColorIndex = 2
             dbPoint.SetDatabaseDefaults()
+            dbPoint.ColorIndex = 2
             currSpaceBlkTblRcd.AppendEntity(dbPoint)
             docTr.AddNewlyCreatedDBObject(dbPoint, True)
             docTr.Commit()
@@ -129,8 +129,8 @@ Module qM_GeomUtility
     End Function
     ''' <summary>
     ''' Intersects the infinite lines through pt1-pt2 and pt3-pt4, always with Z = 0. When q_Flag
-    ''' ends False, q_RetVal is left as passed in. A line counts as vertical only when its X span is
-    ''' below q_Precision, and with the default of 0 none does.
+    ''' ends False, q_RetVal is left as passed in. A line counts as vertical when its X span is at
+    ''' most q_Precision, so with the default of 0 only an exactly vertical line does.
     ''' </summary>
     Sub solleRen_GetInterSection2D(q_pt1 As Point3d, q_pt2 As Point3d, q_pt3 As Point3d, q_pt4 As Point3d, ByRef q_RetVal As Point3d, ByRef q_Flag As Boolean, Optional q_Precision As Double = 0)
         q_Flag = True
@@ -138,14 +138,14 @@ Module qM_GeomUtility
         Dim Flag1, Flag2 As Boolean
         Dim a1, a2, b1, b2 As Double
 
-        If Abs(q_pt2.X - q_pt1.X) < q_Precision Then
+        If Abs(q_pt2.X - q_pt1.X) <= q_Precision Then
             Flag1 = True
         Else
             a1 = (q_pt2.Y - q_pt1.Y) / (q_pt2.X - q_pt1.X)
             b1 = q_pt1.Y - a1 * q_pt1.X
         End If
 
-        If Abs(q_pt4.X - q_pt3.X) < q_Precision Then
+        If Abs(q_pt4.X - q_pt3.X) <= q_Precision Then
             Flag2 = True
         Else
             a2 = (q_pt4.Y - q_pt3.Y) / (q_pt4.X - q_pt3.X)

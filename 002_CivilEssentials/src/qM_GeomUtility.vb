@@ -124,8 +124,8 @@ Module qM_GeomUtility
             Dim qBlockTable As Autodesk.AutoCAD.DatabaseServices.BlockTable = qTransaction.GetObject(qLocalDatabase.BlockTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
             Dim qBlockTableRecord As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord = qTransaction.GetObject(qBlockTable(Autodesk.AutoCAD.DatabaseServices.BlockTableRecord.ModelSpace), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
             Dim qNewDBPoint As New Autodesk.AutoCAD.DatabaseServices.DBPoint(q_pt)
-            qNewDBPoint.ColorIndex = 2
             qNewDBPoint.SetDatabaseDefaults()
+            qNewDBPoint.ColorIndex = 2
             ' The entity has to be appended to model space and registered with the transaction
             ' before the commit, or it is never kept in the drawing.
             qBlockTableRecord.AppendEntity(qNewDBPoint)
@@ -210,14 +210,14 @@ Module qM_GeomUtility
         Dim q_k2 As Double
         Dim q_c2 As Double
 
-        If (Math.Abs(q_pt2.X - q_pt1.X) < q_Precision) Then
+        If (Math.Abs(q_pt2.X - q_pt1.X) <= q_Precision) Then
             q_eqLine1Vert = True
         Else
             q_k1 = (q_pt2.Y - q_pt1.Y) / (q_pt2.X - q_pt1.X)
             q_c1 = q_pt1.Y - q_k1 * q_pt1.X
         End If
 
-        If (Math.Abs(q_pt4.X - q_pt3.X) < q_Precision) Then
+        If (Math.Abs(q_pt4.X - q_pt3.X) <= q_Precision) Then
             q_eqLine2Vert = True
         Else
             q_k2 = (q_pt4.Y - q_pt3.Y) / (q_pt4.X - q_pt3.X)

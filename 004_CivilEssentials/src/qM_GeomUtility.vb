@@ -142,8 +142,8 @@ Module qM_GeomUtility
 
             Dim btr As BlockTableRecord = trans.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
             Dim dbP As New DBPoint(q_pt)
-            dbP.ColorIndex = 2
             dbP.SetDatabaseDefaults()
+            dbP.ColorIndex = 2
             btr.AppendEntity(dbP)
             trans.AddNewlyCreatedDBObject(dbP, True)
             trans.Commit()
@@ -206,9 +206,9 @@ Module qM_GeomUtility
         Dim q_xSame As Boolean
         Dim q_ySame As Boolean
 
-        ' A tolerance of 0 never satisfies "< 0", so a vertical line is only detected when
-        ' q_Precision is positive.
-        If Abs(q_pt2.X - q_pt1.X) < q_Precision Then
+        ' A line is vertical when its X span is at most q_Precision, so with a tolerance of 0
+        ' only an exactly vertical line is.
+        If Abs(q_pt2.X - q_pt1.X) <= q_Precision Then
             q_xSame = True
         Else
             k = (q_pt2.Y - q_pt1.Y) / (q_pt2.X - q_pt1.X)
@@ -217,7 +217,7 @@ Module qM_GeomUtility
 
         Dim k1 As Double
         Dim b1 As Double
-        If Abs(q_pt4.X - q_pt3.X) < q_Precision Then
+        If Abs(q_pt4.X - q_pt3.X) <= q_Precision Then
             q_ySame = True
         Else
             k1 = (q_pt4.Y - q_pt3.Y) / (q_pt4.X - q_pt3.X)
