@@ -253,6 +253,8 @@ Friend Class AeccCogo_XYZ
         ReturnData = ReturnData & Spaces & "AeccCogo Point #: "
         If Not CogoPoint Is Nothing Then
             ReturnData = ReturnData & CogoPoint.Number.ToString & vbCrLf
+        Else
+            ReturnData = ReturnData & vbCrLf
         End If
         If _IsRelationshipBroken = True Then
             ReturnData = ReturnData & Spaces & "Item is broken : " & _IsRelationshipBrokenReason & vbCrLf

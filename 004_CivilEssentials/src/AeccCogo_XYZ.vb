@@ -232,6 +232,8 @@ Class AeccCogo_XYZ
         Desc = Desc & SpaceString & "AeccCogo Point #: "
         If Not (CogoPoint Is Nothing) Then
             Desc = Desc & CogoPoint.Number.ToString & vbCrLf
+        Else
+            Desc = Desc & vbCrLf
         End If
 
         If _IsRelationshipBroken Then

@@ -230,7 +230,7 @@ Friend Class AeccCogo_XYZ
         Dim ExtraSpace As String = Spaces(Indent + 4)
 
         Results &= istr & "AeccCogo Point #: "
-        If Not CogoPoint Is Nothing Then Results &= CogoPoint.Number.ToString & vbCrLf
+        If Not CogoPoint Is Nothing Then Results &= CogoPoint.Number.ToString & vbCrLf Else Results &= vbCrLf
 
         If _IsRelationshipBroken Then
             Results &= istr & "Item is broken : " & _IsRelationshipBrokenReason & vbCrLf
