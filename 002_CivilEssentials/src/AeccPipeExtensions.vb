@@ -197,7 +197,7 @@ Module AeccPipeExtensions
         Cy2 = (Cy - By)
 
         'find length 
-        Dim len As Double = Math.Sqrt(Bx2 ^ 2 + Cy2 ^ 2) * Math.Sqrt(By2 ^ 2 + Cx2 ^ 2)
+        Dim len As Double = Math.Abs(Bx2 * Cy2 - By2 * Cx2)
 
         Return len
 
@@ -317,9 +317,9 @@ Module AeccPipeExtensions
 #Region "UDP Metrics"
 
     ''' <summary>
-    ''' Process-wide cache shared by every pipe and drawing and never cleared, so the first pipe
-    ''' that resolves a description fixes the field name and context for all later pipes. Keys
-    ''' are the description exactly as passed, but the match below ignores case and surrounding
+    ''' Process-wide cache that is never cleared. Entries are kept per drawing and part family,
+    ''' so a field name and context are reused only for pipes of the same family. Keys
+    ''' end with the description exactly as passed, but the match below ignores case and surrounding
     ''' spaces. "Slope" and " slope " therefore make two entries for one field. Failed lookups
     ''' are not cached and are searched again on every call.
     ''' </summary>
@@ -330,11 +330,12 @@ Module AeccPipeExtensions
 
         ' On the first call the dictionary is created and the lookup is skipped, since it
         ' would be empty.
+        Dim cacheKey As String = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe).Database.UnmanagedObject.ToString & "|" & pipe.PartFamily.Guid & "|" & description
         If DescriptionToContext Is Nothing Then
             DescriptionToContext = New Dictionary(Of String, PartDataFieldInfo)
         Else
             Dim pInfo As PartDataFieldInfo = Nothing
-            If DescriptionToContext.TryGetValue(description, pInfo) Then
+            If DescriptionToContext.TryGetValue(cacheKey, pInfo) Then
                 Return pInfo
             End If
 
@@ -357,7 +358,7 @@ Module AeccPipeExtensions
                     partInfo.Context = pDataField.ContextString
                     partInfo.Name = pDataField.Name
                     partInfo.Description = pDataField.Description
-                    DescriptionToContext.Add(description, partInfo)
+                    DescriptionToContext.Add(cacheKey, partInfo)
                     Return partInfo
                 End If
             Next
@@ -700,9 +701,8 @@ Module AeccPipeExtensions
     <System.Runtime.CompilerServices.Extension()> _
     Public Function GetFlowRate(ByVal pipe As AeccPipe) As Double
         Dim ObjId As ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe)
-        ' Opening for write needs a transaction and throws for an entity on a locked layer,
-        ' even though the value is only read.
-        Dim mPipe As Pipe = DirectCast(ObjId.GetObject(OpenMode.ForWrite), Pipe)
+        ' Opening for read needs a transaction; the value is only read.
+        Dim mPipe As Pipe = DirectCast(ObjId.GetObject(OpenMode.ForRead), Pipe)
         Return mPipe.FlowRate
     End Function
 
@@ -732,6 +732,7 @@ Module AeccPipeExtensions
                 ' through COM, then look it up again. A second failure is reported on the
                 ' command line and returns False.
                 pipe.PartDataRecord.Append(udpDesc, pipe.PartDataRecord.Count)
+                myPartData = mPipe.PartData
 
                 Dim pInfo As PartDataFieldInfo = pipe.GetContextByDescription(udpDesc)
                 Dim pField As PartDataField = myPartData.GetDataFieldBy(pInfo.Name)
@@ -1045,7 +1046,7 @@ Module AeccPipeExtensions
         Dim pipeNet As Pipe = pipe.GetNETPipe
         Using curvePipe As New CircularArc2d(If(pipe.StartPoint.Z < pipe.EndPoint.Z, pipeNet.StartPoint.ToPoint2d, pipeNet.EndPoint.ToPoint2d),
                                              pipeNet.GetPointAtParam((pipeNet.EndParam - pipeNet.StartParam) / 2).ToPoint2d,
-                                             If(pipeNet.StartPoint.Z < pipeNet.EndPoint.Z, pipeNet.StartPoint.ToPoint2d, pipeNet.EndPoint.ToPoint2d))
+                                             If(pipeNet.StartPoint.Z < pipeNet.EndPoint.Z, pipeNet.EndPoint.ToPoint2d, pipeNet.StartPoint.ToPoint2d))
             Dim testPt As Point2d = modGLOBAL.PolarPoint(curvePipe.StartPoint.ToPoint3d, curvePipe.StartAngle, 1.0).ToPoint2d
         End Using
     End Sub

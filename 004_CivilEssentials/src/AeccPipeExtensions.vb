@@ -130,9 +130,7 @@ Module AeccPipeExtensions
         Dim CBx As Single = CSng(Cx - Bx)
         Dim CBy As Single = CSng(Cy - By)
 
-        Length = CSng(
-            Math.Sqrt(BAx ^ 2 + CBy ^ 2) *
-            Math.Sqrt(BAy ^ 2 + CBx ^ 2))
+        Length = CSng(Math.Abs(BAx * CBy - BAy * CBx))
 
         Return Length
     End Function
@@ -218,17 +216,18 @@ Module AeccPipeExtensions
 
     Public Property DescriptionToContext As Dictionary(Of String, PartDataFieldInfo)
     Public Function GetContextByDescription(ByVal pipe As Autodesk.AECC.Interop.Pipe.AeccPipe, ByVal description As String) As PartDataFieldInfo
-        ' The cache is module-wide and shared by every pipe, so the first pipe with a matching
-        ' field decides the entry for that description. Misses are not stored, and an unknown
+        ' The cache is module-wide. Entries are kept per drawing and part family, so a field name
+        ' is reused only for pipes of the same family. Misses are not stored, and an unknown
         ' description rescans the part data on each call.
+        Dim cacheKey As String = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe).Database.GetHashCode.ToString & "|" & pipe.PartFamily.Guid & "|" & description
         If _DescriptionToContext Is Nothing Then
             _DescriptionToContext = New Dictionary(Of String, PartDataFieldInfo)
         Else
             Dim val As PartDataFieldInfo = Nothing
-            ' Keys are the description exactly as passed. Option Compare Text does not reach the
+            ' Keys end with the description exactly as passed. Option Compare Text does not reach the
             ' Dictionary comparer, so "Diameter" and " diameter" are separate keys even though the
             ' scan below treats them as equal.
-            If _DescriptionToContext.TryGetValue(description, val) Then
+            If _DescriptionToContext.TryGetValue(cacheKey, val) Then
                 Return val
             End If
         End If
@@ -242,7 +241,7 @@ Module AeccPipeExtensions
                     pd.Context = df.ContextString
                     pd.Name = df.Name
                     pd.Description = df.Description
-                    _DescriptionToContext.Add(description, pd)
+                    _DescriptionToContext.Add(cacheKey, pd)
                     Return pd
                 End If
             Next
@@ -463,8 +462,8 @@ Module AeccPipeExtensions
         Dim civNETPipe As Autodesk.Civil.DatabaseServices.Pipe
         Dim objID As Autodesk.AutoCAD.DatabaseServices.ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe)
         ' GetObject works in the top transaction of the working database, so a transaction must be
-        ' open. The pipe is opened for write even though only FlowRate is read.
-        civNETPipe = objID.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
+        ' open. The pipe is opened for read, as only FlowRate is read.
+        civNETPipe = objID.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
         Return civNETPipe.FlowRate
     End Function
@@ -495,6 +494,7 @@ Module AeccPipeExtensions
                 ' appended through COM, and the same lookup is retried once. A second failure
                 ' prints to the command line and returns False.
                 pipe.PartDataRecord.Append(udpDesc, pipe.PartDataRecord.Count)
+                nPD = civNetPipe.PartData
 
                 Dim udpInfo = GetContextByDescription(pipe, udpDesc)
                 Dim f_desc As Autodesk.Civil.DatabaseServices.PartDataField = nPD.GetDataFieldBy(udpInfo.Name)
@@ -772,7 +772,7 @@ Module AeccPipeExtensions
         Dim curvePipe = GetNETPipe(pipe)
         Dim arcPipe As New Geometry.CircularArc2d(If(pipe.StartPoint.Z < pipe.EndPoint.Z, curvePipe.StartPoint.ToPoint2d, curvePipe.EndPoint.ToPoint2d),
                                                   curvePipe.GetPointAtParam((curvePipe.EndParam - curvePipe.StartParam) / 2).ToPoint2d,
-                                                  If(curvePipe.StartPoint.Z < curvePipe.EndPoint.Z, curvePipe.StartPoint.ToPoint2d, curvePipe.EndPoint.ToPoint2d)
+                                                  If(curvePipe.StartPoint.Z < curvePipe.EndPoint.Z, curvePipe.EndPoint.ToPoint2d, curvePipe.StartPoint.ToPoint2d)
                                                 )
         Try
             Dim testEnd = PolarPoint(arcPipe.StartPoint.ToPoint3d, arcPipe.StartAngle, 1).ToPoint2d

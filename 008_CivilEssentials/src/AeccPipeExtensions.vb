@@ -151,7 +151,7 @@ Module AeccPipeExtensions
         Dim BCy As Single = Cy - By
 
         ' Calculate cross product length.
-        Dim cross As Single = Math.Sqrt(BAx ^ 2 + BCy ^ 2) * Math.Sqrt(BAy ^ 2 + BCx ^ 2)
+        Dim cross As Single = Math.Abs(BAx * BCy - BAy * BCx)
         Return cross
 
     End Function
@@ -248,11 +248,13 @@ Module AeccPipeExtensions
 
         Dim dataFieldContext As PartDataFieldInfo
         ' The first call only creates the empty dictionary. Descriptions that match no field are
-        ' never stored, so each miss scans the part data again.
+        ' never stored, so each miss scans the part data again. Entries are kept per drawing and
+        ' part family, so a field name is reused only for pipes of the same family.
+        Dim cacheKey As String = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe).Database.GetHashCode.ToString & "|" & pipe.PartFamily.Guid & "|" & description
         If _DescriptionToContext Is Nothing Then
             _DescriptionToContext = New Dictionary(Of String, PartDataFieldInfo)
         Else
-            If _DescriptionToContext.TryGetValue(description, dataFieldContext) Then
+            If _DescriptionToContext.TryGetValue(cacheKey, dataFieldContext) Then
                 Return dataFieldContext
             End If
         End If
@@ -271,7 +273,7 @@ Module AeccPipeExtensions
                     pdfInfo.Context = pdf.ContextString
                     pdfInfo.Name = pdf.Name
                     pdfInfo.Description = pdf.Description
-                    _DescriptionToContext.Add(description, pdfInfo)
+                    _DescriptionToContext.Add(cacheKey, pdfInfo)
                     Return pdfInfo
                 End If
             Next
@@ -568,9 +570,9 @@ Module AeccPipeExtensions
     <System.Runtime.CompilerServices.Extension()>
     Public Function GetFlowRate(ByVal pipe As AeccPipe) As Double
         Dim oIDptr As ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe)
-        ' The pipe is opened for write through the caller's transaction, since none is started
-        ' here.
-        Dim oPipe As Pipe = oIDptr.GetObject(OpenMode.ForWrite)
+        ' The pipe is opened for read through the caller's transaction, since none is started
+        ' here; the value is only read.
+        Dim oPipe As Pipe = oIDptr.GetObject(OpenMode.ForRead)
         Return oPipe.FlowRate
     End Function
 
@@ -604,6 +606,7 @@ Module AeccPipeExtensions
                 ' end of the record, then the lookup and write are retried. False and a
                 ' command-line message result only when both attempts fail.
                 pipe.PartDataRecord.Append(udpDesc, pipe.PartDataRecord.Count)
+                pdr = oPipe.PartData
                 Dim pdfInfo As PartDataFieldInfo = GetContextByDescription(pipe, udpDesc)
                 pdr.GetDataFieldBy(pdfInfo.Name).Value = udpValue
                 oPipe.PartData = pdr
@@ -882,8 +885,8 @@ Module AeccPipeExtensions
                                                 civPipe.EndPoint.ToPoint2d()),
                                                 civPipe.GetPointAtParam((civPipe.EndParam - civPipe.StartParam) / 2).ToPoint2d(),
                                                 If(civPipe.StartPoint.Z < civPipe.EndPoint.Z,
-                                                civPipe.StartPoint.ToPoint2d(),
-                                                civPipe.EndPoint.ToPoint2d()))
+                                                civPipe.EndPoint.ToPoint2d(),
+                                                civPipe.StartPoint.ToPoint2d()))
 
             Dim arcOrig As Point3d = halfHalfArc.StartPoint.ToPoint3d()
             Dim arcAngle As Double = halfHalfArc.StartAngle
