@@ -106,6 +106,7 @@ Module AeccStructureExtensions
                         ' below scans the structure's fields again.
                         structureToFind.PartDataRecord.Append(udpDescription, 0)
                         Dim fieldData = GetContextByDescription(structureToFind, udpDescription)
+                        partData = structureCivUv.PartData
                         Dim partDataField As Autodesk.Civil.DatabaseServices.PartDataField
                         partDataField = partData.GetDataFieldBy(fieldData.Name)
                         partDataField.Value = udpValue
@@ -120,7 +121,7 @@ Module AeccStructureExtensions
                 tr.Commit()
             End Using
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+            Util.Print_To_Command_Line(Environment.NewLine & "Could not set the UDP value for " & structureToFind.Name & ": " & ex.Message)
         End Try
     End Sub
 

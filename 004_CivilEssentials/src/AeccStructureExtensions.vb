@@ -55,7 +55,7 @@ Module AeccStructureExtensions
     ''' </summary>
     <System.Runtime.CompilerServices.Extension>
     Public Sub SetUdpProperty(ByVal structureToFind As AeccStructure, ByRef udpDescription As String, ByRef udpValue As String)
-        ' Only AutoCAD runtime exceptions are swallowed here; the inner handlers already catch
+        ' Only AutoCAD runtime exceptions are caught and reported here; the inner handlers already catch
         ' everything raised while setting the value.
         Try
             Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Application.DocumentManager.MdiActiveDocument.Database
@@ -80,6 +80,7 @@ Module AeccStructureExtensions
                         structureToFind.PartDataRecord.Append(udpDescription, Autodesk.AECC.Interop.Pipe.AeccSubdivisionType.kBySize)
                         Dim context As PartDataFieldInfo
                         context = GetContextByDescription(structureToFind, udpDescription)
+                        pRec = struct.PartData
                         pRec.GetDataFieldBy(context.Name).Value = udpValue
                         struct.PartData = pRec
                     Catch innerEx As Exception
@@ -92,6 +93,7 @@ Module AeccStructureExtensions
                 trans.Commit()
             End Using
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Util.Print_To_Command_Line(Environment.NewLine & "Could not set the UDP value for " & structureToFind.Name & ": " & ex.Message)
         End Try
     End Sub
 

@@ -14,7 +14,7 @@ Module AeccStructureExtensions
     End Function
     Public Sub SetUdpProperty(structureToFind As Autodesk.AECC.Interop.Pipe.AeccStructure, ByRef udpDescription As String, ByRef udpValue As String)
         Try
-            ' Only AutoCAD runtime exceptions are swallowed here; anything else thrown outside the
+            ' Only AutoCAD runtime exceptions are caught and reported here; anything else thrown outside the
             ' inner Try reaches the caller.
             Using t As Autodesk.AutoCAD.DatabaseServices.Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Dim oid As Autodesk.AutoCAD.DatabaseServices.ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(structureToFind)
@@ -32,6 +32,7 @@ Module AeccStructureExtensions
                         ' A failed earlier lookup was not cached, so this scans the record again
                         ' and can find the appended field.
                         Dim myField As PartDataFieldInfo = GetContextByDescription(structureToFind, udpDescription)
+                        pdr = str.PartData
                         pid = pdr.GetDataFieldBy(myField.Name)
                         pid.Value = udpValue
                         str.PartData = pdr
@@ -44,6 +45,7 @@ Module AeccStructureExtensions
                 t.Commit()
             End Using
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Util.Print_To_Command_Line(Environment.NewLine & "Could not set the UDP value for " & structureToFind.Name & ": " & ex.Message)
         End Try
     End Sub
     Public Function DrillDown(ByRef db As Autodesk.AutoCAD.DatabaseServices.Database, ByRef val As Autodesk.AutoCAD.DatabaseServices.ObjectId) As Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
