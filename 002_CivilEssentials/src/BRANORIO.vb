@@ -107,8 +107,11 @@ Public Class BRANORIO
                                 ElementFilePath = ElementFilePath & ".D" & StormEventYr
                             End If
                         Else
-                            ' For WSPGW, the suffix is appended to whatever name was picked.
-                            ElementFilePath = ElementFilePath & "_" & StormEventYr & ".WSW"
+                            ' For WSPGW, the suffix is appended unless the picked name already ends
+                            ' in .wsw (any case).
+                            If Not ElementFilePath.ToLower.EndsWith(".wsw") Then
+                                ElementFilePath = ElementFilePath & "_" & StormEventYr & ".WSW"
+                            End If
                         End If
 
                     Else
@@ -119,8 +122,8 @@ Public Class BRANORIO
         End While
 
         ' FileMode.Create truncates an existing file.
-        Dim fileStream As New System.IO.FileStream(ElementFilePath, System.IO.FileMode.Create)
-        Dim sw As New System.IO.StreamWriter(fileStream)
+        Using fileStream As New System.IO.FileStream(ElementFilePath, System.IO.FileMode.Create)
+        Using sw As New System.IO.StreamWriter(fileStream)
 
 
         With sw
@@ -196,11 +199,11 @@ Public Class BRANORIO
                         If deflectionAngGJA.ApproximatelyEquals(0) Or deflectionAngGJA.ApproximatelyEquals(Math.PI) Or deflectionAngGJA.ApproximatelyEquals(2 * Math.PI) Then
                             'Deflection Angle is near zero, PI or 2*PI then
                         Else
-                            ' Non-trivial deflections are shifted down by 2*PI, so the written
-                            ' angle is negative. For example, 0.5 rad becomes -5.7832 rad, or
-                            ' -331.354 deg. Angles within tolerance of 0, PI or 2*PI leave all
+                            ' Non-trivial deflections above PI are shifted down by 2*PI, so the
+                            ' written angle lies between -PI and PI. For example, 0.5 rad stays
+                            ' 0.5 rad, or 28.648 deg. Angles within tolerance of 0, PI or 2*PI leave all
                             ' three strings empty, so no bend is written.
-                            If deflectionAngGJA < 2 * Math.PI Then
+                            If deflectionAngGJA > Math.PI Then
                                 deflectionAngGJA = deflectionAngGJA - Math.PI * 2
                             End If
                             deflectionAngStr = deflectionAngGJA.ToDegrees.ToStringRound(3)
@@ -241,7 +244,7 @@ Public Class BRANORIO
                                     If deflectionAngGJA.ApproximatelyEquals(0) Or deflectionAngGJA.ApproximatelyEquals(Math.PI) Or deflectionAngGJA.ApproximatelyEquals(2 * Math.PI) Then
                                         'Deflection Angle is near zero, PI or 2*PI then
                                     Else
-                                        If deflectionAngGJA < 2 * Math.PI Then
+                                        If deflectionAngGJA > Math.PI Then
                                             deflectionAngGJA = deflectionAngGJA - Math.PI * 2
                                         End If
                                         deflectionAngStr = deflectionAngGJA.ToDegrees.ToStringRound(2)
@@ -422,13 +425,15 @@ Public Class BRANORIO
 
         End With
         fileStream.Close()
+        End Using
+        End Using
         ' The written file is reloaded into the editor. Cancelling leaves the file as written.
         Dim frmTE As New frmTextEditor()
         frmTE.RichTextBoxBRANORIO.LoadFile(ElementFilePath, System.Windows.Forms.RichTextBoxStreamType.PlainText)
         frmTE.RichTextBoxBRANORIO.Font = New System.Drawing.Font("Courier New", 10)
         If Application.ShowModalDialog(frmTE) = System.Windows.Forms.DialogResult.OK Then
-            ' On OK, the editor text replaces the file, split on Environment.NewLine.
-            Dim lines As List(Of String) = frmTE.RichTextBoxBRANORIO.Text.Split(New String() {Environment.NewLine}, StringSplitOptions.None).ToList
+            ' On OK, the editor text replaces the file, one entry per editor line.
+            Dim lines As List(Of String) = frmTE.RichTextBoxBRANORIO.Lines.ToList
             System.IO.File.WriteAllLines(ElementFilePath, lines)
         End If
     End Sub

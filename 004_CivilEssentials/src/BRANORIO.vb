@@ -175,7 +175,9 @@ Public Class BRANORIO
                                 fileName &= ".D" & StormEventYr
                             End If
                         Else
-                            fileName &= "_" & StormEventYr & ".WSW"
+                            If Not fileName.ToLower.EndsWith(".wsw") Then
+                                fileName &= "_" & StormEventYr & ".WSW"
+                            End If
                         End If
 
                     End If
@@ -186,8 +188,8 @@ Public Class BRANORIO
 
 
             ' FileMode.Create truncates an existing file, and the Yes answer above relies on that.
-            Dim fs As New FileStream(fileName, FileMode.Create)
-            Dim sw As New StreamWriter(fs)
+            Using fs As New FileStream(fileName, FileMode.Create)
+            Using sw As New StreamWriter(fs)
 
             With sw
 
@@ -276,7 +278,7 @@ Public Class BRANORIO
                             ' strings empty, so no angle point is written.
                             If Not (deltaAngle.ApproximatelyEquals(0) Or deltaAngle.ApproximatelyEquals(Math.PI) Or deltaAngle.ApproximatelyEquals(2 * Math.PI)) Then
 
-                                If deltaAngle < 2 * Math.PI Then deltaAngle -= 2 * Math.PI
+                                If deltaAngle > Math.PI Then deltaAngle -= 2 * Math.PI
 
                                 strDeltaAng = deltaAngle.ToDegrees().ToStringRound(3)
                                 strDeltaAngDeci = ".000"
@@ -322,7 +324,7 @@ Public Class BRANORIO
 
                                         If Not (deltaAngle2.ApproximatelyEquals(0) Or deltaAngle2.ApproximatelyEquals(Math.PI) Or deltaAngle2.ApproximatelyEquals(2 * Math.PI)) Then
 
-                                            If deltaAngle2 < 2 * Math.PI Then deltaAngle2 -= 2 * Math.PI
+                                            If deltaAngle2 > Math.PI Then deltaAngle2 -= 2 * Math.PI
 
                                             strDeltaAng = deltaAngle2.ToDegrees().ToStringRound(2)
                                             strDeltaAngDeci = ".000"
@@ -528,6 +530,8 @@ Public Class BRANORIO
             End With
 
             fs.Close()
+            End Using
+            End Using
 
             'Launch file in Text Editor
             Dim frmEditBRANORIO As New frmTextEditor
@@ -540,7 +544,7 @@ Public Class BRANORIO
 
             'Process Results
             If response = Windows.Forms.DialogResult.OK Then
-                Dim warnLines As List(Of String) = frmEditBRANORIO.RichTextBoxBRANORIO.Text.Split({Environment.NewLine}, StringSplitOptions.None).ToList()
+                Dim warnLines As List(Of String) = frmEditBRANORIO.RichTextBoxBRANORIO.Lines.ToList()
                 IO.File.WriteAllLines(fileName, warnLines)
             End If
 

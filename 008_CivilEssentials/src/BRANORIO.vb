@@ -100,7 +100,7 @@ Public Class BRANORIO
                         ' it already ends that way, compared case-insensitively.
                         If Not strFileName.ToLower.EndsWith(".d" & StormEventYr) Then strFileName = strFileName & ".D" & StormEventYr
                     Else
-                        strFileName = strFileName & "_" & StormEventYr & ".WSW"
+                        If Not strFileName.ToLower.EndsWith(".wsw") Then strFileName = strFileName & "_" & StormEventYr & ".WSW"
                     End If
                 Else
                     Exit Sub
@@ -109,8 +109,8 @@ Public Class BRANORIO
         End While
 
         ' FileMode.Create truncates a file that already exists.
-        Dim objFS As New FileStream(strFileName, FileMode.Create)
-        Dim objSW As New StreamWriter(objFS)
+        Using objFS As New FileStream(strFileName, FileMode.Create)
+        Using objSW As New StreamWriter(objFS)
         With objSW
             ' The leading 1/0 line is written only in the non-WSPGW format.
             If boolUseWSPGW = False Then
@@ -199,9 +199,8 @@ Public Class BRANORIO
                         ' Angles near 0, π or 2π count as straight-through, so the three fields
                         ' stay empty.
                         If Not (dDeflectionAng.ApproximatelyEquals(0) Or dDeflectionAng.ApproximatelyEquals(Math.PI) Or dDeflectionAng.ApproximatelyEquals(Math.Tau)) Then
-                            ' For any angle below 2π this subtracts a full turn. Example: 0.5 rad
-                            ' becomes about -5.783 rad, which is written as -331.352 degrees.
-                            If dDeflectionAng < Math.Tau Then dDeflectionAng = dDeflectionAng - Math.Tau
+                            ' An angle above π is taken a full turn back, so it lies between -π and π.
+                            If dDeflectionAng > Math.PI Then dDeflectionAng = dDeflectionAng - Math.Tau
                             strDeltaAngle = dDeflectionAng.ToDegrees.ToStringRound(3)
                             strManningsN = ".000"
                             strNumPipes = "0"
@@ -255,7 +254,7 @@ Public Class BRANORIO
                                     Dim dDeflectionAng2 = GetDeflectionAngleByPoints(p, pointLowEnd.ToPoint3d, pointHighEnd.ToPoint3d)
 
                                     If Not (dDeflectionAng2.ApproximatelyEquals(0) Or dDeflectionAng2.ApproximatelyEquals(Math.PI) Or dDeflectionAng2.ApproximatelyEquals(Math.Tau)) Then
-                                        If dDeflectionAng2 < Math.Tau Then dDeflectionAng2 = dDeflectionAng2 - Math.Tau
+                                        If dDeflectionAng2 > Math.PI Then dDeflectionAng2 = dDeflectionAng2 - Math.Tau
                                         ' The last pipe's angle is rounded to 2 places, while
                                         ' middle pipes use 3.
                                         strDeltaAngle = dDeflectionAng2.ToDegrees.ToStringRound(2)
@@ -412,6 +411,8 @@ Public Class BRANORIO
             .Close()
         End With
         objFS.Close()
+        End Using
+        End Using
 
         Dim frmTextFileEditor As New frmTextEditor
         With frmTextFileEditor
@@ -421,7 +422,7 @@ Public Class BRANORIO
 
         ' On OK the edited text replaces the file. On cancel the file stays as generated.
         If Application.ShowModalDialog(frmTextFileEditor) = Windows.Forms.DialogResult.OK Then
-            Dim branorioList As List(Of String) = frmTextFileEditor.RichTextBoxBRANORIO.Text.Split({Environment.NewLine}, StringSplitOptions.None).ToList
+            Dim branorioList As List(Of String) = frmTextFileEditor.RichTextBoxBRANORIO.Lines.ToList
             IO.File.WriteAllLines(strFileName, branorioList)
         End If
     End Sub
