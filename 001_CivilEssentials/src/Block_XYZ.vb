@@ -286,11 +286,11 @@ Class Block_XYZ
         Return s
     End Function
     Public Overrides Function ToString() As String
-        Return "Insert Block::" & blk.Name & "::Attribute::" & Attribute_Name
+        Return "Insert Block::" & If(blk Is Nothing, "", blk.Name) & "::Attribute::" & Attribute_Name
     End Function
     Public Function ToList() As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim rb As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        ceResultBuffer.AddStringToResult(rb, "Insert Block", blk.Name)
+        ceResultBuffer.AddStringToResult(rb, "Insert Block", If(blk Is Nothing, "", blk.Name))
         ceResultBuffer.AddStringToResult(rb, "Attribute", Attribute_Name)
         ceResultBuffer.AddStringToResult(rb, "Elevation Method", Elevation_Method)
         ceResultBuffer.AddStringToResult(rb, "Block Handle", Handle)

@@ -150,7 +150,9 @@ Friend Class Block_XYZ
             Return blk.InsertionPoint(0)
         End Get
         Set(value As Double)
-            blk.InsertionPoint(0) = value
+            Dim pt As Double() = blk.InsertionPoint
+            pt(0) = value
+            blk.InsertionPoint = pt
         End Set
     End Property
     Public Property Y As Double
@@ -158,7 +160,9 @@ Friend Class Block_XYZ
             Return blk.InsertionPoint(1)
         End Get
         Set(value As Double)
-            blk.InsertionPoint(1) = value
+            Dim pt As Double() = blk.InsertionPoint
+            pt(1) = value
+            blk.InsertionPoint = pt
         End Set
     End Property
     Public Property Z As Double
@@ -307,12 +311,12 @@ Friend Class Block_XYZ
 
     End Function
     Public Overrides Function ToString() As String
-        Return "Insert Block::" & blk.Name & "::Attribute::" & Attribute_Name
+        Return "Insert Block::" & If(blk Is Nothing, "", blk.Name) & "::Attribute::" & Attribute_Name
     End Function
     Public Function ToList() As ResultBuffer
 
         Dim ReturnValue As New ResultBuffer()
-        ceResultBuffer.AddStringToResult(ReturnValue, "Insert Block", blk.Name)
+        ceResultBuffer.AddStringToResult(ReturnValue, "Insert Block", If(blk Is Nothing, "", blk.Name))
         ceResultBuffer.AddStringToResult(ReturnValue, "Attribute", Attribute_Name)
         ceResultBuffer.AddStringToResult(ReturnValue, "Elevation Method", Elevation_Method)
         ceResultBuffer.AddStringToResult(ReturnValue, "Block Handle", Handle)

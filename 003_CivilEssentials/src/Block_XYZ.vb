@@ -261,12 +261,12 @@ Class Block_XYZ
         Return msg
     End Function
     Public Overrides Function ToString() As String
-        Return "Insert Block::" & blk.Name & "::Attribute::" & Attribute_Name
+        Return "Insert Block::" & If(blk Is Nothing, "", blk.Name) & "::Attribute::" & Attribute_Name
     End Function
     Public Function ToList() As ResultBuffer
         Dim ListOfValues As New ResultBuffer
 
-        AddStringToResult(ListOfValues, "Insert Block", blk.Name)
+        AddStringToResult(ListOfValues, "Insert Block", If(blk Is Nothing, "", blk.Name))
         AddStringToResult(ListOfValues, "Attribute", Attribute_Name)
         AddStringToResult(ListOfValues, "Elevation Method", Elevation_Method)
         AddStringToResult(ListOfValues, "Block Handle", Handle)

@@ -294,12 +294,12 @@ Class Block_XYZ
     End Function
 
     Public Overrides Function ToString() As String
-        ToString = "Insert Block::" & blk.Name & "::Attribute::" & Attribute_Name
+        ToString = "Insert Block::" & If(blk Is Nothing, "", blk.Name) & "::Attribute::" & Attribute_Name
     End Function
 
     Function ToList() As ResultBuffer
         Dim TheList As New ResultBuffer()
-        ceResultBuffer.AddStringToResult(TheList, "Insert Block", blk.Name)
+        ceResultBuffer.AddStringToResult(TheList, "Insert Block", If(blk Is Nothing, "", blk.Name))
         ceResultBuffer.AddStringToResult(TheList, "Attribute", Attribute_Name)
         ceResultBuffer.AddStringToResult(TheList, "Elevation Method", Elevation_Method)
         ceResultBuffer.AddStringToResult(TheList, "Block Handle", Handle)
