@@ -50,7 +50,7 @@ Public Class Blocks
 
             Else
                 'All spaces were selected
-                NewBlks.m_BlockList.Add(blk)
+                If m_FilterByBlockName = False OrElse blk.Name = m_FilterBlockName Then NewBlks.m_BlockList.Add(blk)
 
             End If
         Next 'blk As Block In m_BlockList
@@ -336,6 +336,8 @@ Public Class BlocksSingleBySelection
         TypeFilterValue.SetValue(New TypedValue(DxfCode.Start, "INSERT"), 0)
         Dim options As New PromptEntityOptions(prompt)
         options.Message = prompt
+        options.SetRejectMessage(vbLf & "Select a block reference.")
+        options.AddAllowedClass(GetType(BlockReference), True)
         Dim result As PromptEntityResult = Nothing
         ' A failed or cancelled pick writes a message or simply returns, leaving the list empty.
         Try

@@ -13,8 +13,7 @@ Public Class Blocks
     Protected m_FilterBlockName As String = ""
     Protected m_FilterByBlockName As Boolean = False
     ''' <summary>
-    ''' The value "AllSpaces" turns off both the space filter and the name filter in
-    ''' TrimBlocksByNameAndSpace.
+    ''' The value "AllSpaces" turns off the space filter in TrimBlocksByNameAndSpace.
     ''' </summary>
     Protected m_FilterSpaceName As String = ""
     Protected m_BlockNames As New List(Of String)
@@ -52,7 +51,7 @@ Public Class Blocks
                     End If
                 End If
             Else  'All spaces  
-                trimmedBlks.m_BlockList.Add(blk)
+                If m_FilterByBlockName = False OrElse blk.Name = m_FilterBlockName Then trimmedBlks.m_BlockList.Add(blk)
             End If
         Next
         Return trimmedBlks
