@@ -133,9 +133,9 @@ Public Class CEUtil
     ''' </summary>
     Public Shared Function DistanceUnits() As String
         Static unitString As String
-        ' The unit string is worked out once and cached for the session. A Static string starts as
-        ' Nothing, which VB treats as equal to "". A unit other than the five handled here leaves
-        ' it empty, so the settings are read again on the next call.
+        ' The unit string is worked out again on every call from the active document, so switching
+        ' drawings is reflected. A unit other than the five handled here leaves it empty.
+        unitString = ""
         If unitString = "" Then
             Dim thisDoc As UiLand.IAeccDocument = ceApp.AeccCOMApp.ActiveDocument
             If thisDoc.Settings.GeneralSettings.AmbientSettings.DistanceSettings.Unit.Value = Land.AeccCoordinateUnitType.aeccCoordinateUnitFoot Then
@@ -286,10 +286,6 @@ Public Class CEUtil
     ''' Build an MText at a specific Point3d in model space.
     ''' </summary>
     Public Shared Function Draw_MText(ByVal pt As Point3d, ByVal textString As String) As ObjectId
-        ' Point3d is a structure, so comparing it with Nothing compares it with the origin. A
-        ' point at 0,0,0 therefore throws.
-        If pt = Nothing Then Throw New ArgumentException("CEUtil.Draw_MText.pt")
-
         Dim db As Database = HostApplicationServices.WorkingDatabase
         Dim trans As Transaction = db.TransactionManager.StartTransaction()
         Dim id As ObjectId = ObjectId.Null

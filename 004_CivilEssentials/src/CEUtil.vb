@@ -114,12 +114,12 @@ Public Class CEUtil
 	End Function
 
 	''' <summary>
-	''' The suffix is kept for the process after the first recognised unit, so later unit changes or
-	''' other documents are not re-read. An unrecognised unit leaves it unset, and the next call
-	''' reads the settings again.
+	''' The suffix is read again on every call from the active document, so unit changes and
+	''' other documents are seen. An unrecognised unit leaves it empty.
 	''' </summary>
 	Public Shared Function DistanceUnits() As String
 		Static text As String
+		text = ""
 
 		If text = "" Then
 			Dim aeccDocument As UiLand.IAeccDocument = DirectCast(ceApp.AeccCOMApp.ActiveDocument, UiLand.IAeccDocument)
@@ -243,12 +243,6 @@ Public Class CEUtil
 	''' Errors are handled as in Draw_Polyline, returning ObjectId.Null.
 	''' </summary>
 	Public Shared Function Draw_MText(ByVal pt As Point3d, ByVal textString As String) As ObjectId
-		' Point3d is a structure, so this compares with its default value: a point at the origin
-		' is rejected.
-		If pt = Nothing Then
-			Throw New ArgumentException("CEUtil.Draw_MText.pt")
-		End If
-
 		Dim workingDatabase As Database = HostApplicationServices.WorkingDatabase
 		Dim transactionManager As TransactionManager = workingDatabase.TransactionManager
 		Using transaction As Transaction = transactionManager.StartTransaction()

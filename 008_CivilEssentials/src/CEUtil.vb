@@ -102,9 +102,8 @@ Public Class CEUtil
     Public Shared Function DistanceUnits() As String
         'always call fresh instead of saving on IAeccSettingsRoot to minimize error
         'm, ft , ft and fractional inches, in
+        strDistanceUnits = ""
         If strDistanceUnits = "" Then
-            ' The unit text is cached once found, so a later change of distance unit or active
-            ' drawing is not seen by this method.
             Dim objLandDoc As IAeccDocument = ceApp.AeccCOMApp.ActiveDocument
             If (objLandDoc.Settings.GeneralSettings.AmbientSettings.DistanceSettings.Unit.Value = AeccCoordinateUnitType.aeccUnitFeet) Then
                 ' Feet are marked with an apostrophe rather than "ft".
@@ -119,8 +118,7 @@ Public Class CEUtil
                 strDistanceUnits = "in."
             End If
         End If
-        ' A unit other than these five leaves the field empty, so the lookup repeats on every call
-        ' and the result is Nothing.
+        ' A unit other than these five leaves the field empty.
         Return strDistanceUnits
     End Function
     Public Shared Function DistancePrecision() As Integer
