@@ -592,6 +592,10 @@ Public Class CatchBasin
             End If
         Next
 
+        If existingPipeInvertMin = 999999 Then
+            Return CreatePipeFromCatchBasinToExistingStructureBySlope(endPT_at_Center, endPT_at_Invert, pipeNtwrkPartValues, pipeOrStructureObjId, coverSurface, ed, hlpTopic)
+        End If
+
         'distAboveExisting_taken_From
         Dim distAboveExisting_taken_From As Double
         If pipeNtwrkPartValues.DistanceAboveExistingTakenFrom = "Obvert" Then
@@ -641,7 +645,7 @@ Public Class CatchBasin
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is not on surface. Unable to check if pipe meets minimum cover")
         End Try
 
-        If slope < pipeNtwrkPartValues.MinimumPipeSlope Then
+        If slope / -100 < pipeNtwrkPartValues.MinimumPipeSlope Then
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is does not have minimum slope between pipes.")
         End If
 
@@ -701,11 +705,12 @@ Public Class CatchBasin
 
         Dim createdstrucobj As ObjectId = ObjectId.Null
         If pipeNtwrkPartValues.ShouldAddStructure Then
-            ' Index 0 is the break structure. This relies on SplitExistingPipe returning a
-            ' non-empty list, which it does only when a break-structure family is set. Without
+            ' Index 0 is the break structure. SplitExistingPipe returns an empty list when no
+            ' break-structure family is set, and then createdstrucobj stays Null. Without
             ' ShouldAddStructure, createdstrucobj stays Null and the new pipe's end is left
             ' unconnected.
-            createdstrucobj = SplitExistingPipe(ipPipeIntoExisting, pipeOrStructureObjId, hlpTopic)(0)
+            Dim splitIds As List(Of ObjectId) = SplitExistingPipe(ipPipeIntoExisting, pipeOrStructureObjId, hlpTopic)
+            If splitIds.Any Then createdstrucobj = splitIds(0)
         End If
 
         ' The network id is passed explicitly because createdstrucobj may be Null, and then the
@@ -772,14 +777,15 @@ Public Class CatchBasin
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is not on surface. Unable to check if pipe meets minimum cover")
         End Try
 
-        If slope < pipeNtwrkPartValues.MinimumPipeSlope Then
+        If slope / -100 < pipeNtwrkPartValues.MinimumPipeSlope Then
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is does not have minimum slope between pipes.")
         End If
 
         Dim createdstrucobj As ObjectId = ObjectId.Null
 
         If pipeNtwrkPartValues.ShouldAddStructure Then
-            createdstrucobj = SplitExistingPipe(ipPipeIntoExisting, pipeOrStructureObjId, hlpTopic)(0)
+            Dim splitIds As List(Of ObjectId) = SplitExistingPipe(ipPipeIntoExisting, pipeOrStructureObjId, hlpTopic)
+            If splitIds.Any Then createdstrucobj = splitIds(0)
         End If
 
         CreateCatchBasinAndStructure(endPT_at_Invert, ipOnPipe_Invert, createdstrucobj, existingPipe.NetworkId, hlpTopic)
@@ -862,6 +868,8 @@ Public Class CatchBasin
                     Dim sizes As List(Of PartSizeItem) = (From s As PartSizeItem In pf.Sizes Where s.InnerDia <= structureDia Order By s.InnerDia Descending Select s).ToList
                     If sizes.Any Then
                         Return sizes(0).ObjId
+                    Else
+                        Return pf.Sizes.First.ObjId
                     End If
                 End If
             Next

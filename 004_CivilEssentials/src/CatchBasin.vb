@@ -733,6 +733,10 @@ Public Class CatchBasin
             End If
         Next
 
+        If existingPipeInvMin = 999999 Then
+            Return CreatePipeFromCatchBasinToExistingStructureBySlope(endPT_at_Center, endPT_at_Invert, pipeNtwrkPartValues, pipeOrStructureObjId, coverSurface, ed, hlpTopic)
+        End If
+
         'Determine DistanceAboveExistingTakenFrom then check min distance
         'Start at distance above existing pipe from selected point and add size of pipe for elevation top inside pipe
         Dim existingObvert As Double
@@ -794,7 +798,7 @@ Public Class CatchBasin
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is not on surface. Unable to check if pipe meets minimum cover")
         End Try
 
-        If existingSlope < pipeNtwrkPartValues.MinimumPipeSlope Then
+        If existingSlope / -100 < pipeNtwrkPartValues.MinimumPipeSlope Then
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is does not have minimum slope between pipes.")
         End If
         'With the catch basin's pipe defined go back into the database and Get an existing pipe to connect to
@@ -884,8 +888,9 @@ Public Class CatchBasin
         ' When a structure is added, the split's break structure, item 0, becomes the connection
         ' for the new pipe. Otherwise the new pipe's end is left unconnected.
         If pipeNtwrkPartValues.ShouldAddStructure Then
-            obvStructure = SplitExistingPipe(existPipeStartPtFromCB,
-                pipeOrStructureObjId, hlpTopic)(0)
+            Dim splitIds As List(Of ObjectId) = SplitExistingPipe(existPipeStartPtFromCB,
+                pipeOrStructureObjId, hlpTopic)
+            If splitIds.Any Then obvStructure = splitIds(0)
         Else
             obvStructure = Nothing
         End If
@@ -982,14 +987,15 @@ Public Class CatchBasin
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is not on surface. Unable to check if pipe meets minimum cover")
         End Try
 
-        If existingSlope < pipeNtwrkPartValues.MinimumPipeSlope Then
+        If existingSlope / -100 < pipeNtwrkPartValues.MinimumPipeSlope Then
             ed.WriteMessage(Environment.NewLine & "** WARNING ** Point where new pipe connects to existing structure is does not have minimum slope between pipes.")
         End If
         'If make structure option is true add capped structure on existing pipe
         Dim obvStructure As ObjectId
         If pipeNtwrkPartValues.ShouldAddStructure Then
-            obvStructure = SplitExistingPipe(existPipeStartPtFromCB,
-                pipeOrStructureObjId, hlpTopic)(0)
+            Dim splitIds As List(Of ObjectId) = SplitExistingPipe(existPipeStartPtFromCB,
+                pipeOrStructureObjId, hlpTopic)
+            If splitIds.Any Then obvStructure = splitIds(0)
         Else
             obvStructure = Nothing
         End If
@@ -1147,10 +1153,12 @@ Public Class CatchBasin
                                      Where s.InnerDia <= structureDia
                                      Order By s.InnerDia Descending
                                      Select s).ToList
-                    ' When every size is larger than requested, the loop continues, and if no
-                    ' later family matches, Nothing is returned.
+                    ' When every size is larger than requested, the first entry in pf.Sizes is
+                    ' returned.
                     If structSizeIdList.Any Then
                         Return structSizeIdList.Item(0).ObjId
+                    Else
+                        Return pf.Sizes.First.ObjId
                     End If
                 End If
             Next
