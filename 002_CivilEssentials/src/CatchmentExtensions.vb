@@ -23,15 +23,25 @@ Module CatchmentExtensions
             Dim TempOverrideText = "BLAHBLAHBLAH"
             Dim oldLabelTextOverrideOfInterestVal As String = tempCatchmentLabel.GetTextComponentOverride(tempCatchmentLabel.GetTextComponentIds()(0))
             tempCatchmentLabel.SetTextComponentOverride(tempCatchmentLabel.GetTextComponentIds()(0), TempOverrideText & propertyString)
-            For Each ent In FullExplode(tempCatchmentLabel)
-                If TypeOf ent Is Autodesk.AutoCAD.DatabaseServices.DBText Then
-                    Dim gNode = DirectCast(ent, Autodesk.AutoCAD.DatabaseServices.DBText)
-                    If gNode.TextString.Contains(TempOverrideText) Then
-                        tempCatchmentLabel.SetTextComponentOverride(tempCatchmentLabel.GetTextComponentIds()(0), oldLabelTextOverrideOfInterestVal)
-                        Return gNode.TextString.Replace(TempOverrideText, "").Trim
+            Dim explodedParts As List(Of DBObject) = Nothing
+            Try
+                explodedParts = FullExplode(tempCatchmentLabel)
+                For Each ent In explodedParts
+                    If TypeOf ent Is Autodesk.AutoCAD.DatabaseServices.DBText Then
+                        Dim gNode = DirectCast(ent, Autodesk.AutoCAD.DatabaseServices.DBText)
+                        If gNode.TextString.Contains(TempOverrideText) Then
+                            Return gNode.TextString.Replace(TempOverrideText, "").Trim
+                        End If
                     End If
+                Next
+            Finally
+                tempCatchmentLabel.SetTextComponentOverride(tempCatchmentLabel.GetTextComponentIds()(0), oldLabelTextOverrideOfInterestVal)
+                If explodedParts IsNot Nothing Then
+                    For Each part In explodedParts
+                        part.Dispose()
+                    Next
                 End If
-            Next
+            End Try
         Catch ex As Exception
 
         End Try
@@ -52,6 +62,7 @@ Module CatchmentExtensions
 
             If TypeOf dxent Is BlockReference Or TypeOf dxent Is MText Then
                 OrdinaryExplode.AddRange(FullExplode(dxent))
+                dxent.Dispose()
             Else
                 OrdinaryExplode.Add(dxent)
             End If

@@ -21,19 +21,26 @@ Module CatchmentExtensions
             Dim old As String = catL.GetTextComponentOverride(catL.GetTextComponentIds()(0))
             catL.SetTextComponentOverride(catL.GetTextComponentIds()(0), uniqueValue & propertyString)
 
-            For Each subent As Autodesk.AutoCAD.DatabaseServices.Entity In FullExplode(CType(catL, Autodesk.AutoCAD.DatabaseServices.Entity))
-                If TypeOf subent Is DBText Then
-                    Dim subenttext As DBText = CType(subent, DBText)
-                    ' The marker picks out the text from the overridden component among all the
-                    ' exploded text.
-                    If subenttext.TextString.Contains(uniqueValue) = True Then
-                        ' The original override is restored only here, when the marker is found.
-                        catL.SetTextComponentOverride(catL.GetTextComponentIds()(0), old)
-                        ' For example, "BLAHBLAHBLAH 2.35 ac" becomes "2.35 ac".
-                        Return subenttext.TextString.Replace(uniqueValue, "").Trim
+            Dim parts As List(Of DBObject) = FullExplode(CType(catL, Autodesk.AutoCAD.DatabaseServices.Entity))
+            Try
+                For Each subent As Autodesk.AutoCAD.DatabaseServices.Entity In parts
+                    If TypeOf subent Is DBText Then
+                        Dim subenttext As DBText = CType(subent, DBText)
+                        ' The marker picks out the text from the overridden component among all the
+                        ' exploded text.
+                        If subenttext.TextString.Contains(uniqueValue) = True Then
+                            ' For example, "BLAHBLAHBLAH 2.35 ac" becomes "2.35 ac".
+                            Return subenttext.TextString.Replace(uniqueValue, "").Trim
+                        End If
                     End If
-                End If
-            Next
+                Next
+            Finally
+                ' The original override is restored, and the exploded pieces are freed.
+                catL.SetTextComponentOverride(catL.GetTextComponentIds()(0), old)
+                For Each part In parts
+                    part.Dispose()
+                Next
+            End Try
         Catch ex As Exception
             'Don't really care about errors
         End Try
@@ -53,6 +60,7 @@ Module CatchmentExtensions
         For Each subent As Autodesk.AutoCAD.DatabaseServices.Entity In dbCol
             If TypeOf subent Is BlockReference Or TypeOf subent Is MText Then
                 toRet.AddRange(FullExplode(subent))
+                subent.Dispose()
             Else
                 toRet.Add(subent)
             End If
