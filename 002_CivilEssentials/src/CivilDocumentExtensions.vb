@@ -43,6 +43,7 @@ Module CivilDocumentExtensions
             Dim docExist As Boolean = IO.File.Exists(dwgPathAndName)
             If docExist = True Then
                 Dim newDocument As Document = acDocs.Open(dwgPathAndName, False)
+                Try
                 Using tr As Transaction = newDocument.Database.TransactionManager.StartTransaction
                     ' Styles are read from CivilApplication.ActiveDocument, taken after Open, so
                     ' they come from the drawing just opened. The civDoc argument is not used for
@@ -55,11 +56,13 @@ Module CivilDocumentExtensions
                     ' replaced by the incoming one.
                     lstyle.ExportTo(acCurDb, StyleConflictResolverType.Override)
                     tr.Commit()
+                    Return True
+                End Using
+                Finally
                     ' The source drawing is closed without saving, so nothing done while it was
                     ' open is kept in it.
                     newDocument.CloseAndDiscard
-                    Return True
-                End Using
+                End Try
             Else
                 Return False
             End If
@@ -82,6 +85,7 @@ Module CivilDocumentExtensions
             Dim docExist As Boolean = IO.File.Exists(dwgLabelsToGet.Item(0).DrawingName)
             If docExist = True Then
                 Dim newDocument As Document = acDocs.Open(dwgLabelsToGet.Item(0).DrawingName, False)
+                Try
                 Using tr As Transaction = newDocument.Database.TransactionManager.StartTransaction
                     'used to use newDocument.CivilDocument, could not get to return correct document data.
                     Dim civDoc2 As CivilDocument = CivilApplication.ActiveDocument
@@ -114,9 +118,11 @@ Module CivilDocumentExtensions
                         End Select
                     Next
                     tr.Commit()
-                    newDocument.CloseAndDiscard
                     Return True
                 End Using
+                Finally
+                    newDocument.CloseAndDiscard
+                End Try
             Else
                 Return False
             End If
@@ -251,6 +257,7 @@ Module CivilDocumentExtensions
             Dim docExist As Boolean = IO.File.Exists(dwgPathAndName)
             If docExist = True Then
                 Dim newDocument As Document = acDocs.Open(dwgPathAndName, False)
+                Try
                 Using tr As Transaction = newDocument.Database.TransactionManager.StartTransaction
                     Dim civDoc2 As CivilDocument = CivilApplication.ActiveDocument
                     Dim labelSlopeStyleId As ObjectId = civDoc2.Styles.LabelStyles _
@@ -258,9 +265,11 @@ Module CivilDocumentExtensions
                     Dim lstyle As LabelStyle = labelSlopeStyleId.GetObject(OpenMode.ForRead)
                     lstyle.ExportTo(acCurDb, StyleConflictResolverType.Override)
                     tr.Commit()
-                    newDocument.CloseAndDiscard
                     Return True
                 End Using
+                Finally
+                    newDocument.CloseAndDiscard
+                End Try
             Else
                 Return False
             End If
@@ -295,7 +304,7 @@ Module CivilDocumentExtensions
             Next
             Dim structureFamilyIds As ObjectIdCollection = oPartsList.GetPartFamilyIdsByDomain(DomainType.Structure)
             For Each pfId As ObjectId In structureFamilyIds
-                Dim oPartFamily As PartFamily = TryCast(pfId.GetObject(OpenMode.ForWrite), PartFamily)
+                Dim oPartFamily As PartFamily = TryCast(pfId.GetObject(OpenMode.ForRead), PartFamily)
                 ' Only structure-domain families go into StructureList.
                 If oPartFamily.Domain = DomainType.Structure Then
                     Dim prtFamily As New PartFamilyItem

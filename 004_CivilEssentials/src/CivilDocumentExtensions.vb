@@ -38,12 +38,15 @@ Module CivilDocumentExtensions
             Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
             If IO.File.Exists(dwgPathAndName) Then
                 Dim openDoc As Document = docColl.Open(dwgPathAndName, False)
+                Try
                 Using t As Transaction = openDoc.Database.TransactionManager.StartTransaction
                     CType(CivilApplication.ActiveDocument.Styles.LabelStyles.SurfaceLabelStyles.SpotElevationLabelStyles(styleName).GetObject(OpenMode.ForRead), LabelStyle).ExportTo(db, StyleConflictResolverType.Override)
                     t.Commit()
-                    openDoc.CloseAndDiscard()
                     Return True
                 End Using
+                Finally
+                    openDoc.CloseAndDiscard()
+                End Try
             Else
                 Return False
             End If
@@ -60,6 +63,7 @@ Module CivilDocumentExtensions
             Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
             If IO.File.Exists(dwgLabelsToGet(0).DrawingName) Then
                 Dim openDoc As Document = docColl.Open(dwgLabelsToGet(0).DrawingName, False)
+                Try
                 Using t As Transaction = openDoc.Database.TransactionManager.StartTransaction
                     Dim targetDoc As CivilDocument = CivilApplication.ActiveDocument
                     For Each strLbl As SurfaceLabels.DrawingSurfaceLabel In dwgLabelsToGet
@@ -81,9 +85,11 @@ Module CivilDocumentExtensions
                         End Select
                     Next
                     t.Commit()
-                    openDoc.CloseAndDiscard()
                     Return True
                 End Using
+                Finally
+                    openDoc.CloseAndDiscard()
+                End Try
             Else
                 Return False
             End If
@@ -218,12 +224,15 @@ Module CivilDocumentExtensions
             Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
             If IO.File.Exists(dwgPathAndName) Then
                 Dim openDoc As Document = docColl.Open(dwgPathAndName, False)
+                Try
                 Using t As Transaction = openDoc.Database.TransactionManager.StartTransaction
                     CType(CivilApplication.ActiveDocument.Styles.LabelStyles.SurfaceLabelStyles.SlopeLabelStyles(styleName).GetObject(OpenMode.ForRead), LabelStyle).ExportTo(db, StyleConflictResolverType.Override)
                     t.Commit()
-                    openDoc.CloseAndDiscard()
                     Return True
                 End Using
+                Finally
+                    openDoc.CloseAndDiscard()
+                End Try
             Else
                 Return False
             End If
@@ -259,7 +268,7 @@ Module CivilDocumentExtensions
 
             Dim oStructIDList As ObjectIdCollection = oPartsList.GetPartFamilyIdsByDomain(Autodesk.Civil.DatabaseServices.DomainType.Structure)
             For Each ofamId As ObjectId In oStructIDList
-                Dim oPartFamily As PartFamily = TryCast(ofamId.GetObject(OpenMode.ForWrite), PartFamily)
+                Dim oPartFamily As PartFamily = TryCast(ofamId.GetObject(OpenMode.ForRead), PartFamily)
                 If oPartFamily.Domain = Autodesk.Civil.DatabaseServices.DomainType.Structure Then
                     Dim ofamItem As New PartFamilyItem
                     ofamItem.Name = oPartFamily.Name
