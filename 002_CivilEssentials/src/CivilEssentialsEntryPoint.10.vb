@@ -40,7 +40,7 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim doc As Document = cApp.Application.DocumentManager.MdiActiveDocument
             Dim db As Database = doc.Database
             Using tx As Transaction = db.TransactionManager.StartTransaction
-                Dim mappingForm As New frmFieldMappingToOBD(fieldMapping)
+                Using mappingForm As New frmFieldMappingToOBD(fieldMapping)
                 cApp.Application.ShowModalDialog(mappingForm)
                 If mappingForm.DialogResult = Windows.Forms.DialogResult.OK Then
                     Dim rbResult As ResultBuffer = Nothing
@@ -67,6 +67,7 @@ Partial Public Class CivilEssentialsEntryPoint
                     ' element before treating it as a table name.
                     Return New ResultBuffer(New TypedValue(RTSTR, "User didn't save value"))
                 End If
+                End Using
             End Using
 
         Catch ex As System.Exception
@@ -439,6 +440,8 @@ Partial Public Class CivilEssentialsEntryPoint
             sp = cePipe.StartPoint
         ElseIf strTypeValue.ToUpper = "ENDPOINT" Then
             sp = cePipe.EndPoint
+        Else
+            Return Nothing
         End If
         Dim resultBuf As New ResultBuffer
 

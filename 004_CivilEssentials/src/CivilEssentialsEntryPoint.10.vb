@@ -242,6 +242,8 @@ Partial Public Class CivilEssentialsEntryPoint
             oPipePoint = oPipe.StartPoint
         ElseIf args.AsArray()(1).Value.ToString.ToUpper = "ENDPOINT" Then
             oPipePoint = oPipe.EndPoint
+        Else
+            Return Nothing
         End If
         Dim XYZReturn As New ResultBuffer
         ' The point goes back as three separate reals in X, Y, Z order, not as one point value.

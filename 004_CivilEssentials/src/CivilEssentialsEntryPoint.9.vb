@@ -299,7 +299,7 @@ Partial Public Class CivilEssentialsEntryPoint
             ' This transaction spans the dialog and is never committed, so it ends aborted when
             ' disposed.
             Using acTrans As Transaction = acApp.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
-                Dim oFrm As New frmFieldMappingToOBD(oDialogMappings)
+                Using oFrm As New frmFieldMappingToOBD(oDialogMappings)
                 Application.ShowModalDialog(oFrm)
                 If oFrm.DialogResult = DialogResult.OK Then
                     Dim oResult As ResultBuffer = Nothing
@@ -320,6 +320,7 @@ Partial Public Class CivilEssentialsEntryPoint
                     ' from an error.
                     Return New ResultBuffer(New TypedValue(RTSTR, "User didn't save value"))
                 End If
+                End Using
             End Using
         Catch ex As System.Exception
             ' Only this one message is passed back as text, compared case-insensitively under
