@@ -542,7 +542,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 Else
                     ' With no path given, the workbook goes beside the drawing under the same
                     ' name, e.g. Site.dwg becomes Site.xlsx.
-                    PathandFile = db.OriginalFileName.Replace(".dwg", ".xlsx")
+                    PathandFile = System.IO.Path.ChangeExtension(db.OriginalFileName, ".xlsx")
                 End If
 
                 Dim export As New CorridorExportToExcel

@@ -339,7 +339,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 Else
                     ' Without a ninth argument the workbook goes next to the drawing, so
                     ' C:\jobs\site.dwg exports to C:\jobs\site.xlsx.
-                    ExcelFName = db.OriginalFileName.Replace(".dwg", ".xlsx")
+                    ExcelFName = System.IO.Path.ChangeExtension(db.OriginalFileName, ".xlsx")
                 End If
 
                 myExcel = New CorridorExportToExcel
