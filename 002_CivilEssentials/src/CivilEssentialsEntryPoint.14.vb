@@ -316,7 +316,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 ' "ProbableSuccess" is returned even when the save dialog was cancelled; only the
                 ' filename element shows whether a file was written.
                 rbfSuccess = New ResultBuffer(New TypedValue(Convert.ToInt32(LispDataType.Text), "ProbableSuccess"))
-                rbfSuccess.Add(New ResultBuffer(New TypedValue(Convert.ToInt32(DxfCode.Text), fileName)))
+                rbfSuccess.Add(New TypedValue(Convert.ToInt32(LispDataType.Text), fileName))
 
                 trans.Commit()
 
@@ -594,7 +594,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
             ' Any failure gives "", and Directory.Exists("") is False, so the caller then returns
             ' the missing-folder message.
-            outval = args(0).Value
+            outval = args.AsArray(0).Value
             Return outval
 
         Catch ex As System.Exception
@@ -609,10 +609,9 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunction("NET_SeldadorCatchmentArea")>
     Public Shared Function CatchmentArea(args As ResultBuffer) As ResultBuffer
 
-        ' An empty argument list makes collective(0) throw here, outside the Try.
-        Dim collective As List(Of TypedValue) = args.AsArray.ToList
-
         Try
+            ' An empty argument list throws here, inside the Try, which then returns nil.
+            Dim collective As List(Of TypedValue) = args.AsArray.ToList
             Dim oId As ObjectId = collective(0).Value
             Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
 
@@ -641,7 +640,7 @@ Partial Public Class CivilEssentialsEntryPoint
             End Using
 
 
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
         End Try
 
         Dim rbfNull As New ResultBuffer(New TypedValue(RTNIL))

@@ -189,7 +189,7 @@ Partial Public Class CivilEssentialsEntryPoint
                         New TypedValue(Convert.ToInt32(CivilEssentialsEntryPoint.RTSTR), "ProbableSuccess"))
 
                 resbuf.Add(
-                    New ResultBuffer(New TypedValue(Convert.ToInt32(DxfCode.Text), filename)))
+                    New TypedValue(Convert.ToInt32(CivilEssentialsEntryPoint.RTSTR), filename))
 
 
                 trx.Commit()
@@ -276,7 +276,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Try
             ' An empty or non-string first argument yields an empty path, which the folder check
             ' then rejects.
-            Return CStr(args(0).Value)
+            Return CStr(args.AsArray(0).Value)
         Catch
             Return ""
         End Try
@@ -340,9 +340,8 @@ Partial Public Class CivilEssentialsEntryPoint
 #Region "Feature Added with 8371"
     <LispFunction("NET_SeldadorCatchmentArea")>
     Public Shared Function CatchmentArea(args As ResultBuffer) As ResultBuffer
-        Dim parameters As List(Of TypedValue) = args.AsArray().ToList()
-
         Try
+            Dim parameters As List(Of TypedValue) = args.AsArray().ToList()
             Dim ID As ObjectId = parameters(0).Value
 
             Using Tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
@@ -369,7 +368,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 Return mRetBuf
             End Using
 
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
             'Do Nothing
         End Try
 
