@@ -81,15 +81,13 @@ Partial Public Class CivilEssentialsEntryPoint
                                                 "K<[Time of Concentration(min|P3|RN)]>"
                                                 })
                 Dim theResult As String = theCatchment.GetTextOverrideValue(props)
-                ' String.Split with delim.ToCharArray splits on each of the characters |, ], & and
-                ' [ on its own, not on the whole six-character delimiter. Empty pieces are
-                ' dropped. A resolved value that holds any of those characters arrives as several
-                ' entries.
-                Dim resultLines As List(Of String) = theResult.Split(delim.ToCharArray, StringSplitOptions.RemoveEmptyEntries).ToList
+                ' String.Split with {delim} splits on the whole six-character delimiter, so each
+                ' tagged field is one entry. Empty pieces are dropped.
+                Dim resultLines As List(Of String) = theResult.Split({delim}, StringSplitOptions.RemoveEmptyEntries).ToList
                 For Each resultLine In resultLines
                     ' Trim, then Remove(0, 1) drops the letter tag that prefixes each field. For
-                    ' example, "A<[Name(CP)]>" resolving to "AC-1" yields "C-1". Every piece,
-                    ' including a fragment from a split value, loses its first character.
+                    ' example, "A<[Name(CP)]>" resolving to "AC-1" yields "C-1". Each field
+                    ' loses only its tag letter.
                     defaultBuffer.Add(New TypedValue(Convert.ToInt32(RTSTR), resultLine.Trim.Remove(0, 1)))
                 Next
                 Return defaultBuffer
