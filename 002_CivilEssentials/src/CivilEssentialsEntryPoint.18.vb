@@ -130,6 +130,10 @@ Partial Public Class CivilEssentialsEntryPoint
             ' AcadObject gives the COM wrapper of the picked entity. TryCast returns Nothing when
             ' the pick is not a structure.
             myaeccstru = TryCast(myents.AcadObject, Autodesk.AECC.Interop.Pipe.AeccStructure)
+            If myaeccstru Is Nothing Then
+                ed.WriteMessage(vbLf & "Only structures allowed")
+                Exit Sub
+            End If
             myaeccstru.SumpDepth = 1.0
         End Using
         cet_hello2(myaeccstru)
