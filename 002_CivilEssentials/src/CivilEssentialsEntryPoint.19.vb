@@ -171,7 +171,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 featureline = Civildoc.Sites.Item(0).FeatureLines.AddFromPolyline(CLng(Objid.OldIdPtr), database.FeatureLineStyles(0))
                 acTrans.Commit()
             Catch ex As Exception
-                ed.WriteMessage("Error : ", ex.Message + vbCrLf)
+                ed.WriteMessage("Error : {0}", ex.Message + vbCrLf)
             End Try
         End Using
     End Sub
@@ -227,7 +227,8 @@ Partial Public Class CivilEssentialsEntryPoint
         Try
             WatershedAreaDelineation.RunCommand()
         Catch ex As Exception
-
+            Dim ed = Application.DocumentManager.MdiActiveDocument.Editor
+            ed.WriteMessage(vbLf + "Error in Watershed Analysis: {0}", ex.Message)
         End Try
     End Sub
 

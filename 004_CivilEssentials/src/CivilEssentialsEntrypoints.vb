@@ -211,7 +211,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 civDoc.Sites.Item(0).FeatureLines.AddFromPolyline(CType(idFLine.OldIdPtr, Long), pAeccDb.FeatureLineStyles.Item(0))
                 tr.Commit()
             Catch ex As System.Exception
-                ed.WriteMessage("Error : ", ex.Message & vbCrLf)
+                ed.WriteMessage("Error : {0}", ex.Message & vbCrLf)
             End Try
         End Using
     End Sub
@@ -281,11 +281,10 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <CommandMethod("cet_WatershedAnalysis")>
     Public Sub cet_WatershedAnalysis()
-        ' Exceptions from the watershed command are swallowed without a message.
         Try
             Call WatershedAreaDelineation.RunCommand()
         Catch ex As System.Exception
-
+            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & "Error in Watershed Analysis: {0}", ex.Message)
         End Try
 
     End Sub
