@@ -426,9 +426,9 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim resultBuff As ResultBuffer
         Dim TYPEDVALUEArgs = args.AsArray()(0)
         surface1 = TYPEDVALUEArgs.Value
-        Dim TYPEDVALUEArgs_1 = args.AsArray()(0)
+        Dim TYPEDVALUEArgs_1 = args.AsArray()(1)
         surface2 = TYPEDVALUEArgs_1.Value
-        Dim TYPEDVALUEArgs_2 = args.AsArray()(0)
+        Dim TYPEDVALUEArgs_2 = args.AsArray()(2)
         surfacename = TYPEDVALUEArgs_2.Value
         resultBuff = SurfaceFunctions.SurfaceDifference(surfacename, surface1, surface2)
         Return resultBuff

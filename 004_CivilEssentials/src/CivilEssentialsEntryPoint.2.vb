@@ -576,9 +576,9 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim typedValue As TypedValue
         typedValue = args.AsArray()(0)
         Dim SurfaceToCompare As String = CStr(typedValue.Value)
-        typedValue = args.AsArray()(0)
+        typedValue = args.AsArray()(1)
         Dim TargetTin As String = CStr(typedValue.Value)
-        typedValue = args.AsArray()(0)
+        typedValue = args.AsArray()(2)
         Return SurfaceFunctions.SurfaceDifference(CStr(typedValue.Value), SurfaceToCompare, TargetTin)
     End Function
     ''' <summary>
