@@ -236,7 +236,7 @@ Partial Public Class CivilEssentialsEntryPoint
                             'Check for PVIs at this point
                             If Alignment.StationOffsetWithCheck(TempLabel.AnchorInfo.Location.X, TempLabel.AnchorInfo.Location.Y, station, offset) Then
                                 If CType(oLabelGroup, AlignmentVerticalGeometryPointLabelGroup).VerticalAlignment.IsValid Then
-                                    If oAlignmentProf.StartingStation < station And station < oAlignmentProf.EndingStation Then
+                                    If oAlignmentProf.StartingStation <= station And station <= oAlignmentProf.EndingStation Then
                                         TempInfo.Elevation = oAlignmentProf.ElevationAt(station)
                                     Else
                                         TempInfo.Elevation = 0
@@ -407,6 +407,7 @@ missing_PVI:
             ReactorTracker.SetReactorStatus(reactorstatus)
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             vargout.Add(New TypedValue(LispDataType.Text, "Error: " & ex.Message))
+            Return vargout
         End Try
 
         vargout.Add(New TypedValue(LispDataType.Text, "Success"))
@@ -438,6 +439,7 @@ missing_PVI:
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             vargout.Add(New TypedValue(LispDataType.Text, "Error: " & ex.Message))
+            Return vargout
         End Try
 
         vargout.Add(New TypedValue(LispDataType.Text, "Success"))

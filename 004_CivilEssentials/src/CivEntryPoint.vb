@@ -44,6 +44,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             result.Add(New TypedValue(RTSTR, "Error: " & ex.Message))
+            Return result
         End Try
         result.Add(New TypedValue(RTSTR, "Success"))
         Return result
@@ -70,6 +71,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             result.Add(New TypedValue(RTSTR, "Error: " & ex.Message))
+            Return result
         End Try
 
         result.Add(New TypedValue(RTSTR, "Success"))

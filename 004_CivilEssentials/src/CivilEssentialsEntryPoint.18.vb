@@ -214,11 +214,10 @@ Partial Public Class CivilEssentialsEntryPoint
                                 pt.Elevation = PointInformation.GetFirstElevation(elevations)
 
                                 ' The elevation read from the label is replaced by the profile
-                                ' elevation. The comparisons are strict, so a station exactly at
-                                ' the profile start or end, or any station off the alignment,
-                                ' gives elevation 0.
+                                ' elevation. A station outside the profile, or any station off
+                                ' the alignment, gives elevation 0.
                                 If align.StationOffsetWithCheck([sub].AnchorInfo.Location.X, [sub].AnchorInfo.Location.Y, station, offset) Then
-                                    If prof.StartingStation < station And station < prof.EndingStation Then
+                                    If prof.StartingStation <= station And station <= prof.EndingStation Then
                                         pt.Elevation = prof.ElevationAt(station)
                                     Else
                                         pt.Elevation = 0
