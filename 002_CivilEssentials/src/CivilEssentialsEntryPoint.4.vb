@@ -97,6 +97,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         Catch ex As System.Exception
             ceResultBuffer.AddStringToResult(returnBuffer, "Error: ", ex.Message)
+            Return returnBuffer
         End Try
         Return Nothing
     End Function
@@ -146,6 +147,7 @@ Partial Public Class CivilEssentialsEntryPoint
             End If
         Catch ex As System.Exception
             ceResultBuffer.AddStringToResult(returnBuffer, "Error: ", ex.Message)
+            Return returnBuffer
         End Try
         Return Nothing
     End Function
@@ -215,7 +217,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         Catch ex As System.Exception
             ' Messages are matched by exact text. On any exception the form is not shown, and a
-            ' message not listed here produces no message box.
+            ' message not listed here is shown as it is.
             If ex.Message = "Alignment Name Different" Then
                 Util.MessageBoxError("Connected pipes joined by null structure possess different alignments.")
             End If
@@ -231,6 +233,7 @@ Partial Public Class CivilEssentialsEntryPoint
             If ex.Message = "Has Duplicate Area XData" Then
                 Util.MessageBoxError("Connected pipes joined by null structure possess different Area Information.")
             End If
+            If Not {"Alignment Name Different", "Diameter Different", "Height Different", "Wall Thickness Different", "Has Duplicate Area XData"}.Contains(ex.Message) Then Util.MessageBoxError(ex.Message)
         End Try
         Return Nothing
     End Function
@@ -356,13 +359,12 @@ Partial Public Class CivilEssentialsEntryPoint
 
 
         Catch ex As System.Exception
-            ' Any parsing or creation failure is reported to Lisp as the exception message text
-            ' instead of "Success".
+            ' Any parsing or creation failure is reported to Lisp as "Error" followed by the
+            ' exception message text instead of "Success".
             Dim LispReturnBuffer As ResultBuffer = Nothing
             LispReturnBuffer = New ResultBuffer(
                 New TypedValue(Convert.ToInt32(LispDataType.Text), "Error"))
-            LispReturnBuffer = New ResultBuffer(
-                New TypedValue(Convert.ToInt32(LispDataType.Text), ex.Message))
+            LispReturnBuffer.Add(New TypedValue(Convert.ToInt32(LispDataType.Text), ex.Message))
             Return LispReturnBuffer
         End Try
 
@@ -462,7 +464,7 @@ Partial Public Class CivilEssentialsEntryPoint
         'This function expects that the current entry of Result Buffer Array is an RTLB, it will load items starting i+1
         'When done filling the list, it will point to an RTLE.  i will then be incremented to set to next element.
         Dim ArrayDimension As Integer() 'This variable will store the number of dimensions to the input list.
-        Dim DimensionIndex As Integer() 'This variable is used by the function as a counter to track which index needs to updated and included in the multi-dimensional array.
+        Dim DimensionIndex As Integer() = New Integer(99) {} 'This variable is used by the function as a counter to track which index needs to updated and included in the multi-dimensional array.
         Dim DimCount As Integer = 0 'this variable will be used to track the dimension that you are currently looping in.
         Dim Index As Integer = -1 'this index will be used as a place holder to tag what index you are currently working on.
         Dim tempTypedValue As TypedValue = args.AsArray(i)
@@ -493,7 +495,7 @@ Partial Public Class CivilEssentialsEntryPoint
         End If
 
 
-        Do Until Index > -1
+        Do While Index > -1
             'increment the result buffer index
             i += 1
             tempTypedValue = args.AsArray(i)

@@ -502,6 +502,7 @@ escape:
 
         Catch ex As System.Exception
             ceResultBuffer.AddStringToResult(objResultBuffer, "Error: ", ex.Message)
+            Return objResultBuffer
         End Try
         Return Nothing
     End Function

@@ -108,6 +108,7 @@ Public Function ce_pipeSpanningDownStream(ByVal args As ResultBuffer) As ResultB
             End If
         Catch ex As System.Exception
             ceResultBuffer.AddStringToResult(aa_ReturnBuffer, "Error: ", ex.Message)
+            Return aa_ReturnBuffer
         End Try
         Return Nothing
     End Function
@@ -167,12 +168,13 @@ Public Function ce_pipeSpanningDownStream(ByVal args As ResultBuffer) As ResultB
             myForm.ForceResize() 'Make sure the form looks right.
         Catch ex As System.Exception
             ' Errors are matched on their exact message text, with case ignored. Any other
-            ' exception is dropped without a message.
+            ' exception is shown as it is.
             If ex.Message = "Alignment Name Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different alignments.")
             If ex.Message = "Diameter Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different diameters or widths.")
             If ex.Message = "Height Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different heights.")
             If ex.Message = "Wall Thickness Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different wall thicknesses.")
             If ex.Message = "Has Duplicate Area XData" Then Util.MessageBoxError("Connected pipes joined by null structure possess different Area Information.")
+            If Not {"Alignment Name Different", "Diameter Different", "Height Different", "Wall Thickness Different", "Has Duplicate Area XData"}.Contains(ex.Message, StringComparer.OrdinalIgnoreCase) Then Util.MessageBoxError(ex.Message)
         End Try
 
         Return Nothing
@@ -276,8 +278,8 @@ Public Function ce_pipeSpanningDownStream(ByVal args As ResultBuffer) As ResultB
 
         Catch ex As System.Exception
             Dim rbError As New ResultBuffer(New TypedValue(RTSTR, "Error"))
-            Dim rbMessage As New ResultBuffer(New TypedValue(RTSTR, ex.Message))
-            Return rbMessage
+            rbError.Add(New TypedValue(RTSTR, ex.Message))
+            Return rbError
         End Try
         Dim rbSuccess As New ResultBuffer(New TypedValue(RTSTR, "Success"))
 
@@ -329,7 +331,7 @@ Public Function ce_pipeSpanningDownStream(ByVal args As ResultBuffer) As ResultB
     End Function
 
     Private Function MoveResultBufferListToMultiDimensionalStringArray(ByVal args As ResultBuffer, ByRef i As Integer) As Object
-        Dim a_i_index As Integer()
+        Dim a_i_index As Integer() = New Integer(99) {}
         Dim a_o_returnObjects(,) As Object
         Dim a_o_returnObjects3D(,,) As Object
         Dim a_o_returnObjects4D(,,,) As Object
@@ -355,7 +357,7 @@ Public Function ce_pipeSpanningDownStream(ByVal args As ResultBuffer) As ResultB
         ElseIf a_i_dims(99) = 4 Then
             ReDim a_o_returnObjects4D(a_i_dims(0), a_i_dims(1), a_i_dims(2), a_i_dims(3))
         End If
-        While a_i_curdim <= -1
+        While a_i_curdim > -1
             i += 1
             a_tv_Item = args.AsArray(i)
             If a_tv_Item.TypeCode = RTLB Then
