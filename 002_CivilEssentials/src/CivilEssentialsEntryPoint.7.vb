@@ -705,6 +705,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         Dim f As New frmPipePartExplorer
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(f)
+        f.Dispose()
 
     End Sub
 
@@ -740,6 +741,8 @@ Partial Public Class CivilEssentialsEntryPoint
                 ' The exception message is written to the command line first, and then LISP
                 ' receives a buffer that holds a single nil.
                 Return New ResultBuffer({New TypedValue(RTNIL)})
+            Finally
+                cbForm.Dispose()
             End Try
         End Using
 

@@ -367,6 +367,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         Dim frmPipeExplorer As New frmPipePartExplorer
         Application.ShowModalDialog(frmPipeExplorer)
+        frmPipeExplorer.Dispose()
 
     End Sub
 
@@ -406,6 +407,8 @@ Partial Public Class CivilEssentialsEntryPoint
 
                 Return New ResultBuffer(New TypedValue() {New TypedValue(LispDataType.Nil)})
 
+            Finally
+                FRM.Dispose()
             End Try
 
         End Using
