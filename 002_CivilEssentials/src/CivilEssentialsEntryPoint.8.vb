@@ -302,10 +302,10 @@ Partial Public Class CivilEssentialsEntryPoint
         pointOnLine2(xi) = p3(xi) + dir2(xi) * t2
         pointOnLine2(yi) = p3(yi) + dir2(yi) * t2
         pointOnLine2(zi) = p3(zi) + dir2(zi) * t2
-        ' A point is returned only when the Z values from the two lines match exactly, with no
-        ' tolerance. The t values are not limited to 0..1, so a crossing beyond either pair of
-        ' picked points is still accepted.
-        If pointOnLine1(xi) = pointOnLine2(xi) And pointOnLine1(yi) = pointOnLine2(yi) And pointOnLine1(zi) = pointOnLine2(zi) Then
+        ' A point is returned only when the two lines meet within 0.000001 in X, Y and Z. The t
+        ' values are not limited to 0..1, so a crossing beyond either pair of picked points is
+        ' still accepted.
+        If pointOnLine1(xi).ApproximatelyEquals(pointOnLine2(xi)) And pointOnLine1(yi).ApproximatelyEquals(pointOnLine2(yi)) And pointOnLine1(zi).ApproximatelyEquals(pointOnLine2(zi)) Then
             Dim rb As New ResultBuffer
             ' The point goes back as a LISP list of three reals, framed by list-begin and
             ' list-end.

@@ -277,7 +277,7 @@ Partial Public Class CivilEssentialsEntryPoint
         returnpt2(z) = p3(z) + eb(z) * t1
 
         'If both point returned are not the same, they do not intersect so return nil
-        If returnpt1(x) = returnpt2(x) And returnpt1(y) = returnpt2(y) And returnpt1(z) = returnpt2(z) Then
+        If returnpt1(x).ApproximatelyEquals(returnpt2(x)) And returnpt1(y).ApproximatelyEquals(returnpt2(y)) And returnpt1(z).ApproximatelyEquals(returnpt2(z)) Then
             Dim list = New ResultBuffer
             'Add the data to the result buffer we build
             list.Add(New TypedValue(RTLB, -1))
