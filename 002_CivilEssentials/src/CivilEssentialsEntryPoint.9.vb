@@ -101,10 +101,10 @@ Partial Public Class CivilEssentialsEntryPoint
 
         objId = CEUtil.Draw_Polyline(pnts)
 
-        ' Lisp sees 0 for bad input, -1 when no polyline was drawn, and otherwise the object's
-        ' pointer value as an integer.
+        ' Lisp sees 0 for bad input, -1 when no polyline was drawn, and otherwise the low 32 bits
+        ' of the object's pointer value as an integer.
         If objId <> ObjectId.Null Then
-            Return CInt(objId.OldIdPtr)
+            Return BitConverter.ToInt32(BitConverter.GetBytes(objId.OldIdPtr.ToInt64()), 0)
         Else
             Return -1
         End If
@@ -259,11 +259,11 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunction("NET_Update_Label_Pipe_Crossing")>
     Public Function NET_Update_Label_Pipe_Crossing(ByVal args As ResultBuffer) As Integer
         'check for argument incorrect arguments
-        If args.AsArray.Length > 2 Then
+        If args IsNot Nothing AndAlso args.AsArray.Length > 2 Then
             Util.Print_To_Command_Line("; error: too many arguments")
             Return 0
         End If
-        If args.AsArray.Length < 2 Then
+        If args Is Nothing OrElse args.AsArray.Length < 2 Then
             Util.Print_To_Command_Line("; error: too few arguments")
             Return 0
         End If

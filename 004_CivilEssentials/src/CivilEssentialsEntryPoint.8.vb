@@ -410,7 +410,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Next
         Dim Pl_id As ObjectId = CEUtil.Draw_Polyline(pl_vertices)
         If Pl_id <> ObjectId.Null Then
-            Return CInt(Pl_id.OldIdPtr)
+            Return BitConverter.ToInt32(BitConverter.GetBytes(Pl_id.OldIdPtr.ToInt64()), 0)
         Else
             Return -1
         End If

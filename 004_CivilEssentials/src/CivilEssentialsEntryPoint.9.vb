@@ -25,7 +25,7 @@ Partial Public Class CivilEssentialsEntryPoint
     Public Function NET_Update_Label_Pipe_Crossing(ByVal args As ResultBuffer) As Int32
         ' Exactly two string arguments are required. Every path, including errors, returns 0, so
         ' the caller cannot tell success from failure by the result.
-        Dim myarguments() As TypedValue = args.AsArray
+        Dim myarguments() As TypedValue = If(args Is Nothing, New TypedValue() {}, args.AsArray)
         If myarguments.Length > 2 Then
             Call Print_To_Command_Line("; error: too many arguments")
             Return (0)
