@@ -233,7 +233,7 @@ Partial Public Class CivilEssentialsEntryPoint
     Public Function CE_Create_Multiple_AeccPoint(args As ResultBuffer)
 
         'Check minimum argument count
-        If args.AsArray.Length < 6 Then
+        If args.AsArray.Length < 5 Then
             Util.Print_To_Command_Line("; error: too few arguments")
             Return Nothing  ' Temporary Value 
         End If
@@ -398,6 +398,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         'Return the result buffer
         frmInstance.Close()
+        frmInstance.Dispose()
         frmInstance = Nothing
         Return resbuf
 
@@ -464,6 +465,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim resbuf As New ResultBuffer
 
         frmInstance.Close()
+        frmInstance.Dispose()
         frmInstance = Nothing
         Return True
 
@@ -495,6 +497,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim resbuf As New ResultBuffer
 
         frmInstance.Close()
+        frmInstance.Dispose()
         frmInstance = Nothing
         Return True
 

@@ -237,7 +237,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         ' The expected layout is: description text, point group text, ListBegin, one or more
         ' Point3d items, ListEnd.
-        If args.AsArray().Length < 6 Then
+        If args.AsArray().Length < 5 Then
             Util.Print_To_Command_Line("; error: too few arguments")
             Return Nothing
         Else
@@ -385,6 +385,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         ' The values were copied into rb before the form is closed.
         frmCurb.Close()
+        frmCurb.Dispose()
         frmCurb = Nothing
         Return rb
 
@@ -435,6 +436,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim rb As New ResultBuffer
 
         frmMS.Close()
+        frmMS.Dispose()
 
         Return True
 
@@ -458,6 +460,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim rb As New ResultBuffer
 
         frmD.Close()
+        frmD.Dispose()
 
         Return True
 
