@@ -477,6 +477,19 @@ ProfilePVI
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub PressurePipeRunGoesOnFromTheFarEndOfAPipeWithoutFittings()
+        ' W3 meets W2's free end with no fitting, so the walk from W1 finds it at W2's end: one run, one feature line.
+        Start("PressurePipe 1F7
+  Name = W3
+  NetworkId = #1F0
+  StartPoint = 70,50,98.3
+  EndPoint = 100,50,98
+")
+        Assert.Single(CType(host.CallLisp("(NET_PressurePipeToFeatureLine ""Water"" ""Invert"")"), ResultBuffer).AsArray())
+        host.Stop()
+    End Sub
+
     Private Shared Function Round(p As Point3d) As Point3d
         Return New Point3d(Math.Round(p.X, 6), Math.Round(p.Y, 6), Math.Round(p.Z, 6))
     End Function

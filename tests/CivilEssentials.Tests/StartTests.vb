@@ -81,6 +81,14 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub A_new_point_number_enters_the_group_number_list_once_and_in_order()
+        ' before a range, joined to a single number and the range after it, and a range grown next to an open bound
+        Assert.Equal("2,5-7,10", cePoint.AddPointNumberToRange("5-7,10", 2))
+        Assert.Equal("4-7", cePoint.AddPointNumberToRange("5,6-7", 4))
+        Assert.Equal("1-3,>10", cePoint.AddPointNumberToRange("1-2,>10", 3))
+    End Sub
+
+    <Fact>
     Public Sub A_point_argument_of_the_wrong_type_prints_the_error_and_returns_0()
         NewDrawing()
         Assert.Equal("0", Lisp("(CE_Create_AeccPoint2 ""ten"" 20.0 ""Trees"" """" ""CivilEssentials"" 5.5 ""OAK"")"))
