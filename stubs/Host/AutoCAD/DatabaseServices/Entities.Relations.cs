@@ -70,6 +70,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
     {
         string AcadBlockReference.Handle { get => Handle.ToString(); set => throw new InvalidOperationException("Handle is read-only"); }
         string AcadBlockReference.Name { get => Name; set => throw new InvalidOperationException("Name is read-only"); }
+        string AcadBlockReference.EffectiveName => Name; // the stand-in has no dynamic blocks, so no anonymous copies
         string AcadBlockReference.Layer { get => Layer; set => ComWrite(() => Layer = value); }
         double AcadBlockReference.Rotation { get => Rotation; set => ComWrite(() => TransformBy(Matrix3d.Rotation(value - Rotation, Normal, Position))); }
         /// <summary>The insertion point as x, y, z; setting it moves the block with its attributes.</summary>

@@ -11,6 +11,7 @@ namespace Autodesk.AutoCAD.Interop.Common
         object InsertionPoint { get; set; }
         string Layer { get; set; }
         string Name { get; set; }
+        string EffectiveName { get; }
         double Rotation { get; set; }
         void Update();
     }
