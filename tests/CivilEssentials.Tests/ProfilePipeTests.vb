@@ -422,6 +422,19 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub PipeDepthReportKeepsTheFirstDepthColumn()
+        Dim csv = IO.Path.Combine(IO.Path.GetTempPath(), "profilepipes-depth-" & Guid.NewGuid().ToString("N") & ".csv")
+        Start("", "@select TabControl1 1", "@check chkSelectAll on", "@select lstSurface 0", "@set txtFileName " & csv,
+              "@set ReportIncrement 10", "@check chkOpenExcel off", "@click cmdOk")
+        host.Execute("(ce_pipedepthreport)")
+        Dim lines = File.ReadAllLines(csv)
+        ' every depth is under 10, so all of it falls in the first column, 0 to 10
+        Assert.Equal("Pipe Name,Pipe Size,From MH,To MH,Material,0.000-10.000,Average, Length, Min Depth, Max Depth", lines(0))
+        Assert.Equal(3.77, CDbl(lines(1).Split(","c)(6)), 2)
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub PipeThicknessTableReturnsTheEditedRowsOnOkOnly()
         Start("", "@cell dgvThickness 1 thickness 70", "@click cmdOK", "@click cmdCancel")
         Dim table = CType(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"") (""0.3"" ""0.6"" ""65"")))"), ResultBuffer)
