@@ -184,6 +184,14 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub SubsiteLabelsShowTopsoilAndPregradeToTwoDecimals()
+        Dim db = Open("(ceSubsiteManager)", "@select lstLayers SUBSITES", "@click cmdSelect", "@click cmdLabel", "@click OK", "@click cmdClose", "@click No")
+        Run()
+        Dim label = Live(Of BlockReference)(db).First(Function(b) b.Name = "subtag")
+        Assert.Equal({"-0.30", "-0.65"}, {1, 2}.Select(Function(k) CType(label.AttributeCollection(k).GetObject(OpenMode.ForRead), AttributeReference).TextString))
+    End Sub
+
+    <Fact>
     Public Sub SubsitesNeedANumericStartCount()
         Open("@cell dgDefault 0 DefaultValue one", "@select lstLayers SUBSITES", "@click cmdSelect", "@click OK", "@click cmdClose")
         Using form As New frmSubsiteManager
