@@ -422,8 +422,8 @@ Polyline 280
         host = Start(LabelDrawing)
         Dim ids = CType(host.CallLisp("(NET_AlignmentLabelToPoint #230)"), ResultBuffer).AsArray().Select(Function(v) CType(CType(v.Value, ObjectId).GetObject(OpenMode.ForRead), CogoPoint)).ToList()
         Assert.Equal({"0+00.00 Start", "0+80.00 PVI"}, ids.Select(Function(p) p.RawDescription))
-        ' at the first station the profile's end is no inner station, so the elevation is 0; at the PVI it is on the curve
-        Assert.Equal(0, ids(0).Location.Z)
+        ' at the first station, the profile's start, the elevation is the start PVI's; at the PVI it is on the curve
+        Assert.Equal(100, ids(0).Location.Z)
         Assert.Equal(104 + (-3 / 98 - 0.05) * 40 / 8, ids(1).Location.Z, 6)
         host.Stop()
     End Sub

@@ -524,6 +524,32 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub StormSewerExportWritesABendAsItsDeflectionNotAFullTurnBack()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        ' P0 comes into MH1 from MH0 to the south, so P1 turns a quarter turn into it
+        Start("Structure 154
+  Name = MH0
+  NetworkId = #150
+  Location = 10,-50,101
+  RimElevation = 101.5
+  SumpElevation = 97
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Pipe 162
+  Name = P0
+  NetworkId = #150
+  StartPoint = 10,-50,98
+  EndPoint = 10,0,97.3
+  StartStructureId = #154
+  EndStructureId = #151
+  SizeName = 300 mm Concrete Pipe
+", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
+              "@click ButtonCreateFile", "@close ok")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Assert.EndsWith(".00090.000 0", File.ReadAllLines(f & ".D10")(8).TrimEnd())
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub GetPipesAndStructuresReturnsTheChosenPipes()
         Start("", "@check chkSelectAll on", "@click ButtonOK")
         ' ce_GetPipesAndStructures' work: the pipes chosen in the dialog, whose structures it then lists

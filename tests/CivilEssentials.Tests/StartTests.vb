@@ -176,6 +176,13 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Sloped_lines_that_meet_intersect_though_their_two_results_differ_in_the_last_digit()
+        NewDrawing()
+        ' computed from each line, the meeting point differs by a few 1E-15 in Y and Z
+        Assert.Equal("(11.7 18.35 9.9)", Lisp("(NET_Inters (4.1 18.8 13.8) (19.3 17.9 6.0) (7.2 3.3 2.9) (16.2 33.4 16.9))"))
+    End Sub
+
+    <Fact>
     Public Sub Debug_messages_go_to_the_log_at_or_below_the_level()
         NewDrawing()
         Dim log = Path.Combine(Path.GetTempPath(), "ce_" & Guid.NewGuid().ToString("N") & ".log")
