@@ -262,6 +262,55 @@ Pipe 111
         Assert.Equal("1", CStr(y.ExcelRead("Z16")))
     End Sub
     <Fact>
+    Public Sub ExportToExcelWritesTheInvertBelowThePipeCentreWithoutADiameterColumn()
+        Open(Storm)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelSaveAndClose()
+        Lisp("(NET_SeldadorExportPipesToExcel)")
+        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
+        frm.rdbExport2Excel.Checked = True
+        frm.txtExcelFile.Text = file
+        frm.cmdTab1Next.PerformClick()
+        frm.txtStartRow.Text = "16"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(6).Cells(1).Value = ""
+        frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
+        frm.cmdTab2Next.PerformClick()
+        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
+        frm.cmdExport.PerformClick()
+        Dim book As Object = GetType(frmExportToExcel).GetField("ExcelWorkBook", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
+        book.Save()
+        frm.Close()
+        Dim y As New ceExcel
+        Assert.True(y.ExcelOpen(file))
+        Assert.Equal("P1", y.ExcelRead("B16"))
+        Assert.Equal(97.0, CDbl(y.ExcelRead("S16")), 6)
+    End Sub
+    <Fact>
+    Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
+        Dim db = Open(Storm)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelWriteString(16, 2, "P1")
+        x.ExcelWriteString(16, 19, "96.9")
+        x.ExcelSaveAndClose()
+        Lisp("(NET_SeldadorExportPipesToExcel)")
+        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
+        frm.rbtImportFromExcel.Checked = True
+        frm.txtExcelFile.Text = file
+        frm.cmdTab1Next.PerformClick()
+        frm.txtStartRow.Text = "16"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(6).Cells(1).Value = ""
+        frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
+        frm.cmdTab2Next.PerformClick()
+        frm.Close()
+        Assert.Equal(97.05, Parts(Of Pipe)(db)(0).StartPoint.Z, 6)
+    End Sub
+    <Fact>
     Public Sub CreatePipeTakesTheLargestSizeOfTheFamilyNotAboveTheAskedDiameter()
         Dim db = Open(Storm)
         Using tr = db.TransactionManager.StartTransaction()
