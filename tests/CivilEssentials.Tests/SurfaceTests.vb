@@ -200,6 +200,26 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub SurfaceDialogTakesASiteWithoutParcels()
+        Start()
+        CType(ceApp.AeccCOMApp.ActiveDocument, Autodesk.AECC.Interop.UiLand.AeccDocument).Sites.Add("Open Space")
+        Dim f As New frmSurface
+        f.Show()
+        f.cboSite.SelectedItem = "Open Space"
+        Assert.Empty(f.cboParcel.Items)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SurfaceDialogFindsAPointInAParcelWiderThanTheRayMargin()
+        Dim f As New frmSurface
+        ' a parcel 2000 long, as Parcel2PL gives it: x,y pairs, closed
+        Assert.True(f.IsPtinPL(New Double() {1500, 5}, New Double() {0, 0, 2000, 0, 2000, 10, 0, 10, 0, 0}))
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ChangeStyleDialogSetsTheStyleAndTheElevationRegions()
         Dim db = Start("@click OK", "@click OK")
         Dim f As New frmChangeStyle
