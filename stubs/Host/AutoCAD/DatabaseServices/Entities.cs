@@ -63,10 +63,15 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public Point3d GetPointAtDist(double dist) => GetPointAtParameter(GetParameterAtDistance(dist));
         public double GetDistAtPoint(Point3d p) => GetDistanceAtParameter(GetParameterAtPoint(p));
         /// <summary>Parameter of the closest point of the curve to p (sampled, then refined).</summary>
-        public virtual double GetParameterAtPoint(Point3d p)
+        public virtual double GetParameterAtPoint(Point3d p) => ClosestParameter(p, new Vector3d(0, 0, 0));
+        /// <summary>As GetParameterAtPoint; with a direction, distances are measured across it (the curve seen
+        /// projected along it onto the plane through p).</summary>
+        private double ClosestParameter(Point3d p, Vector3d direction)
         {
+            var u = direction.GetNormal();
+            Func<double, double> across = t => { var v = GetPointAtParameter(t) - p; return (v - u * v.DotProduct(u)).Length; };
             int n = 400; double best = StartParam, bd = double.MaxValue;
-            for (int i = 0; i <= n; i++) { var t = StartParam + (EndParam - StartParam) * i / n; var d = GetPointAtParameter(t).DistanceTo(p); if (d < bd) { bd = d; best = t; } }
+            for (int i = 0; i <= n; i++) { var t = StartParam + (EndParam - StartParam) * i / n; var d = across(t); if (d < bd) { bd = d; best = t; } }
             double step = (EndParam - StartParam) / n;
             for (int k = 0; k < 40; k++)
             {
@@ -74,13 +79,13 @@ namespace Autodesk.AutoCAD.DatabaseServices
                 foreach (var t in new[] { best - step, best + step })
                 {
                     if (t < StartParam || t > EndParam) continue;
-                    var d = GetPointAtParameter(t).DistanceTo(p); if (d < bd) { bd = d; best = t; }
+                    var d = across(t); if (d < bd) { bd = d; best = t; }
                 }
             }
             return best;
         }
         public Point3d GetClosestPointTo(Point3d p, bool extend) => GetPointAtParameter(GetParameterAtPoint(p));
-        public Point3d GetClosestPointTo(Point3d p, Vector3d direction, bool extend) => GetPointAtParameter(GetParameterAtPoint(p));
+        public Point3d GetClosestPointTo(Point3d p, Vector3d direction, bool extend) => GetPointAtParameter(ClosestParameter(p, direction));
         public Vector3d GetFirstDerivative(double param)
         {
             double h = Math.Max(1e-7, (EndParam - StartParam) * 1e-7);
