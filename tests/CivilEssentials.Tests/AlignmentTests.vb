@@ -297,6 +297,16 @@ Polyline 280
     End Sub
 
     <Fact>
+    Public Sub ProfileInsertByGradeRefusesAStationBeyondTheTwoStations()
+        Dim f As New IntPtOf2Stations With {.qGL_StBegin = 100, .qGL_ElevBegin = 100, .qGL_StEnd = 200, .qGL_ElevEnd = 104}
+        f.Init()
+        f.numCtrlStInt.Value = 250
+        Assert.False(f.btnOK.Enabled)
+        Assert.Equal("Station should be between Start and End Stations", f.lblErrorMessage.Text)
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub CorridorFeatureLinePointsByCode()
         host = Start(CorridorDrawing)
         ' the LISP arguments are the corridor's name and its baseline's profile name

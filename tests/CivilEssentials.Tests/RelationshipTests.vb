@@ -171,6 +171,15 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ASlopedFeatureLineReferenceIsTakenAtItsPointClosestInPlan()
+        Dim db As Database = Open(Ground.Replace("10,50,10; 90,50,10", "10,50,0; 90,50,80"))
+        Assert.Equal("""101-ELEV""", Lisp("(ceAddFeatureLineToPointSlopeAndDeltaRelationship #150 #101 0.1 1)"))
+        ' 5 off the line at station 25, where it is at 25: 25 + 5 x 0.1 + 1
+        Assert.Equal(26.5, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Assert.Contains("(""reference station"" 25.0)", Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
+    End Sub
+
+    <Fact>
     Public Sub FeatureLineLabelsKeepTheirPointsAndAddOnesForNewFeaturePoints()
         Dim db As Database = Open(Ground)
         Assert.Equal("""150_FEATURELINELABEL""", Lisp("(ceAddFeatureLineLabelRelationship #150 """" """" ""FL"" ""ALLPOINT"" 0)"))
