@@ -173,6 +173,16 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub BlocksOnParcelsListsTheParcelsOfASiteWithANameLongerThanThePadding()
+        Dim db = Open("@click cmCancel")
+        CType(db.TryGetObjectId(&H200).GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Site).Name = "Subdivision North Phase Two"
+        Using form As New frmBlocksAtLotEndpoints_Parcels
+            AcadApp.ShowModalDialog(form)
+            Assert.Equal({"Subdivision North Phase TwoLot 1", "Subdivision North Phase TwoLot 2"}, form.lstParcels.Items.Cast(Of String)())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SubsitesAreListedWithTheirAreasAndLabelled()
         Dim db = Open("(ceSubsiteManager)", "@select lstLayers SUBSITES", "@click cmdSelect", "@click cmdLabel", "@click OK", "@click cmdClose", "@click No")
         Run()

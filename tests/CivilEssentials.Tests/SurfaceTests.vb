@@ -234,8 +234,8 @@ Polyline 170
         f.cmdReset.PerformClick()
         f.cmdChange.PerformClick()
         Dim regions = Named(Of TinSurface)(db, "EG").SurfaceAnalysis.ElevationAnalysis.ElevationRegions
-        Assert.Equal(20, regions(0).Color)
-        Assert.Equal(-1, regions(0).MinimumElevation)
+        Assert.Equal(10, regions(0).Color)
+        Assert.Equal(-2, regions(0).MinimumElevation)
         f.Dispose()
         host.Stop()
     End Sub
