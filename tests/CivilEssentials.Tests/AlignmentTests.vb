@@ -242,6 +242,43 @@ Polyline 280
     End Sub
 
     <Fact>
+    Public Sub JoinAlignmentsMovesTheSecondProfileFromItsStartingStation()
+        ' Spur: Branch's line, stationed from 1000, with Branch's profile
+        host = Start("Alignment 170
+  Name = Spur
+  StyleId = #101
+  Layer = Roads
+  StartingStation = 1000
+AlignmentLine
+  Start = 150,60
+  End = 150,160
+Profile 171
+  Name = Spur FG
+  AlignmentId = #170
+  StyleId = #103
+ProfilePVI
+  Station = 1000
+  Elevation = 101
+ProfilePVI
+  Station = 1100
+  Elevation = 103
+")
+        Dim f As New frmJoinAlignments
+        f.Show()
+        f.lstFirst.SelectedItem = "Main"
+        f.lstSecond.SelectedItem = "Spur"
+        f.rbnew.Checked = True
+        f.txtNewAlignName.Text = "Joined"
+        f.cmdOk.PerformClick()
+        Dim joined = Named(Of Alignment)("Joined")
+        Dim fg = Db.AllObjects.OfType(Of Profile).Single(Function(p) p.AlignmentId = joined.ObjectId)
+        Assert.Equal(5, fg.PVIs.Count)
+        Assert.Equal(102, fg.ElevationAt(100 + Math.PI * 25 + 10 + 50), 6)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub OffsetAlignmentMakesGradedFeatureLinesEachSide()
         host = Start()
         StandIn.CommandLine.SetInput(New IO.StringReader("110" & vbLf))
@@ -304,6 +341,21 @@ Polyline 280
         Assert.False(f.btnOK.Enabled)
         Assert.Equal("Station should be between Start and End Stations", f.lblErrorMessage.Text)
         f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ProfileEditorMovesAPviByAFractionalShift()
+        host = Start()
+        StandIn.CommandLine.SetInput(New IO.StringReader("130 40,-150" & vbLf))
+        Dim f As New frmProfileEdit
+        ' the editor's PVI lists are shared: start them empty, and empty them again on closing
+        f.qF_Clean_qProfileChange()
+        f.q_GridInit()
+        f.Show()
+        Assert.True(f.qF_MoveStations({2}, {0.4, 0}, False))
+        Assert.Equal(80.4, Named(Of Profile)("Main FG").PVIs(1).Station, 6)
+        f.Close()
+        host.Stop()
     End Sub
 
     <Fact>
@@ -515,6 +567,24 @@ PointGroup 302
         Assert.Equal({New Autodesk.AutoCAD.Geometry.Point3d(20, -140, 101), New Autodesk.AutoCAD.Geometry.Point3d(70, -120, 103)}, marks)
         Dim texts = Db.AllObjects.OfType(Of DBText).Where(Function(t) Not t.IsErased).Select(Function(t) t.TextString.Trim()).ToList()
         Assert.Equal({"0+20.00 3.00  LT 101.00 TREE", "0+70.00 4.00  RT 103.00 POST"}, texts)
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PointsAreStillLabelledWhenTheirBlockFileIsMissing()
+        host = Start("CogoPoint 300
+  PointNumber = 1
+  Location = 20,3,101
+  RawDescription = TREE
+PointGroup 302
+  Name = Along Main
+  IncludeNumbers = 1
+")
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@select CePointGroupListBox1 0", "@set txtBlockName NOSUCHBLOCK",
+            "@set txtBlockScale 1", "@set txtTextHeight 2", "@click cmdOK", "@click cmdOK", "")))
+        host.RunCommand("CE_pts2profile")
+        Assert.Empty(Db.AllObjects.OfType(Of BlockReference).Where(Function(b) Not b.IsErased))
+        Assert.Equal({"0+20.00 3.00  LT 101.00 TREE"}, Db.AllObjects.OfType(Of DBText).Where(Function(t) Not t.IsErased).Select(Function(t) t.TextString.Trim()))
         host.Stop()
     End Sub
 
