@@ -132,10 +132,9 @@ Public Class CEUtil
     ''' Check and return Distance Unit (e.g. ", ', ", m , ftin ect.) from Civil Ambient Settings
     ''' </summary>
     Public Shared Function DistanceUnits() As String
-        Static unitString As String
         ' The unit string is worked out again on every call from the active document, so switching
         ' drawings is reflected. A unit other than the five handled here leaves it empty.
-        unitString = ""
+        Dim unitString As String = ""
         If unitString = "" Then
             Dim thisDoc As UiLand.IAeccDocument = ceApp.AeccCOMApp.ActiveDocument
             If thisDoc.Settings.GeneralSettings.AmbientSettings.DistanceSettings.Unit.Value = Land.AeccCoordinateUnitType.aeccCoordinateUnitFoot Then

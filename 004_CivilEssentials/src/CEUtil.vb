@@ -118,8 +118,7 @@ Public Class CEUtil
 	''' other documents are seen. An unrecognised unit leaves it empty.
 	''' </summary>
 	Public Shared Function DistanceUnits() As String
-		Static text As String
-		text = ""
+		Dim text As String = ""
 
 		If text = "" Then
 			Dim aeccDocument As UiLand.IAeccDocument = DirectCast(ceApp.AeccCOMApp.ActiveDocument, UiLand.IAeccDocument)

@@ -98,11 +98,10 @@ Public Class CEUtil
         Return (qM_PickAndConvert.PipeDoc.Settings.PipeSettings.AmbientSettings.ElevationSettings.Precision.Value)
     End Function
 
-    Private Shared strDistanceUnits As String
     Public Shared Function DistanceUnits() As String
         'always call fresh instead of saving on IAeccSettingsRoot to minimize error
         'm, ft , ft and fractional inches, in
-        strDistanceUnits = ""
+        Dim strDistanceUnits As String = ""
         If strDistanceUnits = "" Then
             Dim objLandDoc As IAeccDocument = ceApp.AeccCOMApp.ActiveDocument
             If (objLandDoc.Settings.GeneralSettings.AmbientSettings.DistanceSettings.Unit.Value = AeccCoordinateUnitType.aeccUnitFeet) Then
