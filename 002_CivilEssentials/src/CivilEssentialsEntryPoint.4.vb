@@ -220,20 +220,17 @@ Partial Public Class CivilEssentialsEntryPoint
             ' message not listed here is shown as it is.
             If ex.Message = "Alignment Name Different" Then
                 Util.MessageBoxError("Connected pipes joined by null structure possess different alignments.")
-            End If
-            If ex.Message = "Diameter Different" Then
+            ElseIf ex.Message = "Diameter Different" Then
                 Util.MessageBoxError("Connected pipes joined by null structure possess different diameters or widths.")
-            End If
-            If ex.Message = "Height Different" Then
+            ElseIf ex.Message = "Height Different" Then
                 Util.MessageBoxError("Connected pipes joined by null structure possess different heights.")
-            End If
-            If ex.Message = "Wall Thickness Different" Then
+            ElseIf ex.Message = "Wall Thickness Different" Then
                 Util.MessageBoxError("Connected pipes joined by null structure possess different wall thicknesses.")
-            End If
-            If ex.Message = "Has Duplicate Area XData" Then
+            ElseIf ex.Message = "Has Duplicate Area XData" Then
                 Util.MessageBoxError("Connected pipes joined by null structure possess different Area Information.")
+            Else
+                Util.MessageBoxError(ex.Message)
             End If
-            If Not {"Alignment Name Different", "Diameter Different", "Height Different", "Wall Thickness Different", "Has Duplicate Area XData"}.Contains(ex.Message) Then Util.MessageBoxError(ex.Message)
         End Try
         Return Nothing
     End Function

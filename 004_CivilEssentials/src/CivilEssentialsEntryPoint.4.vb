@@ -169,12 +169,14 @@ Public Function ce_pipeSpanningDownStream(ByVal args As ResultBuffer) As ResultB
         Catch ex As System.Exception
             ' Errors are matched on their exact message text, with case ignored. Any other
             ' exception is shown as it is.
-            If ex.Message = "Alignment Name Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different alignments.")
-            If ex.Message = "Diameter Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different diameters or widths.")
-            If ex.Message = "Height Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different heights.")
-            If ex.Message = "Wall Thickness Different" Then Util.MessageBoxError("Connected pipes joined by null structure possess different wall thicknesses.")
-            If ex.Message = "Has Duplicate Area XData" Then Util.MessageBoxError("Connected pipes joined by null structure possess different Area Information.")
-            If Not {"Alignment Name Different", "Diameter Different", "Height Different", "Wall Thickness Different", "Has Duplicate Area XData"}.Contains(ex.Message, StringComparer.OrdinalIgnoreCase) Then Util.MessageBoxError(ex.Message)
+            Select Case ex.Message
+                Case "Alignment Name Different" : Util.MessageBoxError("Connected pipes joined by null structure possess different alignments.")
+                Case "Diameter Different" : Util.MessageBoxError("Connected pipes joined by null structure possess different diameters or widths.")
+                Case "Height Different" : Util.MessageBoxError("Connected pipes joined by null structure possess different heights.")
+                Case "Wall Thickness Different" : Util.MessageBoxError("Connected pipes joined by null structure possess different wall thicknesses.")
+                Case "Has Duplicate Area XData" : Util.MessageBoxError("Connected pipes joined by null structure possess different Area Information.")
+                Case Else : Util.MessageBoxError(ex.Message)
+            End Select
         End Try
 
         Return Nothing
