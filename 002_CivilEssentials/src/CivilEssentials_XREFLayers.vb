@@ -51,9 +51,10 @@ Public Class XREFLayer
                 Dim btrXREF As BlockTableRecord = TryCast(tr.GetObject(nodeOut.BlockTableRecordId, OpenMode.ForRead), BlockTableRecord)
                 ' The host transaction does not cover the reference's own database, so that
                 ' database gets its own transaction.
-                Using trX As Transaction = btrXREF.Database.TransactionManager.StartTransaction
+                Dim xrefDb As Database = btrXREF.GetXrefDatabase(False)
+                Using trX As Transaction = xrefDb.TransactionManager.StartTransaction
                     'need to open the layer table in the XREF database and check each layer name and color
-                    Dim layTableXREF As LayerTable = TryCast(trX.GetObject(btrXREF.Database.LayerTableId, OpenMode.ForRead), LayerTable)
+                    Dim layTableXREF As LayerTable = TryCast(trX.GetObject(xrefDb.LayerTableId, OpenMode.ForRead), LayerTable)
                     For Each layerId As ObjectId In layTableXREF
                         Dim ltrXREF As LayerTableRecord = TryCast(layerId.GetObject(OpenMode.ForRead), LayerTableRecord)
                         ' Skips layers that also exist in every drawing, and layers that
