@@ -84,7 +84,7 @@ Public Class CorridorExportToExcel
         oExcel.ExcelWriteString(1, 1, "THE REGIONAL MUNICIPALITY OF NORTHVALE  -  WORKS DEPARTMENT")
         oExcel.ExcelMergeCells(1, 1, 1, 17, ceExcel.ExcelMergeCellBorderType.AroundMedium, ceExcel.ExcelMergeCellHAlignment.Center, ceExcel.ExcelMergeCellVAlignment.None)
 
-        oExcel.ExcelWriteString(3, 9, "SHOULDER, STRIPPING, SLOPE, & DITCH SHEET")
+        oExcel.ExcelWriteString(3, 2, "SHOULDER, STRIPPING, SLOPE, & DITCH SHEET")
         oExcel.ExcelMergeCells(3, 3, 2, 16, ceExcel.ExcelMergeCellBorderType.AroundMedium, ceExcel.ExcelMergeCellHAlignment.Center, ceExcel.ExcelMergeCellVAlignment.None)
 
         oExcel.ExcelWriteString(5, 1, "REGIONAL RD. No.")

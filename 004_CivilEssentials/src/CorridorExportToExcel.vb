@@ -121,7 +121,7 @@ Public Class CorridorExportToExcel
         oExcel.ExcelColumnWidth(2, 17, 6.25)
         oExcel.ExcelWriteString(1, 1, "THE REGIONAL MUNICIPALITY OF DRATEVO  -  WORKS DEPARTMENT")
         oExcel.ExcelMergeCells(1, 1, 1, 17, ceExcel.ExcelMergeCellBorderType.AroundMedium, ceExcel.ExcelMergeCellHAlignment.Center)
-        oExcel.ExcelWriteString(3, 9, "SHOULDER, STRIPPING, SLOPE, & DITCH SHEET")
+        oExcel.ExcelWriteString(3, 2, "SHOULDER, STRIPPING, SLOPE, & DITCH SHEET")
         oExcel.ExcelMergeCells(3, 3, 2, 16, ceExcel.ExcelMergeCellBorderType.AroundMedium, ceExcel.ExcelMergeCellHAlignment.Center)
         oExcel.ExcelWriteString(5, 1, "REGIONAL RD. No.")
         oExcel.ExcelWriteString(6, 1, "AREA MUNIC.")
