@@ -60,8 +60,8 @@ Module CorridorExtensions
             For Each brg As BaselineRegion In bl.BaselineRegions
                 For Each aa As AppliedAssembly In brg.AppliedAssemblies 'each section in a subassembly
                     For Each cp As CalculatedPoint In aa.GetPointsByCode(pointCodeName) 'gets all points in an applied assembly
-                        ' Added below even if the conversion throws, leaving the point locations
-                        ' and station at their default values.
+                        ' Added below only when the conversion succeeds; a point that fails to
+                        ' convert is skipped.
                         Dim cds As New CorridorPointData 'this will contain the point data for each individual point in section. created as blank parent object.
                         Try
                             'adding point coordinates associated with the point code
@@ -73,6 +73,7 @@ Module CorridorExtensions
                             cds.SectionStation = (cp.StationOffsetElevationToBaseline.X)
                         Catch ex As Exception
                             'exception thrown by link code linear network (LCLN). corporate policy states LCLN should not be used for CAD
+                            Continue For
                         End Try
                         LDL.Add(cds) 'adding this point to the section list 
 

@@ -56,10 +56,10 @@ Module CorridorExtensions
                             sPointDatum.PointLocation = pt3d
                             sPointDatum.SectionStation = oCP.StationOffsetElevationToBaseline.X
                         Catch ex As Exception
-
+                            ' A point that fails to convert is skipped.
+                            Continue For
                         End Try
 
-                        ' Added with default values when the conversion above throws.
                         oCPs.Add(sPointDatum)
                     Next
                 Next
