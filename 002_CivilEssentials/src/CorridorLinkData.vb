@@ -103,8 +103,15 @@ Public Class CorridorLinkData
             Dim p1 As Point3d = _LinkPoints(_LinkPointsSOE.IndexOf(pointList.First))
             Dim p2 As Point3d = _LinkPoints(_LinkPointsSOE.IndexOf(pointList.Last))
 
-            Dim tmpLine As New Line(p1, p2)
-            Dim sampledPoints As Point3dCollection = surface.SampleElevations(tmpLine.ObjectId)
+            Dim sampledPoints As Point3dCollection
+            Using tmpLine As New Line(p1, p2)
+                Using tr As Transaction = surface.Database.TransactionManager.StartTransaction()
+                    Dim modelSpace As BlockTableRecord = CType(tr.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(surface.Database), OpenMode.ForWrite), BlockTableRecord)
+                    modelSpace.AppendEntity(tmpLine)
+                    tr.AddNewlyCreatedDBObject(tmpLine, True)
+                    sampledPoints = surface.SampleElevations(tmpLine.ObjectId)
+                End Using
+            End Using
 
             For Each pnt As Point3d In sampledPoints
                 linkPoints.Add(pnt)

@@ -100,12 +100,21 @@ Public Class CorridorLinkData
             Dim firstMatchPoint As Point3d = _LinkPoints(_LinkPointsSOE.IndexOf(linkPointSorted.First()))
             Dim lastMatchPoint As Point3d = _LinkPoints(_LinkPointsSOE.IndexOf(linkPointSorted.Last()))
 
-            Dim link As New Line(firstMatchPoint, lastMatchPoint)
-            Dim pts As Point3dCollection = surface.SampleElevations(link.ObjectId)
-            For Each obj In pts
-                Dim pt_zero As Point3d = If(obj Is Nothing, Nothing, CType(obj, Point3d))
-                resultSampled.Add(pt_zero)
-            Next
+            ' The line is added to model space only for the sampling; the transaction is not
+            ' committed, so it is removed again.
+            Using link As New Line(firstMatchPoint, lastMatchPoint)
+                Using tr As Transaction = surface.Database.TransactionManager.StartTransaction()
+                    Dim bt As BlockTable = tr.GetObject(surface.Database.BlockTableId, OpenMode.ForRead)
+                    Dim modelSpace As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                    modelSpace.AppendEntity(link)
+                    tr.AddNewlyCreatedDBObject(link, True)
+                    Dim pts As Point3dCollection = surface.SampleElevations(link.ObjectId)
+                    For Each obj In pts
+                        Dim pt_zero As Point3d = If(obj Is Nothing, Nothing, CType(obj, Point3d))
+                        resultSampled.Add(pt_zero)
+                    Next
+                End Using
+            End Using
         Catch ex As Exception
         End Try
 
