@@ -14,7 +14,7 @@ Public Class CreateNetworks
         Using activeTrans As Autodesk.AutoCAD.DatabaseServices.Transaction = acDoc.TransactionManager.StartTransaction
 
             Dim partsLists As List(Of PartsListItem) = civDoc.GetPartsLists
-            Dim pipeNetworkDlg As New frmCatchBasin(partsLists, hlpTopic)
+            Using pipeNetworkDlg As New frmCatchBasin(partsLists, hlpTopic)
             ' Returning here disposes the transaction without Commit, so nothing is written.
             If acApp.ShowModalDialog(pipeNetworkDlg) <> DialogResult.OK Then Return
             Dim pipeNtwkPartValues As PipeNetworkPartValues = pipeNetworkDlg.pipeNtwkPartValues
@@ -68,6 +68,7 @@ Public Class CreateNetworks
             Next
 
             activeTrans.Commit()
+            End Using
 
         End Using
     End Sub

@@ -20,7 +20,7 @@ Public Class CreateNetworks
         Dim cDoc As CivilDocument = CivilApplication.ActiveDocument
         Using tr As Transaction = Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction()
             Dim pls As List(Of PartsListItem) = cDoc.GetPartsLists
-            Dim dlgFrmCB As New frmCatchBasin(pls, hlpTopic)
+            Using dlgFrmCB As New frmCatchBasin(pls, hlpTopic)
             Dim retinit As System.Windows.Forms.DialogResult = Application.ShowModalDialog(dlgFrmCB)
 
             ' Leaving the Using block without Commit discards the transaction, so a cancelled
@@ -81,6 +81,7 @@ Public Class CreateNetworks
                 End If
             Next
             tr.Commit()
+            End Using
         End Using
     End Sub
     ''' <summary>
