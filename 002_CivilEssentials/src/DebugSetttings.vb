@@ -36,6 +36,7 @@ Partial Public Class DebugSetttings
         ' the file controls are disabled here directly.
         If chkB_toFile.Checked = False Then
             txtB_PathAndFileName.Enabled = False
+            btnBrowse.Enabled = False
             chkB_AppendToFile.Enabled = False
         End If
     End Sub
