@@ -83,42 +83,46 @@ Partial Public Class DosLib
         If Not File.Exists(filename) Then
             Return ini
         End If
-        Dim fl As StreamReader = File.OpenText(filename)
-        Dim curLine As String = ""
-        Dim curSection1 As String = ""
-        Dim curSectionD1 As Dictionary(Of String, String) = Nothing
-        While fl.Peek >= 0
-            curLine = fl.ReadLine.Trim
-            If curLine <> "" AndAlso Not curLine.Substring(0, 1) = ";" Then
-                If curLine.Substring(0, 1) = "[" And curLine.EndsWith("]") Then
-                    ' New Section
-                    If curSection1 <> "" And curSectionD1 IsNot Nothing Then
-                        ini.Add(curSection1, curSectionD1)
-                    End If
-                    curSection1 = curLine.Substring(1, curLine.Length - 2)
-                    curSectionD1 = New Dictionary(Of String, String)(StringComparer.CurrentCultureIgnoreCase)
-                Else
-                    ' A line starting with '=' has no key and is ignored. Only the text up to a
-                    ' second '=' is kept, so 'a=b=c' stores 'b'.
-                    If CInt(curLine.IndexOf("=")) > 0 Then
-                        Dim thisline As String() = curLine.Split("=")
-                        Try
-                            ' A key before any section header, or a repeated key, lands here, and
-                            ' the first value is kept.
-                            curSectionD1.Add(thisline(0), thisline(1))
-                        Catch ex As Exception
-                            MsgBox("Error - your settings INI file has been corrupted. Please contact support for assistance" & vbCrLf & curLine)
-                        End Try
+        Using fl As StreamReader = File.OpenText(filename)
+            Dim curLine As String = ""
+            Dim curSection1 As String = ""
+            Dim curSectionD1 As Dictionary(Of String, String) = Nothing
+            While fl.Peek >= 0
+                curLine = fl.ReadLine.Trim
+                If curLine <> "" AndAlso Not curLine.Substring(0, 1) = ";" Then
+                    If curLine.Substring(0, 1) = "[" And curLine.EndsWith("]") Then
+                        ' New Section
+                        If curSection1 <> "" And curSectionD1 IsNot Nothing AndAlso Not ini.ContainsKey(curSection1) Then
+                            ini.Add(curSection1, curSectionD1)
+                        End If
+                        curSection1 = curLine.Substring(1, curLine.Length - 2)
+                        If ini.ContainsKey(curSection1) Then
+                            curSectionD1 = ini(curSection1)
+                        Else
+                            curSectionD1 = New Dictionary(Of String, String)(StringComparer.CurrentCultureIgnoreCase)
+                        End If
+                    Else
+                        ' A line starting with '=' has no key and is ignored. Only the text up to a
+                        ' second '=' is kept, so 'a=b=c' stores 'b'.
+                        If CInt(curLine.IndexOf("=")) > 0 Then
+                            Dim thisline As String() = curLine.Split("=")
+                            Try
+                                ' A key before any section header, or a repeated key, lands here, and
+                                ' the first value is kept.
+                                curSectionD1.Add(thisline(0), thisline(1))
+                            Catch ex As Exception
+                                MsgBox("Error - your settings INI file has been corrupted. Please contact support for assistance" & vbCrLf & curLine)
+                            End Try
+                        End If
                     End If
                 End If
-            End If
-        End While
-        fl.Close()
+            End While
 
-        ' A section is only added when the next header is read, so the last one is added here.
-        If curSection1 <> "" And curSectionD1 IsNot Nothing Then
-            ini.Add(curSection1, curSectionD1)
-        End If
+            ' A section is only added when the next header is read, so the last one is added here.
+            If curSection1 <> "" And curSectionD1 IsNot Nothing AndAlso Not ini.ContainsKey(curSection1) Then
+                ini.Add(curSection1, curSectionD1)
+            End If
+        End Using
 
         Return ini
     End Function

@@ -96,46 +96,50 @@ Public Class DosLib
         If Not System.IO.File.Exists(filename) Then
             Return result
         End If
-        Dim reader As IO.StreamReader = System.IO.File.OpenText(filename)
-        Dim line As String = ""
-        Dim secName As String = ""
-        Dim subDic As Dictionary(Of String, String) = Nothing
-        While reader.Peek >= 0
-            line = reader.ReadLine.Trim
-            If line = "" OrElse line.Substring(0, 1) = ";" Then
-                'comment.. Igrnore
-            Else
-                If line.Substring(0, 1) = "[" And line.EndsWith("]") Then
-                    'Section name
-                    If secName <> "" And subDic IsNot Nothing Then
-                        result.Add(secName, subDic)
-                    End If
-                    ' A repeated section header makes result.Add throw out of this function.
-                    secName = line.Substring(1, line.Length - 2)
-                    subDic = New Dictionary(Of String, String)(StringComparer.CurrentCultureIgnoreCase)
+        Using reader As IO.StreamReader = System.IO.File.OpenText(filename)
+            Dim line As String = ""
+            Dim secName As String = ""
+            Dim subDic As Dictionary(Of String, String) = Nothing
+            While reader.Peek >= 0
+                line = reader.ReadLine.Trim
+                If line = "" OrElse line.Substring(0, 1) = ";" Then
+                    'comment.. Igrnore
                 Else
-                    ' A line starting with "=" has no key and is ignored. Only the text up to a
-                    ' second "=" is kept as the value, so "a=b=c" stores "b". Spaces around "="
-                    ' stay in the key and the value.
-                    If line.IndexOf("=") > 0 Then
-                        Dim line_info As String() = line.Split("=")
-                        Try
-                            ' A duplicate key, or a key line before any section, ends up here and
-                            ' shows the message. Reading then continues.
-                            subDic.Add(line_info(0), line_info(1))
-                        Catch ex As Exception
-                            MsgBox("Error - your settings INI file has been corrupted. Please contact support for assistance" & vbNewLine & line)
-                        End Try
+                    If line.Substring(0, 1) = "[" And line.EndsWith("]") Then
+                        'Section name
+                        If secName <> "" And subDic IsNot Nothing AndAlso Not result.ContainsKey(secName) Then
+                            result.Add(secName, subDic)
+                        End If
+                        ' A repeated section header goes on filling the section read before.
+                        secName = line.Substring(1, line.Length - 2)
+                        If result.ContainsKey(secName) Then
+                            subDic = result(secName)
+                        Else
+                            subDic = New Dictionary(Of String, String)(StringComparer.CurrentCultureIgnoreCase)
+                        End If
                     Else
-                        'Do nothing
+                        ' A line starting with "=" has no key and is ignored. Only the text up to a
+                        ' second "=" is kept as the value, so "a=b=c" stores "b". Spaces around "="
+                        ' stay in the key and the value.
+                        If line.IndexOf("=") > 0 Then
+                            Dim line_info As String() = line.Split("=")
+                            Try
+                                ' A duplicate key, or a key line before any section, ends up here and
+                                ' shows the message. Reading then continues.
+                                subDic.Add(line_info(0), line_info(1))
+                            Catch ex As Exception
+                                MsgBox("Error - your settings INI file has been corrupted. Please contact support for assistance" & vbNewLine & line)
+                            End Try
+                        Else
+                            'Do nothing
+                        End If
                     End If
                 End If
+            End While
+            If secName <> "" And subDic IsNot Nothing AndAlso Not result.ContainsKey(secName) Then
+                result.Add(secName, subDic)
             End If
-        End While
-        reader.Close()
-        If secName <> "" And subDic IsNot Nothing Then
-            result.Add(secName, subDic)
-        End If
+        End Using
         Return result
     End Function
     ''' <summary>
