@@ -93,10 +93,20 @@ Module DoubleExtensions
             Dim tempStr As String = ""
             Select Case format
                 Case (Autodesk.Civil.GradeFormatType.Ratio)
-                    ' This uses the slope precision from CEUtil through RoundPipeSlope. A format
+                    ' This uses the precision and rounding from the drawing's grade settings. A format
                     ' other than Ratio or Percent leaves tempStr empty, so only the sign text is
                     ' returned.
-                    tempStr = RoundPipeSlope(dGrade)
+                    Dim ratio As Double = 1 / dGrade
+                    Dim factor As Double = Math.Pow(10, precision)
+                    Select Case rounding
+                        Case Autodesk.Civil.RoundingType.RoundUp
+                            ratio = Math.Ceiling(ratio * factor) / factor
+                        Case Autodesk.Civil.RoundingType.Truncate
+                            ratio = Math.Truncate(ratio * factor) / factor
+                        Case Else
+                            ratio = Math.Round(ratio, precision, MidpointRounding.AwayFromZero)
+                    End Select
+                    tempStr = ToStringRound(ratio, precision) + ":1"
                 Case (Autodesk.Civil.GradeFormatType.Percent)
                     ' Example: 0.015 becomes 1.5, which prints as "1.5%".
                     dGrade = dGrade * 100

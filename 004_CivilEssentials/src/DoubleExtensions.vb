@@ -88,9 +88,13 @@ Module DoubleExtensions
                     mainString = RoundPipeSlope(dGrade)
                     mainString += "%"
                 Case GradeFormatType.Ratio
-                    ' Ratio shows the rounded magnitude with no suffix; any other format leaves
-                    ' the number out.
-                    mainString = RoundPipeSlope(dGrade)
+                    ' Ratio shows the run for a rise of 1 to the grade's precision and rounding, so
+                    ' 0.02 gives "50.00:1"; any other format leaves the number out.
+                    Dim factor As Double = Math.Pow(10, precision)
+                    Dim run As Double = 1 / dGrade
+                    If rounding = RoundingType.RoundUp Then run = Math.Ceiling(run * factor) / factor
+                    If rounding = RoundingType.Truncate Then run = Math.Truncate(run * factor) / factor
+                    mainString = ToStringRound(run, precision) & ":1"
             End Select
 
             Dim finalString As String = preString & mainString & postString

@@ -15,6 +15,7 @@ namespace Autodesk.Civil.Settings
         public string PipeNameFormat { get; set; } = "Pipe - (<[Next Counter(CP)]>)";
         public GradeFormatType GradeFormat { get; set; } = GradeFormatType.Percent;
         public int GradePrecision { get; set; } = 2;
+        public RoundingType GradeRounding { get; set; } = RoundingType.RoundNormal;
         public SignType GradeSign { get; set; } = SignType.SignNegativeParens;
         public NameFormats NameFormat => new NameFormats(this);
         /// <summary>The pipe grade's format, precision, rounding and sign.</summary>
@@ -35,7 +36,7 @@ namespace Autodesk.Civil.Settings
             internal GradeSettings(SettingsPipeNetwork settings) { s = settings; }
             public Setting<GradeFormatType> Format => new Setting<GradeFormatType>(() => s.GradeFormat, v => s.GradeFormat = v);
             public Setting<int> Precision => new Setting<int>(() => s.GradePrecision, v => s.GradePrecision = v);
-            public Setting<string> Rounding => new Setting<string>(() => "RoundNormal", v => { });
+            public Setting<RoundingType> Rounding => new Setting<RoundingType>(() => s.GradeRounding, v => s.GradeRounding = v);
             public Setting<SignType> Sign => new Setting<SignType>(() => s.GradeSign, v => s.GradeSign = v);
         }
 
