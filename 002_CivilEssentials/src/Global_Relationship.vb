@@ -51,7 +51,7 @@ Partial Module Global_Relationship
         End Try
 
         Try
-            RemoveHandler DocumentManager.MdiActiveDocument.Editor.EnteringQuiescentState, AddressOf callback_General
+            RemoveHandler DocumentManager.MdiActiveDocument.Editor.EnteringQuiescentState, AddressOf callback_EnteringQuiescentState
         Catch
         End Try
 
@@ -124,6 +124,7 @@ Partial Module Global_Relationship
         Finally
             ' Commit runs whether or not the read threw. Nothing is changed before it.
             Trans.Commit()
+            Trans.Dispose()
         End Try
 
         Trans = oLocalDb.TransactionManager.StartTransaction
@@ -145,6 +146,7 @@ Partial Module Global_Relationship
             ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             Trans.Commit()
+            Trans.Dispose()
         End Try
 
         ' end of - lets add reactors
@@ -171,10 +173,14 @@ Partial Module Global_Relationship
                 Dim l As Long = Convert.ToInt64(StrKey, 16)
 
 
-                ' A key whose object no longer exists makes this throw. The Catch below ends the
-                ' loop, so later keys get no close handler.
-                ID = myLocaldb.GetObjectId(False, New Handle(l), 1)
-                ent = Trans.GetObject(ID, OpenMode.ForRead)
+                ' A key whose object no longer exists makes this throw. That key is skipped and
+                ' the loop goes on with the later keys.
+                Try
+                    ID = myLocaldb.GetObjectId(False, New Handle(l), 1)
+                    ent = Trans.GetObject(ID, OpenMode.ForRead)
+                Catch
+                    Continue For
+                End Try
 
                 Try
                     ' Removed first so a repeated AddEvents does not attach the same handler twice
@@ -238,13 +244,13 @@ Partial Module Global_Relationship
             Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity" _
             Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine" _
             Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel " _
+            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" _
             Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" _
             Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject" _
             Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" _
             Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" _
             Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel " _
+            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" _
             Or e.DBObject.ToString = "AeccDbAlignment" _
             Or e.DBObject.ToString = "AeccDbSurfaceTin" Then
             ' pass
@@ -286,8 +292,8 @@ Partial Module Global_Relationship
             ddebug(14, "callback_ObjectErased - past first filter")
         End If
 
-        ' This list is kept apart from the one in callback_ObjectModified, and the two are not the
-        ' same. Changing one leaves the other as it is.
+        ' This list is kept apart from the one in callback_ObjectModified. Changing one leaves the
+        ' other as it is.
         If e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpEntity" Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference" _
             Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpCurve" _
             Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Alignment" _
@@ -298,8 +304,13 @@ Partial Module Global_Relationship
             Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline" _
             Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d" _
             Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d" _
+            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" _
+            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" _
+            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject" _
+            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" _
+            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" _
             Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel " _
+            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" _
             Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" _
             Or e.DBObject.ToString = "AeccDbAlignment" _
             Or e.DBObject.ToString = "AeccDbSurfaceTin" Then

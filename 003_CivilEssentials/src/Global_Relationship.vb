@@ -804,7 +804,7 @@ Module Global_Relationship
 
         'the trycatch is because sometimes you get a hard AutoCAD crash when you try to remove an event you don't already have
         Try : RemoveHandler myWorkingDb.ObjectModified, AddressOf callback_ObjectModified : Catch : End Try
-        Try : RemoveHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.EnteringQuiescentState, AddressOf callback_General : Catch : End Try
+        Try : RemoveHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.EnteringQuiescentState, AddressOf callback_EnteringQuiescentState : Catch : End Try
         Try : RemoveHandler myWorkingDb.ObjectErased, AddressOf callback_ObjectErased : Catch : End Try
         Try : RemoveHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LispEnded, AddressOf callback_General : Catch : End Try
         Try : RemoveHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LispCancelled, AddressOf callback_General : Catch : End Try
@@ -847,6 +847,7 @@ Module Global_Relationship
             ' The commit sits in Finally, so the transaction ends even when ceUpdate is missing.
             ' The list then holds only what was gathered so far.
             pTrans.Commit()
+            pTrans.Dispose()
         End Try
 
 
@@ -865,6 +866,7 @@ Module Global_Relationship
             ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             pTrans.Commit()
+            pTrans.Dispose()
         End Try
         Dim myDb As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
 
@@ -872,17 +874,19 @@ Module Global_Relationship
         pTrans = myWorkingDb.TransactionManager.StartTransaction
         Dim myDoc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Try
-            ' The loop sits inside one Try. The first handle that cannot be opened ends it, and
-            ' the remaining objects get no ObjectClosed handler.
+            ' A handle that cannot be opened is skipped, and the loop goes on with the
+            ' remaining objects.
             For Each item As String In NewObjectList
                 Dim objid As ObjectId
-                ' Keys are parsed as hexadecimal, e.g. "2A3" gives handle 675. False means a
-                ' handle that is not in the database is not created.
-                objid = myDb.GetObjectId(False, New Handle(Convert.ToInt64(item, 16)), 1)
-
-
                 Dim myObj As DBObject = Nothing
-                myObj = pTrans.GetObject(objid, OpenMode.ForRead)
+                Try
+                    ' Keys are parsed as hexadecimal, e.g. "2A3" gives handle 675. False means a
+                    ' handle that is not in the database is not created.
+                    objid = myDb.GetObjectId(False, New Handle(Convert.ToInt64(item, 16)), 1)
+                    myObj = pTrans.GetObject(objid, OpenMode.ForRead)
+                Catch
+                    Continue For
+                End Try
                 Try
                     ' Removing first keeps a repeated AddEvents call from attaching
                     ' callback_ObjectClosed twice to the same object.
@@ -942,7 +946,7 @@ Module Global_Relationship
             e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity" Or
             e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine" Or
             e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel " Or
+            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" Or
             e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or
            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" Or
            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" Or
@@ -950,7 +954,7 @@ Module Global_Relationship
            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" Or
            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" Or
            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel " Or
+           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" Or
            e.DBObject.ToString = "AeccDbAlignment" Or
            e.DBObject.ToString = "AeccDbSurfaceTin") = False Then
             ddebug(14, "callback_ObjectModified second filter detected - exiting")
@@ -992,8 +996,13 @@ Module Global_Relationship
             e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline" Or
             e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d" Or
             e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d" Or
+            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" Or
+            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" Or
+            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject" Or
+            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" Or
+            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" Or
             e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel " Or
+            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" Or
             e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or
             e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" Or
             e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" Or

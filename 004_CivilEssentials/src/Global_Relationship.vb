@@ -48,7 +48,7 @@ Module Global_Relationship
             'don't care if fails
         End Try
         Try
-            RemoveHandler Application.DocumentManager.MdiActiveDocument.Editor.EnteringQuiescentState, AddressOf callback_General
+            RemoveHandler Application.DocumentManager.MdiActiveDocument.Editor.EnteringQuiescentState, AddressOf callback_EnteringQuiescentState
         Catch
             'don't care if fails
         End Try
@@ -124,6 +124,7 @@ Module Global_Relationship
             DebugProc.ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             myTransaction.Commit()
+            myTransaction.Dispose()
         End Try
 
         myTransaction = db.TransactionManager.StartTransaction()
@@ -146,6 +147,7 @@ Module Global_Relationship
             DebugProc.ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             myTransaction.Commit()
+            myTransaction.Dispose()
         End Try
 
         Dim ObjDB As Autodesk.AutoCAD.DatabaseServices.Database
@@ -161,8 +163,8 @@ Module Global_Relationship
 
         dbdoc = Application.DocumentManager.MdiActiveDocument
 
-        ' Any exception inside this loop stops it, and handlers are then not attached for the keys
-        ' after the failing one.
+        ' A key whose object cannot be opened is skipped, and handlers are still attached for the
+        ' keys after it.
         Try
             For Each strKey In IDColl
                 Dim dbobj As DBObject = Nothing
@@ -171,9 +173,12 @@ Module Global_Relationship
                 ' Dictionary keys are hexadecimal handle strings; for example "2A1F" parses to
                 ' 10783.
                 nLongVal = Convert.ToInt64(strKey, 16)
-                oID = ObjDB.GetObjectId(False, New Handle(nLongVal), 1)
-
-                dbobj = myTransaction.GetObject(oID, OpenMode.ForRead)
+                Try
+                    oID = ObjDB.GetObjectId(False, New Handle(nLongVal), 1)
+                    dbobj = myTransaction.GetObject(oID, OpenMode.ForRead)
+                Catch
+                    Continue For
+                End Try
 
                 ' Removing the handler first keeps a single ObjectClosed handler per object when
                 ' AddEvents runs again.
@@ -248,7 +253,7 @@ Module Global_Relationship
         Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity") _
         Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine") _
         Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel ") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface") _
@@ -256,7 +261,7 @@ Module Global_Relationship
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel ") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel") _
         Or (e.DBObject.ToString = "AeccDbAlignment") _
         Or (e.DBObject.ToString = "AeccDbSurfaceTin")) Then
 
@@ -307,8 +312,13 @@ Module Global_Relationship
         Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline") _
         Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d") _
         Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel ") _
+        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface") _
         Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile") _

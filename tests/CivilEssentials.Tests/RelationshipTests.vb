@@ -299,4 +299,17 @@ Public Class RelationshipTests
         Assert.Equal("""Success""", Lisp("(NET_SetReactorsEnabledStatus ""NewReactor"" nil ""dangling"")"))
         Assert.Equal("(""NewReactor"" """" nil)", Lisp("(NET_GetReactorToTrack nil ""NewReactor"")"))
     End Sub
+
+    <Fact>
+    Public Sub ErasingAFeatureLineReferenceDeletesItsRelationships()
+        Dim db As Database = Open(Ground)
+        Lisp("(ceAddFeatureLineToPointSlopeAndDeltaRelationship #150 #101 0.1 1)")
+        Command("CE_Add_Event")
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            tr.GetObject(db.TryGetObjectId(&H150), OpenMode.ForWrite).Erase()
+            tr.Commit()
+        End Using
+        Command("CE_Restart_Event")
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""update"" #101)"))
+    End Sub
 End Class
