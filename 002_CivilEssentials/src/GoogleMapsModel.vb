@@ -28,6 +28,7 @@ Public Class GoogleMapsModel
     Private _lat As Double
     Private _long As Double
     Private _htmlDoc As HtmlDocument
+    Private _lastPagePath As String
 
 
     Public Property ApiKey As String
@@ -41,13 +42,18 @@ Public Class GoogleMapsModel
 
     ''' <summary>
     ''' Fills the template's "{ lat }", "{ long }" and "{APIKEY}" placeholders and writes a new
-    ''' page. GetTempFileName creates an empty file of its own, and the page goes to that name plus
-    ''' ".html". Setting URL raises the change notice that lets the view load the page.
+    ''' page. GetTempFileName creates an empty file of its own, which is removed, and the page goes
+    ''' to that name plus ".html". The page written by the previous call is removed. Setting URL
+    ''' raises the change notice that lets the view load the page.
     ''' </summary>
     Private Sub CreateHTMLPage()
         Dim output = File.ReadAllLines(Util.GetFileLocation(BaseURL)).Select(Function(x) x.Replace("{ lat }", Latitude.ToString()).Replace("{ long }", Longitude.ToString()).Replace("{APIKEY}", ApiKey)).ToList()
-        Dim path = IO.Path.GetTempFileName() + ".html"
+        Dim tempName = IO.Path.GetTempFileName()
+        File.Delete(tempName)
+        Dim path = tempName + ".html"
         File.WriteAllLines(path, output)
+        If _lastPagePath IsNot Nothing AndAlso File.Exists(_lastPagePath) Then File.Delete(_lastPagePath)
+        _lastPagePath = path
         URL = path
     End Sub
 
@@ -251,7 +257,7 @@ Public Class GoogleMapsModel
             'In order to display and plot an attached raster image, the image definition object must be loaded into memory.
             Call acRasterDef.Load()
             'Open the image dictionary for writing.
-            imageDict.UpgradeOpen()
+            If Not imageDict.IsWriteEnabled Then imageDict.UpgradeOpen()
 
             ' Add the image definition object to the RasterImageDef dictionary within the drawing.
             Dim acImageDictID As ObjectId = imageDict.SetAt(Path.GetFileNameWithoutExtension(imageSatellite.FinalFileLocation), acRasterDef)
@@ -345,8 +351,9 @@ Public Class GoogleMapsModel
                                             ' One web request per path, with numberWidthSquares
                                             ' samples along it.
                                             Dim point = GetPathPointsAsJSON(path.Item1, path.Item2, numberWidthSquares)
+                                            If point Is Nothing Then Return
                                             Dim myE As GoogleMapsPathResult.Rootobject = JsonConvert.DeserializeObject(Of GoogleMapsPathResult.Rootobject)(point)
-                                            allResults.PushRange(myE.results.ToArray)
+                                            If myE IsNot Nothing AndAlso myE.results IsNot Nothing Then allResults.PushRange(myE.results.ToArray)
                                         End Sub)
         ResultsTerrain = "Importing Terrain: Data Collected."
         System.Windows.Forms.Application.DoEvents()
@@ -427,16 +434,16 @@ Public Class GoogleMapsModel
 
     ''' <summary>
     ''' Builds an Elevation API path request from start to end with samplePts samples. Points go as
-    ''' "lat,lng" pairs joined by "|". On any download failure, the exception message is returned in
-    ''' place of the JSON body.
+    ''' "lat,lng" pairs joined by "|". On any download failure, Nothing is returned in place of the
+    ''' JSON body.
     ''' </summary>
     Public Function GetPathPointsAsJSON(startLatLongPt As Point2d,
                                         endLatLongPt As Point2d,
                                         samplePts As Integer) As String
         Dim baseUrl As String = GoogleMapsImage.ServiceAddress & "/maps/api/elevation/json?path="
         Dim requestUrl As String = baseUrl &
-                                   String.Join(",", startLatLongPt.X.ToString(), startLatLongPt.Y.ToString()) & "|" &
-                                   String.Join(",", endLatLongPt.X.ToString(), endLatLongPt.Y.ToString()) & "&samples=" & samplePts.ToString("0") & "&key=" & ApiKey
+                                   String.Join(",", startLatLongPt.X.ToString(System.Globalization.CultureInfo.InvariantCulture), startLatLongPt.Y.ToString(System.Globalization.CultureInfo.InvariantCulture)) & "|" &
+                                   String.Join(",", endLatLongPt.X.ToString(System.Globalization.CultureInfo.InvariantCulture), endLatLongPt.Y.ToString(System.Globalization.CultureInfo.InvariantCulture)) & "&samples=" & samplePts.ToString("0") & "&key=" & ApiKey
         'Make a call using the web client and the URL from above
         Using client = New WebClient()
 
@@ -446,7 +453,7 @@ Public Class GoogleMapsModel
                 Return str
 
             Catch ex As Exception
-                Return ex.Message
+                Return Nothing
             End Try
         End Using
     End Function
@@ -536,12 +543,16 @@ Public Class GoogleMapsModel
     ''' </summary>
     Public Shared Function GetAPIKey() As String
         Dim userRoot As RegistryKey = Registry.CurrentUser
-        If userRoot.OpenSubKey("Software").OpenSubKey("Civil Essentials") IsNot Nothing Then
-            Dim filePath = userRoot.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("GoogleMapsAPIKey", "").ToString()
-            Return filePath
-        Else
-            Return ""
-        End If
+        Using softwareKey = userRoot.OpenSubKey("Software")
+            Using essentialsKey = softwareKey.OpenSubKey("Civil Essentials")
+                If essentialsKey IsNot Nothing Then
+                    Dim filePath = essentialsKey.GetValue("GoogleMapsAPIKey", "").ToString()
+                    Return filePath
+                Else
+                    Return ""
+                End If
+            End Using
+        End Using
     End Function
 
     ''' <summary>
@@ -550,8 +561,11 @@ Public Class GoogleMapsModel
     ''' </summary>
     Private Sub SaveApiKey()
         Dim userRoot As RegistryKey = Registry.CurrentUser
-        Dim disclaimerKey As RegistryKey = userRoot.CreateSubKey("Software").CreateSubKey("Civil Essentials")
-        disclaimerKey.SetValue("GoogleMapsAPIKey", ApiKey)
+        Using softwareKey As RegistryKey = userRoot.CreateSubKey("Software")
+            Using disclaimerKey As RegistryKey = softwareKey.CreateSubKey("Civil Essentials")
+                disclaimerKey.SetValue("GoogleMapsAPIKey", ApiKey)
+            End Using
+        End Using
     End Sub
 
 

@@ -42,10 +42,14 @@ Partial Public Class GoogleMapsModel
         Dim newHtml = html _
             .Select(Function(x) x.Replace("{ lat }", Latitude.ToString).Replace("{ long }", Longitude.ToString).Replace("{APIKEY}", ApiKey)) _
             .ToList
-        ' GetTempFileName reserves a unique name; the .html extension on top of it lets the
-        ' browser load the file as a web page.
-        Dim FilePath = Path.GetTempFileName & ".html"
+        ' GetTempFileName reserves a unique name, whose empty file is removed; the .html extension
+        ' on top of it lets the browser load the file as a web page. The previous page is removed.
+        Dim tempName = Path.GetTempFileName
+        File.Delete(tempName)
+        Dim FilePath = tempName & ".html"
         IO.File.WriteAllLines(FilePath, newHtml)
+        If _lastPagePath IsNot Nothing AndAlso File.Exists(_lastPagePath) Then File.Delete(_lastPagePath)
+        _lastPagePath = FilePath
         ' Setting URL does not navigate; LoadURLPath does.
         URL = FilePath
     End Sub
@@ -58,6 +62,7 @@ Partial Public Class GoogleMapsModel
         End Get
     End Property
     Private _url As String
+    Private _lastPagePath As String
 
     Public Property Latitude As Double
         Set(ByVal value As Double)
@@ -333,15 +338,15 @@ Partial Public Class GoogleMapsModel
         System.Windows.Forms.Application.DoEvents()
 
         ' One Elevation API request runs per path, concurrently, so results land in the stack in
-        ' no fixed order. A failed download returns an error message instead of JSON. The
-        ' resulting exception leaves through Parallel.ForEach as an AggregateException, before the
-        ' drawing is opened.
+        ' no fixed order. A path whose download fails gives Nothing and adds no results.
         Parallel.ForEach(pathList,
                         Sub(path)
                             ' Handle the values inside of the function, so that the ConcurrentStack
                             ' predominately gets used.
-                            Dim pathResult As GoogleMapsPathResult.Rootobject = JsonConvert.DeserializeObject(Of GoogleMapsPathResult.Rootobject)(GetPathPointsAsJSON(path.Item1, path.Item2, numOfPointsX))
-                            pathResultConStack.PushRange(pathResult.results.ToArray)
+                            Dim json = GetPathPointsAsJSON(path.Item1, path.Item2, numOfPointsX)
+                            If json Is Nothing Then Return
+                            Dim pathResult As GoogleMapsPathResult.Rootobject = JsonConvert.DeserializeObject(Of GoogleMapsPathResult.Rootobject)(json)
+                            If pathResult IsNot Nothing AndAlso pathResult.results IsNot Nothing Then pathResultConStack.PushRange(pathResult.results.ToArray)
                         End Sub)
 
         ResultsTerrain = "Importing Terrain: Data Collected."
@@ -447,8 +452,8 @@ Partial Public Class GoogleMapsModel
     ''' <returns></returns>
     Function GetPathPointsAsJSON(startLatLongPt As Point2d, endLatLongPt As Point2d, samplePts As Integer) As String
         Dim baseUrl As String = GoogleMapsImage.ServiceAddress & "/maps/api/elevation/json?path="
-        Dim Path As String = baseUrl & String.Join(",", {startLatLongPt.X.ToString, startLatLongPt.Y.ToString}) &
-            "|" & String.Join(",", {endLatLongPt.X.ToString, endLatLongPt.Y.ToString}) &
+        Dim Path As String = baseUrl & String.Join(",", {startLatLongPt.X.ToString(Globalization.CultureInfo.InvariantCulture), startLatLongPt.Y.ToString(Globalization.CultureInfo.InvariantCulture)}) &
+            "|" & String.Join(",", {endLatLongPt.X.ToString(Globalization.CultureInfo.InvariantCulture), endLatLongPt.Y.ToString(Globalization.CultureInfo.InvariantCulture)}) &
             "&samples=" & samplePts.ToString("0") &
             "&key=" & ApiKey
 
@@ -457,9 +462,7 @@ Partial Public Class GoogleMapsModel
             Try
                 Return Client.DownloadString(Path)
             Catch ex As Exception
-                ' The message is returned in place of JSON, so callers cannot tell it apart
-                ' without parsing.
-                Return ex.Message
+                Return Nothing
             End Try
         End Using
     End Function
@@ -586,11 +589,10 @@ Partial Public Class GoogleMapsModel
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
         ' OpenSubKey returns Nothing when the key is absent, so a missing key yields an empty
         ' string rather than an exception.
-        If reg.OpenSubKey("Software").OpenSubKey("ZALDERIX") IsNot Nothing Then
-            Return reg.OpenSubKey("Software").OpenSubKey("ZALDERIX").GetValue("GoogleMapsAPIKey", "").ToString
-        Else
-            Return ""
-        End If
+        Using softwareKey = reg.OpenSubKey("Software"), key = softwareKey.OpenSubKey("ZALDERIX")
+            If key IsNot Nothing Then Return key.GetValue("GoogleMapsAPIKey", "").ToString
+        End Using
+        Return ""
     End Function
 
     Private Sub SaveApiKey()
@@ -598,42 +600,46 @@ Partial Public Class GoogleMapsModel
         ' Key: HKEY_CURRENT_USER\Software\ZALDERIX - GoogleMapsAPIKey
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
         ' CreateSubKey opens the key for writing, creating it if absent.
-        reg.CreateSubKey("Software").CreateSubKey("ZALDERIX").SetValue("GoogleMapsAPIKey", ApiKey)
+        Using softwareKey = reg.CreateSubKey("Software"), key = softwareKey.CreateSubKey("ZALDERIX")
+            key.SetValue("GoogleMapsAPIKey", ApiKey)
+        End Using
     End Sub
 
     Public Shared Function GetFolderLocation() As String
         ' Returns the folder location
         ' Key: HKEY_CURRENT_USER\Software\ZALDERIX - GoogleMapsFolderLocationKey
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-        If reg.OpenSubKey("Software").OpenSubKey("ZALDERIX") IsNot Nothing Then
-            Return reg.OpenSubKey("Software").OpenSubKey("ZALDERIX").GetValue("GoogleMapsFolderLocationKey", "").ToString
-        Else
-            Return ""
-        End If
+        Using softwareKey = reg.OpenSubKey("Software"), key = softwareKey.OpenSubKey("ZALDERIX")
+            If key IsNot Nothing Then Return key.GetValue("GoogleMapsFolderLocationKey", "").ToString
+        End Using
+        Return ""
     End Function
 
     Public Shared Sub SaveFolderLocation(folder As String)
         ' Saves the folder location
         ' Key: HKEY_CURRENT_USER\Software\ZALDERIX - GoogleMapsFolderLocationKey
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-        reg.CreateSubKey("Software").CreateSubKey("ZALDERIX").SetValue("GoogleMapsFolderLocationKey", folder)
+        Using softwareKey = reg.CreateSubKey("Software"), key = softwareKey.CreateSubKey("ZALDERIX")
+            key.SetValue("GoogleMapsFolderLocationKey", folder)
+        End Using
     End Sub
 
     Public Shared Function GetImageFileType() As String
         ' Returns the image Type
         ' Key: HKEY_CURRENT_USER\Software\ZALDERIX - GoogleMapsImageTypeKey
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-        If reg.OpenSubKey("Software").OpenSubKey("ZALDERIX") IsNot Nothing Then
-            Return reg.OpenSubKey("Software").OpenSubKey("ZALDERIX").GetValue("GoogleMapsImageTypeKey", "jpg").ToString
-        Else
-            ' jpg is the default when nothing is stored.
-            Return "jpg"
-        End If
+        Using softwareKey = reg.OpenSubKey("Software"), key = softwareKey.OpenSubKey("ZALDERIX")
+            If key IsNot Nothing Then Return key.GetValue("GoogleMapsImageTypeKey", "jpg").ToString
+        End Using
+        ' jpg is the default when nothing is stored.
+        Return "jpg"
     End Function
 
     Public Shared Sub SaveImageFileType(imageType As String)
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
-        reg.CreateSubKey("Software").CreateSubKey("ZALDERIX").SetValue("GoogleMapsImageTypeKey", imageType)
+        Using softwareKey = reg.CreateSubKey("Software"), key = softwareKey.CreateSubKey("ZALDERIX")
+            key.SetValue("GoogleMapsImageTypeKey", imageType)
+        End Using
     End Sub
 
     Public Shared Function GetImageSuffix(imageFileType As String) As String
