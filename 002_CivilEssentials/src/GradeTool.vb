@@ -462,6 +462,8 @@ Public Class GradeTool
 
                     ' In the three-block options, the saved block 2 becomes the far end (block 3),
                     ' and block 2 is taken as the point being placed between them.
+                    Block_2_elev = Me.Block_2.Elevation
+                    Block_2_pt = Me.Block_2.Location
                     Me.Block_3.ObjId = Me.Block_2.ObjId
                     Me.Block_3.Location = Me.Block_2.Location
                     Me.GetBlockOrAeccPointInformation(Me.Block_2)
@@ -492,7 +494,7 @@ Public Class GradeTool
         If (Me.GradeOption = "Interpolate" Or Me.GradeOption = "Hold Distance" Or Me.GradeOption = "Hold Elevation") Then
             Me.GetBlockOrAeccPointInformation(Me.Block_3)
         End If
-        Dim storeElevation As Double
+        Dim storeElevation As Double = Me.Block_2.Elevation
         If (Me.GradeOption = "No Break") Then
             Me.GetBlockOrAeccPointInformation(Me.Block_2)
             Me.Block_2.Elevation = storeElevation
@@ -758,7 +760,7 @@ Public Class GradeTool
     Public Function DistanceBetween(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As Double
         'Functions get their value this way
         If Not Me.ReferenceLineObjId.IsNull Then
-
+            Return pt1.ToPoint2d.GetDistanceTo(pt2.ToPoint2d)
         Else
             Return pt1.ToPoint2d.GetDistanceTo(pt2.ToPoint2d)
             '5-23-12 changed to get better 2 point inserted blocks distance for grading tool
@@ -828,13 +830,12 @@ Public Class GradeTool
                     Me.GetBlockOrAeccPointInformation(TempBlock2)
                     If Not Me.Block_2.Elevation.ApproximatelyEquals(TempBlock2.Elevation) Then
                         Me.Block_2.SetElevation(ElevRounding)
+                    End If
 
-                        ' Moves block 2 only when its plan position has shifted by more than 0.001
-                        ' drawing units. Elevation-only changes are handled by SetElevation above.
-                        If Me.DistanceBetween(Me.Block_2.Location, TempBlock2.Location) > 0.001 Then
-                            Me.MoveLocation(Me.Block_2.ObjId, Me.Block_2.Location.X, Me.Block_2.Location.Y, Me.Block_2.Location.Z)
-                        End If
-
+                    ' Moves block 2 only when its plan position has shifted by more than 0.001
+                    ' drawing units. Elevation-only changes are handled by SetElevation above.
+                    If Me.DistanceBetween(Me.Block_2.Location, TempBlock2.Location) > 0.001 Then
+                        Me.MoveLocation(Me.Block_2.ObjId, Me.Block_2.Location.X, Me.Block_2.Location.Y, Me.Block_2.Location.Z)
                     End If
                 End If
 
@@ -842,10 +843,10 @@ Public Class GradeTool
                     If Not String.IsNullOrEmpty(Me.NewlyAdded1_2GradeLabel) Then
                         DeleteARelationship(Me.NewlyAdded1_2GradeLabel)
                         Me.NewlyAdded1_2GradeLabel = "" 'we've deleted the block so we can clear out this id number
-                        If Not String.IsNullOrEmpty(Me.NewlyAdded2_3GradeLabel) Then
-                            DeleteARelationship(Me.NewlyAdded2_3GradeLabel)
-                            Me.NewlyAdded2_3GradeLabel = "" 'we've deleted the block so we can clear out this id number
-                        End If
+                    End If
+                    If Not String.IsNullOrEmpty(Me.NewlyAdded2_3GradeLabel) Then
+                        DeleteARelationship(Me.NewlyAdded2_3GradeLabel)
+                        Me.NewlyAdded2_3GradeLabel = "" 'we've deleted the block so we can clear out this id number
                     End If
                     Me.Block_2.ObjId = Me.MakeBlock2()
                     Me.NewlyAddedBlock2 = Me.Block_2.ObjId
@@ -953,8 +954,8 @@ Public Class GradeTool
             Rel.UpdateTarget()
         ElseIf ssName = "INSERT" And stName = "AECC_COGO_POINT" Then
 
-            Dim source As AcadBlockReference = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
-            Dim target As AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
+            Dim source As AcadBlockReference = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
+            Dim target As AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
 
             Dim Rel As New ceRelationShip(source, "elev", target, DecGradeFromPercent, relDelta)
             Rel.WriteRelationship()
@@ -1053,6 +1054,10 @@ Public Class GradeTool
         End If
 
 
+        If Not String.IsNullOrEmpty(Me.NewlyAdded1_2GradeLabel) Then
+            DeleteARelationship(Me.NewlyAdded1_2GradeLabel)
+            Me.NewlyAdded1_2GradeLabel = "" 'we've deleted the block so we can clear out this id number
+        End If
         If block1ent = "INSERT" And block2ent = "INSERT" Then
             If Me.UseBlock = "leader" Then
                 Me.NewlyAdded1_2GradeLabel = ceAddBlockToBlockSlopeLabel(Me.Block_1.ObjId, Me.Block_2.ObjId)
@@ -1072,7 +1077,7 @@ Public Class GradeTool
 
         'Block 2-3 Labels
         If (Me.GradeOption = "Hold Distance" Or Me.GradeOption = "Hold Elevation" Or Me.GradeOption = "Interpolate") Then
-            If block1ent = "INSERT" And block3ent = "INSERT" Then
+            If block2ent = "INSERT" And block3ent = "INSERT" Then
                 If Me.UseBlock = "leader" Then
                     Me.NewlyAdded2_3GradeLabel = ceAddBlockToBlockSlopeLabel(Me.Block_2.ObjId, Me.Block_3.ObjId)
                 Else
@@ -1090,10 +1095,6 @@ Public Class GradeTool
         Else
 
 
-            If Not String.IsNullOrEmpty(Me.NewlyAdded1_2GradeLabel) Then
-                DeleteARelationship(Me.NewlyAdded1_2GradeLabel)
-                Me.NewlyAdded1_2GradeLabel = "" 'we've deleted the block so we can clear out this id number
-            End If
             If Not String.IsNullOrEmpty(Me.NewlyAdded2_3GradeLabel) Then
                 DeleteARelationship(Me.NewlyAdded2_3GradeLabel)
                 Me.NewlyAdded2_3GradeLabel = "" 'we've deleted the block so we can clear out this id number
@@ -1171,7 +1172,7 @@ Public Class GradeTool
         Dim ed As Editor = Doc.Editor
 
         Dim dispBear As String = Me.GetBearing(pt1, pt2)
-        ed.WriteMessage("\n Bearing: " & dispBear.ToString & " Distance: " & bearDist.ToString)
+        ed.WriteMessage(vbLf & " Bearing: " & dispBear.ToString & " Distance: " & bearDist.ToString)
     End Sub
 
     Public Function GetBearing(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As String
@@ -1360,13 +1361,13 @@ Public Class GradeTool
 
         'change block2's settings and remove blk 2
         Me.Block_3.ObjId = Me.Block_2.ObjId
-        ' A null block 2 id makes UpdateTheBlocks create a new block 2 through MakeBlock2.
-        Me.Block_2.ObjId = ObjectId.Null
         Me.Block_1_2_Grade = Me.Grade1_2Field.Grade
         Me.Block_2_3_Grade = Me.Grade2_3Field.Grade
         Me.Block_3.Elevation = Me.Block_2.Elevation
         Me.Block_3.Location = Me.Block_2.Location
         Me.Block_3.ObjId = Me.Block_2.ObjId
+        ' A null block 2 id makes UpdateTheBlocks create a new block 2 through MakeBlock2.
+        Me.Block_2.ObjId = ObjectId.Null
 
         ' When block 2 was at the far end, the whole run would fall to 1-2, so the default
         ' distance puts the new block 2 part way along.

@@ -654,9 +654,7 @@ Public Class GradeTool
 
     End Sub
     Public Function DistanceBetween(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As Double
-        If ReferenceLineObjId.IsNull = True Then
-            DistanceBetween = pt1.ToPoint2d.GetDistanceTo(pt2.ToPoint2d)
-        End If
+        DistanceBetween = pt1.ToPoint2d.GetDistanceTo(pt2.ToPoint2d)
     End Function
     Public Sub UpdateTheBlocks()
         Dim doc As Document = Core.Application.DocumentManager.MdiActiveDocument
@@ -699,10 +697,9 @@ Public Class GradeTool
                     If Block_2.Elevation.ApproximatelyEquals(pt2.Elevation) = False Then
 
                         Block_2.SetElevation(ElevRounding)
-                        If DistanceBetween(Block_2.Location, pt2.Location) > 0.001 Then
-                            MoveLocation(Block_2.ObjId, Block_2.Location.X, Block_2.Location.Y, Block_2.Location.Z)
-
-                        End If
+                    End If
+                    If DistanceBetween(Block_2.Location, pt2.Location) > 0.001 Then
+                        MoveLocation(Block_2.ObjId, Block_2.Location.X, Block_2.Location.Y, Block_2.Location.Z)
 
                     End If
                 End If
@@ -710,10 +707,10 @@ Public Class GradeTool
                     If String.IsNullOrEmpty(NewlyAdded1_2GradeLabel) = False Then
                         DeleteARelationship(NewlyAdded1_2GradeLabel)
                         NewlyAdded1_2GradeLabel = ""
-                        If String.IsNullOrEmpty(NewlyAdded2_3GradeLabel) = False Then
-                            DeleteARelationship(NewlyAdded2_3GradeLabel)
-                            NewlyAdded2_3GradeLabel = ""
-                        End If
+                    End If
+                    If String.IsNullOrEmpty(NewlyAdded2_3GradeLabel) = False Then
+                        DeleteARelationship(NewlyAdded2_3GradeLabel)
+                        NewlyAdded2_3GradeLabel = ""
                     End If
                     Block_2.ObjId = MakeBlock2()
                     NewlyAddedBlock2 = Block_2.ObjId
@@ -866,6 +863,10 @@ Public Class GradeTool
             If Block_2.ObjId.IsNull = False Then block2Type = Block_2.ObjId.ObjectClass.DxfName
             If Block_3.ObjId.IsNull = False Then block3Type = Block_3.ObjId.ObjectClass.DxfName
 
+            If String.IsNullOrEmpty(NewlyAdded1_2GradeLabel) = False Then
+                DeleteARelationship(NewlyAdded1_2GradeLabel)
+                NewlyAdded1_2GradeLabel = ""
+            End If
             If block1Type = "INSERT" And block2Type = "INSERT" Then
                 If UseBlock = "leader" Then
                     NewlyAdded1_2GradeLabel = ceAddBlockToBlockSlopeLabel(Block_1.ObjId, Block_2.ObjId)
@@ -884,7 +885,7 @@ Public Class GradeTool
                 MsgBox("Unable to Add Reactor Slope")
             End If
             If (GradeOption = "Hold Distance") Or (GradeOption = "Hold Elevation") Or (GradeOption = "Interpolate") Then
-                If block1Type = "INSERT" And block3Type = "INSERT" Then
+                If block2Type = "INSERT" And block3Type = "INSERT" Then
                     If UseBlock = "leader" Then
                         NewlyAdded2_3GradeLabel = ceAddBlockToBlockSlopeLabel(Block_2.ObjId, Block_3.ObjId)
                     Else
@@ -903,10 +904,6 @@ Public Class GradeTool
                     MsgBox("Unable to Add Reactor Slope")
                 End If
             Else
-                If String.IsNullOrEmpty(NewlyAdded1_2GradeLabel) = False Then
-                    DeleteARelationship(NewlyAdded1_2GradeLabel)
-                    NewlyAdded1_2GradeLabel = ""
-                End If
                 If String.IsNullOrEmpty(NewlyAdded2_3GradeLabel) = False Then
                     DeleteARelationship(NewlyAdded2_3GradeLabel)
                     NewlyAdded2_3GradeLabel = ""
@@ -973,7 +970,7 @@ Public Class GradeTool
         Dim ed As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor
         Dim bearing As String = GetBearing(pt1, pt2)
 
-        ed.WriteMessage("\n Bearing: " + bearing.ToString + " Distance: " + bearDist.ToString)
+        ed.WriteMessage(vbLf & " Bearing: " + bearing.ToString + " Distance: " + bearDist.ToString)
 
     End Sub
     Public Function GetBearing(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As String
@@ -1107,13 +1104,13 @@ Public Class GradeTool
 
         Original_Distance = Block_1_2_Distance + Block_2_3_Distance
         Block_3.ObjId = Block_2.ObjId
-        Block_2.ObjId = ObjectId.Null
 
         Block_1_2_Grade = Grade1_2Field.Grade
         Block_2_3_Grade = Grade2_3Field.Grade
         Block_3.Elevation = Block_2.Elevation
         Block_3.Location = Block_2.Location
         Block_3.ObjId = Block_2.ObjId
+        Block_2.ObjId = ObjectId.Null
 
 
         'if dist = to the total dist then set to default

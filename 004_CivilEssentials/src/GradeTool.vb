@@ -367,6 +367,8 @@ Public Class GradeTool
       UnloadParametersForDialog(foundData)
       If GradeOption = "Interpolate" Or GradeOption = "Hold Distance" Or GradeOption = "Hold Elevation" Then
         If Not Block_2.ObjId.IsNull Then
+          tempNorthing = Block_2.Elevation
+          tempLocation = Block_2.Location
           Block_3.ObjId = Block_2.ObjId
           Block_3.Location = Block_2.Location
           GetBlockOrAeccPointInformation(Block_2)
@@ -391,6 +393,7 @@ Public Class GradeTool
     If GradeOption = "Interpolate" Or GradeOption = "Hold Distance" Or GradeOption = "Hold Elevation" Then
       GetBlockOrAeccPointInformation(Block_3)
     End If
+    tempNorthing = Block_2.Elevation
     If GradeOption = "No Break" Then
       GetBlockOrAeccPointInformation(Block_2)
       Block_2.Elevation = tempNorthing
@@ -603,16 +606,10 @@ Public Class GradeTool
   Public Sub Grades()
   End Sub
   ''' <summary>
-  ''' Returns 0 whenever a reference line is set; only with no reference line is the plan distance
-  ''' measured, ignoring Z. For example, (0,0,5) to (3,4,9) gives 5. Every grade formula that
-  ''' divides by this value then gets Infinity or NaN, because Double division does not raise an
-  ''' error.
+  ''' Returns the plan distance, ignoring Z. For example, (0,0,5) to (3,4,9) gives 5.
   ''' </summary>
   Public Function DistanceBetween(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As Double
-    DistanceBetween = Nothing
-    If ReferenceLineObjId.IsNull Then
-      DistanceBetween = pt1.ToPoint2d().GetDistanceTo(pt2.ToPoint2d())
-    End If
+    DistanceBetween = pt1.ToPoint2d().GetDistanceTo(pt2.ToPoint2d())
   End Function
 
   ''' <summary>
@@ -657,11 +654,10 @@ Public Class GradeTool
           GetBlockOrAeccPointInformation(gtBlock2)
           If Not Block_2.Elevation.ApproximatelyEquals(gtBlock2.Elevation) Then
             Block_2.SetElevation(ElevRounding)
-            ' The move is considered only when the elevation changed, and it happens only for plan
-            ' shifts larger than 0.001.
-            If DistanceBetween(Block_2.Location, gtBlock2.Location) > 0.001 Then
-              MoveLocation(Block_2.ObjId, Block_2.Location.X, Block_2.Location.Y, Block_2.Location.Z)
-            End If
+          End If
+          ' The move happens only for plan shifts larger than 0.001.
+          If DistanceBetween(Block_2.Location, gtBlock2.Location) > 0.001 Then
+            MoveLocation(Block_2.ObjId, Block_2.Location.X, Block_2.Location.Y, Block_2.Location.Z)
           End If
         End If
         tempObjId = Block_2.ObjId
@@ -671,10 +667,10 @@ Public Class GradeTool
           If Not String.IsNullOrEmpty(NewlyAdded1_2GradeLabel) Then
             Global_Relationship.DeleteARelationship(NewlyAdded1_2GradeLabel)
             NewlyAdded1_2GradeLabel = ""
-            If Not String.IsNullOrEmpty(NewlyAdded2_3GradeLabel) Then
-              Global_Relationship.DeleteARelationship(NewlyAdded2_3GradeLabel)
-              NewlyAdded2_3GradeLabel = ""
-            End If
+          End If
+          If Not String.IsNullOrEmpty(NewlyAdded2_3GradeLabel) Then
+            Global_Relationship.DeleteARelationship(NewlyAdded2_3GradeLabel)
+            NewlyAdded2_3GradeLabel = ""
           End If
           Block_2.ObjId = MakeBlock2()
           NewlyAddedBlock2 = Block_2.ObjId
@@ -755,8 +751,8 @@ Public Class GradeTool
       rel2.WriteRelationship()
       rel2.UpdateTarget()
     ElseIf firstPtDxf = "INSERT" And secondPtDxf = "AECC_COGO_POINT" Then
-      Dim acadBlock2 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
-      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
+      Dim acadBlock2 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
+      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
       Dim rel3 As New ceRelationShip(acadBlock2, "elev", aeccPoint1, gradeVal, relDelta)
       rel3.WriteRelationship()
       rel3.UpdateTarget()
@@ -803,6 +799,10 @@ Public Class GradeTool
       If Not Block_1.ObjId.IsNull Then bpt1 = Block_1.ObjId.ObjectClass.DxfName
       If Not Block_2.ObjId.IsNull Then bpt2 = Block_2.ObjId.ObjectClass.DxfName
       If Not Block_3.ObjId.IsNull Then bpt3 = Block_3.ObjId.ObjectClass.DxfName
+      If Not String.IsNullOrEmpty(NewlyAdded1_2GradeLabel) Then
+        Global_Relationship.DeleteARelationship(NewlyAdded1_2GradeLabel)
+        NewlyAdded1_2GradeLabel = ""
+      End If
       If bpt1 = "INSERT" And bpt2 = "INSERT" Then
         Dim dataKey As String
         If UseBlock = "leader" Then
@@ -823,7 +823,7 @@ Public Class GradeTool
         MsgBox("Unable to Add Reactor Slope")
       End If
       If GradeOption = "Hold Distance" Or GradeOption = "Hold Elevation" Or GradeOption = "Interpolate" Then
-        If bpt1 = "INSERT" And bpt3 = "INSERT" Then
+        If bpt2 = "INSERT" And bpt3 = "INSERT" Then
           Dim dataKey As String
           If UseBlock = "leader" Then
             dataKey = ceAddBlockToBlockSlopeLabel(Block_2.ObjId, Block_3.ObjId)
@@ -843,10 +843,6 @@ Public Class GradeTool
           MsgBox("Unable to Add Reactor Slope")
         End If
       Else
-        If Not String.IsNullOrEmpty(NewlyAdded1_2GradeLabel) Then
-          Global_Relationship.DeleteARelationship(NewlyAdded1_2GradeLabel)
-          NewlyAdded1_2GradeLabel = ""
-        End If
         If Not String.IsNullOrEmpty(NewlyAdded2_3GradeLabel) Then
           Global_Relationship.DeleteARelationship(NewlyAdded2_3GradeLabel)
           NewlyAdded2_3GradeLabel = ""
@@ -904,7 +900,7 @@ Public Class GradeTool
   Public Sub DisplayBearing(ByVal pt1 As Point3d, ByVal pt2 As Point3d, ByVal bearDist As Double)
     Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
     Dim bearing As String = GetBearing(pt1, pt2)
-    ed.WriteMessage("\n Bearing: " & bearing.ToString & " Distance: " & bearDist.ToString)
+    ed.WriteMessage(vbLf & " Bearing: " & bearing.ToString & " Distance: " & bearDist.ToString)
   End Sub
   Public Function GetBearing(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As String
     Dim cvec = pt1.ToPoint2d.GetVectorTo(pt2.ToPoint2d)
@@ -1020,12 +1016,12 @@ Public Class GradeTool
   Public Sub Interpolate()
     Original_Distance = Block_1_2_Distance + Block_2_3_Distance
     Block_3.ObjId = Block_2.ObjId
-    Block_2.ObjId = ObjectId.Null
     Block_1_2_Grade = Grade1_2Field.Grade
     Block_2_3_Grade = Grade2_3Field.Grade
     Block_3.Elevation = Block_2.Elevation
     Block_3.Location = Block_2.Location
     Block_3.ObjId = Block_2.ObjId
+    Block_2.ObjId = ObjectId.Null
     If Block_1_2_Distance = Original_Distance Then
       Block_1_2_Distance = Default_Distance
     End If

@@ -290,4 +290,11 @@ AttributeDefinition 102
         Dim printed = Run().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal({"nil", """Lot 2""", "nil"}, printed.Where(Function(l) "(@;".IndexOf(l(0)) < 0 AndAlso Not l.StartsWith("Loaded") AndAlso Not l.StartsWith("Object name")))
     End Sub
+
+    <Fact>
+    Public Sub GradeToolHoldsTheGradeWithAReferenceLinePicked()
+        Dim db = Open("ce_GradeTool", "130", "140", "@click rbDistanceEntity", "230", "@click rbHoldGrade", "@set txtGrade1_2 3", "@key txtGrade1_2 Enter", "@click cmdUpdate", "@click cmdClose")
+        Run()
+        Assert.Equal(51.75, CType(db.TryGetObjectId(&H140).GetObject(OpenMode.ForRead), BlockReference).Position.Z, 6)
+    End Sub
 End Class
