@@ -17,7 +17,7 @@ Public Class HelpHelper
 
             Help.ShowHelp(controlForHelp, myHelpFile, helpTopic)
         Catch ex As Exception
-
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowAlertDialog("The help file could not be opened: " & ex.Message)
         End Try
 
     End Sub

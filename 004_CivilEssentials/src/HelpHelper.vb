@@ -8,10 +8,11 @@ Public Class HelpHelper
 
         Try
             ' FindFile searches the host's support paths and throws when the file is missing, so
-            ' nothing is shown.
+            ' the alert below tells the user.
             Dim pathName As String = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.FindFile("Civil3dEssentials.chm", myDb, FindFileHint.Default)
             Help.ShowHelp(controlForHelp, pathName, helpTopic)
         Catch ex As Exception
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowAlertDialog("The help file could not be opened: " & ex.Message)
         End Try
     End Sub
 
