@@ -68,6 +68,9 @@ Public Class ImportExportToExcelFormWatcher
     End Sub
 
     Public Shared Sub OnDocumentDestroyed(sender As Object, e As DocumentDestroyedEventArgs)
+        ' The form of the closed drawing, hidden when the drawing was deactivated, is closed too.
+        Dim formToClose As frmExportToExcel
+        If formDictionary.TryGetValue(e.FileName, formToClose) AndAlso Not formToClose.IsDisposed Then formToClose.Close()
         RemoveFormFromDictionary(e.FileName)
     End Sub
 

@@ -50,6 +50,8 @@ Public Class ImportExportToExcelFormWatcher
     End Sub
 
     Public Shared Sub OnDocumentDestroyed(sender As Object, e As DocumentDestroyedEventArgs)
+        Dim destroyedForm As frmExportToExcel = Nothing
+        If formDictionary.TryGetValue(e.FileName, destroyedForm) AndAlso Not destroyedForm.IsDisposed Then destroyedForm.Close()
         RemoveFormFromDictionary(e.FileName)
     End Sub
 

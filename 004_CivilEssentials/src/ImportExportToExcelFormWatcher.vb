@@ -56,7 +56,9 @@ Public Class ImportExportToExcelFormWatcher
 
     Public Shared Sub OnDocumentDestroyed(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.DocumentDestroyedEventArgs)
         ' e.FileName must match the Database.Filename string used as the key, or the entry
-        ' outlives its drawing.
+        ' outlives its drawing. The form of the closed drawing is closed too.
+        Dim targetForm As frmExportToExcel
+        If formDictionary.TryGetValue(e.FileName, targetForm) AndAlso Not targetForm.IsDisposed Then targetForm.Close()
         RemoveFormFromDictionary(e.FileName)
     End Sub
     Public Shared Sub OnDocumentActivated(ByVal sender As Object, ByVal e As Autodesk.AutoCAD.ApplicationServices.DocumentCollectionEventArgs)
