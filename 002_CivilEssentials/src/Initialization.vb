@@ -35,6 +35,10 @@ Public Class Initialization
         '    'From the examples
         For Each ldoc As Document In Application.DocumentManager
             With ldoc.Database
+                RemoveHandler .ObjectModified, AddressOf OnObjectModified
+                RemoveHandler .ObjectErased, AddressOf OnObjectErased
+                RemoveHandler .BeginSave, AddressOf OnBeginSave
+                RemoveHandler ldoc.CommandEnded, AddressOf OnCommandEnded
                 AddHandler .ObjectModified, AddressOf OnObjectModified
                 AddHandler .ObjectErased, AddressOf OnObjectErased
                 AddHandler .BeginSave, AddressOf OnBeginSave
@@ -311,6 +315,7 @@ Public Class Initialization
                 End If
 
                 tr.Commit()
+                Return bCheckLayer
             Catch es As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
                 Return False
@@ -349,17 +354,18 @@ Public Class Initialization
             Using ucfg As IConfigurationSection = Application.UserConfigurationManager.OpenCurrentProfile()
 
                 If ucfg.ContainsSubsection(user_subsection) Then
-                    Dim ucfg_user As IConfigurationSection = ucfg.OpenSubsection(user_subsection)
+                    Using ucfg_user As IConfigurationSection = ucfg.OpenSubsection(user_subsection)
 
-                    If ucfg_user.ContainsSubsection(prop_subsection) Then
-                        Dim ucfg_prop As IConfigurationSection = ucfg_user.OpenSubsection(prop_subsection)
+                        If ucfg_user.ContainsSubsection(prop_subsection) Then
+                            Dim ucfg_prop As IConfigurationSection = ucfg_user.OpenSubsection(prop_subsection)
 
-                        Using ucfg_prop
-                            Dim FilePath = DirectCast(ucfg_prop.ReadProperty(SharedPartPropString, ""), String)
-                            FilePath = IO.Path.Combine(FilePath, "AeccPartParamCfg.xml")
-                            ReadXMLFile(FilePath)
-                        End Using
-                    End If
+                            Using ucfg_prop
+                                Dim FilePath = DirectCast(ucfg_prop.ReadProperty(SharedPartPropString, ""), String)
+                                FilePath = IO.Path.Combine(FilePath, "AeccPartParamCfg.xml")
+                                ReadXMLFile(FilePath)
+                            End Using
+                        End If
+                    End Using
                 End If
             End Using
         Catch exc As System.Exception

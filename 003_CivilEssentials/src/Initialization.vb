@@ -27,6 +27,12 @@ Public Class Initialization
         ' are hooked in onDocumentCreated.
         For Each doc As Document In Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager
             Dim db As Database = doc.Database
+            ' The constructor has already hooked the active drawing, so its handlers are removed
+            ' first to be attached once.
+            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
+            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
+            RemoveHandler db.BeginSave, AddressOf OnBeginSave
+            RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
             AddHandler db.ObjectModified, AddressOf OnObjectModified
             AddHandler db.ObjectErased, AddressOf OnObjectErased
             AddHandler db.BeginSave, AddressOf OnBeginSave
@@ -277,6 +283,7 @@ Public Class Initialization
                 End If
 
                 trans.Commit()
+                Return bCheckLayer
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 trans.Abort()
                 Return False
@@ -308,16 +315,17 @@ Public Class Initialization
             Dim sContentPathValue As String = "SharedContentPath"
             Using currentProfile As IConfigurationSection = Autodesk.AutoCAD.ApplicationServices.Core.Application.UserConfigurationManager.OpenCurrentProfile()
                 If currentProfile.ContainsSubsection(sPrefSec) Then
-                    Dim preferencesSection As IConfigurationSection = currentProfile.OpenSubsection(sPrefSec)
-                    If preferencesSection.ContainsSubsection(sAecPreferencesSec) Then
-                        Using subSetct As IConfigurationSection = preferencesSection.OpenSubsection(sAecPreferencesSec)
-                            ' The file is SharedContentPath with "\AeccPartParamCfg.xml"
-                            ' appended. A missing file or any error leaves the list empty, so
-                            ' the next read of UDPValues tries again.
-                            ReadXMLFile(DirectCast(subSetct.ReadProperty(sContentPathValue, ""), String) & "\AeccPartParamCfg.xml")
+                    Using preferencesSection As IConfigurationSection = currentProfile.OpenSubsection(sPrefSec)
+                        If preferencesSection.ContainsSubsection(sAecPreferencesSec) Then
+                            Using subSetct As IConfigurationSection = preferencesSection.OpenSubsection(sAecPreferencesSec)
+                                ' The file is SharedContentPath with "\AeccPartParamCfg.xml"
+                                ' appended. A missing file or any error leaves the list empty, so
+                                ' the next read of UDPValues tries again.
+                                ReadXMLFile(DirectCast(subSetct.ReadProperty(sContentPathValue, ""), String) & "\AeccPartParamCfg.xml")
 
-                        End Using
-                    End If
+                            End Using
+                        End If
+                    End Using
                 End If
             End Using
         Catch ex As Exception

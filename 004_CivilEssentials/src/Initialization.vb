@@ -38,6 +38,12 @@ Public Class Initialization
 
         For Each Doc As Document In Application.DocumentManager
             Dim db As Database = Doc.Database
+            ' The constructor has already hooked the active drawing, so its handlers are removed
+            ' first to be attached once.
+            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
+            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
+            RemoveHandler db.BeginSave, AddressOf OnBeginSave
+            RemoveHandler Doc.CommandEnded, AddressOf OnCommandEnded
             AddHandler db.ObjectModified, AddressOf OnObjectModified
             AddHandler db.ObjectErased, AddressOf OnObjectErased
             AddHandler db.BeginSave, AddressOf OnBeginSave
@@ -270,6 +276,7 @@ Public Class Initialization
                 End If
 
                 tr.Commit()
+                Return bCheckLayer
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
                 Return False
@@ -335,12 +342,13 @@ Public Class Initialization
             Dim xmlContentFolderKey As String = "SharedContentPath"
             Using configMgr As IConfigurationSection = Application.UserConfigurationManager.OpenCurrentProfile()
                 If configMgr.ContainsSubsection(prefKey) Then
-                    Dim pref As IConfigurationSection = configMgr.OpenSubsection(prefKey)
-                    If pref.ContainsSubsection(UINetworkKey) Then
-                        Using dataFolder As IConfigurationSection = pref.OpenSubsection(UINetworkKey)
-                            ReadXMLFile(DirectCast(dataFolder.ReadProperty(xmlContentFolderKey, ""), String) & "\AeccPartParamCfg.xml")
-                        End Using
-                    End If
+                    Using pref As IConfigurationSection = configMgr.OpenSubsection(prefKey)
+                        If pref.ContainsSubsection(UINetworkKey) Then
+                            Using dataFolder As IConfigurationSection = pref.OpenSubsection(UINetworkKey)
+                                ReadXMLFile(DirectCast(dataFolder.ReadProperty(xmlContentFolderKey, ""), String) & "\AeccPartParamCfg.xml")
+                            End Using
+                        End If
+                    End Using
                 End If
             End Using
 
