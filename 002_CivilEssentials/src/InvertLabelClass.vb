@@ -26,7 +26,7 @@ Public Class InvertLabelInformation
     Public Shared Function GetInvertLabelInfo(invertLblInfo As String) As InvertLabelInformation
         Try
             Dim serializer As Object = New XmlSerializer(GetType(InvertLabelInformation))
-            Using reader As Object = New StringReader(invertLblInfo)
+            Using reader As StringReader = New StringReader(invertLblInfo)
                 Return TryCast(serializer.Deserialize(reader), InvertLabelInformation)
             End Using
         Catch ex As System.Exception
