@@ -89,10 +89,23 @@ Module LabelExtensions
                         output_list(posit).LabelContent = f1(2)
                     End If
                 End If
+                sol.Dispose()
             Next
 
         Catch ex As System.Exception
 
+        Finally
+            'RESTORE THE ORIGINAL OVERRIDES
+            Dim restore_index As Integer = 0
+            For Each restore_id As ObjectId In lbl.GetTextComponentIds()
+                If restore_index >= output_list.Count Then Exit For
+                If output_list(restore_index).IsOverride Then
+                    lbl.SetTextComponentOverride(restore_id, output_list(restore_index).LabelOverrideContent)
+                Else
+                    lbl.ResetTextComponentOverride(restore_id)
+                End If
+                restore_index += 1
+            Next
         End Try
         Return output_list
     End Function
@@ -115,6 +128,7 @@ Module LabelExtensions
             If TypeOf e Is BlockReference Or
                TypeOf e Is MText Then
                 outEnts.AddRange(FullExplode(e))
+                e.Dispose()
             Else
                 outEnts.Add(e)
             End If
@@ -227,6 +241,7 @@ Module LabelExtensions
                 Dim dbt As DBText = DirectCast(sol, DBText)
                 strings.Add(dbt.TextString)
             End If
+            sol.Dispose()
         Next
         If strings.Any Then
             Return String.Join(" ", strings)

@@ -40,7 +40,7 @@ Module LabelExtensions
     ''' <summary>
     ''' Returns one entry per text component, in component order. It writes a numbered marker into
     ''' every component's override, explodes the label and matches the markers, so the label must be
-    ''' open for write and the overrides written here stay on it.
+    ''' open for write; the original overrides are put back at the end.
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
     Public Function GetTextOverrideValues(ByVal lbl As Autodesk.Civil.DatabaseServices.Label) As List(Of TextComponentInformation)
@@ -98,8 +98,21 @@ Module LabelExtensions
                         retval(JUSTtheID).LabelContent = capture(2)
                     End If
                 End If
+                ent.Dispose()
             Next
         Catch ex As System.Exception
+        Finally
+            ' Restore the original overrides
+            Dim restoreIndex As Integer = 0
+            For Each textcompid As ObjectId In lbl.GetTextComponentIds()
+                If restoreIndex >= retval.Count Then Exit For
+                If retval(restoreIndex).IsOverride Then
+                    lbl.SetTextComponentOverride(textcompid, retval(restoreIndex).LabelOverrideContent)
+                Else
+                    lbl.ResetTextComponentOverride(textcompid)
+                End If
+                restoreIndex += 1
+            Next
         End Try
 
         ' Also reached after any exception, which ends the scan and returns the entries gathered
@@ -121,6 +134,7 @@ Module LabelExtensions
         For Each newEnt As Autodesk.AutoCAD.DatabaseServices.Entity In singleLevelExplodeCollection
             If TypeOf newEnt Is BlockReference Or TypeOf newEnt Is MText Then
                 retlist.AddRange(FullExplode(newEnt))
+                newEnt.Dispose()
             Else
                 retlist.Add(newEnt)
             End If

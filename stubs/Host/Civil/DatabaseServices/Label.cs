@@ -40,6 +40,8 @@ namespace Autodesk.Civil.DatabaseServices
             Database?.TransactionManager.NoteOpenForWrite(this);
             if (string.IsNullOrEmpty(text)) TextOverrides.Remove(componentId.Handle.ToString()); else TextOverrides[componentId.Handle.ToString()] = text;
         }
+        /// <summary>Removes a component's override, so it shows its style's contents again.</summary>
+        public void ResetTextComponentOverride(ObjectId componentId) => SetTextComponentOverride(componentId, "");
         public string StyleName => (StyleId.Target as StyleBase)?.Name ?? "";
 
         /// <summary>The text a component shows: its override or its contents, with the property fields filled in.</summary>
