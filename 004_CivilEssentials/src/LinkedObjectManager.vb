@@ -37,7 +37,7 @@ Public Class LinkedItem
     End Function
 
     Public Overrides Function GetHashCode() As Integer
-        Return MyBase.GetHashCode
+        Return ParentObjId.GetHashCode Xor ChildObjId.GetHashCode Xor Type.GetHashCode
     End Function
 
 End Class
