@@ -294,7 +294,7 @@ Public Class LinkedObjectManager
 
     ''' <summary>
     ''' Returns the null id when the dictionary is missing and createIfNotExisting is False, or when
-    ''' an AutoCAD exception occurs.
+    ''' an AutoCAD exception occurs and createIfNotExisting is False; otherwise the exception is rethrown.
     ''' </summary>
     Private Function GetLinkDictionaryId(db As Database, createIfNotExisting As Boolean) As ObjectId
         Try
@@ -345,7 +345,8 @@ Public Class LinkedObjectManager
             ' their own transaction.
             Return oExtdDictId
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            'Nothing, the returned id is the null id
+            'When only reading, the returned id is the null id
+            If createIfNotExisting Then Throw
         End Try
     End Function
 

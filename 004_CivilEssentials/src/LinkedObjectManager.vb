@@ -310,7 +310,7 @@ Public Class LinkedObjectManager
     ''' <summary>
     ''' Layout: named objects dictionary, then kCompanyDict, then kApplicationDict, which holds
     ''' the LINKXREC records. The id returned is always the inner dictionary's. Null means it is
-    ''' absent and was not created.
+    ''' absent and was not created, or could not be read; an error while creating is rethrown.
     ''' </summary>
     Private Function GetLinkDictionaryId(ByVal db As Database, ByVal createIfNotExisting As Boolean) As ObjectId
         Try
@@ -358,7 +358,8 @@ Public Class LinkedObjectManager
             End Using
             Return rval
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            'throw no errors!
+            'throw no errors when only reading; a failed create is rethrown
+            If createIfNotExisting Then Throw
         End Try
     End Function
 
