@@ -29,15 +29,11 @@ Module NetworkExtensions
                             applyRules As Boolean,
                             nameFormat As String)
 
-        ' Settings come from the active Civil document, whichever database netwrk belongs to.
-        Dim doc As CivilDocument = CivilApplication.ActiveDocument
-        Dim sett As SettingsPipeNetwork = doc.Settings.GetSettings(Of SettingsPipeNetwork)()
         'GET CURRENT NAME FORMAT
         Dim currentNF As String
-        ' The value to restore is read from the drawing's structure name format setting, not from
-        ' the network's current template.
+        ' The value to restore is read from the network's current template.
         Try
-            currentNF = sett.NameFormat.Structure.Value
+            currentNF = netwrk.StructureNameTemplate
         Catch ex As Exception
             DebugProc.ddebug(1, String.Format("addStructureNameFormatError:{0}\n\r{1}", ex.Message, ex.StackTrace))
             Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(System.Environment.NewLine & "Error setting name format: " & ex.Message)
@@ -54,7 +50,7 @@ Module NetworkExtensions
                                 location,
                                 rotation,
                                 newStructureId,
-                                False)
+                                applyRules)
         Catch ex As Exception
             Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(System.Environment.NewLine & "Error adding structure: " & ex.Message)
         End Try

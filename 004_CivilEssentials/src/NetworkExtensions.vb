@@ -26,11 +26,10 @@ Module NetworkExtensions
                                ByVal rotation As Double,
                                ByRef newStructureId As ObjectId,
                                ByVal applyRules As Boolean, ByVal nameFormat As String)
-        ' The document's structure name template is read so it can be written back after the add.
-        Dim sNetwork = CivilApplication.ActiveDocument.Settings.GetSettings(Of Autodesk.Civil.Settings.SettingsPipeNetwork)()
+        ' The network's structure name template is read so it can be written back after the add.
         Dim sNameStructureTemplate As String
         Try
-            sNameStructureTemplate = sNetwork.NameFormat.Structure.Value
+            sNameStructureTemplate = netwrk.StructureNameTemplate
         Catch ex As Exception
             DebugProc.ddebug(1, String.Format("addStructureNameFormatError:{0}\n\r{1}", ex.Message, ex.StackTrace))
             Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(Environment.NewLine + "Error setting name format: " + ex.Message)
@@ -45,15 +44,13 @@ Module NetworkExtensions
         Try
             ' Errors from the add are reported and swallowed, so the template restore below still
             ' runs.
-            netwrk.AddStructure(structureFamilyId, structureSizeId, location, rotation, newStructureId, False)
+            netwrk.AddStructure(structureFamilyId, structureSizeId, location, rotation, newStructureId, applyRules)
         Catch ex As Exception
             Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(Environment.NewLine + "Error adding structure: " + ex.Message)
         End Try
 
         If Not String.IsNullOrEmpty(nameFormat) Then
             Try
-                ' The network ends with the template read from document settings, not with
-                ' whatever it held before this call.
                 netwrk.StructureNameTemplate = sNameStructureTemplate
             Catch ex As Exception
                 DebugProc.ddebug(1, String.Format("addStructureNameFormatError:{0}\n\r{1}", ex.Message, ex.StackTrace))

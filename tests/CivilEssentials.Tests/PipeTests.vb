@@ -319,4 +319,11 @@ Pipe 111
             Assert.Equal("450 mm Concrete Pipe", DirectCast(id.GetObject(OpenMode.ForRead), Pipe).PartSizeName)
         End Using
     End Sub
+    <Fact>
+    Public Sub CatchBasinGivesTheNetworkBackItsOwnStructureNameTemplate()
+        Dim db = Open(Storm.Replace("  Name = Storm" & vbLf, "  Name = Storm" & vbLf & "  StructureNameTemplate = MH(<[Next Counter(CP)]>)" & vbLf),
+                      "@select ComboBoxPipePartFamily 0", "@select ComboBoxStructurePartFamily 0", "@click cmdOk")
+        CatchBasin.CreateCatchBasinAndStructure(New Point3d(20, 15, 99.5), New Point3d(50, 0, 99), db.GetObjectId(False, New Handle(&H102), 0), "")
+        Assert.Equal("MH(<[Next Counter(CP)]>)", db.AllObjects.OfType(Of Network)().Single().StructureNameTemplate)
+    End Sub
 End Class
