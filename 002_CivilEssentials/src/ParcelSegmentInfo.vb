@@ -28,6 +28,7 @@ Public Class ParcelSegmentInfo
     Public Shared Function FindSegmentsToJoin(ByRef parcelSegmentInfos As List(Of ParcelSegmentInfo), shouldAddMultipleSegments As Boolean, ByRef siteToUseCOM As Autodesk.AECC.Interop.Land.AeccSite) As Boolean
 
         Dim didRemoveSegments As Boolean = False
+        Dim didAddFail As Boolean = False
         Dim parcelSegmentsToAdd As New List(Of ParcelSegmentInfo)
 
         For Each parcelSegInfo As ParcelSegmentInfo In parcelSegmentInfos
@@ -87,17 +88,19 @@ Public Class ParcelSegmentInfo
                     Try
                         siteToUseCOM.ParcelSegments.AddLine(segmentToAdd.StartPoint.X, segmentToAdd.StartPoint.Y, segmentToAdd.EndPoint.X, segmentToAdd.EndPoint.Y)
                     Catch
+                        didAddFail = True
                     End Try
                 Else
                     Try
                         siteToUseCOM.ParcelSegments.AddCurve(segmentToAdd.StartPoint.X, segmentToAdd.StartPoint.Y, segmentToAdd.Bulge, segmentToAdd.EndPoint.X, segmentToAdd.EndPoint.Y)
                     Catch
+                        didAddFail = True
                     End Try
                 End If
             Next
 
-            ' Removal runs only after all additions.
-            Dim parcelSegsToRemove = From p In parcelSegmentInfos Where p.ShouldDelete Select p
+            ' Removal runs only after all additions, and only if the site accepted every one.
+            Dim parcelSegsToRemove = From p In parcelSegmentInfos Where p.ShouldDelete And Not didAddFail Select p
             For Each seg In parcelSegsToRemove
                 Try
                     siteToUseCOM.ParcelSegments.Remove(seg.ParcelSeg)
@@ -106,7 +109,7 @@ Public Class ParcelSegmentInfo
             Next
         End If
 
-        Return didRemoveSegments
+        Return didRemoveSegments AndAlso Not didAddFail
     End Function
 
     Private Shared Sub GetNewStartAndEndPoints(ByRef parcelSegmentToAdd As ParcelSegmentInfo, ByRef parcelInfoMatch As ParcelSegmentInfo, ByRef parcelSegInfo As ParcelSegmentInfo, ByRef didRemoveSegments As Boolean)

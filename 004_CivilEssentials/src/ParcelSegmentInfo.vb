@@ -25,6 +25,7 @@ Public Class ParcelSegmentInfo
         ' Set by GetNewStartAndEndPoints. It also gates every site edit below, so when nothing
         ' merges the site is left untouched.
         Dim didRemoveSegments As Boolean = False
+        Dim didAddFail As Boolean = False
         Dim segmentsToAdd As New List(Of ParcelSegmentInfo)
         ' Only the items' points and flags change here, never the list itself, so enumerating it
         ' while merging is allowed.
@@ -84,7 +85,7 @@ Public Class ParcelSegmentInfo
             End If
 
             ' Only X and Y are passed to the site, so any Z on the points is dropped. A failed add
-            ' is swallowed and the removals below still run.
+            ' is recorded, and then no segment is removed below.
             For Each parcelSegmentToAdd As ParcelSegmentInfo In segmentsToAdd
                 If Not parcelSegmentToAdd.IsCurve Then
                     Try
@@ -93,7 +94,7 @@ Public Class ParcelSegmentInfo
                                                        parcelSegmentToAdd.EndPoint.X,
                                                        parcelSegmentToAdd.EndPoint.Y)
                     Catch
-                        'just continue, somhow if same start and ent for the line not passed two times, but it deletes it anyway
+                        didAddFail = True
                     End Try
                 Else
                     Try
@@ -105,14 +106,14 @@ Public Class ParcelSegmentInfo
                                                                parcelSegmentToAdd.EndPoint.X,
                                                                             parcelSegmentToAdd.EndPoint.Y)
                     Catch
-                        'just continue, somhow if same start and ent for the line not passed two times, but it deletes it anyway
+                        didAddFail = True
                     End Try
                 End If
             Next
             ' Removal runs after all adds and covers every segment marked for deletion, including
             ' IsSingleSegment ones that the earlier query left out.
             Dim parcelSegsToDelete = From p As ParcelSegmentInfo In parcelSegmentInfos
-                                       Where p.ShouldDelete = True
+                                       Where p.ShouldDelete = True And Not didAddFail
                                        Select p
             For Each parcelSegInfo As ParcelSegmentInfo In parcelSegsToDelete
                 Try
@@ -124,8 +125,8 @@ Public Class ParcelSegmentInfo
                 End Try
             Next
         End If
-        ' True means a merge was found, not that every site edit succeeded.
-        Return didRemoveSegments
+        ' True means a merge was found and every add succeeded.
+        Return didRemoveSegments AndAlso Not didAddFail
     End Function
     Private Shared Sub GetNewStartAndEndPoints(ByRef parcelSegmentToAdd As ParcelSegmentInfo, ByRef parcelInfoMatch As ParcelSegmentInfo, ByRef parcelSegInfo As ParcelSegmentInfo, ByRef didRemoveSegments As Boolean)
         ' Only these three endpoint pairings merge; any other touch exits with no flags set.
