@@ -33,9 +33,9 @@ Public Class PartMatch
             ' The class name is lowercased before comparing, and any object that is not a pipe is
             ' treated as a structure.
             If PipeSourceObjId.ObjectClass.DxfName.ToLower = "aecc_pipe" Then
-                Dim status As String = MatchPipes(PipeSourceObjId)
+                Return MatchPipes(PipeSourceObjId)
             Else
-                Dim status As String = MatchStructures(PipeSourceObjId)
+                Return MatchStructures(PipeSourceObjId)
             End If
 
         Catch ex As System.Exception
@@ -80,8 +80,8 @@ Public Class PartMatch
                 'match size for first family
                 Dim sourcePipeSize As PartSizeItem =
                     (From s As PartSizeItem In pfid.Sizes
-                     Where s.IsRoundPipeOrStructure = True And s.InnerDia = (sourcePipe.InnerDiameterOrWidth * sourcePipeScale) Or
-                    s.IsRoundPipeOrStructure = False And s.Height = (sourcePipe.InnerHeight * sourcePipeScale) And s.InnerWidth = (sourcePipe.InnerDiameterOrWidth * sourcePipeScale)
+                     Where s.IsRoundPipeOrStructure = True And s.InnerDia.ApproximatelyEquals(sourcePipe.InnerDiameterOrWidth * sourcePipeScale) Or
+                    s.IsRoundPipeOrStructure = False And s.Height.ApproximatelyEquals(sourcePipe.InnerHeight * sourcePipeScale) And s.InnerWidth.ApproximatelyEquals(sourcePipe.InnerDiameterOrWidth * sourcePipeScale)
                      Select s).First
 
 

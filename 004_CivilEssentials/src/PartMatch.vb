@@ -32,9 +32,9 @@ Public Class PartMatch
                 ' Option Compare Text makes this comparison case-insensitive. Any id that is not a
                 ' pipe goes to structure matching.
                 If sourceId.ObjectClass.DxfName.ToLower = "aecc_pipe" Then
-                    MatchPipes(sourceId)
+                    Return MatchPipes(sourceId)
                 Else
-                    MatchStructures(sourceId)
+                    Return MatchStructures(sourceId)
                 End If
 
             End If
@@ -102,10 +102,10 @@ Public Class PartMatch
                 ' unchanged.
                 If cdoc.IsMetricDrawing Then multiplier = 1000 Else multiplier = 1
                 ' Round sizes match on inner diameter only. Other shapes need both height and
-                ' inner width to match, using exact equality.
+                ' inner width to match, within the tolerance of ApproximatelyEquals.
                 Dim partslistsize As IEnumerable(Of PartSizeItem) = pfItem.Sizes.
-                        Where(Function(s) (s.IsRoundPipeOrStructure And s.InnerDia = copyPipe.InnerDiameterOrWidth * multiplier) Or
-                             (Not s.IsRoundPipeOrStructure And s.Height = copyPipe.InnerHeight * multiplier And s.InnerWidth = copyPipe.InnerDiameterOrWidth * multiplier)
+                        Where(Function(s) (s.IsRoundPipeOrStructure And s.InnerDia.ApproximatelyEquals(copyPipe.InnerDiameterOrWidth * multiplier)) Or
+                             (Not s.IsRoundPipeOrStructure And s.Height.ApproximatelyEquals(copyPipe.InnerHeight * multiplier) And s.InnerWidth.ApproximatelyEquals(copyPipe.InnerDiameterOrWidth * multiplier))
                         ).
                         Select(Function(s) s)
 
