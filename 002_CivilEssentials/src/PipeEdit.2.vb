@@ -161,7 +161,7 @@ Partial Public Class PipeEdit
                     NewInfo.pipeEditStartInvert = NewInfo.pipeEditEndInvert + (PrevInfo.pipeEditPipeLength * newSlop)
                     NewInfo.pipeEditStartInvertProjected = NewInfo.pipeEditStartInvert - (PrevInfo.pipeEditPipeStartStructRadius * newSlop)
                 Else
-                    NewInfo.pipeEditStartInvertProjected = NewInfo.pipeEditStartInvert - (PrevInfo.pipeEditEndStructRadius * newSlop)
+                    NewInfo.pipeEditStartInvertProjected = NewInfo.pipeEditStartInvert - (PrevInfo.pipeEditPipeStartStructRadius * newSlop)
                     NewInfo.pipeEditEndInvert = NewInfo.pipeEditStartInvert - (PrevInfo.pipeEditPipeLength * newSlop)
                     NewInfo.pipeEditEndInvertProjected = NewInfo.pipeEditEndInvert + (PrevInfo.pipeEditEndStructRadius * newSlop)
                 End If
