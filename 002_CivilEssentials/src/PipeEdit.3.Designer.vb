@@ -355,9 +355,13 @@ Partial Public Class PipeEdit
                             Dim PipeID As Autodesk.AutoCAD.DatabaseServices.ObjectId = DirectCast(PipeBuffer.AsArray(x).Value, Autodesk.AutoCAD.DatabaseServices.ObjectId)
                             OldPipeID = PipeID.OldIdPtr.ToInt64
                             ent = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(OldPipeID)
+                        Else
+                            Continue For
                         End If
                         If TypeOf (ent) Is Autodesk.AECC.Interop.Pipe.AeccPipe Then
                             CurrentPipe = DirectCast(ent, Autodesk.AECC.Interop.Pipe.AeccPipe)
+                        Else
+                            Continue For
                         End If
 
                         '//Pipe checks!
@@ -392,7 +396,10 @@ Partial Public Class PipeEdit
                         Add_Row_To_Datawindow(CurrentPipe)
 
 
-                    Catch
+                    Catch ex As Exception
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Error - a pipe could not be added to the table: " & ex.Message
 
                     End Try
                 Next

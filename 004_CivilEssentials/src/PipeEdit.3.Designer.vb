@@ -282,8 +282,10 @@ Partial Public Class PipeEdit
                             myId = PipeBuffer.AsArray()(Counter).Value 'Get the pipe object so that I only look at the netwroks as I need to
                             myLngAddr = myId.OldIdPtr.ToInt64
                             acadobj = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(myLngAddr)
+                        Else
+                            Continue For
                         End If
-                        If TypeOf acadobj Is Autodesk.AECC.Interop.Pipe.AeccPipe Then ThisPipe = acadobj
+                        If TypeOf acadobj Is Autodesk.AECC.Interop.Pipe.AeccPipe Then ThisPipe = acadobj Else Continue For
                         If ThisPipe.FlowDirection = Autodesk.AECC.Interop.Pipe.AeccPipeFlowDirection.aeccPipeFlowDirectionEndToStart And ThisPipe.StartPoint.Z > ThisPipe.EndPoint.Z Then
                             NumberOfErrors += 1
                             ReDim Preserve ListOfErrors(NumberOfErrors)
@@ -315,6 +317,9 @@ Partial Public Class PipeEdit
                         End If
                         Add_Row_To_Datawindow(ThisPipe)
                     Catch ex As Exception
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Error - a pipe could not be added to the table: " & ex.Message
                     End Try
                 Next 'Continue for the next selection
                 Add_Final_Structure_To_Segment(ThisPipe)

@@ -438,9 +438,11 @@ Partial Public Class PipeEdit
                             tempObjId = PipeBuffer.AsArray()(i).Value
                             NewIntPtr = tempObjId.OldIdPtr.ToInt64
                             NewAcadEntity = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(NewIntPtr)
+                        Else
+                            Continue For
                         End If
 
-                        If TypeOf NewAcadEntity Is Autodesk.AECC.Interop.Pipe.AeccPipe Then NewPipe = NewAcadEntity
+                        If TypeOf NewAcadEntity Is Autodesk.AECC.Interop.Pipe.AeccPipe Then NewPipe = NewAcadEntity Else Continue For
 
                         'Error checking for the pipe row
                         If NewPipe.FlowDirection = 2 And NewPipe.StartPoint.Z > NewPipe.EndPoint.Z Then
@@ -476,7 +478,10 @@ Partial Public Class PipeEdit
                         End If
 
                         Add_Row_To_Datawindow(NewPipe)
-                    Catch
+                    Catch ex As Exception
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Error - a pipe could not be added to the table: " & ex.Message
                     End Try
                 Next
 

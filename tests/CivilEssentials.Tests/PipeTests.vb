@@ -326,4 +326,12 @@ Pipe 111
         CatchBasin.CreateCatchBasinAndStructure(New Point3d(20, 15, 99.5), New Point3d(50, 0, 99), db.GetObjectId(False, New Handle(&H102), 0), "")
         Assert.Equal("MH(<[Next Counter(CP)]>)", db.AllObjects.OfType(Of Network)().Single().StructureNameTemplate)
     End Sub
+
+    <Fact>
+    Public Sub PipeEditorListsEachPipeOnceWhenTheSelectionHoldsAStructure()
+        Dim db = Open(Storm)
+        Dim names As New List(Of String)
+        Editor(db, Sub(frm) names.AddRange(frm.DataGridViewPipes.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value))), &H110, &H102, &H111)
+        Assert.Equal({"P1", "P2"}, names)
+    End Sub
 End Class
