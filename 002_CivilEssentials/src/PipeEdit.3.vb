@@ -624,23 +624,26 @@ Partial Public Class PipeEdit
 
         'adjust the slope based on the sum of the previous line with a projected invert
         Private Sub AdjustPipeFlow(ByRef Pipe As Autodesk.AECC.Interop.Pipe.AeccPipe, ByRef EditedRow As PipeEditTableRow)
-            ' Writes back center Z as row invert plus half the row diameter. It uses the same
+            ' Writes back center Z as row invert plus half the row diameter, or half the row
+            ' height for shape 3. It uses the same
             ' flow-direction mapping as loading, so the row start goes to EndPoint when flow runs
             ' end to start. Changes of 0.001 or less are not written, so round-trip differences
             ' leave the drawing alone.
+            Dim HalfSize As Double = EditedRow.pipeEditPipeDiameterValue / 2
+            If EditedRow.pipeEditPipeShapeType = 3 Then HalfSize = EditedRow.pipeEditPipeHeightValue / 2
             If Pipe.FlowDirection = Autodesk.AECC.Interop.Pipe.AeccPipeFlowDirection.aeccPipeFlowDirectionStartToEnd Then
-                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditEndInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.EndPoint.Z = EditedRow.pipeEditEndInvert + EditedRow.pipeEditPipeDiameterValue / 2
+                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditEndInvert + HalfSize)) > 0.001 Then
+                    Pipe.EndPoint.Z = EditedRow.pipeEditEndInvert + HalfSize
                 End If
-                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditStartInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.StartPoint.Z = EditedRow.pipeEditStartInvert + EditedRow.pipeEditPipeDiameterValue / 2
+                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditStartInvert + HalfSize)) > 0.001 Then
+                    Pipe.StartPoint.Z = EditedRow.pipeEditStartInvert + HalfSize
                 End If
             Else
-                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditStartInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.EndPoint.Z = EditedRow.pipeEditStartInvert + EditedRow.pipeEditPipeDiameterValue / 2
+                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditStartInvert + HalfSize)) > 0.001 Then
+                    Pipe.EndPoint.Z = EditedRow.pipeEditStartInvert + HalfSize
                 End If
-                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditEndInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.StartPoint.Z = EditedRow.pipeEditEndInvert + EditedRow.pipeEditPipeDiameterValue / 2
+                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditEndInvert + HalfSize)) > 0.001 Then
+                    Pipe.StartPoint.Z = EditedRow.pipeEditEndInvert + HalfSize
                 End If
             End If
 

@@ -585,21 +585,23 @@ Partial Public Class PipeEdit
             ' When the pipe is resized inopportune rounding occurs where the pipe invert might change by 0.0001
             ' So this subroutine reset's the pipe to the values in the table
 
+            Dim HalfSize As Double = CDbl(EditedRow.pipeEditPipeDiameterValue) / 2
+            If EditedRow.pipeEditPipeShapeType = 3 Then HalfSize = CDbl(EditedRow.pipeEditPipeHeightValue) / 2
             If Pipe.FlowDirection = Autodesk.AECC.Interop.Pipe.AeccPipeFlowDirection.aeccPipeFlowDirectionStartToEnd Then
                 ' The pipe should go from the higher invert to the lower invert
-                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditEndInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2)) > 0.001 Then
-                    Pipe.EndPoint.Z = EditedRow.pipeEditEndInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2
+                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditEndInvert + HalfSize)) > 0.001 Then
+                    Pipe.EndPoint.Z = EditedRow.pipeEditEndInvert + HalfSize
                 End If
-                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditStartInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2)) > 0.001 Then
-                    Pipe.StartPoint.Z = EditedRow.pipeEditStartInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2
+                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditStartInvert + HalfSize)) > 0.001 Then
+                    Pipe.StartPoint.Z = EditedRow.pipeEditStartInvert + HalfSize
                 End If
             Else
                 ' The pipe should go from the higher invert to the lower invert
-                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditStartInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2)) > 0.001 Then
-                    Pipe.EndPoint.Z = EditedRow.pipeEditStartInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2
+                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditStartInvert + HalfSize)) > 0.001 Then
+                    Pipe.EndPoint.Z = EditedRow.pipeEditStartInvert + HalfSize
                 End If
-                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditEndInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2)) > 0.001 Then
-                    Pipe.StartPoint.Z = EditedRow.pipeEditEndInvert + CDbl(EditedRow.pipeEditPipeDiameterValue) / 2
+                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditEndInvert + HalfSize)) > 0.001 Then
+                    Pipe.StartPoint.Z = EditedRow.pipeEditEndInvert + HalfSize
                 End If
             End If
 

@@ -158,19 +158,21 @@ Partial Public Class PipeEdit
         Private Sub AdjustPipeFlow(ByRef Pipe As Autodesk.AECC.Interop.Pipe.AeccPipe, ByRef EditedRow As PipeEditTableRow)
             'Readjust the z coordinate of the end point of the pipe 
             'after the pipe(s) is/are cut by the structures- for pressure network this is true only after the pipe dia is changed
+            Dim HalfSize As Double = EditedRow.pipeEditPipeDiameterValue / 2
+            If EditedRow.pipeEditPipeShapeType = 3 Then HalfSize = EditedRow.pipeEditPipeHeightValue / 2
             If (Pipe.FlowDirection = 1) Then
-                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditEndInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.EndPoint.Z = EditedRow.pipeEditEndInvert + (EditedRow.pipeEditPipeDiameterValue / 2)
+                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditEndInvert + HalfSize)) > 0.001 Then
+                    Pipe.EndPoint.Z = EditedRow.pipeEditEndInvert + HalfSize
                 End If
-                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditStartInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.StartPoint.Z = EditedRow.pipeEditStartInvert + (EditedRow.pipeEditPipeDiameterValue / 2)
+                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditStartInvert + HalfSize)) > 0.001 Then
+                    Pipe.StartPoint.Z = EditedRow.pipeEditStartInvert + HalfSize
                 End If
             Else
-                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditStartInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.EndPoint.Z = EditedRow.pipeEditStartInvert + (EditedRow.pipeEditPipeDiameterValue / 2)
+                If Math.Abs(Pipe.EndPoint.Z - (EditedRow.pipeEditStartInvert + HalfSize)) > 0.001 Then
+                    Pipe.EndPoint.Z = EditedRow.pipeEditStartInvert + HalfSize
                 End If
-                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditEndInvert + EditedRow.pipeEditPipeDiameterValue / 2)) > 0.001 Then
-                    Pipe.StartPoint.Z = EditedRow.pipeEditEndInvert + (EditedRow.pipeEditPipeDiameterValue / 2)
+                If Math.Abs(Pipe.StartPoint.Z - (EditedRow.pipeEditEndInvert + HalfSize)) > 0.001 Then
+                    Pipe.StartPoint.Z = EditedRow.pipeEditEndInvert + HalfSize
                 End If
             End If
         End Sub

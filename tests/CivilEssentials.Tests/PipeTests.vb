@@ -334,4 +334,17 @@ Pipe 111
         Editor(db, Sub(frm) names.AddRange(frm.DataGridViewPipes.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value))), &H110, &H102, &H111)
         Assert.Equal({"P1", "P2"}, names)
     End Sub
+
+    <Fact>
+    Public Sub PipeEditorSetsABoxPipeCentreHalfItsHeightAboveTheEditedInvert()
+        Dim db = Open(Storm.Replace("StartPoint = 0,0,97.15" & vbLf & "  EndPoint = 50,0,96.65", "StartPoint = 0,0,97.3" & vbLf & "  EndPoint = 50,0,96.8").Replace("SizeName = 300 mm Concrete Pipe" & vbLf & "Pipe 111", "SizeName = 900 x 600 mm Concrete Box Culvert" & vbLf & "Pipe 111"))
+        Editor(db, Sub(frm)
+                       Assert.Equal(97.0, Row(frm, 0).pipeEditStartInvert, 6)
+                       frm.DataGridViewPipes.Rows(0).Cells(2).Value = 97.2
+                       frm.cmdOk.PerformClick()
+                   End Sub, &H110)
+        Dim p = Parts(Of Pipe)(db)(0)
+        Assert.Equal(0.6, p.InnerHeight, 6)
+        Assert.Equal(97.5, p.StartPoint.Z, 6) ' 97.2 + 0.6 / 2, not 97.2 + 0.9 / 2
+    End Sub
 End Class
