@@ -35,6 +35,9 @@ Partial Public Class PipeEdit
                         EditedRow.pipeEditStartStructSumpelev = StructToEdit.SumpElevation
                     Catch
                         DebugProc.ddebug(1, "SaveChangesToStartStructure: Error Setting Sump Elevation")
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Warning - Structure:" & StructToEdit.Name & " sump depth not changed."
                     End Try
                 Else
                     'No Change from the value in the database.  So
@@ -81,6 +84,9 @@ Partial Public Class PipeEdit
                         EditedRow.pipeEditEndStructSumpElev = StructToEdit.SumpElevation
                     Catch
                         DebugProc.ddebug(1, "SaveChangesToEndStructure: Error Setting Sump Elevation")
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Warning - Structure:" & StructToEdit.Name & " sump depth not changed."
                     End Try
                 Else
                     'No Change from the value in the database.  So
@@ -92,6 +98,12 @@ Partial Public Class PipeEdit
                         DebugProc.ddebug(1, "SaveChangesToEndStructure: Error Setting Sump Elevation")
                     End Try
 
+                End If
+
+                ceStructure.Update_Diameter(StructToEdit, EditedRow.pipeEditEndStructDiameter)
+                ceStructure.Update_SumpElev(StructToEdit, EditedRow.pipeEditEndStructSumpElev)
+                If Not StructToEdit.RimElevation = EditedRow.pipeEditEndStructRim Then
+                    ceStructure.Update_RimElevation(StructToEdit, EditedRow.pipeEditEndStructRim)
                 End If
             End If
 

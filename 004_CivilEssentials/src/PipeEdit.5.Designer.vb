@@ -28,6 +28,9 @@ Partial Class PipeEdit
                         EditedRow.pipeEditStartStructSumpelev = currentStructure.SumpElevation
                     Catch
                         Call DebugProc.ddebug(1, "SaveChangesToStartStructure: Error Setting Sump Elevation")
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Warning - Structure:" & currentStructure.Name & " sump depth not changed."
                     End Try
                 Else
                     'if the sump has not changed, refresh the current sump from any input on the drawing or default values
@@ -73,6 +76,9 @@ Partial Class PipeEdit
                         EditedRow.pipeEditEndStructSumpElev = currentStructure.SumpElevation
                     Catch
                         Call DebugProc.ddebug(1, "SaveChangesToEndStructure: Error Setting Sump Elevation")
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Warning - Structure:" & currentStructure.Name & " sump depth not changed."
                     End Try
                 Else
                     'if the sump has not changed, refresh the current sump from any input on the drawing or default values
@@ -82,6 +88,11 @@ Partial Class PipeEdit
                     Catch
                         Call DebugProc.ddebug(1, "SaveChangesToEndStructure: Error Setting Sump Elevation")
                     End Try
+                End If
+                Call ceStructure.Update_Diameter(currentStructure, EditedRow.pipeEditEndStructDiameter)
+                Call ceStructure.Update_SumpElev(currentStructure, EditedRow.pipeEditEndStructSumpElev)
+                If currentStructure.RimElevation <> EditedRow.pipeEditEndStructRim Then
+                    Call ceStructure.Update_RimElevation(currentStructure, EditedRow.pipeEditEndStructRim)
                 End If
 
             End If

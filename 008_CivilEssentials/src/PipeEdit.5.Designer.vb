@@ -196,6 +196,9 @@ Partial Public Class PipeEdit
                         EditedRow.pipeEditStartStructSumpelev = StartStruct.SumpElevation
                     Catch ex As Exception
                         DebugProc.ddebug(1, "SaveChangesToStartStructure: Error Setting Sump Elevation")
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Warning - Structure:" & StartStruct.Name & " sump depth not changed."
                     End Try
                 Else
                     Try
@@ -233,6 +236,9 @@ Partial Public Class PipeEdit
                         EditedRow.pipeEditEndStructSumpElev = EndStruct.SumpElevation
                     Catch ex As Exception
                         DebugProc.ddebug(1, "SaveChangesToEndStructure: Error Setting Sump Elevation")
+                        NumberOfErrors += 1
+                        ReDim Preserve ListOfErrors(NumberOfErrors)
+                        ListOfErrors(NumberOfErrors) = "Warning - Structure:" & EndStruct.Name & " sump depth not changed."
                     End Try
                 Else
                     Try
@@ -242,6 +248,13 @@ Partial Public Class PipeEdit
                         DebugProc.ddebug(1, "SaveChangesToEndStructure: Error Setting Sump Elevation")
                     End Try
 
+                End If
+
+                ceStructure.Update_Diameter(EndStruct, EditedRow.pipeEditEndStructDiameter)
+                ceStructure.Update_SumpElev(EndStruct, EditedRow.pipeEditEndStructSumpElev)
+
+                If EndStruct.RimElevation <> EditedRow.pipeEditEndStructRim Then
+                    ceStructure.Update_RimElevation(EndStruct, EditedRow.pipeEditEndStructRim)
                 End If
             End If
         End Sub
