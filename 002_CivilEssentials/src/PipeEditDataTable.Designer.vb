@@ -18,7 +18,7 @@ Partial Public Class PipeEdit
                 NewInfo.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeWidthValue.ToString & "x" & NewInfo.pipeEditPipeHeightValue.ToString)
                 NewInfo.pipeEditPipeDiameterDropDown = NewInfo.pipeEditPipeWidthValue.ToString & "x" & NewInfo.pipeEditPipeHeightValue.ToString
             Else
-                NewInfo.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeDiameterValue.ToString)
+                NewInfo.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeHeightValue.ToString)
             End If
             NewInfo.pipeEditPipeDiameterValue = NewInfo.pipeEditPipeHeightValue.ToString
             Dim sizeDifference As Double
@@ -96,10 +96,10 @@ Partial Public Class PipeEdit
                 PipeSlope = (NewInfo.pipeEditStartInvertProjected - PrevInfo.pipeEditEndInvertProjected) / PipeLengthBetweenStructureCenters
                 DistanceToAdjust = PipeSlope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius)
                 NewInfo.pipeEditEndInvert = NewInfo.pipeEditStartInvertProjected - DistanceToAdjust
+                DistanceToAdjust = PipeSlope * PrevInfo.pipeEditPipeStartStructRadius
+                NewInfo.pipeEditStartInvert = NewInfo.pipeEditStartInvertProjected + DistanceToAdjust
                 DistanceToAdjust = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert
                 NewInfo.pipeEditStartObvert = PrevInfo.pipeEditStartObvert + DistanceToAdjust
-                DistanceToAdjust = PipeSlope * PrevInfo.pipeEditEndStructRadius
-                NewInfo.pipeEditStartInvert = NewInfo.pipeEditStartInvertProjected + DistanceToAdjust
                 NewInfo.pipeEditSlope = PipeSlope * 100
             End If
         End Sub

@@ -30,7 +30,7 @@ Partial Public Class PipeEdit
                 Else
                     'If the pipe is NOT a rectangular
                     '-Update the pipe description
-                    NewInfo.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeDiameterValue.ToString)
+                    NewInfo.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeHeightValue.ToString)
                 End If
 
                 '- Run checks here-
@@ -134,13 +134,12 @@ Partial Public Class PipeEdit
 
                     '-Apply slope and change to projections
                     NewInfo.pipeEditEndInvert = NewInfo.pipeEditStartInvertProjected - Drop
+                    Drop = NewSlope * PrevInfo.pipeEditPipeStartStructRadius
+                    NewInfo.pipeEditStartInvert = NewInfo.pipeEditStartInvertProjected + Drop
                     Drop = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert
 
                     '-Shift start obvert
                     NewInfo.pipeEditStartObvert = PrevInfo.pipeEditStartObvert + Drop
-                    Drop = NewSlope * PrevInfo.pipeEditEndStructRadius
-
-                    NewInfo.pipeEditStartInvert = NewInfo.pipeEditStartInvertProjected + Drop
                     NewInfo.pipeEditSlope = (NewSlope * 100)
                 End If
             End If
