@@ -169,9 +169,9 @@ Public Class PipeEditTableStructureRowInfo
 
                 End If
             Catch ex As Exception
-                ' This message is logged for any exception thrown by the setter, not only for a
-                ' missing property.
-                ddebug(1, "CopyToPipeEditTableRow: Property Not Found" & sourceProp.Name)
+                ' An exception thrown by the setter is logged with its message, and the remaining
+                ' properties are still written.
+                ddebug(1, "CopyToPipeEditTableRow: Setting " & sourceProp.Name & " failed: " & ex.Message)
 
             End Try
         Next

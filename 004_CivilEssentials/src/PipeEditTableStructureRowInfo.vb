@@ -162,7 +162,7 @@ Public Class PipeEditTableStructureRowInfo
                     DebugProc.ddebug(1, "CopyToPipeEditTableRow: Property Not Found" & sourceProp.Name)
                 End If
             Catch ex As Exception
-                DebugProc.ddebug(1, "CopyToPipeEditTableRow: Property Not Found" & sourceProp.Name)
+                DebugProc.ddebug(1, "CopyToPipeEditTableRow: Setting " & sourceProp.Name & " failed: " & ex.Message)
 
             End Try
         Next
