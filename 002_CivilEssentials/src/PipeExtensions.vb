@@ -21,11 +21,12 @@ Module PipeExtensions
 
         ' Reset first so the caller sees False whenever no structure gets inspected.
         isNullStructure = False
-        ' A Z of Double.MinValue marks that no point was found. It is returned when there is no
-        ' start structure and the location is not OuterCrown.
+        ' A Z of Double.MinValue marks that no point was found. It is returned when the location
+        ' is not OuterCrown and there is no start structure, nor an end structure for the end point.
         Dim newPt As Point3d = New Point3d(0, 0, Double.MinValue)
-        ' This branch runs whenever a start structure is attached, for either requested end.
-        If pipe.StartStructureId <> ObjectId.Null Then
+        ' This branch runs whenever a start structure is attached, for either requested end, or
+        ' when an end structure is attached and a non-OuterCrown end point is requested.
+        If pipe.StartStructureId <> ObjectId.Null OrElse (pipeEnd <> ConnectorPositionType.Start AndAlso locationPt <> PipeEndLocation.OuterCrown AndAlso pipe.EndStructureId <> ObjectId.Null) Then
             'Get line segment  Pipe connected to a structure
             Dim localDb As Database = AcApp.DocumentManager.MdiActiveDocument.Database
             Using acTrans = localDb.TransactionManager.StartTransaction

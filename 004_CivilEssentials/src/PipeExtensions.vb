@@ -24,12 +24,13 @@ Friend Module PipeExtensions
 
         isNullStructure = False
 
-        ' A Z of Double.MinValue means no point was found. This is returned when the pipe has no
-        ' start structure and locationPt is not EndOfPipe.
+        ' A Z of Double.MinValue means no point was found. This is returned when locationPt is not
+        ' EndOfPipe and the pipe has no start structure, nor an end structure for the end point.
         Dim structurePt As New Point3d(0, 0, Double.MinValue)
 
-        ' The branch depends only on the start structure, even when the end point is asked for.
-        If pipe.StartStructureId <> ObjectId.Null Then
+        ' The branch runs when a start structure is attached, for either end, or when an end
+        ' structure is attached and a non-EndOfPipe end point is asked for.
+        If pipe.StartStructureId <> ObjectId.Null OrElse (pipeEnd <> ConnectorPositionType.Start AndAlso locationPt <> PipeEndLocation.EndOfPipe AndAlso pipe.EndStructureId <> ObjectId.Null) Then
             Using tr As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Dim op As Pipe = TryCast(tr.GetObject(pipe.ObjectId, OpenMode.ForWrite), Pipe)
                 ' This transaction is never committed, so disposing it rolls back the endpoint
