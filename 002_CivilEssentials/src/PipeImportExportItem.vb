@@ -306,7 +306,7 @@ Public Class PipeImportExportItem
         For Each p In ExportPipeGroup
 
             ' A start that is not a structure part also ends the search at the current pipe.
-            If p.pipeAeccObj.StartStructure.PartType <> Autodesk.AECC.Interop.Pipe.AeccPartType.aeccStructurePart Or p.pipeAeccObj.StartStructure Is Nothing Then
+            If p.pipeAeccObj.StartStructure Is Nothing OrElse p.pipeAeccObj.StartStructure.PartType <> Autodesk.AECC.Interop.Pipe.AeccPartType.aeccStructurePart Then
                 Return startIndex
             End If
             Dim nextPipe As PipeRunPipe = FindPipeEndToStart(p)
@@ -323,7 +323,7 @@ Public Class PipeImportExportItem
     Public Function LookToEndStructureForNextPipe() As Integer
         Dim endIndex As Integer = 0
         For Each p In ExportPipeGroup
-            If p.pipeAeccObj.EndStructure.PartType <> Autodesk.AECC.Interop.Pipe.AeccPartType.aeccStructurePart Or p.pipeAeccObj.EndStructure Is Nothing Then
+            If p.pipeAeccObj.EndStructure Is Nothing OrElse p.pipeAeccObj.EndStructure.PartType <> Autodesk.AECC.Interop.Pipe.AeccPartType.aeccStructurePart Then
                 Return endIndex
             End If
             Dim nextPipe As PipeRunPipe = FindPipeStartToEnd(p)
@@ -409,7 +409,10 @@ Public Class PipeImportExportItem
             If Not currentPipe.pipeAeccObj.Name = pipe.Name And Not pipeNamesChecked.Contains(pipe.Name) And HasPipe(pipe.Name) Then
 
                 pipeNamesChecked.Add(pipe.Name)
-                Return GetNextHighestPipeStructure(endStruct, GetPipe(pipe.Name), pipeNamesChecked)
+                Dim nextPipe As PipeRunPipe = GetPipe(pipe.Name)
+                Dim nextStruct As Autodesk.AECC.Interop.Pipe.AeccStructure = nextPipe.pipeAeccObj.GetHighEndStructure
+                If nextStruct Is Nothing Then Return endStruct
+                Return GetNextHighestPipeStructure(nextStruct, nextPipe, pipeNamesChecked)
 
             End If
         Next
@@ -990,6 +993,7 @@ Public Class PipeImportExportItem
                     Try
 
                         p.pipeAeccObj.PartDataRecord.Append(udp, 0)
+                        dataRecord = AeccPipe.PartData
                         Dim dataField As Autodesk.Civil.DatabaseServices.PartDataField = dataRecord.GetDataFieldBy(p.pipeAeccObj.GetContextByDescription(udp).Name)
                         dataField.Value = udpValue
                         AeccPipe.PartData = dataRecord
@@ -1085,7 +1089,8 @@ Public Class PipeImportExportItem
                     p = p.GetUpStreamPipe(RunSet)
                 End If
                 If p IsNot Nothing Then
-                    item.IsLoaded = True
+                    item = FindPipeProcessItem(p.pipeAeccObj.Name, pipeIsLoaded)
+                    If item IsNot Nothing Then item.IsLoaded = True
                 End If
             Loop
 

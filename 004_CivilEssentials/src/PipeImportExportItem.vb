@@ -396,7 +396,10 @@ Public Class PipeImportExportItem
             If currentPipe.pipeAeccObj.Name <> newPipe.Name And pipeNamesChecked.Contains(newPipe.Name) = False Then
                 If HasPipe(newPipe.Name) = True Then
                     pipeNamesChecked.Add(newPipe.Name)
-                    Return GetNextHighestPipeStructure(endStruct, GetPipe(newPipe.Name), pipeNamesChecked)
+                    Dim nextPipe As PipeRunPipe = GetPipe(newPipe.Name)
+                    Dim nextStruct As Autodesk.AECC.Interop.Pipe.AeccStructure = nextPipe.pipeAeccObj.GetHighEndStructure
+                    If nextStruct Is Nothing Then Return endStruct
+                    Return GetNextHighestPipeStructure(nextStruct, nextPipe, pipeNamesChecked)
                 End If
             End If
         Next
@@ -890,6 +893,7 @@ Public Class PipeImportExportItem
                 Catch
                     Try
                         pipe.pipeAeccObj.PartDataRecord.Append(udp, 0)
+                        userDefinedPrtDataRec = civilPipe.PartData
                         Dim partDataFieldInfo As PartDataFieldInfo = pipe.pipeAeccObj.GetContextByDescription(udp)
                         userDefinedPrtDataRec.GetDataFieldBy(partDataFieldInfo.Name).Value = udpValue
                         civilPipe.PartData = userDefinedPrtDataRec
@@ -979,7 +983,7 @@ Public Class PipeImportExportItem
         startPipeForCollection = ExportPipeGroup(0)
         If Not startPipeForCollection Is Nothing Then
             ' The first pipe must have a process item in pipeIsLoaded, because the result is used
-            ' without a null check. Only this item's IsLoaded is set.
+            ' without a null check. Each neighbour's item, where it has one, is set too.
             Dim tempPipeIsLoaded As PipeImportExportProcessItem = PipeImportExportItem.FindPipeProcessItem(startPipeForCollection.pipeAeccObj.Name, pipeIsLoaded)
             tempPipeIsLoaded.IsLoaded = True
             Do Until startPipeForCollection Is Nothing
@@ -994,7 +998,10 @@ Public Class PipeImportExportItem
                     startPipeForCollection = startPipeForCollection.GetUpStreamPipe(shortList)
                 End If
 
-                If startPipeForCollection IsNot Nothing Then tempPipeIsLoaded.IsLoaded = True
+                If startPipeForCollection IsNot Nothing Then
+                    tempPipeIsLoaded = PipeImportExportItem.FindPipeProcessItem(startPipeForCollection.pipeAeccObj.Name, pipeIsLoaded)
+                    If tempPipeIsLoaded IsNot Nothing Then tempPipeIsLoaded.IsLoaded = True
+                End If
 
             Loop
         End If

@@ -393,7 +393,10 @@ gotpartsize:
             Dim pipe1 = endStruct.ConnectedPipe(idx)
             If currentPipe.pipeAeccObj.Name <> pipe1.Name And Not pipeNamesChecked.Contains(pipe1.Name) And HasPipe(pipe1.Name) Then
                 pipeNamesChecked.Add(pipe1.Name)
-                Return GetNextHighestPipeStructure(endStruct, GetPipe(pipe1.Name), pipeNamesChecked)
+                Dim nextPipe As PipeRunPipe = GetPipe(pipe1.Name)
+                Dim nextStruct As Autodesk.AECC.Interop.Pipe.AeccStructure = nextPipe.pipeAeccObj.GetHighEndStructure
+                If nextStruct Is Nothing Then Return endStruct
+                Return GetNextHighestPipeStructure(nextStruct, nextPipe, pipeNamesChecked)
             End If
         Next
         Return endStruct
@@ -891,6 +894,7 @@ gotpartsize:
                 Catch
                     Try
                         Pipe.pipeAeccObj.PartDataRecord.Append(udp, 0)
+                        pData = aPipe.PartData
                         Dim udpcon As PartDataFieldInfo = GetContextByDescription(Pipe.pipeAeccObj, udp)
                         pData.GetDataFieldBy(udpcon.Name).Value = udpValue
                         aPipe.PartData = pData
@@ -965,7 +969,8 @@ gotpartsize:
                     curPipe = curPipe.GetUpStreamPipe(shortPipeList)
                 End If
                 If Not curPipe Is Nothing Then
-                    foundPipeId.IsLoaded = True
+                    foundPipeId = FindPipeProcessItem(curPipe.pipeAeccObj.Name, pipeIsLoaded)
+                    If foundPipeId IsNot Nothing Then foundPipeId.IsLoaded = True
                 End If
             End While
         End If
