@@ -475,11 +475,11 @@ Public Class PipeNetworkPartValues
                         If innerDia.ApproximatelyEquals(size.InnerDia / scaleFactor) Then
                             Return size.ObjId
                         End If
-                        If size.InnerDia < innerDia And size.InnerDia / scaleFactor > siBefInnerDia Then
+                        If size.InnerDia / scaleFactor < innerDia And size.InnerDia / scaleFactor > siBefInnerDia Then
                             siBefInnerDia = size.InnerDia / scaleFactor
                             siBefObjID = size.ObjId
                         End If
-                        If size.InnerDia > innerDia And size.InnerDia / scaleFactor < siAftInnerDia Then
+                        If size.InnerDia / scaleFactor > innerDia And size.InnerDia / scaleFactor < siAftInnerDia Then
                             siAftInnerDia = size.InnerDia / scaleFactor
                             siAftObjID = size.ObjId
                         End If

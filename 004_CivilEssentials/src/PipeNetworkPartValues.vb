@@ -472,11 +472,11 @@ Public Class PipeNetworkPartValues
                         If innerDia.ApproximatelyEquals(size.InnerDia / conversionFactor) Then
                             Return size.ObjId
                         Else
-                            If size.InnerDia < innerDia And (size.InnerDia / conversionFactor) > beforeDiam Then
+                            If (size.InnerDia / conversionFactor) < innerDia And (size.InnerDia / conversionFactor) > beforeDiam Then
                                 beforeDiam = size.InnerDia / conversionFactor
                                 beforeDiamID = size.ObjId
                             End If
-                            If size.InnerDia > innerDia And (size.InnerDia / conversionFactor) < afterDiam Then
+                            If (size.InnerDia / conversionFactor) > innerDia And (size.InnerDia / conversionFactor) < afterDiam Then
                                 afterDiam = size.InnerDia / conversionFactor
                                 afterDiamID = size.ObjId
                             End If
