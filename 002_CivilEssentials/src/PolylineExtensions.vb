@@ -19,13 +19,15 @@ Module PolylineExtensions
 
         ' Each operation works on a clone so region1 keeps the original area for comparison.
         Dim unionRegion As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
-        unionRegion.BooleanOperation(acaDb.BooleanOperationType.BoolUnite, region2)
+        Dim region2Unite As acaDb.Region = TryCast(region2.Clone, acaDb.Region)
+        unionRegion.BooleanOperation(acaDb.BooleanOperationType.BoolUnite, region2Unite)
 
         ' Areas are compared exactly, with no tolerance.
         Dim isEqual As Boolean = (areaOrig = unionRegion.Area)
 
         Dim isInterSect2 As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
-        isInterSect2.BooleanOperation(acaDb.BooleanOperationType.BoolSubtract, region2)
+        Dim region2Subtract As acaDb.Region = TryCast(region2.Clone, acaDb.Region)
+        isInterSect2.BooleanOperation(acaDb.BooleanOperationType.BoolSubtract, region2Subtract)
 
         Dim isEqual_2 As Boolean = (areaOrig = isInterSect2.Area)
         Dim region1_resBoolIntersect As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
@@ -33,6 +35,14 @@ Module PolylineExtensions
 
         isIntersect = isInterSect2.Area <> unionRegion.Area
         intersectArea = region1_resBoolIntersect.Area
+
+        region2Unite.Dispose()
+        region2Subtract.Dispose()
+        region1_resBoolIntersect.Dispose()
+        isInterSect2.Dispose()
+        unionRegion.Dispose()
+        region2.Dispose()
+        region1.Dispose()
 
 
         IsInside = isEqual
@@ -53,13 +63,14 @@ Module PolylineExtensions
     <System.Runtime.CompilerServices.Extension>
     Public Function IsPointInside(poly As acaDb.Polyline, pt3d As Point3d) As Boolean
 
-        Dim acRegion As acaDb.Region = poly.ToRegion
+        Using acRegion As acaDb.Region = poly.ToRegion
         Using brep As New acaBr.Brep(acRegion)
             Dim ptContainment As acaBr.PointContainment
             Dim brepEnt As acaBr.BrepEntity = brep.GetPointContainment(pt3d, ptContainment)
 
             ' A point on the boundary counts as inside; only Outside gives False.
             Return Not (ptContainment = acaBr.PointContainment.Outside)
+        End Using
         End Using
     End Function
 

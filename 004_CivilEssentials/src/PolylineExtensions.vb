@@ -23,17 +23,27 @@ Friend Module PolylineExtensions
         Dim ar2 As Object = pReg.Area
         ' Each operation works on its own clone, so pReg keeps its original shape.
         Dim reg1 As Region = TryCast(pReg.Clone(), Region)
-        reg1.BooleanOperation(BooleanOperationType.BoolUnite, cpReg)
+        Dim cpRegUnite As Region = TryCast(cpReg.Clone(), Region)
+        reg1.BooleanOperation(BooleanOperationType.BoolUnite, cpRegUnite)
         ' If the union adds no area, comparePoly lies wholly within poly.
         Dim inside As Boolean = ar2 = reg1.Area
 
         Dim reg2 As Region = TryCast(pReg.Clone(), Region)
-        reg2.BooleanOperation(BooleanOperationType.BoolSubtract, cpReg)
+        Dim cpRegSubtract As Region = TryCast(cpReg.Clone(), Region)
+        reg2.BooleanOperation(BooleanOperationType.BoolSubtract, cpRegSubtract)
 
         Dim reg3 As Region = TryCast(pReg.Clone(), Region)
         reg3.BooleanOperation(BooleanOperationType.BoolIntersect, cpReg)
         isIntersect = reg2.Area <> reg1.Area
         intersectArea = reg3.Area
+
+        cpRegUnite.Dispose()
+        cpRegSubtract.Dispose()
+        reg3.Dispose()
+        reg2.Dispose()
+        reg1.Dispose()
+        cpReg.Dispose()
+        pReg.Dispose()
 
         Return inside
     End Function
@@ -53,12 +63,13 @@ Friend Module PolylineExtensions
 
     <System.Runtime.CompilerServices.Extension>
     Public Function IsPointInside(poly As Polyline, pt3d As Point3d) As Boolean
-        Dim reg As Region = poly.ToRegion
+        Using reg As Region = poly.ToRegion
         Using brepObj As New Brep(reg)
             Dim pointClass As PointContainment
             brepObj.GetPointContainment(pt3d, pointClass)
             ' Points on the boundary count as inside.
             Return pointClass <> PointContainment.Outside
+        End Using
         End Using
     End Function
 
