@@ -59,6 +59,7 @@ Module ProfileViewExtensions
             ' nothing matches, nothing changes and nothing is reported.
             For Each ov In profView.GraphOverrides
                 If ov.ProfileName = pipeName Then
+                    ov.OverrideStyleId = styleObjId
                     ov.UseOverrideStyle = shouldOverride
                     Exit For
                 End If

@@ -43,6 +43,7 @@ Module ProfileViewExtensions
         Try
             For Each profileOverride As ProfileOverride In profView.GraphOverrides
                 If profileOverride.ProfileName = pipeName Then
+                    profileOverride.OverrideStyleId = styleObjId
                     profileOverride.UseOverrideStyle = shouldOverride
                     Exit For
                 End If

@@ -13,6 +13,8 @@ namespace Autodesk.Civil.DatabaseServices
     {
         /// <summary>Persisted: the names of the profiles and parts drawn with their override style.</summary>
         [Persisted] internal List<string> OverrideStyleUsed { get; set; } = new List<string>();
+        /// <summary>Persisted: the override style of each profile or part, by name.</summary>
+        [Persisted] internal Dictionary<string, ObjectId> OverrideStyles { get; set; } = new Dictionary<string, ObjectId>();
 
         internal Alignment Alignment => AlignmentId.Target as Alignment;
         /// <summary>The network parts drawn in the view.</summary>

@@ -46,7 +46,7 @@ namespace Autodesk.Civil.DatabaseServices
             (((Alignment)AlignmentId.Target)?.ProfilesOf().Select(p => new GraphOverride(this, p.Name, p.ObjectId)) ?? Enumerable.Empty<GraphOverride>())
             .Concat(Parts.Select(p => new GraphOverride(this, p.Name, ObjectId.Null))).ToList();
 
-        /// <summary>How the view draws one profile or network part; UseOverrideStyle is kept by the view.</summary>
+        /// <summary>How the view draws one profile or network part; UseOverrideStyle and OverrideStyleId are kept by the view.</summary>
         public sealed class GraphOverride
         {
             private readonly ProfileView view;
@@ -58,6 +58,11 @@ namespace Autodesk.Civil.DatabaseServices
             {
                 get => view.OverrideStyleUsed.Contains(ProfileName);
                 set { view.UpgradeOpen(); if (value) view.OverrideStyleUsed.Add(ProfileName); else view.OverrideStyleUsed.Remove(ProfileName); }
+            }
+            public ObjectId OverrideStyleId
+            {
+                get => view.OverrideStyles.TryGetValue(ProfileName, out var id) ? id : ObjectId.Null;
+                set { view.UpgradeOpen(); view.OverrideStyles[ProfileName] = value; }
             }
         }
 
