@@ -202,6 +202,7 @@ Partial Module Global_Relationship
             ddebug(11, "B--------------------------------------------------------------------------------------------")
             ddebug(11, "ReactorQueue.ProcessQueue clear of queue started")
             _CurrentlyClearingQueue = True
+            Try
 
             ' On a circular result the whole pass is abandoned and the queue is left untouched.
             ' The next event runs the check again on the same handles.
@@ -249,6 +250,7 @@ Partial Module Global_Relationship
 
 
             End While
+            Finally
             ' Failed handles go back to the end of the queue and are shown as waiting again.
             While errqueue.Count > 0
                 Dim mystr As String
@@ -266,6 +268,7 @@ Partial Module Global_Relationship
             ' Cleared so tree entries of the next pass start fresh.
             myfrmReactorProcessTreeNode = Nothing
             myfrmReactorRelationshipTreeNode = Nothing
+            End Try
 
             Exit Sub
 
@@ -326,7 +329,6 @@ Partial Module Global_Relationship
 
                     Trans.Dispose()
                     NOD.Dispose()
-                    oLocalDb.Dispose()
                     ddebug(11, "    CheckForCircular  - end dispose")
 
                 End Try
@@ -458,7 +460,6 @@ Partial Module Global_Relationship
 
                 Trans.Dispose()
                 NOD.Dispose()
-                oLocalDb.Dispose()
                 ddebug(11, "    UpdateRelationshipsForAnEntity  - end dispose")
 
             End Try
@@ -720,7 +721,6 @@ Partial Module Global_Relationship
 
                 Trans.Dispose()
                 NOD.Dispose()
-                oLocalDb.Dispose()
                 ddebug(11, "    DeleteAllRelationshipsForAnEntity  - end dispose")
 
             End Try

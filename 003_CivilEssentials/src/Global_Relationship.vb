@@ -159,6 +159,7 @@ Module Global_Relationship
             ' ProcessDeleteQueue leaves at once. This flag is what keeps event handlers, and the
             ' DoEvents calls in the window helpers, from starting a nested pass.
             _CurrentlyClearingQueue = True
+            Try
 
             ' On a circular result nothing has been dequeued yet. The handles stay queued, and
             ' every later trigger repeats the check against the same set.
@@ -194,6 +195,7 @@ Module Global_Relationship
                     End If
                 End If
             Loop
+            Finally
             ' Skipped handles are put back only after the loop has ended. Requeuing them inside
             ' the loop would have it dequeue the same handle again and never finish.
             Do While ItemsToReAddQueue.Count > 0
@@ -212,6 +214,7 @@ Module Global_Relationship
             ' the last item of a finished pass.
             myfrmReactorProcessTreeNode = Nothing
             myfrmReactorRelationshipTreeNode = Nothing
+            End Try
         End Sub
         Private Function CheckForCircular() As Boolean
             'This is a big fancy function because we have to find out if an arbitrary 
@@ -267,7 +270,6 @@ Module Global_Relationship
                     ddebug(13, "    CheckForCircular  - begin dispose")
                     pTrans.Dispose()
                     pCerefdic.Dispose()
-                    myWorkingDb.Dispose()
                     ddebug(11, "    CheckForCircular  - end dispose")
                 End Try
                 'get the relationship  information/
@@ -402,7 +404,6 @@ Module Global_Relationship
                 ddebug(11, "    UpdateRelationshipsForAnEntity  - begin dispose")
                 pTrans.Dispose()
                 pCerefdic.Dispose()
-                myWorkingDb.Dispose()
                 ddebug(11, "    UpdateRelationshipsForAnEntity  - end dispose")
             End Try
             If bMakeSureThatWeDontDoUpdateOnItemsJustAdded Then
@@ -645,7 +646,6 @@ Module Global_Relationship
                 pTrans.Dispose()
 
                 pCerefdic.Dispose()
-                myWorkingDb.Dispose()
                 ddebug(11, "    DeleteAllRelationshipsForAnEntity  - end dispose")
             End Try
 

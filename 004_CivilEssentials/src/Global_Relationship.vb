@@ -778,6 +778,7 @@ Module Global_Relationship
             DebugProc.ddebug(11, "ReactorQueue.ProcessQueue clear of queue started")
 
             _CurrentlyClearingQueue = True
+            Try
 
             ' On a circular result the queue is left untouched. The same handles stay queued, and
             ' every later trigger repeats this check and aborts again until the stored links
@@ -820,6 +821,7 @@ Module Global_Relationship
                     End If
                 End If
             End While
+            Finally
 
             ' Handles that returned False are re-queued only after the loop, so the While above
             ' cannot take them again in the same pass. The next trigger retries them.
@@ -840,6 +842,7 @@ Module Global_Relationship
             ' The tree node references are dropped so the next pass starts fresh top-level nodes.
             myfrmReactorProcessTreeNode = Nothing
             myfrmReactorRelationshipTreeNode = Nothing
+            End Try
         End Sub
 
         ''' <summary>
@@ -893,7 +896,6 @@ Module Global_Relationship
                     DebugProc.ddebug(13, "    CheckForCircular  - begin dispose")
                     myTransaction.Dispose()
                     myNOD.Dispose()
-                    myDB.Dispose()
                     DebugProc.ddebug(11, "    CheckForCircular  - end dispose")
                 End Try
 
@@ -1006,7 +1008,6 @@ Module Global_Relationship
                 DebugProc.ddebug(11, "    UpdateRelationshipsForAnEntity  - begin dispose")
                 myTransaction.Dispose()
                 myNOD.Dispose()
-                myDB.Dispose()
                 DebugProc.ddebug(11, "    UpdateRelationshipsForAnEntity  - end dispose")
             End Try
 
@@ -1246,7 +1247,6 @@ Module Global_Relationship
                 DebugProc.ddebug(11, "    DeleteAllRelationshipsForAnEntity  - begin dispose")
                 myTransaction.Dispose()
                 myNOD.Dispose()
-                myDB.Dispose()
                 DebugProc.ddebug(11, "    DeleteAllRelationshipsForAnEntity  - end dispose")
             End Try
 
