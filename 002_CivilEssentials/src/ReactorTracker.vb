@@ -48,6 +48,12 @@ Public NotInheritable Class ReactorTracker
             IsLoaded = True
         Catch ex As Exception
             DebugProc.ddebug(1, "LoadReactorTracker" & ex.Message)
+            ' Until a load succeeds, defaults stand in, stamped with the file's write time so the
+            ' age check does not reread the file it just failed to read.
+            If ReactorInfo Is Nothing Then
+                ReactorInfo = New ReactorInformation()
+                ReactorInfo.LastModified = File.GetLastWriteTime(XMLInformationFileLocation)
+            End If
         End Try
 
     End Sub

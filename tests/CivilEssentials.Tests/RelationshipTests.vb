@@ -312,4 +312,17 @@ Public Class RelationshipTests
         Command("CE_Restart_Event")
         Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""update"" #101)"))
     End Sub
+
+    <Fact>
+    Public Sub AnUnreadableReactorFileTakesANewStatusInsteadOfFailing()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "reactors_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(Path.Combine(folder, CivilEssentials.ReactorTracker.XMLFileName), "not xml")
+        IO.File.WriteAllText(Path.Combine(folder, "drawing.dwg"), Drawing)
+        AcApp.DocumentManager.Open(Path.Combine(folder, "drawing.dwg"))
+        CivilEssentials.ReactorTracker.ReactorInfo = Nothing
+        CivilEssentials.ReactorTracker.IsLoaded = False
+        Assert.Equal("""Success""", Lisp("(NET_SetReactorsEnabledStatus ""InvertLabels"" nil)"))
+        Assert.Equal("(""InvertLabels"" """" nil)", Lisp("(NET_GetReactorToTrack nil ""InvertLabels"")"))
+    End Sub
 End Class
