@@ -316,15 +316,15 @@ Friend Class Reference_ItemXYZ
 
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                MyString &= My_Block_XYZ.ToDescription(NewIndent)
+                If Not My_Block_XYZ Is Nothing Then MyString &= My_Block_XYZ.ToDescription(NewIndent)
             Case "AECCCOGOXYZ"
-                MyString &= My_AeccCogo_XYZ.ToDescription(NewIndent)
+                If Not My_AeccCogo_XYZ Is Nothing Then MyString &= My_AeccCogo_XYZ.ToDescription(NewIndent)
             Case "TEXTXYZ"
-                MyString &= My_Text_XYZ.ToDescription(NewIndent)
+                If Not My_Text_XYZ Is Nothing Then MyString &= My_Text_XYZ.ToDescription(NewIndent)
             Case "PROFILESTATION"
-                MyString &= My_Update_Profile_Station.ToDescription(NewIndent)
+                If Not My_Update_Profile_Station Is Nothing Then MyString &= My_Update_Profile_Station.ToDescription(NewIndent)
             Case "FEATURELINEXYZ"
-                MyString &= My_FeatureLine_XYZ.ToDescription(NewIndent)
+                If Not My_FeatureLine_XYZ Is Nothing Then MyString &= My_FeatureLine_XYZ.ToDescription(NewIndent)
             Case Else
                 ' A type that is not listed throws instead of returning partial text.
                 Throw New ArgumentException("Invalid XML Definition")

@@ -419,15 +419,15 @@ Friend Class Reference_ItemXYZ
         ToDescription = ToDescription & spaces & "Reference Item" & vbCrLf
         Select Case (Reference_Item_Type.ToUpper)
             Case "BLOCKXYZ"
-                ToDescription = ToDescription & My_Block_XYZ.ToDescription(indent2)
+                If Not My_Block_XYZ Is Nothing Then ToDescription = ToDescription & My_Block_XYZ.ToDescription(indent2)
             Case "AECCCOGOXYZ"
-                ToDescription = ToDescription & My_AeccCogo_XYZ.ToDescription(indent2)
+                If Not My_AeccCogo_XYZ Is Nothing Then ToDescription = ToDescription & My_AeccCogo_XYZ.ToDescription(indent2)
             Case "TEXTXYZ"
-                ToDescription = ToDescription & My_Text_XYZ.ToDescription(indent2)
+                If Not My_Text_XYZ Is Nothing Then ToDescription = ToDescription & My_Text_XYZ.ToDescription(indent2)
             Case "PROFILESTATION"
-                ToDescription = ToDescription & My_Update_Profile_Station.ToDescription(indent2)
+                If Not My_Update_Profile_Station Is Nothing Then ToDescription = ToDescription & My_Update_Profile_Station.ToDescription(indent2)
             Case "FEATURELINEXYZ"
-                ToDescription = ToDescription & My_FeatureLine_XYZ.ToDescription(indent2)
+                If Not My_FeatureLine_XYZ Is Nothing Then ToDescription = ToDescription & My_FeatureLine_XYZ.ToDescription(indent2)
             Case Else
                 Throw New System.ArgumentException("Invalid XML Definition")
         End Select

@@ -391,18 +391,18 @@ Friend Class Reference_ItemXYZ
 
 
         RStr = RStr & Sp & "Reference Item" & vbCrLf
-        ' If the child is Nothing, calling its ToDescription throws a NullReferenceException.
+        ' A child that is Nothing adds no lines.
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                RStr += My_Block_XYZ.ToDescription(SPRef)
+                If Not My_Block_XYZ Is Nothing Then RStr += My_Block_XYZ.ToDescription(SPRef)
             Case "AECCCOGOXYZ"
-                RStr += My_AeccCogo_XYZ.ToDescription(SPRef)
+                If Not My_AeccCogo_XYZ Is Nothing Then RStr += My_AeccCogo_XYZ.ToDescription(SPRef)
             Case "TEXTXYZ"
-                RStr += My_Text_XYZ.ToDescription(SPRef)
+                If Not My_Text_XYZ Is Nothing Then RStr += My_Text_XYZ.ToDescription(SPRef)
             Case "PROFILESTATION"
-                RStr += My_Update_Profile_Station.ToDescription(SPRef)
+                If Not My_Update_Profile_Station Is Nothing Then RStr += My_Update_Profile_Station.ToDescription(SPRef)
             Case "FEATURELINEXYZ"
-                RStr += My_FeatureLine_XYZ.ToDescription(SPRef)
+                If Not My_FeatureLine_XYZ Is Nothing Then RStr += My_FeatureLine_XYZ.ToDescription(SPRef)
             Case Else
                 Throw New ArgumentException("Invalid XML Definition")
         End Select
