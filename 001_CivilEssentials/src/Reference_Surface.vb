@@ -140,17 +140,17 @@ Friend Class Reference_Surface
     End Function
 
     ''' <summary>
-    ''' ToString and ToList dereference ReferenceSurface, which is Nothing when the XML constructor
-    ''' failed at the handle or type step. ToDescription guards for that.
+    ''' ReferenceSurface is Nothing when the XML constructor failed at the handle or type step;
+    ''' ToString, ToList and ToDescription then leave the name out.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Return "Reference::Surface=" & Me.ReferenceSurface.Name
+        Return "Reference::Surface=" & If(Me.ReferenceSurface Is Nothing, "", Me.ReferenceSurface.Name)
     End Function
 
     Public Function ToList() As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim OutList As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
 
-        ceResultBuffer.AddStringToResult(OutList, "reference surface", Me.ReferenceSurface.Name)
+        ceResultBuffer.AddStringToResult(OutList, "reference surface", If(Me.ReferenceSurface Is Nothing, "", Me.ReferenceSurface.Name))
 
         Return OutList
     End Function

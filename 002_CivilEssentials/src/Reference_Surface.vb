@@ -116,15 +116,19 @@ Friend Class Reference_Surface
         Return OutString
     End Function
     ''' <summary>
-    ''' ToString and ToList read the surface name, so they need a resolved surface. A link broken
-    ''' while reading XML has none.
+    ''' ToString and ToList read the surface name when the surface is resolved. A link broken
+    ''' while reading XML has none, so the name is left empty.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Return "Reference::Surface=" & ReferenceSurface.Name
+        Dim SurfaceName As String = ""
+        If ReferenceSurface IsNot Nothing Then SurfaceName = ReferenceSurface.Name
+        Return "Reference::Surface=" & SurfaceName
     End Function
     Public Function ToList() As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim OutputResBuf As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        ceResultBuffer.AddStringToResult(OutputResBuf, "reference surface", ReferenceSurface.Name)
+        Dim SurfaceName As String = ""
+        If ReferenceSurface IsNot Nothing Then SurfaceName = ReferenceSurface.Name
+        ceResultBuffer.AddStringToResult(OutputResBuf, "reference surface", SurfaceName)
         Return OutputResBuf
     End Function
 End Class

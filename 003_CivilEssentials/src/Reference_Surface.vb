@@ -123,16 +123,16 @@ Friend Class Reference_Surface
         Return DescriptionString
     End Function
     ''' <summary>
-    ''' Needs ReferenceSurface, which is set only when the handle resolved to a surface. ToList has
-    ''' the same requirement.
+    ''' ReferenceSurface is set only when the handle resolved to a surface; without it the name is
+    ''' left empty. ToList does the same.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Return "Reference::Surface=" & ReferenceSurface.Name
+        Return "Reference::Surface=" & If(ReferenceSurface Is Nothing, "", ReferenceSurface.Name)
     End Function
     Public Function ToList() As ResultBuffer
         Dim ResultList As New ResultBuffer
 
-        ceResultBuffer.AddStringToResult(ResultList, "reference surface", ReferenceSurface.Name)
+        ceResultBuffer.AddStringToResult(ResultList, "reference surface", If(ReferenceSurface Is Nothing, "", ReferenceSurface.Name))
         Return ResultList
     End Function
 End Class

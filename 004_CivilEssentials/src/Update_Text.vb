@@ -554,17 +554,17 @@ Class Reference_Surface
     End Function
 
     ''' <summary>
-    ''' Requires a resolved surface. For a broken link, use ToDescription.
+    ''' A broken link with no resolved surface gives an empty name.
     ''' </summary>
     Public Overrides Function ToString() As String
-        ToString = "Reference::Surface=" & ReferenceSurface.Name
+        ToString = "Reference::Surface=" & If(ReferenceSurface Is Nothing, "", ReferenceSurface.Name)
     End Function
     ''' <summary>
-    ''' Requires a resolved surface, as ToString does.
+    ''' A broken link with no resolved surface gives an empty name, as ToString does.
     ''' </summary>
     Public Function ToList() As ResultBuffer
         Dim rbList As ResultBuffer = New ResultBuffer
-        Call ceResultBuffer.AddStringToResult(rbList, "reference surface", ReferenceSurface.Name)
+        Call ceResultBuffer.AddStringToResult(rbList, "reference surface", If(ReferenceSurface Is Nothing, "", ReferenceSurface.Name))
         Return rbList
     End Function
 
