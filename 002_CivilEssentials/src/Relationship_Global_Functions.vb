@@ -45,12 +45,13 @@ Module Relationship_Global_Functions
 							End If
 						Next
 
-						' The filtered list is written only when the handles differ. When the
-						' handle is the same, the list read above, unfiltered, is reused by the
-						' add step below.
+						' The filtered list is always written. When the handle is the same, the
+						' filtered list is reused by the add step below.
+						Util.Write_To_Dictionary(ceDatabase, OldHandle, b2dth)
 						If OldHandle <> NewHandle Then
-							Util.Write_To_Dictionary(ceDatabase, OldHandle, b2dth)
 							oldDictionaryBuffer = Nothing
+						Else
+							oldDictionaryBuffer = b2dth
 						End If
 
 					End If

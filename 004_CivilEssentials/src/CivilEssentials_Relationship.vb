@@ -388,9 +388,11 @@ Module Relationship_Global_Functions
                         End If
                     Next
                     ' Write the Relationship to the targetObject
+                    Util.Write_To_Dictionary(ceDatabase, OldHandle, NewComponent)
                     If OldHandle <> NewHandle Then
-                        Util.Write_To_Dictionary(ceDatabase, OldHandle, NewComponent)
                         NewDictionaryEntry = Nothing
+                    Else
+                        NewDictionaryEntry = NewComponent
                     End If
                 End If
             End If
