@@ -111,53 +111,67 @@ Public Class SelectionSetHelper
             typeVals.Add(New TypedValue(DxfCode.Operator, "<and"))
         End If
 
-        If ShouldPickObjectName Then
+        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then
+            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each Dxf In DxfNames
                 typeVals.Add(New TypedValue(DxfCode.Start, Dxf))
             Next
+            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
 
-        If ShouldPickLayerName Then
+        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then
+            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each Layer In LayerNames
                 typeVals.Add(New TypedValue(DxfCode.LayerName, Layer))
             Next
+            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
 
-        If ShouldPickBlockName Then
+        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then
+            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each BlockName In BlockNames
                 typeVals.Add(New TypedValue(DxfCode.BlockName, BlockName))
             Next
+            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
 
-        If ShouldPickTextStyle Then
+        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then
+            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each TextStyle In TextStyleNames
                 typeVals.Add(New TypedValue(DxfCode.TextStyleName, TextStyle))
             Next
+            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
 
-        If ShouldPickDimensionStyle Then
+        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then
+            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each DimStyle In DimensionStyleNames
                 typeVals.Add(New TypedValue(DxfCode.DimStyleName, DimStyle))
             Next
+            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
 
-        If ShouldPickColor Then
+        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then
+            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each ColorIndex In ColorIndexes
                 typeVals.Add(New TypedValue(DxfCode.Color, ColorIndex))
             Next
+            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
 
-        If ShouldPickLinetype Then
+        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then
+            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each Linetype In LinetypeNames
                 typeVals.Add(New TypedValue(DxfCode.LinetypeName, Linetype))
             Next
+            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'Special handling for Names.. Oh my, what an arse
-        GetNamesAnalyze(nameObjIds)
+        If ShouldPickName Then GetNamesAnalyze(nameObjIds)
 
         'Handle special checks for things with a Z
-        AddElevationFilters(typeVals)
+        If ShouldPickElevation Then AddElevationFilters(typeVals)
 
         'Handle special checks for CogoPts
         getCogoPtsAnalyze(cogoPtIds)
@@ -252,6 +266,8 @@ Public Class SelectionSetHelper
 
             Next
 
+            ptGroup.Erase()
+
         End If
 
     End Sub
@@ -332,13 +348,15 @@ Public Class SelectionSetHelper
 
         For Each ElevationVal As String In ElevationValues
 
-            If ElevationVal.Contains("-") Then
+            Dim dashAt As Integer = If(ElevationVal.Length > 1, ElevationVal.IndexOf("-"c, 1), -1)
+            If dashAt > 0 Then
 
                 'This is a range
-                Dim vals As List(Of String) = ElevationVal.Split(New String() {"-"}, StringSplitOptions.RemoveEmptyEntries).ToList
+                Dim vals As List(Of String) = {ElevationVal.Substring(0, dashAt), ElevationVal.Substring(dashAt + 1)}.Where(Function(v) v.Length > 0).ToList
 
                 ' A range needs two parts after the split, so "5-" leaves one part and adds no
-                ' filter at all. Parts past the second are ignored.
+                ' filter at all. A leading dash is a sign, and the text after the separating dash
+                ' is the upper bound.
                 If vals.Count > 1 Then
 
                     ' A relational operator applies to the numeric group right after it, so each

@@ -107,68 +107,81 @@ Public Class SelectionSetHelper
 
         'Modifer For OR selection
         If UseOrBetweenCriteria Then
-            ' Each value added below becomes its own term in this group. With AND, an object has
-            ' to satisfy every listed value, including several values of the same kind. With OR,
-            ' any one of them is enough.
+            ' Each kind of value added below becomes one term in this group, in which any one of its
+            ' values is enough. With AND, an object has to satisfy every kind; with OR, any one.
             tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
         Else
             tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<and"))
         End If
 
         'object names
-        If ShouldPickObjectName Then
+        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In DxfNames
                 tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Start, n))
             Next
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'layer name filter
-        If ShouldPickLayerName Then
+        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In LayerNames
                 tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.LayerName, n))
             Next
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'block name filter
-        If ShouldPickBlockName Then
+        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In BlockNames
                 tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.BlockName, n))
             Next
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'Text style filter
-        If ShouldPickTextStyle Then
+        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In TextStyleNames
                 tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.TextStyleName, n))
             Next
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'Dim style filter
-        If ShouldPickDimensionStyle Then
+        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In DimensionStyleNames
                 tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(3, n))
             Next
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'Color filter
-        If ShouldPickColor Then
+        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In ColorIndexes
                 tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Color, n))
             Next
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'Linetype filter
-        If ShouldPickLinetype Then
+        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In LinetypeNames
                 tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.LinetypeName, n))
             Next
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
 
         'Names stuff
-        GetNamesAnalyze(namesToSelect)
+        If ShouldPickName Then GetNamesAnalyze(namesToSelect)
 
         'Elevation
-        AddElevationFilters(tvs)
+        If ShouldPickElevation Then AddElevationFilters(tvs)
 
         'CogoPoints
         getCogoPtsAnalyze(objIdsToSelect)
@@ -222,7 +235,7 @@ Public Class SelectionSetHelper
 
             Dim doc As CivilDocument = CivilApplication.ActiveDocument
             ' Each call adds a point group with a new GUID name to the drawing so the query can
-            ' run; nothing in this method removes it.
+            ' run, and erases it once its point numbers are read.
             Dim tmp As PointGroup = TryCast(doc.PointGroups.Add(Guid.NewGuid.ToString).GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), PointGroup)
             Dim queeries As StandardPointGroupQuery = New StandardPointGroupQuery
 
@@ -248,6 +261,7 @@ Public Class SelectionSetHelper
             For Each ptNo As UInteger In tmp.GetPointNumbers
                 cogoPtIds.Add(doc.CogoPoints.GetPointByPointNumber(ptNo))
             Next
+            tmp.Erase()
 
         End If
 
@@ -328,12 +342,12 @@ Public Class SelectionSetHelper
         'Elevation
         For Each elev As String In ElevationValues
 
-            If elev.Contains("-") Then
-                ' Every entry that holds "-" is read as a range and split on "-", and this check
-                ' runs before "<" and ">". For example, "100-120" becomes >= 100 and <= 120. "-5"
-                ' leaves only one piece, so that entry adds nothing. ">=-5" splits into ">=" and
-                ' "5".
-                Dim elevVals = elev.Split(New String() {"-"}, StringSplitOptions.RemoveEmptyEntries).ToList
+            Dim dashAt As Integer = If(elev.Length > 1, elev.IndexOf("-"c, 1), -1)
+            If dashAt > 0 Then
+                ' An entry with a "-" after its first character is read as a range split at that
+                ' "-", and this check runs before "<" and ">". For example, "100-120" becomes
+                ' >= 100 and <= 120, and "-5--2" >= -5 and <= -2; a leading "-" is a sign.
+                Dim elevVals = {elev.Substring(0, dashAt), elev.Substring(dashAt + 1)}.Where(Function(v) v.Length > 0).ToList
                 If elevVals.Count > 1 Then
                     ' The two bounds are wrapped in their own <or ... or> group, so the range
                     ' counts as one term inside the outer and/or group.

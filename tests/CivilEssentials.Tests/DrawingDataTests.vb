@@ -240,10 +240,10 @@ Public Class DrawingDataTests
         Return AcApp.DocumentManager.MdiActiveDocument.Editor
     End Function
 
-    ''' <summary>Runs the selection set dialog: the layer of a picked object, the elevation typed, Analyze, OK.</summary>
-    Private Function SelectByLayerAndElevation(elevation As String) As String
+    ''' <summary>Runs the selection set dialog: the layers of the picked objects, the elevation typed, Analyze, OK.</summary>
+    Private Function SelectByLayerAndElevation(elevation As String, Optional picks As String = "101") As String
         Dim ed = SelectionDrawing()
-        StandIn.CommandLine.SetInput(New StringReader("101" & vbLf))
+        StandIn.CommandLine.SetInput(New StringReader(picks & vbLf))
         Dim result As String = Nothing
         OnDialog(Of frmSelectionSet)(Sub(f)
                                          f.CheckBoxPickLayer.Checked = True
@@ -267,6 +267,11 @@ Public Class DrawingDataTests
     <Fact>
     Public Sub SelectionSetElevationBelowAValueComparesWithThatValue()
         Assert.Equal("Roads: 1 objects selected! 101", SelectByLayerAndElevation("<20"))
+    End Sub
+
+    <Fact>
+    Public Sub SelectionSetInAndModeTakesTheObjectsOfEitherPickedLayer()
+        Assert.Equal("Roads,Walks: 4 objects selected! 101,102,103,104", SelectByLayerAndElevation("", "101 103"))
     End Sub
 
     Private Shared host As HostStart.Host
