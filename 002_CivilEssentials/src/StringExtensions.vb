@@ -79,7 +79,7 @@ Module StringExtensions
             If strIn.Contains("(") And strIn.Contains(")") Then
                 negate = -1
             ElseIf strIn.Contains("-") Then
-                negate = 1
+                negate = -1
             End If
             ' Both branches divide by 100, so "2" and "2%" both give 0.02.
             If strIn.Contains("%") Then

@@ -62,7 +62,7 @@ Module StringExtensions
             If strIn.Contains("(") And strIn.Contains(")") Then
                 posNeg = -1
             ElseIf strIn.Contains("-") Then
-                posNeg = 1
+                posNeg = -1
             End If
 
             Dim grade As Double
