@@ -279,4 +279,18 @@ Polyline 170
         Assert.Equal("""CANCEL""", Lisp("(NET_OffsetSurface)"))
         host.Stop()
     End Sub
+
+    <Fact>
+    Public Sub LabelExportWritesTheColourOfTheLabelsLayer()
+        Dim db = Start("all")
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim layer = CType(tr.GetObject(db.Clayer, OpenMode.ForWrite), LayerTableRecord)
+            layer.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, 30)
+            tr.Commit()
+        End Using
+        Dim file = IO.Path.GetTempFileName()
+        Lisp("(NET_SeldadorExportSurfaceLabels """ & file & """)")
+        Assert.Contains("|LayerColor:30" & Environment.NewLine, IO.File.ReadAllText(file))
+        host.Stop()
+    End Sub
 End Class

@@ -177,7 +177,7 @@ Public Class SurfaceElevationLabelExportImport
                 'Get Layer Name
                 Dim labelLayer As LayerTableRecord = surfaceLabel.LayerId.GetObject(OpenMode.ForRead)
                 'Get Layer Information and add to the contentList
-                contentList(LayerColorIndex) = "|" & LayerColorLabel & labelLayer.Color.ColorName.Length & Environment.NewLine
+                contentList(LayerColorIndex) = "|" & LayerColorLabel & labelLayer.Color.ColorIndex & Environment.NewLine
                 contentList(LayerLineTypeIndex) = "|" & LayerLineTypeLabel & CType(labelLayer.LinetypeObjectId.GetObject(OpenMode.ForRead), LinetypeTableRecord).Name & Environment.NewLine
                 contentList(LayerIsFrozenIndex) = "|" & LayerIsFrozenLabel & labelLayer.IsFrozen.ToString & Environment.NewLine
                 contentList(LayerIsOffIndex) = "|" & LayerIsOffLabel & labelLayer.IsOff.ToString & Environment.NewLine

@@ -246,7 +246,7 @@ Public Class SurfaceElevationLabelExportImport
                 ''---------------------Label Layer --------------''
                 Dim qLayer As LayerTableRecord
                 qLayer = lblObj.LayerId.GetObject(OpenMode.ForRead)
-                labelPropertiesToWrite(LayerColorIndex) = "|LayerColor:" & qLayer.Color.ColorName.Length & Environment.NewLine
+                labelPropertiesToWrite(LayerColorIndex) = "|LayerColor:" & qLayer.Color.ColorIndex & Environment.NewLine
                 labelPropertiesToWrite(LayerLineTypeIndex) = "|LayerLineType:" & DirectCast(qLayer.LinetypeObjectId.GetObject(OpenMode.ForRead), LinetypeTableRecord).Name & Environment.NewLine
                 labelPropertiesToWrite(LayerIsFrozenIndex) = "|IsLayerFrozen:" & qLayer.IsFrozen.ToString() & Environment.NewLine
                 labelPropertiesToWrite(LayerIsOffIndex) = "|IsLayerOff:" & qLayer.IsOff.ToString() & Environment.NewLine
