@@ -165,7 +165,7 @@ Namespace SurfaceLabels
 
                     'for write data of layer properties
                     Dim layerTableRec As LayerTableRecord = slopeLabel.LayerId.GetObject(OpenMode.ForRead)
-                    labelcontents(LayerColorIndex) = "|" & LayerColorLabel & layerTableRec.Color.ColorName.Length & Environment.NewLine
+                    labelcontents(LayerColorIndex) = "|" & LayerColorLabel & layerTableRec.Color.ColorIndex & Environment.NewLine
                     labelcontents(LayerLineTypeIndex) = "|" & LayerLineTypeLabel & CType(layerTableRec.LinetypeObjectId.GetObject(OpenMode.ForRead), SymbolTableRecord).Name & Environment.NewLine
                     labelcontents(LayerIsFrozenIndex) = "|" & LayerIsFrozenLabel & layerTableRec.IsFrozen.ToString() & Environment.NewLine
                     labelcontents(LayerIsOffIndex) = "|" & LayerIsOffLabel & layerTableRec.IsOff.ToString() & Environment.NewLine

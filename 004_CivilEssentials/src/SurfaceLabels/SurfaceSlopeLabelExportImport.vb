@@ -186,7 +186,7 @@ Public Class SurfaceSlopeLabelExportImport
                 ls(DraggedOffsetZIndex) = "|" & DraggedOffsetZLabel & "0" & Environment.NewLine
                 ls(DraggedOffsetLengthIndex) = "|" & DraggedOffsetLengthLabel & Environment.NewLine
                 Dim acLyrTblRec As LayerTableRecord = labelToWrite.LayerId.GetObject(OpenMode.ForRead)
-                ls(LayerColorIndex) = "|" & LayerColorLabel & acLyrTblRec.Color.ColorName.Length & Environment.NewLine
+                ls(LayerColorIndex) = "|" & LayerColorLabel & acLyrTblRec.Color.ColorIndex & Environment.NewLine
                 ls(LayerLineTypeIndex) = "|" & LayerLineTypeLabel & CType(acLyrTblRec.LinetypeObjectId.GetObject(OpenMode.ForRead), LinetypeTableRecord).Name & Environment.NewLine
                 ls(LayerIsFrozenIndex) = "|" & LayerIsFrozenLabel & acLyrTblRec.IsFrozen.ToString & Environment.NewLine
                 ls(LayerIsOffIndex) = "|" & LayerIsOffLabel & acLyrTblRec.IsOff.ToString & Environment.NewLine
