@@ -6,6 +6,7 @@ Imports Autodesk.Civil.DatabaseServices
 Imports Autodesk.Civil.DatabaseServices.Styles
 Imports CivilEssentials.Classes
 Imports CivilEssentials.SurfaceLabels
+Imports System.Text.RegularExpressions
 
 Public Class SurfaceLabelsExportImport
 
@@ -82,11 +83,14 @@ Public Class SurfaceLabelsExportImport
 
         Dim contents As String
         If String.IsNullOrEmpty(fileName) Then
-            ' With no file name given, the dialog is shown and starts at the drawing's full path.
-            contents = GetFile(IO.Path.GetFullPath(db.OriginalFileName), False)
+            ' With no file name given, the dialog is shown and starts at the drawing's folder.
+            contents = GetFile(IO.Path.GetDirectoryName(IO.Path.GetFullPath(db.OriginalFileName)), False)
         Else
             contents = GetFile(fileName, True)
         End If
+
+        'Abort if our data is bad
+        If String.IsNullOrEmpty(contents) Then Exit Sub
 
         'Replace surface names
         For Each citem As ConversionValue In conversions
@@ -94,13 +98,11 @@ Public Class SurfaceLabelsExportImport
                 Case "SurfaceName"
                     ' Names are swapped in the raw text before any record is parsed, so the lookup
                     ' into surfaces in GetValuesToCreateLabel already sees the destination name.
-                    contents = contents.Replace(SurfaceNameLabel & citem.SourceName, SurfaceNameLabel & citem.DestinationName)
+                    Dim destination As String = SurfaceNameLabel & citem.DestinationName
+                    contents = Regex.Replace(contents, Regex.Escape(SurfaceNameLabel & citem.SourceName) & "(?=\s*(\||$))", Function(m) destination)
                 Case Else
             End Select
         Next
-
-        'Abort if our data is bad
-        If String.IsNullOrEmpty(contents) Then Exit Sub
 
 
         '	Get all Label styles stored in the Drawing

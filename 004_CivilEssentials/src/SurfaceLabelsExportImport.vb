@@ -8,6 +8,7 @@ Imports Autodesk.Civil.DatabaseServices.Styles
 Imports CivilEssentials.SurfaceLabels
 Imports CivilEssentials.Classes
 Imports System.IO
+Imports System.Text.RegularExpressions
 Public Class SurfaceLabelsExportImport
     Private Const LabelTypeIndex As Integer = 0
     Private Const LabelTypeLabel As String = "LabelType:"
@@ -72,23 +73,21 @@ Public Class SurfaceLabelsExportImport
         Dim civildoc As CivilDocument = CivilApplication.ActiveDocument
         Dim surfaces As Dictionary(Of String, Autodesk.Civil.DatabaseServices.Surface) = GetSurfaces()
         If String.IsNullOrEmpty(fileName) Then
-            surfaceLabelFilename = GetFile(Path.GetFullPath(db.OriginalFileName), False)
+            surfaceLabelFilename = GetFile(Path.GetDirectoryName(Path.GetFullPath(db.OriginalFileName)), False)
         Else
             surfaceLabelFilename = GetFile(fileName, True)
+        End If
+        If String.IsNullOrEmpty(surfaceLabelFilename) Then
+            Return
         End If
 
         For Each conversion As ConversionValue In conversions
             If conversion.ConversionType = "SurfaceName" Then
-                ' This is a plain substring replace over the whole file text, so a source name
-                ' that is a prefix of another surface's name also rewrites that name. For example,
-                ' EG to FG turns SurfaceName:EG2 into SurfaceName:FG2.
-                surfaceLabelFilename = surfaceLabelFilename.Replace(SurfaceNameLabel + conversion.SourceName,
-                                                                    SurfaceNameLabel + conversion.DestinationName)
+                ' Only a whole surface name is rewritten, so EG to FG leaves SurfaceName:EG2 as it is.
+                Dim destination As String = SurfaceNameLabel + conversion.DestinationName
+                surfaceLabelFilename = Regex.Replace(surfaceLabelFilename, Regex.Escape(SurfaceNameLabel + conversion.SourceName) & "(?=\s*(\||$))", Function(m) destination)
             End If
         Next
-        If String.IsNullOrEmpty(surfaceLabelFilename) Then
-            Return
-        End If
         ' These shared lists and default ids are filled here, before any label is parsed or
         ' created, and are overwritten on every import.
         SurfaceElevLabelStyleList = civildoc.GetSurfaceElevationLabelStyles

@@ -293,4 +293,20 @@ Polyline 170
         Assert.Contains("|LayerColor:30" & Environment.NewLine, IO.File.ReadAllText(file))
         host.Stop()
     End Sub
+
+    <Fact>
+    Public Sub ImportRenamesOnlyAWholeSurfaceName()
+        Dim db = Start("all")
+        Using tr = db.TransactionManager.StartTransaction()
+            Named(Of TinSurface)(db, "EG").Name = "EG2"
+            tr.Commit()
+        End Using
+        Dim file = IO.Path.GetTempFileName()
+        Lisp("(NET_SeldadorExportSurfaceLabels """ & file & """)")
+        ' EG to FG leaves the labels of EG2 on EG2
+        Lisp("(NET_SeldadorImportSurfaceLabels """ & file & """ ""SurfaceName|EG|FG"")")
+        Dim made = db.AllObjects.OfType(Of SurfaceElevationLabel)().Single(Function(l) Not l.IsErased AndAlso l.Handle.Value <> &H130)
+        Assert.Equal(Named(Of TinSurface)(db, "EG2").ObjectId, made.FeatureId)
+        host.Stop()
+    End Sub
 End Class
