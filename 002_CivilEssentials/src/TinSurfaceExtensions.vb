@@ -37,7 +37,7 @@ Friend Module TinSurfaceExtensions
         Dim boundaryLines As ObjectIdCollection = tinSurf.ExtractBorder(Autodesk.Civil.SurfaceExtractionSettingsType.Plan)
         Dim boundaryLines2 As New ObjectIdCollection()
         For Each line As ObjectId In boundaryLines
-            If line.ObjectClass.GetRXClass().DxfName = RXObject.GetClass(GetType(Autodesk.AutoCAD.DatabaseServices.Polyline)).Name Then
+            If line.ObjectClass.GetRXClass().DxfName = RXObject.GetClass(GetType(Autodesk.AutoCAD.DatabaseServices.Polyline)).DxfName Then
                 boundaryLines2.Add(line)
             Else
                 ' Any border entity other than a lightweight polyline is treated as a 3D polyline
