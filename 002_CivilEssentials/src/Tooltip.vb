@@ -17,6 +17,7 @@ Public Class Tooltip
 
         Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
         Dim ed As Editor = acDoc.Editor
+        ed.TurnForcedPickOn()
         AddHandler ed.PointMonitor, New PointMonitorEventHandler(AddressOf ed_PointMonitor)
     End Sub
 
@@ -59,5 +60,6 @@ Public Class Tooltip
         txt.TextHeight = tileSize
 
         e.Context.DrawContext.Geometry.Draw(txt)
+        txt.Dispose()
     End Sub
 End Class

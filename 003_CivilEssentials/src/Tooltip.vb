@@ -17,6 +17,7 @@ Public Class Tooltip
 
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim ed As Editor = doc.Editor
+        ed.TurnForcedPickOn()
         ' Add PointMonitor event handler
         AddHandler ed.PointMonitor, AddressOf ed_PointMonitor
     End Sub
@@ -61,6 +62,7 @@ Public Class Tooltip
         mtext.TextHeight = TextHt
 
         e.Context.DrawContext.Geometry.Draw(mtext)
+        mtext.Dispose()
 
     End Sub
 

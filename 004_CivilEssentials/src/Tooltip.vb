@@ -24,6 +24,7 @@ Public Class Tooltip
         IsTooltipStarted = True
         ' Attaches to the document that is active now. StopMonitor detaches from whichever
         ' document is active then, so both calls need the same active document.
+        Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.TurnForcedPickOn()
         AddHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.PointMonitor, AddressOf ed_PointMonitor
     End Sub
     Public Shared Sub StopMonitor()
@@ -54,5 +55,6 @@ Public Class Tooltip
         note.TextHeight = textSize
         ' Drawn as transient geometry on every monitor event. Nothing is added to the drawing.
         e.Context.DrawContext.Geometry.Draw(note)
+        note.Dispose()
     End Sub
 End Class
