@@ -498,15 +498,15 @@ Class Update_ItemXYZ
 
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                OutString &= My_Block_XYZ.ToDescription(NewIndent)
+                If My_Block_XYZ IsNot Nothing Then OutString &= My_Block_XYZ.ToDescription(NewIndent)
             Case "AECCCOGOXYZ"
-                OutString &= My_AeccCogo_XYZ.ToDescription(NewIndent)
+                If My_AeccCogo_XYZ IsNot Nothing Then OutString &= My_AeccCogo_XYZ.ToDescription(NewIndent)
             Case "TEXTXYZ"
-                OutString &= My_Text_XYZ.ToDescription(NewIndent)
+                If My_Text_XYZ IsNot Nothing Then OutString &= My_Text_XYZ.ToDescription(NewIndent)
             Case "PROFILESTATION"
-                OutString &= My_Update_Profile_Station.ToDescription(NewIndent)
+                If My_Update_Profile_Station IsNot Nothing Then OutString &= My_Update_Profile_Station.ToDescription(NewIndent)
             Case "FEATURELINEXYZ"
-                OutString &= My_FeatureLine_XYZ.ToDescription(NewIndent)
+                If My_FeatureLine_XYZ IsNot Nothing Then OutString &= My_FeatureLine_XYZ.ToDescription(NewIndent)
 
             Case Else
                 ' This line has no indent and no trailing newline, unlike the other lines.
@@ -579,15 +579,15 @@ Class Update_ItemXYZ
     Public Sub Delete()
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                My_Block_XYZ.Delete()
+                If My_Block_XYZ IsNot Nothing Then My_Block_XYZ.Delete()
             Case "AECCCOGOXYZ"
-                My_AeccCogo_XYZ.Delete()
+                If My_AeccCogo_XYZ IsNot Nothing Then My_AeccCogo_XYZ.Delete()
             Case "TEXTXYZ"
-                My_Text_XYZ.Delete()
+                If My_Text_XYZ IsNot Nothing Then My_Text_XYZ.Delete()
             Case "PROFILESTATION"
-                My_Update_Profile_Station.Delete()
+                If My_Update_Profile_Station IsNot Nothing Then My_Update_Profile_Station.Delete()
             Case "FEATURELINEXYZ"
-                My_FeatureLine_XYZ.Delete()
+                If My_FeatureLine_XYZ IsNot Nothing Then My_FeatureLine_XYZ.Delete()
         End Select
     End Sub
 

@@ -466,15 +466,15 @@ Friend Class Update_ItemXYZ
 
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                Result += My_Block_XYZ.ToDescription(Indent4)
+                If My_Block_XYZ IsNot Nothing Then Result += My_Block_XYZ.ToDescription(Indent4)
             Case "AECCCOGOXYZ"
-                Result += My_AeccCogo_XYZ.ToDescription(Indent4)
+                If My_AeccCogo_XYZ IsNot Nothing Then Result += My_AeccCogo_XYZ.ToDescription(Indent4)
             Case "TEXTXYZ"
-                Result += My_Text_XYZ.ToDescription(Indent4)
+                If My_Text_XYZ IsNot Nothing Then Result += My_Text_XYZ.ToDescription(Indent4)
             Case "PROFILESTATION"
-                Result += My_Update_Profile_Station.ToDescription(Indent4)
+                If My_Update_Profile_Station IsNot Nothing Then Result += My_Update_Profile_Station.ToDescription(Indent4)
             Case "FEATURELINEXYZ"
-                Result += My_FeatureLine_XYZ.ToDescription(Indent4)
+                If My_FeatureLine_XYZ IsNot Nothing Then Result += My_FeatureLine_XYZ.ToDescription(Indent4)
 
             Case Else
                 ' This text carries neither the indent nor a trailing line break used by the other
@@ -548,15 +548,15 @@ Friend Class Update_ItemXYZ
     Public Sub Delete()
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                My_Block_XYZ.Delete()
+                If My_Block_XYZ IsNot Nothing Then My_Block_XYZ.Delete()
             Case "AECCCOGOXYZ"
-                My_AeccCogo_XYZ.Delete()
+                If My_AeccCogo_XYZ IsNot Nothing Then My_AeccCogo_XYZ.Delete()
             Case "TEXTXYZ"
-                My_Text_XYZ.Delete()
+                If My_Text_XYZ IsNot Nothing Then My_Text_XYZ.Delete()
             Case "PROFILESTATION"
-                My_Update_Profile_Station.Delete()
+                If My_Update_Profile_Station IsNot Nothing Then My_Update_Profile_Station.Delete()
             Case "FEATURELINEXYZ"
-                My_FeatureLine_XYZ.Delete()
+                If My_FeatureLine_XYZ IsNot Nothing Then My_FeatureLine_XYZ.Delete()
             Case Else
 
         End Select

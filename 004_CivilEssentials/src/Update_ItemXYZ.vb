@@ -392,15 +392,15 @@ Class Update_ItemXYZ
         End If
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                Descript = Descript & My_Block_XYZ.ToDescription(myindent)
+                If My_Block_XYZ IsNot Nothing Then Descript = Descript & My_Block_XYZ.ToDescription(myindent)
             Case "AECCCOGOXYZ"
-                Descript = Descript & My_AeccCogo_XYZ.ToDescription(myindent)
+                If My_AeccCogo_XYZ IsNot Nothing Then Descript = Descript & My_AeccCogo_XYZ.ToDescription(myindent)
             Case "TEXTXYZ"
-                Descript = Descript & My_Text_XYZ.ToDescription(myindent)
+                If My_Text_XYZ IsNot Nothing Then Descript = Descript & My_Text_XYZ.ToDescription(myindent)
             Case "PROFILESTATION"
-                Descript = Descript & My_Update_Profile_Station.ToDescription(myindent)
+                If My_Update_Profile_Station IsNot Nothing Then Descript = Descript & My_Update_Profile_Station.ToDescription(myindent)
             Case "FEATURELINEXYZ"
-                Descript = Descript & My_FeatureLine_XYZ.ToDescription(myindent)
+                If My_FeatureLine_XYZ IsNot Nothing Then Descript = Descript & My_FeatureLine_XYZ.ToDescription(myindent)
             Case Else
                 ' This message does not get the indent or a trailing newline.
                 Descript = Descript & "Reference Item has invalid xml"
@@ -463,19 +463,19 @@ Class Update_ItemXYZ
     Public Sub Delete()
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                My_Block_XYZ.Delete()
+                If My_Block_XYZ IsNot Nothing Then My_Block_XYZ.Delete()
                 Exit Sub
             Case "AECCCOGOXYZ"
-                My_AeccCogo_XYZ.Delete()
+                If My_AeccCogo_XYZ IsNot Nothing Then My_AeccCogo_XYZ.Delete()
                 Exit Sub
             Case "TEXTXYZ"
-                My_Text_XYZ.Delete()
+                If My_Text_XYZ IsNot Nothing Then My_Text_XYZ.Delete()
                 Exit Sub
             Case "PROFILESTATION"
-                My_Update_Profile_Station.Delete()
+                If My_Update_Profile_Station IsNot Nothing Then My_Update_Profile_Station.Delete()
                 Exit Sub
             Case "FEATURELINEXYZ"
-                My_FeatureLine_XYZ.Delete()
+                If My_FeatureLine_XYZ IsNot Nothing Then My_FeatureLine_XYZ.Delete()
                 Exit Sub
         End Select
     End Sub
