@@ -10,7 +10,7 @@ Class Update_Line
     Private _ItemType As String = "3dpoly" 'could be 3dpoly, 2dpoly, profile, featureline
     Private _StartStation As Double
     Private _EndStation As Double
-    Private _ElevPoints As ArrayList ' of Update_ElevationPoint
+    Private _ElevPoints As New ArrayList ' of Update_ElevationPoint
     Private _OrigElevPoints As ArrayList ' of Update_ElevationPoint
 
     ''' <summary>
@@ -22,8 +22,9 @@ Class Update_Line
         _EndStation = EndStation
         _3dpoly = UpdateLine
 
-        For i = 0 To UBound(_3dpoly.Coordinates)
-            Dim ThePoint As Double = _3dpoly.Coordinates(i)
+        For i = 0 To UBound(_3dpoly.Coordinates) Step 3
+            Dim ThePoint() As Double = New Double() {_3dpoly.Coordinates(i), _3dpoly.Coordinates(i + 1), _3dpoly.Coordinates(i + 2)}
+            _ElevPoints.Add(ThePoint)
         Next
 
     End Sub

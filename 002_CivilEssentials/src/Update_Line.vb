@@ -14,7 +14,7 @@ Friend Class Update_Line
 	Private _StartStation As Double
 	Private _EndStation As Double
 
-	Private _ElevPoints As ArrayList
+	Private _ElevPoints As New ArrayList
 	Private _OrigElevPoints As ArrayList
 
 	Sub New(UpdateLine As Acad3DPolyline, StartStation As Double, EndStation As Double)
@@ -22,9 +22,10 @@ Friend Class Update_Line
 		_EndStation = EndStation
 		_3dpoly = UpdateLine
 
-		For i As Integer = 0 To UBound(_3dpoly.Coordinates)
-			Dim MyPoint As Double
-			MyPoint = _3dpoly.Coordinates(i)
+		For i As Integer = 0 To UBound(_3dpoly.Coordinates) Step 3
+			Dim MyPoint As Double()
+			MyPoint = New Double() {_3dpoly.Coordinates(i), _3dpoly.Coordinates(i + 1), _3dpoly.Coordinates(i + 2)}
+			_ElevPoints.Add(MyPoint)
 
 		Next
 	End Sub

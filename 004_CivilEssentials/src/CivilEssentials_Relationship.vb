@@ -21,7 +21,7 @@ Class Update_Line
     Private _ItemType As String = "3dpoly"
     Private _StartStation As Double
     Private _EndStation As Double
-    Private _ElevPoints As ArrayList
+    Private _ElevPoints As New ArrayList
     Private _OrigElevPoints As ArrayList
 
     Public ReadOnly Property ElevPointCount() As Integer
@@ -35,8 +35,9 @@ Class Update_Line
         _EndStation = EndStation
         _3dpoly = UpdateLine
         Dim md As Integer
-        For md = 0 To UBound(_3dpoly.Coordinates)
-            Dim testPoint As Double() = _3dpoly.Coordinates(md)
+        For md = 0 To UBound(_3dpoly.Coordinates) Step 3
+            Dim testPoint As Double() = New Double() {_3dpoly.Coordinates(md), _3dpoly.Coordinates(md + 1), _3dpoly.Coordinates(md + 2)}
+            _ElevPoints.Add(testPoint)
         Next
     End Sub
 
