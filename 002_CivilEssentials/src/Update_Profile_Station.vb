@@ -114,6 +114,7 @@ Friend Class Update_Profile_Station
 		xmlRoot.AppendChild(EL_ItemType)
 		xmlRoot.AppendChild(EL_Handle)
 		xmlRoot.AppendChild(EL_Station)
+		xmlRoot.AppendChild(EL_PVIAdded)
 
 
 		XMLDefinition = xmlRoot
@@ -204,6 +205,7 @@ Friend Class Update_Profile_Station
 				' The station is recorded so a later move or Delete can find this PVI again.
 				dPVIStationAdded = dStation
 				_IsDirty = True
+				CreateXMLDefinition()
 			Else
 				CurvePVI.Elevation = value
 			End If
