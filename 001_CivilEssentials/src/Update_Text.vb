@@ -349,11 +349,11 @@ Friend Class Update_Text
 
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                OutString = OutString & My_Block_XYZ.ToDescription(IndentNum)
+                If My_Block_XYZ IsNot Nothing Then OutString = OutString & My_Block_XYZ.ToDescription(IndentNum)
             Case "AECCCOGOXYZ"
-                OutString = OutString & My_AeccCogo_XYZ.ToDescription(IndentNum)
+                If My_AeccCogo_XYZ IsNot Nothing Then OutString = OutString & My_AeccCogo_XYZ.ToDescription(IndentNum)
             Case "TEXTXYZ"
-                OutString = OutString & My_Text_XYZ.ToDescription(IndentNum)
+                If My_Text_XYZ IsNot Nothing Then OutString = OutString & My_Text_XYZ.ToDescription(IndentNum)
             Case Else
                 OutString = OutString & "Reference Item has invalid xml"
         End Select

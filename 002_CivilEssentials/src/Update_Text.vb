@@ -302,11 +302,11 @@ Friend Class Update_Text
         If IsBroken Then OutString &= Spaces & "Item is broken : " & _IsRelationshipBrokenReason & vbNewLine
         Select Case Reference_Item_Type.ToUpper
             Case Is = "BLOCKXYZ"
-                OutString &= My_Block_XYZ.ToDescription(NewIndent)
+                If My_Block_XYZ IsNot Nothing Then OutString &= My_Block_XYZ.ToDescription(NewIndent)
             Case Is = "AECCCOGOXYZ"
-                OutString &= My_AeccCogo_XYZ.ToDescription(NewIndent)
+                If My_AeccCogo_XYZ IsNot Nothing Then OutString &= My_AeccCogo_XYZ.ToDescription(NewIndent)
             Case Is = "TEXTXYZ"
-                OutString &= My_Text_XYZ.ToDescription(NewIndent)
+                If My_Text_XYZ IsNot Nothing Then OutString &= My_Text_XYZ.ToDescription(NewIndent)
             ' This fallback text has no leading Spaces and no newline.
             Case Else
                 OutString &= "Reference Item has invalid xml"

@@ -311,11 +311,11 @@ Friend Class Update_Text
         If IsBroken = True Then DescriptionString &= IndentString & "Item is broken : " & _IsRelationshipBrokenReason & vbNewLine
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                DescriptionString &= My_Block_XYZ.ToDescription(IndentPlus)
+                If My_Block_XYZ IsNot Nothing Then DescriptionString &= My_Block_XYZ.ToDescription(IndentPlus)
             Case "AECCCOGOXYZ"
-                DescriptionString &= My_AeccCogo_XYZ.ToDescription(IndentPlus)
+                If My_AeccCogo_XYZ IsNot Nothing Then DescriptionString &= My_AeccCogo_XYZ.ToDescription(IndentPlus)
             Case "TEXTXYZ"
-                DescriptionString &= My_Text_XYZ.ToDescription(IndentPlus)
+                If My_Text_XYZ IsNot Nothing Then DescriptionString &= My_Text_XYZ.ToDescription(IndentPlus)
             Case Else
                 DescriptionString &= "Reference Item has invalid xml"
         End Select

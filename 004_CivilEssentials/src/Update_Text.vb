@@ -350,11 +350,11 @@ Class Update_Text
 
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                sb.Append(My_Block_XYZ.ToDescription(FurtherIndented))
+                If My_Block_XYZ IsNot Nothing Then sb.Append(My_Block_XYZ.ToDescription(FurtherIndented))
             Case "AECCCOGOXYZ"
-                sb.Append(My_AeccCogo_XYZ.ToDescription(FurtherIndented))
+                If My_AeccCogo_XYZ IsNot Nothing Then sb.Append(My_AeccCogo_XYZ.ToDescription(FurtherIndented))
             Case "TEXTXYZ"
-                sb.Append(My_Text_XYZ.ToDescription(FurtherIndented))
+                If My_Text_XYZ IsNot Nothing Then sb.Append(My_Text_XYZ.ToDescription(FurtherIndented))
             Case Else
                 sb.Append("Reference Item has invalid xml")
         End Select
