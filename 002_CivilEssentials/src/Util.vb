@@ -116,7 +116,6 @@ Public Class Util
             myT.Abort()
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
     End Sub
 
@@ -170,7 +169,6 @@ Public Class Util
             myT.Abort()
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -247,7 +245,6 @@ Public Class Util
             myT.Abort()
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
     End Sub
 
@@ -295,7 +292,6 @@ Public Class Util
             myT.Abort()
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
     End Sub
 
@@ -344,7 +340,6 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
         Return ncol
     End Function
@@ -381,7 +376,6 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
         Return arrl
     End Function
@@ -431,7 +425,6 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary:", ex)
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
         Return arrl
     End Function
@@ -472,7 +465,6 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary:", ex)
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
         Return arrl
     End Function
@@ -510,7 +502,6 @@ Public Class Util
         Finally
             myT.Dispose()
             acDatabTable.Dispose()
-            acCurDb.Dispose()
         End Try
     End Function
 
@@ -552,7 +543,6 @@ Public Class Util
         Finally
             myT.Dispose()
             acDatabTable.Dispose()
-            acCurDb.Dispose()
         End Try
         Return returnResbufpt
     End Function
@@ -694,7 +684,6 @@ Public Class Util
             myT.Abort()
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
     End Sub
 
@@ -729,7 +718,7 @@ Public Class Util
         Dim dictDestination As DBDictionary = CType(trans.GetObject(entDestination.ExtensionDictionary, OpenMode.ForWrite), DBDictionary)
 
 
-        For Each dictentry As DictionaryEntry In dictSource
+        For Each dictentry As DBDictionaryEntry In dictSource
             Dim keyent = dictentry.Key.ToString
             Dim originalXrecord As Xrecord = CType(trans.GetObject(dictSource.GetAt(keyent), OpenMode.ForRead), Xrecord)
             ' Each copy is a new Xrecord. A destination key equal to a source key is overwritten,
@@ -779,7 +768,6 @@ Public Class Util
             myT.Abort()
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
     End Sub
 
@@ -804,7 +792,11 @@ Public Class Util
                 myT.Abort()
                 Return
             End Try
+            Dim entries As New System.Collections.Generic.List(Of DBDictionaryEntry)
             For Each dictentry As DBDictionaryEntry In acReleaseDict
+                entries.Add(dictentry)
+            Next
+            For Each dictentry As DBDictionaryEntry In entries
 
                 Dim keyentstr = dictentry.Key.ToString()
                 Dim keyentoid As ObjectId = acReleaseDict.GetAt(keyentstr)
@@ -825,7 +817,6 @@ Public Class Util
             myT.Abort()
         Finally
             myT.Dispose()
-            acCurDb.Dispose()
         End Try
     End Sub
 
@@ -834,33 +825,35 @@ Public Class Util
     ''' </summary>
     Public Shared Sub WriteXData(ByVal MyOjbectID As ObjectId, ByVal AppName As String, ByVal MyData As String)
         Dim acDoc As Autodesk.AutoCAD.ApplicationServices.Document = AcApp.DocumentManager.MdiActiveDocument
-        Dim acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
-        Dim Obj As DBObject = acTrans.GetObject(MyOjbectID, OpenMode.ForWrite)
-        Dim acCurDb As Database = acDoc.Database
+        Using acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
+            Dim Obj As DBObject = acTrans.GetObject(MyOjbectID, OpenMode.ForWrite)
+            Dim acCurDb As Database = acDoc.Database
 
-        ' Check the application name and create it if not present
-        Dim acTransAction As Transaction = acDoc.TransactionManager.StartTransaction()
-        Dim acRegAppTbl As RegAppTable = acTransAction.GetObject(acCurDb.RegAppTableId, OpenMode.ForRead, False)
+            ' Check the application name and create it if not present
+            Using acTransAction As Transaction = acDoc.TransactionManager.StartTransaction()
+                Dim acRegAppTbl As RegAppTable = acTransAction.GetObject(acCurDb.RegAppTableId, OpenMode.ForRead, False)
 
-        If Not acRegAppTbl.Has(AppName) Then
-            acRegAppTbl.UpgradeOpen()
-            Dim acRegAppTblRec As New RegAppTableRecord()
+                If Not acRegAppTbl.Has(AppName) Then
+                    acRegAppTbl.UpgradeOpen()
+                    Dim acRegAppTblRec As New RegAppTableRecord()
 
-            acRegAppTblRec.Name = AppName
-            acRegAppTbl.Add(acRegAppTblRec)
-            acTransAction.AddNewlyCreatedDBObject(acRegAppTblRec, True)
-        End If
+                    acRegAppTblRec.Name = AppName
+                    acRegAppTbl.Add(acRegAppTblRec)
+                    acTransAction.AddNewlyCreatedDBObject(acRegAppTblRec, True)
+                End If
 
-        acTransAction.Commit()
+                acTransAction.Commit()
+            End Using
 
 
-        ' Create the XData and set it to the object
-        Dim rb As New ResultBuffer(New TypedValue(1001, AppName), New TypedValue(1000, MyData))
-        ' Assigning XData that starts with AppName replaces that application's data on the object.
-        Obj.XData = rb
-        rb.Dispose()
+            ' Create the XData and set it to the object
+            Dim rb As New ResultBuffer(New TypedValue(1001, AppName), New TypedValue(1000, MyData))
+            ' Assigning XData that starts with AppName replaces that application's data on the object.
+            Obj.XData = rb
+            rb.Dispose()
 
-        acTrans.Commit()
+            acTrans.Commit()
+        End Using
     End Sub
 
     ''' <summary>

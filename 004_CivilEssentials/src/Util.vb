@@ -660,7 +660,7 @@ Public Class Util
             End Try
             Dim dictionaryDestination As Autodesk.AutoCAD.DatabaseServices.DBDictionary = trans.GetObject(entDestination.ExtensionDictionary, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
 
-            For Each entry As DictionaryEntry In dictionarySource
+            For Each entry As Autodesk.AutoCAD.DatabaseServices.DBDictionaryEntry In dictionarySource
                 Dim key As String = entry.Key.ToString
                 Dim recordSource As Autodesk.AutoCAD.DatabaseServices.Xrecord = trans.GetObject(dictionarySource.GetAt(key), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                 Dim recordDestination As New Autodesk.AutoCAD.DatabaseServices.Xrecord
@@ -737,7 +737,11 @@ Public Class Util
                 trans.Abort() : Exit Sub
             End Try
 
+            Dim entries As New List(Of Autodesk.AutoCAD.DatabaseServices.DBDictionaryEntry)
             For Each entry As Autodesk.AutoCAD.DatabaseServices.DBDictionaryEntry In GardenDictionary
+                entries.Add(entry)
+            Next
+            For Each entry As Autodesk.AutoCAD.DatabaseServices.DBDictionaryEntry In entries
                 Dim key As String = CType(entry, DictionaryEntry).Key.ToString                               'get the key of all items in Garden
                 GardenDictionary.GetAt(key)
                 CType(trans.GetObject(GardenDictionary.GetAt(key), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Xrecord).Erase()
@@ -758,39 +762,41 @@ Public Class Util
 
     Public Shared Sub WriteXData(ByVal MyOjbectID As ObjectId, ByVal AppName As String, ByVal MyData As String)
         Dim AcadDoc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
-        Dim myTrans As Autodesk.AutoCAD.DatabaseServices.Transaction = AcadDoc.TransactionManager.StartTransaction
-        Dim myEnt As Autodesk.AutoCAD.DatabaseServices.DBObject = myTrans.GetObject(MyOjbectID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
-        Dim DB As Autodesk.AutoCAD.DatabaseServices.Database = AcadDoc.Database()
+        Using myTrans As Autodesk.AutoCAD.DatabaseServices.Transaction = AcadDoc.TransactionManager.StartTransaction
+            Dim myEnt As Autodesk.AutoCAD.DatabaseServices.DBObject = myTrans.GetObject(MyOjbectID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
+            Dim DB As Autodesk.AutoCAD.DatabaseServices.Database = AcadDoc.Database()
 
-        ' This transaction starts while myTrans is still open, so it is nested, and its commit
-        ' becomes permanent only when myTrans commits. The application name has to be in the
-        ' RegAppTable before xdata naming it can be set.
-        Dim rcTransaction As Autodesk.AutoCAD.DatabaseServices.Transaction = AcadDoc.TransactionManager.StartTransaction
+            ' This transaction starts while myTrans is still open, so it is nested, and its commit
+            ' becomes permanent only when myTrans commits. The application name has to be in the
+            ' RegAppTable before xdata naming it can be set.
+            Using rcTransaction As Autodesk.AutoCAD.DatabaseServices.Transaction = AcadDoc.TransactionManager.StartTransaction
 
-        Dim appTable As Autodesk.AutoCAD.DatabaseServices.RegAppTable = rcTransaction.GetObject(DB.RegAppTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+                Dim appTable As Autodesk.AutoCAD.DatabaseServices.RegAppTable = rcTransaction.GetObject(DB.RegAppTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
-        If appTable.Has(AppName) = False Then
-            appTable.UpgradeOpen() 'open it for write
+                If appTable.Has(AppName) = False Then
+                    appTable.UpgradeOpen() 'open it for write
 
-            Dim appRecord As New Autodesk.AutoCAD.DatabaseServices.RegAppTableRecord
-            appRecord.Name = AppName
+                    Dim appRecord As New Autodesk.AutoCAD.DatabaseServices.RegAppTableRecord
+                    appRecord.Name = AppName
 
-            appTable.Add(appRecord)
-            rcTransaction.AddNewlyCreatedDBObject(appRecord, True)
+                    appTable.Add(appRecord)
+                    rcTransaction.AddNewlyCreatedDBObject(appRecord, True)
 
-        End If
+                End If
 
-        rcTransaction.Commit()
+                rcTransaction.Commit()
+            End Using
 
-        ' Code 1001 names the registered application and 1000 holds the string. Setting XData
-        ' replaces only the data of the applications named in the buffer; xdata of other
-        ' applications stays.
-        Dim MyDataBuffer As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, AppName), New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, MyData))
+            ' Code 1001 names the registered application and 1000 holds the string. Setting XData
+            ' replaces only the data of the applications named in the buffer; xdata of other
+            ' applications stays.
+            Dim MyDataBuffer As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, AppName), New Autodesk.AutoCAD.DatabaseServices.TypedValue(1000, MyData))
 
-        myEnt.XData = MyDataBuffer
+            myEnt.XData = MyDataBuffer
 
-        MyDataBuffer.Dispose()
-        myTrans.Commit()
+            MyDataBuffer.Dispose()
+            myTrans.Commit()
+        End Using
 
     End Sub
 

@@ -95,7 +95,8 @@ Public Class Util
                 Throw New ArgumentNullException(NameOf(infoType))
         End Select
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
 
             Try
 
@@ -150,7 +151,8 @@ Public Class Util
             Throw New ArgumentNullException("dictionaryValue")
         End If
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
 
                 Dim dictCMEDctnry As DBDictionary = DirectCast(currTrans.GetObject(acCurDb.NamedObjectsDictionaryId, OpenMode.ForWrite, False), DBDictionary)
@@ -239,7 +241,8 @@ Public Class Util
 
         End Select
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
 
             Try
 
@@ -296,7 +299,8 @@ Public Class Util
             Throw New ArgumentNullException("Util.Write_To_Dictionary.dataValue")
         End If
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
                 Dim acEnt As Entity = DirectCast(currTrans.GetObject(oid, OpenMode.ForWrite, False), Entity)
 
@@ -339,7 +343,8 @@ Public Class Util
 
         Dim nvc As NameValueCollection = New NameValueCollection()
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
 
                 Dim dictCMEDctnry As DBDictionary = DirectCast(currTrans.GetObject(acCurDb.NamedObjectsDictionaryId, OpenMode.ForRead, False), DBDictionary)
@@ -385,7 +390,8 @@ Public Class Util
 
         Dim lc As New Collection
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
 
                 Dim dictCMEDctnry As DBDictionary = DirectCast(currTrans.GetObject(acCurDb.NamedObjectsDictionaryId, OpenMode.ForRead, False), DBDictionary)
@@ -431,7 +437,8 @@ Public Class Util
 
         Dim lc As New Collection
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
 
                 Dim acEnt As Entity = DirectCast(currTrans.GetObject(oid, OpenMode.ForRead, False), Entity)
@@ -481,7 +488,8 @@ Public Class Util
 
         Dim lc As New Collection
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
 
                 Dim dictCMEDctnry As DBDictionary = DirectCast(currTrans.GetObject(acCurDb.NamedObjectsDictionaryId, OpenMode.ForRead, False), DBDictionary)
@@ -527,7 +535,8 @@ Public Class Util
 
         Dim rb As ResultBuffer
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
 
             Try
 
@@ -568,7 +577,8 @@ Public Class Util
 
         Dim objRB As Object
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
 
             Try
 
@@ -723,7 +733,8 @@ Public Class Util
             Throw New ArgumentNullException("Util.Copy_Dictionary.oidDestination")
         End If
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
 
                 Dim acEnt As Entity = DirectCast(currTrans.GetObject(oidSource, OpenMode.ForWrite, False), Entity)
@@ -783,11 +794,11 @@ Public Class Util
 
             Dim dictDest As DBDictionary = DirectCast(trans.GetObject(entDestination.ExtensionDictionary(), OpenMode.ForWrite, False), DBDictionary)
             Dim recDest As Xrecord
-            Dim kvp As DictionaryEntry
+            Dim kvp As DBDictionaryEntry
 
             ' Only top-level entries are copied. Any entry that is not an Xrecord fails the
             ' DirectCast and stops the copy with an InvalidCastException.
-            For Each de As DictionaryEntry In xrecords
+            For Each de As DBDictionaryEntry In xrecords
                 kvp = de
                 Dim key As String = kvp.Key.ToString()
 
@@ -820,7 +831,8 @@ Public Class Util
             Throw New ArgumentNullException("Util.Remove_From_Dictionary.strDictionaryKey")
         End If
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
             Try
 
                 Dim dictCMEDctnry As DBDictionary = DirectCast(currTrans.GetObject(acCurDb.NamedObjectsDictionaryId, OpenMode.ForWrite, False), DBDictionary)
@@ -862,7 +874,8 @@ Public Class Util
             Throw New ArgumentNullException("Util.Remove_From_Dictionary.strDictionaryName")
         End If
 
-        Using acCurDb As Database = HostApplicationServices.WorkingDatabase, currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
+        Using currTrans As Transaction = acCurDb.TransactionManager.StartTransaction
 
             Try
                 Dim dictCMEDctnry As DBDictionary = DirectCast(currTrans.GetObject(acCurDb.NamedObjectsDictionaryId, OpenMode.ForWrite, False), DBDictionary)
@@ -875,8 +888,12 @@ Public Class Util
                     Exit Sub
                 End Try
 
-                Dim kvp As DictionaryEntry
+                Dim kvp As DBDictionaryEntry
+                Dim entries As New List(Of DBDictionaryEntry)
                 For Each de As DBDictionaryEntry In GisDictionary
+                    entries.Add(de)
+                Next
+                For Each de As DBDictionaryEntry In entries
                     kvp = de
                     Dim key As String = kvp.Key.ToString()
                     GisDictionary.GetAt(key)
@@ -906,41 +923,42 @@ Public Class Util
     Public Shared Sub WriteXData(ByVal MyOjbectID As ObjectId, ByVal AppName As String, ByVal MyData As String)
 
         Dim acDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
-        Dim currTrans As Transaction = acDoc.TransactionManager.StartTransaction
-        Dim regAppTrans As Transaction
-        Dim glyphRefID As DBObject = currTrans.GetObject(MyOjbectID, OpenMode.ForWrite)
+        Using currTrans As Transaction = acDoc.TransactionManager.StartTransaction
+            Dim glyphRefID As DBObject = currTrans.GetObject(MyOjbectID, OpenMode.ForWrite)
 
-        Dim acCurDb As Database = acDoc.Database
+            Dim acCurDb As Database = acDoc.Database
 
-        ' The registration runs in its own transaction and is committed before the XData is set on
-        ' the object.
-        regAppTrans = acDoc.TransactionManager.StartTransaction
-        Dim regAppTblRcds As RegAppTable = DirectCast(regAppTrans.GetObject(acCurDb.RegAppTableId, OpenMode.ForRead, False), RegAppTable)
+            Dim resbuf As ResultBuffer
 
-        Dim resbuf As ResultBuffer
+            ' The registration runs in its own transaction and is committed before the XData is set on
+            ' the object.
+            Using regAppTrans As Transaction = acDoc.TransactionManager.StartTransaction
+                Dim regAppTblRcds As RegAppTable = DirectCast(regAppTrans.GetObject(acCurDb.RegAppTableId, OpenMode.ForRead, False), RegAppTable)
 
-        ' The application name must be registered before XData can carry it. The Has check keeps
-        ' repeated calls from adding it twice.
-        If (Not regAppTblRcds.Has(AppName)) Then
+                ' The application name must be registered before XData can carry it. The Has check keeps
+                ' repeated calls from adding it twice.
+                If (Not regAppTblRcds.Has(AppName)) Then
 
-            regAppTblRcds.UpgradeOpen()
-            Dim regAppTblRcd As New RegAppTableRecord
-            regAppTblRcd.Name = AppName
-            regAppTblRcds.Add(regAppTblRcd)
-            regAppTrans.AddNewlyCreatedDBObject(regAppTblRcd, True)
-        End If
-        regAppTrans.Commit()
+                    regAppTblRcds.UpgradeOpen()
+                    Dim regAppTblRcd As New RegAppTableRecord
+                    regAppTblRcd.Name = AppName
+                    regAppTblRcds.Add(regAppTblRcd)
+                    regAppTrans.AddNewlyCreatedDBObject(regAppTblRcd, True)
+                End If
+                regAppTrans.Commit()
+            End Using
 
-        ' XData must start with the 1001 application-name group. The string that follows belongs
-        ' to that application.
-        resbuf = New ResultBuffer(New TypedValue(CInt(DxfCode.ExtendedDataRegAppName), AppName),
-                                      New TypedValue(CInt(DxfCode.ExtendedDataAsciiString), MyData))
+            ' XData must start with the 1001 application-name group. The string that follows belongs
+            ' to that application.
+            resbuf = New ResultBuffer(New TypedValue(CInt(DxfCode.ExtendedDataRegAppName), AppName),
+                                          New TypedValue(CInt(DxfCode.ExtendedDataAsciiString), MyData))
 
-        ' Setting XData replaces only the data under this application name. Data from other
-        ' applications on the object remains.
-        glyphRefID.XData = resbuf
-        resbuf.Dispose()
-        currTrans.Commit()
+            ' Setting XData replaces only the data under this application name. Data from other
+            ' applications on the object remains.
+            glyphRefID.XData = resbuf
+            resbuf.Dispose()
+            currTrans.Commit()
+        End Using
     End Sub
 
 End Class
