@@ -46,7 +46,7 @@ Public Class WatershedAreaDelineation
         ' A cancelled surface dialog leaves SurfObjId as it was, possibly Null. The name is read
         ' only when an id is set.
         If currentWaterShd.SurfObjId <> ObjectId.Null Then
-            Dim tSurf As TinSurface = TryCast(currentWaterShd.SurfObjId.GetObject(OpenMode.ForRead), TinSurface)
+            Dim tSurf As Autodesk.Civil.DatabaseServices.Surface = TryCast(currentWaterShd.SurfObjId.GetObject(OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Surface)
             currentWaterShd.SurfaceName = tSurf.Name
         End If
     End Sub

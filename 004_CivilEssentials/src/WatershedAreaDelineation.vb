@@ -50,7 +50,7 @@ Public Class WatershedAreaDelineation
         End If
         ' The surface name is looked up only when an id has been set.
         If currentWaterShd.SurfObjId <> ObjectId.Null Then
-            Dim tinsurf As TinSurface = TryCast(currentWaterShd.SurfObjId.GetObject(OpenMode.ForRead), TinSurface)
+            Dim tinsurf As Autodesk.Civil.DatabaseServices.Surface = TryCast(currentWaterShd.SurfObjId.GetObject(OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Surface)
             currentWaterShd.SurfaceName = tinsurf.Name
         End If
     End Sub
