@@ -9,10 +9,10 @@ Public Class WatershedObject
     Public Property Name As String
     Public Property Attributes As List(Of WatershedAttribute)
     ''' <summary>
-    ''' Adds to the Attributes list itself, not a copy, so each call appends another "Name" entry.
+    ''' Returns a copy of the Attributes list with a "Name" entry appended; the Attributes list itself is not changed.
     ''' </summary>
     Public Function GetAttributes() As List(Of WatershedAttribute)
-        Dim watershedAttributes As List(Of WatershedAttribute) = Attributes
+        Dim watershedAttributes As New List(Of WatershedAttribute)(Attributes)
         Dim attr As New WatershedAttribute
         attr.Name = "Name"
         attr.Unit = "String"

@@ -11,9 +11,8 @@ Public Class WatershedObject
     Property Attributes As List(Of WatershedAttribute)
 
     Public Function GetAttributes() As List(Of WatershedAttribute)
-        ' attribs is the same list as Attributes, so every call adds one more Name entry to the
-        ' stored attributes.
-        Dim attribs As List(Of WatershedAttribute) = Attributes
+        ' attribs is a copy of Attributes, so the Name entry is not added to the stored attributes.
+        Dim attribs As New List(Of WatershedAttribute)(Attributes)
         Dim watersheAttribute As New WatershedAttribute
         watersheAttribute.Name = "Name"
         watersheAttribute.Unit = "String"
