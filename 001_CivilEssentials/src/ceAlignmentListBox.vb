@@ -9,9 +9,9 @@ Public Class ceAlignmentListBox
             Return _Alignments
         End Get
         Set(ByVal value As Autodesk.AECC.Interop.Land.AeccAlignments)
-            ' Names are appended to Items without clearing, so each assignment adds to what is
-            ' already listed.
+            ' Names from any earlier assignment are removed first, so the list holds only these.
             Me._Alignments = value
+            If Me.DataSource Is Nothing Then Me.Items.Clear()
             If Not Me._Alignments Is Nothing Then
                 If Me._Alignments.Count <> 0 Then
                     For Each _CivilDocumentAlignment As Autodesk.AECC.Interop.Land.AeccAlignment In Me._Alignments
@@ -27,9 +27,12 @@ Public Class ceAlignmentListBox
             Return _AlignmentCollection
         End Get
         Set(value As ArrayList)
-            ' A null or empty list is ignored, and any earlier binding stays in place.
+            ' A null list is ignored, and any earlier binding stays in place; an empty list unbinds.
             If Not value Is Nothing Then
-                If value.Count <> 0 Then
+                If value.Count = 0 Then
+                    _AlignmentCollection = value
+                    Me.DataSource = Nothing
+                Else
                     _AlignmentCollection = value
                     Me.DataSource = _AlignmentCollection
                     ' The elements must expose Name and COMAlignment properties, or the binding

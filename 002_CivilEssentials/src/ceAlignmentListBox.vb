@@ -23,6 +23,7 @@ Public Class ceAlignmentListBox
         Set(ByVal Value As AECC.Interop.Land.AeccAlignments)
             Dim objAlign As AECC.Interop.Land.AeccAlignment  'Object Variable to Hold Current Alignment
             _Alignments = Value 'set the internal collection to assigned value
+            If Me.DataSource Is Nothing Then Me.Items.Clear() 'remove names from any earlier assignment
             If _Alignments Is Nothing Then Exit Property 'Exit Property if no Assignment is made
             If _Alignments.Count = 0 Then Exit Property 'Exit Property if no Alignments in DWG
             'Add the names of the Alignments to the ListBox
@@ -37,7 +38,11 @@ Public Class ceAlignmentListBox
         End Get
         Set(value As ArrayList)
             If value Is Nothing Then Exit Property
-            If value.Count = 0 Then Exit Property
+            If value.Count = 0 Then
+                _AlignmentCollection = value
+                Me.DataSource = Nothing
+                Exit Property
+            End If
             _AlignmentCollection = value
             Me.DataSource = _AlignmentCollection
             Me.DisplayMember = "Name"

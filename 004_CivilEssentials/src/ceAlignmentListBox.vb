@@ -11,9 +11,9 @@ Public Class ceAlignmentListBox
             Return _Alignments
         End Get
         Set(ByVal value As AeccAlignments)
-            ' Names are appended without clearing Items, so assigning twice lists each name twice.
-            ' Null or empty leaves the items unchanged.
+            ' Names from any earlier assignment are removed first, so the list holds only these.
             _Alignments = value
+            If Me.DataSource Is Nothing Then Me.Items.Clear()
             If Not _Alignments Is Nothing AndAlso _Alignments.Count <> 0 Then
                 For Each a As AeccAlignment In _Alignments
                     Me.Items.Add(a.Name)
@@ -27,9 +27,12 @@ Public Class ceAlignmentListBox
             Return _AlignmentCollection
         End Get
         Set(ByVal value As ArrayList)
-            ' Null or empty is ignored, and the previous DataSource stays in place. Items cannot
-            ' be changed once DataSource is set, so do not also use Alignments.
-            If Not value Is Nothing AndAlso value.Count <> 0 Then
+            ' Null is ignored, and the previous DataSource stays in place; an empty list unbinds.
+            ' Items cannot be changed once DataSource is set, so do not also use Alignments.
+            If Not value Is Nothing AndAlso value.Count = 0 Then
+                _AlignmentCollection = value
+                Me.DataSource = Nothing
+            ElseIf Not value Is Nothing Then
                 _AlignmentCollection = value
                 Me.DataSource = _AlignmentCollection
                 Me.DisplayMember = "Name"
