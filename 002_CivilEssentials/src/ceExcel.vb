@@ -63,6 +63,8 @@ Public Class ceExcel
 
             Catch ex As Exception
                 ExcelOpen = False
+                ExcelWorkBook.Close(False)
+                ExcelApplication.Quit()
             End Try
 
             Return ExcelOpen
@@ -130,7 +132,12 @@ Public Class ceExcel
                 ' Positional Workbooks.Open arguments: UpdateLinks 0 leaves external links
                 ' un-updated, ReadOnly False opens for writing, and AddToMru False keeps the file
                 ' off Excel's recent list.
-                ExcelWorkBook = ExcelApplication.Workbooks.Open(FileToOpen, 0, False, 5, , , False, , , True, False, , False)
+                Try
+                    ExcelWorkBook = ExcelApplication.Workbooks.Open(FileToOpen, 0, False, 5, , , False, , , True, False, , False)
+                Catch ex As Exception
+                    ExcelApplication.Quit()
+                    Throw
+                End Try
 
                 If (ExcelWorkBook Is Nothing) Then
                     MsgBox("ERROR: Could not open selected Excel Workbook")

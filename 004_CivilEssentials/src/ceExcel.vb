@@ -21,8 +21,8 @@ Public Class ceExcel
     Dim ExcelWorkSheet As Excel.Worksheet
 
     ''' <summary>
-    ''' Opens the file, then selects the named sheet. If the sheet is missing it returns False but
-    ''' leaves Excel and the workbook open, so the caller must still close them.
+    ''' Opens the file, then selects the named sheet. If the sheet is missing it closes the workbook,
+    ''' quits Excel and returns False.
     ''' </summary>
     Public Function ExcelOpen(ByVal FileToOpen As String, ByVal Worksheet As String) As Boolean
         ExcelOpen = ExcelOpen(FileToOpen)
@@ -33,6 +33,8 @@ Public Class ceExcel
                 ExcelWorkSheet.Activate()
             Catch ex As Exception
                 ExcelOpen = False
+                ExcelWorkBook.Close(False)
+                ExcelApplication.Quit()
             End Try
         End If
     End Function
@@ -92,7 +94,12 @@ Public Class ceExcel
 
         ' The third argument, False, opens the file for editing, and the second, 0, skips updating
         ' external links. This lets ExcelSaveAndClose save in place.
-        ExcelWorkBook = ExcelApplication.Workbooks.Open(FileToOpen, 0, False, 5, Type.Missing, Type.Missing, False, Type.Missing, Type.Missing, True, False, Type.Missing, False, Type.Missing, Type.Missing)
+        Try
+            ExcelWorkBook = ExcelApplication.Workbooks.Open(FileToOpen, 0, False, 5, Type.Missing, Type.Missing, False, Type.Missing, Type.Missing, True, False, Type.Missing, False, Type.Missing, Type.Missing)
+        Catch ex As Exception
+            ExcelApplication.Quit()
+            Throw
+        End Try
 
         If ExcelWorkBook Is Nothing Then
             MsgBox("ERROR: Could not open selected Excel Workbook")
