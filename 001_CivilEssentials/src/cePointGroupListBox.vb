@@ -10,11 +10,11 @@ Public Class cePointGroupListBox
             Return _PointGroups
         End Get
         Set(ByVal value As Autodesk.AECC.Interop.Land.AeccPointGroups)
-            ' Names are appended to Items without clearing, so each assignment adds to what is
-            ' already listed.
+            ' Items are cleared first, so each assignment lists the names once.
             Me._PointGroups = value
             If Not Me._PointGroups Is Nothing Then
                 If Me._PointGroups.Count <> 0 Then
+                    Me.Items.Clear()
                     For Each _CivilDocumentPointGroup As Autodesk.AECC.Interop.Land.AeccPointGroup In Me._PointGroups
                         Me.Items.Add(_CivilDocumentPointGroup.Name)
                     Next

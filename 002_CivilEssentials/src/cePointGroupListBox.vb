@@ -21,6 +21,7 @@ Public Class cePointGroupListBox
             If _PointGroups Is Nothing Then Exit Property 'Exit Property if no Assignment is made
             If _PointGroups.Count = 0 Then Exit Property 'Exit Property if no Point Groups in DWG
             'Add the names of the Point Groups to the ListBox
+            Me.Items.Clear()
             For Each objPointGroup In _PointGroups
                 Me.Items.Add(objPointGroup.Name)
             Next objPointGroup

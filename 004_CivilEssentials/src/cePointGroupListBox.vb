@@ -11,10 +11,11 @@ Public Class cePointGroupListBox
             Return _PointGroups
         End Get
         Set(value As AeccPointGroups)
-            ' Names are appended without clearing Items, so assigning twice lists each name twice.
+            ' Items are cleared first, so assigning twice lists each name once.
             ' Null or empty leaves the items unchanged.
             _PointGroups = value
             If Not _PointGroups Is Nothing AndAlso _PointGroups.Count <> 0 Then
+                Me.Items.Clear()
                 For Each pg As AeccPointGroup In _PointGroups
                     Me.Items.Add(pg.Name)
                 Next
