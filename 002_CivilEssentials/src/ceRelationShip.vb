@@ -494,10 +494,10 @@ Public Sub New(ByVal ReferencePoint As Autodesk.AECC.Interop.Land.AeccPoint, _
 
                 Reference_String = arrMain(i).Value
                 ExistingRelationship = Util.Read_From_Dictionary("ceRelationship", Reference_String)
-                ' A key with no stored data ends the whole search with "", even if a later key in
-                ' the list would match.
+                ' A key with no stored data is skipped, and the search goes on with the next key
+                ' in the list.
                 If ExistingRelationship Is Nothing Then
-                    Return ""
+                    Continue For
                 End If
 
                 Dim arrMain2() As TypedValue

@@ -410,9 +410,9 @@ Public Class ceRelationShip
             label_Relationship_Key = MyResultsBufferWithone.AsArray(i).Value
             MyResultsBufferFromDictionary = Util.Read_From_Dictionary("ceRelationship", label_Relationship_Key)
             If MyResultsBufferFromDictionary = Nothing Then
-                ' A key with no record in "ceRelationship" ends the whole search with "", so keys
-                ' after it are not checked.
-                Return ""
+                ' A key with no record in "ceRelationship" is skipped, and the keys after it are
+                ' still checked.
+                Continue For
             End If
 
             Dim xmlstring As String = MyResultsBufferFromDictionary.AsArray(0).Value

@@ -275,11 +275,11 @@ Public Class ceRelationShip
             For i = 0 To MyReferenceBuffer.AsArray.GetUpperBound(0)
                 Dim MyRelationshipKey As String = MyReferenceBuffer.AsArray(i).Value
                 Dim MyDictionaryInfo As ResultBuffer = Util.Read_From_Dictionary("ceRelationship", MyRelationshipKey)
-                ' Returns "" as soon as one key has no stored data, so keys after it in the list
-                ' are not examined.
+                ' A key with no stored data is skipped, so keys after it in the list are still
+                ' examined.
                 If MyDictionaryInfo = Nothing Then
                     ' this relationship no longer holds information
-                    Return ""
+                    Continue For
                 End If
 
 
