@@ -78,23 +78,23 @@ Friend Class ceRelationshipElev
         If xmlNodeReference IsNot Nothing Then
             Try
                 ReferenceItem = New Reference_ItemXYZ(xmlNodeReference)
+                ReferenceHandle = ReferenceItem.ItemHandle
+                OldRefHandle = ReferenceItem.ItemHandle
             Catch
                 _IsRelationshipBroken = True
                 _IsRelationshipBrokenReason += " || Slope and Delta Method - Reference ItemXYZ is  in error"
             End Try
-            ReferenceHandle = ReferenceItem.ItemHandle
-            OldRefHandle = ReferenceItem.ItemHandle
         End If
         xmlNode = xmlDefinition.SelectSingleNode("UPDATE_ITEM")
         If xmlNode IsNot Nothing Then
             Try
                 UpdateItem = New Update_ItemXYZ(xmlNode)
+                UpdateHandle = UpdateItem.ItemHandle
+                OldUpdateHandle = UpdateItem.ItemHandle
             Catch
                 _IsRelationshipBroken = True
                 _IsRelationshipBrokenReason += " || Slope and Delta Method-  Update ItemXYZ is  in error"
             End Try
-            UpdateHandle = UpdateItem.ItemHandle
-            OldUpdateHandle = UpdateItem.ItemHandle
         End If
 
         'Exit due to error
@@ -562,7 +562,7 @@ Friend Class ceRelationshipElev
                 'get the station
                 i += 1  'go to the next argument
                 tv = RelationshipInfo.AsArray(i)
-                If tv.TypeCode = 5001 Or tv.TypeCode = 5003 Or tv.TypeCode = 5010 Or tv.TypeCode Then
+                If tv.TypeCode = 5001 Or tv.TypeCode = 5003 Or tv.TypeCode = 5010 Then
 
                 ElseIf tv.TypeCode = 5002 Then
 
@@ -720,7 +720,7 @@ Friend Class ceRelationshipElev
         ' The dictionary is rewritten only when the item reports a change, so an update that
         ' produces the same elevation leaves the stored definition alone.
         If UpdateItem.IsDirty Then
-            XMLDefinition.ReplaceChild(xmlNodeUpdate, UpdateItem.XMLNodeDefinition)
+            xmlNodeUpdate.InnerXml = UpdateItem.XMLNodeDefinition.InnerXml
             ' Persists the whole definition and refreshes both attachment lists under the
             ' relationship key.
             WriteRelationShip()
@@ -804,11 +804,18 @@ Friend Class ceRelationshipElev
         s = s & strSpaces & "Delta: " & dDelta.ToString & vbNewLine
 
         s = s & strSpaces & "Reference Item Info" & vbNewLine
-        ' ReferenceItem and UpdateItem must not be Nothing here. Unlike ToString, this does not
-        ' guard against a missing item.
-        s = s & ReferenceItem.ToDescription(IndentMore) & vbNewLine
+        ' As in ToString, a missing item is reported as NOTHING.
+        If ReferenceItem Is Nothing Then
+            s = s & Spaces(IndentMore) & "Reference is NOTHING" & vbNewLine
+        Else
+            s = s & ReferenceItem.ToDescription(IndentMore) & vbNewLine
+        End If
         s = s & strSpaces & "Updated Item Item Info" & vbNewLine
-        s = s & UpdateItem.ToDescription(IndentMore)
+        If UpdateItem Is Nothing Then
+            s = s & Spaces(IndentMore) & "Update is NOTHING"
+        Else
+            s = s & UpdateItem.ToDescription(IndentMore)
+        End If
 
         Return s
     End Function

@@ -586,7 +586,7 @@ Friend Class ceRelationshipElev
                 Dim myRefProfile As AeccProfile = CType(myObject, AeccProfile)
                 iArg = iArg + 1
                 MyArg = RelationshipInfo.AsArray()(iArg)
-                If Not CBool(CShort(MyArg.TypeCode = 5001 Or MyArg.TypeCode = 5003 Or MyArg.TypeCode = 5010) Or MyArg.TypeCode) AndAlso (MyArg.TypeCode <> 5002) Then
+                If Not CBool(CShort(MyArg.TypeCode = 5001 Or MyArg.TypeCode = 5003 Or MyArg.TypeCode = 5010)) AndAlso (MyArg.TypeCode <> 5002) Then
                     strErrorMessage = "Argument " & (iArg + 1).ToString & " should be either a station or a 2D point (x,y) for the reference profile"
                 End If
             End If
@@ -767,7 +767,7 @@ Friend Class ceRelationshipElev
         ' The definition is rewritten and saved only when the update item reports a change, so an
         ' update that leaves the elevation as it was causes no dictionary write.
         If UpdateItem.IsDirty Then
-            XMLDefinition.ReplaceChild(XNUpdateItem, UpdateItem.XMLNodeDefinition)
+            XNUpdateItem.InnerXml = UpdateItem.XMLNodeDefinition.InnerXml
             WriteRelationShip()
         End If
 
@@ -862,10 +862,18 @@ Friend Class ceRelationshipElev
 
 
         strDescription &= (Sp & "Reference Item Info" & vbNewLine)
-        strDescription &= (ReferenceItem.ToDescription(Indent2Part) & vbNewLine)
+        If ReferenceItem Is Nothing Then
+            strDescription &= (Spaces(Indent2Part) & "Reference is NOTHING" & vbNewLine)
+        Else
+            strDescription &= (ReferenceItem.ToDescription(Indent2Part) & vbNewLine)
+        End If
 
         strDescription &= (Sp & "Updated Item Item Info" & vbNewLine)
-        strDescription &= (UpdateItem.ToDescription(Indent2Part))
+        If UpdateItem Is Nothing Then
+            strDescription &= (Spaces(Indent2Part) & "Update is NOTHING")
+        Else
+            strDescription &= (UpdateItem.ToDescription(Indent2Part))
+        End If
 
         Return strDescription
 
