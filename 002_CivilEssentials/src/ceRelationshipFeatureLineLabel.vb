@@ -249,11 +249,13 @@ Class ceRelationshipFeatureLineLabel
                 Dim currntDist As Double = 0
                 Pt3d = myCurve.EndPoint
                 Dim Length2D As Double = CType(myCurve, Autodesk.Civil.DatabaseServices.FeatureLine).Length2D
+                Dim FlatCurve As Curve = myCurve.GetOrthoProjectedCurve(New Geometry.Plane(Geometry.Point3d.Origin, Geometry.Vector3d.ZAxis))
                 Do Until currntDist > Length2D
-                    Pt3d = myCurve.GetPointAtDist(currntDist)
+                    Pt3d = myCurve.GetClosestPointTo(FlatCurve.GetPointAtDist(Math.Min(currntDist, FlatCurve.GetDistanceAtParameter(FlatCurve.EndParam))), Geometry.Vector3d.ZAxis, False)
                     ListofPoints.Add(Pt3d)
                     currntDist += _Interval
                 Loop
+                FlatCurve.Dispose()
                 myT.Commit()
                 End Using
             Catch
