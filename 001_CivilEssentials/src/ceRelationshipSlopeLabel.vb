@@ -134,8 +134,10 @@ Friend Class ceRelationshipSlopeLabel
                 _isRelationshipBrokenReason = _isRelationshipBrokenReason & "  ||  Reference Item1 is invalid"
             End Try
 
-            ReferenceHandle1 = ReferenceItem1.ItemHandle
-            OldReferenceHandle1 = ReferenceItem1.ItemHandle
+            If ReferenceItem1 IsNot Nothing Then
+                ReferenceHandle1 = ReferenceItem1.ItemHandle
+                OldReferenceHandle1 = ReferenceItem1.ItemHandle
+            End If
         End If  'referenceitem1
 
         XMLNode = XMLDefinition.SelectSingleNode("REFERENCE_ITEM2")    'critical to create 'subs and grade elements
@@ -147,8 +149,10 @@ Friend Class ceRelationshipSlopeLabel
                 _isRelationshipBrokenReason = _isRelationshipBrokenReason & "  ||  Reference Item2 is invalid"
             End Try
 
-            ReferenceHandle2 = ReferenceItem2.ItemHandle
-            OldReferenceHandle2 = ReferenceItem2.ItemHandle
+            If ReferenceItem2 IsNot Nothing Then
+                ReferenceHandle2 = ReferenceItem2.ItemHandle
+                OldReferenceHandle2 = ReferenceItem2.ItemHandle
+            End If
         End If  'referenceitem2
 
 
@@ -179,8 +183,10 @@ Friend Class ceRelationshipSlopeLabel
                 _isRelationshipBrokenReason = _isRelationshipBrokenReason & "  ||  UpdateTextXML is invalid"
             End Try
 
-            UpdateTextHandle = UpdateText.ItemHandle
-            OldUpdateTextHandle = UpdateText.ItemHandle
+            If UpdateText IsNot Nothing Then
+                UpdateTextHandle = UpdateText.ItemHandle
+                OldUpdateTextHandle = UpdateText.ItemHandle
+            End If
         End If  'updatetext
 
         UpdateLeader = Nothing
@@ -686,7 +692,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
             Dim n As Integer
             Dim myAtt As Object()
             Dim cOMAttobj As AutoCAD.Interop.Common.AcadAttributeReference
-            myAtt = UpdateBlockCOM.GetAttributes
+            myAtt = If(UpdateBlockCOM Is Nothing, New Object() {}, UpdateBlockCOM.GetAttributes)
             For n = 0 To UBound(myAtt)
                 Dim objEnt = myAtt(n)
                 If TypeOf (objEnt) Is AutoCAD.Interop.Common.AcadAttributeReference Then
@@ -751,6 +757,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         Catch
             acTrans.Abort()
         End Try
+        acTrans.Dispose()
 
         Dim acObjId As ObjectId = acDBText.ObjectId
 
@@ -819,6 +826,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         Catch
             acTrans.Abort()
         End Try
+        acTrans.Dispose()
 
 
         Dim Obj As Object = Nothing
@@ -853,7 +861,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
 
             Dim ObjectID_NewBlock As ObjectId
             'Start a transaction
-            Dim acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
+            Using acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
 
             ' Open the Block table for read
             Dim acBlkTbl As BlockTable
@@ -955,6 +963,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
             End If
 
             acTrans.Commit()
+            End Using
             acDb.CloseInput(True)
             acDb.Dispose()
 
@@ -996,8 +1005,6 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         Dim objecthandle1 As Handle
         Dim objecthandle2 As Handle
 
-        acDoc.Editor.GetEntity("" + vbLf + "Select first entity: ")
-
         ' Start a transaction
         Using acTr As Transaction = acDoc.Database.TransactionManager.StartTransaction()
 
@@ -1029,7 +1036,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
 
     ''' <summary>
     ''' This sets rotation and position directly on the block stored by handle. The RIGHT tag
-    ''' receives LeftV, and the LEFT tag receives RightV.
+    ''' receives RightV, and the LEFT tag receives LeftV.
     ''' </summary>
     Public Sub UpdateBlockGrLabel(ByVal BlockText As String, ByVal LeftV As String, ByVal RightV As String, ByVal BlockAngle As Double, ByVal thePoint As Point3d)
 
@@ -1039,8 +1046,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         Dim acDoc As AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
 
         ' Start a Transaction
-        Dim acTrans As Transaction
-        acTrans = acDoc.TransactionManager.StartTransaction()
+        Using acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
         Dim acBlkRef As BlockReference = DirectCast(acTrans.GetObject(objectID, OpenMode.ForWrite), BlockReference)
 
         acBlkRef.Rotation = BlockAngle
@@ -1054,14 +1060,15 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
             If attRef.Tag = "%grade" Then
                 attRef.TextString = BlockText
             ElseIf attRef.Tag = "RIGHT" Then
-                attRef.TextString = LeftV
-            ElseIf attRef.Tag = "LEFT" Then
                 attRef.TextString = RightV
+            ElseIf attRef.Tag = "LEFT" Then
+                attRef.TextString = LeftV
             End If
         Next
 
         ' Commit the changes and end the transaction
         acTrans.Commit()
+        End Using
 
     End Sub
 

@@ -114,8 +114,10 @@ Class ceRelationshipSlopeLabel
                 _isRelationshipBroken = True
                 _isRelationshipBrokenReason &= "  ||  Reference Item1 is invalid"
             End Try
-            ReferenceHandle1 = ReferenceItem1.ItemHandle
-            OldReferenceHandle1 = ReferenceItem1.ItemHandle
+            If ReferenceItem1 IsNot Nothing Then
+                ReferenceHandle1 = ReferenceItem1.ItemHandle
+                OldReferenceHandle1 = ReferenceItem1.ItemHandle
+            End If
         End If
 
         oNode = XMLDefinition.SelectSingleNode("REFERENCE_ITEM2")
@@ -127,8 +129,10 @@ Class ceRelationshipSlopeLabel
                 _isRelationshipBroken = True
                 _isRelationshipBrokenReason &= "  ||  Reference Item2 is invalid"
             End Try
-            ReferenceHandle2 = ReferenceItem2.ItemHandle
-            OldReferenceHandle2 = ReferenceItem2.ItemHandle
+            If ReferenceItem2 IsNot Nothing Then
+                ReferenceHandle2 = ReferenceItem2.ItemHandle
+                OldReferenceHandle2 = ReferenceItem2.ItemHandle
+            End If
         End If
 
         ' An empty REFERENCE_LINE element, as CreateXMLDefinition writes when no polyline is
@@ -153,8 +157,10 @@ Class ceRelationshipSlopeLabel
                 _isRelationshipBroken = True
                 _isRelationshipBrokenReason &= "  ||  UpdateTextXML is invalid"
             End Try
-            UpdateTextHandle = UpdateText.ItemHandle
-            OldUpdateTextHandle = UpdateText.ItemHandle
+            If UpdateText IsNot Nothing Then
+                UpdateTextHandle = UpdateText.ItemHandle
+                OldUpdateTextHandle = UpdateText.ItemHandle
+            End If
         End If
 
         UpdateLeader = Nothing : UpdateLeaderHandle = "" : OldUpdateLeaderHandle = ""
@@ -728,7 +734,7 @@ Class ceRelationshipSlopeLabel
             Dim myObjectAttribRef As AcadAttributeReference
             ' If the block has no %GR attribute, the start point stays recorded. An empty
             ' attribute array gives UBound -1, so the loop does not run.
-            Dim myObjects() As Object = CType(UpdateBlockCOM.GetAttributes, Object())
+            Dim myObjects() As Object = If(UpdateBlockCOM Is Nothing, New Object() {}, CType(UpdateBlockCOM.GetAttributes, Object()))
             Dim idx As Integer = UBound(myObjects)
             For i As Integer = 0 To idx
                 If TypeOf myObjects(i) Is AcadAttributeReference Then
@@ -794,6 +800,7 @@ Class ceRelationshipSlopeLabel
         Catch
             acTrans.Abort()
         End Try
+        acTrans.Dispose()
         Dim acObjId_DB As ObjectId
         acObjId_DB = acText.ObjectId
 
@@ -856,6 +863,7 @@ Class ceRelationshipSlopeLabel
         Catch
             acTrans.Abort()
         End Try
+        acTrans.Dispose()
 
         Dim acadObject = Nothing
         Try
@@ -896,8 +904,7 @@ Class ceRelationshipSlopeLabel
             Using acDbDblTemp As Database = New Database(False, False)
                 Try
                     ' Start a transaction
-                    Dim acTrans As Transaction
-                    acTrans = acCurDoc.TransactionManager.StartTransaction()
+                    Using acTrans As Transaction = acCurDoc.TransactionManager.StartTransaction()
 
                     ' Open the Block table for read
                     Dim acBlkTbl As BlockTable
@@ -1004,11 +1011,13 @@ Class ceRelationshipSlopeLabel
                     End If
 
                     acTrans.Commit()
+                    End Using
                     acDbDblTemp.CloseInput(True)
                     acDbDblTemp.Dispose()
 
                 Catch
-
+                    MsgBox("The block " & BlockName & " could not be created. ")
+                    Exit Sub
                 End Try
             End Using
 
@@ -1048,8 +1057,6 @@ Class ceRelationshipSlopeLabel
 
         Dim acDoc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim acCurEditor As Editor = acDoc.Editor
-        Dim entRes As PromptEntityResult = _
-            acCurEditor.GetEntity(vbLf & "Select first entity: ")
         Dim objID_a As ObjectId
         Dim objID_b As ObjectId
         Dim thandleA As Handle
@@ -1090,7 +1097,7 @@ Class ceRelationshipSlopeLabel
 
         Dim acDoc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
 
-        Dim myTrans As Transaction
+        Dim myTrans As Transaction = Nothing
         Try
             ' Start a transaction
             myTrans = acDoc.TransactionManager.StartTransaction()
@@ -1108,16 +1115,16 @@ Class ceRelationshipSlopeLabel
                 If attRef.Tag = "%grade" Then
                     attRef.TextString = BlockText
                 ElseIf attRef.Tag = "RIGHT" Then
-                    attRef.TextString = LeftV
-                ElseIf attRef.Tag = "LEFT" Then
                     attRef.TextString = RightV
+                ElseIf attRef.Tag = "LEFT" Then
+                    attRef.TextString = LeftV
                 End If
             Next
 
             myTrans.Commit()
 
         Finally
-
+            If myTrans IsNot Nothing Then myTrans.Dispose()
         End Try
 
 

@@ -119,7 +119,7 @@ Class ceRelationshipSlopeLabel
 				_isRelationshipBroken = True
 				_isRelationshipBrokenReason += "  ||  Reference Item1 is invalid"
 			End Try
-			ReferenceHandle1 = ReferenceItem1.ItemHandle : OldReferenceHandle1 = ReferenceItem1.ItemHandle
+			If ReferenceItem1 IsNot Nothing Then ReferenceHandle1 = ReferenceItem1.ItemHandle : OldReferenceHandle1 = ReferenceItem1.ItemHandle
 		End If
 
 		xNode = XMLDefinition.SelectSingleNode("REFERENCE_ITEM2")
@@ -130,7 +130,7 @@ Class ceRelationshipSlopeLabel
 				_isRelationshipBroken = True
 				_isRelationshipBrokenReason += "  ||  Reference Item2 is invalid"
 			End Try
-			ReferenceHandle2 = ReferenceItem2.ItemHandle : OldReferenceHandle2 = ReferenceItem2.ItemHandle
+			If ReferenceItem2 IsNot Nothing Then ReferenceHandle2 = ReferenceItem2.ItemHandle : OldReferenceHandle2 = ReferenceItem2.ItemHandle
 		End If
 
 		xNode = XMLDefinition.SelectSingleNode("REFERENCE_LINE")
@@ -153,7 +153,7 @@ Class ceRelationshipSlopeLabel
 				_isRelationshipBroken = True
 				_isRelationshipBrokenReason += "  ||  UpdateTextXML is invalid"
 			End Try
-			UpdateTextHandle = UpdateText.ItemHandle : OldUpdateTextHandle = UpdateText.ItemHandle
+			If UpdateText IsNot Nothing Then UpdateTextHandle = UpdateText.ItemHandle : OldUpdateTextHandle = UpdateText.ItemHandle
 		End If
 
 		'Load up the UPDATE_LEADER - try to get the first one otherwise create one
@@ -699,7 +699,7 @@ Class ceRelationshipSlopeLabel
 			'get the location of the bql block - %GR
 			Dim varAttributes() As Object
 			Dim GRAttribute As AcadAttributeReference
-			varAttributes = CType(UpdateBlockCOM.GetAttributes, Object())
+			varAttributes = If(UpdateBlockCOM Is Nothing, New Object() {}, CType(UpdateBlockCOM.GetAttributes, Object()))
 			Dim i As Integer
 			For i = 0 To UBound(varAttributes)
 				If TypeOf varAttributes(i) Is AcadAttributeReference Then
@@ -741,6 +741,7 @@ Class ceRelationshipSlopeLabel
 		Catch
 			tempTrans.Abort()
 		End Try
+		tempTrans.Dispose()
 		Dim BTR_ObjectID As ObjectId = objDBText.ObjectId 	'the object ID of the new text
 
 
@@ -788,6 +789,7 @@ Class ceRelationshipSlopeLabel
 		Catch
 			tempTrans.Abort()
 		End Try
+		tempTrans.Dispose()
 		Dim BTR_ObjectID As ObjectId = objDBText.ObjectId 	'the object ID of the new leader
 
 		'then create all the reference variables
@@ -830,6 +832,7 @@ Class ceRelationshipSlopeLabel
 					fname = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.Current.FindFile(fileString, LSP_Doc.Database, FindFileHint.Default)
 				Catch
 					MsgBox("The block " & BlockName & " could not be found. ")
+					trx.Dispose()
 					Exit Sub
 				End Try
 
@@ -903,6 +906,7 @@ Class ceRelationshipSlopeLabel
 
 			'SHOW THE RESULTS
 			trx.Commit()
+			trx.Dispose()
 			SrcDB.CloseInput(True)
 			SrcDB.Dispose()
 
@@ -944,8 +948,6 @@ Class ceRelationshipSlopeLabel
 
 		Dim doc As Document = Application.DocumentManager.MdiActiveDocument
 		Dim ed As Editor = doc.Editor
-		Dim peo As PromptEntityOptions = New PromptEntityOptions(vbLf & "Select first entity: ")
-		ed.GetEntity(peo)
 		Dim entity1ObjectId, entity2ObjectId As Autodesk.AutoCAD.DatabaseServices.ObjectId
 		Dim handleOne, handleTwo As Handle
 
@@ -976,7 +978,7 @@ Class ceRelationshipSlopeLabel
 					  , ByVal BlockAngle As Double, ByVal thePoint As Point3d)
 		Dim blkRefId As ObjectId = GetObjectIDFromHandle(UpdateBlockHandle)
 
-		Dim transBr As Transaction = Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction()
+		Using transBr As Transaction = Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction()
 		Dim bref As BlockReference = CType(transBr.GetObject(blkRefId, OpenMode.ForWrite), BlockReference)
 		bref.Rotation = BlockAngle : bref.Position = thePoint
 
@@ -987,13 +989,14 @@ Class ceRelationshipSlopeLabel
 			If objAttRef.Tag = "%grade" Then
 				objAttRef.TextString = BlockText
 			ElseIf objAttRef.Tag = "RIGHT" Then
-				objAttRef.TextString = LeftV
-			ElseIf objAttRef.Tag = "LEFT" Then
 				objAttRef.TextString = RightV
+			ElseIf objAttRef.Tag = "LEFT" Then
+				objAttRef.TextString = LeftV
 			End If
 		Next
 
 		transBr.Commit()
+		End Using
 	End Sub
 
 	Private Function GetObjectIDFromHandle(ByVal HandleString As String) As ObjectId 'get the ID from the handle
