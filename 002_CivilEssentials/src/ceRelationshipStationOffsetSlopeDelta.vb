@@ -81,8 +81,10 @@ Friend Class ceRelationshipStationOffsetSlopeDelta
                     _IsRelationshipBroken = True
                     _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || StationOffsest - Update ItemXYZ threw an error"
                 End Try
-                UpdateHandle = UpdateItem.ItemHandle
-                OldUpdateHandle = UpdateItem.ItemHandle
+                If UpdateItem IsNot Nothing Then
+                    UpdateHandle = UpdateItem.ItemHandle
+                    OldUpdateHandle = UpdateItem.ItemHandle
+                End If
             End If
 
             XMLReferenceProfile = xmlDefinition.SelectSingleNode("REFERENCE_PROFILE")
@@ -97,8 +99,10 @@ Friend Class ceRelationshipStationOffsetSlopeDelta
                     _IsRelationshipBroken = True
                     _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || Reference Profile threw an error"
                 End Try
-                ReferenceHandle = ReferenceLine.Handle
-                OldRefHandle = ReferenceLine.Handle
+                If ReferenceLine IsNot Nothing Then
+                    ReferenceHandle = ReferenceLine.Handle
+                    OldRefHandle = ReferenceLine.Handle
+                End If
             End If
         Else
             _IsRelationshipBroken = True
@@ -381,9 +385,13 @@ Friend Class ceRelationshipStationOffsetSlopeDelta
 
         strDesc = strDesc & d1 & "Type of Elevation Relationship: Profile Station & Offset updates a Point via Slope and Delta" & vbNewLine
         strDesc = strDesc & d1 & "Reference Profile Info" & vbNewLine
-        strDesc = strDesc & ReferenceLine.ToDescription(i2) & vbNewLine
+        If ReferenceLine IsNot Nothing Then
+            strDesc = strDesc & ReferenceLine.ToDescription(i2) & vbNewLine
+        End If
         strDesc = strDesc & d1 & "Updated Item Item Info" & vbNewLine
-        strDesc = strDesc & d1 & UpdateItem.ToDescription(i2)
+        If UpdateItem IsNot Nothing Then
+            strDesc = strDesc & d1 & UpdateItem.ToDescription(i2)
+        End If
 
         Return strDesc
     End Function

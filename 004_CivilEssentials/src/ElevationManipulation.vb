@@ -376,8 +376,10 @@ Class ceRelationshipStationOffsetSlopeDelta
                     _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || StationOffsest - Update ItemXYZ threw an error"
                 End Try
 
-                _UpdateHandle = _UpdateItem.ItemHandle
-                OldUpdateHandle = _UpdateItem.ItemHandle
+                If _UpdateItem IsNot Nothing Then
+                    _UpdateHandle = _UpdateItem.ItemHandle
+                    OldUpdateHandle = _UpdateItem.ItemHandle
+                End If
             End If
 
             Dim xmlReferenceElement As XmlNode = xmlDefinition.SelectSingleNode("REFERENCE_PROFILE")
@@ -395,8 +397,10 @@ Class ceRelationshipStationOffsetSlopeDelta
                     _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || Reference Profile threw an error"
                 End Try
 
-                _ReferenceHandle = _ReferenceLine.Handle
-                OldRefHandle = _ReferenceLine.Handle
+                If _ReferenceLine IsNot Nothing Then
+                    _ReferenceHandle = _ReferenceLine.Handle
+                    OldRefHandle = _ReferenceLine.Handle
+                End If
             End If
         Else
             _IsRelationshipBroken = True
@@ -595,12 +599,16 @@ Class ceRelationshipStationOffsetSlopeDelta
         ToDescription = ToDescription & workstring & "Type of Elevation Relationship: Profile Station & Offset updates a Point via Slope and Delta" & vbCrLf
 
         ToDescription = ToDescription & workstring & "Reference Profile Info" & vbCrLf
-        ToDescription = ToDescription & _ReferenceLine.ToDescription(NewIndent) & vbCrLf
+        If _ReferenceLine IsNot Nothing Then
+            ToDescription = ToDescription & _ReferenceLine.ToDescription(NewIndent) & vbCrLf
+        End If
 
         ToDescription = ToDescription & workstring & "Updated Item Item Info" & vbCrLf
         ' The update item's own indent is added after this block's indent, so it sits further in
         ' than the reference block.
-        ToDescription = ToDescription & workstring & _UpdateItem.ToDescription(NewIndent)
+        If _UpdateItem IsNot Nothing Then
+            ToDescription = ToDescription & workstring & _UpdateItem.ToDescription(NewIndent)
+        End If
 
     End Function
     Public Function ToList() As ResultBuffer
