@@ -115,6 +115,7 @@ Friend Class ceRelationshipSurfaceElevation
         Dim SuspendInProgress As Boolean
         SuspendInProgress = Global_Relationship.SuspendEvent
         Global_Relationship.SuspendEvent = True
+        Try
 
         Dim temp As String
         temp = "<RELATIONSHIP></RELATIONSHIP>"
@@ -161,7 +162,9 @@ Friend Class ceRelationshipSurfaceElevation
         xmlDoc.FirstChild.AppendChild(XmlUpdateNode)
         xmlDefinition = xmlDoc.FirstChild
 
-        Global_Relationship.SuspendEvent = SuspendInProgress
+        Finally
+            Global_Relationship.SuspendEvent = SuspendInProgress
+        End Try
 
 
     End Sub
@@ -172,6 +175,7 @@ Friend Class ceRelationshipSurfaceElevation
         Dim SuspendInProgress As Boolean
         SuspendInProgress = Global_Relationship.SuspendEvent
         Global_Relationship.SuspendEvent = True
+        Try
 
         Dim temp As String
         temp = "<RELATIONSHIP></RELATIONSHIP>"
@@ -214,7 +218,9 @@ Friend Class ceRelationshipSurfaceElevation
         xmlDoc.FirstChild.AppendChild(XmlUpdateNode)
         xmlDefinition = xmlDoc.FirstChild
 
-        Global_Relationship.SuspendEvent = SuspendInProgress
+        Finally
+            Global_Relationship.SuspendEvent = SuspendInProgress
+        End Try
 
 
     End Sub
@@ -321,7 +327,7 @@ Friend Class ceRelationshipSurfaceElevation
     Public Overrides Function toString() As String
         Dim temp As String
         temp = "Relationship = Surface Elevation to Point | "
-        ' This check lets a broken link still be described. ToDescription, ToList and the item
+        ' This check lets a broken link still be described. The item
         ' properties do not check, and they throw when either part failed to load.
         If ReferenceSurface Is Nothing Then
             temp = temp & "Reference Surface is in ERROR"
@@ -354,9 +360,9 @@ Friend Class ceRelationshipSurfaceElevation
 
         strDesc = strDesc & d1 & "Type of Elevation Relationship: Surface Elevation to Point" & vbNewLine
         strDesc = strDesc & d1 & "Reference Item Info" & vbNewLine
-        strDesc = strDesc & ReferenceSurface.ToDescription(i2) & vbNewLine
+        If ReferenceSurface IsNot Nothing Then strDesc = strDesc & ReferenceSurface.ToDescription(i2) & vbNewLine
         strDesc = strDesc & d1 & "Updated Item Item Info" & vbNewLine
-        strDesc = strDesc & UpdateItem.ToDescription(i2)
+        If UpdateItem IsNot Nothing Then strDesc = strDesc & UpdateItem.ToDescription(i2)
 
         Return strDesc
     End Function
@@ -365,8 +371,8 @@ Friend Class ceRelationshipSurfaceElevation
         Dim MyResult As ResultBuffer = New ResultBuffer
 
         ceResultBuffer.AddStringToResult(MyResult, "type", "Surface Elevation to Point")
-        ceResultBuffer.AddResultBufferToResult(MyResult, "reference information", ReferenceSurface.ToList)
-        ceResultBuffer.AddResultBufferToResult(MyResult, "update information", UpdateItem.ToList)
+        If ReferenceSurface IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(MyResult, "reference information", ReferenceSurface.ToList)
+        If UpdateItem IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(MyResult, "update information", UpdateItem.ToList)
 
         Return MyResult
     End Function

@@ -114,6 +114,7 @@ Class ceRelationshipSurfaceElevation
         ' The previous value is restored at the end rather than cleared, so a caller that had
         ' already suspended stays suspended.
         SuspendEvent = True
+        Try
 
         Dim xmlString As String = "<RELATIONSHIP></RELATIONSHIP>"
         xmlDoc = New XmlDocument
@@ -146,7 +147,9 @@ Class ceRelationshipSurfaceElevation
         xmlDoc.FirstChild.AppendChild(xmlReferenceElement)
         xmlDoc.FirstChild.AppendChild(xmlUpdateElement)
         xmlDefinition = xmlDoc.FirstChild
-        SuspendEvent = save_suspend
+        Finally
+            SuspendEvent = save_suspend
+        End Try
     End Sub
     ''' <summary>
     ''' Same as the point constructor, but the updated item is a feature line vertex at the given
@@ -156,6 +159,7 @@ Class ceRelationshipSurfaceElevation
         ' this handles when a new relationship is created from a surface
         Dim save_suspend As Boolean = SuspendEvent
         SuspendEvent = True
+        Try
 
         Dim xmlString As String = "<RELATIONSHIP></RELATIONSHIP>"
         xmlDoc = New XmlDocument
@@ -181,7 +185,9 @@ Class ceRelationshipSurfaceElevation
         xmlDoc.FirstChild.AppendChild(xmlReferenceElement)
         xmlDoc.FirstChild.AppendChild(xmlUpdateElement)
         xmlDefinition = xmlDoc.FirstChild
-        SuspendEvent = save_suspend
+        Finally
+            SuspendEvent = save_suspend
+        End Try
     End Sub
     ''' <summary>
     ''' Removes this key from the reference item's list and the update item's list, then drops the
@@ -292,10 +298,10 @@ Class ceRelationshipSurfaceElevation
         ToDescription = ToDescription & workstring & "Type of Elevation Relationship: Surface Elevation to Point" & vbCrLf
 
         ToDescription = ToDescription & workstring & "Reference Item Info" & vbCrLf
-        ToDescription = ToDescription & _ReferenceSurface.ToDescription(NewIndent) & vbCrLf
+        If _ReferenceSurface IsNot Nothing Then ToDescription = ToDescription & _ReferenceSurface.ToDescription(NewIndent) & vbCrLf
 
         ToDescription = ToDescription & workstring & "Updated Item Item Info" & vbCrLf
-        ToDescription = ToDescription & _UpdateItem.ToDescription(NewIndent)
+        If _UpdateItem IsNot Nothing Then ToDescription = ToDescription & _UpdateItem.ToDescription(NewIndent)
 
     End Function
     Public Function ToList() As ResultBuffer
@@ -303,8 +309,8 @@ Class ceRelationshipSurfaceElevation
 
         AddStringToResult(thisRB, "type", "Surface Elevation to Point")
 
-        AddResultBufferToResult(thisRB, "reference information", _ReferenceSurface.ToList)
-        AddResultBufferToResult(thisRB, "update information", _UpdateItem.ToList)
+        If _ReferenceSurface IsNot Nothing Then AddResultBufferToResult(thisRB, "reference information", _ReferenceSurface.ToList)
+        If _UpdateItem IsNot Nothing Then AddResultBufferToResult(thisRB, "update information", _UpdateItem.ToList)
 
         Return thisRB
     End Function

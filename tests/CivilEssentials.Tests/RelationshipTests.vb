@@ -325,4 +325,16 @@ Public Class RelationshipTests
         Assert.Equal("""Success""", Lisp("(NET_SetReactorsEnabledStatus ""InvertLabels"" nil)"))
         Assert.Equal("(""InvertLabels"" """" nil)", Lisp("(NET_GetReactorToTrack nil ""InvertLabels"")"))
     End Sub
+
+    <Fact>
+    Public Sub AFailedSurfaceRelationshipLeavesTheAutoUpdateOn()
+        ' the feature line lies off the surface, so no elevation can be taken for it
+        Dim db As Database = Open(Ground.Replace("10,50,10; 90,50,10", "110,50,10; 190,50,10"))
+        Assert.Equal("nil", Lisp("(ceAddSurfaceToFeatureLineRelationship #140 #150 0.0)"))
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0 1)")
+        Command("CE_Add_Event")
+        SetElevation(db, &H100, 20)
+        Command("ce_Clear_Reactor_Queue")
+        Assert.Equal(21, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
 End Class
