@@ -101,8 +101,8 @@ Public Class ceResultBuffer
                 End If
             End If
         End If
-        ' Fewer than five values return Nothing.
-        If RbUBound < 3 Then
+        ' Fewer than four values return Nothing.
+        If RbUBound < 2 Then
             Return Nothing
         Else
             RbCounter = 0
@@ -274,7 +274,7 @@ Public Class ceResultBuffer
     Public Shared Sub AddIntegerToResult(ByRef MyBuff As ResultBuffer, ByVal FieldName As String, ByVal FieldValue As Integer)
         MyBuff.Add(New TypedValue(5016, -1))
         MyBuff.Add(New TypedValue(5005, FieldName))
-        MyBuff.Add(New TypedValue(5003, FieldValue))
+        MyBuff.Add(New TypedValue(5010, FieldValue))
         MyBuff.Add(New TypedValue(5017, -1))
     End Sub
 

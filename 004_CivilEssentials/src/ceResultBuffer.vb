@@ -99,7 +99,7 @@ Public Class ceResultBuffer
         If UB = -1 Then
             ' For a single-entry point buffer, element 0, 1 (and 2 for a Point3d) returns the X, Y
             ' or Z coordinate as a one-entry Double buffer. Any other ElementNumber falls through
-            ' and returns Nothing, because UB is below 3.
+            ' and returns Nothing, because UB is below 2.
             If rb.AsArray()(0).TypeCode = LispDataType.Point2d Then
                 Dim P2d As Point2d = CType(rb.AsArray()(0).Value, Point2d)
                 If ElementNumber = 0 Then
@@ -123,9 +123,9 @@ Public Class ceResultBuffer
                 End If
             End If
         End If
-        ' UB here is the index before the closing ListEnd, so buffers of four or fewer entries
+        ' UB here is the index before the closing ListEnd, so buffers of three or fewer entries
         ' return Nothing.
-        If UB < 3 Then Return Nothing
+        If UB < 2 Then Return Nothing
         Dim K As Integer = 0
         Do Until K >= UB Or rb.AsArray()(K).TypeCode = LispDataType.ListBegin
             K += 1
@@ -387,7 +387,7 @@ Public Class ceResultBuffer
         MyBuff.Add(New TypedValue(LispDataType.ListBegin, -1))
         MyBuff.Add(New TypedValue(LispDataType.Text, FieldName))
 
-        MyBuff.Add(New TypedValue(LispDataType.Int16, FieldValue))
+        MyBuff.Add(New TypedValue(LispDataType.Int32, FieldValue))
         MyBuff.Add(New TypedValue(LispDataType.ListEnd, -1))
 
     End Sub

@@ -110,8 +110,8 @@ Public Class ceResultBuffer
                 End If
             End If
         End If
-        ' Fewer than five values cannot hold a group, so Nothing.
-        If i < 3 Then Return Nothing
+        ' Fewer than four values cannot hold a group, so Nothing.
+        If i < 2 Then Return Nothing
 
         'this is not a real list. Elements that are sub lists (array within array)
         'are ignored here (group codes 1005 and 1006. I will try to add those as I run into them)
@@ -279,8 +279,7 @@ Public Class ceResultBuffer
     Public Shared Sub AddIntegerToResult(ByRef MyBuff As ResultBuffer, ByVal FieldName As String, ByVal FieldValue As Integer)
         MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin, -1))
         MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, FieldName))
-        ' Stored under the Int16 code, so only values in the 16-bit range fit it.
-        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Int16, FieldValue))
+        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Int32, FieldValue))
         MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, -1))
     End Sub
 
