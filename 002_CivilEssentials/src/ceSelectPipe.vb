@@ -394,10 +394,8 @@ Public Class ceSelectPipe
                 For i = 0 To qGL_TempPipes.Count - 1
                     SelectedPipes(i) = qGL_TempPipes.Item(i)
                 Next
+                SelectedPipesCount = SelectedPipes.Length
             End If
-
-
-            SelectedPipesCount = SelectedPipes.Length
 
 
         End If
@@ -768,6 +766,12 @@ Public Class ceSelectPipe
                 cmbPV_Aign.Items.Add(q_Alignment.Name.ToString)
             Next
 
+            If qGL_AlignmentLs.Count = 0 Then
+                qGL_ProfileViewLsLs.Clear()
+                cmbPV_ProfileV.Items.Clear()
+                Exit Sub
+            End If
+
             cmbPV_Aign.SelectedIndex = i
 
             qGL_ProfileViewLsLs.Clear()
@@ -958,10 +962,10 @@ Public Class ceSelectPipe
                 If ((Rect1(0) <= Rect3(0) And Rect3(0) <= Rect2(0)) And (Rect1(1) < Rect3(1) And Rect3(1) < Rect2(1))) Or ((Rect1(0) <= Rect4(0) And Rect4(0) <= Rect2(0)) And (Rect1(1) < Rect4(1) And Rect4(1) < Rect2(1))) Then
                     Dim myPipeNetworkParts As AeccPipeNetwork
                     ' Graph parts carry only a name, so they are matched back to pipes by name
-                    ' across every network in the document.
+                    ' within the current network.
                     For Each myPipeNetworkParts In page_pNetworkParts
                         For Each myPipeNetworkPart As AeccPipe In myPipeNetworkParts.Pipes
-                            If page_pNetworkPart.Name = myPipeNetworkPart.Name Then
+                            If page_pNetworkPart.Name = myPipeNetworkPart.Name AndAlso myPipeNetworkParts.Name = PipeNetwork.Name Then
                                 q_PipeLs.Add(myPipeNetworkPart)
                             End If
                         Next

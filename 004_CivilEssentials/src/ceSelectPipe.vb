@@ -408,11 +408,10 @@ Public Class ceSelectPipe
                             For i As Integer = 0 To qGL_TempPipes.Count - 1
                                 SelectedPipes(i) = qGL_TempPipes.Item(i)
                             Next
+                            SelectedPipesCount = SelectedPipes.Length
 
                         End If
 
-
-                        SelectedPipesCount = SelectedPipes.Length
 
 
                         Exit Sub
@@ -797,6 +796,11 @@ Public Class ceSelectPipe
                         For Each qL_Alignment In qGL_AlignmentLs
                             cmbPV_Aign.Items.Add(qL_Alignment.Name.ToString)
                         Next
+                        If qGL_AlignmentLs.Count = 0 Then
+                            qGL_ProfileViewLsLs.Clear()
+                            cmbPV_ProfileV.Items.Clear()
+                            Exit Sub
+                        End If
                         cmbPV_Aign.SelectedIndex = IndexAlign
 
                         qGL_ProfileViewLsLs.Clear()

@@ -344,10 +344,10 @@ Public Class ceSelectPipe
                     For i = 0 To qGL_TempPipes.Count - 1
                         SelectedPipes(i) = qGL_TempPipes.Item(i)
                     Next
+                    SelectedPipesCount = SelectedPipes.Length
 
                 End If
 
-                SelectedPipesCount = SelectedPipes.Length
 
             End If
         End If
@@ -674,7 +674,7 @@ Public Class ceSelectPipe
             TabControl1.SelectedIndex = cboSelectionMethod.SelectedIndex
         Else
             ' Each time this method is chosen, the combos reset to the first alignment and its
-            ' first profile view. qGL_AlignmentLs must not be empty, or Item(0) fails.
+            ' first profile view. With no alignment that has a profile view, both stay empty.
             If cboSelectionMethod.Text = "By Profile View" Then
 
                 TabControl1.SelectedIndex = cboSelectionMethod.SelectedIndex
@@ -685,6 +685,11 @@ Public Class ceSelectPipe
                 For Each i In qGL_AlignmentLs
                     cmbPV_Aign.Items.Add(i.Name.ToString)
                 Next
+                If qGL_AlignmentLs.Count = 0 Then
+                    qGL_ProfileViewLsLs.Clear()
+                    cmbPV_ProfileV.Items.Clear()
+                    Exit Sub
+                End If
                 ' Setting the index also fires the alignment combo handler, which fills the
                 ' profile view list as well.
                 cmbPV_Aign.SelectedIndex = myI

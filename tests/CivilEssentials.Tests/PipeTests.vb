@@ -347,4 +347,16 @@ Pipe 111
         Assert.Equal(0.6, p.InnerHeight, 6)
         Assert.Equal(97.5, p.StartPoint.Z, 6) ' 97.2 + 0.6 / 2, not 97.2 + 0.9 / 2
     End Sub
+
+    <Fact>
+    Public Sub PipeSelectionByProfileViewIsEmptyInADrawingWithoutProfileViews()
+        Open(Storm)
+        Using f As New Form
+            Dim c As New ceSelectPipe
+            f.Controls.Add(c)
+            f.Show()
+            c.cboSelectionMethod.Text = "By Profile View"
+            Assert.Equal(0, c.cmbPV_ProfileV.Items.Count)
+        End Using
+    End Sub
 End Class
