@@ -147,7 +147,7 @@ Public Class ceSelectPipe2
             ' the first four characters.
             lstPipe.Items.Add("     " + CurrentPipe.Name)
             SelectedPipesList.Add(CurrentPipe)
-            If Not CurrentPipe Is Nothing Then
+            If CurrentPipe Is BranchStartPipe Then
                 qGL_SelectedPipes.Add(CurrentPipe)
             End If
             Index = Find_Index_From_Pipe_Name(CurrentPipe.Name)
@@ -293,12 +293,12 @@ Public Class ceSelectPipe2
     Private Function PipeEndStructure(myPipe As AeccPipe) As AeccStructure
         ' Returns the downstream structure according to the flow direction.
         If myPipe.FlowDirection = AeccPipeFlowDirection.aeccPipeFlowDirectionStartToEnd Then
-            If Not myPipe.StartStructure Is Nothing Then
+            If Not myPipe.EndStructure Is Nothing Then
                 Return myPipe.EndStructure
             End If
             Return Nothing
         Else
-            If Not myPipe.EndStructure Is Nothing Then
+            If Not myPipe.StartStructure Is Nothing Then
                 Return myPipe.StartStructure
             End If
             Return Nothing

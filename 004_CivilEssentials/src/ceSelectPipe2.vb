@@ -183,7 +183,7 @@ Public Class ceSelectPipe2
             Do Until CurrentPipe Is Nothing
                 Me.lstPipe.Items.Add("     " & CurrentPipe.Name)
                 SelectedPipesList.Add(CurrentPipe)
-                If Not CurrentPipe Is Nothing Then
+                If CurrentPipe Is RunStartPipe Then
                     Me.qGL_SelectedPipes.Add(CurrentPipe)
                 End If
 

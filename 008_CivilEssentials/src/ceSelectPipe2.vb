@@ -174,7 +174,7 @@ Public Class ceSelectPipe2
         Do While CurrentPipe Is Nothing = False
             lstPipe.Items.Add("     " & CurrentPipe.Name)
             SelectedPipesList.Add(CurrentPipe)
-            If CurrentPipe Is Nothing = False Then
+            If CurrentPipe Is PipeStart Then
                 qGL_SelectedPipes.Add(CurrentPipe)
             End If
             SelectedPipesIdx = Find_Index_From_Pipe_Name(CurrentPipe.Name)
