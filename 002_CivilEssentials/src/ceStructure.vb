@@ -145,10 +145,10 @@ Public Class ceStructure
         If exclusionError = True Then
 
             Dim JunctionInver As Double
-            For i As Integer = 0 To myStructure.ConnectedPipesCount - 1
-                Dim mypipe As Autodesk.AECC.Interop.Pipe.AeccPipe = myStructure(i)
+            For i As Integer = 0 To ConnectedPipesCount(myStructure) - 1
+                Dim mypipe As Autodesk.AECC.Interop.Pipe.AeccPipe = ConnectedPipe(myStructure, i)
 
-                If mypipe.StartStructure.Handle = myStructure.Handle Then
+                If Not mypipe.StartStructure Is Nothing AndAlso mypipe.StartStructure.Handle = myStructure.Handle Then
                     ' The invert is the pipe's centre Z at this structure minus half its inner
                     ' diameter. For example, Z 100.0 and diameter 0.6 give 99.7. The value left
                     ' after the loop comes from the last pipe.
@@ -204,9 +204,9 @@ Public Class ceStructure
     ''' </summary>
     Public Shared Sub Update_SumpDepth(myStructure As Autodesk.AECC.Interop.Pipe.AeccStructure, SumpDepth As Double)
 
+        If myStructure Is Nothing Then Throw New Exception("ceStructure.Update_SumpDepth.myStructure")
         DebugProc.ddebug(1, String.Format("Before_Update_SumpDepth:name={0},SumpElevation= {1}, SumpDepth={2}, ToElev={3}, RimElev={4}, ControlBy={5}", _
                                      myStructure.Name, myStructure.SumpElevation, myStructure.SumpDepth, SumpDepth, myStructure.RimElevation, myStructure.ControlSumpBy))
-        If myStructure Is Nothing Then Throw New Exception("ceStructure.Update_SumpDepth.myStructure")
         If myStructure.ControlSumpBy = Autodesk.AECC.Interop.Pipe.AeccStructureControlSumpBy.aeccElevation Then
 
             ' 999999 marks that no connected pipe ends at this structure. In that case nothing is

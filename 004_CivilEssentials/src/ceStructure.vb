@@ -126,8 +126,8 @@ Public Class ceStructure
             Dim inv As Double
             ' 999999 marks "no invert found yet", so any real pipe invert is lower than it.
             Dim minelev As Double = 999999
-            While i < myStructure.ConnectedPipesCount
-                mypipe = myStructure.Item(i)
+            While i < ConnectedPipesCount(myStructure)
+                mypipe = ConnectedPipe(myStructure, i)
                 ' A pipe counts as starting here only when its start structure has this handle.
                 ' Every other pipe is measured at its end point.
                 If mypipe.StartStructure IsNot Nothing AndAlso mypipe.StartStructure.Handle = myStructure.Handle Then
@@ -177,10 +177,10 @@ Public Class ceStructure
 
     Public Shared Sub Update_SumpDepth(ByVal myStructure As AECC.Interop.Pipe.AeccStructure, ByVal SumpDepth As Double)
         'VBCSNT:ignore
-        DebugProc.ddebug(1, String.Format("Before_Update_SumpDepth:name={0},SumpElevation= {1}, SumpDepth={2}, ToElev={3}, RimElev={4}, ControlBy={5}", myStructure.Name, myStructure.SumpElevation, myStructure.SumpDepth, SumpDepth, myStructure.RimElevation, myStructure.ControlSumpBy))
         If myStructure Is Nothing Then
             Throw New Exception("ceStructure.Update_SumpDepth.myStructure")
         End If
+        DebugProc.ddebug(1, String.Format("Before_Update_SumpDepth:name={0},SumpElevation= {1}, SumpDepth={2}, ToElev={3}, RimElev={4}, ControlBy={5}", myStructure.Name, myStructure.SumpElevation, myStructure.SumpDepth, SumpDepth, myStructure.RimElevation, myStructure.ControlSumpBy))
         ' With elevation control, the requested depth is turned into a sump elevation below the
         ' lowest connected invert.
         If myStructure.ControlSumpBy = AECC.Interop.Pipe.AeccStructureControlSumpBy.aeccElevation Then

@@ -142,12 +142,12 @@ Public Class ceStructure
             Dim mininvert As Double = 999999
             'We sometime runs into error when code tring to match rim and sump elevation. 
             ' here we will just move sump elevation to the lowest invert allowed.
-            For ipipe = 0 To myStructure.ConnectedPipesCount - 1
-                pipeNew = myStructure.ConnectedPipe(ipipe)
+            For ipipe = 0 To ConnectedPipesCount(myStructure) - 1
+                pipeNew = ConnectedPipe(myStructure, ipipe)
                 ' A pipe that does not start at this structure is taken to end here. The
                 ' invert is that end's Z less half the inner diameter, e.g. 95.0 - 1.5 / 2 =
                 ' 94.25.
-                If pipeNew.StartStructure.Handle = myStructure.Handle Then
+                If pipeNew.StartStructure IsNot Nothing AndAlso pipeNew.StartStructure.Handle = myStructure.Handle Then
                     maxpipeinvert = pipeNew.StartPoint.Z - pipeNew.InnerDiameterOrWidth / 2
                 Else
                     maxpipeinvert = pipeNew.EndPoint.Z - pipeNew.InnerDiameterOrWidth / 2
@@ -197,12 +197,11 @@ Public Class ceStructure
     ''' first branch does not change ControlSumpBy, so only one branch runs.
     ''' </summary>
     Public Shared Sub Update_SumpDepth(ByVal myStructure As AeccStructure, ByVal SumpDepth As Double)
-        DebugProc.ddebug(1, String.Format("Before_Update_SumpDepth:name={0},SumpElevation= {1}, SumpDepth={2}, ToElev={3}, RimElev={4}, ControlBy={5}", _
-            myStructure.Name, myStructure.SumpElevation, myStructure.SumpDepth, SumpDepth, myStructure.RimElevation, myStructure.ControlSumpBy))
-
         If myStructure Is Nothing Then
             Throw New System.Exception("ceStructure.Update_SumpDepth.myStructure")
         End If
+        DebugProc.ddebug(1, String.Format("Before_Update_SumpDepth:name={0},SumpElevation= {1}, SumpDepth={2}, ToElev={3}, RimElev={4}, ControlBy={5}", _
+            myStructure.Name, myStructure.SumpElevation, myStructure.SumpDepth, SumpDepth, myStructure.RimElevation, myStructure.ControlSumpBy))
         ' First we need to determine how sump elev is control. If control by elevatin, then 
         If myStructure.ControlSumpBy = AeccStructureControlSumpBy.aeccControlBySumpElevation Then
             Dim ii As Integer
