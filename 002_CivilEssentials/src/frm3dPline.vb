@@ -430,11 +430,12 @@ Public Class frm3dPline
     End Sub
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
-        ' Ok and Cancel both call Close, so both go through the Closing prompt. Ok also has
-        ' DialogResult set in the designer.
+        ' Ok and Cancel both call Close; Ok sets CloseIt first so it skips the Closing prompt.
+        ' Ok also has DialogResult set in the designer.
         ISGUTTER = 1
 
         InternalReturnCode = 1
+        CloseIt = True
         Me.Close()
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click

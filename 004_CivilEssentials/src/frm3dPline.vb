@@ -408,10 +408,11 @@ Public Class frm3dPline
     
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
 
-        ' The caller reads ISGUTTER to learn which button was pressed. It is set before Close, so
-        ' it stays 1 even if the user then answers No and the dialog stays open.
+        ' The caller reads ISGUTTER to learn which button was pressed. CloseIt skips the exit
+        ' prompt, as Ok keeps the changes.
         ISGUTTER = 1
         InternalReturnCode = 1
+        CloseIt = True
         Close()
 
     End Sub
