@@ -61,9 +61,13 @@ Public Class frmAddBySideshot
         Me.Hide()
     End Sub
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
+        If Not MeasurementsValid() Then
+            MsgBox("Enter a number in each measurement box.")
+            Return
+        End If
         Arguments = New ResultBuffer
-        ' CDec follows the current culture and throws on empty or non-numeric text; the form then
-        ' stays shown with Arguments partly filled.
+        ' CDec follows the current culture; every measurement box has been checked above, so it
+        ' cannot fail on their text here.
         ceResultBuffer.AddDecimalToResult(Arguments, "hi", CDec(txtHI.Text))
         ceResultBuffer.AddDecimalToResult(Arguments, "rodheight", CDec(txtRodHeight.Text))
         ceResultBuffer.AddStringToResult(Arguments, "horizontalangle", CDec(txtHorizontalAngle.Text))
@@ -74,6 +78,10 @@ Public Class frmAddBySideshot
         Me.Hide()
     End Sub
     Private Sub cmdNext_Click(sender As Object, e As EventArgs) Handles cmdNext.Click
+        If Not MeasurementsValid() Then
+            MsgBox("Enter a number in each measurement box.")
+            Return
+        End If
         Arguments = New ResultBuffer
         ceResultBuffer.AddDecimalToResult(Arguments, "hi", CDec(txtHI.Text))
         ceResultBuffer.AddDecimalToResult(Arguments, "rodheight", CDec(txtRodHeight.Text))
@@ -86,4 +94,16 @@ Public Class frmAddBySideshot
         Me.Hide()
     End Sub
 
+    Private Function MeasurementsValid() As Boolean
+        Try
+            For Each value As String In {txtHI.Text, txtRodHeight.Text, txtHorizontalAngle.Text, txtVerticalAngle.Text, txtSlopeDistance.Text}
+                Dim parsed As Decimal = CDec(value)
+            Next
+            Return True
+        Catch ex As InvalidCastException
+            Return False
+        Catch ex As OverflowException
+            Return False
+        End Try
+    End Function
 End Class

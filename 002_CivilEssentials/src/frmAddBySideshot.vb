@@ -56,9 +56,12 @@ Public Class frmAddBySideshot
     End Sub
 
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
+        If Not MeasurementsValid() Then
+            MsgBox("Enter a number in each measurement box.")
+            Return
+        End If
         Arguments = New ResultBuffer
-        ' CDec throws on empty or non-numeric text, leaving Arguments partly filled and the form
-        ' still shown.
+        ' Every measurement box has been checked above, so CDec cannot fail on their text here.
         ceResultBuffer.AddDecimalToResult(Arguments, "hi", CDec(txtHI.Text))
         ceResultBuffer.AddDecimalToResult(Arguments, "rodheight", CDec(txtRodHeight.Text))
         ' The horizontal angle is parsed as a number but returned as a string, unlike the other
@@ -72,6 +75,10 @@ Public Class frmAddBySideshot
     End Sub
 
     Private Sub cmdNext_Click(sender As Object, e As EventArgs) Handles cmdNext.Click
+        If Not MeasurementsValid() Then
+            MsgBox("Enter a number in each measurement box.")
+            Return
+        End If
         Arguments = New ResultBuffer
         ceResultBuffer.AddDecimalToResult(Arguments, "hi", CDec(txtHI.Text))
         ceResultBuffer.AddDecimalToResult(Arguments, "rodheight", CDec(txtRodHeight.Text))
@@ -83,4 +90,17 @@ Public Class frmAddBySideshot
         ceResultBuffer.AddStringToResult(Arguments, "returncode", "next")
         Me.Hide()
     End Sub
+
+    Private Function MeasurementsValid() As Boolean
+        Try
+            For Each value As String In {txtHI.Text, txtRodHeight.Text, txtHorizontalAngle.Text, txtVerticalAngle.Text, txtSlopeDistance.Text}
+                Dim parsed As Decimal = CDec(value)
+            Next
+            Return True
+        Catch ex As InvalidCastException
+            Return False
+        Catch ex As OverflowException
+            Return False
+        End Try
+    End Function
 End Class

@@ -46,9 +46,12 @@ Public Class frmAddBySideshot
     End Sub
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
+        If Not MeasurementsValid() Then
+            MsgBox("Enter a number in each measurement box.")
+            Return
+        End If
         Me.Arguments = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        ' CDec throws on empty or non-numeric text, leaving Arguments as a new, partly filled
-        ' buffer with the form still shown.
+        ' Every measurement box has been checked above, so CDec cannot fail on their text here.
         ceResultBuffer.AddDecimalToResult(Me.Arguments, "hi", CDec(Me.txtHI.Text))
         ceResultBuffer.AddDecimalToResult(Me.Arguments, "rodheight", CDec(Me.txtRodHeight.Text))
         ' The horizontal angle goes back as text of the parsed decimal, unlike the other numbers,
@@ -62,6 +65,10 @@ Public Class frmAddBySideshot
     End Sub
 
     Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
+        If Not MeasurementsValid() Then
+            MsgBox("Enter a number in each measurement box.")
+            Return
+        End If
         Me.Arguments = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         ceResultBuffer.AddDecimalToResult(Me.Arguments, "hi", CDec(Me.txtHI.Text))
         ceResultBuffer.AddDecimalToResult(Me.Arguments, "rodheight", CDec(Me.txtRodHeight.Text))
@@ -72,4 +79,17 @@ Public Class frmAddBySideshot
         ceResultBuffer.AddStringToResult(Me.Arguments, "returncode", "next")
         Me.Hide()
     End Sub
+
+    Private Function MeasurementsValid() As Boolean
+        Try
+            For Each value As String In {Me.txtHI.Text, Me.txtRodHeight.Text, Me.txtHorizontalAngle.Text, Me.txtVerticalAngle.Text, Me.txtSlopeDistance.Text}
+                Dim parsed As Decimal = CDec(value)
+            Next
+            Return True
+        Catch ex As InvalidCastException
+            Return False
+        Catch ex As OverflowException
+            Return False
+        End Try
+    End Function
 End Class

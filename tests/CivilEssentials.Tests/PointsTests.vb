@@ -398,4 +398,15 @@ PointCreationSettings 1A0
         Assert.Equal("MANHOLE", made(0).FullDescription.Trim())
         Assert.False(db.AllObjects.OfType(Of BlockReference)().Any(Function(b) Not b.IsErased))
     End Sub
+
+    <Fact>
+    Public Sub SideshotDialogAsksAgainForAMeasurementThatIsNoNumber()
+        Open(Survey, "@set txtSlopeDistance x", "@click cmdOk", "@close ok", "@set txtSlopeDistance 25.5", "@click cmdOk")
+        Using frm As New frmAddBySideshot
+            frm.Arguments = Args("((""hi"" 1.5) (""rodheight"" 2.0) (""horizontalangle"" ""45"") (""verticalangle"" 90.0) (""slopedistance"" 10.0))")
+            ShowModal(frm)
+            Assert.Equal("((""hi"" 1.5) (""rodheight"" 2.0) (""horizontalangle"" ""45"") (""verticalangle"" 90.0) (""slopedistance"" 25.5) (""description"" """") (""returncode"" ""place""))",
+                         HostStart.Lisp.Print(frm.Arguments))
+        End Using
+    End Sub
 End Class
