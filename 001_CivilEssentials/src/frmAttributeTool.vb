@@ -58,12 +58,15 @@ Public Class frmAttributeTool
         Dim dblRoundCheck As Double
         If optPointGroup.Checked And cboPointGroup.SelectedIndex < 0 Then
             Util.MessageBoxError("Please select point group")
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         ElseIf optPointStyle.Checked And cboPointStyle.SelectedIndex < 0 Then
             Util.MessageBoxError("Please select point label style")
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         ElseIf Not Double.TryParse(txtRoundDecimal.Text, dblRoundCheck) Then
             Util.MessageBoxError("Please enter round decimal value")
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
 
         End If

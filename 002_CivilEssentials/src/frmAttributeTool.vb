@@ -41,15 +41,18 @@ Public Class frmAttributeTool
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If optPointGroup.Checked = True And cboPointGroup.SelectedIndex < 0 Then
             Util.MessageBoxError("Please select point group")
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         End If
         If optPointStyle.Checked = True And cboPointStyle.SelectedIndex < 0 Then
             Util.MessageBoxError("Please select point label style")
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         End If
         Dim RoundCheck As Double
         If Not Double.TryParse(txtRoundDecimal.Text, RoundCheck) Then
             Util.MessageBoxError("Please enter round decimal value")
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         End If
         Dim TypeCol As TypedValue '---selection type, group name or style name
@@ -76,8 +79,7 @@ Public Class frmAttributeTool
             RoundCol = New TypedValue(5003, 3)
         End If
         Dim RoundVal As TypedValue '---round decimal
-        ' Sent for every rounding mode. Only empty text is rejected above, so text that is not a
-        ' number throws here.
+        ' Sent for every rounding mode; the text was checked to be a number above.
         RoundVal = New TypedValue(5001, Convert.ToDouble(txtRoundDecimal.Text))
         ' Four values in fixed order: selection mode, name, rounding mode, decimal count.
         prbRet = New ResultBuffer(TypeCol, NameCol, RoundCol, RoundVal)
