@@ -389,6 +389,7 @@ Partial Class frmBRANORIOElement
         Me.RadioButton1.TabStop = True
         Me.RadioButton1.Text = "Hydraulic Grade Line"
         Me.RadioButton1.UseVisualStyleBackColor = True
+        Me.RadioButton1.Visible = False
         '
         'frmBRANORIOElement
         '
