@@ -275,8 +275,9 @@ Public Class frmBRANORIOElement
         'Get from Registry
         Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
 
-        If regKey.OpenSubKey("Software").OpenSubKey("Civil Essentials") IsNot Nothing Then
-            Dim ES As String = regKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("BRANORIOEngineers", "").ToString
+        Using swKey As Microsoft.Win32.RegistryKey = regKey.OpenSubKey("Software"), ceKey As Microsoft.Win32.RegistryKey = swKey.OpenSubKey("Civil Essentials")
+        If ceKey IsNot Nothing Then
+            Dim ES As String = ceKey.GetValue("BRANORIOEngineers", "").ToString
             Dim EL As List(Of String) = ES.Split({";"c}).ToList
 
             For Each E As String In EL
@@ -287,6 +288,7 @@ Public Class frmBRANORIOElement
                 End If
             Next
         End If
+        End Using
 
         If ComboBoxEngineer.Items.Count > 0 Then
             ' FindString matches case-insensitively on the start of an item, so a saved name can

@@ -214,9 +214,10 @@ Public Class frmBRANORIOElement
         Dim rk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser
         Dim LoadPoints As List(Of String)
 
-        If rk.OpenSubKey("Software").OpenSubKey("Civil Essentials") IsNot Nothing Then
+        Using swKey As Microsoft.Win32.RegistryKey = rk.OpenSubKey("Software"), ceKey As Microsoft.Win32.RegistryKey = swKey.OpenSubKey("Civil Essentials")
+        If ceKey IsNot Nothing Then
             LoadPoints =
-                rk.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("BRANORIOEngineers", "").ToString.Split(";"c).ToList
+                ceKey.GetValue("BRANORIOEngineers", "").ToString.Split(";"c).ToList
 
             For Each e As String In LoadPoints
                 ' Skips the "||" separators written by SaveEngineers.
@@ -225,6 +226,7 @@ Public Class frmBRANORIOElement
                 End If
             Next
         End If
+        End Using
 
         If ComboBoxEngineer.Items.Count > 0 Then
             ' FindString matches the first item that begins with EngineerName, ignoring case. When

@@ -280,10 +280,11 @@ Public Class frmBRANORIOElement
     ''' </summary>
     Private Sub GetEngineers()
         Dim ceRegKey As RegistryKey = Registry.CurrentUser
-        If ceRegKey.OpenSubKey("Software").OpenSubKey("Civil Essentials") IsNot Nothing Then
+        Using swKey As RegistryKey = ceRegKey.OpenSubKey("Software"), ceKey As RegistryKey = swKey.OpenSubKey("Civil Essentials")
+        If ceKey IsNot Nothing Then
             ' The registry value is split on the same ";||;" separator that SaveEngineers joins
             ' with.
-            Dim BRANORIOEngineersList As List(Of String) = ceRegKey.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("BRANORIOEngineers", "").ToString.Split(";||;").ToList
+            Dim BRANORIOEngineersList As List(Of String) = ceKey.GetValue("BRANORIOEngineers", "").ToString.Split(";||;").ToList
             For Each BRANORIOEngineersListItem In BRANORIOEngineersList
                 ' Pieces equal to "||" are skipped so separator fragments never become engineer
                 ' names.
@@ -292,6 +293,7 @@ Public Class frmBRANORIOElement
                 End If
             Next
         End If
+        End Using
 
         If ComboBoxEngineer.Items.Count > 0 Then
             ' FindString matches the first item that starts with the saved name, ignoring case, so
