@@ -176,7 +176,7 @@ Public Class frmCalcArea
         ' the returned values
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "frmCalcArea_Starting_Area_Number"))
         ' this would return a number
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtStartingArea.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtStartingArea.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "frmCalcArea_Enter_Number_of_People"))

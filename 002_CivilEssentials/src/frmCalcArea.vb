@@ -164,7 +164,7 @@ Public Class frmCalcArea
         qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))
 
         qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, "frmCalcArea_Starting_Area_Number"))
-        qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, Me.txtStartingArea.Value))
+        qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Double, CDbl(Me.txtStartingArea.Value)))
         qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))

@@ -156,7 +156,7 @@ Public Class frmCalcArea
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "frmCalcArea_Starting_Area_Number"))
         ' The Decimal from the control is stored as a Lisp real.
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtStartingArea.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtStartingArea.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
