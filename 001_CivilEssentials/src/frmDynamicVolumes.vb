@@ -189,10 +189,6 @@ Partial Public Class frmDynamicVolumes
         Dim UDPTotal As Integer
         Dim myArrayList As New ArrayList
 
-        'Set the classification to unclassified so no pesky errors
-        MyDatabase.Sites.Item(0).Parcels.Properties.SetUserDefinedPropertyClassification( _
-        CType(1, Autodesk.AECC.Interop.Land.AeccUDPClassificationApplyWay), "Unclassified")
-
 
         While ClassCount < ClassTotal
             MyClassification = MyDatabase.ParcelUserDefinedPropertyClassifications.Item(ClassCount)
@@ -204,7 +200,6 @@ Partial Public Class frmDynamicVolumes
             Do While (UDPCount < UDPTotal)
 
                 MyUDP = MyClassification.UserDefinedProperties.Item(UDPCount)
-                Dim strUDPType As Object = MyParcel.GetUserDefinedPropertyValue(MyUDP.Name)
                 myArrayList.Add(MyUDP.Name)
 
                 UDPCount = UDPCount + 1

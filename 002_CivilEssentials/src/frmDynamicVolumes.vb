@@ -185,7 +185,7 @@ Public Class frmDynamicVolumes
             Using tr
                 For Each selectedobject In SelSet
                     curObjId = selectedobject.ObjectId
-                    Part = TryCast(curObjId.GetObject(OpenMode.ForWrite), Parcel)
+                    Part = TryCast(curObjId.GetObject(OpenMode.ForRead), Parcel)
                     PartName = Part.Name()
                     ' Skips parcels already listed; removing a name lstNotSelected does not hold
                     ' does nothing.
@@ -213,10 +213,6 @@ Public Class frmDynamicVolumes
         Dim myvariant As Object
         Dim thisare As Object
 
-        ' This changes the drawing: every parcel in the first site is set to the "Unclassified"
-        ' classification, once for each parcel scanned.
-        idatabase.Sites.Item(0).Parcels.Properties.SetUserDefinedPropertyClassification(AECC.AeccUDPClassificationApplyWay.aeccUDPClassificationApplyAll, "Unclassified")
-
         While j < i
             pc = idatabase.ParcelUserDefinedPropertyClassifications.Item(j)
             n = pc.UserDefinedProperties.Count
@@ -224,7 +220,6 @@ Public Class frmDynamicVolumes
             thisare = pc.Name
             While x < n
                 ps = pc.UserDefinedProperties.Item(x)
-                myvariant = MyParcel.GetUserDefinedPropertyValue(ps.Name)
                 ' Names come from every classification, whatever the parcel, so each parcel yields
                 ' the same list; LoadParcelNames drops the repeats.
                 pList.Add(ps.Name)

@@ -198,9 +198,6 @@ Partial Public Class frmDynamicVolumes
         ay = 0
         arudpClassifications = acadDb3.ParcelUserDefinedPropertyClassifications.Count
         Dim Myarray As ArrayList = New ArrayList()
-        ' This runs once for every parcel and always targets the first site, whichever site
-        ' MyParcel belongs to.
-        acadDb3.Sites.Item(0).Parcels.Properties.SetUserDefinedPropertyClassification(AeccUDPClassificationApplyWay.aeccUDPClassificationApplyAll, "Unclassified")
         Do While (ay < arudpClassifications)
             udpClassification1 = acadDb3.ParcelUserDefinedPropertyClassifications.Item(ay)
             az = udpClassification1.UserDefinedProperties.Count
@@ -208,7 +205,6 @@ Partial Public Class frmDynamicVolumes
             Dim udpClassificationName1 As String = udpClassification1.Name
             Do While (ax < az)
                 udp = udpClassification1.UserDefinedProperties.Item(ax)
-                Dim what As Object = MyParcel.GetUserDefinedPropertyValue(udp.Name)
                 Myarray.Add(udp.Name)
                 ax = (ax + 1)
             Loop
