@@ -24,9 +24,8 @@ Public Class frmEBlock
             ceResultBuffer.AddStringToResult(args, "layer", cboLayer.Text)
             ceResultBuffer.AddBooleanToResult(args, "descriptor", chkDescriptor.Checked)
             ceResultBuffer.AddBooleanToResult(args, "delta", chkDelta.Checked)
-            ' CDec needs numeric text here whether or not Delta is checked; an empty or
-            ' non-numeric box makes this getter throw.
-            ceResultBuffer.AddDecimalToResult(args, "elevation delta", CDec(txtElevationDelta.Text))
+            ' Text that is not a number, such as an empty box while Delta is unticked, is sent as 0.
+            ceResultBuffer.AddDecimalToResult(args, "elevation delta", If(IsNumeric(txtElevationDelta.Text), CDec(txtElevationDelta.Text), 0D))
 
             Return args
         End Get

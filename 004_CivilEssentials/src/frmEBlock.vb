@@ -37,7 +37,8 @@ Public Class frmEBlock
 
             ceResultBuffer.AddBooleanToResult(rb, "delta", chkDelta.Checked)
 
-            ceResultBuffer.AddDecimalToResult(rb, "elevation delta", CDec(txtElevationDelta.Text))
+            ' Text that is not a number, such as an empty box while Delta is unticked, is sent as 0.
+            ceResultBuffer.AddDecimalToResult(rb, "elevation delta", If(IsNumeric(txtElevationDelta.Text), CDec(txtElevationDelta.Text), 0D))
 
             Return rb
 

@@ -409,4 +409,12 @@ PointCreationSettings 1A0
                          HostStart.Lisp.Print(frm.Arguments))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub EBlockHandsBackOkWithDeltaUntickedAndItsBoxEmpty()
+        Open(Survey, "@click cmdOk")
+        Dim result As String = HostStart.Lisp.Print(host.CallLisp("(CE_EBlock)"))
+        Assert.StartsWith("((""returncode"" ""OK"")", result)
+        Assert.EndsWith("(""delta"" nil) (""elevation delta"" 0.0))", result)
+    End Sub
 End Class
