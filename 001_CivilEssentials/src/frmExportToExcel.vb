@@ -215,7 +215,10 @@ Partial Public Class frmExportToExcel
                 Else
                     pipeRunPipe = pipeRunPipe.GetUpStreamPipe(shortPipeList)
                 End If
-                If pipeRunPipe IsNot Nothing Then pipeProcessItem.IsLoaded = True
+                If pipeRunPipe IsNot Nothing Then
+                    pipeProcessItem = FindPipeProcessItem(CType(pipeRunPipe.pipeAeccObj, Autodesk.AECC.Interop.Pipe.IAeccPipe).Name)
+                    pipeProcessItem.IsLoaded = True
+                End If
             End While
 
         End If
@@ -244,7 +247,10 @@ Partial Public Class frmExportToExcel
                 Else
                     pipeRunPipe = pipeRunPipe.GetDownStreamPipe(shortPipeList)
                 End If
-                If pipeRunPipe IsNot Nothing Then pipeProcessItem.IsLoaded = True
+                If pipeRunPipe IsNot Nothing Then
+                    pipeProcessItem = FindPipeProcessItem(pipeRunPipe.PipeName)
+                    pipeProcessItem.IsLoaded = True
+                End If
             End While
 
         End If

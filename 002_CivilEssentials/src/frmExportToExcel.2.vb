@@ -189,6 +189,7 @@ Partial Public Class frmExportToExcel
                     pipeFitting = pipeFitting.GetUpStreamPipe(shortPipeList)
                 End If
                 If Not pipeFitting Is Nothing Then
+                    CPItem = FindPipeProcessItem(pipeFitting.pipeAeccObj.Name)
                     CPItem.IsLoaded = True
                 End If
             Loop Until pipeFitting Is Nothing
@@ -216,6 +217,7 @@ Partial Public Class frmExportToExcel
                     pipeFitting = pipeFitting.GetDownStreamPipe(shortPipeList)
                 End If
                 If Not pipeFitting Is Nothing Then
+                    CPItem = FindPipeProcessItem(pipeFitting.PipeName)
                     CPItem.IsLoaded = True
                 End If
             Loop Until pipeFitting Is Nothing

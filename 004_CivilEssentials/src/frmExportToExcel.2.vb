@@ -196,6 +196,7 @@ Partial Public Class frmExportToExcel
                     ANewPipe = ANewPipe.GetUpStreamPipe(CivilPipeNames)
                 End If
                 If Not (ANewPipe Is Nothing) Then
+                    TempPipeInfo = FindPipeProcessItem(ANewPipe.pipeAeccObj.Name)
                     TempPipeInfo.IsLoaded = True
                 End If
             Loop
@@ -218,6 +219,7 @@ Partial Public Class frmExportToExcel
                     ANewPipe = ANewPipe.GetDownStreamPipe(shortPipeList)
                 End If
                 If Not (ANewPipe Is Nothing) Then
+                    TempPipeInfo = FindPipeProcessItem(ANewPipe.PipeName)
                     TempPipeInfo.IsLoaded = True
                 End If
             Loop
