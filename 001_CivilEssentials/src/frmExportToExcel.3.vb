@@ -320,15 +320,15 @@ Partial Public Class frmExportToExcel
 
         'Check to see if we need to update the pipe invert in the drawing
         '
+        currentPipeHeight = currentpipe.InnerHeight
         If Check_Column(txtStartInvert) Then
             cellname = txtStartInvert & CurrentExcelRow
             'always read from excel on import
             If IsNumeric(ExcelWorkSheet.Range(cellname).Value) Then
                 ' The sheet holds the invert, but the pipe's Z is set half the inner height
                 ' above it. For example, an invert of 100.00 with an inner height of 0.60
-                ' gives Z 100.30. currentPipeHeight is in drawing units. With size columns it
-                ' is read after any resize, so the new height is used. With no size columns
-                ' it is the pipe's current inner height.
+                ' gives Z 100.30. currentPipeHeight is in drawing units, read after any resize
+                ' or size swap, so the new height is used.
                 If currentpipe.StartPoint.Z <> CDbl(ExcelWorkSheet.Range(cellname).Value) + currentPipeHeight / 2 Then
                     currentpipe.SetStartPointZ(CDbl(ExcelWorkSheet.Range(cellname).Value) + currentPipeHeight / 2)
                 End If
@@ -500,7 +500,7 @@ Partial Public Class frmExportToExcel
 
                 StartStructureTopDia = aStartStructure.StructureInnerDiameterOrWidth
 
-                If Not StartStructureTopDiaFromExcel.ApproximatelyEquals(StartStructureTopDia) Then
+                If IsNumeric(ExcelWorkSheet.Range(cellname).Value) AndAlso Not StartStructureTopDiaFromExcel.ApproximatelyEquals(StartStructureTopDia) Then
                     ' The structure arrives as a COM object. Its ObjectId is opened for write
                     ' so the managed resize can run, which needs a transaction open around
                     ' this call.
@@ -606,7 +606,7 @@ Partial Public Class frmExportToExcel
 
                 EndStructureTopDia = aEndStructure.StructureInnerDiameterOrWidth
 
-                If Not EndStructureTopDiaFromExcel.ApproximatelyEquals(EndStructureTopDia) Then
+                If IsNumeric(ExcelWorkSheet.Range(cellname).Value) AndAlso Not EndStructureTopDiaFromExcel.ApproximatelyEquals(EndStructureTopDia) Then
                     Dim objId As ObjectId = DBObject.FromAcadObject(aEndStructure)
                     Dim dbObj As DBObject = objId.GetObject(OpenMode.ForWrite)
                     CType(dbObj, Civil.DatabaseServices.Structure).ResizeStructure(PipeNtwrkPartValues, EndStructureTopDiaFromExcel)

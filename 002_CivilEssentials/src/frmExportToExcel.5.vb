@@ -261,6 +261,7 @@ Partial Public Class frmExportToExcel
             End If
         End If
 
+        currentpipeheight = currentpipe.InnerHeight
         If Check_Column(txtStartInvert) Then
             excelcellname = txtStartInvert & CurrentExcelRow
             ' Blank or non-numeric cells leave the elevation untouched.
@@ -388,7 +389,7 @@ Partial Public Class frmExportToExcel
                 excelcellname = txtSMDiameter & CurrentExcelRow
                 dMHDiameter = ExcelWorkSheet.Range(excelcellname).Value
                 dcurrentstructrdiameter = currentstruct.StructureInnerDiameterOrWidth
-                If Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
+                If IsNumeric(ExcelWorkSheet.Range(excelcellname).Value) AndAlso Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
                     ' The resize is done on the .NET Structure, opened for write from the COM
                     ' object's id.
                     Dim oId As ObjectId = DBObject.FromAcadObject(currentstruct)
@@ -481,7 +482,7 @@ Partial Public Class frmExportToExcel
                 excelcellname = txtEMDiameter & CurrentExcelRow
                 dMHDiameter = ExcelWorkSheet.Range(excelcellname).Value
                 dcurrentstructrdiameter = currentstruct.StructureInnerDiameterOrWidth
-                If Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
+                If IsNumeric(ExcelWorkSheet.Range(excelcellname).Value) AndAlso Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
                     Dim oId As ObjectId = DBObject.FromAcadObject(currentstruct)
                     Dim oStructure As Autodesk.Civil.DatabaseServices.Structure = oId.GetObject(OpenMode.ForWrite)
                     oStructure.ResizeStructure(PipeNtwrkPartValues, dMHDiameter)

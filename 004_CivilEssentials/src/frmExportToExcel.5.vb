@@ -281,6 +281,7 @@ Partial Public Class frmExportToExcel
         End If
         'set start invert
 
+        drawingheight = currentpipe.InnerHeight
         If Check_Column(Me.txtStartInvert) = True Then
 
             currentcell = Me.txtStartInvert & CStr(Me.CurrentExcelRow)
@@ -290,8 +291,7 @@ Partial Public Class frmExportToExcel
 
                 ' The sheet holds the invert but the pipe point is set at invert plus half the
                 ' inner height. For example, invert 100.00 and inner height 1.5 give Z 100.75.
-                ' drawingheight is the pipe's inner height; with size columns it is re-read after
-                ' a resize.
+                ' drawingheight is the pipe's inner height, read after any resize or size swap.
                 If currentpipe.StartPoint.Z <> CDbl(Me.ExcelWorkSheet.Range(currentcell).Value) + drawingheight / 2 Then
                     currentpipe.SetStartPointZ(CDbl(Me.ExcelWorkSheet.Range(currentcell).Value) + drawingheight / 2)
                 End If
@@ -441,11 +441,10 @@ Partial Public Class frmExportToExcel
             If Check_Column(Me.txtSMDiameter) = True Then
 
                 currentcell = Me.txtSMDiameter & CStr(Me.CurrentExcelRow)
-                ' An empty cell gives 0 here, which then differs from any nonzero structure width
-                ' and triggers a resize.
+                ' An empty cell gives 0 here; it leaves the structure as it is.
                 Dim structwidth = CDbl(Me.ExcelWorkSheet.Range(currentcell).Value)
 
-                If structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
+                If IsNumeric(Me.ExcelWorkSheet.Range(currentcell).Value) AndAlso structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
 
                     ' The resize goes through the .NET Structure, opened for write from the COM
                     ' object. The rim, sump and UDP edits that follow go through the COM object.
@@ -546,7 +545,7 @@ Partial Public Class frmExportToExcel
                 currentcell = Me.txtEMDiameter & CStr(Me.CurrentExcelRow)
                 Dim structwidth = CDbl(Me.ExcelWorkSheet.Range(currentcell).Value)
 
-                If structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
+                If IsNumeric(Me.ExcelWorkSheet.Range(currentcell).Value) AndAlso structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
 
                     CType(DBObject.FromAcadObject(structure1).GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Structure).ResizeStructure(PipeNtwrkPartValues, structwidth)
 

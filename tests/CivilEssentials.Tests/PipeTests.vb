@@ -359,4 +359,26 @@ Pipe 111
             Assert.Equal(0, c.cmbPV_ProfileV.Items.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ImportFromExcelLeavesAStructureWhoseDiameterCellIsBlank()
+        Dim db = Open(Storm)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelWriteString(16, 2, "P1")
+        x.ExcelSaveAndClose()
+        Lisp("(NET_SeldadorExportPipesToExcel)")
+        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
+        frm.rbtImportFromExcel.Checked = True
+        frm.txtExcelFile.Text = file
+        frm.cmdTab1Next.PerformClick()
+        frm.txtStartRow.Text = "16"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(6).Cells(1).Value = ""
+        frm.dgStartManhole.Rows(1).Cells(1).Value = "ad" ' the start manhole's diameter column, empty in row 16
+        frm.cmdTab2Next.PerformClick()
+        frm.Close()
+        Assert.Equal("1200 mm dia Concentric Cylindrical Structure", Parts(Of [Structure])(db)(0).PartSizeName)
+    End Sub
 End Class
