@@ -172,7 +172,7 @@ Public Class frmGradeTool
             If CBool(ResultBufferGroup1.AsArray(0).Value) Then
                 ' Checking rbDistanceEntity raises its CheckedChanged handler whenever it was not
                 ' already checked. That handler sets ReturnMethod to "PICKREFERENCELINE" and hides
-                ' the form.
+                ' the form; ReturnMethod is set back to "EXIT" below.
                 rbDistanceEntity.Checked = True
                 Me.Button6.Enabled = True
             Else
@@ -181,6 +181,7 @@ Public Class frmGradeTool
                 rbDistanceLinear.Checked = True
             End If
         End If
+        ReturnMethod = "EXIT"
         ResultBufferGroup1 = CivilEssentials.ceResultBuffer.GetGroup(MyResBuff, "UseBlock")
         If Not ResultBufferGroup1 Is Nothing Then
             ' "BLOCK", in any letter case, hides the leader and text size inputs. Any other value
@@ -411,6 +412,7 @@ Public Class frmGradeTool
             ' stored under the current user's key.
             subKey.SetValue("x", Me.Left, Microsoft.Win32.RegistryValueKind.DWord)
             subKey.SetValue("y", Me.Top, Microsoft.Win32.RegistryValueKind.DWord)
+            subKey.Close()
         End If
 
         ReturnMethod = "EXIT"
@@ -890,7 +892,7 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grade1_2
 
                     Case "txtGrade1_2"
-                        Grade1_2 = txtGrade1_2.Text
+                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = (Grade1_2 / 100) * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -933,7 +935,7 @@ Public Class frmGradeTool
                         Recalc_Grade_2_3_and_Delta_2_3_using_Elev_2_and_Elev3(Elev2, Dist2_3, Elev3)
 
                     Case "txtGrade1_2"
-                        Grade1_2 = txtGrade1_2.Text
+                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -962,7 +964,7 @@ Public Class frmGradeTool
                         txtElev3.Text = Math.Round(Elev3, ElevRounding).ToString
 
                     Case "txtGrade2_3"
-                        Grade2_3 = txtGrade2_3.Text
+                        Grade2_3 = Grade2_3Field.Grade
                         Grade2_3Field.Grade = Grade2_3
                         Delta2_3 = Dist2_3 * (Grade2_3 / 100)
                         txtDelta2_3.Text = Math.Round(Delta2_3, ElevRounding).ToString
@@ -1018,7 +1020,7 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grade2_3
                     Case "txtGrade1_2"
 
-                        Grade1_2 = txtGrade1_2.Text
+                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString

@@ -188,7 +188,8 @@ Public Class frmGradeTool
 
 
         ' When the checked state changes, the distance radio handlers run, setting ReturnMethod to
-        ' PICKREFERENCELINE or REMOVEREFERENCELINE and hiding the form.
+        ' PICKREFERENCELINE or REMOVEREFERENCELINE and hiding the form; ReturnMethod is set back to
+        ' EXIT afterwards, as loading is no user action.
         MyResBuffEntry = ceResultBuffer.GetGroup(MyResBuff, "GT:isPL")
         If MyResBuffEntry IsNot Nothing Then
             If MyResBuffEntry.AsArray(0).Value Then
@@ -198,6 +199,7 @@ Public Class frmGradeTool
                 rbDistanceLinear.Checked = True
             End If
         End If
+        ReturnMethod = "EXIT"
 
         '******
         '****** Set Leader Options: Hide when Block is being used
@@ -431,6 +433,7 @@ Public Class frmGradeTool
         If myReg IsNot Nothing Then
             myReg.SetValue("x", Me.Left, Microsoft.Win32.RegistryValueKind.DWord)
             myReg.SetValue("y", Me.Top, Microsoft.Win32.RegistryValueKind.DWord)
+            myReg.Close()
         End If
         ReturnMethod = "EXIT"
         Me.Hide()
@@ -932,8 +935,8 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grade1_2
 
                     Case "txtGrade1_2"
-                        ' Read from the text, not the Grade property, as the user just typed it.
-                        Grade1_2 = txtGrade1_2.Text
+                        ' Read through the Grade property, which uses the typed text only when the user changed it.
+                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -972,7 +975,7 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grade1_2
                         Recalc_Grade_2_3_and_Delta_2_3_using_Elev_2_and_Elev3(Elev2, Dist2_3, Elev3)
                     Case "txtGrade1_2"
-                        Grade1_2 = txtGrade1_2.Text
+                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -993,7 +996,7 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grade2_3
                         txtElev3.Text = Math.Round(Elev3, ElevRounding).ToString
                     Case "txtGrade2_3"
-                        Grade2_3 = txtGrade2_3.Text
+                        Grade2_3 = Grade2_3Field.Grade
                         Grade2_3Field.Grade = Grade2_3
                         Delta2_3 = Dist2_3 * (Grade2_3 / 100)
                         txtDelta2_3.Text = Math.Round(Delta2_3, ElevRounding).ToString
@@ -1054,7 +1057,7 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grade2_3
 
                     Case "txtGrade1_2"
-                        Grade1_2 = txtGrade1_2.Text
+                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString

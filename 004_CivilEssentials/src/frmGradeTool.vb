@@ -149,8 +149,9 @@ Public Class frmGradeTool
         GradeResBuff = ceResultBuffer.GetGroup(MyResBuff, "GT:isPL")
         If Not GradeResBuff Is Nothing Then
             ' Checking rbDistanceEntity here raises rbDistanceEntity_CheckedChanged, which sets
-            ' ReturnMethod to PICKREFERENCELINE and hides the form. Setting rbDistanceLinear
-            ' raises nothing when it is already checked, as it is in the designer.
+            ' ReturnMethod to PICKREFERENCELINE and hides the form; ReturnMethod is set back to
+            ' EXIT below. Setting rbDistanceLinear raises nothing when it is already checked, as
+            ' it is in the designer.
             If GradeResBuff.AsArray(0).Value Then
                 rbDistanceEntity.Checked = True
                 Button6.Enabled = True
@@ -158,6 +159,7 @@ Public Class frmGradeTool
                 rbDistanceLinear.Checked = True
             End If
         End If
+        ReturnMethod = "EXIT"
 
         GradeResBuff = ceResultBuffer.GetGroup(MyResBuff, "UseBlock")
         If Not GradeResBuff Is Nothing Then
@@ -418,6 +420,7 @@ Public Class frmGradeTool
             ' The form position is stored per user as DWORD values.
             loAppKey.SetValue("x", Me.Left, RegistryValueKind.DWord)
             loAppKey.SetValue("y", Me.Top, RegistryValueKind.DWord)
+            loAppKey.Close()
         End If
 
         ReturnMethod = "EXIT"
@@ -1055,7 +1058,7 @@ Public Class frmGradeTool
                         Grd1_2 = (Delta1_2 / Dist1_2) * 100
                         Grade1_2Field.Grade = Grd1_2
                     Case Is = "txtGrade1_2"     ' Changed Grade 1 to 2
-                        Grd1_2 = CDbl(txtGrade1_2.Text)
+                        Grd1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grd1_2
                         Delta1_2 = Grd1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -1094,7 +1097,7 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grd1_2
                         Recalc_Grade_2_3_and_Delta_2_3_using_Elev_2_and_Elev3(Elev2, Dist2_3, Elev3)
                     Case Is = "txtGrade1_2"  ' Changed Grade 1 to 2
-                        Grd1_2 = CDbl(txtGrade1_2.Text)
+                        Grd1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grd1_2
                         Delta1_2 = Grd1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -1115,7 +1118,7 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grd2_3
                         txtElev3.Text = Math.Round(Elev3, ElevRounding).ToString
                     Case Is = "txtGrade2_3"  ' Changed Grade 2 to 3
-                        Grd2_3 = CDbl(txtGrade2_3.Text)
+                        Grd2_3 = Grade2_3Field.Grade
                         Grade2_3Field.Grade = Grd2_3
                         Delta2_3 = Dist2_3 * (Grd2_3 / 100)
                         txtDelta2_3.Text = Math.Round(Delta2_3, ElevRounding).ToString
@@ -1170,7 +1173,7 @@ Public Class frmGradeTool
                         Grd2_3 = (Delta2_3 / Dist2_3) * 100
                         Grade2_3Field.Grade = Grd2_3
                     Case Is = "txtGrade1_2"  ' Changed Grade 1 to 2
-                        Grd1_2 = CDbl(txtGrade1_2.Text)
+                        Grd1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grd1_2
                         Delta1_2 = Grd1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
