@@ -385,11 +385,10 @@ Partial Public Class frmLotLineDesignerOld
     End Function
 
     ''' <summary>
-    ''' Only "true" in any letter case gives True, and any other text gives False. A Nothing
-    ''' argument throws NullReferenceException.
+    ''' Only "true" in any letter case gives True, and any other text or Nothing gives False.
     ''' </summary>
     Private Function MBool(ByVal field As String) As Boolean
-        If field.ToUpper = "TRUE" Then Return True
+        If field IsNot Nothing AndAlso field.ToUpper = "TRUE" Then Return True
         Return False
     End Function
 

@@ -817,7 +817,7 @@ Public Class frmLotLineDesignerOld
     ''' Only "true", in any letter case, gives True; every other string gives False.
     ''' </summary>
     Private Function MBool(ByVal field As String) As Boolean
-        If field.ToUpper = "TRUE" Then
+        If field IsNot Nothing AndAlso field.ToUpper = "TRUE" Then
             Return True
         Else
             Return False

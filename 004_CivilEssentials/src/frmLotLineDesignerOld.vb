@@ -721,11 +721,11 @@ Public Class frmLotLineDesignerOld
     End Function
     ''' <summary>
     ''' Returns True only for "true" in any letter case; anything else, including an empty string,
-    ''' gives False. Nothing makes ToUpper throw, so callers must pass a real string.
+    ''' gives False, and so does Nothing.
     ''' </summary>
     Private Function MBool(ByVal field As String) As Boolean
         Dim R As Boolean
-        If field.ToUpper = "TRUE" Then
+        If field IsNot Nothing AndAlso field.ToUpper = "TRUE" Then
             R = True
         Else
             R = False
