@@ -114,7 +114,20 @@ Public Class frmLotPt_DCL
     End Sub
 
     Private Sub cmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOk.Click
-
+        ' CDec throws on empty or non-numeric text, so the numbers are read first and the
+        ' form stays open until they convert.
+        Dim ptNumber As Decimal
+        Dim searchWindow As Decimal
+        Try
+            ptNumber = CDec(txtStart.Text)
+            searchWindow = CDec(txtDistance.Text)
+        Catch ex As InvalidCastException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        Catch ex As OverflowException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        End Try
         Arguments = New ResultBuffer
 
         If rbLayer.Checked Then
@@ -136,10 +149,8 @@ Public Class frmLotPt_DCL
         End If
 
         ceResultBuffer.AddStringToResult(Arguments, "added_descriptor", txtDescriptor.Text)
-        ' CDec raises on empty or non-numeric text. The form then stays open with Arguments partly
-        ' filled.
-        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", CDec(txtStart.Text))
-        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", CDec(txtDistance.Text))
+        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", ptNumber)
+        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", searchWindow)
         ceResultBuffer.AddStringToResult(Arguments, "civil3dpointgroup", cboPointGroup.Text)
 
         Me.Hide()

@@ -101,6 +101,20 @@ Public Class frmLotPt_DCL
     End Sub
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
+        ' CDec throws on empty or non-numeric text, so the numbers are read first and the
+        ' form stays open until they convert.
+        Dim ptNumber As Decimal
+        Dim searchWindow As Decimal
+        Try
+            ptNumber = CDec(txtStart.Text)
+            searchWindow = CDec(txtDistance.Text)
+        Catch ex As InvalidCastException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        Catch ex As OverflowException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        End Try
         ' A fresh buffer replaces the defaults, so only keys written below reach the caller.
         Arguments = New ResultBuffer
         If rbLayer.Checked Then
@@ -119,9 +133,8 @@ Public Class frmLotPt_DCL
             ceResultBuffer.AddStringToResult(Arguments, "copy_elev", "2")
         End If
         ceResultBuffer.AddStringToResult(Arguments, "added_descriptor", txtDescriptor.Text)
-        ' CDec throws on empty or non-numeric text, so Hide is never reached.
-        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", CDec(txtStart.Text))
-        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", CDec(txtDistance.Text))
+        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", ptNumber)
+        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", searchWindow)
         ceResultBuffer.AddStringToResult(Arguments, "civil3dpointgroup", cboPointGroup.Text)
         Me.Hide()
     End Sub

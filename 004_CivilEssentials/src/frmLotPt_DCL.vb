@@ -82,6 +82,20 @@ Public Class frmLotPt_DCL
     End Sub
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         'Triggers when ok button is clicked
+        ' CDec throws on empty or non-numeric text, so the numbers are read first and the
+        ' form stays open until they convert.
+        Dim ptNumber As Decimal
+        Dim searchWindow As Decimal
+        Try
+            ptNumber = CDec(txtStart.Text)
+            searchWindow = CDec(txtDistance.Text)
+        Catch ex As InvalidCastException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        Catch ex As OverflowException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        End Try
         Me.Arguments = New ResultBuffer 'create result buffer
 
         'store entity selection mode
@@ -103,10 +117,8 @@ Public Class frmLotPt_DCL
             ceResultBuffer.AddStringToResult(Me.Arguments, "copy_elev", "2")
         End If
         ceResultBuffer.AddStringToResult(Me.Arguments, "added_descriptor", txtDescriptor.Text)
-        ' An empty or non-numeric start number or distance makes CDec throw before Hide, leaving
-        ' Arguments partly filled.
-        ceResultBuffer.AddDecimalToResult(Me.Arguments, "ptnumber", CDec(txtStart.Text))
-        ceResultBuffer.AddDecimalToResult(Me.Arguments, "search_window", CDec(txtDistance.Text))
+        ceResultBuffer.AddDecimalToResult(Me.Arguments, "ptnumber", ptNumber)
+        ceResultBuffer.AddDecimalToResult(Me.Arguments, "search_window", searchWindow)
         ceResultBuffer.AddStringToResult(Me.Arguments, "civil3dpointgroup", cboPointGroup.Text)
 
         Me.Hide()

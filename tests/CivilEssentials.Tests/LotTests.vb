@@ -297,4 +297,10 @@ AttributeDefinition 102
         Run()
         Assert.Equal(51.75, CType(db.TryGetObjectId(&H140).GetObject(OpenMode.ForRead), BlockReference).Position.Z, 6)
     End Sub
+
+    <Fact>
+    Public Sub LotPointsDialogAsksAgainForAStartNumberThatIsNoNumber()
+        Open("(CE_frmLotPT_DCL ((""ptnumber"" 100) (""search_window"" 5.0)))", "@set txtStart abc", "@click cmdOk", "@close ok", "@set txtStart 120", "@click cmdOk")
+        Assert.Contains("(""ptnumber"" 120.0) (""search_window"" 5.0)", Run())
+    End Sub
 End Class
