@@ -97,6 +97,20 @@ Public Class frmLotPt_DCL_ldd
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
 
+        ' CDec throws on empty or non-numeric text, so both numbers are read before Arguments
+        ' is replaced. The dialog then stays open.
+        Dim ptNumber As Decimal
+        Dim searchWindow As Decimal
+        Try
+            ptNumber = CDec(txtStart.Text)
+            searchWindow = CDec(txtDistance.Text)
+        Catch ex As InvalidCastException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        Catch ex As OverflowException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        End Try
         ' A new buffer replaces the defaults passed in, so the caller gets only the keys written
         ' below.
         Arguments = New ResultBuffer
@@ -123,9 +137,8 @@ Public Class frmLotPt_DCL_ldd
 
         ceResultBuffer.AddStringToResult(Arguments, "added_descriptor", txtDescriptor.Text)
 
-        ' Empty or non-numeric text throws here, before the form hides.
-        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", CType(txtStart.Text, Decimal))
-        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", CType(txtDistance.Text, Decimal))
+        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", ptNumber)
+        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", searchWindow)
 
         Hide()
     End Sub

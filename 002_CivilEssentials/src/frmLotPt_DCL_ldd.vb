@@ -79,6 +79,20 @@ Public Class frmLotPt_DCL_ldd
     End Sub
 
     Private Sub cmdOk_Click(sender As System.Object, e As System.EventArgs) Handles cmdOk.Click
+        ' CDec throws on empty or non-numeric text, so both numbers are read before Arguments
+        ' is replaced. The dialog then stays open.
+        Dim ptNumber As Decimal
+        Dim searchWindow As Decimal
+        Try
+            ptNumber = CDec(Me.txtStart.Text)
+            searchWindow = CDec(Me.txtDistance.Text)
+        Catch ex As InvalidCastException
+            System.Windows.Forms.MessageBox.Show("Enter a number for the start number and the distance.")
+            Return
+        Catch ex As OverflowException
+            System.Windows.Forms.MessageBox.Show("Enter a number for the start number and the distance.")
+            Return
+        End Try
         ' The new buffer replaces the input, so only the groups written below reach the caller.
         Me.Arguments = New ResultBuffer
          If Me.rbLayer.Checked Then
@@ -98,10 +112,8 @@ Public Class frmLotPt_DCL_ldd
             ceResultBuffer.AddStringToResult(Me.Arguments, "copy_elev", "2")
         End If
         ceResultBuffer.AddStringToResult(Me.Arguments, "added_descriptor", Me.txtDescriptor.Text)
-        ' CDec throws on empty or non-numeric text. Arguments then holds only the groups added so
-        ' far, and Hide is not reached.
-        ceResultBuffer.AddDecimalToResult(Me.Arguments, "ptnumber", CDec(Me.txtStart.Text))
-        ceResultBuffer.AddDecimalToResult(Me.Arguments, "search_window", CDec(Me.txtDistance.Text))
+        ceResultBuffer.AddDecimalToResult(Me.Arguments, "ptnumber", ptNumber)
+        ceResultBuffer.AddDecimalToResult(Me.Arguments, "search_window", searchWindow)
 
         Me.Hide()
     End Sub

@@ -72,6 +72,20 @@ Public Class frmLotPt_DCL_ldd
     End Sub
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
+        ' CDec throws on empty or non-numeric text, so both numbers are read before Arguments
+        ' is replaced. The dialog then stays open.
+        Dim ptNumber As Decimal
+        Dim searchWindow As Decimal
+        Try
+            ptNumber = CDec(txtStart.Text)
+            searchWindow = CDec(txtDistance.Text)
+        Catch ex As InvalidCastException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        Catch ex As OverflowException
+            MsgBox("Enter a number for the start number and the distance.")
+            Return
+        End Try
         Arguments = New ResultBuffer
         If rbLayer.Checked = True Then
             ceResultBuffer.AddIntegerToResult(Arguments, "entity_sel", 1)
@@ -89,10 +103,8 @@ Public Class frmLotPt_DCL_ldd
             ceResultBuffer.AddStringToResult(Arguments, "copy_elev", "2")
         End If
         ceResultBuffer.AddStringToResult(Arguments, "added_descriptor", txtDescriptor.Text)
-        ' Both boxes must hold numbers. CDec throws on empty or non-numeric text before Hide is
-        ' reached, leaving the form open.
-        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", CDec(txtStart.Text))
-        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", CDec(txtDistance.Text))
+        ceResultBuffer.AddDecimalToResult(Arguments, "ptnumber", ptNumber)
+        ceResultBuffer.AddDecimalToResult(Arguments, "search_window", searchWindow)
         Me.Hide()
     End Sub
 
