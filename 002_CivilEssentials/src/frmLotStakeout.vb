@@ -475,8 +475,9 @@ OuttaHere:
         End If
     End Function
     ''' <summary>
-    ''' Returns True whenever an object was picked, filling pt with X, Y and elevation and copying
-    ''' the elevation into e1. Only a failed pick returns False.
+    ''' Returns True when an object was picked and an elevation obtained, filling pt with X, Y and
+    ''' elevation and copying the elevation into e1. A failed pick or a cancelled elevation prompt
+    ''' returns False.
     ''' </summary>
     Private Function PickHeight(ByVal prompt As String, ByRef pt() As Double, ByRef e1 As Double) As Boolean
         Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
@@ -539,7 +540,9 @@ OuttaHere:
                     'user has specified a point for elevation, not a drawing object
                     pt(0) = res.PickedPoint.X
                     pt(1) = res.PickedPoint.Y
-                    pt(2) = ed.GetDouble("Enter elevation to be used: ").Value
+                    Dim elevRes As PromptDoubleResult = ed.GetDouble("Enter elevation to be used: ")
+                    If elevRes.Status <> PromptStatus.OK Then Return False
+                    pt(2) = elevRes.Value
                     e1 = pt(2)
                 End If
                 myT.Commit()

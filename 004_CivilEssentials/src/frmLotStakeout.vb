@@ -454,7 +454,7 @@ Public Class frmLotStakeout
 
     ''' <summary>
     ''' Fills pt with X, Y and height, and e1 with the height, based on the picked object's type.
-    ''' Returns False only for a cancelled pick.
+    ''' Returns False for a cancelled pick or a cancelled elevation prompt.
     ''' </summary>
     Private Function PickHeight(ByVal prompt As String, ByRef pt() As Double, ByRef e1 As Double) As Boolean
         Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
@@ -527,7 +527,9 @@ Public Class frmLotStakeout
             Else
                 pt(0) = per.PickedPoint.X
                 pt(1) = per.PickedPoint.Y
-                pt(2) = UCase(ed.GetDouble("Enter elevation to be used: ").Value.ToString)
+                Dim elevRes As PromptDoubleResult = ed.GetDouble("Enter elevation to be used: ")
+                If elevRes.Status <> PromptStatus.OK Then Return False
+                pt(2) = UCase(elevRes.Value.ToString)
                 e1 = pt(2)
             End If
             myT.Commit()

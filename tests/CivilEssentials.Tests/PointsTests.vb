@@ -417,4 +417,14 @@ PointCreationSettings 1A0
         Assert.StartsWith("((""returncode"" ""OK"")", result)
         Assert.EndsWith("(""delta"" nil) (""elevation delta"" 0.0))", result)
     End Sub
+
+    <Fact>
+    Public Sub LotStakeoutMakesNoPointWhenTheTypedElevationIsCancelled()
+        Dim db = Open(Survey & "Line 1F0" & vbLf & "  Start = 0,0,0" & vbLf & "  End = 20,0,0" & vbLf,
+                      "@set txtPointNumber 30", "@click optLotElev_PickOther", "@click cmdPickLotPts", "1F0 12,3", "*cancel*", "", "", "", "N", "*cancel*")
+        Using frm As New frmLotStakeout
+            ShowModal(frm)
+        End Using
+        Assert.DoesNotContain(30UI, Points(db).Select(Function(p) p.PointNumber))
+    End Sub
 End Class
