@@ -95,12 +95,14 @@ Public Class frmNetworkPartValues
         result.Add(New TypedValue(LispDataType.ObjectId, Me.PipeFamilyId))
         result.Add(New TypedValue(LispDataType.ObjectId, Me.PipeSizeId))
         Util.Write_To_Dictionary("Civil Essentials", "PipeNetworkPartValuesKey", result)
+        result.Dispose()
 
         Dim result2 As New ResultBuffer
         ' The stored value is the inverse of the checkbox, so it answers "should add", saved as
         ' the text "True" or "False".
         result2.Add(New TypedValue(LispDataType.Text, (Not CheckBoxDontAddStructure.Checked).ToString))
         Util.Write_To_Dictionary("Civil Essentials", "PipeNetworkShouldAddStructureKey", result2)
+        result2.Dispose()
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub

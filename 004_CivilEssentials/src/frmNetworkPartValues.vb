@@ -109,6 +109,7 @@ Public Class frmNetworkPartValues
         rbList.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5006, PipeSizeId))
 
         Util.Write_To_Dictionary("Civil Essentials", "PipeNetworkPartValuesKey", rbList)
+        rbList.Dispose()
 
         '------------------------------Add Structure bool---------------------
         Dim rbAddStr As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
@@ -117,6 +118,7 @@ Public Class frmNetworkPartValues
         rbAddStr.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5005, (CheckBoxDontAddStructure.Checked <> True).ToString))
 
         Util.Write_To_Dictionary("Civil Essentials", "PipeNetworkShouldAddStructureKey", rbAddStr)
+        rbAddStr.Dispose()
 
         '-----------------------Dialog result--------------------------------
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

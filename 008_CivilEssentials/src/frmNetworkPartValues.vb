@@ -87,11 +87,13 @@ Public Class frmNetworkPartValues
         rb.Add(New TypedValue(LispDataType.ObjectId, PipeFamilyId))
         rb.Add(New TypedValue(LispDataType.ObjectId, PipeSizeId))
         Util.Write_To_Dictionary("Civil Essentials", "PipeNetworkPartValuesKey", rb)
+        rb.Dispose()
         Dim rb2 As New ResultBuffer
         ' The stored text is the inverse of the box: "True" means structures should be added, so a
         ' checked box stores "False".
         rb2.Add(New TypedValue(LispDataType.Text, (Not CheckBoxDontAddStructure.Checked).ToString))
         Util.Write_To_Dictionary("Civil Essentials", "PipeNetworkShouldAddStructureKey", rb2)
+        rb2.Dispose()
         Me.DialogResult = DialogResult.OK
     End Sub
 
