@@ -105,6 +105,13 @@ Public Class frmO3P
                 txtBlkLayer.Text = ArrayList(0).ToString
             End If
         End If
+        ArrayList.Clear()
+        ArrayList = solleRen_FilterAndData.solleRen_CleanAssoc(qGL_Data, "txtOffset")
+        If ArrayList.Count > 0 Then
+            If ArrayList(0) IsNot Nothing Then
+                txtOffset.Value = CDec(ArrayList(0))
+            End If
+        End If
 
 
         ArrayList.Clear()
@@ -132,6 +139,7 @@ Public Class frmO3P
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
 
         ' The first ListBegin opens the outer list, which is closed at the end. Each entry inside
         ' is a two-item list of key name and value, for example (("chkGrade" ...) ... ("txtOffset"

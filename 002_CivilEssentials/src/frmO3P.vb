@@ -98,6 +98,13 @@ Public Class frmO3P
             End If
         End If
         qGL_ArrRes.Clear()
+        qGL_ArrRes = solleRen_CleanAssoc(qGL_Data, "txtOffset")
+        If qGL_ArrRes.Count > 0 Then
+            If Not qGL_ArrRes(0) Is Nothing Then
+                txtOffset.Value = CType(qGL_ArrRes(0), Decimal)
+            End If
+        End If
+        qGL_ArrRes.Clear()
         qGL_ArrRes = solleRen_CleanAssoc(qGL_Data, "use-station")
         If qGL_ArrRes.Count > 0 Then
             If Not qGL_ArrRes(0) Is Nothing Then
@@ -119,6 +126,7 @@ Public Class frmO3P
     End Sub
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' The result is one outer list holding a (key value) list per setting. The checkbox and
         ' layer keys match the ones Load reads.
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))

@@ -107,6 +107,13 @@ Public Class frmO3P
             End If
         End If
         qGL_TempArray.Clear()
+        qGL_TempArray = solleRen_FilterAndData.solleRen_CleanAssoc(qGL_Data, "txtOffset")
+        If qGL_TempArray.Count > 0 Then
+            If qGL_TempArray(0) IsNot Nothing Then
+                txtOffset.Value = CDec(qGL_TempArray(0))
+            End If
+        End If
+        qGL_TempArray.Clear()
         ' A stored 0 selects Pline and 1 selects CL; any other value leaves both buttons as the
         ' designer left them.
         qGL_TempArray = solleRen_FilterAndData.solleRen_CleanAssoc(qGL_Data, "use-station")
@@ -129,6 +136,7 @@ Public Class frmO3P
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
 
         ' The first ListBegin opens the outer list and the second opens the first (name value)
         ' pair; the extra ListEnd closes the outer list.
