@@ -77,7 +77,7 @@ Public Class frmPackPoints
                 newpt = Nothing
             End Try
             If newpt Is Nothing Then
-                MsgBox("Could not retrieve point number " & i, , )
+                MsgBox("Could not retrieve point number " & temppoints(i, 0), , )
             Else
                 'grab the point using the current number we are packing onto
                 Dim temppt As AeccPoint

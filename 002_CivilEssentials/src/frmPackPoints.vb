@@ -94,7 +94,7 @@ Public Class frmPackPoints
             End Try
 
             If mPoint Is Nothing Then
-                MsgBox("Could not retrieve point number " & lszPoint)
+                MsgBox("Could not retrieve point number " & pointRange(lszPoint, 0))
             Else
                 Try
                     nPoint = g_odocument.Points.Find(CInt(pointRange(lszPoint, 1)))

@@ -113,7 +113,7 @@ Public Class frmPackPoints
             End Try
 
             If oPoint_1 Is Nothing Then
-                MsgBox("Could not retrieve point number " & l_PointIndex)
+                MsgBox("Could not retrieve point number " & l_PointNumbers(l_PointIndex, 0))
             Else
 
                 Try
