@@ -303,4 +303,13 @@ AttributeDefinition 102
         Open("(CE_frmLotPT_DCL ((""ptnumber"" 100) (""search_window"" 5.0)))", "@set txtStart abc", "@click cmdOk", "@close ok", "@set txtStart 120", "@click cmdOk")
         Assert.Contains("(""ptnumber"" 120.0) (""search_window"" 5.0)", Run())
     End Sub
+
+    <Fact>
+    Public Sub ParkingIslandsKeepTheSurfaceAndLayerPassedIn()
+        Open("(CE_ParkingIslands ((""surface"" ""FG"") (""gutterlayer"" ""LOTS"")))", "@click cmdOk")
+        Dim result = Run().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Single(Function(l) l.StartsWith("((""returncode"""))
+        Assert.Contains("(""gutterlayer"" ""LOTS"")", result)
+        Assert.Contains("(""surface"" ""FG"")", result)
+    End Sub
+
 End Class
