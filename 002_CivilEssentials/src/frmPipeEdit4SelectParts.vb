@@ -37,9 +37,11 @@ Public Class frmPipeEdit4SelectParts
         Next
         ' After the loop CurrentParts holds the last parts list, so the dialog opens with the last
         ' list chosen.
-        cboPartsList.Text = CurrentParts.Name
         CurrentlySelectedPartFamily = Nothing
-        SelectPartsList()
+        If CurrentParts IsNot Nothing Then
+            cboPartsList.Text = CurrentParts.Name
+            SelectPartsList()
+        End If
         Exit Sub
     End Sub
     Private Sub SelectPartsList()

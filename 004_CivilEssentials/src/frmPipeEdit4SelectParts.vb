@@ -34,10 +34,11 @@ Public Class frmPipeEdit4SelectParts
         Next
         ' After the loop tmpPartsList holds the last list in the collection, so the dialog starts
         ' on that parts list.
-        cboPartsList.Text = tmpPartsList.Name
         CurrentlySelectedPartFamily = Nothing
-
-        SelectPartsList()
+        If tmpPartsList IsNot Nothing Then
+            cboPartsList.Text = tmpPartsList.Name
+            SelectPartsList()
+        End If
     End Sub
 
     Private Sub SelectPartsList()

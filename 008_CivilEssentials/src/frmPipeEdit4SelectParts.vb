@@ -30,12 +30,13 @@ Public Class frmPipeEdit4SelectParts
 
         Next
         ' After the loop this holds the last parts list, so that one is the default.
-        cboPartsList.Text = CurrentPartsList.Name
-
         ' Cleared so a family chosen on an earlier showing is not returned.
         CurrentlySelectedPartFamily = Nothing
 
-        SelectPartsList()
+        If CurrentPartsList IsNot Nothing Then
+            cboPartsList.Text = CurrentPartsList.Name
+            SelectPartsList()
+        End If
     End Sub
 
     Private Sub SelectPartsList()
