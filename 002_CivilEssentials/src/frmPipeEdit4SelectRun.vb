@@ -80,6 +80,7 @@ Public Class frmPipeEdit4SelectRun
 
             Acad.ShowModelessDialog(Me)
             oPipeEditForm.Close()
+            oPipeEditForm.Dispose()
             oPipeEditForm = Nothing
 
         Else

@@ -80,6 +80,7 @@ Public Class frmPipeEdit4SelectRun
             Application.ShowModelessDialog(Me)
 
             oPipeEditForm.Close()
+            oPipeEditForm.Dispose()
             oPipeEditForm = Nothing
         Else
 

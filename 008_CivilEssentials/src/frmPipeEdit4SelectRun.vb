@@ -81,6 +81,7 @@ Public Class frmPipeEdit4SelectRun
         If Me.oPipeEditForm.ReturnCode = "SELECT" Then
             Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(Me)
             Me.oPipeEditForm.Close()
+            Me.oPipeEditForm.Dispose()
             Me.oPipeEditForm = Nothing
         Else
             Me.Close()
