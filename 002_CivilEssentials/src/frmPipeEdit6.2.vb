@@ -95,9 +95,11 @@ Partial Public Class frmPipeEdit6
                 ' after that call.
                 LoadPartFamilies(Me.PipeEdit.PipeEditTable.CurrentPipeNetwork)
             Else
-                ' With no buffer, the error label and cmdHere are left unchanged, so a previous
-                ' error state can stay visible.
+                ' With no buffer, the error label and cmdHere are hidden, so no previous
+                ' error state stays visible.
                 lblNoPipes.Visible = True
+                lblError.Visible = False
+                Me.cmdHere.Visible = False
             End If
             ' These steps run whether or not a buffer was given, so the part lists and saved
             ' settings load even when no pipes were found.

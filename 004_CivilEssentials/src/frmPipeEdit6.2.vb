@@ -53,7 +53,7 @@ Partial Public Class frmPipeEdit6
 
     ''' <summary>
     ''' Setting this loads the pipes from the selection buffer and refreshes the whole form; setting
-    ''' Nothing only shows the no-pipes notice.
+    ''' Nothing shows the no-pipes notice and hides the error notice.
     ''' </summary>
     Public Property SelectResultBuffer() As ResultBuffer
         Get
@@ -75,9 +75,11 @@ Partial Public Class frmPipeEdit6
                 End If
                 LoadPartFamilies(Me.PipeEdit.PipeEditTable.CurrentPipeNetwork)
             Else
-                ' The error label and its button keep whatever visibility they had, so an earlier
-                ' error notice can stay shown.
+                ' The error label and its button are hidden, so no earlier error notice stays
+                ' shown.
                 lblNoPipes.Visible = True
+                lblError.Visible = False
+                cmdHere.Visible = False
             End If
             ' These steps run whether or not a buffer was given, so parts and tab settings are
             ' loaded even with no pipes.

@@ -40,7 +40,8 @@ Partial Public Class frmPipeEdit6
                 LoadPartFamilies(PipeEdit.PipeEditTable.CurrentPipeNetwork)
             Else
                 lblNoPipes.Visible = True
-
+                lblError.Visible = False
+                cmdHere.Visible = False
             End If
             Load_All_PipeParts()
 
