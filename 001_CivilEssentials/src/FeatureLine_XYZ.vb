@@ -262,6 +262,8 @@ Friend Class FeatureLine_XYZ
                 _PreviouslyInsertedX = 0
                 _PreviouslyInsertedY = 0
                 _PreviouslyInsertedZ = 0
+                _IsDirty = True
+                CreateXMLDefinition()
 
             End If
 
@@ -298,6 +300,7 @@ Friend Class FeatureLine_XYZ
                 _IsDirty = True
                 CreateXMLDefinition()
             End If
+            _LocationPoint = New Geometry.Point3d(_LocationPoint.X, _LocationPoint.Y, value)
 
         End Set
     End Property

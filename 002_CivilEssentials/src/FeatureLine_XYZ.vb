@@ -91,6 +91,7 @@ Friend Class FeatureLine_XYZ
 		Catch
 			_IsRelationshipBroken = True
 			_IsRelationshipBrokenReason += " || Handle is not Entity"
+			Exit Sub
 		End Try
 
 		If AcadEntity.ObjectName = "AeccDbFeatureLine" Then
@@ -256,6 +257,8 @@ Friend Class FeatureLine_XYZ
 				_PreviouslyInsertedX = 0.0
 				_PreviouslyInsertedY = 0.0
 				_PreviouslyInsertedZ = 0.0
+				_IsDirty = True
+				CreateXMLDefinition()
 			End If
 
 
@@ -288,6 +291,7 @@ Friend Class FeatureLine_XYZ
 				CreateXMLDefinition()
 
 			End If
+			_LocationPoint = New Point3d(_LocationPoint.X, _LocationPoint.Y, value)
 		End Set
 	End Property
 	Public ReadOnly Property Angle As Double

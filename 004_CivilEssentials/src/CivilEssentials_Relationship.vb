@@ -114,6 +114,7 @@ Class FeatureLine_XYZ
         Catch
             _IsRelationshipBroken = True
             _IsRelationshipBrokenReason = _IsRelationshipBrokenReason & " || Handle is not Entity"
+            Exit Sub
         End Try
         If targetObject.ObjectName = "AeccDbFeatureLine" Then
             FeatureLineEntity = targetObject
@@ -268,6 +269,8 @@ Class FeatureLine_XYZ
                 _PreviouslyInsertedX = 0.0
                 _PreviouslyInsertedY = 0.0
                 _PreviouslyInsertedZ = 0.0
+                _IsDirty = True
+                CreateXMLDefinition()
             End If
 
 
@@ -304,6 +307,7 @@ Class FeatureLine_XYZ
                 _IsDirty = True
                 CreateXMLDefinition()
             End If
+            _LocationPoint = New Point3d(_LocationPoint.X, _LocationPoint.Y, Value)
         End Set
     End Property
 
