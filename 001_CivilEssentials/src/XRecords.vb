@@ -12,7 +12,8 @@ Friend Module XRecords
         Dim curDoc As Document = Application.DocumentManager.MdiActiveDocument
         Dim rbres As ResultBuffer
 
-        Using curDb As Database = curDoc.Database, curtrans As Autodesk.AutoCAD.DatabaseServices.Transaction = curDb.TransactionManager.StartTransaction
+        Dim curDb As Database = curDoc.Database
+        Using curtrans As Autodesk.AutoCAD.DatabaseServices.Transaction = curDb.TransactionManager.StartTransaction
 
             Try
 
@@ -52,7 +53,8 @@ Friend Module XRecords
         Dim curDoc As Document = Application.DocumentManager.MdiActiveDocument
 
 
-        Using curDb As Database = curDoc.Database, curtrans As Transaction = curDb.TransactionManager.StartTransaction
+        Dim curDb As Database = curDoc.Database
+        Using curtrans As Transaction = curDb.TransactionManager.StartTransaction
             Dim Xrec As New Xrecord
             Try
                 ' Writing to the drawing database needs the document locked; the lock is released
@@ -96,7 +98,8 @@ Friend Module XRecords
     Public Function qF_DeleteDictByName(ByVal DictName As String) As Boolean
         Dim curDoc As Document = Application.DocumentManager.MdiActiveDocument
 
-        Using curDb As Database = curDoc.Database, curtrans As Transaction = curDb.TransactionManager.StartTransaction
+        Dim curDb As Database = curDoc.Database
+        Using curtrans As Transaction = curDb.TransactionManager.StartTransaction
             Try
                 Dim NOD As DBDictionary = curTrans.GetObject(curDb.NamedObjectsDictionaryId, OpenMode.ForRead, False)
                 Try

@@ -50,7 +50,6 @@ Module XRecords
             MsgBox(ex.ToString)
             Return Nothing
         Finally
-            db.Dispose()
             myT.Dispose()
         End Try
         Dim ret() As TypedValue = q_dictRB.AsArray
@@ -106,7 +105,6 @@ Module XRecords
             MsgBox(ex.ToString)
             Return Nothing
         Finally
-            db.Dispose()
             myT.Dispose()
         End Try
 
@@ -143,7 +141,6 @@ Module XRecords
         Catch ex As System.Exception
             MsgBox(ex.ToString)
         Finally
-            db.Dispose()
             myT.Dispose()
         End Try
     End Function
