@@ -109,6 +109,7 @@ Public Class MovePipeLabels
 
                     Next
                     acTrans.Commit()
+                    running = True
                 Finally
                     acTrans.Dispose()
                 End Try
@@ -117,7 +118,7 @@ Public Class MovePipeLabels
                 Return False
             End If
             If Not running Then
-                ' This message prints after every processed pick before the next prompt.
+                ' A processed pick sets running, so this message prints only when none was made.
                 Util.Print_To_Command_Line(vbLf & "Invalid response: Requires a pipe in the profile.")
             End If
 

@@ -103,6 +103,7 @@ Public Class MovePipeLabels
                     End Try
                 Next
                 NewTrans.Commit()
+                found = True
             End Using
 
             If Not found Then

@@ -99,6 +99,7 @@ Public Class MovePipeLabels
                     End Try
                 Next
                 myT.Commit()
+                Finished = True
 
 
             End Using
