@@ -329,7 +329,7 @@ Public Class frmPipeDepthReport
                 MyStreamWriter = New System.IO.StreamWriter(Filename)
             Catch ErrorMsg
                 MsgBox("The report file could not be created." & vbCrLf & vbCrLf & ErrorMsg.Message)
-                Exit Sub
+                Throw
             End Try
             MyStreamWriter.Write("Pipe Name,Pipe Size,From MH,To MH,Material")
             If MaxColumnIndex >= 0 Then
@@ -644,8 +644,8 @@ Public Class frmPipeDepthReport
             MyStreamWriter.WriteLine("")
             MyStreamWriter.WriteLine("")
             MyStreamWriter.Write("Size,Description,Cover Type,Total Vertical,Number of Structures")
-            For ColumnIndex = FirstColumn To MaxColumnIndex
-                MyStreamWriter.Write("," & Format(PipeSummaryCountList(0, ColumnIndex).StartRange, "0.000") & "-" & Format(PipeSummaryCountList(0, ColumnIndex).EndRange, "0.000"))
+            For ColumnIndex = FirstColumn To StructureSummaryMaxColumnIndex
+                MyStreamWriter.Write("," & Format(StructureSummaryCountList(0, ColumnIndex).StartRange, "0.000") & "-" & Format(StructureSummaryCountList(0, ColumnIndex).EndRange, "0.000"))
             Next
             MyStreamWriter.Write(",Total")
             MyStreamWriter.WriteLine(" ")
@@ -778,6 +778,10 @@ Public Class frmPipeDepthReport
             PipeDepthReport(mypipename, myPipeHandle, txtFileName.Text, CDbl(ReportIncrement.Text), TopOrBottom, chkOpenExcel.Checked, CDbl(SampleDistance.Text), lstSurface.SelectedItem.ToString, CheckBoxPlaceAvgDepthOnPlan.Checked, GeneralNoteLabelStyleName, CheckBoxShowMinCoverNotMet.Checked, GeneralNoteLabelStyleNameOverrideForMinCover, TextBoxMinCover.Text.ToDouble, CheckBoxUseMinCoverGeneralNoteLabel.Checked, CheckBoxUseMinCoverX.Checked)
             currentTrans.Commit()
         End Using
+        Catch ex As System.IO.IOException
+            ' WriteData has shown why the file could not be created; the labels are dropped and
+            ' the dialog stays open for another file name.
+            Exit Sub
         Finally
 
         lblStatus.Text = ""

@@ -105,6 +105,9 @@ Public Class frmPipeDepthReport
             tran.Commit()
 
         End Using
+        Catch ex As System.IO.IOException
+            ' The report file could not be created, as WriteData has shown; the dialog stays open.
+            Exit Sub
         Finally
 
 
@@ -1039,14 +1042,14 @@ Public Class frmPipeDepthReport
             'open file for overwrite
             Dim myFile As System.IO.StreamWriter
             Try
-                ' If the file cannot be created, the user is told here. The later append writers
-                ' exit silently on the same error.
+                ' If the file cannot be created, the user is told here and the error goes on to
+                ' cmdOk_Click, so no later writer runs.
                 myFile = New IO.StreamWriter(Filename)
 
             Catch ex As System.IO.IOException
                 MsgBox("The report file could not be created." & vbCrLf & vbCrLf & ex.Message)
 
-                Exit Sub
+                Throw
             End Try
 
             'output the headers to the file
@@ -1481,8 +1484,8 @@ Public Class frmPipeDepthReport
             'output the headers to the file
             myFile.Write("Size,Description,Cover Type,Total Vertical,Number of Structures")
 
-            For j As Integer = StartingColumn To MaxColumnIndex
-                myFile.Write("," & Format(PipeSummaryCountList(0, j).StartRange, "0.000") & "-" & Format(PipeSummaryCountList(0, j).EndRange, "0.000"))
+            For j As Integer = StartingColumn To StructureSummaryMaxColumnIndex
+                myFile.Write("," & Format(StructureSummaryCountList(0, j).StartRange, "0.000") & "-" & Format(StructureSummaryCountList(0, j).EndRange, "0.000"))
             Next
 
             myFile.Write(",Total")

@@ -130,6 +130,9 @@ Public Class frmPipeDepthReport
                                  CheckBoxUseMinCoverX.Checked)
             trans.Commit()
         End Using
+        Catch ex As System.IO.IOException
+            ' The report file could not be created, as WriteData has shown; the dialog stays open.
+            Exit Sub
         Finally
 
         lblStatus.Text = ""
@@ -1186,13 +1189,13 @@ Public Class frmPipeDepthReport
             'create the report text
             Try
                 ' This writer opens without append and replaces any existing file. On an
-                ' IOException the user is told and nothing is written, while the later writers
-                ' return without a message.
+                ' IOException the user is told and the error goes on to cmdOk_Click, so no later
+                ' writer runs.
                 sw = New System.IO.StreamWriter(Filename)
             Catch ex As System.IO.IOException
                 MsgBox("The report file could not be created." & vbCrLf & vbCrLf & _
                     ex.Message)
-                Return
+                Throw
             End Try
 
             'lets write a header row for the column range
@@ -1676,10 +1679,10 @@ Public Class frmPipeDepthReport
             sw.Write("Size,Description,Cover Type,Total Vertical,Number of Structures")
 
             'write the count range headers
-            For ColumnIndex = FirstCount To MaxColumnIndex
+            For ColumnIndex = FirstCount To StructureSummaryMaxColumnIndex
                 sw.Write("," &
-                         Format(PipeSummaryCountList(0, ColumnIndex).StartRange, "0.000") & "-" &
-                         Format(PipeSummaryCountList(0, ColumnIndex).EndRange, "0.000"))
+                         Format(StructureSummaryCountList(0, ColumnIndex).StartRange, "0.000") & "-" &
+                         Format(StructureSummaryCountList(0, ColumnIndex).EndRange, "0.000"))
             Next ColumnIndex
 
 
