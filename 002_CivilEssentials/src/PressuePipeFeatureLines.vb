@@ -333,7 +333,7 @@ Public Class PressuePipeFeatureLines
         ' Matches an unused pipe sharing the given fitting at either end or, when there is no
         ' fitting, one whose start or end lies at testPt in plan. The first match wins, so at a
         ' branch the other pipes go to later runs.
-        Dim nxtPp As List(Of PressurePipe) = (From p As PressurePipe In pressPipes Where Not processedPipeObjIds.Contains(p.ObjectId) And ((Not fittingObjId.IsNull And fittingObjId = p.EndFittingId) Or (fittingObjId = p.StartFittingId) Or (fittingObjId.IsNull And ((testPt.X.ApproximatelyEquals(p.EndPoint.X) And testPt.Y.ApproximatelyEquals(p.EndPoint.Y)) Or (testPt.X.ApproximatelyEquals(p.StartPoint.X) And testPt.Y.ApproximatelyEquals(p.StartPoint.Y)))))).Select(Function(p) p).ToList
+        Dim nxtPp As List(Of PressurePipe) = (From p As PressurePipe In pressPipes Where Not processedPipeObjIds.Contains(p.ObjectId) And ((Not fittingObjId.IsNull And fittingObjId = p.EndFittingId) Or (Not fittingObjId.IsNull And fittingObjId = p.StartFittingId) Or (fittingObjId.IsNull And ((testPt.X.ApproximatelyEquals(p.EndPoint.X) And testPt.Y.ApproximatelyEquals(p.EndPoint.Y)) Or (testPt.X.ApproximatelyEquals(p.StartPoint.X) And testPt.Y.ApproximatelyEquals(p.StartPoint.Y)))))).Select(Function(p) p).ToList
         If nxtPp.Any Then
             Return nxtPp(0)
         Else
