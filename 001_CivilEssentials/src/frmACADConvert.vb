@@ -226,7 +226,7 @@ Public Class frmACADConvert
                             ' 102.35, and text that starts with a letter gives 0, which still
                             ' creates a point.
                             z = Val(textEnt.TextString)
-                            If ConvType = "Text Elevation - Insertion Point" Then
+                            If ConvType = "Text Elevation - Insertion Point" OrElse textEnt.Alignment = AcAlignment.acAlignmentLeft Then
                                 point_ary(0) = textEnt.InsertionPoint(0)
                                 point_ary(1) = textEnt.InsertionPoint(1)
                                 point_ary(2) = 0

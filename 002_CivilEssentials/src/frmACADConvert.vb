@@ -215,6 +215,7 @@ Public Class frmACADConvert
         ' The form is hidden and pending messages are pumped so the dialog is gone before the
         ' drawing prompt starts.
         Me.Hide()
+        Try
         System.Windows.Forms.Application.DoEvents()
         ' Ask the user to select miscellaneous entities.
         Dim pso As Autodesk.AutoCAD.EditorInput.PromptSelectionOptions = New Autodesk.AutoCAD.EditorInput.PromptSelectionOptions()
@@ -285,7 +286,7 @@ Public Class frmACADConvert
                             ' decimal point. "123.45 FT" gives 123.45, and text with no leading
                             ' number gives 0.
                             z = Val(AcadTx.TextString)
-                            If acType = "Text Elevation - Insertion Point" Then
+                            If acType = "Text Elevation - Insertion Point" OrElse AcadTx.Alignment = AcInterop.Common.AcAlignment.acAlignmentLeft Then
                                 LocAry(0) = AcadTx.InsertionPoint(0)
                                 LocAry(1) = AcadTx.InsertionPoint(1)
                                 LocAry(2) = 0
@@ -323,6 +324,9 @@ Public Class frmACADConvert
                 MsgBox("Nothing has been selected")
             End If
         End If
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
         Me.Show()
 
     End Sub

@@ -207,6 +207,7 @@ Public Class frmACADConvert
         cnAeccPts = AeccDb.Points
 
         Me.Hide()
+        Try
         ' Lets the hidden form repaint away before the selection prompt takes over.
         System.Windows.Forms.Application.DoEvents()
 
@@ -289,7 +290,7 @@ Public Class frmACADConvert
                             ' leading number gives 0, and a point is still created.
                             rotAng = Val(acadTxt.TextString)
 
-                            If sObjType = "Text Elevation - Insertion Point" Then
+                            If sObjType = "Text Elevation - Insertion Point" OrElse acadTxt.Alignment = AcAlignment.acAlignmentLeft Then
                                 po(0) = acadTxt.InsertionPoint(0)
                                 po(1) = acadTxt.InsertionPoint(1)
                                 po(2) = 0
@@ -335,6 +336,9 @@ Public Class frmACADConvert
                 MsgBox("Nothing has been selected")
             End If
         End If
+        Catch ex As System.Exception
+            MsgBox(ex.ToString)
+        End Try
         Me.Show()
 
     End Sub

@@ -146,7 +146,8 @@ Public Class frmACADConvert
         objType = CStr(Me.lstAcadObjType.Items.Item(lstAcadObjType.SelectedIndex))
 
         ' Entry 0 filters by entity type and entry 1 by layer, and the selection must satisfy
-        ' both. Both text modes select TEXT; which point is used is decided later from objType.
+        ' both. Both text modes select TEXT; which point is used is decided later from objType
+        ' and the text's justification.
         Dim pntTypeFlt(1) As TypedValue
         Select Case objType
             Case "3D Point Node"
@@ -255,7 +256,7 @@ Public Class frmACADConvert
                             ' Val reads only a leading number. "102.5 FG" gives 102.5, while "EL
                             ' 102.5" gives 0 and still creates a point at elevation 0.
                             elev = Val(acadTxtElevIP.TextString)
-                            If objType = "Text Elevation - Insertion Point" Then
+                            If objType = "Text Elevation - Insertion Point" OrElse acadTxtElevIP.Alignment = Autodesk.AutoCAD.Interop.Common.AcAlignment.acAlignmentLeft Then
                                 newPt(0) = acadTxtElevIP.InsertionPoint(0)
                                 newPt(1) = acadTxtElevIP.InsertionPoint(1)
                                 newPt(2) = 0

@@ -427,4 +427,14 @@ PointCreationSettings 1A0
         End Using
         Assert.DoesNotContain(30UI, Points(db).Select(Function(p) p.PointNumber))
     End Sub
+
+    <Fact>
+    Public Sub AcadConvertPutsLeftJustifiedTextAtItsInsertionPointInAttachmentPointMode()
+        Dim db = Open(Survey, "@select lstAcadObjType 2", "@click cmdConvert", "all", "@close ok", "@close cancel")
+        Using frm As New frmACADConvert
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
+        End Using
+        Dim made = Points(db).Single(Function(p) p.PointNumber > 5)
+        Assert.Equal({5.0, 5.0, 100.5}, {made.Easting, made.Northing, made.Elevation})
+    End Sub
 End Class
