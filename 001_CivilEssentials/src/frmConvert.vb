@@ -320,8 +320,8 @@ Public Class frmConvert
 
 
         Dim line As String = sr.ReadLine
-        ' The first line is always consumed as a header. If it is a number it sets the progress
-        ' maximum; otherwise 100 is used and the line is still discarded.
+        ' A numeric first line is a header that sets the progress maximum; otherwise 100 is used
+        ' and the line is read as the first record.
         If (IsNumeric(line) = True) Then
             NumberOfRecords = CInt(line)
         Else
@@ -333,7 +333,7 @@ Public Class frmConvert
         ProgressBar1.Maximum = NumberOfRecords
         ProgressBar1.Value = 0
 
-        line = sr.ReadLine()
+        If IsNumeric(line) = True Then line = sr.ReadLine()
 
         AddMessage("Starting ....")
         Do Until line Is Nothing

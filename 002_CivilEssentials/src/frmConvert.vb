@@ -367,7 +367,7 @@ Public Class frmConvert
         ProgressBar1.Maximum = intMax
         ProgressBar1.Value = 0
 
-        strPointLayer = objFSO.ReadLine
+        If IsNumeric(strPointLayer) = True Then strPointLayer = objFSO.ReadLine
         AddMessage("Starting ....")
 
         ' ReadLine returns Nothing at end of file, which ends the loop.

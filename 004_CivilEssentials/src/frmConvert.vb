@@ -322,8 +322,8 @@ Public Class frmConvert
 
         Dim sr As StreamReader = New StreamReader(sFileName)
         Try
-        ' The first line is a record count used only for the progress bar. If it isn't numeric,
-        ' 100 is assumed, and the line is still consumed rather than read as a record.
+        ' A numeric first line is a record count used only for the progress bar. Otherwise 100 is
+        ' assumed, and the line is read as the first record.
         Dim InLine As String = sr.ReadLine()
         If IsNumeric(InLine) = True Then
             iRecordCount = CType(InLine, Integer)
@@ -334,7 +334,7 @@ Public Class frmConvert
         ProgressBar1.Maximum = iRecordCount
         ProgressBar1.Value = 0
 
-        InLine = sr.ReadLine()
+        If IsNumeric(InLine) = True Then InLine = sr.ReadLine()
         Dim rowdata() As String
         AddMessage("Starting ....")
         While Not InLine Is Nothing

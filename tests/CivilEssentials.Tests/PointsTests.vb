@@ -437,4 +437,17 @@ PointCreationSettings 1A0
         Dim made = Points(db).Single(Function(p) p.PointNumber > 5)
         Assert.Equal({5.0, 5.0, 100.5}, {made.Easting, made.Northing, made.Elevation})
     End Sub
+
+    <Fact>
+    Public Sub ConvertCivil3dReadsAFirstLineWithoutARecordCountAsADescriptionKey()
+        Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "keys_" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(IO.Path.Combine(dir, "Site Keys.csv"), "MH*,MANHOLE $1,V-MH,," & vbLf & "TR*,$*,V-TREE,," & vbLf)
+        Dim db = Open(Survey, "@select ComboBox1 1", "@set txtDatabase " & IO.Path.Combine(dir, "Site Keys.csv"), "@set txtDirectory " & dir,
+                      "@click cmdConvert", "@click cmdCancel")
+        Using frm As New frmConvert
+            ShowModal(frm)
+        End Using
+        Dim keys = db.AllObjects.OfType(Of PointDescriptionKeySet)().Single(Function(k) k.Name = "Site Keys")
+        Assert.Equal({"MH*", "TR*"}, keys.Keys.Select(Function(k) k.Code))
+    End Sub
 End Class
