@@ -215,7 +215,6 @@ Public Class frmInput
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL3B.Checked)))
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL2B.Checked)))
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL1B.Checked)))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL1B.Checked)))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.Nil))
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkR1B.Checked)))

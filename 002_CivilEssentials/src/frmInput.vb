@@ -171,7 +171,6 @@ Public Class frmInput
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL3B.Checked)))
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL2B.Checked)))
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL1B.Checked)))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkL1B.Checked)))
         qGL_RetVal.Add(New TypedValue(LispDataType.Nil))
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkR1B.Checked)))
         qGL_RetVal.Add(New TypedValue(LispDataType.Double, qF_Bool1OrO(chkR2B.Checked)))
@@ -742,7 +741,7 @@ Public Class frmInput
         Dim SaveFileDialog1 = New SaveFileDialog()
         SaveFileDialog1.InitialDirectory = FileName
         SaveFileDialog1.FileName = FileName
-        SaveFileDialog1.Filter = ext & "  files (*." & ext & ")|*." & ext & "|All files (*.*)|*.*"
+        SaveFileDialog1.Filter = ext & "  files (*" & ext & ")|*" & ext & "|All files (*.*)|*.*"
         SaveFileDialog1.FilterIndex = 2
         SaveFileDialog1.RestoreDirectory = True
         If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then

@@ -282,7 +282,6 @@ Public Class frmInput
         qGL_RetVal.Add(New TypedValue(5001, Me.qF_Bool1OrO(Me.chkL1B.Checked)))
 
         'C 
-        qGL_RetVal.Add(New TypedValue(5001, Me.qF_Bool1OrO(Me.chkL1B.Checked)))
         qGL_RetVal.Add(New TypedValue(5019))
 
         'R

@@ -312,4 +312,11 @@ AttributeDefinition 102
         Assert.Contains("(""surface"" ""FG"")", result)
     End Sub
 
+    <Fact>
+    Public Sub OffsetPolylineDialogHandsBackOneBlockAtEndFlagForEachRow()
+        Open("@check chkR1 on", "@check chkR1B on", "@click cmdOK")
+        Dim result As String = Lisp.Print(host.CallLisp("(net_frmInput ((""qGL_FileIn"" ) (qGL_FileOut ) (""isGutter"" 1)))"))
+        ' L4 L3 L2 L1, the centre row (no block), R1 R2 R3 R4
+        Assert.EndsWith("(""BlockAtEnd"" 0.0 0.0 0.0 0.0 nil 1.0 0.0 0.0 0.0))", result)
+    End Sub
 End Class
