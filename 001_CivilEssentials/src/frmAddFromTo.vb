@@ -121,7 +121,7 @@ Public Class frmAddFromTo
             ' Reads four-item records (list begin, table, column, list end) starting at index 1. A
             ' record whose ends don't match is skipped but still advances by four. The last record
             ' needs at least one item after it, such as the closing list end.
-            Do While I + 3 < UBound(rb.AsArray)
+            Do While rb IsNot Nothing AndAlso I + 3 < UBound(rb.AsArray)
                 If rb.AsArray(I).TypeCode = 5016 And rb.AsArray(I + 3).TypeCode = 5017 Then
                     Temp.TableName = rb.AsArray(I + 1).Value
                     Temp.ColumnName = rb.AsArray(I + 2).Value

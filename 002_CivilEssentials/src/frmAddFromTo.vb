@@ -103,7 +103,7 @@ Public Class frmAddFromTo
             ' Reads four-item windows (ListBegin, table, column, ListEnd) starting at index 1,
             ' stepping by 4. For example, items 1 to 4 are the first pair and 5 to 8 the second. A
             ' window is used only when it starts and ends with those markers.
-            Do While count + 3 < UBound(TmpBuffer.AsArray())
+            Do While TmpBuffer IsNot Nothing AndAlso count + 3 < UBound(TmpBuffer.AsArray())
                 If TmpBuffer.AsArray()(count).TypeCode = LispDataType.ListBegin And TmpBuffer.AsArray()(count + 3).TypeCode = LispDataType.ListEnd Then
                     selecteditems.TableName = TmpBuffer.AsArray()(count + 1).Value
                     selecteditems.ColumnName = TmpBuffer.AsArray()(count + 2).Value

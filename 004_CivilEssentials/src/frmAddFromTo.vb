@@ -100,7 +100,7 @@ Public Class frmAddFromTo
             ' SelectedItem is a Structure, so each Add stores a copy. Reusing Item across
             ' iterations does not change entries already added.
             Dim Item As SelectedItem = Nothing
-            For I = 1 To UBound(bufTables.AsArray) - 4 Step 4
+            For I = 1 To If(bufTables Is Nothing, 0, UBound(bufTables.AsArray) - 4) Step 4
                 If (bufTables.AsArray(I).TypeCode = 5016) And (bufTables.AsArray(I + 3).TypeCode = 5017) Then
                     Item.TableName = bufTables.AsArray(I + 1).Value
                     Item.ColumnName = bufTables.AsArray(I + 2).Value

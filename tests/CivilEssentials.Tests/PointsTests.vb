@@ -450,4 +450,14 @@ PointCreationSettings 1A0
         Dim keys = db.AllObjects.OfType(Of PointDescriptionKeySet)().Single(Function(k) k.Name = "Site Keys")
         Assert.Equal({"MH*", "TR*"}, keys.Keys.Select(Function(k) k.Code))
     End Sub
+
+    <Fact>
+    Public Sub AddFromToDialogOpensWithOnlyTheTableList()
+        Open(Survey, "@select lstSrcTables LOTS", "@click cmdSrcAdd", "@click cmdOK")
+        Using frm As New frmAddFromTo
+            frm.Args = Args("((""tablesandcolumns"" ((""LOTS"" (""ID"" ""OWNER"")))))")
+            ShowModal(frm)
+            Assert.Equal("((""sourcetablescolumnsselected"" ((""LOTS"" ""ID""))) (""destinationtablesselected"" ()))", HostStart.Lisp.Print(frm.Args))
+        End Using
+    End Sub
 End Class
