@@ -420,7 +420,7 @@ Partial Public Class cePoint
             End If
 
             ' For an empty list, the first number becomes the whole list.
-            If NewInclude.Length = 0 Then
+            If String.IsNullOrEmpty(NewInclude) Then
                 NewInclude = pt.Number.ToString
             Else
                 NewInclude = AddPointNumberToRange(NewInclude, pt.Number)
@@ -524,7 +524,7 @@ Partial Public Class cePoint
             pt.Elevation = ThePoints(j).Z
             ' Description must have an entry at every index of ThePoints, or this line throws.
             pt.RawDescription = Description(j)
-            If NewInclude.Length = 0 Then
+            If String.IsNullOrEmpty(NewInclude) Then
                 NewInclude = pt.Number.ToString
             Else
                 NewInclude = cePoint.AddPointNumberToRange(NewInclude, pt.Number)
@@ -623,7 +623,7 @@ Partial Public Class cePoint
             pt.Elevation = ThePoints(j).Z
             pt.RawDescription = Description
 
-            If NewInclude.Length = 0 Then
+            If String.IsNullOrEmpty(NewInclude) Then
                 NewInclude = pt.Number.ToString
             Else
                 NewInclude = cePoint.AddPointNumberToRange(NewInclude, pt.Number)
