@@ -431,7 +431,6 @@ Partial Public Class frmExportToExcel
             End If
         Finally
             TabControl1.Enabled = True
-            lblStatus.Text = "Export Completed"
             ExcelApplication.Visible = True
         End Try
     End Sub

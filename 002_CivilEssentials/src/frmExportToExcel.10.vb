@@ -499,7 +499,6 @@ Partial Public Class frmExportToExcel
 
         Finally
             TabControl1.Enabled = True
-            lblStatus.Text = "Export Completed"
             ExcelApplication.Visible = True
         End Try
 

@@ -442,8 +442,6 @@ Partial Public Class frmExportToExcel
         Finally
 
             TabControl1.Enabled = True
-            ' This text is set in Finally, so it appears even after an error message.
-            lblStatus.Text = "Export Completed"
             ExcelApplication.Visible = True
         End Try
 
