@@ -13,8 +13,8 @@ Partial Public Class frmExportToExcel
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Each pipe is listed with IsLoaded False, and Index is its position within its own network,
-    ''' restarting at 0 for every network.
+    ''' Each pipe is listed with IsLoaded False, and Index is its position in the whole list, so it
+    ''' does not repeat across networks.
     ''' </summary>
     Private Sub Setup_Array_of_Not_Loaded_Pipes()
         Dim iNetworkCounter As Integer
