@@ -194,6 +194,7 @@ Public Class IntPtOf2Stations
             Else
                 qGL_ErrorMessage = ""
                 btnOK.Enabled = True
+                qGl_IntPt = q_ptTemp
                 numCtrlStInt.Value = q_ptTemp.X.ToString
                 numCtrlElevInt.Value = q_ptTemp.Y.ToString
                 ' The typed grades are kept as entered instead of being recomputed from the

@@ -175,6 +175,7 @@ Public Class IntPtOf2Stations
             Else
                 qGL_ErrorMessage = ""
                 btnOK.Enabled = True
+                qGl_IntPt = q_ptInt
                 Me.numCtrlStInt.Value = q_ptInt.X.ToString
                 Me.numCtrlElevInt.Value = q_ptInt.Y.ToString
                 qGL_GradeIn = Me.numCtrSlope1.Value

@@ -211,6 +211,7 @@ Public Class IntPtOf2Stations
                 qGL_ErrorMessage = ""
                 btnOK.Enabled = True
                 'Redefine intersection pt
+                qGl_IntPt = l_IntPt
                 numCtrlStInt.Value = l_IntPt.X.ToString
                 numCtrlElevInt.Value = l_IntPt.Y.ToString
                 'Grades
