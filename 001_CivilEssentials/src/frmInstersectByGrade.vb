@@ -69,29 +69,37 @@ Public Class frmInstersectByGrade
 #End Region
 #Region "Value Changes"
     Private Sub txtSlope2_TextChanged(sender As Object, e As EventArgs) Handles txtSlope2.TextChanged
-        ' Non-numeric or partly typed text is ignored, keeping the last good value and skipping
-        ' recalculation.
+        ' Non-numeric or partly typed text is not stored, keeping the last good value and skipping
+        ' recalculation; Ok stays disabled until valid text is typed.
         If IsNumeric(txtSlope2.Text) Then
             Slope2 = CDbl(txtSlope2.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
     End Sub
     Private Sub txtSlope1_TextChanged(sender As Object, e As EventArgs) Handles txtSlope1.TextChanged
         If IsNumeric(txtSlope1.Text) Then
             Slope1 = CDbl(txtSlope1.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
     End Sub
     Private Sub txtStationMid_TextChanged(sender As Object, e As EventArgs) Handles txtStationMid.TextChanged
         If IsNumeric(txtStationMid.Text) Then
             MidStation = CDbl(txtStationMid.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
     End Sub
     Private Sub txtElevationMid_TextChanged(sender As Object, e As EventArgs) Handles txtElevationMid.TextChanged
         If IsNumeric(txtElevationMid.Text) Then
             MidElevation = CDbl(txtElevationMid.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
     End Sub
 #End Region
@@ -201,9 +209,9 @@ Public Class frmInstersectByGrade
             txtSlope1.Text = Slope1
             txtStationMid.Text = MidStation
         End If
-        ' Whichever pair was locked, the intersection must lie between the start and end stations
-        ' (local 0 to EndStationLocal), or the result is rejected.
-        If MidStationLocal < 0 Or MidStationLocal > EndStationLocal Then
+        ' Whichever pair was locked, the intersection must lie strictly between the start and end
+        ' stations (local 0 to EndStationLocal), so both grades have run, or the result is rejected.
+        If MidStationLocal <= 0 Or MidStationLocal >= EndStationLocal Then
             'invald calculation based on start and end station
             DataIsValid(False)
         End If

@@ -78,11 +78,13 @@ Public Class frmInstersectByGrade
 
     Private Sub txtSlope2_TextChanged(sender As Object, e As EventArgs) Handles txtSlope2.TextChanged
 
-        ' Text that is not numeric is ignored, so the field keeps its last numeric value until
-        ' valid text is typed.
+        ' Text that is not numeric is not stored, so the field keeps its last numeric value, and
+        ' OK stays disabled until valid text is typed.
         If IsNumeric(txtSlope2.Text) Then
             Slope2 = txtSlope2.Text
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
 
     End Sub
@@ -92,6 +94,8 @@ Public Class frmInstersectByGrade
         If IsNumeric(txtSlope1.Text) Then
             Slope1 = txtSlope1.Text
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
 
     End Sub
@@ -101,6 +105,8 @@ Public Class frmInstersectByGrade
         If IsNumeric(txtStationMid.Text) Then
             MidStation = txtStationMid.Text
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
 
     End Sub
@@ -110,6 +116,8 @@ Public Class frmInstersectByGrade
         If IsNumeric(txtElevationMid.Text) Then
             MidElevation = txtElevationMid.Text
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
 
     End Sub
@@ -263,9 +271,9 @@ Public Class frmInstersectByGrade
 
         End If
 
-        ' The intersection must lie between the start and end stations. Otherwise the warning is
-        ' shown and OK is disabled.
-        If StaMid < 0 Or StaMid > Sta2 Then
+        ' The intersection must lie strictly between the start and end stations, so both grades
+        ' have run. Otherwise the warning is shown and OK is disabled.
+        If StaMid <= 0 Or StaMid >= Sta2 Then
             DataIsValid(False)
         End If
 

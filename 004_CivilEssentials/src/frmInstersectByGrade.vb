@@ -74,13 +74,15 @@ Public Class frmInstersectByGrade
         CheckValidityOfEnabledFields()
     End Sub
     ''' <summary>
-    ''' Non-numeric text is ignored and the last numeric value is kept, so partial entries do not
-    ''' reset the value or trigger a recalculation.
+    ''' Non-numeric text is not stored and the last numeric value is kept, so partial entries do not
+    ''' reset the value or trigger a recalculation; Ok stays disabled until valid text is typed.
     ''' </summary>
     Private Sub txtSlope2_TextChanged(sender As Object, e As EventArgs) Handles txtSlope2.TextChanged
         If IsNumeric(txtSlope2.Text) = True Then
             Slope2 = CDbl(txtSlope2.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
 
     End Sub
@@ -88,18 +90,24 @@ Public Class frmInstersectByGrade
         If IsNumeric(txtSlope1.Text) = True Then
             Slope1 = CDbl(txtSlope1.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
     End Sub
     Private Sub txtStationMid_TextChanged(sender As Object, e As EventArgs) Handles txtStationMid.TextChanged
         If IsNumeric(txtStationMid.Text) = True Then
             MidStation = CDbl(txtStationMid.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
     End Sub
     Private Sub txtElevationMid_TextChanged(sender As Object, e As EventArgs) Handles txtElevationMid.TextChanged
         If IsNumeric(txtElevationMid.Text) = True Then
             MidElevation = CDbl(txtElevationMid.Text)
             CheckValidityOfEnabledFields()
+        Else
+            DataIsValid(False)
         End If
     End Sub
 
@@ -247,9 +255,9 @@ Public Class frmInstersectByGrade
 
         'perform final test to see if number is valid
 
-        '1. is the mid station less than the start
-        '2. is the mid station greater than the end station
-        If RunSlope < 0 Or RunSlope > RunOpp Then
+        '1. is the mid station at or before the start
+        '2. is the mid station at or beyond the end station
+        If RunSlope <= 0 Or RunSlope >= RunOpp Then
             ' The meet point must lie between the start and end stations. In the station-locked
             ' pairs, and when equal slopes are locked, RunSlope still comes from the typed mid
             ' station.
@@ -276,7 +284,10 @@ Public Class frmInstersectByGrade
         GetPrecision()
 
 
-        If _FormData Is Nothing Then Exit Sub
+        If _FormData Is Nothing Then
+            PauseRecalculate = False
+            Exit Sub
+        End If
 
         Dim rb As ResultBuffer
         rb = ceResultBuffer.GetGroup(_FormData, "startstation")

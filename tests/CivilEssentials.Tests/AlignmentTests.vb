@@ -651,4 +651,24 @@ PointGroup 302
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub IntersectByGradeRefusesAMidStationAtTheStart()
+        host = Start()
+        Dim args As New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin))
+        For Each v In {("startstation", 100D), ("startelevation", 100D), ("slope1", 2D), ("midelevation", 101D), ("midstation", 150D), ("slope2", 2D), ("endstation", 200D), ("endelevation", 104D)}
+            ceResultBuffer.AddDecimalToResult(args, v.Item1, v.Item2)
+        Next
+        args.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd))
+        Dim f As New frmInstersectByGrade
+        f.LoadFormData(args)
+        f.chkStation.Checked = True
+        f.chkElevation.Checked = True
+        f.chkSlope1.Checked = False
+        f.chkSlope2.Checked = False
+        f.txtStationMid.Text = "100"
+        Assert.False(f.cmdOk.Enabled)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
 End Class
