@@ -405,11 +405,15 @@ Public Class frmJoinAlignments
 
                     DestStation = ProfileVerticalArc.StartStation + StationOffsetAmount
                     DestElevation = ProfileVerticalArc.StartElevation
-                    DestProfile.PVIs.Add(DestStation, DestElevation, AeccProfilePVICurveType.aeccPnt)
+                    If CheckIfPVIExists(DestProfile.PVIs, DestStation, DestElevation) = False And CheckIfPVIExists(SourceProfile.PVIs, ProfileVerticalArc.StartStation, ProfileVerticalArc.StartElevation) = True Then
+                        DestProfile.PVIs.Add(DestStation, DestElevation, AeccProfilePVICurveType.aeccPnt)
+                    End If
 
                     DestStation = ProfileVerticalArc.EndStation + StationOffsetAmount
                     DestElevation = ProfileVerticalArc.EndElevation
-                    DestProfile.PVIs.Add(DestStation, DestElevation, AeccProfilePVICurveType.aeccPnt)
+                    If CheckIfPVIExists(DestProfile.PVIs, DestStation, DestElevation) = False And CheckIfPVIExists(SourceProfile.PVIs, ProfileVerticalArc.EndStation, ProfileVerticalArc.EndElevation) = True Then
+                        DestProfile.PVIs.Add(DestStation, DestElevation, AeccProfilePVICurveType.aeccPnt)
+                    End If
 
                     DestStation = ProfileVerticalArc.PVIStation + StationOffsetAmount
                     DestElevation = ProfileVerticalArc.PVIElevation

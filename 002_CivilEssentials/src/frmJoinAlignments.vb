@@ -379,14 +379,17 @@ Public Class frmJoinAlignments
                         ' Create the PVI for the start of the curve
                         FirstStation = sourceCurve.StartStation + StationOffsetAmount
                         FirstElevation = sourceCurve.StartElevation
-                        ' Circular curves add start, end and curve PVIs without any existence
-                        ' check.
-                        TargetFG.PVIs.Add(FirstStation, FirstElevation)
+                        ' Circular curves add the curve PVI without any existence check.
+                        If CheckIfPVIExists(TargetFG.PVIs, FirstStation, FirstElevation) = False And CheckIfPVIExists(SourceFGProfile.PVIs, sourceCurve.StartStation, sourceCurve.StartElevation) = True Then
+                            TargetFG.PVIs.Add(FirstStation, FirstElevation)
+                        End If
 
                         ' Create the PVI for the end of the curve
                         SecondStation = sourceCurve.EndStation + StationOffsetAmount
                         SecondElevation = sourceCurve.EndElevation
-                        TargetFG.PVIs.Add(SecondStation, SecondElevation)
+                        If CheckIfPVIExists(TargetFG.PVIs, SecondStation, SecondElevation) = False And CheckIfPVIExists(SourceFGProfile.PVIs, sourceCurve.EndStation, sourceCurve.EndElevation) = True Then
+                            TargetFG.PVIs.Add(SecondStation, SecondElevation)
+                        End If
 
                         PVIStation = sourceCurve.PVIStation + StationOffsetAmount
                         PviElevation = sourceCurve.PVIElevation

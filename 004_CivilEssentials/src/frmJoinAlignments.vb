@@ -383,18 +383,22 @@ Public Class frmJoinAlignments
                         'Currently no need to handle, because both profile will either have elevation tangents or both have asymmetric
                         AsymmetricProfile = SourceFG.Entities.EntityAtId(CurrentEnt)
                     Case AECC.Interop.Land.AeccProfileEntityType.aeccProfileEntityCurveCircular
-                        'For a circlar curve, we add the entering and exiting tangent pvis, and then add the SVI.  This will override any for elevation tangent point already added
+                        'For a circlar curve, we add the entering and exiting tangent pvis, and then add the SVI.
                         CircularProfile = SourceFG.Entities.EntityAtId(CurrentEnt)
 
                         NewStartStation = CircularProfile.StartStation + StationOffsetAmount
                         NewStartElevation = CircularProfile.StartElevation
-                        ' Circular curves add their three PVIs without checking for existing ones,
-                        ' unlike the parabola case below.
-                        DestFG.PVIs.Add(NewStartStation, NewStartElevation, AECC.Interop.Land.AeccProfilePVICurveType.aeccProfileTangent)
+                        ' As in the parabola case below, the entering and exiting PVIs are added only
+                        ' where the source has them and the destination does not.
+                        If Not CheckIfPVIExists(DestFG.PVIs, NewStartStation, NewStartElevation) And CheckIfPVIExists(SourceFG.PVIs, CircularProfile.StartStation, CircularProfile.StartElevation) Then
+                            DestFG.PVIs.Add(NewStartStation, NewStartElevation, AECC.Interop.Land.AeccProfilePVICurveType.aeccProfileTangent)
+                        End If
 
                         NewEndStation = CircularProfile.EndStation + StationOffsetAmount
                         NewEndElevation = CircularProfile.EndElevation
-                        DestFG.PVIs.Add(NewEndStation, NewEndElevation, AECC.Interop.Land.AeccProfilePVICurveType.aeccProfileTangent)
+                        If Not CheckIfPVIExists(DestFG.PVIs, NewEndStation, NewEndElevation) And CheckIfPVIExists(SourceFG.PVIs, CircularProfile.EndStation, CircularProfile.EndElevation) Then
+                            DestFG.PVIs.Add(NewEndStation, NewEndElevation, AECC.Interop.Land.AeccProfilePVICurveType.aeccProfileTangent)
+                        End If
 
                         PVIStation = CircularProfile.PVIStation + StationOffsetAmount
                         PVIEnvelope = CircularProfile.PVIElevation

@@ -671,4 +671,45 @@ PointGroup 302
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub JoinAlignmentsCopiesACircularCurveAsOnePvi()
+        ' Spur's profile rises 6%, then falls 2% past a circular curve of radius 500 at 1050 (BVC 1030, EVC 1070)
+        host = Start("Alignment 170
+  Name = Spur
+  StyleId = #101
+  Layer = Roads
+  StartingStation = 1000
+AlignmentLine
+  Start = 150,60
+  End = 150,160
+Profile 171
+  Name = Spur FG
+  AlignmentId = #170
+  StyleId = #103
+ProfilePVI
+  Station = 1000
+  Elevation = 101
+ProfilePVI
+  Station = 1050
+  Elevation = 104
+  CurveType = aeccProfileArc
+  Radius = 500
+ProfilePVI
+  Station = 1100
+  Elevation = 103
+")
+        Dim f As New frmJoinAlignments
+        f.Show()
+        f.lstFirst.SelectedItem = "Main"
+        f.lstSecond.SelectedItem = "Spur"
+        f.rbnew.Checked = True
+        f.txtNewAlignName.Text = "Joined"
+        f.cmdOk.PerformClick()
+        Dim joined = Named(Of Alignment)("Joined")
+        Dim fg = Db.AllObjects.OfType(Of Profile).Single(Function(p) p.AlignmentId = joined.ObjectId)
+        Assert.Equal(6, fg.PVIs.Count)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
 End Class
