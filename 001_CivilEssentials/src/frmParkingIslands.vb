@@ -106,7 +106,6 @@ Public Class frmParkingIslands
         If lstSurfs.Items.Count > 0 Then
             lstSurfs.SelectedIndex = 0
         End If
-        ApplyPassedText(lstSurfs, "surface")
 
         ' get list of layers
         Dim aLayerList As List(Of String) = qM_AutoCADcommands.solleRen_GetAllLayers()
@@ -120,20 +119,13 @@ Public Class frmParkingIslands
         ' IndexOf returns -1 if the current layer is not in the list, which leaves the combo with
         ' no selection.
         lstGutterLayers.SelectedIndex = lstGutterLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(lstGutterLayers, "gutterlayer")
         lstFaceLayers.Items.AddRange(Layers)
         lstFaceLayers.SelectedIndex = lstFaceLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(lstFaceLayers, "facelayer")
         lstBackLayers.Items.AddRange(Layers)
         lstBackLayers.SelectedIndex = lstBackLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(lstBackLayers, "backlayer")
+        ' The lists are filled only now, so the passed surface and layers are set again.
+        If _Arguments IsNot Nothing Then Me.Arguments = _Arguments
 
-    End Sub
-
-    Private Sub ApplyPassedText(ByVal ctl As Control, ByVal key As String)
-        If _Arguments Is Nothing Then Exit Sub
-        Dim trb As ResultBuffer = ceResultBuffer.GetGroup(_Arguments, key)
-        If Not trb Is Nothing Then ctl.Text = CStr(trb.AsArray(0).Value)
     End Sub
 
     ''' <summary>

@@ -112,7 +112,6 @@ Public Class frmParkingIslands
         ' With no surfaces in the drawing, nothing is selected and the "surface" value sent back
         ' is empty unless text was typed or passed in.
         If Me.lstSurfs.Items.Count() > 0 Then Me.lstSurfs.SelectedIndex = 0
-        ApplyPassedText(Me.lstSurfs, "surface")
 
         ' get list of layers from autocad
         Dim allLayers As List(Of String) = qM_AutoCADcommands.solleRen_GetAllLayers()
@@ -132,25 +131,18 @@ Public Class frmParkingIslands
         ' IndexOf returns -1 when the current layer is not in the list, which leaves the picker
         ' with no selection.
         Me.lstGutterLayers.SelectedIndex = Me.lstGutterLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(Me.lstGutterLayers, "gutterlayer")
 
         ' populate picker for face layer
         Call Me.lstFaceLayers.Items.AddRange(allLayersArr)
         Me.lstFaceLayers.SelectedIndex = Me.lstFaceLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(Me.lstFaceLayers, "facelayer")
 
         ' populate picker for back layer
         Call Me.lstBackLayers.Items.AddRange(allLayersArr)
         Me.lstBackLayers.SelectedIndex = Me.lstBackLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(Me.lstBackLayers, "backlayer")
+        ' The lists are filled only now, so the passed surface and layers are set again.
+        If _Arguments IsNot Nothing Then Me.Arguments = _Arguments
 
 
-    End Sub
-
-    Private Sub ApplyPassedText(ByVal ctl As Control, ByVal key As String)
-        If _Arguments Is Nothing Then Exit Sub
-        Dim trb As ResultBuffer = ceResultBuffer.GetGroup(_Arguments, key)
-        If Not trb Is Nothing Then ctl.Text = CStr(trb.AsArray(0).Value)
     End Sub
 
     ''' <summary>

@@ -108,7 +108,6 @@ Public Class frmParkingIslands
         ' With no surfaces in the drawing, nothing is selected and lstSurfs.Text stays empty
         ' unless a surface was passed in.
         If lstSurfs.Items.Count > 0 Then lstSurfs.SelectedIndex = 0
-        ApplyPassedText(lstSurfs, "surface")
 
         Dim AllLayers As List(Of String)
         AllLayers = solleRen_GetAllLayers()
@@ -124,19 +123,12 @@ Public Class frmParkingIslands
         ' IndexOf returns -1 when CLAYER is not in the list, and that leaves the combo with no
         ' selection.
         lstGutterLayers.SelectedIndex = lstGutterLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(lstGutterLayers, "gutterlayer")
         lstFaceLayers.Items.AddRange(layerList)
         lstFaceLayers.SelectedIndex = lstFaceLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(lstFaceLayers, "facelayer")
         lstBackLayers.Items.AddRange(layerList)
         lstBackLayers.SelectedIndex = lstBackLayers.Items.IndexOf(Layer_CurSelection)
-        ApplyPassedText(lstBackLayers, "backlayer")
-    End Sub
-
-    Private Sub ApplyPassedText(ByVal ctl As Control, ByVal key As String)
-        If _Arguments Is Nothing Then Exit Sub
-        Dim trb As ResultBuffer = ceResultBuffer.GetGroup(_Arguments, key)
-        If Not trb Is Nothing Then ctl.Text = CStr(trb.AsArray(0).Value)
+        ' The lists are filled only now, so the passed surface and layers are set again.
+        If _Arguments IsNot Nothing Then Me.Arguments = _Arguments
     End Sub
 
     ''' <summary>
