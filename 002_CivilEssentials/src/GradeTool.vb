@@ -759,13 +759,8 @@ Public Class GradeTool
     ''' </summary>
     Public Function DistanceBetween(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As Double
         'Functions get their value this way
-        If Not Me.ReferenceLineObjId.IsNull Then
-            Return pt1.ToPoint2d.GetDistanceTo(pt2.ToPoint2d)
-        Else
-            Return pt1.ToPoint2d.GetDistanceTo(pt2.ToPoint2d)
-            '5-23-12 changed to get better 2 point inserted blocks distance for grading tool
-        End If
-
+        '5-23-12 changed to get better 2 point inserted blocks distance for grading tool
+        Return pt1.ToPoint2d.GetDistanceTo(pt2.ToPoint2d)
     End Function
 
     ''' <summary>
