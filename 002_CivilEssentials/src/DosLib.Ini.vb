@@ -91,15 +91,11 @@ Partial Public Class DosLib
                 curLine = fl.ReadLine.Trim
                 If curLine <> "" AndAlso Not curLine.Substring(0, 1) = ";" Then
                     If curLine.Substring(0, 1) = "[" And curLine.EndsWith("]") Then
-                        ' New Section
-                        If curSection1 <> "" And curSectionD1 IsNot Nothing AndAlso Not ini.ContainsKey(curSection1) Then
-                            ini.Add(curSection1, curSectionD1)
-                        End If
+                        ' New Section. A repeated header goes on filling the section read before.
                         curSection1 = curLine.Substring(1, curLine.Length - 2)
-                        If ini.ContainsKey(curSection1) Then
-                            curSectionD1 = ini(curSection1)
-                        Else
+                        If Not ini.TryGetValue(curSection1, curSectionD1) Then
                             curSectionD1 = New Dictionary(Of String, String)(StringComparer.CurrentCultureIgnoreCase)
+                            If curSection1 <> "" Then ini.Add(curSection1, curSectionD1)
                         End If
                     Else
                         ' A line starting with '=' has no key and is ignored. Only the text up to a
@@ -117,11 +113,6 @@ Partial Public Class DosLib
                     End If
                 End If
             End While
-
-            ' A section is only added when the next header is read, so the last one is added here.
-            If curSection1 <> "" And curSectionD1 IsNot Nothing AndAlso Not ini.ContainsKey(curSection1) Then
-                ini.Add(curSection1, curSectionD1)
-            End If
         End Using
 
         Return ini

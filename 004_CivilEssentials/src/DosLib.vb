@@ -107,15 +107,11 @@ Public Class DosLib
                 Else
                     If line.Substring(0, 1) = "[" And line.EndsWith("]") Then
                         'Section name
-                        If secName <> "" And subDic IsNot Nothing AndAlso Not result.ContainsKey(secName) Then
-                            result.Add(secName, subDic)
-                        End If
                         ' A repeated section header goes on filling the section read before.
                         secName = line.Substring(1, line.Length - 2)
-                        If result.ContainsKey(secName) Then
-                            subDic = result(secName)
-                        Else
+                        If Not result.TryGetValue(secName, subDic) Then
                             subDic = New Dictionary(Of String, String)(StringComparer.CurrentCultureIgnoreCase)
+                            If secName <> "" Then result.Add(secName, subDic)
                         End If
                     Else
                         ' A line starting with "=" has no key and is ignored. Only the text up to a
@@ -136,9 +132,6 @@ Public Class DosLib
                     End If
                 End If
             End While
-            If secName <> "" And subDic IsNot Nothing AndAlso Not result.ContainsKey(secName) Then
-                result.Add(secName, subDic)
-            End If
         End Using
         Return result
     End Function
