@@ -164,17 +164,16 @@ Partial Public Class frmPipeEdit6
                         Dim New_cell As DataGridViewComboBoxCell
                         New_cell = DataGridViewPipes.Rows(selectedcell.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index)
 
-                        Dim ddsr As DropDownData.DropDownStringRow
-                        ddsr = DataGridViewPipes.Rows(selectedcell.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index).Value
-
-                        Dim prow As PipeEdit.PipeEditTableRow = CType(DataGridViewPipes.Rows(selectedcell.RowIndex).DataBoundItem, PipeEdit.PipeEditTableRow)
-                        prow.pipeEditPipeShapeType = ddsr.PipeShapeCodeType
+                        Dim prow As PipeEdit.PipeEditTableRow = CType(DataGridViewPipes.Rows(selectedcell.RowIndex).DataBoundItem.Row, PipeEdit.PipeEditTableRow)
 
                         ' Setting the value while the flag is False keeps this write from calling
                         ' the handler again. PipeDiameterCombo below then reloads that row's size
                         ' list for the new family.
                         selectedcell.Value = TestValue
                         PipeDiameterCombo(New_cell.RowIndex)
+                        ' The shape type is the new family's, from the sizes PipeDiameterCombo listed for it.
+                        Dim newSizes = CType(DropDownBindings(CStr(TestValue)), DropDownBindingsStructure).DDDAta.DropDownString
+                        If newSizes.Count > 0 Then prow.pipeEditPipeShapeType = newSizes(0).PipeShapeCodeType
 
                     End If
                 Next

@@ -191,7 +191,6 @@ Partial Public Class frmPipeEdit6
 
 
     Private Sub DataGridViewPipes_CellValueChanged(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewPipes.CellValueChanged
-        Dim itemCodeTypeNew As DropDownData.DropDownStringRow
         Dim cell As DataGridViewCell
         Dim CurrentCellValue
 
@@ -219,13 +218,13 @@ Partial Public Class frmPipeEdit6
                         If Not cell.RowIndex = e.RowIndex And (cell.ColumnIndex = pipeEditPipePartFamilyDropDown.Index) Then
                             Dim comboCell As DataGridViewComboBoxCell
                             comboCell = Me.DataGridViewPipes.Rows(cell.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index)
-                            itemCodeTypeNew = Me.DataGridViewPipes.Rows(CInt(cell.RowIndex)).Cells(pipeEditPipePartFamilyDropDown.Index).Value
-                            Dim tableRowPipe = CType(Me.DataGridViewPipes.Rows(CInt(cell.RowIndex)).DataBoundItem, PipeEdit.PipeEditTableRow)
-
-                            tableRowPipe.pipeEditPipeShapeType = itemCodeTypeNew.PipeShapeCodeType
+                            Dim tableRowPipe = CType(Me.DataGridViewPipes.Rows(CInt(cell.RowIndex)).DataBoundItem.Row, PipeEdit.PipeEditTableRow)
 
                             cell.Value = CurrentCellValue
                             PipeDiameterCombo(comboCell.RowIndex)
+                            ' The shape type is the new family's, from the sizes PipeDiameterCombo listed for it.
+                            Dim newSizes = CType(DropDownBindings.Item(CStr(CurrentCellValue)), DropDownBindingsStructure).DDDAta.DropDownString
+                            If newSizes.Count > 0 Then tableRowPipe.pipeEditPipeShapeType = newSizes(0).PipeShapeCodeType
                         End If
                     Next
                     ShouldProcessDGV1CellValueChange = True

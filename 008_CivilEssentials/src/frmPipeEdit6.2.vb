@@ -220,13 +220,13 @@ Partial Public Class frmPipeEdit6
                             For Each dgvc As DataGridViewCell In DataGridViewPipes.SelectedCells
                                 If dgvc.RowIndex <> e.RowIndex And dgvc.ColumnIndex = pipeEditPipePartFamilyDropDown.Index Then
                                     Dim dgvcb As DataGridViewComboBoxCell = DataGridViewPipes.Rows(dgvc.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index)
-                                    Dim sr As DropDownData.DropDownStringRow = DataGridViewPipes.Rows(dgvc.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index).Value
-
-                                    DirectCast(DataGridViewPipes.Rows(dgvc.RowIndex).DataBoundItem, PipeEdit.PipeEditTableRow).pipeEditPipeShapeType = sr.PipeShapeCodeType
 
 
                                     dgvc.Value = tmpOldValue
                                     PipeDiameterCombo(dgvcb.RowIndex)
+                                    ' The shape type is the new family's, from the sizes PipeDiameterCombo listed for it.
+                                    Dim newSizes = CType(DropDownBindings.Item(CStr(tmpOldValue)), DropDownBindingsStructure).DDDAta.DropDownString
+                                    If newSizes.Count > 0 Then DirectCast(DataGridViewPipes.Rows(dgvc.RowIndex).DataBoundItem.Row, PipeEdit.PipeEditTableRow).pipeEditPipeShapeType = newSizes(0).PipeShapeCodeType
                                 End If
 
                             Next

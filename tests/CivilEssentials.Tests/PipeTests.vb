@@ -381,4 +381,20 @@ Pipe 111
         frm.Close()
         Assert.Equal("1200 mm dia Concentric Cylindrical Structure", Parts(Of [Structure])(db)(0).PartSizeName)
     End Sub
+
+    <Fact>
+    Public Sub PipeEditorGivesANewPartFamilyAndItsShapeToTheOtherSelectedRows()
+        Dim db = Open(Storm)
+        Dim family As Object = Nothing, shape As Object = Nothing
+        Editor(db, Sub(frm)
+                       Dim c = frm.pipeEditPipePartFamilyDropDown.Index
+                       frm.DataGridViewPipes.Rows(1).Cells(c).Selected = True
+                       frm.DataGridViewPipes.Rows(0).Cells(c).Selected = True
+                       frm.DataGridViewPipes.Rows(0).Cells(c).Value = "Concrete Box Culvert"
+                       family = frm.DataGridViewPipes.Rows(1).Cells(c).Value
+                       shape = Row(frm, 1).pipeEditPipeShapeType
+                   End Sub, &H110, &H111)
+        Assert.Equal("Concrete Box Culvert", family)
+        Assert.Equal("3", shape)
+    End Sub
 End Class
