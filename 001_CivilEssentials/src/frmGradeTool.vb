@@ -115,13 +115,13 @@ Public Class frmGradeTool
         ' precision 2 and elevation precision 1 give ElevRounding 3.
         ElevRounding = Math.Max(CEUtil.ElevationPrecision(), SlopeRounding + 1)
         DistanceRounding = Math.Max(CEUtil.DistancePrecision(), SlopeRounding + 1)
-        ' add fields to grade class
-        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
-        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
         ' The following resbuff fields are stored differently and so determinations to how they are interrogated and their value ascertained will be made accordingly.
         ElevRounding = GetResBuffInteger(MyResBuff, "ElevationRounding", ElevRounding)
         SlopeRounding = GetResBuffInteger(MyResBuff, "SlopeRounding", SlopeRounding)
         DistanceRounding = GetResBuffInteger(MyResBuff, "DistanceRounding", DistanceRounding)
+        ' add fields to grade class
+        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
+        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
         Block_2_Location_fixed = GetResBuffBoolean(MyResBuff, "GT:Block_2_Location_fixed", False)
         Dim resultbuffergroup As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = CivilEssentials.ceResultBuffer.GetGroup(MyResBuff, "SelectedPointGroup")
         If resultbuffergroup IsNot Nothing Then
@@ -860,6 +860,11 @@ Public Class frmGradeTool
         ' The guard lets Enter and the LostFocus that follows it share one recalculation. The
         ' second call finds IsDirty False unless the user edited a box in between.
         If IsDirty = True Then
+            ' Nothing is recalculated while any box holds text that is not a number.
+            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
             IsDirty = False
             Dim Elev1 As Double = txtElev1.Text
             Dim Grade1_2 As Double

@@ -569,6 +569,11 @@ Public Class frmGradeToolModeless
     ''' </summary>
     Private Sub RecalcFields()
         If GradeToolCmd.IsDirty = False Then Exit Sub
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         GradeToolCmd.IsDirty = False
         UpdateValues()
         ' The grades come from the grade fields, not from the text boxes, because those fields own

@@ -129,14 +129,12 @@ Public Class frmPlaceBlock
         ' 4 and elevation precision 2, ElevRounding becomes 5.
         ElevRounding = Math.Max(CEUtil.ElevationPrecision, SlopeRounding + 1)
         DistanceRounding = Math.Max(CEUtil.DistancePrecision, SlopeRounding + 1)
-        ' The grade fields copy SlopeRounding now, before the buffer's SlopeRounding is read
-        ' below. Their display rounding therefore stays at the CEUtil precision even when the
-        ' buffer supplies another value.
-        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
-        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
         ElevRounding = GetResBuffInteger(MyResBuff, "ElevationRounding", ElevRounding)
         SlopeRounding = GetResBuffInteger(MyResBuff, "SlopeRounding", SlopeRounding)
         DistanceRounding = GetResBuffInteger(MyResBuff, "DistanceRounding", DistanceRounding)
+        ' The grade fields copy SlopeRounding now, after the buffer's SlopeRounding is read.
+        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
+        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
         Block_2_Location_fixed = GetResBuffBoolean(MyResBuff, "GT:Block_2_Location_fixed", False)
 
         Dim PtGroupResBuff As ResultBuffer = ceResultBuffer.GetGroup(MyResBuff, "SelectedPointGroup")
@@ -879,6 +877,11 @@ Public Class frmPlaceBlock
     Private Sub RecalcFields()
 
         If IsDirty = True Then
+            ' Nothing is recalculated while any box holds text that is not a number.
+            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
             IsDirty = False
 
             Dim Elev1 As Double = txtElev1.Text

@@ -122,14 +122,13 @@ Public Class frmGradeTool
         DistanceRounding = Math.Max(CEUtil.DistancePrecision, SlopeRounding + 1)
 
 
-        ' The grade fields are built before the buffer's SlopeRounding is read below, so they
-        ' round with CEUtil.SlopePrecision.
-        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
-        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
 
         ElevRounding = GetResBuffInteger(MyResBuff, "ElevationRounding", ElevRounding)
         SlopeRounding = GetResBuffInteger(MyResBuff, "SlopeRounding", SlopeRounding)
         DistanceRounding = GetResBuffInteger(MyResBuff, "DistanceRounding", DistanceRounding)
+        ' The grade fields are built after the buffer's SlopeRounding is read, so they round with it.
+        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
+        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
 
         Block_2_Location_fixed = GetResBuffBoolean(MyResBuff, "GT:Block_2_Location_fixed", False)
 
@@ -905,6 +904,11 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub RecalcFields()
         If IsDirty Then
+            ' Nothing is recalculated while any box holds text that is not a number.
+            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
             IsDirty = False
             Dim Elev1 As Double = txtElev1.Text
             Dim Dist1_2 As Double = txtDist1_2.Text

@@ -121,16 +121,16 @@ Public Class frmPlaceBlock
         ElevRounding = Math.Max(CEUtil.ElevationPrecision(), SlopeRounding + 1)
         DistanceRounding = Math.Max(CEUtil.DistancePrecision(), SlopeRounding + 1)
 
-        ' The grade fields keep the precision they are given at construction, so the system slope
-        ' precision must already be read here.
-        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
-        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
-
         ' Values in the buffer override the system precision only when present; otherwise the
         ' value just computed is kept.
         ElevRounding = GetResBuffInteger(MyResBuff, "ElevationRounding", ElevRounding)
         SlopeRounding = GetResBuffInteger(MyResBuff, "SlopeRounding", SlopeRounding)
         DistanceRounding = GetResBuffInteger(MyResBuff, "DistanceRounding", DistanceRounding)
+
+        ' The grade fields keep the precision they are given at construction, so the final slope
+        ' precision must already be read here.
+        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
+        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
 
         Block_2_Location_fixed = GetResBuffBoolean(MyResBuff, "GT:Block_2_Location_fixed", False)
 
@@ -1030,6 +1030,11 @@ Public Class frmPlaceBlock
 
     Private Sub RecalcFields()
         If IsDirty = True Then
+            ' Nothing is recalculated while any box holds text that is not a number.
+            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
             ' Clearing the flag before any writes matters: every text written below raises
             ' TextChanged and sets IsDirty again. The reset at the end then stops the LostFocus
             ' that follows an Enter from running the same recalculation twice.

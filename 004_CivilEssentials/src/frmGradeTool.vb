@@ -68,15 +68,14 @@ Public Class frmGradeTool
         ' values read next replace these floors when present.
         ElevRounding = Math.Max(ceUtil.ElevationPrecision, (SlopeRounding + 1))
         DistanceRounding = Math.Max(ceUtil.DistancePrecision, (SlopeRounding + 1))
-        ' These are built with ceUtil.SlopePrecision, before the caller's SlopeRounding is read
-        ' below, so grade display keeps that precision.
-        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
-        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
 
         ElevRounding = GetResBuffInteger(MyResBuff, "ElevationRounding", ElevRounding)
         SlopeRounding = GetResBuffInteger(MyResBuff, "SlopeRounding", SlopeRounding)
 
         DistanceRounding = GetResBuffInteger(MyResBuff, "DistanceRounding", DistanceRounding)
+        ' These are built after the caller's SlopeRounding is read, so grade display keeps it.
+        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
+        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
         Block_2_Location_fixed = GetResBuffBoolean(MyResBuff, "GT:Block_2_Location_fixed", False)
 
         ' Only the first value of the group is used.
@@ -1027,6 +1026,11 @@ Public Class frmGradeTool
         Dim Elev3 As Double
 
         If IsDirty Then
+            ' Nothing is recalculated while any box holds text that is not a number.
+            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
             ' Cleared first so that a LostFocus following an Enter recalculation does nothing
             ' unless the user has typed again.
             IsDirty = False

@@ -565,6 +565,11 @@ Public Class frmGradeToolModeless
         ' Enter and the LostFocus that follows both call here. The IsDirty check makes only the
         ' first of them recalculate, and a field left unchanged causes no work.
         If GradeToolCmd.IsDirty Then
+            ' Nothing is recalculated while any box holds text that is not a number.
+            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
             GradeToolCmd.IsDirty = False
             ' Every text box is pushed into the GradeTool first, so each case below starts from
             ' the typed values. The text is converted implicitly, so each box must hold a number

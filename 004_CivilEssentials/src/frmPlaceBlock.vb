@@ -24,13 +24,12 @@ Public Class frmPlaceBlock
         ' buffer below replace these without that floor.
         ElevRounding = Math.Max(CEUtil.ElevationPrecision(), SlopeRounding + 1)
         DistanceRounding = Math.Max(CEUtil.DistancePrecision(), SlopeRounding + 1)
-        ' The grade fields capture SlopeRounding now, so a SlopeRounding read from the buffer
-        ' below does not change how they round.
-        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
-        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
         ElevRounding = GetResBuffInteger(MyResBuff, "ElevationRounding", ElevRounding)
         SlopeRounding = GetResBuffInteger(MyResBuff, "SlopeRounding", SlopeRounding)
         DistanceRounding = GetResBuffInteger(MyResBuff, "DistanceRounding", DistanceRounding)
+        ' The grade fields capture SlopeRounding now, so it is built after the buffer is read.
+        Grade1_2Field = New GradeClass(txtGrade1_2, lblGrade1_2, lblGrade1_2b, SlopeRounding)
+        Grade2_3Field = New GradeClass(txtGrade2_3, lblGrade2_3a, lblGrade2_3b, SlopeRounding)
         Dim tempRes As ResultBuffer
         Block_2_Location_fixed = GetResBuffBoolean(MyResBuff, "GT:Block_2_Location_fixed", False)
 
@@ -827,6 +826,11 @@ Public Class frmPlaceBlock
         ' Recalculation runs only if some text changed since the last one. Pressing Enter and then
         ' leaving the field therefore recalculates once, not twice.
         If IsDirty Then
+            ' Nothing is recalculated while any box holds text that is not a number.
+            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
             ' Reset IsDirty
             IsDirty = False
         Else

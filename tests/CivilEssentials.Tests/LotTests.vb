@@ -218,6 +218,24 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub PlaceBlockRoundsTheGradesToTheSlopeRoundingItIsGiven()
+        Open()
+        Using form As New frmPlaceBlock
+            form.SetInitialValues(Args("((""SlopeRounding"" 1) (""GT:Block_1_2_Grade"" 2.345))"))
+            Assert.Equal("2.3", form.txtGrade1_2.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlaceBlockWaitsForANumberInAnElevationBox()
+        Open("(net_frmPlaceBlock ((""GT:Block_1_Elevation"" 100.0) (""GT:Block_1_2_Delta"" 1.0) (""GT:GradeOption"" ""Hold Grade"")))",
+             "@set txtElev1 x", "@key txtElev1 Enter", "@set txtElev1 101", "@key txtElev1 Enter", "@close ok")
+        Dim out = Run()
+        Assert.DoesNotContain("; error:", out)
+        Assert.Contains("(""GT:Block_2_Elevation"" 102.0)", out)
+    End Sub
+
+    <Fact>
     Public Sub GradeToolOpensNothingWhenTheSecondPickIsCancelled()
         Dim db = Open("ce_GradeTool", "130", "*cancel*")
         Dim before = Windows.Forms.Application.OpenForms.OfType(Of frmGradeToolModeless)().Count()
