@@ -52,44 +52,57 @@ Public Class frmPtGroups2Profile_DCL
 
         ' Only the first value of each group is read. A missing group leaves the control as the
         ' designer set it.
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "profile_vert_ex")
         If rbResult IsNot Nothing Then tb_profile_vert_ex.Text = rbResult.AsArray(0).Value.ToString
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "text_height")
         If rbResult IsNot Nothing Then tb_text_height.Text = rbResult.AsArray(0).Value.ToString
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "offset_suffix")
         If rbResult IsNot Nothing Then tb_offset_suffix.Text = rbResult.AsArray(0).Value.ToString
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "block_scale")
         If rbResult IsNot Nothing Then tb_block_scale.Text = rbResult.AsArray(0).Value.ToString
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "block")
         If rbResult IsNot Nothing Then tb_block.Text = rbResult.AsArray(0).Value.ToString
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "station_option")
         ' Matches the text Boolean.ToString writes in btnOK_Click. Any other value unchecks the
         ' box.
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_station_option.Checked = True Else chb_station_option.Checked = False
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "elevation_option")
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_elevation_option.Checked = True Else chb_elevation_option.Checked = False
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "descriptor_option")
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_descriptor_option.Checked = True Else chb_descriptor_option.Checked = False
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "point_number_option")
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_point_number_option.Checked = True Else chb_point_number_option.Checked = False
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "offset_option")
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_offset_option.Checked = True Else chb_offset_option.Checked = False
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "on_point_option")
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_on_point_option.Checked = True Else chb_on_point_option.Checked = False
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "lt_rt_option")
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_lt_rt_option.Checked = True Else chb_lt_rt_option.Checked = False
 
+        If rbResult IsNot Nothing Then rbResult.Dispose()
         rbResult = ceResultBuffer.GetGroup(qGl_Arguments, "general_note_option")
         If rbResult IsNot Nothing Then If rbResult.AsArray(0).Value.ToString = "True" Then chb_general_note_option.Checked = True Else chb_general_note_option.Checked = False
 

@@ -38,22 +38,28 @@ Public Class frmPtGroups2Profile_DCL
             Next
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "profile_vert_ex")
         ' Only the first value of a group is used for a text box.
         If Not Group Is Nothing Then tb_profile_vert_ex.Text = Group.AsArray()(0).Value.ToString
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "text_height")
         If Not Group Is Nothing Then tb_text_height.Text = Group.AsArray()(0).Value.ToString
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "offset_suffix")
         If Not Group Is Nothing Then tb_offset_suffix.Text = Group.AsArray()(0).Value.ToString
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "block_scale")
         If Not Group Is Nothing Then tb_block_scale.Text = Group.AsArray()(0).Value.ToString
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "block")
         If Not Group Is Nothing Then tb_block.Text = Group.AsArray()(0).Value.ToString
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "station_option")
         If Not Group Is Nothing Then
             ' Options are stored as the strings "True"/"False", as written by btnOK_Click. Any
@@ -65,6 +71,7 @@ Public Class frmPtGroups2Profile_DCL
             End If
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "elevation_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -74,6 +81,7 @@ Public Class frmPtGroups2Profile_DCL
             End If
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "descriptor_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -83,6 +91,7 @@ Public Class frmPtGroups2Profile_DCL
             End If
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "point_number_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -92,6 +101,7 @@ Public Class frmPtGroups2Profile_DCL
             End If
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "offset_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -101,6 +111,7 @@ Public Class frmPtGroups2Profile_DCL
             End If
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "on_point_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -110,6 +121,7 @@ Public Class frmPtGroups2Profile_DCL
             End If
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "lt_rt_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -119,6 +131,7 @@ Public Class frmPtGroups2Profile_DCL
             End If
         End If
 
+        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "general_note_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then

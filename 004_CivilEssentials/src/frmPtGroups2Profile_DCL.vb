@@ -41,31 +41,37 @@ Public Class frmPtGroups2Profile_DCL
                 LstBoxPointGroups.Items.Add(sVal)
             Next
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "profile_vert_ex")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_profile_vert_ex.Text = sVal
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "text_height")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_text_height.Text = sVal
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "offset_suffix")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_offset_suffix.Text = sVal
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "block_scale")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_block_scale.Text = sVal
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "block")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_block.Text = sVal
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "station_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -78,6 +84,7 @@ Public Class frmPtGroups2Profile_DCL
                 chb_station_option.Checked = False
             End If
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "elevation_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -87,6 +94,7 @@ Public Class frmPtGroups2Profile_DCL
                 chb_elevation_option.Checked = False
             End If
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "descriptor_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -96,6 +104,7 @@ Public Class frmPtGroups2Profile_DCL
                 chb_descriptor_option.Checked = False
             End If
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "point_number_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -105,6 +114,7 @@ Public Class frmPtGroups2Profile_DCL
                 chb_point_number_option.Checked = False
             End If
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "offset_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -114,6 +124,7 @@ Public Class frmPtGroups2Profile_DCL
                 chb_offset_option.Checked = False
             End If
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "on_point_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -123,6 +134,7 @@ Public Class frmPtGroups2Profile_DCL
                 chb_on_point_option.Checked = False
             End If
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "lt_rt_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -132,6 +144,7 @@ Public Class frmPtGroups2Profile_DCL
                 chb_lt_rt_option.Checked = False
             End If
         End If
+        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "general_note_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
