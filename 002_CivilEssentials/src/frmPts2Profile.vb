@@ -79,12 +79,12 @@ Public Class frmPts2Profile
 
         ' The empty check must run first, because OrElse then skips the numeric comparison, and
         ' comparing blank text to 0 would throw.
-        If Me.txtBlockScale.Text.Trim() = "" OrElse Me.txtBlockScale.Text = 0 Then
+        If Me.txtBlockScale.Text.Trim() = "" OrElse Not IsNumeric(Me.txtBlockScale.Text) OrElse Me.txtBlockScale.Text = 0 Then
             MessageBox.Show("Block scale cannot be empty")
             Exit Sub
         End If
 
-        If Me.txtTextHeight.Text.Trim() = "" OrElse Me.txtTextHeight.Text = 0 Then
+        If Me.txtTextHeight.Text.Trim() = "" OrElse Not IsNumeric(Me.txtTextHeight.Text) OrElse Me.txtTextHeight.Text = 0 Then
             MessageBox.Show("Text height cannot be empty")
             Exit Sub
         End If
