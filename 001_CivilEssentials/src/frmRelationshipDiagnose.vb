@@ -64,6 +64,7 @@ Public Class frmRelationshipDiagnose
                     dvReference.Rows(RowId).Cells(2).Value = "Invalid Relationship - relationship is broken"
                 End Try
             Next
+            MyReferenceResults.Dispose()
         End If
 
         Dim MyUpdateResults As ResultBuffer = Read_From_Dictionary("ceUpdate", MyHandle)
@@ -84,6 +85,7 @@ Public Class frmRelationshipDiagnose
                 End Try
 
             Next
+            MyUpdateResults.Dispose()
         End If
 
 

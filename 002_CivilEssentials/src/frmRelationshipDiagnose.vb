@@ -52,6 +52,7 @@ Public Class frmRelationshipDiagnose
                     dvReference.Rows(Row).Cells(2).Value = "Invalid Relationship - relationship is broken"
                 End Try
             Next
+            myBuffer.Dispose()
         End If
         'UPDATES SECTION
         '   WE WANT THIS OBJECT
@@ -70,6 +71,7 @@ Public Class frmRelationshipDiagnose
                     dvUpdate.Rows(Row).Cells(2).Value = "Invalid Relationship - relationship is broken"
                 End Try
             Next
+            myBuffer.Dispose()
         End If
 
         ' Clears a True left over from an earlier Pick Another.
@@ -132,9 +134,10 @@ Public Class frmRelationshipDiagnose
             Dim myCERS As ceRelationShip = Nothing
             Try
                 myCERS = New ceRelationShip(myKey)
+                txtMoreInfo.Text = myCERS.ToDescription
             Catch ex As Exception
+                txtMoreInfo.Text = "Invalid Relationship - relationship is broken"
             End Try
-            txtMoreInfo.Text = myCERS.ToDescription
         End If
     End Sub
 
@@ -156,9 +159,10 @@ Public Class frmRelationshipDiagnose
             Dim myCERS As ceRelationShip = Nothing
             Try
                 myCERS = New ceRelationShip(myKey)
+                txtMoreInfo.Text = myCERS.ToDescription
             Catch ex As Exception
+                txtMoreInfo.Text = "Invalid Relationship - relationship is broken"
             End Try
-            txtMoreInfo.Text = myCERS.ToDescription
         End If
     End Sub
 

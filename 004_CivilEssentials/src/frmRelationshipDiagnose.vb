@@ -58,6 +58,7 @@ Public Class frmRelationshipDiagnose
                     dvReference.Rows(r).Cells(2).Value = "Invalid Relationship - relationship is broken"
                 End Try
             Next C
+            myResultBuffer.Dispose()
         End If
 
         myResultBuffer = Util.Read_From_Dictionary("ceUpdate", Handle)
@@ -77,6 +78,7 @@ Public Class frmRelationshipDiagnose
                     dvUpdate.Rows(r).Cells(2).Value = "Invalid Relationship - relationship is broken"
                 End Try
             Next C
+            myResultBuffer.Dispose()
         End If
 
         ' Reset on every fill so an earlier Pick Another does not carry over to this object.
