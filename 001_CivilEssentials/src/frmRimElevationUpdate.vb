@@ -87,10 +87,10 @@ Public Class frmRimElevationUpdate
                 If Array.IndexOf(ArrayOfNamesDone, objStructure.Name) < 0 Then
                     Dim ContinueWithUpdate As Boolean = True
                     objAlignment.StationOffset(objStructure.Position.X, objStructure.Position.Y, dblStationNum, dblOffset)
-                    ' A zero station or a zero offset is not taken at face value. The structure is
+                    ' A zero station with a zero offset is not taken at face value. The structure is
                     ' accepted only if it sits on the alignment's start point; otherwise it is
                     ' reported as not adjacent and skipped.
-                    If dblStationNum = 0 Or dblOffset = 0 Then 'pipes are often connected to//with alignments
+                    If dblStationNum = 0 And dblOffset = 0 Then 'pipes are often connected to//with alignments
                         'changed to check if pointlocation at start station is 0,0 instead of Station and Offset = 0
                         Dim X As Double, Y As Double
                         objAlignment.PointLocation(objAlignment.StartingStation, 0.0, X, Y)
@@ -158,7 +158,7 @@ Public Class frmRimElevationUpdate
                 If Array.IndexOf(ArrayOfNamesDone, objStructure.Name) < 0 Then
                     Dim ContinueWithUpdate As Boolean = True
                     objAlignment.StationOffset(objStructure.Position.X, objStructure.Position.Y, dblStationNum, dblOffset)
-                    If dblStationNum = 0 Or dblOffset = 0 Then 'pipes are often connected to//with alignments
+                    If dblStationNum = 0 And dblOffset = 0 Then 'pipes are often connected to//with alignments
                         Dim X As Double, Y As Double
                         objAlignment.PointLocation(objAlignment.StartingStation, 0.0, X, Y)
                         If Not Math.Round(X, 0) = Math.Round(objStructure.Position.X, 0) Or Not Math.Round(Y, 0) = Math.Round(objStructure.Position.Y, 0) Then

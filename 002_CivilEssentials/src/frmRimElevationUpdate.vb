@@ -147,7 +147,7 @@ Public Class frmRimElevationUpdate
                     oAeccAlignment.StationOffset(oStructureIn.Position.X, oStructureIn.Position.Y, ThisStationStation, ThisStationOffset)
 
                     ' if the let doesn't return an answer then try just the start of the alignment and see if any adjacent
-                    If ThisStationStation = 0.0 Or ThisStationOffset = 0.0 Then
+                    If ThisStationStation = 0.0 And ThisStationOffset = 0.0 Then
                         Dim TestX As Double
                         Dim TestY As Double
 
@@ -234,7 +234,7 @@ Public Class frmRimElevationUpdate
                     oAeccAlignment.StationOffset(oStructureOut.Position.X, oStructureOut.Position.Y, ThisStationStation, ThisStationOffset)
 
                     ' if the let doesn't return an answer then try just the start of the alignment and see if any adjacent
-                    If ThisStationStation = 0.0 Or ThisStationOffset = 0.0 Then
+                    If ThisStationStation = 0.0 And ThisStationOffset = 0.0 Then
                         Dim OutTestX As Double
                         Dim OutTestY As Double
 

@@ -135,10 +135,10 @@ Public Class frmRimElevationUpdate
                     Alignment.StationOffset([Structure].Position.X, [Structure].Position.Y,
                                              StationAlign, Offset)
 
-                    ' A zero station or offset is accepted only when the structure lies at the
-                    ' alignment start point, compared to the nearest whole unit. PointLocation
+                    ' A zero station with a zero offset is accepted only when the structure lies at
+                    ' the alignment start point, compared to the nearest whole unit. PointLocation
                     ' writes the X and Y of that point into StartingStation and StartingOffset.
-                    If StationAlign = 0 Or Offset = 0 Then
+                    If StationAlign = 0 And Offset = 0 Then
                         Dim StartingStation As Double, StartingOffset As Double
                         Alignment.PointLocation(Alignment.StartingStation, 0, StartingStation, StartingOffset)
                         If Math.Round(StartingStation, 0) <> Math.Round([Structure].Position.X, 0) Or Math.Round(StartingOffset, 0) <> Math.Round([Structure].Position.Y, 0) Then
@@ -208,7 +208,7 @@ Public Class frmRimElevationUpdate
                     Alignment.StationOffset([Structure].Position.X, [Structure].Position.Y,
                                              StationAlign, Offset)
 
-                    If StationAlign = 0 Or Offset = 0 Then
+                    If StationAlign = 0 And Offset = 0 Then
                         Dim StartingStation As Double, StartingOffset As Double
                         Alignment.PointLocation(Alignment.StartingStation, 0, StartingStation, StartingOffset)
                         If Math.Round(StartingStation, 0) <> Math.Round([Structure].Position.X, 0) Or Math.Round(StartingOffset, 0) <> Math.Round([Structure].Position.Y, 0) Then

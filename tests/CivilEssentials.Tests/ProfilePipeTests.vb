@@ -399,6 +399,17 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub RimElevationUpdateSetsTheRimOfAStructureOnTheCentreline()
+        Dim db = Start("", "@select cboAlignment Main", "@select cboProfile Main FG", "@check chkSelectAll on", "@set txtCrossfall 2",
+                       "@click cmdOk", "@click cmdCancel")
+        Using frm As New frmRimElevationUpdate
+            AcApp.ShowModalDialog(frm)
+        End Using
+        Assert.Equal(101 - 2 * 10 / 120.0, Obj(Of [Structure])(db, &H151).RimElevation, 6) ' MH1 lies on Main, offset 0
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub CorrectFlowDirectionTurnsTheUphillPipe()
         Dim db = Start("", "160 161")
         host.Execute("CorrectPipeFlowDirection")
