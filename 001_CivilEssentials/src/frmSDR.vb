@@ -134,6 +134,7 @@ Public Class frmSDR
 
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' The reply has the form (("txtFile" path) ("txtOutFile" path) ("txtPtNo" text) ("chkZ"
         ' flag) ("chkMetric" flag) ("chkUSFeet" flag)). The point number is returned as raw text.
         qGL_RetVal.Add(New TypedValue(CInt(LispDataType.ListBegin), CInt(-1)))

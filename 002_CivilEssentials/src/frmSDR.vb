@@ -178,6 +178,7 @@ Public Class frmSDR
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' This outer ListBegin and the ListEnd at the bottom wrap every pair, giving (("txtFile"
         ' path) ("txtOutFile" path) ... ("chkUSFeet" flag)); the calling command looks the values
         ' up by these key strings, so they and the nesting must stay in step.

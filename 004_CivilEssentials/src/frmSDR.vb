@@ -175,6 +175,7 @@ Public Class frmSDR
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' The reply is one outer list of (key value) pairs. The keys are the control names, and
         ' the caller must look them up by the same strings.
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
