@@ -53,7 +53,7 @@ Public Class frmStationOffset
         ceResultBuffer.AddStringToResult(ReturnValue, "txtstapref", txtStaPref.Text)
         ceResultBuffer.AddStringToResult(ReturnValue, "csvfile", txtStaFile.Text)
 
-        ' Written even while the box is disabled. LoadData never restores it.
+        ' Written even while the box is disabled.
         ceResultBuffer.AddStringToResult(ReturnValue, "txtcomment", txtComment.Text)
         Me.Close()
     End Sub
@@ -128,6 +128,10 @@ Public Class frmStationOffset
             ResItem = ceResultBuffer.GetGroup(ReturnValue, "csvfile")
             If ResItem IsNot Nothing Then
                 txtStaFile.Text = CStr(ResItem.AsArray(0).Value)
+            End If
+            ResItem = ceResultBuffer.GetGroup(ReturnValue, "txtcomment")
+            If ResItem IsNot Nothing Then
+                txtComment.Text = CStr(ResItem.AsArray(0).Value)
             End If
         End If
 

@@ -117,6 +117,9 @@ Public Class frmStationOffset
 			rbData = ceResultBuffer.GetGroup(ReturnValue, "csvfile")
 			If Not rbData Is Nothing Then txtStaFile.Text = rbData.AsArray()(0).Value
 
+			rbData = ceResultBuffer.GetGroup(ReturnValue, "txtcomment")
+			If Not rbData Is Nothing Then txtComment.Text = rbData.AsArray()(0).Value
+
 
 		End If
 

@@ -167,6 +167,11 @@ Public Class frmStationOffset
                 Me.txtStaFile.Text = rb.AsArray(0).Value
             End If
 
+            rb = ceResultBuffer.GetGroup(Me.ReturnValue, "txtcomment")
+            If rb IsNot Nothing Then
+                Me.txtComment.Text = rb.AsArray(0).Value
+            End If
+
         End If
 
     End Sub

@@ -323,6 +323,13 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub StationOffsetDialogKeepsTheCommentPassedIn()
+        Open("(net_frmStationOffset ((""dist"" ""10"") (""txtcomment"" ""CURB"")))", "@click cmdOk")
+        Dim result = Run().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Single(Function(l) l.StartsWith("((""dist"""))
+        Assert.Contains("(""txtcomment"" ""CURB"")", result)
+    End Sub
+
+    <Fact>
     Public Sub ParkingIslandsKeepTheSurfaceAndLayerPassedIn()
         Open("(CE_ParkingIslands ((""surface"" ""FG"") (""gutterlayer"" ""LOTS"")))", "@click cmdOk")
         Dim result = Run().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Single(Function(l) l.StartsWith("((""returncode"""))
