@@ -98,6 +98,7 @@ Partial Public Class frmUC_DrawRect
             Dim BorderPen As New Pen(BorderColor, BorderWidth * 2)
             Dim BorderRect As New Rectangle(0, 0, Wscr, Hscr)
             e.Graphics.DrawRectangle(BorderPen, BorderRect)
+            BorderPen.Dispose()
         End If
 
         If Not MainArrayListScr Is Nothing Then
@@ -110,6 +111,7 @@ Partial Public Class frmUC_DrawRect
                 End If
                 ' DrawLines needs at least two points in each polyline.
                 e.Graphics.DrawLines(LinePen, pline.Item(0))
+                LinePen.Dispose()
             Next
         End If
 
@@ -131,6 +133,8 @@ Partial Public Class frmUC_DrawRect
         e.Graphics.DrawString("x=" & RealXminScrBoxStr & " , y=" & RealYminScrBoxStr, TextFont, TextColor, New Point(10, Hscr - 20))
         e.Graphics.DrawString("x=" & RealXmaxScrBoxStr, TextFont, TextColor, New Point(Wscr - 75, Hscr - 20))
         e.Graphics.DrawString("y=" & RealYmaxScrBoxStr, TextFont, TextColor, New Point(10, 10))
+        CrossPen.Dispose()
+        TextFont.Dispose()
     End Sub
 
     ''' <summary>
@@ -808,6 +812,10 @@ Partial Public Class frmUC_DrawRect
                 Dim typeC As Type = LColor1.GetType()
                 If typeC.FullName = "System.Drawing.Color" Then
                     temLst.Add(LColor1)
+                ElseIf HL Then
+                    temLst.Add(PLineColorHL)
+                Else
+                    temLst.Add(PLineColor)
                 End If
             Catch ex As Exception
                 If HL Then

@@ -72,6 +72,7 @@ Public Class frmUC_DrawRect
             Dim pnBorder = New Pen(Me.BorderColor, CType(Me.BorderWidth * 2, Integer))
             Dim rect = New Rectangle(0, 0, Wscr, Hscr)
             e.Graphics.DrawRectangle(pnBorder, rect)
+            pnBorder.Dispose()
         End If
 
         If Me.MainArrayListScr IsNot Nothing Then
@@ -88,6 +89,7 @@ Public Class frmUC_DrawRect
                 End If
 
                 e.Graphics.DrawLines(pn, CType(PLine(0), Point()))
+                pn.Dispose()
             Next
         End If
 
@@ -107,6 +109,8 @@ Public Class frmUC_DrawRect
         e.Graphics.DrawString("x=" & RealXminScrBoxStr & " , y=" & RealYminScrBoxStr, CType(LabelFont, Font), Me.TextColor, New Point(10, Hscr - 20))
         e.Graphics.DrawString("x=" & RealXmaxScrBoxStr, CType(LabelFont, Font), Me.TextColor, New Point(Wscr - 75, Hscr - 20))
         e.Graphics.DrawString("y=" & RealYmaxScrBoxStr, CType(LabelFont, Font), Me.TextColor, New Point(10, 10))
+        CrossPn.Dispose()
+        LabelFont.Dispose()
     End Sub
 #End Region
 
@@ -572,6 +576,10 @@ Public Class frmUC_DrawRect
             Try
                 If LColor1.GetType.FullName = "System.Drawing.Color" Then
                     a.Add(LColor1)
+                ElseIf hl Then
+                    a.Add(Me.PLineColorHL)
+                Else
+                    a.Add(Me.PLineColor)
                 End If
             Catch ex As Exception
                 ' The highlight colour and width are defaults only. A colour or width passed in is

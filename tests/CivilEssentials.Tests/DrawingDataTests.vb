@@ -204,6 +204,14 @@ Public Class DrawingDataTests
     End Sub
 
     <Fact>
+    Public Sub GraphControlTakesItsDefaultColourForAColourGivenAsNumber()
+        Dim c As New frmUC_DrawRect
+        Dim pts = {New System.Drawing.PointF(0, 0), New System.Drawing.PointF(10, 5)}
+        c.AddLine(pts, System.Drawing.Color.Red.ToArgb(), Nothing, Nothing, Nothing)
+        Assert.Equal(1, c.AddLine(pts))
+    End Sub
+
+    <Fact>
     Public Sub PurgeStylesDeletesTheUnusedStylesOfEveryKindButStandard()
         Const S = "Autodesk.Civil.DatabaseServices.Styles."
         Dim db = Open("purge.dwg", S & "SurfaceStyle 100", "  Name = Contours", S & "SurfaceStyle 101", "  Name = Border", S & "SurfaceStyle 102", "  Name = standard",
