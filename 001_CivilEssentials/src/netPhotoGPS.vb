@@ -24,12 +24,14 @@ Public Class netPhotoGPS
 
                 Dim originalImage As Drawing.Image = New Drawing.Bitmap(filename)
                 Dim propIds As Drawing.Imaging.PropertyItem() = originalImage.PropertyItems
+                originalImage.Dispose()
                 Dim pi As System.Drawing.Imaging.PropertyItem
                 Dim ascii As New System.Text.ASCIIEncoding()
                 Dim lon As Double = 0.0
                 Dim lat As Double = 0.0
                 Dim northsouth As String = Nothing
                 Dim eastwest As String = Nothing
+                Dim gpsFound As Boolean = False
 
                 'convert the image tag info to usable Convertedcoordinates
                 For Each pi In propIds
@@ -44,19 +46,16 @@ Public Class netPhotoGPS
                         Dim min As UInt32 = BitConverter.ToUInt32(pi.Value, 8)
                         Dim sec As UInt32 = BitConverter.ToUInt32(pi.Value, 16)
                         Dim secc As UInt32 = BitConverter.ToUInt32(pi.Value, 20)
-                        ' The minutes numerator is read as hundredths of a minute, and no
-                        ' denominator is read. For example, deg 45 and min 3075 give mind 30.75,
-                        ' so the result is 45 + 30.75 / 60 = 45.5125 degrees.
-                        Dim mind As Double = CDbl(min / 100)
-                        lat = deg + mind / 60.0
+                        ' Each rational is numerator over denominator; minutes are sixtieths and
+                        ' seconds 3600ths of a degree.
+                        lat = deg / BitConverter.ToUInt32(pi.Value, 4) + min / BitConverter.ToUInt32(pi.Value, 12) / 60.0 + sec / secc / 3600.0
                     End If
 
                     If pi.Id = CDbl("4") Then ' longitude = 4
                         ' for pi.Id = 4
                         Dim deg As UInt32 = BitConverter.ToUInt32(pi.Value, 0)
                         Dim min As UInt32 = BitConverter.ToUInt32(pi.Value, 8)
-                        Dim mind As Double = CDbl(min / 100)
-                        lon = deg + mind / 60.0
+                        lon = deg / BitConverter.ToUInt32(pi.Value, 4) + min / BitConverter.ToUInt32(pi.Value, 12) / 60.0 + BitConverter.ToUInt32(pi.Value, 16) / BitConverter.ToUInt32(pi.Value, 20) / 3600.0
                     End If
 
                     If pi.Id = CDbl("1") Then 'lat ref = 1
@@ -71,8 +70,8 @@ Public Class netPhotoGPS
 
 
                     ' This check runs after every tag. Once all four tags are seen, the point is
-                    ' built and the rest of the tags are skipped. If a tag is missing, canvas
-                    ' keeps the previous photo's point, or the origin for the first photo.
+                    ' built and the rest of the tags are skipped. If a tag is missing, no block is
+                    ' placed for the photo.
                     If lon > 0.0 And lat > 0.0 And northsouth IsNot Nothing And eastwest IsNot Nothing Then
                         ' This reduces the ref to "W" or "S" only when that letter appears. Any
                         ' other ref leaves the coordinate unflipped.
@@ -99,10 +98,16 @@ Public Class netPhotoGPS
                         End If
 
                         canvas = New Autodesk.AutoCAD.Geometry.Point3d(lon, lat, 0)
+                        gpsFound = True
                         Exit For
                     End If
 
                 Next pi
+
+                If Not gpsFound Then
+                    acadEditor.WriteMessage(vbLf & "No GPS position in " & filename)
+                    Continue For
+                End If
 
                 ' Each photo gets its own transaction, so a failure only drops that photo's block
                 ' and the loop goes on to the next file.

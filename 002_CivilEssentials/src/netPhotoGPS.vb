@@ -45,6 +45,7 @@ Public Class netPhotoGPS
                 Dim BMP As New Bitmap(fileName)
 
                 Dim propItems() As System.Drawing.Imaging.PropertyItem = BMP.PropertyItems
+                BMP.Dispose()
 
                 Dim asciiEncoding As New ASCIIEncoding()
 
@@ -52,6 +53,7 @@ Public Class netPhotoGPS
                 Dim latDD As Double = 0.00
                 Dim lat As String = Nothing
                 Dim lon As String = Nothing
+                Dim gpsFound As Boolean = False
 
                 For Each propItem As System.Drawing.Imaging.PropertyItem In propItems
 
@@ -63,28 +65,15 @@ Public Class netPhotoGPS
                         Dim degahc As UInt32 = BitConverter.ToUInt32(propItem.Value, 8)
                         Dim minach As UInt32 = BitConverter.ToUInt32(propItem.Value, 16)
                         Dim minahc As UInt32 = BitConverter.ToUInt32(propItem.Value, 20)
-                        ' Example: degach 45 and degahc 3456 give 34.56, latM "34", latS 336 and
-                        ' the text "45.34336". Values below 10 get a leading zero, and "G10"
-                        ' rounds away float noise such as 336.0000000000001.
-                        Dim latDM As Double = degahc / 100
-                        Dim latD As Int32 = Truncate(latDM)
-                        Dim latM As String = latD.ToString("G10")
-                        If latD < 10 Then latM = "0" + latD.ToString("G10")
-                        Dim latS As Double = ((latDM - latD) * 60) * 10
-                        Dim latstring As String = degach.ToString("G10") & "." & latM & latS.ToString("G10")
-                        latDD = latstring
+                        ' Each rational is numerator over denominator; minutes are sixtieths and
+                        ' seconds 3600ths of a degree.
+                        latDD = degach / BitConverter.ToUInt32(propItem.Value, 4) + degahc / BitConverter.ToUInt32(propItem.Value, 12) / 60 + minach / minahc / 3600
                     End If
 
                     If propItem.Id = "4" Then
                         Dim degach As UInt32 = BitConverter.ToUInt32(propItem.Value, 0)
                         Dim degahc As UInt32 = BitConverter.ToUInt32(propItem.Value, 8)
-                        Dim lonDM As Double = degahc / 100
-                        Dim lonD As Int32 = Truncate(lonDM)
-                        Dim lonM As String = lonD.ToString("G10")
-                        If lonD < 10 Then lonM = "0" + lonD.ToString()
-                        Dim lonS As Double = ((lonDM - lonD) * 60) * 10
-                        Dim lonstring As String = degach.ToString("G10") & "." & lonM & lonS.ToString("G10")
-                        lonDD = lonstring
+                        lonDD = degach / BitConverter.ToUInt32(propItem.Value, 4) + degahc / BitConverter.ToUInt32(propItem.Value, 12) / 60 + BitConverter.ToUInt32(propItem.Value, 16) / BitConverter.ToUInt32(propItem.Value, 20) / 3600
                     End If
 
                     ' The reference text is ASCII with a trailing null, so as read it never equals
@@ -94,7 +83,7 @@ Public Class netPhotoGPS
 
                     ' This check runs after every tag and passes only once all four are read; a
                     ' zero value counts as not yet read. If a photo lacks any of them,
-                    ' stationcoord keeps the value it already had.
+                    ' no block is placed for it.
                     If lonDD > 0 And latDD > 0 And lat IsNot Nothing And lon IsNot Nothing Then
 
                         Dim characters() As Char = lon.ToCharArray
@@ -118,11 +107,17 @@ Public Class netPhotoGPS
                         stationcoord = New Autodesk.AutoCAD.Geometry.Point3d(lonDD, latDD, 0)
 
                         ' Leaving here applies the sign only once.
+                        gpsFound = True
                         Exit For
 
                     End If
 
                 Next
+
+                If Not gpsFound Then
+                    acEd.WriteMessage(vbLf & "No GPS position in " & fileName)
+                    Continue For
+                End If
 
                 ' One transaction per photo, so a failure loses only that photo's block.
                 Using lclTrans As Transaction = acDb.TransactionManager.StartTransaction()

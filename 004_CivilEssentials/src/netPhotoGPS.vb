@@ -36,6 +36,7 @@ Public Class netPhotoGPS
             For Each photofile As String In ofdPhotos.FileNames
                 Dim bm As New Bitmap(photofile)
                 Dim propertyItems As PropertyItem() = bm.PropertyItems
+                bm.Dispose()
 
                 Dim E As New System.Text.ASCIIEncoding()
                 Dim latitude As Double = 0.0
@@ -43,40 +44,20 @@ Public Class netPhotoGPS
                 Dim NorS As String = Nothing
                 Dim EorW As String = Nothing
                 Dim ptMove As Autodesk.AutoCAD.Geometry.Point3d
+                Dim gpsFound As Boolean = False
                 For Each p As System.Drawing.Imaging.PropertyItem In propertyItems
-                    ' The value holds 8-byte rationals. Offset 0 is the first numerator and offset
-                    ' 8 the second. The second is read as hundredths.
+                    ' The value holds three 8-byte rationals (degrees, minutes, seconds), each
+                    ' numerator over denominator.
                     If p.Id = "2" Then
                         Dim dblDegreesLat As Double = System.BitConverter.ToUInt32(p.Value, 0)
                         Dim dblsecondsLat As Double = System.BitConverter.ToUInt32(p.Value, 8)
-                        System.BitConverter.ToUInt32(p.Value, 16)
-                        System.BitConverter.ToUInt32(p.Value, 20)
-                        ' Example: degrees 45 and raw 3075 give 30.75, so minutes is 30 and
-                        ' seconds is 0.75 * 60 * 10 = 450. The text "45.30450" becomes 45.3045.
-                        Dim dblSecondsDecimal As Double = dblsecondsLat / 100
-                        Dim minutesLat As Integer = Convert.ToInt32(Math.Truncate(dblSecondsDecimal))
-                        Dim deciminutesLat As String = minutesLat.ToString("G10")
-                        ' Pads to two digits so the minutes always take the first two places after
-                        ' the decimal point, for example 5 becomes "05".
-                        If minutesLat < 10 Then
-                            deciminutesLat = "0" & minutesLat.ToString("G10")
-                        End If
-                        Dim seconds As Double = (dblSecondsDecimal - minutesLat) * 60 * 10
-                        ' The joined text is turned into a Double by implicit conversion.
-                        longitude = (dblDegreesLat.ToString("G10") & "." & deciminutesLat & seconds.ToString("G10"))
+                        longitude = dblDegreesLat / System.BitConverter.ToUInt32(p.Value, 4) + dblsecondsLat / System.BitConverter.ToUInt32(p.Value, 12) / 60 + System.BitConverter.ToUInt32(p.Value, 16) / System.BitConverter.ToUInt32(p.Value, 20) / 3600
                     End If
 
                     If p.Id = "4" Then
                         Dim dblDegrees As Double = System.BitConverter.ToUInt32(p.Value, 0)
                         Dim dblminutes As Double = System.BitConverter.ToUInt32(p.Value, 8)
-                        Dim dblMinutesDecimal As Double = dblminutes / 100
-                        Dim minutes As Integer = Convert.ToInt32(Math.Truncate(dblMinutesDecimal))
-                        Dim deciminutes As String = minutes.ToString("G10")
-                        If minutes < 10 Then
-                            deciminutes = "0" & minutes.ToString()
-                        End If
-                        Dim seconds As Double = (dblMinutesDecimal - minutes) * 60 * 10
-                        latitude = (dblDegrees.ToString("G10") & "." & deciminutes & seconds.ToString("G10"))
+                        latitude = dblDegrees / System.BitConverter.ToUInt32(p.Value, 4) + dblminutes / System.BitConverter.ToUInt32(p.Value, 12) / 60 + System.BitConverter.ToUInt32(p.Value, 16) / System.BitConverter.ToUInt32(p.Value, 20) / 3600
                     End If
 
                     ' The ASCII text may hold more than the letter. The loops below reduce it to a
@@ -89,8 +70,7 @@ Public Class netPhotoGPS
                     End If
 
                     ' Checked after every property item. The loop stops once all four values are
-                    ' found. If any is missing or zero, ptMove stays at the origin, and that
-                    ' origin is still converted and placed.
+                    ' found. If any is missing or zero, no block is placed for the photo.
                     If latitude > 0.0 And longitude > 0.0 And NorS IsNot Nothing And EorW IsNot Nothing Then
                         Dim ca As Char() = EorW.ToCharArray()
                         Dim temp As Char = "W"
@@ -110,10 +90,16 @@ Public Class netPhotoGPS
                         If EorW = "W" Then longitude = 1.0 - longitude
 
                         ptMove = New Autodesk.AutoCAD.Geometry.Point3d(latitude, longitude, 0.0)
+                        gpsFound = True
 
                         Exit For
                     End If
                 Next
+
+                If Not gpsFound Then
+                    objEd.WriteMessage(vbLf & "No GPS position in " & photofile)
+                    Continue For
+                End If
 
                 ' One transaction per photo, so a failure rolls back only that photo's block.
                 ' Blocks already committed stay.

@@ -298,8 +298,8 @@ PointCreationSettings 1A0
         Assert.Equal(2, Points(db).Count)
     End Sub
 
-    ''' <summary>A small JPEG whose EXIF data holds a GPS position (degrees and hundredths of minutes) with its hemispheres.</summary>
-    Private Shared Function Photo(folder As String, name As String, ns As Char, latDeg As Integer, latMin100 As Integer, ew As Char, lonDeg As Integer, lonMin100 As Integer) As String
+    ''' <summary>A small JPEG whose EXIF data holds a GPS position (degrees, hundredths of minutes and seconds) with its hemispheres.</summary>
+    Private Shared Function Photo(folder As String, name As String, ns As Char, latDeg As Integer, latMin100 As Integer, ew As Char, lonDeg As Integer, lonMin100 As Integer, Optional latSec As Integer = 0, Optional lonSec As Integer = 0) As String
         Dim t As New List(Of Byte)
         Dim u16 = Sub(v As Integer) t.AddRange({CByte(v And &HFF), CByte((v >> 8) And &HFF)})
         Dim u32 = Sub(v As Integer)
@@ -311,7 +311,7 @@ PointCreationSettings 1A0
         t.AddRange({&H49, &H49}) : u16(42) : u32(8)
         u16(1) : entry(&H8825, 4, 1, 26) : u32(0)
         u16(4) : entry(1, 2, 2, AscW(ns)) : entry(2, 5, 3, 80) : entry(3, 2, 2, AscW(ew)) : entry(4, 5, 3, 104) : u32(0)
-        For Each r In {latDeg, 1, latMin100, 100, 0, 1, lonDeg, 1, lonMin100, 100, 0, 1}
+        For Each r In {latDeg, 1, latMin100, 100, latSec, 1, lonDeg, 1, lonMin100, 100, lonSec, 1}
             u32(r)
         Next
         Dim ms As New MemoryStream()
@@ -331,6 +331,23 @@ PointCreationSettings 1A0
         Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "photos_" & Guid.NewGuid().ToString("N"))).FullName
         Dim a = Photo(dir, "a.jpg", "N"c, 45, 3075, "W"c, 97, 1530)
         Dim db = Open(Survey & "SettingsUnitZone 1D0" & vbLf & "  CoordinateSystemCode = UTM84-14N" & vbLf, "@set ComboBox#1 " & a, "@click Open", "MH")
+        Call New netPhotoGPS().PhotoBlocks()
+        Dim placed = db.AllObjects.OfType(Of BlockReference)().Where(Function(r) r.Handle.Value > &H1D0).ToList()
+        Assert.Equal(1, placed.Count)
+        Assert.Equal(636300.75, placed(0).Position.X, 0)
+        Assert.Equal(5041366.18, placed(0).Position.Y, 0)
+    End Sub
+
+    <Fact>
+    Public Sub PhotoGpsReadsTheSecondsAndPlacesNoBlockForAPhotoWithoutGps()
+        Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "photos_" & Guid.NewGuid().ToString("N"))).FullName
+        ' 45°30'45" N, 97°15'18" W: the same place as 45°30.75' N, 97°15.30' W
+        Photo(dir, "a.jpg", "N"c, 45, 3000, "W"c, 97, 1500, 45, 18)
+        Using bmp As New Drawing.Bitmap(8, 8)
+            bmp.Save(IO.Path.Combine(dir, "b.jpg"), Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim db = Open(Survey & "SettingsUnitZone 1D0" & vbLf & "  CoordinateSystemCode = UTM84-14N" & vbLf,
+                      "@set ComboBox#1 " & dir, "@click Open", "@set ComboBox#1 ""a.jpg"" ""b.jpg""", "@click Open", "MH")
         Call New netPhotoGPS().PhotoBlocks()
         Dim placed = db.AllObjects.OfType(Of BlockReference)().Where(Function(r) r.Handle.Value > &H1D0).ToList()
         Assert.Equal(1, placed.Count)
