@@ -7,7 +7,7 @@ Module qF_SystemForm
         ' instead of returning Nothing.
         Dim containerForm As Windows.Forms.Form = DirectCast(containerObj, Windows.Forms.Form)
         ' Only controls collected by solleRen_GetAllFormsControls can be found. An unnamed control, or
-        ' one inside a container whose first child is unnamed, is never returned.
+        ' one inside an unnamed container, is never returned.
         Dim tCtrlTEST() As Windows.Forms.Control = qF_SystemForm.solleRen_GetAllFormsControls(DirectCast(containerObj, Windows.Forms.Control))
 
         Try
@@ -274,9 +274,9 @@ Module qF_SystemForm
                 objListOfControls.Add(ctrl)
                 '<Deep research of all direct children with control informations>()
                 If ctrl.Controls.Count > 0 Then
-                    ' Descent depends only on the first child's name. If that child is unnamed,
-                    ' none of this container's children are collected, even named ones.
-                    If ctrl.Controls.Item(0).Name <> "" Then
+                    ' Descent happens when any child is named. Unnamed children are skipped
+                    ' by the recursive call itself.
+                    If ctrl.Controls.Cast(Of Windows.Forms.Control)().Any(Function(c) c.Name <> "") Then
                         ' This is mutual recursion through solleRen_GetAllFormsControls, which calls
                         ' back into this function one nesting level down.
                         retArrayList.AddRange(

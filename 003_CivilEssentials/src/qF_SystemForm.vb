@@ -264,9 +264,9 @@ Module qF_SystemForm
                 aloResult.Add(tempControl)
                 ControlList.Add(tempControl)
                 If ((tempControl.Controls.Count > 0)) Then
-                    ' Descends only when the first child has a name. If that child is unnamed,
-                    ' none of the children are visited, even the named ones.
-                    If (tempControl.Controls.Item(0).Name <> "") Then
+                    ' Descends when any child has a name. Unnamed children are skipped by the
+                    ' recursive call itself.
+                    If tempControl.Controls.Cast(Of Control)().Any(Function(c) c.Name <> "") Then
                         ' Recursion goes through solleRen_GetAllFormsControls, which calls back into
                         ' this function for the subtree.
                         aloResult.AddRange(solleRen_GetAllFormsControls(tempControl))
