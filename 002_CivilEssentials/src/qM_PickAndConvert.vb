@@ -341,7 +341,7 @@ Module qM_PickAndConvert
                 If obj.ObjectId.ObjectClass.DxfName = "AECC_FEATURE_LINE" Then
                     Dim str_handle As String = Hex(p.Handle.Value)
                     Dim cFLColl As List(Of AeccLandFeatureLine) = solleRen_GetAllFeatureLines()
-                    If cFLColl.Count > 0 Then
+                    If cFLColl IsNot Nothing AndAlso cFLColl.Count > 0 Then
                         For i = 0 To cFLColl.Count - 1
                             If cFLColl(i).Handle = str_handle Then qFeatureLine = cFLColl(i)
                         Next
@@ -378,6 +378,7 @@ Module qM_PickAndConvert
         ' An empty name returns Nothing.
         If q_Name <> "" Then
             Dim q_RetSite As AeccSite = solleRen_GetSiteByName(q_Name)
+            If q_RetSite Is Nothing Then Return Nothing
             ReDim solleRen_GetParcelsListBySite(q_RetSite.Parcels.Count - 1)
             For i = 0 To q_RetSite.Parcels.Count - 1 Step 1
                 solleRen_GetParcelsListBySite.SetValue(q_RetSite.Parcels(i).Name, i)

@@ -397,7 +397,7 @@ Module qM_PickAndConvert
                     ' Handle string of each feature line.
                     Dim qHndl As String = Hex(obj.Handle.Value)
                     Dim q_FL_List As System.Collections.Generic.List(Of Autodesk.AECC.Interop.Land.AeccLandFeatureLine) = solleRen_GetAllFeatureLines()
-                    If q_FL_List.Count > 0 Then
+                    If q_FL_List IsNot Nothing AndAlso q_FL_List.Count > 0 Then
                         For i As Integer = 0 To q_FL_List.Count - 1
                             If q_FL_List(i).Handle = qHndl Then
                                 q_FL = q_FL_List(i)
@@ -447,6 +447,7 @@ Module qM_PickAndConvert
         ' return Nothing.
         If q_Name <> "" Then
             Dim q_RetSite As Autodesk.AECC.Interop.Land.AeccSite = solleRen_GetSiteByName(q_Name)
+            If q_RetSite Is Nothing Then Return Nothing
             Dim ArrParcelsName(0 To q_RetSite.Parcels.Count - 1) As String
             For p As Integer = 0 To q_RetSite.Parcels.Count - 1
                 ArrParcelsName(p) = q_RetSite.Parcels.Item(p).Name

@@ -457,6 +457,7 @@ Module qM_PickAndConvert
         ' An empty name yields Nothing instead of an empty array.
         If q_Name <> "" Then
             Dim q_RetSite As AeccSite = solleRen_GetSiteByName(q_Name)
+            If q_RetSite Is Nothing Then Return Nothing
             ReDim q_StrFinList(q_RetSite.Parcels.Count - 1)
 
             For q = 0 To q_RetSite.Parcels.Count - 1
