@@ -86,7 +86,7 @@ Module qM_UpdatedItems
             ' Stops at the first PI whose 2D distance reaches the target, so Pt2 is at or past it
             ' and Pt1 is before it. A 0 percent target leaves ctr at 1. At least two PIs are
             ' needed.
-            While fLine.Get2dDistanceAtPoint(PT1t) < q_DistTo3D And ctr <= fLine.PIPointsCount - 1
+            While fLine.Get2dDistanceAtPoint(PT1t) < q_DistTo3D And ctr < Lst.Count - 1
                 ctr += 1
                 PT1t = Lst(ctr)(0)
             End While
@@ -223,10 +223,10 @@ Module qM_UpdatedItems
                 SignificantVertices.Clear()
                 Dim pvi As AeccProfilePVI
                 For Each pvi In offProf.PVIs
-                    currSta = pvi.Station
+                    currSta = pvi.Station - offProf.StartingStation
                     If Not SignificantVertices.ContainsKey(currSta / _profLength * 100 / _profLength * 100) Then
-                        ' The key is the station over the profile length times 100. For example,
-                        ' station 50 on a 200 length gives 25.
+                        ' The key is the distance from the starting station over the profile length
+                        ' times 100. For example, station 50 on a 200 length starting at 0 gives 25.
                         SignificantVertices.Add(currSta / _profLength * 100, pvi.Elevation)
                     End If
                 Next
@@ -242,7 +242,7 @@ Module qM_UpdatedItems
             Dim _profLength As Double = offProf.EndingStation - offProf.StartingStation
             Dim _ToleranceForNewStation As Double = q_ToleranceForNewStation * 0.01 * _profLength
             ' For example, 30 percent of a 400 long profile gives 120.
-            Dim q_3dDist As Double = _profLength * q_PerD * 0.01 'This will be the assumed station according to the percentage provided.
+            Dim q_3dDist As Double = offProf.StartingStation + _profLength * q_PerD * 0.01 'This will be the assumed station according to the percentage provided.
 
 
             'Either set it within tolerance or setup the new station.

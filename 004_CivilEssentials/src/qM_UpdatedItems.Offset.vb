@@ -87,7 +87,7 @@ Module qM_UpdatedItems
             ' target, so the target lies between Arr2(i - 1) and Arr2(i).
             i = 1
             Dim ArrString As Double() = CType(Arr2(i)(0), Double())
-            While Entity.Get2dDistanceAtPoint(ArrString) < TargetLengthIn2D And i <= Entity.PIPointsCount - 1
+            While Entity.Get2dDistanceAtPoint(ArrString) < TargetLengthIn2D And i < Arr2.Count - 1
                 i = i + 1
                 ArrString = CType(Arr2(i)(0), Double())
             End While
@@ -192,7 +192,7 @@ Module qM_UpdatedItems
                 ListOfStations.Clear()
                 For Each PVI As Land.AeccProfilePVI In Entity.PVIs
                     If Not ListOfStations.ContainsKey(PVI.Station / TotalLength * 100.0 / TotalLength * 100.0) Then
-                        ListOfStations.Add(PVI.Station / TotalLength * 100.0, PVI.Elevation)
+                        ListOfStations.Add((PVI.Station - Entity.StartingStation) / TotalLength * 100.0, PVI.Elevation)
                     End If
                 Next
                 Return ListOfStations
@@ -202,7 +202,7 @@ Module qM_UpdatedItems
         Public Sub UpdateStationElevation(ByVal q_PerD As Double, ByVal q_Elev As Double, ByVal q_ToleranceForNewStation As Double)
             Dim TotalLength As Double = Entity.EndingStation - Entity.StartingStation
             Dim ToleranceForNewStation = q_ToleranceForNewStation * 0.01 * (TotalLength)
-            Dim TargetLengthIn2D As Double = TotalLength * q_PerD * 0.01
+            Dim TargetLengthIn2D As Double = Entity.StartingStation + TotalLength * q_PerD * 0.01
             Dim StationToModify As Double = TargetLengthIn2D
             Dim FindNewStation As Boolean = True
             Dim PVIToUpdate As Land.AeccProfilePVI = Nothing

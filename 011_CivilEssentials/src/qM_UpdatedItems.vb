@@ -63,7 +63,7 @@ Module qM_UpdatedItems
 			p0 = pointsInfo(partIndex)(0)
 			' allElev is a 2D distance along the line, not an elevation. partIndex starts at 1, so
 			' p0 is never before vertex 0.
-			Do Until Entity.Get2dDistanceAtPoint(p0) >= allElev Or partIndex > Entity.PIPointsCount - 1
+			Do Until Entity.Get2dDistanceAtPoint(p0) >= allElev Or partIndex >= pointsInfo.Count - 1
 				partIndex += 1
 				p0 = pointsInfo(partIndex)(0)
 			Loop
@@ -148,8 +148,8 @@ Module qM_UpdatedItems
 				vertexsS.Clear()
 				For Each tmpPVI As Autodesk.AECC.Interop.Land.AeccProfilePVI In Entity.PVIs
 					Dim curElev As Double = tmpPVI.Elevation
-					If vertexsS.ContainsKey(tmpPVI.Station / totLength * 100) = False Then
-						vertexsS.Add(tmpPVI.Station / totLength * 100, curElev)
+					If vertexsS.ContainsKey((tmpPVI.Station - Entity.StartingStation) / totLength * 100) = False Then
+						vertexsS.Add((tmpPVI.Station - Entity.StartingStation) / totLength * 100, curElev)
 					End If
 				Next
 				Return vertexsS
@@ -158,7 +158,7 @@ Module qM_UpdatedItems
 		Public Sub UpdateStationElevation(q_PerD As Double, q_Elev As Double, q_ToleranceForNewStation As Double)
 			Dim allLength As Double = Entity.EndingStation - Entity.StartingStation
 			Dim ToleranceRad As Double = q_ToleranceForNewStation * 0.01 * allLength
-			Dim allElev As Double = allLength * q_PerD * 0.01
+			Dim allElev As Double = Entity.StartingStation + allLength * q_PerD * 0.01
 			Dim allStation As Double = allElev
 			Dim theExisted As Boolean = True
 			Dim existStation As Autodesk.AECC.Interop.Land.AeccProfilePVI = Nothing

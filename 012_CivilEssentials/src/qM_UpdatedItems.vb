@@ -92,7 +92,7 @@ Module qM_UpdatedItems
             'This Loop finds the first node at or beyond the station.
             Dim TMP_lcStartIndex As Integer = 1
             Dim lcTestPoint As Double() = lcNodeArray(TMP_lcStartIndex)(0)
-            While Entity.Get2dDistanceAtPoint(lcTestPoint) < q_Station And TMP_lcStartIndex <= Entity.PIPointsCount - 1
+            While Entity.Get2dDistanceAtPoint(lcTestPoint) < q_Station And TMP_lcStartIndex < lcNodeArray.Count - 1
                 TMP_lcStartIndex += 1
                 lcTestPoint = lcNodeArray(TMP_lcStartIndex)(0)
             End While
@@ -216,7 +216,7 @@ Module qM_UpdatedItems
                 For Each objPVI As Land.AeccProfilePVI In Entity.PVIs
                     lcTotalStationElev = objPVI.Elevation
 
-                    lcCurrentStationCount = objPVI.Station
+                    lcCurrentStationCount = objPVI.Station - Entity.StartingStation
 
                     ' /Entire length of the profile * 100 = PerD Value
                     Dim lcPerD As Double = lcCurrentStationCount / lcTotalStationCount * 100
@@ -236,7 +236,7 @@ Module qM_UpdatedItems
 
             Dim lcStationToleranceDistance As Double = q_ToleranceForNewStation * 0.01 * lcLength
 
-            Dim lcNew_Station_Value As Double = lcLength * q_PerD * 0.01
+            Dim lcNew_Station_Value As Double = Entity.StartingStation + lcLength * q_PerD * 0.01
 
             Dim lcNewStation As Double = lcNew_Station_Value
 
