@@ -59,7 +59,7 @@ Module qM_WinAcad
                         Case "Double"
                             tclSt.Add(New TypedValue(CType(DxfCode.Real, Integer), CType(arrProp(i), Double)))
                         Case "Decimal"
-                            tclSt.Add(New TypedValue(CType(DxfCode.Real, Integer), CType(arrProp(i), Decimal)))
+                            tclSt.Add(New TypedValue(CType(DxfCode.Real, Integer), CDbl(CType(arrProp(i), Decimal))))
                         Case "Boolean"
                             tclSt.Add(New TypedValue(CType(DxfCode.Bool, Integer), CType(arrProp(i), Boolean)))
                     End Select
