@@ -23,8 +23,8 @@ Module solleRen_FilterAndData
         Dim q_Open_1 As Boolean = False
 
         'Verify we enter the foreach only once
-        If q_TypedValueOriginalLs(0).Value = -1 And _
-        q_TypedValueOriginalLs(0).TypeCode = LispDataType.ListBegin Then
+        If q_TypedValueOriginalLs(0).TypeCode = LispDataType.ListBegin AndAlso _
+        q_TypedValueOriginalLs(0).Value = -1 Then
             ''-> Only than enter
             q_Open = 0
         For Each q_value2 In q_TypedValueOriginalLs
@@ -132,8 +132,8 @@ Module solleRen_FilterAndData
         Dim q_Open_2 As Boolean = True
 
         'Verify we enter the foreach only once
-        If q_TypedValueLsOper(0).Value = -1 And _
-        q_TypedValueLsOper(0).TypeCode = LispDataType.ListBegin Then
+        If q_TypedValueLsOper(0).TypeCode = LispDataType.ListBegin AndAlso _
+        q_TypedValueLsOper(0).Value = -1 Then
             ''-> Only than enter
             q_Open = 0
         For Each q_value2 In q_TypedValueLsOper

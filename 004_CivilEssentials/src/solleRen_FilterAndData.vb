@@ -27,7 +27,7 @@ Module solleRen_FilterAndData
         Dim cnt_ToleranceTest2 As Boolean = False
 
         '-4,"<AND"
-        If q_TypedValueOriginalLs(0).Value = -1 And q_TypedValueOriginalLs(0).TypeCode = 5016 Then
+        If q_TypedValueOriginalLs(0).TypeCode = 5016 AndAlso q_TypedValueOriginalLs(0).Value = -1 Then
 
 
             cnt_Tolerance = 0
@@ -127,7 +127,7 @@ Module solleRen_FilterAndData
         Dim cnt_ToleranceTest2 As Boolean = True
 
         '-4,"<AND"
-        If q_TypedValueLsOper(0).Value = -1 And q_TypedValueLsOper(0).TypeCode = 5016 Then
+        If q_TypedValueLsOper(0).TypeCode = 5016 AndAlso q_TypedValueLsOper(0).Value = -1 Then
 
 
             cnt_Tolerance = 0
