@@ -55,6 +55,7 @@ Public Class DropPipe
                     DlgDropPipe.txtDepth.Text = "1"
                     Select Case Util.ShowModalDialog(DlgDropPipe)
                         Case DialogResult.Cancel
+                            DlgDropPipe.Dispose()
                             Exit Do
                         Case Else
                     End Select

@@ -36,6 +36,7 @@ Public Class DropPipe
                 myInputTemp.txtDepth.Text = 1
                 Dim result As DialogResult = Util.ShowModalDialog(myInputTemp)
                 If result = DialogResult.Cancel Then
+                    myInputTemp.Dispose()
                     Exit Sub
                 End If
                 dropSize = myInputTemp.dropSize
@@ -99,7 +100,7 @@ Public Class DropPipe
                 depth = hPt.Z - myRefPipe.MyPipe.InnerDiameterOrWidth / 2 - elevation
             End If
             'find slope of pipe
-            Dim m As Double = (hPt.Z - lPt.Z) / (hStation - lStation)
+            Dim m As Double = (lPt.Z - hPt.Z) / Math.Abs(hStation - lStation)
             Dim wallWidth As Double = myStructure.MyStructure.StructureDiameterOrWidth
             ' With a structure width of 4 and m = 0.1, q = 0.2.
             Dim q As Double = 0.5 * wallWidth * m 'assumes dropPipe is plum
@@ -109,13 +110,13 @@ Public Class DropPipe
             ' Vertical distances are multiplied by myProfileView.ve, but the horizontal
             ' offsets dropOffset and dropSize are not.
             q = dropOffset * m * myProfileView.ve
-            depth = depth * myProfileView.ve
+            Dim vDepth As Double = depth * myProfileView.ve
             'calculate points
             Dim p1 As New Point3d(startPipeLoc.X + IIf(left, -1, 1) * dropOffset, startPipeLoc.Y + q, startPipeLoc.Z)
-            Dim p2 As New Point3d(startPipeLoc.X + IIf(left, -1, 1) * dropOffset, startPipeLoc.Y - depth, startPipeLoc.Z)
-            Dim p3 As New Point3d(startPipeLoc.X, startPipeLoc.Y - depth, startPipeLoc.Z)
-            Dim p4 As New Point3d(startPipeLoc.X, startPipeLoc.Y - depth - dropSize * myProfileView.ve, startPipeLoc.Z)
-            Dim p5 As New Point3d(startPipeLoc.X + IIf(left, -1, 1) * (dropOffset + dropSize), startPipeLoc.Y - depth - dropSize * myProfileView.ve, startPipeLoc.Z)
+            Dim p2 As New Point3d(startPipeLoc.X + IIf(left, -1, 1) * dropOffset, startPipeLoc.Y - vDepth, startPipeLoc.Z)
+            Dim p3 As New Point3d(startPipeLoc.X, startPipeLoc.Y - vDepth, startPipeLoc.Z)
+            Dim p4 As New Point3d(startPipeLoc.X, startPipeLoc.Y - vDepth - dropSize * myProfileView.ve, startPipeLoc.Z)
+            Dim p5 As New Point3d(startPipeLoc.X + IIf(left, -1, 1) * (dropOffset + dropSize), startPipeLoc.Y - vDepth - dropSize * myProfileView.ve, startPipeLoc.Z)
             q = (dropOffset + dropSize) * m * myProfileView.ve
             Dim p6 As New Point3d(startPipeLoc.X + IIf(left, -1, 1) * (dropOffset + dropSize), startPipeLoc.Y + q, startPipeLoc.Z)
             Dim newPoints As New Point3dCollection()

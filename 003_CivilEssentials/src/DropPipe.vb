@@ -37,6 +37,7 @@ Public Class DropPipe
                     frm.txtDropOffset.Text = "1"
                     frm.txtDepth.Text = "1"
                     If ShowModalDialog(frm) = System.Windows.Forms.DialogResult.Cancel Then
+                        frm.Dispose()
                         Exit Sub
                     End If
                     dropSize = frm.dropSize
@@ -106,9 +107,9 @@ Public Class DropPipe
                         - elevation
                 End If
 
-                ' Both differences run from the structure end to the far end, so the sign follows
-                ' the station direction.
-                Dim slope As Double = (upstreamPoint.Z - downstreamPoint.Z) / (stationStart - stationEnd)
+                ' The slope is the change in Z per unit distance going away from the structure,
+                ' whatever the station direction.
+                Dim slope As Double = (downstreamPoint.Z - upstreamPoint.Z) / Math.Abs(stationEnd - stationStart)
                 Dim rise As Double = 0.5 * ceS.MyStructure.StructureDiameterOrWidth * slope
 
                 ' The drop point sits half a structure width from the structure's station, on the
@@ -120,16 +121,16 @@ Public Class DropPipe
                 ' Vertical distances are scaled by ceP.ve before use as drawing Y, while X offsets
                 ' are not.
                 rise = dropOffset * slope * ceP.ve
-                depth = depth * ceP.ve
+                Dim vDepth As Double = depth * ceP.ve
                 ' Vertex order: pt1 on the pipe line at dropOffset, down by depth, back to the
                 ' drop point's X, down by dropSize, out to dropOffset + dropSize, then up to the
                 ' pipe line again.
                 Dim pt1 As New Point3d(dropPt.X + IIf(flip = True, -1, 1) * dropOffset, dropPt.Y + rise, dropPt.Z)
-                Dim pt2 As New Point3d(dropPt.X + IIf(flip = True, -1, 1) * dropOffset, dropPt.Y - depth, dropPt.Z)
-                Dim pt3 As New Point3d(dropPt.X, dropPt.Y - depth, dropPt.Z)
-                Dim pt4 As New Point3d(dropPt.X, dropPt.Y - depth - dropSize * ceP.ve, dropPt.Z)
+                Dim pt2 As New Point3d(dropPt.X + IIf(flip = True, -1, 1) * dropOffset, dropPt.Y - vDepth, dropPt.Z)
+                Dim pt3 As New Point3d(dropPt.X, dropPt.Y - vDepth, dropPt.Z)
+                Dim pt4 As New Point3d(dropPt.X, dropPt.Y - vDepth - dropSize * ceP.ve, dropPt.Z)
                 Dim pt5 As New Point3d(dropPt.X + IIf(flip = True, -1, 1) * (dropOffset + dropSize), _
-                                   dropPt.Y - depth - dropSize * ceP.ve, dropPt.Z)
+                                   dropPt.Y - vDepth - dropSize * ceP.ve, dropPt.Z)
                 rise = (dropOffset + dropSize) * slope * ceP.ve
                 Dim pt6 As New Point3d(dropPt.X + IIf(flip = True, -1, 1) * (dropOffset + dropSize), dropPt.Y + rise, dropPt.Z)
                 Dim cPoints As New Autodesk.AutoCAD.Geometry.Point3dCollection _

@@ -117,17 +117,17 @@ WhilePicking:
         'Calculate the elevation distance along the pipe
         a = dropOffset * slope * myView.ve
         'Increase the depth by the vertical exa.
-        depth = depth * myView.ve
+        Dim vDepth As Double = depth * myView.ve
         'Point second point
         p2 = New Point3d(p1.X + IIf(flow, -1, 1) * dropOffset, p1.Y + a, p1.Z)
         'Point third point
-        p3 = New Point3d(p1.X + IIf(flow, -1, 1) * dropOffset, p1.Y - depth, p1.Z)
+        p3 = New Point3d(p1.X + IIf(flow, -1, 1) * dropOffset, p1.Y - vDepth, p1.Z)
         'Point 4
-        p4 = New Point3d(p1.X, p1.Y - depth, p1.Z)
+        p4 = New Point3d(p1.X, p1.Y - vDepth, p1.Z)
         'Point 5
-        p5 = New Point3d(p1.X, p1.Y - depth - dropSize * myView.ve, p1.Z)
+        p5 = New Point3d(p1.X, p1.Y - vDepth - dropSize * myView.ve, p1.Z)
         'Point  6
-        p6 = New Point3d(p1.X + IIf(flow, -1, 1) * (dropOffset + dropSize), p1.Y - depth - dropSize * myView.ve, p1.Z)
+        p6 = New Point3d(p1.X + IIf(flow, -1, 1) * (dropOffset + dropSize), p1.Y - vDepth - dropSize * myView.ve, p1.Z)
         'Elevation distance to the last point
         a = (dropOffset + dropSize) * slope * myView.ve
         'Point 7
