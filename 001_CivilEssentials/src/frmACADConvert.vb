@@ -193,7 +193,7 @@ Public Class frmACADConvert
                     ReDim objEnts(CInt(validIds.GetLength(0)) - 1)
                     For i As Integer = 0 To CInt(validIds.GetLength(0)) - 1
                         ' The third argument also opens erased objects.
-                        Dim ent As Autodesk.AutoCAD.DatabaseServices.Entity = myTrans.GetObject(validIds(i), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite, True)
+                        Dim ent As Autodesk.AutoCAD.DatabaseServices.Entity = myTrans.GetObject(validIds(i), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead, True)
                         objEnts(i) = ent.AcadObject
                     Next
                 End Using

@@ -250,7 +250,7 @@ Public Class frmACADConvert
                     For i As Integer = 0 To ObjectIdAry.GetLength(0) - 1
                         ' The COM wrappers are collected first, so the loop below works only
                         ' through COM objects.
-                        Dim Entity2 As Autodesk.AutoCAD.DatabaseServices.Entity = CType(tm.GetObject(ObjectIdAry(i), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite, True), Autodesk.AutoCAD.DatabaseServices.Entity)
+                        Dim Entity2 As Autodesk.AutoCAD.DatabaseServices.Entity = CType(tm.GetObject(ObjectIdAry(i), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead, True), Autodesk.AutoCAD.DatabaseServices.Entity)
                         AcadObj(i) = Entity2.AcadObject
                     Next i
                 End Using

@@ -244,7 +244,7 @@ Public Class frmACADConvert
                 Try
                     ReDim AcadObj(acadobject.GetLength(0) - 1)
                     For i = 0 To acadobject.GetLength(0) - 1
-                        objdbentity = tr.GetObject(acadobject(i), OpenMode.ForWrite, True)
+                        objdbentity = tr.GetObject(acadobject(i), OpenMode.ForRead, True)
                         AcadObj(i) = objdbentity.AcadObject
                     Next
                 Finally

@@ -225,7 +225,7 @@ Public Class frmACADConvert
                     'copy objectid into an acadobject
                     Dim objBase As Entity
                     For i As Integer = 0 To myids.Length - 1
-                        objBase = CType(tm.GetObject(myids(i), OpenMode.ForWrite, True), Entity)
+                        objBase = CType(tm.GetObject(myids(i), OpenMode.ForRead, True), Entity)
                         acadEnts(i) = objBase.AcadObject
                     Next
                 End Using
