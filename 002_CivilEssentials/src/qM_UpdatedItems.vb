@@ -305,7 +305,9 @@ Module qM_UpdatedItems
                 For ctr = 0 To Pts.Count - 4 Step 3
                     currSta = currSta + solleRen_GetDist2D({Pts(ctr), Pts(ctr + 1)}, {Pts(ctr + 3), Pts(ctr + 4)})
                     ' Pts(ctr + 5) is the Z of the vertex that ends the segment.
-                    SignificantVertices.Add(currSta / totLen * 100, Pts(ctr + 5))
+                    If Not SignificantVertices.ContainsKey(currSta / totLen * 100) Then
+                        SignificantVertices.Add(currSta / totLen * 100, Pts(ctr + 5))
+                    End If
                 Next
 
                 'Return the Loaded SortedList Collection

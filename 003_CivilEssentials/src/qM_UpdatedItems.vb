@@ -102,7 +102,7 @@ Module qM_UpdatedItems
 
             Dim _P3dCurrent As Double() = _NewPtS3dArr.Item(_IntCStaValue)(0)
 
-            While _FeatureLine.Get2dDistanceAtPoint(_P3dCurrent) < _CStaValue And _IntCStaValue <= _FeatureLine.PIPointsCount - 1
+            While _FeatureLine.Get2dDistanceAtPoint(_P3dCurrent) < _CStaValue AndAlso _IntCStaValue < _NewPtS3dArr.Count - 1
 
                 _IntCStaValue += 1
                 _P3dCurrent = _NewPtS3dArr.Item(_IntCStaValue)(0)
@@ -233,7 +233,7 @@ Module qM_UpdatedItems
 
                 For Each _PVI As Aecc220.AeccProfilePVI In Entity.PVIs
 
-                    Dim _Station As Double = _PVI.Station / _PIlength * 100
+                    Dim _Station As Double = (_PVI.Station - Entity.StartingStation) / _PIlength * 100
 
                     If Not _SVertices.ContainsKey(_Station / _PIlength * 100) Then
                         _SVertices.Add(_Station, _PVI.Elevation)
@@ -256,7 +256,7 @@ Module qM_UpdatedItems
             Dim _PIlength As Double = _Profile.EndingStation - _Profile.StartingStation
 
             Dim _ToleranceStation As Double = q_ToleranceForNewStation * 0.01 * _PIlength
-            Dim _Station As Double = _PIlength * q_PerD * 0.01
+            Dim _Station As Double = _Profile.StartingStation + _PIlength * q_PerD * 0.01
             Dim _MinimtStation As Double = _Station
 
             Dim _CanAddPv As Boolean = True
@@ -331,8 +331,8 @@ Module qM_UpdatedItems
 
                 _SVertices.Clear()
 
-                ' The first vertex is always key 0. Keys after it are cumulative percents, so a
-                ' zero-length segment repeats a key and SortedList.Add throws.
+                ' The first vertex is always key 0. Keys after it are cumulative percents; a
+                ' zero-length segment repeats a key, and the first elevation found is kept.
                 _SVertices.Add(0, _Vertices(2))
 
                 Dim _DistP As Double = 0
@@ -343,7 +343,9 @@ Module qM_UpdatedItems
                         solleRen_GetDist2D(New Double() {_Vertices(_CountI), _Vertices(_CountI + 1)},
                             New Double() {_Vertices(_CountI + 3), _Vertices(_CountI + 4)})
 
-                    _SVertices.Add(_DistP / _LengthP * 100, _Vertices(_CountI + 5))
+                    If Not _SVertices.ContainsKey(_DistP / _LengthP * 100) Then
+                        _SVertices.Add(_DistP / _LengthP * 100, _Vertices(_CountI + 5))
+                    End If
 
                 Next
 

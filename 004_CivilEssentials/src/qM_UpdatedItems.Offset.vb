@@ -260,7 +260,9 @@ Module qM_UpdatedItems
                 For i = 0 To list.Count - 4 Step 3
                     sumToIone += solleRen_GetDist2D({list(i), list(i + 1)}, {list(i + 3), list(i + 4)})
                     ' list(i + 5) is the z of the far vertex of this segment.
-                    ListOfStations.Add(sumToIone / TotalLength * 100.0, list(i + 5))
+                    If Not ListOfStations.ContainsKey(sumToIone / TotalLength * 100.0) Then
+                        ListOfStations.Add(sumToIone / TotalLength * 100.0, list(i + 5))
+                    End If
                 Next
                 Return ListOfStations
             End Get

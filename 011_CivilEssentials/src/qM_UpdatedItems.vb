@@ -206,9 +206,11 @@ Module qM_UpdatedItems
 				Dim leStation As Double = 0
 				For tmpI As Integer = 0 To polyVertices.Count - 4 Step 3
 					leStation += solleRen_GetDist2D({polyVertices(tmpI), polyVertices(tmpI + 1)}, {polyVertices(tmpI + 3), polyVertices(tmpI + 4)})
-					' Keys must be distinct: Add throws if two consecutive vertices share a plan
-					' position.
-					vertexsS.Add(leStation / totLength * 100, polyVertices(tmpI + 5))
+					' Two consecutive vertices sharing a plan position repeat a key; the first
+					' elevation is kept.
+					If vertexsS.ContainsKey(leStation / totLength * 100) = False Then
+						vertexsS.Add(leStation / totLength * 100, polyVertices(tmpI + 5))
+					End If
 				Next
 
 				Return vertexsS

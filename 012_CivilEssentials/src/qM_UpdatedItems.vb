@@ -333,9 +333,11 @@ Module qM_UpdatedItems
                     ' /lcTotalDistance * 100 = PerD Value
                     Dim lcPerD As Double = lcCurrentDistance / lcTotalDistance * 100
 
-                    ' Add throws on a duplicate key. A zero-length segment repeats the previous
-                    ' percentage and makes this fail.
-                    lcList.Add(lcPerD, lcLastElev)
+                    ' A zero-length segment repeats the previous percentage; the first elevation
+                    ' found is kept.
+                    If Not lcList.ContainsKey(lcPerD) Then
+                        lcList.Add(lcPerD, lcLastElev)
+                    End If
 
                 Next
 
