@@ -73,7 +73,7 @@ Module qM_WinAcad
                         Case "Decimal"
                             ' A NumericUpDown Decimal is stored as a real and read back with CDec
                             ' on restore.
-                            tr_Re.Add(New TypedValue(40, CDec(vrData(attrI))))
+                            tr_Re.Add(New TypedValue(40, CDbl(vrData(attrI))))
                             Exit Select
                         Case "Boolean"
                             tr_Re.Add(New TypedValue(290, CBool(vrData(attrI))))
