@@ -224,12 +224,12 @@ Public Class BRANORIO
                                     ' on both the outline and the line count.
                                     structPoly.IntersectWith(structCheckLine, Intersect.OnBothOperands, intersectPointsColl, Nothing, Nothing)
                                     ' When the pipe never crosses the outline, direction is taken
-                                    ' from the high end along the outline's second derivative at
-                                    ' the nearest point.
+                                    ' from the high end along the outline's tangent at the
+                                    ' nearest point.
                                     If intersectPointsColl.Count = 0 Then
                                         Dim highPt As Point2d = currentPipe.GetHighEndPoint2d
                                         Dim closestPt = structPoly.GetClosestPointTo(highPt.ToPoint3d, True)
-                                        Dim slope = (structPoly.GetSecondDerivative(closestPt)).AngleOnPlane(New Plane())
+                                        Dim slope = (structPoly.GetFirstDerivative(closestPt)).AngleOnPlane(New Plane())
                                         directionStartPt = highPt
                                         directionEndPt = PolarPoint(highPt.ToPoint3d, slope, 1).ToPoint2d
                                     Else
@@ -394,10 +394,11 @@ Public Class BRANORIO
                                strTempWEString, dLatPipeSize1, dLatPipeSize2, Flow1, Flow2, strLLatInv1, strLLatInv2, angleDeflectionOne, angleDeflectionTwo, currentPipe.HGLUp)
 
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                    ' Only AutoCAD runtime errors are caught here; that pipe writes no lines and
-                    ' the run continues. Any other exception ends the file and reaches the message
-                    ' returned by RunBRANORIO.
+                    ' Only AutoCAD runtime errors are caught here; that pipe writes no lines, the user
+                    ' is told and the run continues. Any other exception ends the file and reaches the
+                    ' message returned by RunBRANORIO.
                     Dim errPrompt = ex.Message
+                    MsgBox("Pipe " & currentPipe.Name & " was not written: " & errPrompt, MsgBoxStyle.Exclamation, "BRANORIO File")
                 End Try
                 ' This increments even when the pipe failed, so intNumLines always equals
                 ' pipeCounter. WriteElementLines relies on that to choose the first, middle or
@@ -819,8 +820,7 @@ Public Class BRANORIO
                         sw.WriteLine(tempWEString)
                     End If
 
-                    ' With one lateral, its angle goes in the angle-point column and the
-                    ' angle-of-curve column is left blank.
+                    ' With one lateral, its angle goes in the first lateral's angle column.
                     sw.WriteLine(GetElementPunchCardString(useWSPGW,
                                                            "JX",
                                                            sta1_______04to12:=lowMHStation.ToStringTwoPlaces,
@@ -833,8 +833,8 @@ Public Class BRANORIO
                                                            q4_________41to48:="",
                                                            inv3_______49to55:=latInv1.ToStringTwoPlaces,
                                                            inv4_______56to62:="",
-                                                           angOfCurve_63to68:="",
-                                                           angPt______69to74:=deflectionAng1.ToDouble.ToStringOnePlace,
+                                                           angOfCurve_63to68:=deflectionAng1.ToDouble.ToStringOnePlace,
+                                                           angPt______69to74:="",
                                                            noMHs______75to76:="",
                                                            empty______77to80:=""))
 

@@ -308,7 +308,7 @@ Public Class BRANORIO
                                         If point3dLst.Count = 0 Then
                                             pt1 = p.GetHighEndPoint2d()
                                             Dim highEndPtPlineGetClosesPt As Point3d = poly.GetClosestPointTo(pt1.ToPoint3d(), True)
-                                            Dim derivAtPt As Vector3d = poly.GetSecondDerivative(highEndPtPlineGetClosesPt)
+                                            Dim derivAtPt As Vector3d = poly.GetFirstDerivative(highEndPtPlineGetClosesPt)
                                             Dim deltaAngle As Double = derivAtPt.AngleOnPlane(New Plane)
                                             pt2 = PolarPoint(pt1.ToPoint3d(), deltaAngle, 1).ToPoint2d()
                                         Else
@@ -413,7 +413,7 @@ Public Class BRANORIO
                         If highStructure2 IsNot Nothing Then
 
                             hiWidth = Math.Round(highStructure2.StructureDiameterOrWidth, 2)
-                            s.GetStation(alignment, totalRunOff)
+                            highStructure2.GetStation(alignment, totalRunOff)
 
                             ' The high structure's full width is added to totalRunOff only after
                             ' this pipe is done, and only when that structure has no alignment and
@@ -499,6 +499,7 @@ Public Class BRANORIO
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
                         Dim failStr As String = ex.Message
+                        MsgBox("Pipe " & p.Name & " was not written: " & failStr, MsgBoxStyle.Exclamation, "BRANORIO File")
 
                     End Try
 
@@ -797,7 +798,7 @@ Public Class BRANORIO
                     End If
 
                     'Write your cards
-                    sw.WriteLine(GetElementPunchCardString(useWSPGW, "JX", lowMHStation.ToStringTwoPlaces(), lowPipeInvert.ToStringTwoPlaces(), pipeSizeInch.ToString("0"), dLatPipeSize1.ToString("0"), EMPTY_STR, Mannings.ToString(".000"), flowRateLat1.ToStringOnePlace(), EMPTY_STR, latInv1.ToStringTwoPlaces(), EMPTY_STR, EMPTY_STR, deflectionAng1.ToDouble.ToStringOnePlace(), EMPTY_STR, EMPTY_STR))
+                    sw.WriteLine(GetElementPunchCardString(useWSPGW, "JX", lowMHStation.ToStringTwoPlaces(), lowPipeInvert.ToStringTwoPlaces(), pipeSizeInch.ToString("0"), dLatPipeSize1.ToString("0"), EMPTY_STR, Mannings.ToString(".000"), flowRateLat1.ToStringOnePlace(), EMPTY_STR, latInv1.ToStringTwoPlaces(), EMPTY_STR, deflectionAng1.ToDouble.ToStringOnePlace(), EMPTY_STR, EMPTY_STR, EMPTY_STR))
 
                     If includeWEAndWXAtStructures Then
 

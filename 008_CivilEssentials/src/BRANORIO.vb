@@ -229,13 +229,13 @@ Public Class BRANORIO
                                     Dim ptOutlineThruCenter As Point2d
                                     Dim vecFirstDeriv As Vector3d
                                     ' With no hit, the test direction comes from the outline's
-                                    ' second derivative at the point nearest the pipe's high end.
+                                    ' tangent at the point nearest the pipe's high end.
                                     ' No 90° turn is added here.
                                     If (intersecPtsLnPlyMhOutline.Count = 0) Then
                                         'if it does not then use the pipe
                                         ptOutlineThruCenter = p.GetHighEndPoint2d
                                         Dim ptClosestToEndOfPipe = plyMhOutline.GetClosestPointTo(ptOutlineThruCenter.ToPoint3d, True)
-                                        vecFirstDeriv = plyMhOutline.GetSecondDerivative(ptClosestToEndOfPipe)
+                                        vecFirstDeriv = plyMhOutline.GetFirstDerivative(ptClosestToEndOfPipe)
                                         Dim angle As Double = vecFirstDeriv.AngleOnPlane(New Plane())
                                         pointLowEnd = ptOutlineThruCenter
                                         pointHighEnd = PolarPoint(ptOutlineThruCenter.ToPoint3d, angle, 1).ToPoint2d
@@ -383,7 +383,7 @@ Public Class BRANORIO
 
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     Dim dummy As String = ex.Message
-                    '   Pass on all exceptions during iteration.
+                    MsgBox("Pipe " & p.Name & " was not written: " & dummy, MsgBoxStyle.Exclamation, "BRANORIO File")
                 End Try
 
 
@@ -573,7 +573,7 @@ Public Class BRANORIO
                         sw.WriteLine(tempWEString)
                     End If
 
-                    sw.WriteLine(GetElementPunchCardString(useWSPGW, "JX", lowMHStation.ToStringTwoPlaces, lowPipeInvert.ToStringTwoPlaces, pipeSizeInch.ToString("0"), dLatPipeSize1.ToString("0"), "", Mannings.ToString(".000"), flowRateLat1.ToStringOnePlace(), "", latInv1.ToStringTwoPlaces(), "", "", deflectionAng1.ToDouble().ToStringOnePlace, "", ""))
+                    sw.WriteLine(GetElementPunchCardString(useWSPGW, "JX", lowMHStation.ToStringTwoPlaces, lowPipeInvert.ToStringTwoPlaces, pipeSizeInch.ToString("0"), dLatPipeSize1.ToString("0"), "", Mannings.ToString(".000"), flowRateLat1.ToStringOnePlace(), "", latInv1.ToStringTwoPlaces(), "", deflectionAng1.ToDouble().ToStringOnePlace, "", "", ""))
 
                     If includeWEAndWXAtStructures = True Then
                         sw.WriteLine(GetWXString(useWSPGW, lowMHStation, lowPipeInvert, pipeSizeInch))

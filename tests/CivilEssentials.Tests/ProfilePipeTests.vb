@@ -561,6 +561,49 @@ Pipe 162
     End Sub
 
     <Fact>
+    Public Sub StormSewerExportWritesTheAngleOfASingleLateralInTheFirstLateralsColumn()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        ' P0, P1 and P2 are picked; L1, outside the selection, comes into MH2 from the north
+        Start("Structure 154
+  Name = MH0
+  NetworkId = #150
+  Location = 10,-50,101
+  RimElevation = 101.5
+  SumpElevation = 97
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Pipe 162
+  Name = P0
+  NetworkId = #150
+  StartPoint = 10,-50,98
+  EndPoint = 10,0,97.3
+  StartStructureId = #154
+  EndStructureId = #151
+  SizeName = 300 mm Concrete Pipe
+Structure 155
+  Name = MH4
+  NetworkId = #150
+  Location = 60,40,100
+  RimElevation = 100.5
+  SumpElevation = 97
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Pipe 163
+  Name = L1
+  NetworkId = #150
+  StartPoint = 60,40,97.5
+  EndPoint = 60,0,96.8
+  StartStructureId = #155
+  EndStructureId = #152
+  SizeName = 300 mm Concrete Pipe
+", "@select lstPipes 0,1,2", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
+              "@click ButtonCreateFile", "@close ok")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Dim jx = File.ReadAllLines(f & ".D10").Single(Function(l) l.StartsWith("JX")).PadRight(80)
+        Assert.NotEqual("", jx.Substring(62, 6).Trim())
+        Assert.Equal("", jx.Substring(68, 6).Trim())
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub GetPipesAndStructuresReturnsTheChosenPipes()
         Start("", "@check chkSelectAll on", "@click ButtonOK")
         ' ce_GetPipesAndStructures' work: the pipes chosen in the dialog, whose structures it then lists
