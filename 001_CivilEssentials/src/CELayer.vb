@@ -18,7 +18,7 @@ Public Class CELayer
     ''' unchanged.
     ''' </summary>
     Public Shared Sub IsLocked(ByVal lyrName As String)
-        If lyrName Is Nothing Or lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsLocked.lyrName")
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsLocked.lyrName")
 
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
 
@@ -52,7 +52,7 @@ Public Class CELayer
     ''' </summary>
     Public Shared Sub IsOffFreezeLock(ByVal lyrName As String)
 
-        If lyrName Is Nothing Or lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsLocked.lyrName")
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsLocked.lyrName")
 
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
 
@@ -92,8 +92,8 @@ Public Class CELayer
         ' Creates the layer if it is missing, otherwise updates it, and returns its ObjectId. The
         ' result stays ObjectId.Null if an AutoCAD error aborts before the layer is found or
         ' added.
-        If lyrName Is Nothing Or lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.lyrName")
-        If LayColor Is Nothing Or LayColor.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.LayColor")
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.lyrName")
+        If LayColor Is Nothing OrElse LayColor.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.LayColor")
 
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
         Dim LayerId As ObjectId
@@ -152,9 +152,9 @@ Public Class CELayer
 
 
     Public Shared Function IsExisted(ByVal lyrName As String, ByVal LayColor As String, ByVal LineType As String, ByVal LayFr As Boolean, ByVal LayOff As Boolean, ByVal LayLock As Boolean) As ObjectId
-        If lyrName Is Nothing Or lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.lyrName")
-        If LineType Is Nothing Or LineType.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.LineType")
-        If LayColor Is Nothing Or LayColor.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.LayColor")
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.lyrName")
+        If LineType Is Nothing OrElse LineType.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.LineType")
+        If LayColor Is Nothing OrElse LayColor.Length = 0 Then Throw New ArgumentNullException("Util.IRRALayer.IsExisted.LayColor")
 
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
         Dim LayerId As ObjectId

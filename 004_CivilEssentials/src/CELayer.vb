@@ -23,7 +23,7 @@ Public Class CELayer
     ''' </summary>
     Public Shared Sub IsLocked(ByVal lyrName As String)
 
-        If lyrName Is Nothing Or lyrName.Length = 0 Then
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then
             Throw New System.ArgumentNullException("Util.MIVOROLayer.IsLocked.lyrName")
         End If
 
@@ -62,7 +62,7 @@ Public Class CELayer
     ''' </summary>
     Public Shared Sub IsOffFreezeLock(ByVal lyrName As String)
 
-        If lyrName Is Nothing Or lyrName.Length = 0 Then
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then
             Throw New System.ArgumentNullException("Util.MIVOROLayer.IsLocked.lyrName")
         End If
 
@@ -106,11 +106,11 @@ Public Class CELayer
     ''' </summary>
     Public Shared Function IsExisted(ByVal lyrName As String, ByVal LayColor As String, ByVal LayFr As Boolean, ByVal LayOff As Boolean, ByVal LayLock As Boolean) As ObjectId
 
-        If lyrName Is Nothing Or lyrName.Length = 0 Then
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then
             Throw New System.ArgumentNullException("Util.MIVOROLayer.IsExisted.lyrName")
         End If
 
-        If LayColor Is Nothing Or LayColor.Length = 0 Then
+        If LayColor Is Nothing OrElse LayColor.Length = 0 Then
             Throw New System.ArgumentNullException("Util.MIVOROLayer.IsExisted.LayColor")
         End If
 
@@ -177,15 +177,15 @@ Public Class CELayer
 
     Public Shared Function IsExisted(ByVal lyrName As String, ByVal LayColor As String, ByVal LineType As String, ByVal LayFr As Boolean, ByVal LayOff As Boolean, ByVal LayLock As Boolean) As ObjectId
 
-        If lyrName Is Nothing Or lyrName.Length = 0 Then
+        If lyrName Is Nothing OrElse lyrName.Length = 0 Then
             Throw New System.ArgumentNullException("Util.MIVOROLayer.IsExisted.lyrName")
         End If
 
-        If LineType Is Nothing Or LineType.Length = 0 Then
+        If LineType Is Nothing OrElse LineType.Length = 0 Then
             Throw New System.ArgumentNullException("Util.MIVOROLayer.IsExisted.LineType")
         End If
 
-        If LayColor Is Nothing Or LayColor.Length = 0 Then
+        If LayColor Is Nothing OrElse LayColor.Length = 0 Then
             Throw New System.ArgumentNullException("Util.MIVOROLayer.IsExisted.LayColor")
         End If
 
