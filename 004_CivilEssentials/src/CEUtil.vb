@@ -199,7 +199,7 @@ Public Class CEUtil
 		End If
 
 		If num > 3 Then
-			sta = $"{sta.Substring(0, num - 3)}+{sta.Substring(num - 2)}"
+			sta = $"{sta.Substring(0, num - 3)}+{sta.Substring(num - 3)}"
 		Else
 			sta = $"0+{New String("0"c, 3 - num)}{sta}"
 		End If
@@ -357,7 +357,7 @@ Public Class CEUtil
 				text3 = RoundVal(dRadAng, angPrec, angRounding)
 				text2 = text2
 			Case Land.AeccAngleUnitType.aeccAngleUnitRadian
-				dRadAng = dRadAng * Math.PI / 360.0
+				dRadAng = dRadAng * Math.PI / 180.0
 				text3 = RoundVal(dRadAng, angPrec, angRounding)
 				text2 = text2
 		End Select

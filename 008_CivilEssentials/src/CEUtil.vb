@@ -187,7 +187,7 @@ Public Class CEUtil
             lenStr += 1
         End If
         If lenStr > 3 Then
-            sta = $"{sta.Substring(0, lenStr - 3)}+{sta.Substring(lenStr - 2)}"
+            sta = $"{sta.Substring(0, lenStr - 3)}+{sta.Substring(lenStr - 3)}"
         Else
             ' Short integer parts get a "0+" prefix and left zeros; with Userr3 not zero, "5.00"
             ' becomes "0+005.00".
