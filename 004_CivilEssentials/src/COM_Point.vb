@@ -416,7 +416,7 @@ Partial Public Class cePoint
             End If
             ' An empty list is seeded with the bare number, because the range routine expects at
             ' least one entry.
-            If includeNumbersQuery.Length = 0 Then
+            If String.IsNullOrEmpty(includeNumbersQuery) Then
                 includeNumbersQuery = myPoint.Number.ToString
             Else
                 ' if not the first point added, then add to the list and expand any previous ranges
@@ -508,7 +508,7 @@ Partial Public Class cePoint
             End If
             myPoint.Elevation = ThePoints(iP).Z
             myPoint.RawDescription = Description(iP)
-            If includeNumbersQuery.Length = 0 Then
+            If String.IsNullOrEmpty(includeNumbersQuery) Then
                 includeNumbersQuery = CStr(myPoint.Number)
             Else
                 includeNumbersQuery = AddPointNumberToRange(includeNumbersQuery, myPoint.Number)
@@ -592,7 +592,7 @@ Partial Public Class cePoint
             End If
             myPoint.Elevation = ThePoints(iP).Z
             myPoint.RawDescription = Description
-            If includeNumbersQuery.Length = 0 Then
+            If String.IsNullOrEmpty(includeNumbersQuery) Then
                 includeNumbersQuery = CStr(myPoint.Number)
             Else
                 includeNumbersQuery = AddPointNumberToRange(includeNumbersQuery, myPoint.Number)
@@ -659,7 +659,7 @@ Public Class cePointGroup
             ' An empty group raises an exception instead of returning an empty list, so callers
             ' must handle that case.
             If PointIndexes.Length = 0 Then
-                Throw New Autodesk.AutoCAD.Runtime.Exception(CInt("cePointGroup.COMPointCollection.Points empty"))
+                Throw New Autodesk.AutoCAD.Runtime.Exception(Autodesk.AutoCAD.Runtime.ErrorStatus.InvalidInput, "cePointGroup.COMPointCollection.Points empty")
             End If
 
             Dim coll As New ArrayList
