@@ -391,7 +391,7 @@ missing_PVI:
         Dim vargout As New ResultBuffer
 
         'Get arguments that are passed by the user
-        Dim argarr() = args.AsArray()
+        Dim argarr() = If(args Is Nothing, New TypedValue() {}, args.AsArray())
         Dim largs As List(Of TypedValue) = argarr.ToList
 
 

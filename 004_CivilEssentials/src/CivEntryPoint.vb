@@ -24,7 +24,7 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' </summary>
     <LispFunction("NET_SetReactorsEnabledStatus")>
     Public Shared Function NET_SetReactorsEnabledStatusCommand(args As ResultBuffer) As ResultBuffer
-        Dim typedValueList As List(Of TypedValue) = args.AsArray().ToList()
+        Dim typedValueList As List(Of TypedValue) = If(args Is Nothing, New List(Of TypedValue)(), args.AsArray().ToList())
         Dim result As New ResultBuffer()
         Try
             ' Process the input in pairs: reactor "name" followed by boolean status.
