@@ -20,11 +20,11 @@ Partial Public Class CivilEssentialsEntryPoint
     Public Shared Function DOS_GetIni(ByVal args As ResultBuffer) As String
 
         ' Accepts three or four arguments: section, key, file and an optional default.
-        If args.AsArray.Length > 4 Then
+        If args IsNot Nothing AndAlso args.AsArray.Length > 4 Then
             Util.Print_To_Command_Line("; error: too many arguments")
             Return Nothing
 
-        ElseIf args.AsArray.Length < 3 Then
+        ElseIf args Is Nothing OrElse args.AsArray.Length < 3 Then
             Util.Print_To_Command_Line("; error: too few arguments")
             Return Nothing
         End If
@@ -58,11 +58,11 @@ Partial Public Class CivilEssentialsEntryPoint
 
 
         ' Exactly four arguments are required: section, key, value, file.
-        If args.AsArray.Length > 4 Then
+        If args IsNot Nothing AndAlso args.AsArray.Length > 4 Then
             Util.Print_To_Command_Line("; error: too many arguments")
             Return Nothing
 
-        ElseIf args.AsArray.Length < 4 Then
+        ElseIf args Is Nothing OrElse args.AsArray.Length < 4 Then
             Util.Print_To_Command_Line("; error: too few arguments")
             Return Nothing
         End If
@@ -575,9 +575,8 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunction("NET_CheckSumps")>
     Public Function NET_CheckSumps(ByVal args As ResultBuffer) As ResultBuffer
         Dim argum = args.AsArray(0)
-        ' Unlike the other pipe functions, this one takes the old id as a number, not an entity
-        ' name. Lisp must pass the value OldIdPtr would give, or ObjectIdToObject finds nothing.
-        Dim cePipeOLDId As Long = argum.Value
+        ' Takes the pipe's entity name, as the other pipe functions do, or its old id as a number.
+        Dim cePipeOLDId As Long = If(TypeOf argum.Value Is ObjectId, CType(argum.Value, ObjectId).OldIdPtr.ToInt64, argum.Value)
 
         Dim res As Object = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(cePipeOLDId) 'convert the ce pipeOid to an AeccPipe
         ' There is no explicit Return, so the function yields Nothing and Lisp always receives

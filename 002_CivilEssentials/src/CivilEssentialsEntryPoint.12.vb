@@ -33,11 +33,11 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' </summary>
     <LispFunction("CE_MkDir")>
     Public Shared Function DOS_MkDir(args As ResultBuffer) As Object
-        If args.AsArray.Length > 1 Then
+        If args IsNot Nothing AndAlso args.AsArray.Length > 1 Then
             Util.Print_To_Command_Line($"; error: too many arguments")
             Return Nothing
         End If
-        If args.AsArray.Length < 1 Then
+        If args Is Nothing OrElse args.AsArray.Length < 1 Then
             Util.Print_To_Command_Line($"; error: too few arguments")
             Return Nothing
         End If
@@ -60,11 +60,11 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunction("CE_OkCancel")>
     Public Shared Function CE_OkCancel(args As ResultBuffer) As Integer
 
-        If args.AsArray.Length > 2 Then
+        If args IsNot Nothing AndAlso args.AsArray.Length > 2 Then
             Util.Print_To_Command_Line($"; error: too many arguments")
             Return 0
         End If
-        If args.AsArray.Length < 2 Then
+        If args Is Nothing OrElse args.AsArray.Length < 2 Then
             Util.Print_To_Command_Line($"; error: too few arguments")
             Return 0
         End If
@@ -107,11 +107,11 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunction("CE_Copy")>
     Public Shared Function DOS_Copy(args As ResultBuffer) As Object
 
-        If args.AsArray.Length > 2 Then
+        If args IsNot Nothing AndAlso args.AsArray.Length > 2 Then
             Util.Print_To_Command_Line($"; error: too many arguments")
             Return Nothing
         End If
-        If args.AsArray.Length < 2 Then
+        If args Is Nothing OrElse args.AsArray.Length < 2 Then
             Util.Print_To_Command_Line($"; error: too few arguments")
             Return Nothing
         End If
@@ -135,11 +135,11 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' </summary>
     <LispFunction("CE_Delete")>
     Public Shared Function DOS_Delete(args As ResultBuffer) As Object
-        If args.AsArray.Length > 1 Then
+        If args IsNot Nothing AndAlso args.AsArray.Length > 1 Then
             Util.Print_To_Command_Line($"; error: too many arguments")
             Return Nothing
         End If
-        If args.AsArray.Length < 1 Then
+        If args Is Nothing OrElse args.AsArray.Length < 1 Then
             Util.Print_To_Command_Line($"; error: too few arguments")
             Return Nothing
         End If
@@ -157,7 +157,7 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunction("CE_ListBox")>
     Public Shared Function DOS_ListBox(args As ResultBuffer) As String
 
-        If args.AsArray.Length < 3 Then
+        If args Is Nothing OrElse args.AsArray.Length < 3 Then
             Util.Print_To_Command_Line($"; error: too few arguments")
             Return Nothing
         End If

@@ -148,7 +148,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("NET_CheckSumps")>
     Public Function NET_CheckSumps(args As ResultBuffer) As ResultBuffer
-        Dim PipObjID As Long = args.AsArray(0).Value
+        Dim PipObjID As Long = If(TypeOf args.AsArray(0).Value Is ObjectId, CType(args.AsArray(0).Value, ObjectId).OldIdPtr.ToInt64, args.AsArray(0).Value)
         Dim PipObj = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(PipObjID)
         If TypeOf PipObj Is Autodesk.AECC.Interop.Pipe.AeccPipe Then
             Dim Pipe As Autodesk.AECC.Interop.Pipe.AeccPipe = PipObj
@@ -233,6 +233,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("CE_GetIni")>
     Public Shared Function DOS_GetIni(args As ResultBuffer) As String
+        If args Is Nothing Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
 
         If args.AsArray.Length > 4 Then Call Util.Print_To_Command_Line("; error: too many arguments") : Return Nothing
         If args.AsArray.Length < 3 Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
@@ -256,6 +257,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("CE_SetIni")>
     Public Shared Function DOS_SetIni(args As ResultBuffer) As ResultBuffer
+        If args Is Nothing Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
 
         If args.AsArray.Length > 4 Then Call Util.Print_To_Command_Line("; error: too many arguments") : Return Nothing
         ' Exactly four arguments are required: file, section, item, value.
@@ -274,6 +276,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("CE_MkDir")>
     Public Shared Function DOS_MkDir(args As ResultBuffer) As ResultBuffer
+        If args Is Nothing Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
 
         If args.AsArray.Length > 1 Then Call Util.Print_To_Command_Line("; error: too many arguments") : Return Nothing
         If args.AsArray.Length < 1 Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
@@ -289,6 +292,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("CE_OkCancel")>
     Public Shared Function CE_OkCancel(args As ResultBuffer) As Integer
+        If args Is Nothing Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return 0
         If args.AsArray.Length > 2 Then Call Util.Print_To_Command_Line("; error: too many arguments") : Return 0
         If args.AsArray.Length < 2 Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return 0
         Dim TitleBar As String = CStr(args.AsArray(0).Value)
@@ -317,6 +321,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("CE_Copy")>
     Public Shared Function DOS_Copy(args As ResultBuffer) As ResultBuffer
+        If args Is Nothing Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
 
         If args.AsArray.Length > 2 Then Call Util.Print_To_Command_Line("; error: too many arguments") : Return Nothing
         If args.AsArray.Length < 2 Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
@@ -330,6 +335,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("CE_Delete")>
     Public Shared Function DOS_Delete(args As ResultBuffer) As ResultBuffer
+        If args Is Nothing Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
 
         If args.AsArray.Length > 1 Then Call Util.Print_To_Command_Line("; error: too many arguments") : Return Nothing
         If args.AsArray.Length < 1 Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
@@ -343,6 +349,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
     <LispFunction("CE_ListBox")>
     Public Shared Function DOS_ListBox(args As ResultBuffer) As String
+        If args Is Nothing Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
         If args.AsArray.Length < 3 Then Call Util.Print_To_Command_Line("; error: too few arguments") : Return Nothing
         Dim TitleBar As String = CStr(args.AsArray(0).Value)
         Dim Message As String = CStr(args.AsArray(1).Value)

@@ -193,6 +193,13 @@ Pipe 111
     End Sub
 
     <Fact>
+    Public Sub CheckSumpsFromLispTakesThePipeEntity()
+        Dim db = Open(Storm.Replace("SumpElevation = 95.5", "SumpElevation = 96.7"))
+        Lisp("(NET_CheckSumps #110)")
+        Assert.Equal(96.5 - 0.15, Parts(Of [Structure])(db)(1).SumpElevation, 6)
+    End Sub
+
+    <Fact>
     Public Sub DefaultStructureLayerIsSetToALayerOfTheDrawing()
         Open("LayerTableRecord 100" & vbLf & "  Name = C-STORM" & vbLf)
         Assert.Equal("""0""", Lisp("(ce_GetPipeLayer)"))
