@@ -67,6 +67,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim frm As New frmExcelCheck
         Application.ShowModalDialog(frm)
         frm.Close()
+        frm.Dispose()
         frm = Nothing
     End Sub
 

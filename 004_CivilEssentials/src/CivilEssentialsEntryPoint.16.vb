@@ -380,6 +380,7 @@ Partial Public Class CivilEssentialsEntryPoint
         ACAD_APP.ShowModalDialog(frm)
 
         frm.Close()
+        frm.Dispose()
 
     End Sub
 
