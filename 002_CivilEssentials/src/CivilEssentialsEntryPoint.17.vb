@@ -309,6 +309,8 @@ Partial Public Class CivilEssentialsEntryPoint
                 theRB.Add(New TypedValue(RTSTR, theReturn))
                 theRB.Add(New TypedValue(RTLE, -1))
                 i = i + 4
+            Else
+                Exit Do
             End If
             vT1 = args.AsArray(i)
         Loop

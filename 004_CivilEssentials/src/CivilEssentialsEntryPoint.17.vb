@@ -266,6 +266,8 @@ Partial Public Class CivilEssentialsEntryPoint
                 rb.Add(New TypedValue(RTLE, -1))
 
                 i = i + 4
+            Else
+                Exit While
             End If
             tvItr = args.AsArray()(i)
         End While

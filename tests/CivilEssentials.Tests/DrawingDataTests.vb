@@ -339,6 +339,15 @@ Public Class DrawingDataTests
     End Sub
 
     <Fact>
+    Public Sub ExcelReadMultiEndsAtASublistOfAnotherShape()
+        Dim file = PipesWorkbook()
+        Open("xl.dwg")
+        Lisp("(ce_ExcelOpen """ & file & """)")
+        Assert.Equal("((""A2"" ""P-1"") (""A3"" ""P-2""))", Lisp("(ce_ExcelReadMulti ((""A2"") (""A3"") (""B"" 3.0)))"))
+        Assert.Equal("T", Lisp("(ce_ExcelClose)"))
+    End Sub
+
+    <Fact>
     Public Sub ExcelFindMultiMatchesWholeCellsOrPartsWithTheWildCard()
         Dim file = PipesWorkbook()
         Open("xl.dwg")
