@@ -423,7 +423,7 @@ Partial Public Class CivilEssentialsEntryPoint
 				For Each contentId As ObjectId In label_old.GetTextComponentIds()
 					If label_old.IsTextComponentOverriden(contentId) Then
 						Dim textComp = TryCast(contentId.GetObject(OpenMode.ForRead), LabelStyleTextComponent)
-						label_new.SetTextComponentOverride(contentId, textComp.Text.Contents.Value)
+						label_new.SetTextComponentOverride(contentId, label_old.GetTextComponentOverride(contentId))
 					End If
 				Next
 

@@ -233,7 +233,7 @@ Partial Public Class CivilEssentialsEntryPoint
             End Using
 
         Catch ex As System.Exception
-
+            Return New ResultBuffer({New TypedValue(Convert.ToInt32(RTSTR), ex.Message)})
         End Try
 
         Return Nothing
@@ -253,7 +253,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 tr.Commit()
             End Using
         Catch ex As System.Exception
-
+            Return New ResultBuffer({New TypedValue(Convert.ToInt32(RTSTR), ex.Message)})
         End Try
     End Function
 
@@ -300,7 +300,7 @@ Partial Public Class CivilEssentialsEntryPoint
                     ' on the new surface.
                     If sourceLabel.IsTextComponentOverriden(cId) Then
                         Dim component As Autodesk.Civil.DatabaseServices.Styles.LabelStyleTextComponent = TryCast(cId.GetObject(OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Styles.LabelStyleTextComponent)
-                        destinationLabel.SetTextComponentOverride(cId, component.Text.Contents.Value)
+                        destinationLabel.SetTextComponentOverride(cId, sourceLabel.GetTextComponentOverride(cId))
                     End If
                 Next
 
@@ -314,7 +314,7 @@ Partial Public Class CivilEssentialsEntryPoint
             End Using
 
         Catch ex As System.Exception
-
+            Return New ResultBuffer({New TypedValue(Convert.ToInt32(RTSTR), ex.Message)})
         End Try
     End Function
 

@@ -160,6 +160,19 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub MovingALabelToAnotherSurfaceKeepsItsOverriddenText()
+        Dim db = Start()
+        Using tr = db.TransactionManager.StartTransaction()
+            CType(tr.GetObject(db.TryGetObjectId(&H130), OpenMode.ForWrite), SurfaceElevationLabel).SetTextComponentOverride(db.TryGetObjectId(&H121), "TOP")
+            tr.Commit()
+        End Using
+        Lisp("(NET_SeldadorSetLabeledSurface #130 #111)")
+        Dim made = db.AllObjects.OfType(Of SurfaceElevationLabel)().Single(Function(l) Not l.IsErased)
+        Assert.Equal("TOP", made.GetTextComponentOverride(db.TryGetObjectId(&H121)))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub PondStorageTabulatesTheVolumeBelowEachElevation()
         Dim db = Start("0,0")
         Dim csv = IO.Path.GetTempFileName()
