@@ -536,7 +536,7 @@ Partial Public Class CivilEssentialsEntryPoint
     End Function
 
     <CommandMethod("ce_Clear_Reactor_Queue")>
-    Public Shared Sub ceClearReactorQueue(ByVal args As ResultBuffer)
+    Public Shared Sub ceClearReactorQueue()
 
         callback_UserInitiated()
 
