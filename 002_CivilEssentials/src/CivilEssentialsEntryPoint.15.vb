@@ -419,9 +419,9 @@ Partial Public Class CivilEssentialsEntryPoint
         ' Instantiate the dialog and pass the argument list in
         ' a public member.
         dlg = New frmAtt
-        dlg.qGL_Data = args.AsArray
         ' On an exception, the empty ResultBuffer created above is returned.
         Try
+            dlg.qGL_Data = args.AsArray
             ' Show the dialog
             Application.ShowModalDialog(dlg)
             ' Get the result value

@@ -16,9 +16,9 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim frm As New frmAtt
         Dim ret_buff As New ResultBuffer
 
-        frm.qGL_Data = args.AsArray
-
         Try
+            frm.qGL_Data = args.AsArray
+
             Call Application.ShowModalDialog(frm)
 
             ret_buff = frm.qGL_RetVal
