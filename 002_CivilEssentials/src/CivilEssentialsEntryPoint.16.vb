@@ -127,6 +127,7 @@ Partial Public Class CivilEssentialsEntryPoint
             ' Stored as DWORD so that GetValue returns an Integer on the next open.
             sKey.SetValue("x", frm.Left, Microsoft.Win32.RegistryValueKind.DWord)
             sKey.SetValue("y", frm.Top, Microsoft.Win32.RegistryValueKind.DWord)
+            sKey.Close()
         End If
 
         frm.Close()
@@ -156,6 +157,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
             X = sKey.GetValue("x")
             Y = sKey.GetValue("y")
+            sKey.Close()
             frm.Left = X
             frm.Top = Y
         Else

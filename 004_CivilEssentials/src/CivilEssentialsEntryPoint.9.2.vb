@@ -361,6 +361,7 @@ Partial Public Class CivilEssentialsEntryPoint
         If rk1 IsNot Nothing Then
             rk1.SetValue("x", frm.Left, Microsoft.Win32.RegistryValueKind.DWord)
             rk1.SetValue("y", frm.Top, Microsoft.Win32.RegistryValueKind.DWord)
+            rk1.Close()
         End If
         frm.Close()
         If frm IsNot Nothing Then
@@ -389,6 +390,7 @@ Partial Public Class CivilEssentialsEntryPoint
         If rk IsNot Nothing Then
             xAxis = rk.GetValue("x")
             yAxis = rk.GetValue("y")
+            rk.Close()
             frm.Left = xAxis
             frm.Top = yAxis
         Else
