@@ -37,7 +37,7 @@ Public Class CreateNetworks
                 '<-- Add structures to the network and store in a dictionary
                 Dim newStruct_objId As ObjectId
                 pipeNetwork.AddStructure(pipeNtwkPartValues.StructureFamilyId, pipeNtwkPartValues.StructureSizeId, New Point3d(structInfo.dX, structInfo.dY, structInfo.Rim), 0, newStruct_objId, False)
-                Dim newStruct As [Structure] = TryCast(newStruct_objId.GetObject(OpenMode.ForRead), [Structure])
+                Dim newStruct As [Structure] = TryCast(newStruct_objId.GetObject(OpenMode.ForWrite), [Structure])
                 newStruct.Name = structInfo.Name
                 newStruct.RimElevation = structInfo.Rim
                 newStruct.SumpElevation = structInfo.Sump
