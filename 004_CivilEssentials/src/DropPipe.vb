@@ -47,7 +47,7 @@ WhilePicking:
             dlg.txtDropSize.Text = myPipe.MyPipe.InnerDiameterOrWidth
             dlg.txtDropOffset.Text = "1"
             dlg.txtDepth.Text = "1"
-            If Util.ShowModalDialog(dlg) = DialogResult.Cancel Then Exit Sub
+            If Util.ShowModalDialog(dlg) = DialogResult.Cancel Then dlg.Dispose() : Exit Sub
             dropSize = dlg.dropSize
             dropOffset = dlg.dropOffset
             opt = dlg.opt
@@ -105,7 +105,7 @@ WhilePicking:
         End If
 
         'calculate the slope
-        slope = (pt1.Z - pt2.Z) / (sta1 - sta2)  ' this is the flow slope
+        slope = (pt2.Z - pt1.Z) / Math.Abs(sta2 - sta1)  ' this is the flow slope
 
         'calculate the drop pipe distance
         dropDist = myStructure.MyStructure.StructureDiameterOrWidth
