@@ -257,7 +257,7 @@ Module EditorExtensions
             ' INSERT is the DXF name of a block reference.
             If id.ObjectClass.DxfName.StartsWith("INSERT") Then
                 Dim br As BlockReference = TryCast(id.GetObject(OpenMode.ForRead), BlockReference)
-                Dim bname As String = br.BlockName
+                Dim bname As String = br.Name
                 ' A block named POINT prints the message and prompts again. The result of the
                 ' repeated call, including Null on cancel, is returned as is.
                 If bname = "POINT" Then

@@ -228,7 +228,7 @@ Module EditorExtensions
                 Dim pointInsert As BlockReference = TryCast(point.GetObject(OpenMode.ForRead), BlockReference)
                 ' Option Compare Text makes this comparison case-insensitive, so a block named
                 ' "point" is rejected too.
-                If pointInsert.BlockName = "POINT" Then
+                If pointInsert.Name = "POINT" Then
                     'Point still but need to be a block
                     ed.WriteMessage(System.Environment.NewLine & "Block must be a point block." & System.Environment.NewLine)
                     ' Re-prompts by recursion; each rejected pick adds a call until the user picks

@@ -245,6 +245,16 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub GradeToolRefusesAPickedPointBlock()
+        Dim db = Open("ce_GradeTool", "130", "*cancel*")
+        Using tr = db.TransactionManager.StartTransaction()
+            CType(tr.GetObject(db.TryGetObjectId(&H110), OpenMode.ForWrite), BlockTableRecord).Name = "POINT"
+            tr.Commit()
+        End Using
+        Assert.Contains("Block must be a point block.", Run())
+    End Sub
+
+    <Fact>
     Public Sub FeatureLinesByDeltaRefuseTheSameSurfaceTwice()
         Open("@select lstSurfs EG", "@select lstSurfs2 EG", "@click cmdOk", "@click OK", "@select lstSurfs2 FG", "@click cmdOk")
         Using form As New frmEditFeatureLinesByDelta
