@@ -16,6 +16,7 @@ Public Class Initialization
     Public Shared m_C3DLoading As Boolean = False
     Public Shared m_linkManager As LinkedObjectManager
     Public Shared m_entitiesToUpdate As ObjectIdCollection
+    Private Shared s_extension As Initialization
 
     Public Sub Initialize() Implements IExtensionApplication.Initialize
         '    'Register the event handler so that
@@ -32,6 +33,9 @@ Public Class Initialization
         End With
 
         ShouldUpdate = True
+        s_extension = Me
+        m_linkManager = New LinkedObjectManager()
+        m_entitiesToUpdate = New ObjectIdCollection()
         '    'From the examples
         For Each ldoc As Document In Application.DocumentManager
             With ldoc.Database
@@ -49,17 +53,20 @@ Public Class Initialization
         '-------------------------------------------------------
     End Sub
     ''' <summary>
-    ''' Failures, such as having no active document, are swallowed.
+    ''' Removes this instance's handlers and the extension instance's. Failures, such as having no
+    ''' active document, are swallowed.
     ''' </summary>
     Public Sub RemoveHandlers()
         Try
             Dim adoc As Document = Application.DocumentManager.MdiActiveDocument
-            With adoc.Database
-                RemoveHandler .ObjectModified, AddressOf OnObjectModified
-                RemoveHandler .ObjectErased, AddressOf OnObjectErased
-                RemoveHandler .BeginSave, AddressOf OnBeginSave
-            End With
-            RemoveHandler adoc.CommandEnded, AddressOf OnCommandEnded
+            For Each target As Initialization In {Me, If(s_extension, Me)}
+                With adoc.Database
+                    RemoveHandler .ObjectModified, AddressOf target.OnObjectModified
+                    RemoveHandler .ObjectErased, AddressOf target.OnObjectErased
+                    RemoveHandler .BeginSave, AddressOf target.OnBeginSave
+                End With
+                RemoveHandler adoc.CommandEnded, AddressOf target.OnCommandEnded
+            Next
         Catch ex As System.Exception
 
         End Try
@@ -122,12 +129,13 @@ Public Class Initialization
     ''' Creates objects, sets up event handlers
     ''' </summary>
     Public Sub New()
-        ' The constructor needs an active document and subscribes only to it. Initialize later
+        ' The constructor subscribes only the active document, if any. Initialize later
         ' subscribes every open document.
         Dim adoc As Document = Application.DocumentManager.MdiActiveDocument
-        Dim adb As Database = adoc.Database
         'Set up event handlers for the initial (probable) document
         _UDPValues = New List(Of PipeNetworkUDP)
+        If adoc Is Nothing Then Return
+        Dim adb As Database = adoc.Database
 
         With adb
             AddHandler .ObjectModified, AddressOf OnObjectModified
@@ -136,8 +144,6 @@ Public Class Initialization
         End With
         ' Unlike the database events, CommandEnded is raised by the document.
         AddHandler adoc.CommandEnded, AddressOf OnCommandEnded
-        m_linkManager = New LinkedObjectManager()
-        m_entitiesToUpdate = New ObjectIdCollection()
 
     End Sub
     ''' <summary>
@@ -159,7 +165,7 @@ Public Class Initialization
         End Try
     End Sub
     ''' <summary>
-    ''' This reloads links from the active document into the current manager without resetting the
+    ''' This reloads links from the active document into a new manager without resetting the
     ''' queue.
     ''' </summary>
     <CommandMethod("C3DRLOADLINKS")>
@@ -168,6 +174,7 @@ Public Class Initialization
         Dim doc As Document = Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
 
+        m_linkManager = New LinkedObjectManager()
         m_linkManager.LoadFromDatabase(db) 'everything else!
     End Sub
 

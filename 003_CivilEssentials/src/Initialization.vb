@@ -23,6 +23,7 @@ Public Class Initialization
         AddHandler docMan.DocumentCreated, AddressOf onDocumentCreated
         AddHandler docMan.DocumentActivated, AddressOf onDocumentActivated
         Initialization.ShouldUpdate = True
+        s_extension = Me
         ' Drawings already open when the add-in loads are hooked here; drawings opened later
         ' are hooked in onDocumentCreated.
         For Each doc As Document In Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager
@@ -52,6 +53,13 @@ Public Class Initialization
             RemoveHandler db.ObjectErased, AddressOf OnObjectErased
             RemoveHandler db.BeginSave, AddressOf OnBeginSave
             RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
+            ' The extension instance holds the handlers attached by Initialize.
+            If s_extension IsNot Nothing AndAlso s_extension IsNot Me Then
+                RemoveHandler db.ObjectModified, AddressOf s_extension.OnObjectModified
+                RemoveHandler db.ObjectErased, AddressOf s_extension.OnObjectErased
+                RemoveHandler db.BeginSave, AddressOf s_extension.OnBeginSave
+                RemoveHandler doc.CommandEnded, AddressOf s_extension.OnCommandEnded
+            End If
         Catch ex As Exception
 
         End Try
@@ -100,18 +108,20 @@ Public Class Initialization
     Public Sub New()
 
         Dim doc As Document = acApp.DocumentManager.MdiActiveDocument
-        Dim db As Database = doc.Database
         ' The list must exist before UDPValues is read, because an empty list is what triggers
         ' loading.
         _UDPValues = New List(Of PipeNetworkUDP)
-        AddHandler db.ObjectModified, AddressOf OnObjectModified
-        AddHandler db.ObjectErased, AddressOf OnObjectErased
-        AddHandler db.BeginSave, AddressOf OnBeginSave
-        AddHandler doc.CommandEnded, AddressOf OnCommandEnded
-        ' This manager starts empty; links are loaded only on document events or
+        If doc IsNot Nothing Then
+            Dim db As Database = doc.Database
+            AddHandler db.ObjectModified, AddressOf OnObjectModified
+            AddHandler db.ObjectErased, AddressOf OnObjectErased
+            AddHandler db.BeginSave, AddressOf OnBeginSave
+            AddHandler doc.CommandEnded, AddressOf OnCommandEnded
+        End If
+        ' The first manager starts empty; links are loaded only on document events or
         ' C3DRLOADLINKS.
-        m_linkManager = New LinkedObjectManager
-        m_entitiesToUpdate = New ObjectIdCollection
+        If m_linkManager Is Nothing Then m_linkManager = New LinkedObjectManager
+        If m_entitiesToUpdate Is Nothing Then m_entitiesToUpdate = New ObjectIdCollection
 
     End Sub
 
@@ -139,10 +149,12 @@ Public Class Initialization
     Private bAutoCADFinished As Boolean
     Private bCheckLayer As Boolean
     Private Shared _UDPValues As List(Of PipeNetworkUDP)
+    Private Shared s_extension As Initialization
 
     <CommandMethod("C3DRLOADLINKS")>
     Public Sub LoadLinkSettings()
         Dim db As Database = acApp.DocumentManager.MdiActiveDocument.Database
+        m_linkManager = New LinkedObjectManager
         m_linkManager.LoadFromDatabase(db)
 
     End Sub

@@ -16,6 +16,7 @@ Public Class Initialization
     Private bCheckLayer As Boolean
     Private Shared _UDPValues As List(Of PipeNetworkUDP)
     Public Shared m_C3DLoading As Boolean = False
+    Private Shared s_extension As Initialization
 
     ''' <summary>
     ''' Handlers are attached here to drawings already open at load, and drawings opened later get
@@ -35,6 +36,7 @@ Public Class Initialization
 
         ' Update the application state
         ShouldUpdate = True
+        s_extension = Me
 
         For Each Doc As Document In Application.DocumentManager
             Dim db As Database = Doc.Database
@@ -60,8 +62,20 @@ Public Class Initialization
             RemoveHandler db.ObjectErased, AddressOf OnObjectErased
             RemoveHandler db.BeginSave, AddressOf OnBeginSave
             RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
+            ' The extension instance holds the handlers attached by Initialize.
+            If s_extension IsNot Nothing AndAlso s_extension IsNot Me Then
+                DetachHandlers(s_extension, doc)
+            End If
         Catch ex As System.Exception
         End Try
+    End Sub
+
+    Private Shared Sub DetachHandlers(ByVal target As Initialization, ByVal doc As Document)
+        Dim db As Database = doc.Database
+        RemoveHandler db.ObjectModified, AddressOf target.OnObjectModified
+        RemoveHandler db.ObjectErased, AddressOf target.OnObjectErased
+        RemoveHandler db.BeginSave, AddressOf target.OnBeginSave
+        RemoveHandler doc.CommandEnded, AddressOf target.OnCommandEnded
     End Sub
 
     Sub onDocumentActivated(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
@@ -106,15 +120,17 @@ Public Class Initialization
     ''' </summary>
     Public Sub New()
         Dim doc As Document = Application.DocumentManager.MdiActiveDocument
-        Dim db As Database = doc.Database
         _UDPValues = New List(Of PipeNetworkUDP)()
-        ' Add event handlers
-        AddHandler db.ObjectModified, AddressOf OnObjectModified
-        AddHandler db.ObjectErased, AddressOf OnObjectErased
-        AddHandler db.BeginSave, AddressOf OnBeginSave
-        AddHandler doc.CommandEnded, AddressOf OnCommandEnded
-        m_linkManager = New LinkedObjectManager
-        m_entitiesToUpdate = New ObjectIdCollection()
+        If doc IsNot Nothing Then
+            Dim db As Database = doc.Database
+            ' Add event handlers
+            AddHandler db.ObjectModified, AddressOf OnObjectModified
+            AddHandler db.ObjectErased, AddressOf OnObjectErased
+            AddHandler db.BeginSave, AddressOf OnBeginSave
+            AddHandler doc.CommandEnded, AddressOf OnCommandEnded
+        End If
+        If m_linkManager Is Nothing Then m_linkManager = New LinkedObjectManager
+        If m_entitiesToUpdate Is Nothing Then m_entitiesToUpdate = New ObjectIdCollection()
     End Sub
     Protected Overrides Sub Finalize()
         Try
@@ -136,6 +152,7 @@ Public Class Initialization
     Public Sub LoadLinkSettings()
         Dim db As Database =
                 Application.DocumentManager.MdiActiveDocument.Database
+        m_linkManager = New LinkedObjectManager
         m_linkManager.LoadFromDatabase(db)
     End Sub
 
@@ -184,6 +201,9 @@ Public Class Initialization
             ' Sender is the database that's going to be saved
             Dim db As Database = TryCast(sender, Database)
             If db Is Nothing Then Return
+            ' The shared link manager holds the active drawing's links only
+            Dim activeDoc As Document = Application.DocumentManager.MdiActiveDocument
+            If activeDoc Is Nothing OrElse activeDoc.Database IsNot db Then Return
             ' Save the link state
             ' (Note that we pass the database in order for it to be
             ' visited in the correct context)

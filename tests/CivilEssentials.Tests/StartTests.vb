@@ -56,6 +56,26 @@ Public Class StartTests
         Assert.True(Initialization.m_entitiesToUpdate.Contains(parentAgain))
     End Sub
 
+    ''' <summary>A line linked to a text as its label, in the plug-in's link manager; returns the line.</summary>
+    Private Shared Function LinkedLine(db As Database) As ObjectId
+        Dim parent, child As ObjectId
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim ms = CType(tr.GetObject(db.ModelSpaceId, OpenMode.ForWrite), BlockTableRecord)
+            parent = ms.AppendEntity(New Line(New Autodesk.AutoCAD.Geometry.Point3d(0, 0, 0), New Autodesk.AutoCAD.Geometry.Point3d(1, 0, 0)))
+            child = ms.AppendEntity(New MText())
+            tr.Commit()
+        End Using
+        Initialization.m_linkManager.CreateLink(New PipeInterferenceLinkedItem With {.Type = LinkedItem.LinkType.PipeInterferenceLabel, .ParentObjId = parent, .ChildObjId = child, .LabelObjectId = child})
+        Return parent
+    End Function
+
+    <Fact>
+    Public Sub Turning_links_off_keeps_the_links_made_so_far()
+        Dim parent = LinkedLine(NewDrawing())
+        host.RunCommand("C3DRTurnOffLinks")
+        Assert.True(Initialization.m_linkManager.Contains(parent))
+    End Sub
+
     Private Shared Sub Touch(id As ObjectId)
         Using tr = id.Database.TransactionManager.StartTransaction()
             CType(tr.GetObject(id, OpenMode.ForWrite), Line).EndPoint = New Autodesk.AutoCAD.Geometry.Point3d(2, 0, 0)
