@@ -73,6 +73,7 @@ Public Class LabelPipeCrossing
         ' extended get no label.
         Dim line1 As New Line(New Point3d(pointS1.X, pointS1.Y, 0), New Point3d(pointE1.X, pointE1.Y, 0))
         Dim line2 As New Line(New Point3d(pointS2.X, pointS2.Y, 0), New Point3d(pointE2.X, pointE2.Y, 0))
+        Try
         Dim point3d As New Point3dCollection
         line1.IntersectWith(line2, Intersect.OnBothOperands, point3d, 0L, 0L)
         If point3d.Count > 0 Then
@@ -119,10 +120,12 @@ Public Class LabelPipeCrossing
                                                                                                                 New TypedValue(DxfCode.Handle, objMText.Handle),
                                                                                                                 New TypedValue(DxfCode.Handle, myCePipe1.MyProfilePipe.Handle)}))
         End If
+        Finally
         ' The lines are temporary and never added to the drawing, so they are disposed whether or
         ' not a crossing was found.
         line1.Dispose()
         line2.Dispose()
+        End Try
         DebugProc.ddebug(1, $">LabelPipeCrossing.Create_Pipe_Crossing_Label")
     End Sub
 

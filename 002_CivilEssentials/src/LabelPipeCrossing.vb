@@ -107,6 +107,7 @@ Public Class LabelPipeCrossing
         ' the pipes themselves to cross, not their extensions.
         Dim MyLine As New Autodesk.AutoCAD.DatabaseServices.Line(New Point3d(MyPoint1.X, MyPoint1.Y, 0), New Point3d(MyPoint2.X, MyPoint2.Y, 0))
         Dim MyLine2 As New Autodesk.AutoCAD.DatabaseServices.Line(New Point3d(MyPnt1.X, MyPnt1.Y, 0), New Point3d(MyPnt2.X, MyPnt2.Y, 0))
+        Try
         Dim Pnt3dColl As New Autodesk.AutoCAD.Geometry.Point3dCollection
 
         MyLine.IntersectWith(MyLine2, Intersect.ExtendNone, Pnt3dColl, 0, 0)
@@ -152,10 +153,12 @@ Public Class LabelPipeCrossing
                                                                                                                              New TypedValue(DxfCode.Handle, myCePipe1.MyProfilePipe.Handle)}))
         End If
 
+        Finally
         ' The temporary lines are never added to the database, so they are disposed here, whether
         ' or not the pipes cross.
         MyLine.Dispose()
         MyLine2.Dispose()
+        End Try
 
         ddebug(1, String.Format(">LabelPipeCrossing.Create_Pipe_Crossing_Label"))
 

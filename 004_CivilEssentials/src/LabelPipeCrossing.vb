@@ -87,6 +87,7 @@ Public Class LabelPipeCrossing
         ' crossing within both segments, not on their extensions.
         Dim mylineA As New Line(New Point3d(mystartpoint1.X, mystartpoint1.Y, 0), New Point3d(myEndpoint1.X, myEndpoint1.Y, 0))
         Dim mylineB As New Line(New Point3d(mystartpoint2.X, mystartpoint2.Y, 0), New Point3d(myEndpoint2.X, myEndpoint2.Y, 0))
+        Try
 
         Dim myIntersectionPoints As New Point3dCollection()
         mylineA.IntersectWith(mylineB, Intersect.OnBothOperands, myIntersectionPoints, 0L, 0L)
@@ -134,9 +135,11 @@ Public Class LabelPipeCrossing
                                      }))
         End If
 
-        ' These lines were never added to the database, so they are disposed here.
-        mylineA.Dispose()
-        mylineB.Dispose()
+        Finally
+            ' These lines were never added to the database, so they are disposed here.
+            mylineA.Dispose()
+            mylineB.Dispose()
+        End Try
 
         DebugProc.ddebug(1, String.Format(">LabelPipeCrossing.Create_Pipe_Crossing_Label"))
     End Sub
