@@ -15,7 +15,7 @@ Namespace LandXMLClass
      System.Xml.Serialization.XmlRootAttribute([Namespace]:="http://www.landxml.org/schema/LandXML-1.2", IsNullable:=False)>
     Public Class Curve
 
-        Private itemsField() As Object
+        Private itemsField As Object
 
         Private itemsElementNameField As ItemsChoiceType
 
@@ -94,9 +94,9 @@ Namespace LandXMLClass
                 Return Me.itemsField
             End Get
             Set(ByVal value As Object)
-                ' CType to Object() means the setter accepts only an Object array or Nothing. Any
-                ' other value throws InvalidCastException.
-                Me.itemsField = CType(value, Object())
+                ' The setter stores the single chosen child element, or Nothing, as given.
+                ' ItemsElementName names the element it is written as.
+                Me.itemsField = value
             End Set
         End Property
 
