@@ -141,6 +141,7 @@ Public Class ParcelSegmentOptimizer
                     If parcEl.ParcelSegment.Count > 1 And parcSegs.Contains(segInfo) = False AndAlso parcSegs.Contains(segInfo) = False Then
                         Dim segsToAdd As New List(Of ParcelSegmentInfo)
                         GetParcelSegments(parcEl.ParcelSegment, segsToAdd, parcelSegmentIndex)
+                        parcelSegmentIndex += 1
                         RemoveUnneededPIs(parcEl.ParcelSegment, siteToUseCOM)
                         hasMultiples = True
                         parcSegs.AddRange(segsToAdd)

@@ -175,6 +175,7 @@ Public Class ParcelSegmentOptimizer
                         If Not completedParcelSegments.Contains(newInfo) Then
                             Dim childParcelSegs As New List(Of ParcelSegmentInfo)
                             GetParcelSegments(parcSegBoundary.ParcelSegment, childParcelSegs, parcelSegmentIndex)
+                            parcelSegmentIndex += 1
                             parcSegBoundary.ParcelSegment.RemoveUnneededPIs(siteToUseCOM)
                             removedPIS = True
                             completedParcelSegments.AddRange(childParcelSegs)

@@ -145,6 +145,7 @@ Public Class ParcelSegmentOptimizer
                     Not parcSegInfoTemp.Contains(parcSegInfo) Then
                         Dim parcSegments As New List(Of ParcelSegmentInfo)
                         GetParcelSegments(parcSeg.ParcelSegment, parcSegments, parcSegmentIndex)
+                        parcSegmentIndex += 1
                         ' Unneeded PIs are removed only from segments that have more than one
                         ' element.
                         parcSeg.ParcelSegment.RemoveUnneededPIs(siteToUseCOM)
