@@ -312,7 +312,6 @@ Friend Class Reference_ItemXYZ
         If IsBroken Then
             MyString &= MySpaces & "Item is broken : " & _IsRelationshipBrokenReason & vbNewLine
         End If
-        MyString &= MySpaces & "Reference Item" & vbNewLine
 
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"

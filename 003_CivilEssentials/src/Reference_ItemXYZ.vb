@@ -416,7 +416,6 @@ Friend Class Reference_ItemXYZ
             ToDescription = ToDescription & spaces & "Item is broken : " & _IsRelationshipBrokenReason & vbCrLf
         End If
 
-        ToDescription = ToDescription & spaces & "Reference Item" & vbCrLf
         Select Case (Reference_Item_Type.ToUpper)
             Case "BLOCKXYZ"
                 If Not My_Block_XYZ Is Nothing Then ToDescription = ToDescription & My_Block_XYZ.ToDescription(indent2)

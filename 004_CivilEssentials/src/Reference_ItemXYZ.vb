@@ -390,7 +390,6 @@ Friend Class Reference_ItemXYZ
         End If
 
 
-        RStr = RStr & Sp & "Reference Item" & vbCrLf
         ' A child that is Nothing adds no lines.
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
