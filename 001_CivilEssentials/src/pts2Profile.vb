@@ -119,9 +119,8 @@ Public Class pts2Profile
                             End Using
                         End If
 
-                        ' Text is created only when offset, elevation or description is checked.
-                        ' Station alone produces no label.
-                        If frm.chkDescriptor.Checked Or frm.chkElevation.Checked Or frm.chkOffset.Checked Then
+                        ' Text is created only when station, offset, elevation or description is checked.
+                        If frm.chkDescriptor.Checked Or frm.chkElevation.Checked Or frm.chkOffset.Checked Or frm.chkStation.Checked Then
                             'Place Text
                             Using itemIdText As CompBldrCurSpace = New CompBldrCurSpace(curdwg)
                                 itemIdText.Start()

@@ -132,7 +132,7 @@ Public Class pts2Profile
                             End Using
                         End If
                         'new for version 1.1.2 insert point number or others
-                        If sf.chkDescriptor.Checked Or sf.chkElevation.Checked Or sf.chkOffset.Checked Then
+                        If sf.chkDescriptor.Checked Or sf.chkElevation.Checked Or sf.chkOffset.Checked Or sf.chkStation.Checked Then
                             Using bldr As New CompBldrCurSpace(db)
                                 bldr.Start()
                                 Dim txt As New DBText

@@ -121,9 +121,8 @@ Public Class pts2Profile
                 End Using
             End If
 
-            ' The label is made only when description, elevation or offset is checked; station is
-            ' added only together with one of these.
-            If frmGT.chkDescriptor.Checked Or frmGT.chkElevation.Checked Or frmGT.chkOffset.Checked Then
+            ' The label is made only when description, elevation, offset or station is checked.
+            If frmGT.chkDescriptor.Checked Or frmGT.chkElevation.Checked Or frmGT.chkOffset.Checked Or frmGT.chkStation.Checked Then
                 Using acTrans As New CompBldrCurSpace(cdDb)
                     acTrans.Start()
                     Dim pntnewText As New DBText

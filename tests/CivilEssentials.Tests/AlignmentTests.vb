@@ -589,6 +589,23 @@ PointGroup 302
     End Sub
 
     <Fact>
+    Public Sub PointsAreLabelledWithTheirStationAlone()
+        host = Start("CogoPoint 300
+  PointNumber = 1
+  Location = 20,3,101
+  RawDescription = TREE
+PointGroup 302
+  Name = Along Main
+  IncludeNumbers = 1
+")
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@select CePointGroupListBox1 0", "@check chkOffset off", "@check chkElevation off",
+            "@check chkDescriptor off", "@set txtBlockScale 1", "@set txtTextHeight 2", "@click cmdOK", "@click cmdOK", "")))
+        host.RunCommand("CE_pts2profile")
+        Assert.Equal({"0+20.00"}, Db.AllObjects.OfType(Of DBText).Where(Function(t) Not t.IsErased).Select(Function(t) t.TextString.Trim()))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub MultipleProfilesDialogListsTheDrawingsAlignmentsAndStyles()
         host = Start("TinSurface 240
   Name = EG
