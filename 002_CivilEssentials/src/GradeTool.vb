@@ -932,8 +932,8 @@ Public Class GradeTool
         Dim stName As String = CStr(secondPtObjId.ObjectClass.DxfName)
         Dim DecGradeFromPercent As Double = relSlope / 100.0
         If ssName = "AECC_COGO_POINT" And stName = "AECC_COGO_POINT" Then
-            Dim source As AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
-            Dim target As AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
+            Dim source As AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
+            Dim target As AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
 
             Dim Rel As New ceRelationShip(source, target, DecGradeFromPercent, relDelta)
             Rel.WriteRelationship()
@@ -941,7 +941,7 @@ Public Class GradeTool
 
         ElseIf ssName = "AECC_COGO_POINT" And stName = "INSERT" Then
 
-            Dim source As AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
+            Dim source As AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
             Dim target As AcadBlockReference = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
 
             Dim Rel As New ceRelationShip(source, target, "elev", DecGradeFromPercent, relDelta)
@@ -950,7 +950,7 @@ Public Class GradeTool
         ElseIf ssName = "INSERT" And stName = "AECC_COGO_POINT" Then
 
             Dim source As AcadBlockReference = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
-            Dim target As AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
+            Dim target As AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
 
             Dim Rel As New ceRelationShip(source, "elev", target, DecGradeFromPercent, relDelta)
             Rel.WriteRelationship()
@@ -1440,7 +1440,7 @@ Public Class GradeTool
     ''' </summary>
     Private Sub MoveLocation(ByRef objId As ObjectId, ByRef easting As Double, ByRef northing As Double, ByRef elevation As Double)
         If objId.ObjectClass.DxfName = "AECC_COGO_POINT" Then
-            Dim tempCogList As AeccPoint = objId.GetObject(OpenMode.ForWrite)
+            Dim tempCogList As AeccPoint = objId.GetObject(OpenMode.ForWrite).AcadObject
             tempCogList.Elevation = elevation
             tempCogList.Northing = northing
             tempCogList.Easting = easting

@@ -778,14 +778,14 @@ Public Class GradeTool
         Dim optGrade = relSlope / 100
         If firstType = "AECC_COGO_POINT" And secondType = "AECC_COGO_POINT" Then
             '2 cg points
-            Dim pt1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
-            Dim pt2 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
+            Dim pt1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
+            Dim pt2 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
             Dim rs As ceRelationShip = New ceRelationShip(pt1, pt2, optGrade, relDelta)
             rs.WriteRelationship()
             rs.UpdateTarget()
 
         ElseIf firstType = "AECC_COGO_POINT" And secondType = "INSERT" Then
-            Dim pt1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
+            Dim pt1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
             Dim pt2 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
             Dim rs As New ceRelationShip(pt1, pt2, "elev", optGrade, relDelta)
             rs.WriteRelationship()
@@ -794,7 +794,7 @@ Public Class GradeTool
         ElseIf firstType = "INSERT" And secondType = "AECC_COGO_POINT" Then
             'cogo and block
             Dim pt1 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
-            Dim pt2 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
+            Dim pt2 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
             Dim rs As ceRelationShip = New ceRelationShip(pt1, "elev", pt2, optGrade, relDelta)
             rs.WriteRelationship()
             rs.UpdateTarget()
@@ -1158,7 +1158,7 @@ Public Class GradeTool
     End Sub
     Private Sub MoveLocation(ByRef objId As ObjectId, ByRef easting As Double, ByRef northing As Double, ByRef elevation As Double)
         If objId.ObjectClass.DxfName = "AECC_COGO_POINT" Then
-            Dim cp As Autodesk.AECC.Interop.Land.AeccPoint = objId.GetObject(OpenMode.ForWrite)
+            Dim cp As Autodesk.AECC.Interop.Land.AeccPoint = objId.GetObject(OpenMode.ForWrite).AcadObject
             cp.Elevation = elevation
             cp.Northing = northing
             cp.Easting = easting

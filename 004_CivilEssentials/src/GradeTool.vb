@@ -739,27 +739,27 @@ Public Class GradeTool
     Dim secondPtDxf As String = secondPtObjId.ObjectClass.DxfName
     Dim gradeVal As Double = relSlope / 100
     If firstPtDxf = "AECC_COGO_POINT" And secondPtDxf = "AECC_COGO_POINT" Then
-      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
-      Dim aeccPoint2 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
+      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
+      Dim aeccPoint2 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
       Dim rel1 As New ceRelationShip(aeccPoint1, aeccPoint2, gradeVal, relDelta)
       rel1.WriteRelationship()
       rel1.UpdateTarget()
     ElseIf firstPtDxf = "AECC_COGO_POINT" And secondPtDxf = "INSERT" Then
-      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite)
+      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
       Dim acadBlock2 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
       Dim rel2 As New ceRelationShip(aeccPoint1, acadBlock2, "elev", gradeVal, relDelta)
       rel2.WriteRelationship()
       rel2.UpdateTarget()
     ElseIf firstPtDxf = "INSERT" And secondPtDxf = "AECC_COGO_POINT" Then
       Dim acadBlock2 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
-      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite)
+      Dim aeccPoint1 As Autodesk.AECC.Interop.Land.AeccPoint = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
       Dim rel3 As New ceRelationShip(acadBlock2, "elev", aeccPoint1, gradeVal, relDelta)
       rel3.WriteRelationship()
       rel3.UpdateTarget()
     ElseIf firstPtDxf = "INSERT" And secondPtDxf = "INSERT" Then
       Dim acadBlock2 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
-      Dim acadBlock1 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = secondPtObjId.GetObject(OpenMode.ForWrite).AcadObject
-      Dim rel4 As New ceRelationShip(acadBlock2, "elev", acadBlock1, "elev", gradeVal, relDelta)
+      Dim acadBlock1 As Autodesk.AutoCAD.Interop.Common.AcadBlockReference = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
+      Dim rel4 As New ceRelationShip(acadBlock1, "elev", acadBlock2, "elev", gradeVal, relDelta)
       rel4.WriteRelationship()
       rel4.UpdateTarget()
     End If
@@ -1082,7 +1082,7 @@ Public Class GradeTool
   ''' </summary>
   Private Sub MoveLocation(ByRef objId As ObjectId, ByRef easting As Double, ByRef northing As Double, ByRef elevation As Double)
     If objId.ObjectClass.DxfName = "AECC_COGO_POINT" Then
-      Dim aeccPoint As Autodesk.AECC.Interop.Land.AeccPoint = CType(objId.GetObject(OpenMode.ForWrite), Autodesk.AECC.Interop.Land.AeccPoint)
+      Dim aeccPoint As Autodesk.AECC.Interop.Land.AeccPoint = CType(objId.GetObject(OpenMode.ForWrite).AcadObject, Autodesk.AECC.Interop.Land.AeccPoint)
       aeccPoint.Elevation = elevation
       aeccPoint.Northing = northing
       aeccPoint.Easting = easting
