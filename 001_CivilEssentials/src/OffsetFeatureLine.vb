@@ -207,9 +207,10 @@ Public Class OffsetFeatureLine
         Next
 
         Dim oldOsMode As Integer
-        ' The snap mode is saved and cleared here, and restored after the transaction.
+        ' The snap mode is saved and cleared here, and restored after the transaction, also on an error.
         oldOsMode = CInt(Application.GetSystemVariable("osmode"))
         Application.SetSystemVariable("osmode", 0)
+        Try
 
         'Get the current document and database
         Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
@@ -299,8 +300,9 @@ Public Class OffsetFeatureLine
             acDoc.Editor.Regen()
 
         End Using
-
+        Finally
         Application.SetSystemVariable("osmode", oldOsMode)
+        End Try
 
         Return new_feature_line
 
@@ -367,7 +369,6 @@ Public Class OffsetFeatureLine
         End If
 
         If tr Is Nothing Then Return
-        tr.Dispose()
 
         qF_OffsetFeatureLine(oImpCurve, 100, "Standard")
         qF_OffsetFeatureLine(oImpCurve, -100, "Standard")
@@ -389,6 +390,8 @@ Public Class OffsetFeatureLine
 
         qF_OffsetFeatureLine(q_FL, 200, "Standard")
         qF_OffsetFeatureLine(q_FL, -200, "Standard")
+        tr.Commit()
+        tr.Dispose()
 
     End Sub
 End Class

@@ -191,9 +191,10 @@ Public Class OffsetFeatureLine
             LinePoints.Add(listOneData)
         Next
         ' Running object snaps are switched off while entities are created. The saved value is put
-        ' back just before the return.
+        ' back when the function ends, also on an error.
         Dim q_osmode As Integer = CType(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("osmode"), Integer)
         Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("osmode", 0)
+        Try
         Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
         Using myLine As Autodesk.AutoCAD.DatabaseServices.Transaction = db.TransactionManager.StartTransaction()
@@ -256,9 +257,11 @@ Public Class OffsetFeatureLine
             doc.Editor.UpdateScreen()
             doc.Editor.Regen()
 
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("osmode", q_osmode)
             Return q_newFeatureLine
         End Using
+        Finally
+            Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("osmode", q_osmode)
+        End Try
 
 
     End Function
@@ -310,8 +313,6 @@ Public Class OffsetFeatureLine
 
         ' Returns here when the pick was cancelled or the picked object is not a feature line.
         If myTran Is Nothing Then Return
-        ' Nothing was opened for write, so disposing without Commit loses no change.
-        myTran.Dispose()
 
         Dim NewCurves As AeccLandFeatureLine = qF_OffsetFeatureLine(myCivilCurve, 100, "Standard")
         Dim NewCurves2 As AeccLandFeatureLine = qF_OffsetFeatureLine(myCivilCurve, -100, "Standard")
@@ -333,6 +334,9 @@ Public Class OffsetFeatureLine
 
         Dim NewCurves3 As AeccLandFeatureLine = Me.qF_OffsetFeatureLine(myOperFeatureLine, 200, "Standard")
         Dim NewCurves4 As AeccLandFeatureLine = Me.qF_OffsetFeatureLine(myOperFeatureLine, -200, "Standard")
+        ' Committed, not aborted, so the offsets made inside it are kept.
+        myTran.Commit()
+        myTran.Dispose()
     End Sub
 
 End Class
