@@ -56,6 +56,10 @@ Public Class frmSurfaceOffset
     End Sub
 
     Private Sub cmdOk_Click(sender As System.Object, e As System.EventArgs) Handles cmdOk.Click
+        If lstSurface.SelectedIndex = -1 Then
+            MsgBox("You must select a surface")
+            Exit Sub
+        End If
         If cboSurfaceStyle.SelectedIndex = -1 Then
             MsgBox("You must select a surface style ")
             Exit Sub

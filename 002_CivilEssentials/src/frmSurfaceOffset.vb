@@ -43,6 +43,10 @@ Public Class frmSurfaceOffset
     End Sub
 
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
+        If lstSurface.SelectedIndex = -1 Then
+            MsgBox("You must select a surface")
+            Exit Sub
+        End If
         If cboSurfaceStyle.SelectedIndex = -1 Then
             MsgBox("You must select a surface style ")
             Exit Sub

@@ -55,6 +55,10 @@ Public Class frmSurfaceOffset
     End Sub
 
     Private Sub cmdOk_Click(sender As System.Object, e As System.EventArgs) Handles cmdOk.Click
+        If Me.lstSurface.SelectedIndex = -1 Then
+            MsgBox("You must select a surface")
+            Exit Sub
+        End If
         If Me.cboSurfaceStyle.SelectedIndex = -1 Then
             MsgBox("You must select a surface style ")
             Exit Sub

@@ -294,6 +294,13 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub OffsetDialogAsksForTheSurfaceToOffset()
+        Start("@set txtSurfaceName OFFS", "@set txtOffsetAmount 2.5", "@click cmdOk", "@click OK", "@click cmdCancel")
+        Assert.Equal("""CANCEL""", Lisp("(NET_OffsetSurface)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub LabelExportWritesTheColourOfTheLabelsLayer()
         Dim db = Start("all")
         Using tr = db.TransactionManager.StartTransaction()
