@@ -689,8 +689,8 @@ Public Class frmVolGridTic3d
         'frmVolGridTic3dchkCreateSurf()
         qD_VelData.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.ListBegin, -1))
         qD_VelData.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Text, "frmVolGridTic3dchkCreateSurf"))
-        If Me.chkProcessOverallParcels.Checked Then
-            qD_VelData.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.T_atom, Me.chkProcessOverallParcels.Checked))
+        If Me.chkCreateSurface.Checked Then
+            qD_VelData.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.T_atom, Me.chkCreateSurface.Checked))
         Else
             qD_VelData.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(LispDataType.Nil))
         End If

@@ -671,8 +671,8 @@ Public Class frmVolGridTic3d
 
         q_RetVal.Add(New TypedValue(5016, -1))
         q_RetVal.Add(New TypedValue(5005, "frmVolGridTic3dchkCreateSurf"))
-        If Me.chkProcessOverallParcels.Checked = True Then
-            q_RetVal.Add(New TypedValue(5021, Me.chkProcessOverallParcels.Checked))
+        If Me.chkCreateSurface.Checked = True Then
+            q_RetVal.Add(New TypedValue(5021, Me.chkCreateSurface.Checked))
         Else
             q_RetVal.Add(New TypedValue(5019))
         End If

@@ -612,8 +612,8 @@ Public Class frmVolprism3d
         qL_RetVal.Add(New TypedValue(5016, -1))
         qL_RetVal.Add(New TypedValue(5005, "frmVolGridTic3dchkCreateSurf"))
 
-        If chkProcessOverallParcels.Checked = True Then
-            qL_RetVal.Add(New TypedValue(5021, chkProcessOverallParcels.Checked))
+        If chkCreateSurface.Checked = True Then
+            qL_RetVal.Add(New TypedValue(5021, chkCreateSurface.Checked))
         Else
             qL_RetVal.Add(New TypedValue(5019))
         End If

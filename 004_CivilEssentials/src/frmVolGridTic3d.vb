@@ -549,8 +549,8 @@ Public Class frmVolGridTic3d
 
         returnVal.Add(New TypedValue(LispDataType.ListBegin))
         returnVal.Add(New TypedValue(LispDataType.Text, "frmVolGridTic3dchkCreateSurf"))
-        If chkProcessOverallParcels.Checked = True Then
-            returnVal.Add(New TypedValue(LispDataType.T_atom, chkProcessOverallParcels.Checked))
+        If chkCreateSurface.Checked = True Then
+            returnVal.Add(New TypedValue(LispDataType.T_atom, chkCreateSurface.Checked))
         Else
             returnVal.Add(New TypedValue(LispDataType.Nil))
         End If

@@ -540,8 +540,8 @@ Public Class frmVolprism3d
         ' overall-parcel flag. A LISP assoc lookup returns the earlier entry.
         qResBuf.Add(New TypedValue(5005, "frmVolGridTic3dchkCreateSurf"))
 
-        If (chkProcessOverallParcels.Checked) Then
-            qResBuf.Add(New TypedValue(5021, chkProcessOverallParcels.Checked))
+        If (chkCreateSurface.Checked) Then
+            qResBuf.Add(New TypedValue(5021, chkCreateSurface.Checked))
         Else
             qResBuf.Add(New TypedValue(5019))
         End If

@@ -301,6 +301,14 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub PrismVolumeDialogSendsTheCreateSurfaceChoice()
+        ' Create Differential Surface is checked and Process Overall Parcel is not
+        Start("@click cmdOK")
+        Assert.DoesNotContain("(""frmVolGridTic3dchkCreateSurf"" nil)", Lisp("(net_frmVolprism3d ""ReportFile"")"))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub LabelExportWritesTheColourOfTheLabelsLayer()
         Dim db = Start("all")
         Using tr = db.TransactionManager.StartTransaction()
