@@ -463,7 +463,7 @@ Partial Friend Class frmSubsiteManager
     End Sub
 
     Private Sub cmdMoveDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdMoveDown.Click
-        If dgSubsites.CurrentRow.Index < dgSubsites.RowCount - 1 Then
+        If dgSubsites.CurrentRow IsNot Nothing AndAlso dgSubsites.CurrentRow.Index < dgSubsites.RowCount - 1 Then
 
             With dgSubsites
                 Dim rowindex As Integer = .CurrentRow.Index()
@@ -482,7 +482,7 @@ Partial Friend Class frmSubsiteManager
 
     Private Sub cmdMoveUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdMoveUp.Click
 
-        If dgSubsites.CurrentRow.Index > 0 Then
+        If dgSubsites.CurrentRow IsNot Nothing AndAlso dgSubsites.CurrentRow.Index > 0 Then
 
             With dgSubsites
                 Dim rowindex As Integer = .CurrentRow.Index()
@@ -688,7 +688,7 @@ Partial Friend Class frmSubsiteManager
     End Sub
 
     Private Sub cmdCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCopy.Click
-        If dgSubsites.CurrentCell Is Nothing = False Then
+        If dgSubsites.CurrentCell Is Nothing = False AndAlso Convert.ToString(dgSubsites.CurrentCell.Value) <> "" Then
             Me.txtclip.Text = dgSubsites.CurrentCell.Value
             txtclip.Copy()
             Clipboard.SetText(dgSubsites.CurrentCell.Value)
@@ -739,6 +739,7 @@ Partial Friend Class frmSubsiteManager
         'Subsite labels are placed on this layer
         Dim elayer As String
         elayer = "C-AREA-IDEN"
+        Dim failedCount As Integer = 0
 
         Try
             doc.Layers.Add(elayer)
@@ -817,7 +818,7 @@ Partial Friend Class frmSubsiteManager
                 Call mypoly.Update()
 
             Catch ex As System.Exception
-
+                failedCount += 1
             End Try
 
             pbar1.Value = pbar1.Value + 1
@@ -827,7 +828,11 @@ Partial Friend Class frmSubsiteManager
         Me._StatusBar1_Panel1.Text = vbNullString
         pbar1.Value = 0
 
-        MsgBox("Done Settings Subsite Labels!", MsgBoxStyle.Information, "DirtDemon 3D Message")
+        If failedCount > 0 Then
+            MsgBox(CStr(failedCount) & " subsite label(s) could not be placed.", MsgBoxStyle.Exclamation, "DirtDemon 3D Message")
+        Else
+            MsgBox("Done Settings Subsite Labels!", MsgBoxStyle.Information, "DirtDemon 3D Message")
+        End If
 
     End Sub
 

@@ -442,7 +442,7 @@ Friend Class frmSubsiteManager
 
         ' The last row cannot move down. Removing and reinserting the same row object keeps its
         ' cell values and style.
-        If Me.dgSubsites.CurrentRow.Index < Me.dgSubsites.RowCount - 1 Then
+        If Me.dgSubsites.CurrentRow IsNot Nothing AndAlso Me.dgSubsites.CurrentRow.Index < Me.dgSubsites.RowCount - 1 Then
             currrow = Me.dgSubsites.CurrentRow.Index
             currowObj = Me.dgSubsites.CurrentRow
             currcellObj = Me.dgSubsites.CurrentCell
@@ -458,7 +458,7 @@ Friend Class frmSubsiteManager
         Dim currcellObj As DataGridViewCell
 
         ' The first row cannot move up.
-        If Me.dgSubsites.CurrentRow.Index > 0 Then
+        If Me.dgSubsites.CurrentRow IsNot Nothing AndAlso Me.dgSubsites.CurrentRow.Index > 0 Then
             currrow = Me.dgSubsites.CurrentRow.Index
             currowObj = Me.dgSubsites.CurrentRow
             currcellObj = Me.dgSubsites.CurrentCell
@@ -481,7 +481,7 @@ Friend Class frmSubsiteManager
         If Me.dgSubsites.SelectedRows.Count > 0 Then
             ' The handle and name are dropped from their lists before the row goes, so
             ' SubsiteHandles and SubsiteNames keep matching the grid.
-            For i = 0 To Me.dgSubsites.SelectedRows.Count - 1
+            For i = Me.dgSubsites.SelectedRows.Count - 1 To 0 Step -1
                 dgvRow = Me.dgSubsites.SelectedRows(i)
                 RemoveHandle(dgvRow)
                 RemoveName(dgvRow)
@@ -648,7 +648,7 @@ Friend Class frmSubsiteManager
 
     Private Sub cmdCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCopy.Click
 
-        If Me.dgSubsites.CurrentCell Is Nothing Then
+        If Me.dgSubsites.CurrentCell Is Nothing OrElse Convert.ToString(Me.dgSubsites.CurrentCell.Value) = "" Then
             Exit Sub
         End If
 
@@ -693,6 +693,7 @@ Friend Class frmSubsiteManager
         Dim handle As String
         Dim i As Integer
         Dim lname As String = "C-AREA-IDEN"
+        Dim failedCount As Integer = 0
 
         Try
             acadLayerobj = doc.Layers
@@ -755,6 +756,7 @@ Friend Class frmSubsiteManager
                 myent.Update()
 
             Catch ex As Exception
+                failedCount += 1
             End Try
 
             pbar1.Value += 1
@@ -763,7 +765,11 @@ Friend Class frmSubsiteManager
 
         _StatusBar1_Panel1.Text = ""
         pbar1.Value = 0
-        MsgBox("Done Settings Subsite Labels!", MsgBoxStyle.Information, "DirtDemon 3D Message")
+        If failedCount > 0 Then
+            MsgBox(CStr(failedCount) & " subsite label(s) could not be placed.", MsgBoxStyle.Exclamation, "DirtDemon 3D Message")
+        Else
+            MsgBox("Done Settings Subsite Labels!", MsgBoxStyle.Information, "DirtDemon 3D Message")
+        End If
 
 
     End Sub
@@ -873,13 +879,13 @@ Friend Class frmSubsiteManager
             If ValidEntity Then
                 Dim uniqueName As String = CheckNameAvailability(sname)
                 Dim testString = uniqueName & ControlChars.Tab
-                testString = testString & String.Format(myarea, "0.00") & ControlChars.Tab & sgroup & ControlChars.Tab
-                testString = testString & String.Format(sgrid, "0.00") & ControlChars.Tab & String.Format(scutfactor, "0.00") & ControlChars.Tab & String.Format(sfillfactor, "0.00") & ControlChars.Tab
-                testString = testString & String.Format(stopsoildepth, "0.000") & ControlChars.Tab & String.Format(spregrade, "0.000") & ControlChars.Tab & suffix
+                testString = testString & Format(myarea, "0.00") & ControlChars.Tab & sgroup & ControlChars.Tab
+                testString = testString & Format(sgrid, "0.00") & ControlChars.Tab & Format(scutfactor, "0.00") & ControlChars.Tab & Format(sfillfactor, "0.00") & ControlChars.Tab
+                testString = testString & Format(stopsoildepth, "0.000") & ControlChars.Tab & Format(spregrade, "0.000") & ControlChars.Tab & suffix
 
                 ' The argument order must match the column constants. Grid size, cut and fill
                 ' always get 3, 1 and 1 here and go into hidden columns.
-                Me.dgSubsites.Rows.Add(uniqueName, String.Format(myarea, "0.00"), sgroup, String.Format(sgrid, "0.00"), String.Format(scutfactor, "0.00"), String.Format(sfillfactor, "0.00"), String.Format(stopsoildepth, "0.000"), String.Format(spregrade, "0.000"), suffix)
+                Me.dgSubsites.Rows.Add(uniqueName, Format(myarea, "0.00"), sgroup, Format(sgrid, "0.00"), Format(scutfactor, "0.00"), Format(sfillfactor, "0.00"), Format(stopsoildepth, "0.000"), Format(spregrade, "0.000"), suffix)
                 Dim dgvRow = Me.dgSubsites.Rows(Me.dgSubsites.Rows.Count - 1)
                 AddHandle(dgvRow)
                 AddName(dgvRow)
@@ -906,7 +912,7 @@ Friend Class frmSubsiteManager
             ' Yes saves then closes, No closes without saving, Cancel keeps the form open.
             Select Case MsgBox("Save Changes?", MsgBoxStyle.YesNoCancel, "Save Changes")
                 Case MsgBoxResult.Yes
-                    SaveForm()
+                    cmdSave_Click(sender, e)
                 Case MsgBoxResult.Cancel
                     e.Cancel = True
             End Select

@@ -435,7 +435,7 @@ Partial Friend Class frmSubsiteManager
 		Dim curr_index As Integer
 		Dim row_to_move As DataGridViewRow
 		Dim celltolose As DataGridViewCell
-		If dgSubsites.CurrentRow.Index < (dgSubsites.RowCount() - 1) Then
+		If dgSubsites.CurrentRow IsNot Nothing AndAlso dgSubsites.CurrentRow.Index < (dgSubsites.RowCount() - 1) Then
 			curr_index = dgSubsites.CurrentRow.Index
 			row_to_move = dgSubsites.CurrentRow
 			celltolose = dgSubsites.CurrentCell
@@ -452,7 +452,7 @@ Partial Friend Class frmSubsiteManager
 		Dim curr_index As Integer
 		Dim row_to_move As DataGridViewRow
 		Dim celltolose As DataGridViewCell
-		If dgSubsites.CurrentRow.Index > 0 Then
+		If dgSubsites.CurrentRow IsNot Nothing AndAlso dgSubsites.CurrentRow.Index > 0 Then
 			curr_index = dgSubsites.CurrentRow.Index
 			row_to_move = dgSubsites.CurrentRow
 			celltolose = dgSubsites.CurrentCell
@@ -469,7 +469,7 @@ Partial Friend Class frmSubsiteManager
 		If dgSubsites.SelectedRows.Count > 0 Then
 			Dim i As Int16
 			Dim dgvSelectedRowToRemove As DataGridViewRow
-			For i = 0 To dgSubsites.SelectedRows.Count - 1
+			For i = dgSubsites.SelectedRows.Count - 1 To 0 Step -1
 				dgvSelectedRowToRemove = dgSubsites.SelectedRows(i)
 				' The handle and name lists must stay in step with the grid. cmdSelect_Click and
 				' CheckNameAvailability rely on them.
@@ -624,7 +624,7 @@ Partial Friend Class frmSubsiteManager
 	End Sub
 	
 	Private Sub cmdCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCopy.Click
-		If Not dgSubsites.CurrentCell Is Nothing Then
+		If Not dgSubsites.CurrentCell Is Nothing AndAlso Convert.ToString(dgSubsites.CurrentCell.Value) <> "" Then
 			txtclip.Text = dgSubsites.CurrentCell.Value
 			txtclip.Copy()
 			My.Computer.Clipboard.SetText(dgSubsites.CurrentCell.Value)
@@ -658,6 +658,7 @@ Partial Friend Class frmSubsiteManager
 		Dim atts As Object
 		
 		Dim layername As String = "C-AREA-IDEN"
+		Dim failedCount As Integer = 0
 		' Object snap is turned off so it cannot affect block insertion.
 		doc.ObjectSnapMode = False
 		
@@ -723,7 +724,7 @@ Partial Friend Class frmSubsiteManager
 				obj.Update()
 				
 			Catch ex As Exception
-				
+				failedCount += 1
 			End Try
 			
 			pbar1.Value = pbar1.Value + 1
@@ -733,7 +734,11 @@ Partial Friend Class frmSubsiteManager
 		
 		pbar1.Value = 0
 		
-		MsgBox("Done Settings Subsite Labels!", vbInformation, "ZenteTor 3D Message")
+		If failedCount > 0 Then
+			MsgBox(CStr(failedCount) & " subsite label(s) could not be placed.", vbExclamation, "ZenteTor 3D Message")
+		Else
+			MsgBox("Done Settings Subsite Labels!", vbInformation, "ZenteTor 3D Message")
+		End If
 	End Sub
 	
 	Private Sub cmdSaveSubDefaults_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveSubDefaults.Click
@@ -867,11 +872,11 @@ Partial Friend Class frmSubsiteManager
 	
 	Private Sub frmSubsiteManager_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 		If IsDirty Then
-			' Yes saves to the current file, Cancel keeps the form open, and No closes without
-			' saving.
+			' Yes saves as Save does (Save As when there is no file yet), Cancel keeps the form open,
+			' and No closes without saving.
 			Dim answer As Integer = MsgBox("Save Changes?", vbYesNoCancel, "Save Changes")
 			If answer = vbYes Then
-				SaveForm()
+				cmdSave_Click(sender, e)
 			ElseIf answer = vbCancel Then
 				e.Cancel = True
 			End If

@@ -202,6 +202,12 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub SubsiteEditorMovesNothingInAnEmptyListAndCopiesNoEmptyCell()
+        Open("(ceSubsiteManager)", "@click cmdMoveDown", "@click cmdMoveUp", "@select lstLayers SUBSITES", "@click cmdSelect", "@cell dgSubsites 0 Group", "@click cmdCopy", "@click cmdClose", "@click No")
+        Assert.DoesNotContain("; error", Run())
+    End Sub
+
+    <Fact>
     Public Sub SubsitesNeedANumericStartCount()
         Open("@cell dgDefault 0 DefaultValue one", "@select lstLayers SUBSITES", "@click cmdSelect", "@click OK", "@click cmdClose")
         Using form As New frmSubsiteManager
