@@ -21,8 +21,9 @@ Module CatchmentExtensions
             Dim old As String = catL.GetTextComponentOverride(catL.GetTextComponentIds()(0))
             catL.SetTextComponentOverride(catL.GetTextComponentIds()(0), uniqueValue & propertyString)
 
-            Dim parts As List(Of DBObject) = FullExplode(CType(catL, Autodesk.AutoCAD.DatabaseServices.Entity))
+            Dim parts As New List(Of DBObject)
             Try
+                parts.AddRange(FullExplode(CType(catL, Autodesk.AutoCAD.DatabaseServices.Entity)))
                 For Each subent As Autodesk.AutoCAD.DatabaseServices.Entity In parts
                     If TypeOf subent Is DBText Then
                         Dim subenttext As DBText = CType(subent, DBText)
