@@ -63,6 +63,7 @@ Public Class frmRelationship
         ReferenceBlock = SelectBlock()
 
         If ReferenceBlock IsNot Nothing Then
+            lstRefAttributes.Items.Clear()
             Dim Attributes As Object = ReferenceBlock.GetAttributes
             Dim Attr As AcadAttributeReference
             ' GetAttributes returns a COM variant array, so the bounds are read from it rather
@@ -111,6 +112,7 @@ Public Class frmRelationship
         UpdateBlock = SelectBlock()
 
         If UpdateBlock IsNot Nothing Then
+            lstUpdateAttributes.Items.Clear()
             Dim Attributes As Object = UpdateBlock.GetAttributes
             Dim Attr As AcadAttributeReference
             For i = LBound(Attributes) To UBound(Attributes)

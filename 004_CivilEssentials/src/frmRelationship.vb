@@ -60,6 +60,7 @@ Public Class frmRelationship
         ReferenceBlock = SelectBlock()
 
         If ReferenceBlock IsNot Nothing Then
+            lstRefAttributes.Items.Clear()
             Dim Attributes As Object = ReferenceBlock.GetAttributes
 
             ' GetAttributes comes back late-bound as Object, so its bounds are read with LBound
@@ -107,6 +108,7 @@ Public Class frmRelationship
         UpdateBlock = SelectBlock()
 
         If UpdateBlock IsNot Nothing Then
+            lstUpdateAttributes.Items.Clear()
             Dim Attributes As Object = UpdateBlock.GetAttributes
 
             For Idx As Integer = LBound(Attributes) To UBound(Attributes)

@@ -293,6 +293,19 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub PickingAnotherBlockReplacesTheAttributeList()
+        Open()
+        Using form As New CivilEssentials.frmRelationship
+            form.Show()
+            form.cboReference.SelectedIndex = 1
+            StandIn.CommandLine.SetInput(New StringReader("111" & vbLf & "113" & vbLf))
+            form.cmdSelectBlock.PerformClick()
+            form.cmdSelectBlock.PerformClick()
+            Assert.Equal({"ELEV"}, form.lstRefAttributes.Items.Cast(Of String)().ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ReactorLookupTakesTheNameFromTheSecondArgumentAndAddsAnUnknownOneEnabled()
         NewReactorFile()
         Assert.Equal("(""NewReactor"" """" T)", Lisp("(NET_GetReactorToTrack ""ignored"" ""NewReactor"")"))
