@@ -287,9 +287,10 @@ Partial Module Global_Relationship
             ' FIRST BUILD a list of all of the items that will be checked for updates- that way we can check for circular references before we update
             Dim myFullCheckList As New ArrayList
             ' The list grows inside the loop and the While re-reads Count, so appended handles are
-            ' visited too. It ends because a repeat returns at once and the drawing has finitely
-            ' many handles.
+            ' visited too. It ends because each handle is appended once and the drawing has
+            ' finitely many handles.
             myFullCheckList.AddRange(HandleCollection.ToArray)
+            Dim Edges As New ArrayList
 
             Dim myRelationship As ceRelationShip
             Dim myRelationshipListBuffer As ResultBuffer
@@ -357,15 +358,14 @@ Partial Module Global_Relationship
                                 'add only handles that are NOT in the list
 
                                 For jj = 0 To UBound(AllItemsToBeUpdated)
-                                    Dim myindex As Integer
-                                    myindex = myFullCheckList.IndexOf(AllItemsToBeUpdated(jj))
-                                    If Not myindex < 0 Then
-                                        ' an item is being UPDATED twice
+                                    If AllItemsToBeUpdated(jj) = strHand OrElse PathExists(Edges, AllItemsToBeUpdated(jj), strHand) Then
+                                        ' the item leads back to this handle
                                         'circular reference- Cancelling
                                         Return True '  CIRCULAR REFERENCE FOUND
                                     Else
                                         'add latest item
-                                        myFullCheckList.Add(AllItemsToBeUpdated(jj))
+                                        Edges.Add(New String() {strHand, AllItemsToBeUpdated(jj)})
+                                        If myFullCheckList.IndexOf(AllItemsToBeUpdated(jj)) < 0 Then myFullCheckList.Add(AllItemsToBeUpdated(jj))
 
                                     End If
                                 Next
@@ -381,6 +381,23 @@ Partial Module Global_Relationship
 
             End While
             Return False ' no circular reference found
+        End Function
+
+        Private Function PathExists(ByVal Edges As ArrayList, ByVal FromHandle As String, ByVal ToHandle As String) As Boolean
+            Dim Visited As New ArrayList
+            Dim Pending As New System.Collections.Queue
+            Pending.Enqueue(FromHandle)
+            While Pending.Count > 0
+                Dim Current As String = CStr(Pending.Dequeue)
+                If Current = ToHandle Then Return True
+                If Not Visited.Contains(Current) Then
+                    Visited.Add(Current)
+                    For Each Edge As String() In Edges
+                        If Edge(0) = Current Then Pending.Enqueue(Edge(1))
+                    Next
+                End If
+            End While
+            Return False
         End Function
 
         ''' <summary>
@@ -490,8 +507,8 @@ Partial Module Global_Relationship
                                 AddReactorInfoOnReactorWindow("Update-" & myRelationshipStringToAdd, myRelationship.ToString)
                                 ddebug(11, String.Format("    UpdateRelationshipsForAnEntity  - upd 1 updating a relationship ({0} handle) (key {1})", strHand, myRelationshipStringToAdd))
                                 myRelationship.UpdateTarget()
-                            Catch
-
+                            Catch ex As System.Exception
+                                ddebug(1, String.Format("UpdateRelationshipsForAnEntity - upd 1 exception ({0} handle) (key {1})", strHand, myRelationshipStringToAdd), ex)
                             End Try
                         Next
                         SuspendEvent = myOldSuspendEventValue

@@ -230,16 +230,17 @@ Module Global_Relationship
             'the queue has the current, saved, original set of stuff to be updated.
             'my variable "ItemsToExamine" will be the current work varibale, if a item is processed from here we don't need to
             'process it again. So basically we keep adding and processing ItemsToExamine until it is empty
-            'then note that adding we also have to make sure we are not adding an intial queue item beause this means we have a circular reference because we are going to update it twice
+            'then note that a link leading back to the item it starts from means we have a circular reference
             Dim ItemsToExamine As New ArrayList
             ItemsToExamine.AddRange(HandleCollection.ToArray)
+            Dim Edges As New ArrayList
 
             'now lets start refrencing. Look at the relationship items to see if they reference itself. if they reference something alreadry in the queue, then thats a duplicate update, but thats ok, because the second updatge will put it rught
             Dim CeReferences As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
             Dim counter As Integer = 0
             Dim x As Integer = 0
             ' ItemsToExamine grows inside the loop, so its bound is read again on each turn. The
-            ' walk ends only when every appended handle has been examined or a repeat is found.
+            ' walk ends when every appended handle has been examined or a loop is found.
             ' Example: the queue holds A, A's references target B, and B's target C; the list
             ' becomes A, B, C and the loop runs three times.
             While counter <= ItemsToExamine.Count - 1
@@ -299,16 +300,14 @@ Module Global_Relationship
                             Dim TargetItems = NewRelationship.UpdateItems
                             If TargetItems IsNot Nothing Then
                                 For Each itm In TargetItems
-                                    'ok so were pointing to something, and that something is in the queue already, send back a error condition
-                                    If ItemsToExamine.IndexOf(itm) >= 0 Then
-                                        ' Any target already in ItemsToExamine counts as circular,
-                                        ' whether it was in the original queue or was reached
-                                        ' earlier through another relationship. So two references
-                                        ' that lead to the same object also end the check with
-                                        ' True.
+                                    ' A target that leads back to this handle closes a loop,
+                                    ' and that counts as circular. A target reached twice is only
+                                    ' a duplicate update.
+                                    If itm = handle OrElse PathExists(Edges, itm, handle) Then
                                         Return True
                                     End If
-                                    ItemsToExamine.Add(itm)
+                                    Edges.Add(New String() {handle, itm})
+                                    If ItemsToExamine.IndexOf(itm) < 0 Then ItemsToExamine.Add(itm)
                                 Next
 
                             End If
@@ -323,6 +322,23 @@ Module Global_Relationship
             End While
             Return False
 
+        End Function
+
+        Private Function PathExists(ByVal Edges As ArrayList, ByVal FromHandle As String, ByVal ToHandle As String) As Boolean
+            Dim Visited As New ArrayList
+            Dim Pending As New Queue
+            Pending.Enqueue(FromHandle)
+            While Pending.Count > 0
+                Dim Current As String = CStr(Pending.Dequeue)
+                If Current = ToHandle Then Return True
+                If Not Visited.Contains(Current) Then
+                    Visited.Add(Current)
+                    For Each Edge As String() In Edges
+                        If Edge(0) = Current Then Pending.Enqueue(Edge(1))
+                    Next
+                End If
+            End While
+            Return False
         End Function
 
         ''' <summary>
@@ -438,7 +454,7 @@ Module Global_Relationship
                                 ddebug(11, String.Format("    UpdateRelationshipsForAnEntity  - upd 1 updating a relationship ({0} handle) (key {1})", strHand, strRelationshipKey))
                                 myNewRel.UpdateTarget()
                             Catch ex As System.Exception
-
+                                ddebug(1, String.Format("UpdateRelationshipsForAnEntity - upd 1 exception ({0} handle) (key {1})", strHand, strRelationshipKey), ex)
                             End Try
 
                         Next

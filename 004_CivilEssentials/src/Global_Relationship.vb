@@ -857,20 +857,21 @@ Module Global_Relationship
 
         ''' <summary>
         ''' Reads only the ceReference entries of the queued handles; ceUpdate links play no part in
-        ''' the test. Returns True at the first repeated target and False when none repeats.
+        ''' the test. Returns True at the first link that closes a loop and False when none does.
         ''' </summary>
         Private Function CheckForCircular() As Boolean
 
 
             Dim IDColl As New ArrayList
             IDColl.AddRange(HandleCollection.ToArray())
+            Dim Edges As New ArrayList
             Dim rb As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
             Dim index As Integer = 0
             Dim index2 As Integer = 0
 
 
-            ' VB evaluates the For bound only once, so handles added to IDColl below are compared
-            ' against but never expanded. The check reaches one level past the queued handles.
+            ' Only the queued handles are expanded; the links read from them are kept in Edges, and
+            ' a link that closes a loop among them counts as circular.
             For index = 0 To IDColl.Count - 1
 
                 Dim StrHand As String = CStr(IDColl(index))
@@ -911,13 +912,13 @@ Module Global_Relationship
                             Dim strItems() As String = myrs.UpdateItems
                             If Not (strItems Is Nothing) Then
                                 For index3 = 0 To UBound(strItems)
-                                    ' A hit means this target is already queued or was named by an
-                                    ' earlier relationship in this check. Either case counts as
-                                    ' circular and abandons the whole update pass.
-                                    If IDColl.IndexOf(strItems(index3)) >= 0 Then
+                                    ' A hit means this target already leads back to the handle
+                                    ' being read. That counts as circular and abandons the whole
+                                    ' update pass.
+                                    If strItems(index3) = StrHand OrElse PathExists(Edges, strItems(index3), StrHand) Then
                                         Return True
                                     Else
-                                        IDColl.Add(strItems(index3))
+                                        Edges.Add(New String() {StrHand, strItems(index3)})
                                     End If
 
                                 Next index3
@@ -933,6 +934,23 @@ Module Global_Relationship
 
             Return False
 
+        End Function
+
+        Private Function PathExists(ByVal Edges As ArrayList, ByVal FromHandle As String, ByVal ToHandle As String) As Boolean
+            Dim Visited As New ArrayList
+            Dim Pending As New Collections.Queue
+            Pending.Enqueue(FromHandle)
+            While Pending.Count > 0
+                Dim Current As String = CStr(Pending.Dequeue)
+                If Current = ToHandle Then Return True
+                If Not Visited.Contains(Current) Then
+                    Visited.Add(Current)
+                    For Each Edge As String() In Edges
+                        If Edge(0) = Current Then Pending.Enqueue(Edge(1))
+                    Next
+                End If
+            End While
+            Return False
         End Function
         ''' <summary>
         ''' Runs every relationship stored for one handle: ceUpdate entries first, then ceReference
@@ -1039,6 +1057,7 @@ Module Global_Relationship
                                 DebugProc.ddebug(11, String.Format("    UpdateRelationshipsForAnEntity  - upd 1 updating a relationship ({0} handle) (key {1})", strHand, strKeyString))
                                 myrs.UpdateTarget()
                             Catch
+                                DebugProc.ddebug(1, String.Format("UpdateRelationshipsForAnEntity - upd 1 exception ({0} handle) (key {1})", strHand, strKeyString))
                             End Try
                         Next index2
 

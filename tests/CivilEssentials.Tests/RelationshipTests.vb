@@ -230,6 +230,23 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub AReferenceEditedTogetherWithItsTargetIsNotTakenForCircular()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0 1)")
+        Lisp("(ceAddPointToBlockSlopeAndDeltaRelationship #101 #113 ""ELEV"" 0 1)")
+        Command("CE_Add_Event")
+        ' both points edited in one transaction
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            DirectCast(tr.GetObject(db.TryGetObjectId(&H100), OpenMode.ForWrite), CogoPoint).Elevation = 10
+            DirectCast(tr.GetObject(db.TryGetObjectId(&H101), OpenMode.ForWrite), CogoPoint).Elevation = 70
+            tr.Commit()
+        End Using
+        Assert.Equal(0, CivilEssentials.Global_Relationship.myReactorQueue.Count)
+        Assert.Equal(11, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        Assert.Equal("12.00", Item(Of AttributeReference)(db, &H114).TextString)
+    End Sub
+
+    <Fact>
     Public Sub ErasingTheReferenceDeletesItsRelationships()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
