@@ -27,7 +27,7 @@ Public Class Tooltip
         Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
         Dim ed As Editor = acDoc.Editor
 
-        ed.TurnForcedPickOn()
+        ed.TurnForcedPickOff()
 
         RemoveHandler ed.PointMonitor, AddressOf ed_PointMonitor
 

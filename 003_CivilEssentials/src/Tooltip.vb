@@ -30,7 +30,7 @@ Public Class Tooltip
 
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim ed As Editor = doc.Editor
-        ed.TurnForcedPickOn()
+        ed.TurnForcedPickOff()
         ' Remove PointMonitor event handler
         RemoveHandler ed.PointMonitor, AddressOf ed_PointMonitor
 

@@ -30,7 +30,7 @@ Public Class Tooltip
     Public Shared Sub StopMonitor()
         IsTooltipStarted = False
         Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        ed.TurnForcedPickOn()
+        ed.TurnForcedPickOff()
         RemoveHandler ed.PointMonitor, AddressOf ed_PointMonitor
     End Sub
 

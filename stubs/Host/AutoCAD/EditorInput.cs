@@ -478,6 +478,7 @@ namespace Autodesk.AutoCAD.EditorInput
         public void SwitchToPaperSpace() => doc.Database.TileMode = false;
         public void SwitchToModelSpace() => doc.Database.TileMode = true;
         public void TurnForcedPickOn() { }
+        public void TurnForcedPickOff() { }
         public void UpdateScreen() { }
         public void Regen() { }
         /// <summary>Temporary graphics: the vector is reported on the command line.</summary>
