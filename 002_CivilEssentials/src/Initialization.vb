@@ -15,6 +15,7 @@ Public Class Initialization
 
     Public Shared m_C3DLoading As Boolean = False
     Public Shared m_linkManager As LinkedObjectManager
+    Private Shared m_linkManagers As New Dictionary(Of Database, LinkedObjectManager)
     Public Shared m_entitiesToUpdate As ObjectIdCollection
     Private Shared s_extension As Initialization
 
@@ -30,12 +31,14 @@ Public Class Initialization
         With Application.DocumentManager
             AddHandler .DocumentCreated, AddressOf onDocumentCreated
             AddHandler .DocumentActivated, AddressOf onDocumentActivated
+            AddHandler .DocumentToBeDestroyed, AddressOf onDocumentToBeDestroyed
         End With
 
         ShouldUpdate = True
         s_extension = Me
         m_linkManager = New LinkedObjectManager()
         m_entitiesToUpdate = New ObjectIdCollection()
+        If Application.DocumentManager.MdiActiveDocument IsNot Nothing Then m_linkManagers(Application.DocumentManager.MdiActiveDocument.Database) = m_linkManager
         '    'From the examples
         For Each ldoc As Document In Application.DocumentManager
             With ldoc.Database
@@ -73,8 +76,9 @@ Public Class Initialization
 
     End Sub
     ''' <summary>
-    ''' The manager and queue are shared fields. Each activation replaces them with links loaded
-    ''' from the activated document, so ids still queued for the previous document are dropped.
+    ''' The manager and queue are shared fields. Each activation switches to the activated
+    ''' document's manager, loaded from it the first time, and starts a new queue, so ids still
+    ''' queued for the previous document are dropped.
     ''' </summary>
     Public Sub onDocumentActivated(sender As Object, e As DocumentCollectionEventArgs)
 
@@ -83,11 +87,17 @@ Public Class Initialization
         If doc IsNot Nothing Then
             Dim db As Database = doc.Database
 
-            m_linkManager = New LinkedObjectManager()
             m_entitiesToUpdate = New ObjectIdCollection()
-
-            m_linkManager.LoadFromDatabase(db)
+            If Not m_linkManagers.TryGetValue(db, m_linkManager) Then
+                m_linkManager = New LinkedObjectManager()
+                m_linkManager.LoadFromDatabase(db)
+                m_linkManagers(db) = m_linkManager
+            End If
         End If
+    End Sub
+
+    Public Sub onDocumentToBeDestroyed(sender As Object, e As DocumentCollectionEventArgs)
+        If e.Document IsNot Nothing Then m_linkManagers.Remove(e.Document.Database)
     End Sub
 
     Public Sub onDocumentCreated(sender As Object, e As DocumentCollectionEventArgs)
@@ -112,6 +122,7 @@ Public Class Initialization
 
             'reload all links for the document
             m_linkManager.LoadFromDatabase(ldoc.Database)
+            m_linkManagers(ldoc.Database) = m_linkManager
 
             ' This flag is reset in the Catch as well, so a failed load never leaves it set.
             m_C3DLoading = True
@@ -175,6 +186,7 @@ Public Class Initialization
         Dim db As Database = doc.Database
 
         m_linkManager = New LinkedObjectManager()
+        m_linkManagers(db) = m_linkManager
         m_linkManager.LoadFromDatabase(db) 'everything else!
     End Sub
 
@@ -220,14 +232,16 @@ Public Class Initialization
         End If
     End Sub
     ''' <summary>
-    ''' sender is the database being saved, so links are written into the file being saved.
+    ''' sender is the database being saved, so its own links are written into the file being saved. A
+    ''' database whose links were never loaded is left as it is.
     ''' </summary>
     Private Sub OnBeginSave(sender As Object, e As DatabaseIOEventArgs)
         '        'save the .... database
         If ShouldUpdate = False Then Return
         Dim db As Database = TryCast(sender, Database)
         If db Is Nothing Then Return
-        m_linkManager.SaveToDatabase(db)
+        Dim manager As LinkedObjectManager = Nothing
+        If m_linkManagers.TryGetValue(db, manager) Then manager.SaveToDatabase(db)
     End Sub
 
     ''' <summary>
@@ -377,6 +391,7 @@ Public Class Initialization
             End Using
         Catch exc As System.Exception
             Dim s As String = exc.Message
+            _UDPValues.Clear()
         End Try
     End Sub
     Private Shared Sub ReadXMLFile(ByVal fileName As String)
@@ -449,7 +464,7 @@ Public Class Initialization
                                 SaveListValue.Index = nodeAttribute.Value
                             Case "internal"
                                 ' CBool throws on non-boolean text. The exception ends the whole
-                                ' read in LoadPartContext, and entries already added stay.
+                                ' read in LoadPartContext, which empties the list again.
                                 SaveListValue.Internal = CBool(nodeAttribute.Value)
                             Case "name"
                                 SaveListValue.Name = nodeAttribute.Value

@@ -22,8 +22,10 @@ Public Class Initialization
         Dim docMan As DocumentCollection = Core.Application.DocumentManager
         AddHandler docMan.DocumentCreated, AddressOf onDocumentCreated
         AddHandler docMan.DocumentActivated, AddressOf onDocumentActivated
+        AddHandler docMan.DocumentToBeDestroyed, AddressOf onDocumentToBeDestroyed
         Initialization.ShouldUpdate = True
         s_extension = Me
+        If docMan.MdiActiveDocument IsNot Nothing Then m_linkManagers(docMan.MdiActiveDocument.Database) = m_linkManager
         ' Drawings already open when the add-in loads are hooked here; drawings opened later
         ' are hooked in onDocumentCreated.
         For Each doc As Document In Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager
@@ -71,12 +73,20 @@ Public Class Initialization
 
         If doc Is Nothing Then Return
         Dim db As Database = doc.Database
-        ' The manager and queue are shared, so activation replaces them with fresh ones loaded
-        ' from this drawing. Ids queued for the previous drawing are dropped.
-        m_linkManager = New LinkedObjectManager
+        ' The manager and queue are shared, so activation switches to this drawing's manager,
+        ' loading it from the drawing the first time, and starts a fresh queue. Ids queued for
+        ' the previous drawing are dropped.
         m_entitiesToUpdate = New ObjectIdCollection
-        m_linkManager.LoadFromDatabase(db)
+        If Not m_linkManagers.TryGetValue(db, m_linkManager) Then
+            m_linkManager = New LinkedObjectManager
+            m_linkManager.LoadFromDatabase(db)
+            m_linkManagers(db) = m_linkManager
+        End If
 
+    End Sub
+
+    Private Sub onDocumentToBeDestroyed(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
+        If e.Document IsNot Nothing Then m_linkManagers.Remove(e.Document.Database)
     End Sub
 
     Public Sub onDocumentCreated(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
@@ -92,6 +102,7 @@ Public Class Initialization
                 m_linkManager = New LinkedObjectManager
                 m_entitiesToUpdate = New ObjectIdCollection
                 m_linkManager.LoadFromDatabase(db)
+                m_linkManagers(db) = m_linkManager
                 m_C3DLoading = True
                 For i = 0 To Initialization.m_linkManager.Count - 1
                 Next
@@ -155,6 +166,7 @@ Public Class Initialization
     Public Sub LoadLinkSettings()
         Dim db As Database = acApp.DocumentManager.MdiActiveDocument.Database
         m_linkManager = New LinkedObjectManager
+        m_linkManagers(db) = m_linkManager
         m_linkManager.LoadFromDatabase(db)
 
     End Sub
@@ -167,6 +179,7 @@ Public Class Initialization
     End Sub
 
     Public Shared m_linkManager As LinkedObjectManager
+    Private Shared m_linkManagers As New Dictionary(Of Database, LinkedObjectManager)
     Public Shared m_entitiesToUpdate As ObjectIdCollection
 
     Private Sub OnObjectModified(ByVal sender As Object, ByVal e As ObjectEventArgs)
@@ -211,8 +224,9 @@ Public Class Initialization
     Private Sub OnBeginSave(ByVal sender As Object, ByVal e As DatabaseIOEventArgs)
         If ShouldUpdate Then
             Dim db As Database = TryCast(sender, Database)
-            If db IsNot Nothing Then
-                m_linkManager.SaveToDatabase(db)
+            Dim mgr As LinkedObjectManager = Nothing
+            If db IsNot Nothing AndAlso m_linkManagers.TryGetValue(db, mgr) Then
+                mgr.SaveToDatabase(db)
             End If
 
         End If
@@ -342,6 +356,7 @@ Public Class Initialization
             End Using
         Catch ex As Exception
             Dim strMsg As String = ex.Message
+            _UDPValues.Clear()
 
         End Try
 

@@ -34,9 +34,13 @@ Public Class Initialization
         AddHandler docManager.DocumentActivated,
            AddressOf Me.onDocumentActivated
 
+        AddHandler docManager.DocumentToBeDestroyed,
+           AddressOf Me.onDocumentToBeDestroyed
+
         ' Update the application state
         ShouldUpdate = True
         s_extension = Me
+        If docManager.MdiActiveDocument IsNot Nothing Then m_linkManagers(docManager.MdiActiveDocument.Database) = m_linkManager
 
         For Each Doc As Document In Application.DocumentManager
             Dim db As Database = Doc.Database
@@ -83,11 +87,18 @@ Public Class Initialization
         If doc Is Nothing Then Return
 
         Dim db As Database = doc.Database
-        ' Activation replaces the shared manager and pending queue, so ids queued for the
-        ' previously active drawing are discarded and links are reloaded from this drawing.
-        m_linkManager = New LinkedObjectManager
+        ' Activation switches to this drawing's manager, loaded from it the first time, and
+        ' replaces the pending queue, so ids queued for the previously active drawing are
+        ' discarded.
         m_entitiesToUpdate = New ObjectIdCollection()
-        m_linkManager.LoadFromDatabase(db)
+        If Not m_linkManagers.TryGetValue(db, m_linkManager) Then
+            m_linkManager = New LinkedObjectManager
+            m_linkManager.LoadFromDatabase(db)
+            m_linkManagers(db) = m_linkManager
+        End If
+    End Sub
+    Sub onDocumentToBeDestroyed(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
+        If e.Document IsNot Nothing Then m_linkManagers.Remove(e.Document.Database)
     End Sub
     Sub onDocumentCreated(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
         If ShouldUpdate Then
@@ -103,6 +114,7 @@ Public Class Initialization
                 m_linkManager = New LinkedObjectManager
                 m_entitiesToUpdate = New ObjectIdCollection()
                 m_linkManager.LoadFromDatabase(db)
+                m_linkManagers(db) = m_linkManager
                 m_C3DLoading = True
                 For iIdxNumber As Integer = 0 To m_linkManager.Count - 1
 
@@ -153,6 +165,7 @@ Public Class Initialization
         Dim db As Database =
                 Application.DocumentManager.MdiActiveDocument.Database
         m_linkManager = New LinkedObjectManager
+        m_linkManagers(db) = m_linkManager
         m_linkManager.LoadFromDatabase(db)
     End Sub
 
@@ -201,13 +214,14 @@ Public Class Initialization
             ' Sender is the database that's going to be saved
             Dim db As Database = TryCast(sender, Database)
             If db Is Nothing Then Return
-            ' The shared link manager holds the active drawing's links only
-            Dim activeDoc As Document = Application.DocumentManager.MdiActiveDocument
-            If activeDoc Is Nothing OrElse activeDoc.Database IsNot db Then Return
+            ' Each drawing is saved with its own links; one whose links were never loaded is left
+            ' as it is.
+            Dim mgr As LinkedObjectManager = Nothing
+            If Not m_linkManagers.TryGetValue(db, mgr) Then Return
             ' Save the link state
             ' (Note that we pass the database in order for it to be
             ' visited in the correct context)
-            m_linkManager.SaveToDatabase(db)
+            mgr.SaveToDatabase(db)
         End If
     End Sub
 
@@ -270,6 +284,7 @@ Public Class Initialization
     End Sub
 
     Public Shared m_linkManager As LinkedObjectManager
+    Private Shared m_linkManagers As New Dictionary(Of Database, LinkedObjectManager)
     Public Shared m_entitiesToUpdate As ObjectIdCollection
     Public Shared ShouldUpdate As Boolean
 
@@ -351,7 +366,7 @@ Public Class Initialization
     ''' <summary>
     ''' The file path is the shared content folder from the current profile (Preferences, then
     ''' AeccUiNetwork100, then SharedContentPath) followed by AeccPartParamCfg.xml. Any exception is
-    ''' swallowed and leaves the list as far as it got.
+    ''' swallowed and empties the list, so the next read tries again.
     ''' </summary>
     Private Shared Sub LoadPartContext()
         Dim docManager As DocumentCollection = Application.DocumentManager
@@ -374,6 +389,7 @@ Public Class Initialization
 
         Catch ex As System.Exception
             Dim Message As String = ex.Message
+            _UDPValues.Clear()
         End Try
 
     End Sub

@@ -76,6 +76,22 @@ Public Class StartTests
         Assert.True(Initialization.m_linkManager.Contains(parent))
     End Sub
 
+    <Fact>
+    Public Sub Links_made_in_a_drawing_stay_when_another_drawing_is_active_and_saved_with_their_own_drawing()
+        Dim db = NewDrawing()
+        Dim doc = AcApp.DocumentManager.MdiActiveDocument
+        Dim parent = LinkedLine(db)
+        NewDrawing()
+        ' saved while the other drawing is active
+        Dim drawingFile = Path.Combine(Path.GetTempPath(), "links_" & Guid.NewGuid().ToString("N") & ".dwg")
+        db.SaveAs(drawingFile, DwgVersion.Current)
+        AcApp.DocumentManager.MdiActiveDocument = doc
+        Assert.True(Initialization.m_linkManager.Contains(parent))
+
+        Dim reopened = AcApp.DocumentManager.Open(drawingFile).Database
+        Assert.True(Initialization.m_linkManager.Contains(reopened.TryGetObjectId(parent.Handle.Value)))
+    End Sub
+
     Private Shared Sub Touch(id As ObjectId)
         Using tr = id.Database.TransactionManager.StartTransaction()
             CType(tr.GetObject(id, OpenMode.ForWrite), Line).EndPoint = New Autodesk.AutoCAD.Geometry.Point3d(2, 0, 0)
