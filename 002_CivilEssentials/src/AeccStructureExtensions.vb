@@ -219,24 +219,24 @@ Module AeccStructureExtensions
 
     ''' <summary>
     '''     Finds the part data field of a structure whose description matches the given description.
-    '''     Found fields are cached by description.
+    '''     Found fields are cached by structure and description.
     ''' </summary>
     ''' <returns>The field information, or Nothing if no field matches.</returns>
     <System.Runtime.CompilerServices.Extension>
     Public Function GetContextByDescription(str As AeccStructure, description As String) As PartDataFieldInfo
-        ' One cache serves all structures, keyed by the description exactly as passed in. Matching
-        ' below trims and ignores case, so "Depth" and "depth " get separate entries. A cached
-        ' entry is returned without reading this structure. Only matches are cached, so a miss
-        ' rescans on every call. A Nothing description throws here, before the Try.
+        ' One cache serves all structures, keyed by the drawing, the structure and the description
+        ' exactly as passed in. Matching below trims and ignores case, so "Depth" and "depth " get
+        ' separate entries. Only matches are cached, so a miss rescans on every call.
+        Dim structureId As ObjectId = DBObject.FromAcadObject(str)
+        Dim cacheKey As String = structureId.Database.GetHashCode.ToString & "|" & structureId.ToString & "|" & description
         If _DescriptionToContext Is Nothing Then
             _DescriptionToContext = New Dictionary(Of String, PartDataFieldInfo)
         Else
             Dim result As PartDataFieldInfo
-            If _DescriptionToContext.TryGetValue(description, result) Then
+            If _DescriptionToContext.TryGetValue(cacheKey, result) Then
                 Return result
             End If
         End If
-        Dim structureId As ObjectId = DBObject.FromAcadObject(str)
         Dim structureCivUV As Autodesk.Civil.DatabaseServices.Structure = structureId.GetObject(OpenMode.ForRead)
         Dim partData As PartDataRecord = structureCivUV.PartData
         Try
@@ -246,7 +246,7 @@ Module AeccStructureExtensions
                     fieldInfo.Context = field.ContextString
                     fieldInfo.Name = field.Name
                     fieldInfo.Description = field.Description
-                    _DescriptionToContext.Add(description, fieldInfo)
+                    _DescriptionToContext.Add(cacheKey, fieldInfo)
                     Return fieldInfo
                 End If
             Next

@@ -176,7 +176,7 @@ Module AeccStructureExtensions
     End Sub
 
     ''' <summary>
-    ''' Caches a dictionary which maps a description of struct's UDPs to that UDP's context 
+    ''' Caches a dictionary which maps a structure and a description of its UDPs to that UDP's context 
     ''' </summary>
     Private _DescriptionToContext As Dictionary(Of String, PartDataFieldInfo)
     ' All the below definitely do not belong to the structures.
@@ -186,19 +186,20 @@ Module AeccStructureExtensions
     ''' </summary>
     <System.Runtime.CompilerServices.Extension>
     Public Function GetContextByDescription(ByVal str As AeccStructure, ByVal description As String) As PartDataFieldInfo
-        ' The cache is shared by the whole module and keyed only by the description. The first
-        ' structure that resolves a description fixes the context for every later structure. Keys
+        ' The cache is shared by the whole module and keyed by the drawing, the structure and the
+        ' description, so each structure resolves its own context. Keys
         ' are case- and space-sensitive even though the match below ignores both.
+        Dim objId As Autodesk.AutoCAD.DatabaseServices.ObjectId = DBObject.FromAcadObject(str)
+        Dim cacheKey As String = objId.Database.GetHashCode.ToString & "|" & objId.ToString & "|" & description
         If _DescriptionToContext Is Nothing Then
             _DescriptionToContext = New Dictionary(Of String, PartDataFieldInfo)
         Else
             Dim found As PartDataFieldInfo
-            If _DescriptionToContext.TryGetValue(description, found) Then
+            If _DescriptionToContext.TryGetValue(cacheKey, found) Then
                 Return found
             End If
         End If
 
-        Dim objId As Autodesk.AutoCAD.DatabaseServices.ObjectId = DBObject.FromAcadObject(str)
         Dim pRec As PartDataRecord = CType(objId.GetObject(OpenMode.ForRead), [Structure]).PartData
         Try
             For Each d As PartDataField In pRec.GetAllDataFields
@@ -208,7 +209,7 @@ Module AeccStructureExtensions
                     toRet.Name = d.Name
                     toRet.Description = d.Description
                     ' Only successful lookups are cached; a miss is searched again on every call.
-                    _DescriptionToContext.Add(description, toRet)
+                    _DescriptionToContext.Add(cacheKey, toRet)
                     Return toRet
                 End If
             Next

@@ -106,20 +106,21 @@ Module AeccStructureExtensions
         End If
     End Sub
     ''' <summary>
-    ''' The cache is module-wide and keyed by the exact description text, not per structure, though
-    ''' matching ignores case and outer spaces.
+    ''' The cache is module-wide and keyed by the drawing, the structure and the exact description
+    ''' text, though matching ignores case and outer spaces.
     ''' </summary>
     Public Function GetContextByDescription(str As Autodesk.AECC.Interop.Pipe.AeccStructure, description As String) As PartDataFieldInfo
+        Dim oid As Autodesk.AutoCAD.DatabaseServices.ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(str)
+        Dim cacheKey As String = oid.Database.GetHashCode.ToString & "|" & oid.ToString & "|" & description
         If _DescriptionToContext Is Nothing Then
             _DescriptionToContext = New Dictionary(Of String, PartDataFieldInfo)
         Else
             Dim desc As PartDataFieldInfo
-            If _DescriptionToContext.TryGetValue(description, desc) Then
+            If _DescriptionToContext.TryGetValue(cacheKey, desc) Then
                 Return desc
             End If
         End If
 
-        Dim oid As Autodesk.AutoCAD.DatabaseServices.ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(str)
         ' This needs an active transaction, and failures here are outside the Try, so they reach
         ' the caller.
         Dim civStructure As Autodesk.Civil.DatabaseServices.Structure = oid.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
@@ -131,7 +132,7 @@ Module AeccStructureExtensions
                     ctx.Context = field.ContextString
                     ctx.Name = field.Name
                     ctx.Description = field.Description
-                    _DescriptionToContext.Add(description, ctx)
+                    _DescriptionToContext.Add(cacheKey, ctx)
                     Return ctx
                 End If
             Next
