@@ -84,10 +84,12 @@ Public Class MovePipeLabels
                     For Each acObjId As ObjectId In objIds
                         ' Objects are opened for write, with erased objects included.
                         Dim acEnt As Entity = acTransMgr.GetObject(acObjId, OpenMode.ForWrite, True)
+                        Dim firstMoveDone As Boolean = False
                         Try
                             oProfileLabel = CType(ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(acEnt.ObjectId.OldIdPtr), AeccPipe.AeccStructureProfileLabel)
 
                             oProfileLabel.Move(arrayPoints, commandPoints)
+                            firstMoveDone = True
                             oProfileLabel.GetBoundingBox(bbLow1, bbHigh1)
 
                             ' From here these variables hold the label's box, not the profile
@@ -104,7 +106,8 @@ Public Class MovePipeLabels
                             oProfileLabel.Move(arrayPoints2, commandPoints2)
                             ed.WriteMessage((vbLf & "You selected: " & acEnt.GetType().FullName & " " & oProfileLabel.Layer & " ") + CObj(oProfileLabel).LabelStyleName)
                         Catch es As Autodesk.AutoCAD.Runtime.Exception
-
+                            If firstMoveDone Then oProfileLabel.Move(commandPoints, arrayPoints)
+                            ed.WriteMessage(vbLf & "Could not move label: " & es.Message)
                         End Try
 
                     Next

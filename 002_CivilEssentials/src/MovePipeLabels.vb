@@ -84,11 +84,13 @@ Public Class MovePipeLabels
                 Dim ss1 As ObjectId
                 For Each ss1 In AnArray
                     Dim ent1 As Entity = CType(myTrans.GetObject(ss1, OpenMode.ForWrite, True), Entity)
-                    ' An AutoCAD runtime error on one entity is ignored, and the loop moves on to
-                    ' the next entity.
+                    ' An AutoCAD runtime error on one entity is reported, any first move is undone,
+                    ' and the loop moves on to the next entity.
+                    Dim firstMoveDone As Boolean = False
                     Try
                         ProfileLabel = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(ent1.ObjectId.OldIdPtr)
                         ProfileLabel.Move(myDeltaPos, myReferencePoint)
+                        firstMoveDone = True
                         ProfileLabel.GetBoundingBox(pt1, pt2)
                         ProfViewRectLowerLeft = New Point3d(pt1)
                         ProfViewRectUpperRight = New Point3d(pt2)
@@ -100,6 +102,8 @@ Public Class MovePipeLabels
                         acCurEd.WriteMessage(vbLf + "You selected: " + ent1.GetType.FullName + " " + ProfileLabel.Layer + " " +
                                              CObj(ProfileLabel).LabelStyleName)
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        If firstMoveDone Then ProfileLabel.Move(myReferencePoint, myDeltaPos)
+                        acCurEd.WriteMessage(vbLf + "Could not move label: " + ex.Message)
                     End Try
                 Next
                 NewTrans.Commit()

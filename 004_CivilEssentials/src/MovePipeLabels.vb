@@ -76,11 +76,13 @@ Public Class MovePipeLabels
                 For Each entid As ObjectId In ids
                     ' True also opens erased objects.
                     Dim ent As Entity = DirectCast(tm.GetObject(entid, OpenMode.ForWrite, True), Entity)
-                    ' An Autodesk runtime failure on one entity skips that entity, and the loop
-                    ' moves on to the next.
+                    ' An Autodesk runtime failure on one entity is reported, any first move is
+                    ' undone, and the loop moves on to the next.
+                    Dim FirstMoveDone As Boolean = False
                     Try
                         structpipelabel = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(ent.ObjectId.OldIdPtr.ToInt64)
                         structpipelabel.Move(ReferenceVector, PipeLabelVector)  'move the label in the vertical direction till bottom of label ~ 0
+                        FirstMoveDone = True
                         ' The box is read after the first move, so the second move is measured
                         ' from the label's new position. The final top Y therefore does not depend
                         ' on the first move.
@@ -96,6 +98,8 @@ Public Class MovePipeLabels
                         structpipelabel.Move(TargetVector, MoveVector)
                         ed.WriteMessage(vbLf + "You selected: " + ent.GetType().FullName + " " + structpipelabel.Layer + " " + CObj(structpipelabel).LabelStyleName)
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        If FirstMoveDone Then structpipelabel.Move(PipeLabelVector, ReferenceVector)
+                        ed.WriteMessage(vbLf + "Could not move label: " + ex.Message)
                     End Try
                 Next
                 myT.Commit()
