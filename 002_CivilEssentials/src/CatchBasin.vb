@@ -382,9 +382,12 @@ Public Class CatchBasin
     ''' throws on a duplicate key.
     ''' </summary>
     Private Shared Function GetCatchBasinInfo(hlpTopic As String) As Boolean
+        Dim priorForm As frmCatchBasin = Nothing
+        If CatchBasinFormDict IsNot Nothing Then CatchBasinFormDict.TryGetValue(Application.DocumentManager.MdiActiveDocument.Name, priorForm)
         Dim AlreadyHadForm As Boolean = HasCatchBasinFormInDict(hlpTopic)
-
-        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(CatchBasinForm)
+        If CatchBasinForm Is Nothing Then Throw New Exception("Catch Basin Info Error")
+        ' A form that HasCatchBasinFormInDict has just shown is not shown again.
+        If CatchBasinForm Is priorForm Then Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(CatchBasinForm)
         If CatchBasinForm.DialogResult = System.Windows.Forms.DialogResult.OK Then
             SurfObjId = CatchBasinForm.SurfaceObjId
             If Not AlreadyHadForm Then

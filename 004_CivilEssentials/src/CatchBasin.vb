@@ -470,8 +470,12 @@ Public Class CatchBasin
     ''' throws, which ends the command step.
     ''' </summary>
     Private Shared Function GetCatchBasinInfo(hlpTopic As String) As Boolean
+        Dim priorForm As frmCatchBasin = Nothing
+        If CatchBasinFormDict IsNot Nothing Then CatchBasinFormDict.TryGetValue(Application.DocumentManager.MdiActiveDocument.Name, priorForm)
         Dim errorFound As Boolean = HasCatchBasinFormInDict(hlpTopic)
-        Application.ShowModalDialog(CatchBasinForm)
+        If CatchBasinForm Is Nothing Then Throw New System.Exception("Catch Basin Info Error")
+        ' A form that HasCatchBasinFormInDict has just shown is not shown again.
+        If CatchBasinForm Is priorForm Then Application.ShowModalDialog(CatchBasinForm)
         If CatchBasinForm.DialogResult = Windows.Forms.DialogResult.OK Then
             SurfObjId = CatchBasinForm.SurfaceObjId
             'add form to the dictionary

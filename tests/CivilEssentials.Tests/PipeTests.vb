@@ -335,6 +335,15 @@ Pipe 111
     End Sub
 
     <Fact>
+    Public Sub CatchBasinShowsItsSettingsOnceWhenTheFirstAreCancelled()
+        Open(Storm & "TinSurface 120
+  Name = EG
+  Vertices = -10,-10,101; 110,-10,101; 110,10,101; -10,10,101
+", "@close cancel", "@select ComboBoxPipePartFamily 0", "@select ComboBoxStructurePartFamily 0", "@select cboSurface EG", "@click cmdOk", "@close cancel")
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorCatchBasinPipeAndStructureCmd """")"))
+    End Sub
+
+    <Fact>
     Public Sub PipeEditorListsEachPipeOnceWhenTheSelectionHoldsAStructure()
         Dim db = Open(Storm)
         Dim names As New List(Of String)
