@@ -577,10 +577,10 @@ Partial Public Class CivilEssentialsEntryPoint
         CoglifeID = objid.OldIdPtr.ToInt64()
         Dim trypoint = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(CoglifeID)
         Dim AttachmentName As String
-        AttachmentName = args.AsArray()(1).ToString()
+        AttachmentName = CStr(args.AsArray()(1).Value)
 
         Dim IDTAG As String
-        IDTAG = args.AsArray()(2).ToString()
+        IDTAG = CStr(args.AsArray()(2).Value)
 
         Util.WriteXData(objid, AttachmentName, IDTAG)
         Return Nothing
