@@ -526,8 +526,7 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
             Using tr As Transaction = db.TransactionManager.StartTransaction()
 
-                ' If this throws, collToRet stays empty and an empty buffer is returned after the
-                ' error message.
+                ' If this throws, the error message is shown and returned as a single string.
                 collToRet = FolderDrawingReferences.GetDrawingXrefsAndDataShortcuts(folderPath)
 
                 tr.Commit()
@@ -539,6 +538,7 @@ Partial Public Class CivilEssentialsEntryPoint
             'Display error message
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
             ed.WriteMessage(vbLf & ex.Message)
+            Return New ResultBuffer(New TypedValue(RTSTR, "Error Reading Drawing References. " & ex.Message))
         End Try
 
         Dim rbfResult As New ResultBuffer()

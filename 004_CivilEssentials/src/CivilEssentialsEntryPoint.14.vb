@@ -305,7 +305,8 @@ Partial Public Class CivilEssentialsEntryPoint
                 tr.Commit()
             End Using
         Catch ex As System.Exception
-
+            Return New ResultBuffer(
+                      New TypedValue(CivilEssentialsEntryPoint.RTSTR, "Error Reading Drawing References. " & ex.Message))
         End Try
 
         ' Each drawing becomes (name (xref ...) ((type name) ...)), for example ("A.dwg" ("B.dwg")

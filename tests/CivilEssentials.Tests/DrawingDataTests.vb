@@ -81,6 +81,14 @@ Public Class DrawingDataTests
     End Sub
 
     <Fact>
+    Public Sub FolderListWithAnUnreadableDrawingGivesTheErrorNotAnEmptyList()
+        HostDrawing()
+        Drawing("bad.dwg", "not a drawing")
+        Dim result = CivilEssentialsEntryPoint.CET_FolderXrefAndDataShortcutList(Args("(""" & folder & """)")).AsArray()
+        Assert.StartsWith("Error Reading Drawing References. ", CStr(result.Single().Value))
+    End Sub
+
+    <Fact>
     Public Sub XrefLayerDialogListsMismatchedColoursAndResetTakesTheXrefs()
         Dim db = HostDrawing()
         Dim listed As String = Nothing
