@@ -361,9 +361,9 @@ missing_PVI:
         Dim largs As List(Of TypedValue) = argarr.ToList
 
         Try
-            ' The name is taken from the second argument and the first is never read. A call
-            ' therefore needs at least two arguments.
-            Dim ReactorName = largs(1).Value.ToString
+            ' The name is taken from the last argument, so a call with the name alone works, as
+            ' does one with a first argument before it.
+            Dim ReactorName = largs(largs.Count - 1).Value.ToString
 
             Dim Reactor As ReactorClassification
             If ReactorTracker.TryGetReactorClassification(ReactorName, Reactor) Then

@@ -167,9 +167,8 @@ Module LabelExtensions
                                 ' position, not at the anchor. Returns False when the point does
                                 ' not project onto the alignment.
                                 If almt.StationOffsetWithCheck(lbl.LabelLocation.X, lbl.LabelLocation.Y, s, o) Then
-                                    ' The bounds are strict, so a label exactly at the start or
-                                    ' end station gets -99999.
-                                    If prof.StartingStation < s And s < prof.EndingStation Then
+                                    ' A label outside the profile's stations gets -99999.
+                                    If prof.StartingStation <= s And s <= prof.EndingStation Then
                                         outtuple.Add(New Tuple(Of String, Double)(prof.Name, prof.ElevationAt(s)))
                                     Else
                                         outtuple.Add(New Tuple(Of String, Double)(prof.Name, -99999))
@@ -210,7 +209,7 @@ Module LabelExtensions
                                 Dim s As Double = Double.MaxValue
                                 Dim o As Double = Double.MaxValue
                                 If almt.StationOffsetWithCheck(lbl.AnchorInfo.Location.X, lbl.AnchorInfo.Location.Y, s, o) Then
-                                    If prof.StartingStation < s And s < prof.EndingStation Then
+                                    If prof.StartingStation <= s And s <= prof.EndingStation Then
                                         outtuple.Add(New Tuple(Of String, Double)(prof.Name, prof.ElevationAt(s)))
                                     Else
                                         outtuple.Add(New Tuple(Of String, Double)(prof.Name, -99999))

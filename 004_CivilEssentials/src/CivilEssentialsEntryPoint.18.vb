@@ -340,9 +340,10 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim returnBuffer As New ResultBuffer()
         Dim reactorClassification As ReactorClassification
         Try
-            ' The name is read from the second argument, and the first argument is not used. A
-            ' call with a single argument throws and returns error text.
-            If ReactorTracker.TryGetReactorClassification(argsTyped(1).Value.ToString, reactorClassification) Then
+            ' The name is read from the last argument, so a call with the name alone works, as
+            ' does one with a first argument before it. A call with no arguments throws and
+            ' returns error text.
+            If ReactorTracker.TryGetReactorClassification(argsTyped(argsTyped.Count - 1).Value.ToString, reactorClassification) Then
                 returnBuffer.Add(New TypedValue(LispDataType.ListBegin))
                 returnBuffer.Add(New TypedValue(LispDataType.Text, reactorClassification.Name))
                 returnBuffer.Add(New TypedValue(LispDataType.Text, reactorClassification.Description))

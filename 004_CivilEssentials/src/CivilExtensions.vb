@@ -175,11 +175,10 @@ Module LabelExtensions
                                 Dim stin As Double = Double.MaxValue
                                 Dim offin As Double = Double.MaxValue
                                 If AlignmentExtensions.StationOffsetWithCheck(align, lbl.LabelLocation.X, lbl.LabelLocation.Y, stin, offin) Then
-                                    ' Bounds are strict, so a datum exactly at the start or end
-                                    ' station counts as outside. Outside stations and a failed
-                                    ' station lookup both give -99999, not NaN; callers must test
-                                    ' for both.
-                                    If profc.StartingStation < stin And stin < profc.EndingStation Then
+                                    ' The start and end stations count as inside. Outside stations
+                                    ' and a failed station lookup both give -99999, not NaN;
+                                    ' callers must test for both.
+                                    If profc.StartingStation <= stin And stin <= profc.EndingStation Then
                                         Dim elv As Double = profc.ElevationAt(stin)
                                         ' We got a station, generate the tuple.
                                         Dim tpl As New Tuple(Of String, Double)(profc.Name, elv)
@@ -229,9 +228,9 @@ Module LabelExtensions
                                 Dim stin As Double = Double.MaxValue
                                 Dim offin As Double = Double.MaxValue
                                 If AlignmentExtensions.StationOffsetWithCheck(align, lbl.AnchorInfo.Location.X, lbl.AnchorInfo.Location.Y, stin, offin) Then
-                                    ' Strict bounds: stations at either end give -99999, as does a
-                                    ' failed lookup below.
-                                    If profc.StartingStation < stin And stin < profc.EndingStation Then
+                                    ' Stations outside the profile give -99999, as does a failed
+                                    ' lookup below.
+                                    If profc.StartingStation <= stin And stin <= profc.EndingStation Then
                                         Dim elv As Double = profc.ElevationAt(stin)
                                         ' We got a station, generate the tuple.
                                         Dim tpl As New Tuple(Of String, Double)(profc.Name, elv)

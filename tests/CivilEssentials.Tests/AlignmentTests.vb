@@ -491,6 +491,21 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub TangentStartLabelAtTheProfileStartTakesTheProfileElevation()
+        host = Start(LabelDrawing & "LabelGroup 290
+  FeatureId = #110
+  LabelType = TangentStart
+  StyleId = #200
+LabelGroupSubEntity
+  AnchorLocation = 0,0,0
+  ReferenceTargets = 202=#130
+")
+        Dim id = CType(CType(host.CallLisp("(NET_AlignmentLabelToPoint #290)"), ResultBuffer).AsArray().Single().Value, ObjectId)
+        Assert.Equal(100, CType(id.GetObject(OpenMode.ForRead), CogoPoint).Location.Z)
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub LabelCommandSettingsTakeKnownStylesOnly()
         host = Start(LabelDrawing)
         Assert.Equal("nil", Lisp("(ce_UpdateAddSegmentCurveLabelCommandSettings ""Curve Std"")"))

@@ -123,6 +123,7 @@ Public Class RelationshipTests
         StandIn.CommandLine.SetInput(New StringReader("@click chkAll" & vbLf & "@click cmdOk" & vbLf))
         Assert.Equal("""Success""", Lisp("(NET_ShowReactors)"))
         Assert.Equal("(""InvertLabels"" ""invert labels"" T)", Lisp("(NET_GetReactorToTrack nil ""InvertLabels"")"))
+        Assert.Equal("(""InvertLabels"" ""invert labels"" T)", Lisp("(NET_GetReactorToTrack ""InvertLabels"")"))
         Assert.Contains("<IsEnabled>true</IsEnabled>", File.ReadAllText(CivilEssentials.ReactorTracker.XMLInformationFileLocation))
     End Sub
 
