@@ -173,12 +173,14 @@ Partial Public Class CivilEssentialsEntryPoint
 
         '~~~~~~~~~~~~~~~Convert Data to Pass to Lisp~~~~~~~~~~~~~~~~~~~~~~~~~~~~
         'If Command was "OK" then export Selected Data
+        Dim result As ResultBuffer = Nothing
         If frm4Selection.ExitMethod = "OK" Then
-            Return (Move2DimensionalStringArraytoResultBuffer(frm4Selection.DataArray))
+            result = Move2DimensionalStringArraytoResultBuffer(frm4Selection.DataArray)
         End If
+        frm4Selection.Dispose()
 
         'if the Exit Method is Cancel, then exit and return no list.
-        Return Nothing
+        Return result
 
     End Function
 #End Region

@@ -86,8 +86,8 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' <remarks></remarks>
     <CommandMethod("CEShowRelationship")>
     Public Sub CE_Show_Relationship()
-        ' The loop ends when the user presses Enter at the prompt, or when the form reports that
-        ' no more picks are wanted.
+        ' The loop ends when the user presses Enter or Escape at the prompt, or when the form
+        ' reports that no more picks are wanted.
         Dim more As Boolean = True
 
         Dim dfrmDiagnose As New frmRelationshipDiagnose
@@ -98,8 +98,8 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim AEApplication As aeccUiLib.AeccApplication = ceApp.AeccCOMApp
         Dim AEAEDoc As aeccUiLib.AeccDocument = AEApplication.ActiveDocument
 
-        ' Any status other than None or OK, such as a cancel, leaves more unchanged, so the user
-        ' is prompted again.
+        ' Any status other than None, Cancel or OK leaves more unchanged, so the user is prompted
+        ' again.
         Do While more = True
             Dim peo As New PromptEntityOptions(vbCrLf & "Select a entity: ")
             ' AllowNone makes a bare Enter return PromptStatus.None, which is the normal way to
@@ -108,7 +108,7 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim per As PromptEntityResult
             per = AEEditor.GetEntity(peo)
 
-            If per.Status = PromptStatus.None Then
+            If per.Status = PromptStatus.None Or per.Status = PromptStatus.Cancel Then
                 more = False
             ElseIf per.Status = PromptStatus.OK Then
 

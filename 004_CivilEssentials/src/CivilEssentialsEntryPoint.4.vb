@@ -131,10 +131,12 @@ Public Function ce_pipeSpanningDownStream(ByVal args As ResultBuffer) As ResultB
 
         ' Option Compare Text makes this comparison, and every other string = test in this file,
         ' ignore case.
+        Dim aa_Result As ResultBuffer = Nothing
         If ThicknessForm.ExitMethod = "OK" Then
-            Return Me.Move2DimensionalStringArraytoResultBuffer(ThicknessForm.DataArray)
+            aa_Result = Me.Move2DimensionalStringArraytoResultBuffer(ThicknessForm.DataArray)
         End If
-        Return Nothing
+        ThicknessForm.Dispose()
+        Return aa_Result
     End Function
 #End Region
 #Region "No Longer Used Excel Connection"
@@ -730,13 +732,13 @@ Public Function NET_GridToGround(ByVal args As ResultBuffer) As ResultBuffer
         Dim myACADAPP As Autodesk.AutoCAD.Interop.AcadApplication = ceApp.AcadCOMApp
         Dim MyDoc As AeccDocument = ceApp.AeccCOMApp.ActiveDocument
 
-        ' Pressing Enter at the prompt ends the loop. After a pick, the form's PickMore decides
-        ' whether to continue. Any other status, Escape included, prompts again.
+        ' Pressing Enter or Escape at the prompt, or cancelling the command, ends the loop. After
+        ' a pick, the form's PickMore decides whether to continue. Any other status prompts again.
         Do While ab_Keep_Going
             Dim peo As PromptEntityOptions = New PromptEntityOptions(vbCrLf & "Select a entity: ")
             peo.AllowNone = True
             Dim per As PromptEntityResult = ed.GetEntity(peo)
-            If per.Status = PromptStatus.None Then
+            If per.Status = PromptStatus.None Or per.Status = PromptStatus.Cancel Then
                 ab_Keep_Going = False
             ElseIf per.Status = PromptStatus.OK Then
                 ' The COM document looks objects up by the old integer id, which is why OldIdPtr

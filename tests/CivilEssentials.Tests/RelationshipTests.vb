@@ -295,6 +295,13 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub EscapeAtTheDiagnosePickEndsTheCommand()
+        Open()
+        Dim run = Threading.Tasks.Task.Run(Function() Command("CEShowRelationship", "*cancel*"))
+        Assert.True(run.Wait(10000), "the pick was asked again after Escape")
+    End Sub
+
+    <Fact>
     Public Sub RelationshipManagerStopsAtTheLicenceButItsFormListsAPickedBlocksAttributes()
         Open()
         ' the licence stand-in refuses: the licence message is shown and the manager is not
