@@ -404,7 +404,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
 
                 Dim res As ResultBuffer = Nothing
-                res = New ResultBuffer(New TypedValue(1, val))
+                res = New ResultBuffer(New TypedValue(RTSTR, val))
 
                 Return res
 

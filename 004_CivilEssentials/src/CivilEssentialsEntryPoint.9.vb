@@ -129,7 +129,7 @@ Partial Public Class CivilEssentialsEntryPoint
                 ' The commit runs whether or not a component matched. The caller has to read the
                 ' returned text, "Success" or "Component Not Found", to tell the two apart.
                 acTrans.Commit()
-                Return New ResultBuffer(New TypedValue(1, returnValue))
+                Return New ResultBuffer(New TypedValue(RTSTR, returnValue))
             End Using
         Catch ex As System.Exception
             Return New ResultBuffer(New TypedValue(RTSTR, ex.Message))
