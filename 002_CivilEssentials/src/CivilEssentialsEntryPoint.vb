@@ -56,6 +56,8 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunctionAttribute("CE_Create_AeccPoint")>
     Public Function CE_Create_AeccPoint(args As ResultBuffer) As Integer
 
+        ' A call with no arguments passes Nothing: it gets the too-few-arguments message.
+        If args Is Nothing Then args = New ResultBuffer()
         'Check to see if there are too many arguments
         If args.AsArray.Length > 6 Then
             ' The message imitates the format of AutoLISP's own errors, so it reads like a
@@ -151,6 +153,8 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunctionAttribute("CE_Create_AeccPoint2")>
     Public Function CE_Create_AeccPoint2(args As ResultBuffer) As Integer
 
+        ' A call with no arguments passes Nothing: it gets the too-few-arguments message.
+        If args Is Nothing Then args = New ResultBuffer()
         'Check to see if there are too many arguments
         If args.AsArray.Length > 7 Then
             Util.Print_To_Command_Line("; error: too many arguments")
@@ -233,7 +237,7 @@ Partial Public Class CivilEssentialsEntryPoint
     Public Function CE_Create_Multiple_AeccPoint(args As ResultBuffer)
 
         'Check minimum argument count
-        If args.AsArray.Length < 5 Then
+        If args Is Nothing OrElse args.AsArray.Length < 5 Then
             Util.Print_To_Command_Line("; error: too few arguments")
             Return Nothing  ' Temporary Value 
         End If

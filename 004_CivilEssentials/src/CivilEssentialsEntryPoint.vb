@@ -76,7 +76,8 @@ Partial Public Class CivilEssentialsEntryPoint
         Public Function CE_Create_AeccPoint(ByVal args As ResultBuffer) As Integer
 
         ' Exactly six arguments are accepted, in this order: x, y, raw description, point group,
-        ' z, point style.
+        ' z, point style. A call with no arguments passes Nothing and gets the too-few message.
+        If args Is Nothing Then args = New ResultBuffer()
         If args.AsArray().Length > 6 Then
             Util.Print_To_Command_Line("; error: too many arguments")
             Return 0
@@ -164,7 +165,9 @@ Partial Public Class CivilEssentialsEntryPoint
 
 
         ' Exactly seven arguments are accepted, in this order: x, y, raw description, point group,
-        ' elevation, z, point style.
+        ' elevation, z, point style. A call with no arguments passes Nothing and gets the too-few
+        ' message.
+        If args Is Nothing Then args = New ResultBuffer()
         If args.AsArray().Length > 7 Then
             Util.Print_To_Command_Line("; error: too many arguments")
             Return 0
@@ -237,7 +240,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
         ' The expected layout is: description text, point group text, ListBegin, one or more
         ' Point3d items, ListEnd.
-        If args.AsArray().Length < 5 Then
+        If args Is Nothing OrElse args.AsArray().Length < 5 Then
             Util.Print_To_Command_Line("; error: too few arguments")
             Return Nothing
         Else
