@@ -32,7 +32,7 @@ Partial Public Class CivilEssentialsEntryPoint
                     Dim surfLabel = DirectCast(CivilLabel.GetObject(OpenMode.ForRead), SurfaceSlopeLabel)
                     out.Add(New TypedValue(RTSTR, surfLabel.SlopeLabelType.ToString))
                     If surfLabel.SlopeLabelType = SurfaceSlopeLabelType.TwoPoint Then
-                        out.Add(New TypedValue(RTPOINT, surfLabel.Location2))
+                        out.Add(New TypedValue(RT3DPOINT, surfLabel.Location2))
                     End If
                 ElseIf CivilLabel.ObjectClass.Name.ToUpper = "AECCDBGENERALLABEL" Then
                     Dim entId = lab.FeatureId

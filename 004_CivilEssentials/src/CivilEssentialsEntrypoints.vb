@@ -52,7 +52,7 @@ Partial Public Class CivilEssentialsEntryPoint
                     Dim surfaceThing As CivDB.SurfaceSlopeLabel = TryCast(labelObjectID.GetObject(OpenMode.ForRead), CivDB.SurfaceSlopeLabel)
                     results.Add(New TypedValue(RTSTR, surfaceThing.SlopeLabelType.ToString))
                     If surfaceThing.SlopeLabelType = CivDB.SurfaceSlopeLabelType.TwoPoint Then
-                        results.Add(New TypedValue(RTPOINT, surfaceThing.Location2))
+                        results.Add(New TypedValue(RT3DPOINT, surfaceThing.Location2))
                     End If
                 ElseIf labelObjectID.ObjectClass.Name.ToUpper = "AECCDBGENERALLABEL" Then
                     curveID = Label.FeatureId
@@ -96,7 +96,7 @@ Partial Public Class CivilEssentialsEntryPoint
                         If textComponent.Text.Contents.Value.Contains("General Segment Start") And secondEnd = False Then
                             Dim returnPoint As New Acad.Geometry.Point3d
                             Dim locationParam As Integer
-                            locationParam = curve.GetParameterAtPoint(curve.GetClosestPointTo(Label.AnchorInfo.Location, plane.Normal, False))
+                            locationParam = Math.Truncate(curve.GetParameterAtPoint(curve.GetClosestPointTo(Label.AnchorInfo.Location, plane.Normal, False)))
                             results.Add(New TypedValue(RTSTR, "StartPoint"))
                             ' When the anchor resolves to the final vertex, the point one vertex
                             ' back is returned, so the result is always the start of a real
