@@ -481,13 +481,9 @@ Module CivilDocumentExtensions
     <System.Runtime.CompilerServices.Extension()>
     Public Function GetProfileViewObjIds(ByVal civDoc As CivilDocument) As List(Of ObjectId)
         Dim oIds As New List(Of ObjectId)
-        ' Profile views from site alignments and siteless alignments are both gathered into one
-        ' list.
+        ' GetAlignmentIds gives every alignment in the drawing, siteless ones included, so each
+        ' profile view is listed once.
         For Each aId As ObjectId In civDoc.GetAlignmentIds()
-            Dim align As Alignment = TryCast(aId.GetObject(OpenMode.ForRead), Alignment)
-            oIds.AddRange(align.GetProfileViewIds().ToList)
-        Next
-        For Each aId As ObjectId In civDoc.GetSitelessAlignmentIds()
             Dim align As Alignment = TryCast(aId.GetObject(OpenMode.ForRead), Alignment)
             oIds.AddRange(align.GetProfileViewIds().ToList)
         Next

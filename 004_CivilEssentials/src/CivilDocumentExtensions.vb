@@ -415,13 +415,9 @@ Module CivilDocumentExtensions
     <Extension()> _
     Public Function GetProfileViewObjIds(ByVal civDoc As CivilDocument) As List(Of ObjectId)
         Dim pvIdList As New List(Of ObjectId)
-        ' Profile views are gathered from both site and siteless alignments, so the list covers
-        ' every alignment in the drawing.
+        ' GetAlignmentIds gives every alignment in the drawing, siteless ones included, so each
+        ' profile view is listed once.
         For Each alignID As ObjectId In civDoc.GetAlignmentIds()
-            Dim oAlign As Alignment = TryCast(alignID.GetObject(OpenMode.ForRead), Alignment)
-            pvIdList.AddRange(oAlign.GetProfileViewIds.ToList)
-        Next
-        For Each alignID As ObjectId In civDoc.GetSitelessAlignmentIds()
             Dim oAlign As Alignment = TryCast(alignID.GetObject(OpenMode.ForRead), Alignment)
             pvIdList.AddRange(oAlign.GetProfileViewIds.ToList)
         Next

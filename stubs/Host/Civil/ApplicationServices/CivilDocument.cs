@@ -11,7 +11,6 @@ namespace Autodesk.Civil.ApplicationServices
         public CogoPointCollection CogoPoints => new CogoPointCollection(Database);
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Select(a => a.ObjectId).ToArray());
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetPipeNetworkIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Network>().Select(n => n.ObjectId).ToArray());
-        public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSitelessAlignmentIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Alignment>().Where(a => a.SiteId.IsNull).Select(a => a.ObjectId).ToArray());
         /// <summary>The surfaces of the drawing.</summary>
         public Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection GetSurfaceIds() => new Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection(Database.Live<Surface>().Select(s => s.ObjectId).ToArray());
         public PointGroupCollection PointGroups => new PointGroupCollection(Database);
