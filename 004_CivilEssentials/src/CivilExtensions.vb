@@ -266,6 +266,7 @@ Module LabelExtensions
                 Dim txt As DBText = ent
                 lblVals.Add(txt.TextString)
             End If
+            ent.Dispose()
         Next
         If lblVals.Any Then
             Return String.Join(" ", lblVals)
@@ -310,9 +311,9 @@ Module LabelExtensions
 
                 If Not lbl.Reversed Then
                     ' if label is reversed, then the ???pointatparameter is actually the end pt.
-                    Return If(New LineSegment2d(startpt, endpt).MidPoint.Equals(v_midpt), "Line", "Curve")
+                    Return If(New LineSegment2d(startpt, endpt).MidPoint.IsEqualTo(v_midpt), "Line", "Curve")
                 Else
-                    Return If(New LineSegment2d(endpt, startpt).MidPoint.Equals(v_midpt), "Line", "Curve")
+                    Return If(New LineSegment2d(endpt, startpt).MidPoint.IsEqualTo(v_midpt), "Line", "Curve")
                 End If
         End Select
 

@@ -480,6 +480,22 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub LabelOnAStraightSegmentWhoseMidpointRoundsIsALine()
+        ' (0.1 + 0.7) / 2 and 0.1 + 0.6 / 2 differ in the last bit
+        host = Start(LabelDrawing & "Polyline 300
+  Vertices = 0.1,0.2; 0.7,1.1
+  Bulges = 0; 0
+GeneralSegmentLabel 301
+  StyleId = #203
+  FeatureId = #300
+  Ratio = 0.5
+  AnchorLocation = 0.4,0.65,0
+")
+        Assert.Equal("""Line""", Lisp("(ce_GetLineOrCurveLabelProperties #301)"))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub AlignmentLabelGroupBecomesPointsWithStationsAndProfileElevations()
         host = Start(LabelDrawing)
         Dim ids = CType(host.CallLisp("(NET_AlignmentLabelToPoint #230)"), ResultBuffer).AsArray().Select(Function(v) CType(CType(v.Value, ObjectId).GetObject(OpenMode.ForRead), CogoPoint)).ToList()
