@@ -304,7 +304,10 @@ Friend Class ceRelationshipStationOffsetSlopeDelta
     'Call this method to make the update
     Public Sub UpdateTarget()
         Dim IsChanged As Boolean = False
-       
+        ' A link marked broken at load time is never evaluated.
+        If _IsRelationshipBroken Then
+            Return
+        End If
         UpdateByStationOffsetSlopeDelta(xmlDefinition)
 
     End Sub

@@ -541,7 +541,10 @@ Class ceRelationshipStationOffsetSlopeDelta
     ''' effect on the next update.
     ''' </summary>
     Public Sub UpdateTarget()
-        UpdateByStationOffsetSlopeDelta(xmlDefinition)
+        ' Broken links are skipped, so the item's Z is left as it was.
+        If Not _IsRelationshipBroken Then
+            UpdateByStationOffsetSlopeDelta(xmlDefinition)
+        End If
     End Sub
     Private Sub UpdateByStationOffsetSlopeDelta(ByVal RelationshipNode As XmlNode)
         ' First: get the update point, then get the reference profile
@@ -589,7 +592,8 @@ Class ceRelationshipStationOffsetSlopeDelta
     End Sub
 
     Public Overrides Function ToString() As String
-        Return "Relationship= Profile Station Offse to Point Slope and Delta | " & _ReferenceLine.ToString & " | " & _UpdateItem.ToString
+        ' Either part may be Nothing after a failed load, so each is checked before use.
+        Return "Relationship= Profile Station Offse to Point Slope and Delta | " & If(_ReferenceLine Is Nothing, "Reference Profile is in ERROR", _ReferenceLine.ToString) & " | " & If(_UpdateItem Is Nothing, "Update Point is in ERROR", _UpdateItem.ToString)
     End Function
     Public Function ToDescription(ByVal Indent As Integer) As String
         ToDescription = ""
