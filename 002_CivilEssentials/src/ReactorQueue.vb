@@ -358,7 +358,7 @@ Partial Module Global_Relationship
                                 'add only handles that are NOT in the list
 
                                 For jj = 0 To UBound(AllItemsToBeUpdated)
-                                    If AllItemsToBeUpdated(jj) = strHand OrElse PathExists(Edges, AllItemsToBeUpdated(jj), strHand) Then
+                                    If PathExists(Edges, AllItemsToBeUpdated(jj), strHand) Then
                                         ' the item leads back to this handle
                                         'circular reference- Cancelling
                                         Return True '  CIRCULAR REFERENCE FOUND

@@ -303,7 +303,7 @@ Module Global_Relationship
                                     ' A target that leads back to this handle closes a loop,
                                     ' and that counts as circular. A target reached twice is only
                                     ' a duplicate update.
-                                    If itm = handle OrElse PathExists(Edges, itm, handle) Then
+                                    If PathExists(Edges, itm, handle) Then
                                         Return True
                                     End If
                                     Edges.Add(New String() {handle, itm})

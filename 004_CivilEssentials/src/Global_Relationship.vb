@@ -915,7 +915,7 @@ Module Global_Relationship
                                     ' A hit means this target already leads back to the handle
                                     ' being read. That counts as circular and abandons the whole
                                     ' update pass.
-                                    If strItems(index3) = StrHand OrElse PathExists(Edges, strItems(index3), StrHand) Then
+                                    If PathExists(Edges, strItems(index3), StrHand) Then
                                         Return True
                                     Else
                                         Edges.Add(New String() {StrHand, strItems(index3)})
