@@ -534,11 +534,9 @@ ProfilePVI
         host.Stop()
     End Sub
 
-    <Fact>
-    Public Sub StormSewerExportWritesABendAsItsDeflectionNotAFullTurnBack()
-        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
-        ' P0 comes into MH1 from MH0 to the south, so P1 turns a quarter turn into it
-        Start("Structure 154
+    ''' <summary>Manhole MH0 to the south of MH1, and pipe P0 from it into MH1.</summary>
+    Private Const PipeFromTheSouth As String =
+"Structure 154
   Name = MH0
   NetworkId = #150
   Location = 10,-50,101
@@ -553,7 +551,13 @@ Pipe 162
   StartStructureId = #154
   EndStructureId = #151
   SizeName = 300 mm Concrete Pipe
-", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
+"
+
+    <Fact>
+    Public Sub StormSewerExportWritesABendAsItsDeflectionNotAFullTurnBack()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        ' P0 comes into MH1 from MH0 to the south, so P1 turns a quarter turn into it
+        Start(PipeFromTheSouth, "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
               "@click ButtonCreateFile", "@close ok")
         Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
         Assert.EndsWith(".00090.000 0", File.ReadAllLines(f & ".D10")(8).TrimEnd())
@@ -564,22 +568,7 @@ Pipe 162
     Public Sub StormSewerExportWritesTheAngleOfASingleLateralInTheFirstLateralsColumn()
         Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
         ' P0, P1 and P2 are picked; L1, outside the selection, comes into MH2 from the north
-        Start("Structure 154
-  Name = MH0
-  NetworkId = #150
-  Location = 10,-50,101
-  RimElevation = 101.5
-  SumpElevation = 97
-  SizeName = 1200 mm dia Concentric Cylindrical Structure
-Pipe 162
-  Name = P0
-  NetworkId = #150
-  StartPoint = 10,-50,98
-  EndPoint = 10,0,97.3
-  StartStructureId = #154
-  EndStructureId = #151
-  SizeName = 300 mm Concrete Pipe
-Structure 155
+        Start(PipeFromTheSouth & "Structure 155
   Name = MH4
   NetworkId = #150
   Location = 60,40,100
