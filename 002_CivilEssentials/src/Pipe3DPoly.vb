@@ -355,14 +355,17 @@ Public Class Pipe3DPoly
                 If pipeToUseNET.SubEntityType = PartSubEntityType.Curve Then
                     If pipe3DPolyFrm.CommandSettings.ShouldOutput3DPolyline Then
                         FillPipeCurveInformation(False, pipeToUseNET, pipe3DPolyFrm.CommandSettings, ptList)
-                    Else
                         FillPipeEndInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
+                    Else
+                        Dim prevPipePtIdx = ptList.Count - 1
+                        FillPipeEndInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
+                        Dim thisPipePtIdx = Math.Min(prevPipePtIdx + 1, ptList.Count - 1)
                         ' A feature line keeps a curved pipe as its end points with a bulge. The
-                        ' bulge sits on the second-to-last point, the vertex that starts the arc
-                        ' segment. 3D polylines hold no bulges, so for them the curve is sampled
-                        ' instead.
-                        Dim bulge As Object = PressuePipeFeatureLines.GetArcBulge(ptList(ptList.Count - 2).Location, pipeToUseNET.GetPointAtParam((pipeToUseNET.EndParam - pipeToUseNET.StartParam) / 2), ptList(ptList.Count - 1).Location)
-                        ptList(ptList.Count - 2).Bulge = CDbl(bulge)
+                        ' bulge sits on the last high-end point, the vertex that starts the arc
+                        ' segment to the first low-end point. 3D polylines hold no bulges, so for
+                        ' them the curve is sampled instead.
+                        Dim bulge As Object = PressuePipeFeatureLines.GetArcBulge(ptList(prevPipePtIdx).Location, pipeToUseNET.GetPointAtParam((pipeToUseNET.StartParam + pipeToUseNET.EndParam) / 2), ptList(thisPipePtIdx).Location)
+                        ptList(prevPipePtIdx).Bulge = CDbl(bulge)
                     End If
                 Else
                     FillPipeEndInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
@@ -372,10 +375,13 @@ Public Class Pipe3DPoly
                 If pipeToUseNET.SubEntityType = PartSubEntityType.Curve Then
                     If pipe3DPolyFrm.CommandSettings.ShouldOutput3DPolyline Then
                         FillPipeCurveInformation(True, pipeToUseNET, pipe3DPolyFrm.CommandSettings, ptList)
-                    Else
                         FillPipeStartInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
-                        Dim bulge As Object = PressuePipeFeatureLines.GetArcBulge(ptList(ptList.Count - 2).Location, pipeToUseNET.GetPointAtParam((pipeToUseNET.EndParam - pipeToUseNET.StartParam) / 2), ptList(ptList.Count - 1).Location)
-                        ptList(ptList.Count - 2).Bulge = CDbl(bulge)
+                    Else
+                        Dim prevPipePtIdx = ptList.Count - 1
+                        FillPipeStartInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
+                        Dim thisPipePtIdx = Math.Min(prevPipePtIdx + 1, ptList.Count - 1)
+                        Dim bulge As Object = PressuePipeFeatureLines.GetArcBulge(ptList(prevPipePtIdx).Location, pipeToUseNET.GetPointAtParam((pipeToUseNET.StartParam + pipeToUseNET.EndParam) / 2), ptList(thisPipePtIdx).Location)
+                        ptList(prevPipePtIdx).Bulge = CDbl(bulge)
                     End If
                 Else
                     FillPipeStartInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)

@@ -275,20 +275,21 @@ Public Class Pipe3DPoly
                 'Start is high end
                 FillPipeStartInformation(False, pipeToUse, p, ptList, pipe3DPolyFrm.CommandSettings)
                 If pipeToUse.SubEntityType = PipeSubEntityType.Curved Then
-                    ' In 3D polyline mode a curved pipe gets sampled points along its curve and no
-                    ' points at its low end. Feature lines instead use the end points and a bulge.
+                    ' In 3D polyline mode a curved pipe gets sampled points along its curve followed
+                    ' by its low-end points. Feature lines instead use the end points and a bulge.
                     If Not pipe3DPolyFrm.CommandSettings.ShouldOutput3DPolyline Then
+                        Dim prevPipePtIdx = ptList.Count - 1
                         FillPipeEndInformation(True, pipeToUse, p, ptList, pipe3DPolyFrm.CommandSettings)
-                        Dim prevPipePtIdx = ptList.Count - 2
-                        Dim thisPipePtIdx = ptList.Count - 1
+                        Dim thisPipePtIdx = Math.Min(prevPipePtIdx + 1, ptList.Count - 1)
                         ' A point halfway through the parameter span is the third point that fixes
                         ' the arc. The bulge is stored on the earlier vertex because a polyline
                         ' bulge describes the segment leaving that vertex.
-                        Dim bulge = PressuePipeFeatureLines.GetArcBulge(ptList.Item(prevPipePtIdx).Location, pipeToUse.GetPointAtParam((pipeToUse.EndParam - pipeToUse.StartParam) / 2), ptList.Item(thisPipePtIdx).Location)
+                        Dim bulge = PressuePipeFeatureLines.GetArcBulge(ptList.Item(prevPipePtIdx).Location, pipeToUse.GetPointAtParam((pipeToUse.StartParam + pipeToUse.EndParam) / 2), ptList.Item(thisPipePtIdx).Location)
                         ptList.Item(prevPipePtIdx).Bulge = bulge    'Set bulge in prev point equal to the bulge
                     Else
                         'Add points along the curve for the 3d polyline
                         FillPipeCurveInformation(False, pipeToUse, pipe3DPolyFrm.CommandSettings, ptList)
+                        FillPipeEndInformation(True, pipeToUse, p, ptList, pipe3DPolyFrm.CommandSettings)
                     End If
                 Else
                     'Straight pipe, add the end condition
@@ -299,14 +300,15 @@ Public Class Pipe3DPoly
                 FillPipeEndInformation(False, pipeToUse, p, ptList, pipe3DPolyFrm.CommandSettings)
                 If pipeToUse.SubEntityType = PipeSubEntityType.Curved Then
                     If Not pipe3DPolyFrm.CommandSettings.ShouldOutput3DPolyline Then
+                        Dim prevPipePtIdx = ptList.Count - 1
                         FillPipeStartInformation(True, pipeToUse, p, ptList, pipe3DPolyFrm.CommandSettings)
-                        Dim prevPipePtIdx = ptList.Count - 2
-                        Dim thisPipePtIdx = ptList.Count - 1
-                        Dim bulge = PressuePipeFeatureLines.GetArcBulge(ptList.Item(prevPipePtIdx).Location, pipeToUse.GetPointAtParam((pipeToUse.EndParam - pipeToUse.StartParam) / 2), ptList.Item(thisPipePtIdx).Location)
+                        Dim thisPipePtIdx = Math.Min(prevPipePtIdx + 1, ptList.Count - 1)
+                        Dim bulge = PressuePipeFeatureLines.GetArcBulge(ptList.Item(prevPipePtIdx).Location, pipeToUse.GetPointAtParam((pipeToUse.StartParam + pipeToUse.EndParam) / 2), ptList.Item(thisPipePtIdx).Location)
                         ptList.Item(prevPipePtIdx).Bulge = bulge    'Set bulge in prev point equal to the bulge
                     Else
                         'Add points along the curve for the 3d polyline
                         FillPipeCurveInformation(True, pipeToUse, pipe3DPolyFrm.CommandSettings, ptList)
+                        FillPipeStartInformation(True, pipeToUse, p, ptList, pipe3DPolyFrm.CommandSettings)
                     End If
                 Else
                     'Straight pipe, add the start condition
