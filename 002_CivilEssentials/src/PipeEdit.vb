@@ -60,6 +60,7 @@ Partial Public Class PipeEdit
 
             ' Disable the processing of any events while processing a column change
             AllowProcessRowChangedEvent = False
+            Try
 
             AdjustStructureChanges(columnName, TempRow, NextRow, PrevRow)
 
@@ -91,11 +92,13 @@ Partial Public Class PipeEdit
             AdjustEndStructureDrop(columnName, PrevInfo, NewInfo, NextRow, PrevRow)
 
 
+            Finally
             ' You can not have any two row property changing events at the same time
             ' This is because it will cause the event to continously fire setting off the deadlock
             ' So, 1st disable the event, making the change should not set off another event
             ' 2nd after the event is done make sure you enable the event again so you konw the downstream changes will fire 
             AllowProcessRowChangedEvent = True
+            End Try
         End Sub
 
         Private Sub AdjustStructureChanges(ByRef columnName As String, ByRef TempRow As PipeEditTableRow, ByRef NextRow As PipeEditTableRow, ByRef PrevRow As PipeEditTableRow)

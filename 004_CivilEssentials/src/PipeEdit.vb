@@ -55,6 +55,7 @@ Partial Class PipeEdit
                     ' ColumnChanged again on this table. Clearing the flag keeps those nested
                     ' events from cascading and from overwriting PreviousValue.
                     AllowProcessRowChangedEvent = False
+                    Try
 
                     AdjustStructureChanges(TempColName, TempRow, NextRow, PrevRow)
 
@@ -102,7 +103,9 @@ Partial Class PipeEdit
 
                     AdjustEndStructureDrop(TempColName, PrevInfo, NewInfo, NextRow, PrevRow)
 
+                    Finally
                     AllowProcessRowChangedEvent = True
+                    End Try
                 End If
             End If
 

@@ -42,6 +42,7 @@ Partial Class PipeEdit
                 ' ColumnChanged again; with the flag off those calls do nothing, so PreviousValue
                 ' keeps the user's old value and the handler does not recurse.
                 AllowProcessRowChangedEvent = False
+                Try
 
                 AdjustStructureChanges(columnName, TempRow, NextRow, PrevRow)
                 'structure rows changed
@@ -80,7 +81,9 @@ Partial Class PipeEdit
                 AdjustStartStructureDrop(columnName, NextRow, PrevRow, PrevInfo, NewInfo)
                 AdjustStartStructureDropCenter(columnName, NextRow, PrevRow, PrevInfo, NewInfo)
                 AdjustEndStructureDrop(columnName, PrevInfo, NewInfo, NextRow, PrevRow)
+                Finally
                 AllowProcessRowChangedEvent = True
+                End Try
             End If
         End Sub
 
