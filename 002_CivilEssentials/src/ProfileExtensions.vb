@@ -44,12 +44,11 @@ Friend Module ProfileExtensions
             ' Errors while labelling an entity are swallowed. The walk then goes on with whatever
             ' nextEnt holds at that point.
             Try
-                ' The first entity is tested first. For a one-entity profile it takes this branch,
-                ' and no End pair is added.
+                ' The first entity is tested first. A one-entity profile gets both Start and End.
                 If currentEnt.EntityId = prof.Entities.FirstEntity Then
                     midStations.Add(New Tuple(Of Double, String)(currentEnt.StartStation, "Start"))
-                    nextEnt = prof.Entities.EntityAtId(currentEnt.EntityAfter)
-                ElseIf currentEnt.EntityId = prof.Entities.LastEntity Then
+                End If
+                If currentEnt.EntityId = prof.Entities.LastEntity Then
                     midStations.Add(New Tuple(Of Double, String)(currentEnt.EndStation, "End"))
                     nextEnt = Nothing
                 Else

@@ -37,8 +37,8 @@ Module ProfileExtensions
                 ' in the list.
                 If currentEnt.EntityId = prof.Entities.FirstEntity Then
                     ProfilePointTypes.Add(New Tuple(Of Double, String)(currentEnt.StartStation, "Start"))
-                    nextEnt = prof.Entities.EntityAtId(currentEnt.EntityAfter)
-                ElseIf currentEnt.EntityId = prof.Entities.LastEntity Then
+                End If
+                If currentEnt.EntityId = prof.Entities.LastEntity Then
                     ProfilePointTypes.Add(New Tuple(Of Double, String)(currentEnt.EndStation, "End"))
                     nextEnt = Nothing
                 Else

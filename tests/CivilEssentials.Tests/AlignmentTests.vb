@@ -655,6 +655,8 @@ PointGroup 302
         Dim crest = 60 + 0.05 * 40 / (0.05 + 3 / 98)
         Assert.Equal({"0 Start", "60 TanCurve", "80 PVI", Math.Round(crest, 3).ToString("0.###") & " HighPoint", "100 CurveTan", "178 End"},
                      fg.GetProfileStations().Select(Function(t) Math.Round(t.Item1, 3).ToString("0.###") & " " & t.Item2))
+        ' a profile of one tangent, which is its first and its last entity, gets both ends
+        Assert.Equal({"0 Start", "100 End"}, Named(Of Profile)("Branch FG").GetProfileStations().Select(Function(t) t.Item1.ToString("0.###") & " " & t.Item2))
         host.Stop()
     End Sub
 
