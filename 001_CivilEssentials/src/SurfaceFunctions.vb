@@ -23,7 +23,9 @@ Module SurfaceFunctions
         oTinSurface = DirectCast(ceApp.AeccCOMApp.ActiveDocument, Autodesk.AECC.Interop.UiLand.IAeccDocument).Surfaces.AddTinSurface(oTinCreationData)
         ' BoundaryPline is used twice: first as a clip boundary, then as a standard breakline.
         oTinSurface.Boundaries.Add(BoundaryPline, "Surface Boundary", Autodesk.AECC.Interop.Land.AeccBoundaryType.aeccBoundaryDataClip, True, 1.0)
-        oTinSurface.Breaklines.AddStandardBreakline(BoundaryPline, "Surface Breakline", 1.0)
+        Dim boundaryBrk(0) As Autodesk.AutoCAD.Interop.Common.AcadEntity
+        boundaryBrk(0) = BoundaryPline
+        oTinSurface.Breaklines.AddStandardBreakline(boundaryBrk, "Surface Breakline", 1.0)
     End Sub
 
     Public Function Create3dVolumeSurface(ByVal SurfaceOne As String, ByVal SurfaceTwo As String) As String
@@ -89,7 +91,7 @@ Module SurfaceFunctions
             Dim flag As Boolean = False
             ' Compares against every vertex kept so far, so a vertex shared by several triangles
             ' is sent only once.
-            For l As Long = 0 To lastPoint Step 3
+            For l As Long = 0 To lastPoint - 3 Step 3
                 If points(l) = tris(tr) And points(l + 1) = tris(tr + 1) And points(l + 2) = tris(tr + 2) Then
                     flag = True
                 End If
@@ -180,10 +182,11 @@ Module SurfaceFunctions
         Dim PointList As New List(Of Double())
         Dim x As Integer = 0
         While (x + 2) < UBound(myTris)
+            aPoint = New Double(2) {}
             aPoint(0) = myTris(x)
             aPoint(1) = myTris(x + 1)
             aPoint(2) = myTris(x + 2)
-            If Not PointList.Contains(aPoint) Then
+            If Not PointList.Any(Function(q) q.SequenceEqual(aPoint)) Then
                 PointList.Add(aPoint)
             End If
             x += 3

@@ -53,7 +53,9 @@ Module SurfaceFunctions
 		' The same polyline serves as the outer boundary and as a standard breakline, so the
 		' surface edge follows it.
 		Call oAeccSurf.Boundaries.Add(BoundaryPline, "Surface Boundary", Autodesk.AECC.Interop.Land.AeccBoundaryType.aeccBoundaryOuter, True, 1)
-		Call oAeccSurf.Breaklines.AddStandardBreakline(BoundaryPline, "Surface Breakline", 1)
+		Dim oBoundaryBrk(0) As Autodesk.AutoCAD.Interop.Common.AcadEntity
+		oBoundaryBrk(0) = BoundaryPline
+		Call oAeccSurf.Breaklines.AddStandardBreakline(oBoundaryBrk, "Surface Breakline", 1)
 	End Sub
 
 	Function Create3dVolumeSurface(ByVal SurfaceOne As String, ByVal SurfaceTwo As String) As String
@@ -152,7 +154,7 @@ Module SurfaceFunctions
 		' shared vertices repeat; each vertex is kept only once before being added to the target.
 		For j = 0 To UBound(out) Step 3
 			exists = False
-			For p = 0 To c Step 3
+			For p = 0 To c - 3 Step 3
 				If outpts(p) = out(j) And outpts(p + 1) = out(j + 1) And outpts(p + 2) = out(j + 2) Then
 					exists = True
 				End If
@@ -313,10 +315,11 @@ Module SurfaceFunctions
 
 		t = UBound(out)
 		Do Until (j + 2) >= t
+			pt = New Double(2) {}
 			pt(0) = out(j)
 			pt(1) = out(j + 1)
 			pt(2) = out(j + 2)
-			If vertList.Contains(pt) = False Then
+			If vertList.Any(Function(q) q.SequenceEqual(pt)) = False Then
 				vertList.Add(pt)
 			End If
 			j = j + 3

@@ -53,7 +53,9 @@ Module SurfaceFunctions
         newsurface.Boundaries.Add(BoundaryPline, "Surface Boundary", AeccLand.AeccBoundaryType.aeccBoundaryOuter, True, 1)
         ' The same polyline acts as both the outer boundary and a standard breakline, so the
         ' surface edge follows it exactly.
-        newsurface.Breaklines.AddStandardBreakline(BoundaryPline, "Surface Breakline", 1)
+        Dim BoundaryBrk(0) As AcadEntity
+        BoundaryBrk(0) = BoundaryPline
+        newsurface.Breaklines.AddStandardBreakline(BoundaryBrk, "Surface Breakline", 1)
 
     End Sub
 
@@ -145,7 +147,7 @@ Module SurfaceFunctions
             MyTest = False
 
             'Check the Point against each Point kept so far
-            For X = 0 To P Step 3
+            For X = 0 To P - 3 Step 3
                 If MyCPointArray(X) = MyTriangles(I) And
                    MyCPointArray(X + 1) = MyTriangles(I + 1) And
                    MyCPointArray(X + 2) = MyTriangles(I + 2) Then
@@ -261,11 +263,12 @@ Module SurfaceFunctions
         Dim N As Integer
         ' Stopping at UBound - 2 keeps N + 2 inside the array.
         For N = 0 To UBound(OriginalPointArr) - 2 Step 3
+            tempPt = New Double() {0.0, 0.0, 0.0}
             tempPt(0) = OriginalPointArr(N)
             tempPt(1) = OriginalPointArr(N + 1)
             tempPt(2) = OriginalPointArr(N + 2)
 
-            If Not tempPointList.Contains(tempPt) Then
+            If Not tempPointList.Any(Function(q) q.SequenceEqual(tempPt)) Then
                 tempPointList.Add(tempPt)
             End If
 
