@@ -75,8 +75,10 @@ Module TinSurfaceExtensions
         returnBuff.Add(New TypedValue(LispDataType.ListBegin))
 
         Dim allVerts() As TinSurfaceVertex = tinSurf.GetOutputPoints(tr)
-        ' Parallel.For runs in no fixed order, so the list order need not match the vertex array.
-        Parallel.For(0, allVerts.Count, Sub(index) returnBuff.Add(New TypedValue(LispDataType.Point3d, allVerts(index).Location)))
+        ' The list order matches the vertex array.
+        For index As Integer = 0 To allVerts.Count - 1
+            returnBuff.Add(New TypedValue(LispDataType.Point3d, allVerts(index).Location))
+        Next
 
 
         returnBuff.Add(New TypedValue(LispDataType.ListEnd))
@@ -113,12 +115,16 @@ Module TinSurfaceExtensions
         ' Inside the outer list the above list comes first, then the below list.
         returnBuff.Add(New TypedValue(LispDataType.ListBegin))
         Dim outputPointsAbove_ListOfPnt3d() As Point3d = outputPointsAbove.ToArray
-        Parallel.For(0, outputPointsAbove_ListOfPnt3d.Count, Sub(index) returnBuff.Add(New TypedValue(LispDataType.Point3d, outputPointsAbove_ListOfPnt3d(index))))
+        For index As Integer = 0 To outputPointsAbove_ListOfPnt3d.Count - 1
+            returnBuff.Add(New TypedValue(LispDataType.Point3d, outputPointsAbove_ListOfPnt3d(index)))
+        Next
         returnBuff.Add(New TypedValue(LispDataType.ListEnd))
 
         returnBuff.Add(New TypedValue(LispDataType.ListBegin))
         Dim outputPointsBelow_ListOfPnt3d() As Point3d = outputPointsBelow.ToArray
-        Parallel.For(0, outputPointsBelow_ListOfPnt3d.Count, Sub(index) returnBuff.Add(New TypedValue(LispDataType.Point3d, outputPointsBelow_ListOfPnt3d(index))))
+        For index As Integer = 0 To outputPointsBelow_ListOfPnt3d.Count - 1
+            returnBuff.Add(New TypedValue(LispDataType.Point3d, outputPointsBelow_ListOfPnt3d(index)))
+        Next
         returnBuff.Add(New TypedValue(LispDataType.ListEnd))
 
         returnBuff.Add(New TypedValue(LispDataType.ListEnd))
