@@ -58,6 +58,7 @@ Public Class ceExcel
         ExcelWorkBook = ExcelApplication.Workbooks.Add()
         Dim tempSheet As Excel.Sheets = ExcelWorkBook.Sheets
         ExcelWorkSheet = ExcelWorkBook.ActiveSheet
+        Return True
     End Function
 
     ''Returns false if it can't start Excel
@@ -250,7 +251,7 @@ Public Class ceExcel
 
 
     Public Function ExcelWrite(ByVal Column1toCheck As String, ByVal Value1ToCheck As String, ByVal Column2toCheck As String, ByVal Value2ToCheck As String, ByVal ColumnToStart As String, ByVal ListOfValues As ResultBuffer) As Integer
-        ExcelWrite(Column1toCheck, Value1ToCheck, Column2toCheck, Value2ToCheck, ColumnToStart, ListOfValues, False)
+        Return ExcelWrite(Column1toCheck, Value1ToCheck, Column2toCheck, Value2ToCheck, ColumnToStart, ListOfValues, False)
     End Function
 
     ''' <summary>
