@@ -44,6 +44,9 @@ Public Class ceSymTbl
     ''' <returns>Returns an objectid of the symbolic table record or, if the record does not exist, returns an invalid objectId.</returns>
     Public Shared Function GetSymbolTableRecId(ByVal classType As Type, ByVal symName As String, ByVal db As Database) As ObjectId
         Dim SymTblId As ObjectId = GetSymbolTableId(classType, db)
+        If SymTblId.IsNull Then
+            Return ObjectId.Null
+        End If
         Dim SymTblRecId As ObjectId = Nothing
         With db.TransactionManager
             Using Trans As Transaction = .StartTransaction

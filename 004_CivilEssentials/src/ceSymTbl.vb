@@ -70,6 +70,9 @@ Public Class ceSymTbl
                                   ByVal db As Database) As ObjectId
 
         Dim symTblId As ObjectId = GetSymbolTableId(classType, db)
+        If symTblId.IsNull Then
+            Return ObjectId.Null
+        End If
         Dim sid As ObjectId = Nothing
 
         ' The table is opened only for reading, so committing ends the transaction without
