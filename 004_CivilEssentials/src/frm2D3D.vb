@@ -87,6 +87,7 @@ Public Class frm2D3D
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         ' Builds a list of (name value) sublists whose names must match the keys Load looks up, or
         ' the settings are not restored next time.
         qGL_RetVal.Add(New TypedValue(5016, -1))                            'add the start of the list.
