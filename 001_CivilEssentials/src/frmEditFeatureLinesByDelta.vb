@@ -133,10 +133,10 @@ Public Class frmEditFeatureLinesByDelta
         If openFD.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Dim IniFileName As String
             IniFileName = openFD.FileName
-            ' The extension test ignores case. Any other extension gets ".ini" appended, so
-            ' "a.txt" becomes "a.txt.ini".
+            ' The extension test ignores case. Any other extension gets ".ini" appended only when
+            ' no file exists under the chosen name, so an existing "a.txt" is read as is.
             Dim Ext As String = Path.GetExtension(IniFileName).ToLower()
-            If Ext <> ".ini" Then
+            If Ext <> ".ini" AndAlso Not File.Exists(IniFileName) Then
                 IniFileName = IniFileName & ".ini"
             End If
 

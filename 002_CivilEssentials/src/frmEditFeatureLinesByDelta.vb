@@ -112,8 +112,9 @@ Public Class frmEditFeatureLinesByDelta
         If (OpenFileDialog1.ShowDialog() = DialogResult.OK) Then
             Dim filename As String = OpenFileDialog1.FileName
 
-            ' Any other extension gets ".ini" appended, so "x.txt" becomes "x.txt.ini".
-            If System.IO.Path.GetExtension(filename).ToLower <> ".ini" Then filename = filename & ".ini"
+            ' Any other extension gets ".ini" appended only when no file exists under the chosen
+            ' name, so an existing "x.txt" is read as is.
+            If System.IO.Path.GetExtension(filename).ToLower <> ".ini" AndAlso Not System.IO.File.Exists(filename) Then filename = filename & ".ini"
             ' Only the six offset and delta fields are loaded, from section "parkingisland". The
             ' checkboxes and surfaces are not stored. Loaded text is not checked here; Ok checks
             ' it.

@@ -172,9 +172,9 @@ Public Class frmEditFeatureLinesByDelta
             .RestoreDirectory = True
             If .ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Dim FileName As String = .FileName
-                ' A name with any other extension gets ".ini" appended, so "set.txt" becomes
-                ' "set.txt.ini".
-                If Not System.IO.Path.GetExtension(FileName).ToLower = ".ini" Then
+                ' A name with any other extension gets ".ini" appended only when no file exists
+                ' under the chosen name, so an existing "set.txt" is read as is.
+                If Not System.IO.Path.GetExtension(FileName).ToLower = ".ini" AndAlso Not System.IO.File.Exists(FileName) Then
                     FileName = FileName & ".ini"
                 End If
                 ' Section and key names must match those written by cmdSave. Loaded text is not

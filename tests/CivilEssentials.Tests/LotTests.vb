@@ -272,6 +272,17 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub FeatureLinesByDeltaLoadTheChosenSettingsFileOfAnotherExtension()
+        Dim settings = Path.Combine(Path.GetTempPath(), "islands_" & Guid.NewGuid().ToString("N") & ".txt")
+        File.WriteAllText(settings, "[parkingisland]" & vbLf & "gutter_offset=1.5" & vbLf)
+        Open("@click cmdLoad", "@set ComboBox#1 " & settings, "@click Open", "@click cmdCancel")
+        Using form As New frmEditFeatureLinesByDelta
+            AcadApp.ShowModalDialog(form)
+            Assert.Equal("1.5", form.txtGutterOffset.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CalcAreaWantsAnExistingHydraflowFileWhenItIsToBeUpdated()
         Open("@check chkUpdateHydraFlow on", "@click cmdOk", "@click OK", "@check chkUpdateHydraFlow off", "@click cmdOk")
         Using form As New frmCalcArea With {.qGL_Data = Args("((""frmCalcArea_Starting_Area_Number"" 5))").AsArray()}
