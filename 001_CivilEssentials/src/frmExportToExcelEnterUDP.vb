@@ -97,8 +97,9 @@ Public Class frmExportToExcelEnterUDP
                     partDataField = partDataRecord.Item(c)
                     ' Context strings are kept so the add-in's own properties below are not listed
                     ' again, while the user sees only descriptions.
+                    Dim desc As String = partDataField.Description.ToString
                     Autodesk_udps.Add(partDataField.ContextString)
-                    txtUDP.Items.Add(partDataField.Description.ToString)
+                    txtUDP.Items.Add(desc)
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 End Try
             Next

@@ -81,8 +81,9 @@ Public Class frmExportToExcelEnterUDP
             ' the list.
             Try
                 udp = aeccPartDataRecord.Item(i)
+                Dim desc As String = udp.Description.ToString
                 lstExistingUDP.Add(udp.ContextString)
-                txtUDP.Items.Add(udp.Description.ToString)
+                txtUDP.Items.Add(desc)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 'Do Nothing
             End Try

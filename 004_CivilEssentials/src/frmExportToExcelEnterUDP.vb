@@ -89,8 +89,8 @@ Public Class frmExportToExcelEnterUDP
             Try
                 theGUDP = GUDPs.Item(i)
                 Dim thecontextgudp As String = theGUDP.ContextString
-                contextList.Add(thecontextgudp)
                 Dim desc As Object = theGUDP.Description.ToString
+                contextList.Add(thecontextgudp)
                 txtUDP.Items.Add(desc)
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
