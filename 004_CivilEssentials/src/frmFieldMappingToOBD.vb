@@ -39,8 +39,10 @@ Public Class frmFieldMappingToOBD
             Exit Sub
         End If
 
-        ' If the drawing has no tables, index 0 is out of range and throws.
-        ComboBoxObjectData.SelectedIndex = 0
+        ' If the drawing has no tables, there is no first item to select.
+        If ComboBoxObjectData.Items.Count > 0 Then
+            ComboBoxObjectData.SelectedIndex = 0
+        End If
 
     End Sub
 
