@@ -34,6 +34,8 @@ Public Class frmGridToGround
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
         If cboSurfaceStyle.SelectedIndex = -1 Then
             MsgBox("You must select a surface style ", MsgBoxStyle.ApplicationModal)
+        ElseIf lstSurface.SelectedIndex = -1 Then
+            MsgBox("You must select a surface", MsgBoxStyle.ApplicationModal)
         ElseIf txtSurfaceName.Text = "" Then
             MsgBox("You must supply a surface name", MsgBoxStyle.ApplicationModal)
         ElseIf txtOffsetAmount.Text = "" Or Not IsNumeric(txtOffsetAmount.Text) Then

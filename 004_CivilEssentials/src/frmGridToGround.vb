@@ -56,6 +56,11 @@ Public Class frmGridToGround
             Exit Sub
         End If
 
+        If lstSurface.SelectedIndex = -1 Then
+            MsgBox("You must select a surface")
+            Exit Sub
+        End If
+
         If txtSurfaceName.Text = "" Then
             MsgBox("You must supply a surface name")
             Exit Sub

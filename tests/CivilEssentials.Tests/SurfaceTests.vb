@@ -126,6 +126,9 @@ Polyline 170
         File.WriteAllText(src, "<LandXML><CgPoints><CgPoint name=""1"">1000 2000 50</CgPoint></CgPoints></LandXML>")
         Assert.Equal("""1 coordinates scaled by 1.5 into " & dst & """", Lisp("(ce_GridToGround """ & src & """ """ & dst & """ 1.5)"))
         Assert.Contains(">1500 3000 50<", File.ReadAllText(dst))
+        ' OK with no surface chosen is refused until one is chosen
+        Answer("@set txtSurfaceName G2G", "@select cboSurfaceStyle 0", "@set txtOffsetAmount 1.5", "@click cmdOk", "@close ok", "@select lstSurface 0", "@click cmdOk")
+        Assert.Equal("(""OK"" ""EG"" ""G2G"" ""1.5"" ""Transformation Surface"" ""0"" ""Standard"" T nil nil 10.0)", Lisp("(NET_GridToGround)"))
         host.Stop()
     End Sub
 
