@@ -75,52 +75,52 @@ Public Class frmLotLine
                 If rbGroup IsNot Nothing Then
                     ' If a key is missing, its string stays Nothing and its Boolean stays False,
                     ' so the row is still added with blank or unchecked cells.
-                    Dim setbackValue As String
+                    Dim setbackValue As String = Nothing
                     Dim rbValues As ResultBuffer = ceResultBuffer.GetGroup(rbGroup, "setback")
                     If rbValues IsNot Nothing Then
                         setbackValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim redOSValue As String
+                    Dim redOSValue As String = Nothing
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "redos")
                     If rbValues IsNot Nothing Then
                         redOSValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim redWidthValue As String
+                    Dim redWidthValue As String = Nothing
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "redwidth")
                     If rbValues IsNot Nothing Then
                         redWidthValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim redLabelValue As Boolean
+                    Dim redLabelValue As Boolean = False
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "redlabel")
                     If rbValues IsNot Nothing Then
                         redLabelValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim yellowOSValue As String
+                    Dim yellowOSValue As String = Nothing
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "yellowos")
                     If rbValues IsNot Nothing Then
                         yellowOSValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim yellowWidthValue As String
+                    Dim yellowWidthValue As String = Nothing
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "yellowwidth")
                     If rbValues IsNot Nothing Then
                         yellowWidthValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim yellowLabelValue As Boolean
+                    Dim yellowLabelValue As Boolean = False
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "yellowlabel")
                     If rbValues IsNot Nothing Then
                         yellowLabelValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim cyanOSValue As String
+                    Dim cyanOSValue As String = Nothing
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "cyanos")
                     If rbValues IsNot Nothing Then
                         cyanOSValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim cyanWidthValue As String
+                    Dim cyanWidthValue As String = Nothing
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "cyanwidth")
                     If rbValues IsNot Nothing Then
                         cyanWidthValue = rbValues.AsArray()(0).Value
                     End If
-                    Dim cyanLabelValue As Boolean
+                    Dim cyanLabelValue As Boolean = False
                     rbValues = ceResultBuffer.GetGroup(rbGroup, "cyanlabel")
                     If rbValues IsNot Nothing Then
                         cyanLabelValue = rbValues.AsArray()(0).Value

@@ -111,15 +111,13 @@ Public Class frmLotLine
                 groupbuff = ceResultBuffer.GetGroup(value, CStr(i))
 
                 If groupbuff IsNot Nothing Then
-                    ' These locals have no initializer inside the loop, so a key missing from one
-                    ' group keeps the value read for the previous row. In the first row it is
-                    ' Nothing, or False for the booleans.
-                    Dim _setback, _redos, _redwidth As String
-                    Dim _redlabel As Boolean
-                    Dim _yellowos, _yellowwidth As String
-                    Dim _yellowlabel As Boolean
-                    Dim _cyanos, _cyanwidth As String
-                    Dim _cyanlabel As Boolean
+                    ' A key missing from a group leaves its value Nothing, or False for the booleans.
+                    Dim _setback As String = Nothing, _redos As String = Nothing, _redwidth As String = Nothing
+                    Dim _redlabel As Boolean = False
+                    Dim _yellowos As String = Nothing, _yellowwidth As String = Nothing
+                    Dim _yellowlabel As Boolean = False
+                    Dim _cyanos As String = Nothing, _cyanwidth As String = Nothing
+                    Dim _cyanlabel As Boolean = False
 
                     subbuffer = ceResultBuffer.GetGroup(groupbuff, "setback")
                     If subbuffer IsNot Nothing Then _setback = CStr(subbuffer.AsArray()(0).Value)

@@ -83,53 +83,53 @@ Public Class frmLotLine
                 rowrb = ceResultBuffer.GetGroup(value, i.ToString)
                 If rowrb IsNot Nothing Then
                     Dim temp As ResultBuffer
-                    Dim setbackValue As String
+                    Dim setbackValue As String = Nothing
                     ' A missing group leaves a string value as Nothing and a label flag as False.
                     temp = ceResultBuffer.GetGroup(rowrb, "setback")
                     If temp IsNot Nothing Then
                         setbackValue = temp.AsArray(0).Value
                     End If
-                    Dim redosValue As String
+                    Dim redosValue As String = Nothing
                     temp = ceResultBuffer.GetGroup(rowrb, "redos")
                     If temp IsNot Nothing Then
                         redosValue = temp.AsArray(0).Value
                     End If
-                    Dim redwidthValue As String
+                    Dim redwidthValue As String = Nothing
                     temp = ceResultBuffer.GetGroup(rowrb, "redwidth")
                     If temp IsNot Nothing Then
                         redwidthValue = temp.AsArray(0).Value
                     End If
-                    Dim redlabelValue As Boolean
+                    Dim redlabelValue As Boolean = False
                     temp = ceResultBuffer.GetGroup(rowrb, "redlabel")
                     If temp IsNot Nothing Then
                         redlabelValue = temp.AsArray(0).Value
                     End If
-                    Dim yellowosValue As String
+                    Dim yellowosValue As String = Nothing
                     temp = ceResultBuffer.GetGroup(rowrb, "yellowos")
                     If temp IsNot Nothing Then
                         yellowosValue = temp.AsArray(0).Value
                     End If
-                    Dim yellowwidthValue As String
+                    Dim yellowwidthValue As String = Nothing
                     temp = ceResultBuffer.GetGroup(rowrb, "yellowwidth")
                     If temp IsNot Nothing Then
                         yellowwidthValue = temp.AsArray(0).Value
                     End If
-                    Dim yellowlabelValue As Boolean
+                    Dim yellowlabelValue As Boolean = False
                     temp = ceResultBuffer.GetGroup(rowrb, "yellowlabel")
                     If temp IsNot Nothing Then
                         yellowlabelValue = temp.AsArray(0).Value
                     End If
-                    Dim cyanosValue As String
+                    Dim cyanosValue As String = Nothing
                     temp = ceResultBuffer.GetGroup(rowrb, "cyanos")
                     If temp IsNot Nothing Then
                         cyanosValue = temp.AsArray(0).Value
                     End If
-                    Dim cyanwidthValue As String
+                    Dim cyanwidthValue As String = Nothing
                     temp = ceResultBuffer.GetGroup(rowrb, "cyanwidth")
                     If temp IsNot Nothing Then
                         cyanwidthValue = temp.AsArray(0).Value
                     End If
-                    Dim cyanlabelValue As Boolean
+                    Dim cyanlabelValue As Boolean = False
                     temp = ceResultBuffer.GetGroup(rowrb, "cyanlabel")
                     If temp IsNot Nothing Then
                         cyanlabelValue = temp.AsArray(0).Value

@@ -350,6 +350,12 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub LotLineRowLeavesAValueItWasNotGivenEmpty()
+        Open("(CE_LotLine ((""1"" ((""setback"" ""10"") (""redos"" ""5"") (""redlabel"" T))) (""2"" ((""setback"" ""20"")))))", "@click cmdOk")
+        Assert.Contains("(""2"" ((""setback"" ""20"") (""redos"" nil) (""redwidth"" nil) (""redlabel"" nil)", Run())
+    End Sub
+
+    <Fact>
     Public Sub StationOffsetDialogKeepsTheCommentPassedIn()
         Open("(net_frmStationOffset ((""dist"" ""10"") (""txtcomment"" ""CURB"")))", "@click cmdOk")
         Dim result = Run().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Single(Function(l) l.StartsWith("((""dist"""))
