@@ -279,6 +279,7 @@ Public Class frmLotLineDesigner
 
     Private Sub cmdDeleteRow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDeleteRow.Click
 
+        If Me.DataGridView1.CurrentRow Is Nothing Then Exit Sub
         Me.DataGridView1.Rows.Remove(Me.DataGridView1.CurrentRow)
         ' Every remaining row is renumbered from 1, so numbers stay consecutive after a removal
         ' anywhere.
@@ -346,7 +347,7 @@ Public Class frmLotLineDesigner
             ' Rows are scanned downward for the same reason as in the save routine, and the name
             ' match ignores case.
             If SettingsTable.Rows(i)("SettingName") = lstSelectedTemplate.Text Then
-                SettingsTable.Rows(i).Delete()
+                SettingsTable.Rows.RemoveAt(i)
             End If
         Next
         Call SaveSettingsToFile(CivilEssentialsXMLFile)
@@ -432,7 +433,7 @@ Public Class frmLotLineDesigner
         For i As Integer = SettingsTable.Rows.Count - 1 To 0 Step -1
             If SettingsTable.Rows(i)("SettingName") = SettingName Then
                 ' Delete old setting
-                SettingsTable.Rows(i).Delete()
+                SettingsTable.Rows.RemoveAt(i)
             End If
         Next
 
