@@ -285,6 +285,9 @@ Partial Public Class frmLotLineDesignerOld
             ' Fields are assigned one by one, so an exception part way leaves earlier fields
             ' already changed. Front and rear property offsets are not read.
             xd.Load(d.FileName)
+            Dim co As Boolean = InProcess
+            InProcess = True
+            Try
 
             clPointStyle.Text = ReadSetting(xd, "pointlabelstyle")
 
@@ -341,6 +344,9 @@ Partial Public Class frmLotLineDesignerOld
 
             rearpropertydescription.Text = ReadSetting(xd, "rearpropertydescription")
             rearpropertyelevationedit.Checked = MBool(ReadSetting(xd, "rearpropertyelevationedit"))
+            Finally
+                InProcess = co
+            End Try
 
             ' Called with Nothing for sender and event arguments once all fields are loaded, so
             ' that handler must not depend on them.

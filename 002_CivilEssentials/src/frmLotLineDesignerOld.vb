@@ -700,8 +700,8 @@ Public Class frmLotLineDesignerOld
 
     ''' <summary>
     ''' Applies a preset over the current values. A key missing from the file gives Nothing, which
-    ''' leaves a text box empty. The guard is not held here. Each insert box that changes runs its
-    ''' own recalculation with the values loaded so far.
+    ''' leaves a text box empty. The guard is held while loading, so an insert box that changes
+    ''' only updates visibility.
     ''' </summary>
     Public Sub ReadSettings()
 
@@ -717,6 +717,9 @@ Public Class frmLotLineDesignerOld
 
         settings.XmlResolver = Nothing
         settings.Load(fd.FileName)
+        Dim co As Boolean = InProcess
+        InProcess = True
+        Try
 
         clPointStyle.Text = ReadSetting(settings, "pointlabelstyle")
         ' clroadoffset is a label that ValidateOffsets resets to 0, so the loaded value is
@@ -766,6 +769,9 @@ Public Class frmLotLineDesignerOld
         rearpropertygrade.Text = ReadSetting(settings, "swalerearproperytgrade")
         rearpropertydescription.Text = ReadSetting(settings, "rearpropertydescription")
         rearpropertyelevationedit.Checked = MBool(ReadSetting(settings, "rearpropertyelevationedit"))
+        Finally
+            InProcess = co
+        End Try
 
         ' One full pass of clamping and elevation chaining runs after everything is loaded. The
         ' section is then consistent regardless of what the insert handlers computed along the

@@ -610,8 +610,8 @@ Public Class frmLotLineDesignerOld
         End If
     End Sub
     ''' <summary>
-    ''' Loads the keys SaveSettings wrote back into the controls. The flag is not set, so each
-    ''' checkbox change here can run a full recalculation on a partly loaded form; the
+    ''' Loads the keys SaveSettings wrote back into the controls. The flag is set while loading, so
+    ''' checkbox changes here only update visibility; the
     ''' gutteroffset_Leave call at the end makes one pass over the finished values. A key missing
     ''' from the file gives Nothing: a text box then shows empty, and MBool throws.
     ''' </summary>
@@ -626,6 +626,9 @@ Public Class frmLotLineDesignerOld
         If openFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             ' A file that is not well-formed XML throws here, before any control changes.
             xd.Load(openFileDialog1.FileName)
+            Dim co As Boolean = InProcess
+            InProcess = True
+            Try
             clPointStyle.Text = ReadSetting(xd, "pointlabelstyle")
             ' The CL road offset is loaded, but the final ValidateOffsets pass resets it to 0.
             clroadoffset.Text = ReadSetting(xd, "clroadoffset")
@@ -673,6 +676,9 @@ Public Class frmLotLineDesignerOld
             rearpropertygrade.Text = ReadSetting(xd, "swalerearproperytgrade")
             rearpropertydescription.Text = ReadSetting(xd, "rearpropertydescription")
             rearpropertyelevationedit.Checked = MBool(ReadSetting(xd, "rearpropertyelevationedit"))
+            Finally
+                InProcess = co
+            End Try
             ' Clips the loaded offsets against the front and rear property absolutes, then
             ' rebuilds deltas and elevations from the CL road elevation. Those absolutes are not
             ' in the file, so the clipping uses whatever LoadData put there.

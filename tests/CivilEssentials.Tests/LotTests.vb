@@ -163,6 +163,16 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub LotLineDesignerKeepsTheOffsetsOfASettingsFileWithOtherInsertFlags()
+        Dim settings = Path.Combine(Path.GetTempPath(), "lotline_" & Guid.NewGuid().ToString("N") & ".xml")
+        File.WriteAllText(settings, "<configuration><appSettings><add key=""gutteroffset"" value=""12"" /><add key=""gutterinsert"" value=""True"" />" &
+                                    "<add key=""topofcurbinsert"" value=""False"" /></appSettings></configuration>")
+        Open("(CE_LotLineDesigner ((""frontproperty"" ((""absolute"" 20.0))) (""rearproperty"" ((""absolute"" 100.0)))))",
+             "@select TabControl1 1", "@click cmdLoad", "@set ComboBox#1 " & settings, "@click Open", "@click cmdExit")
+        Assert.Contains("(""gutter"" ((""offset"" 12.0)", Run())
+    End Sub
+
+    <Fact>
     Public Sub BlocksOnParcelsAsksForASurfaceThenReturnsTheChosenParcels()
         Open("@select lstParcels 1", "@click cmdOk", "@click OK", "@select cboSurface EG", "@click cmdOk")
         Using form As New frmBlocksAtLotEndpoints_Parcels With {.Arguments = Args("((""pointnumber"" ""100"") (""closestdistance"" ""0.5""))")}
