@@ -85,6 +85,7 @@ Public Class frmPlacePointsOnFeatureLines
         ' ReturnCode must be set before CreateReturnValues, which branches on it.
         ReturnCode = "OK"
         CreateReturnValues()
+        If ReturnCode <> "OK" Then Exit Sub
         ' Hiding instead of closing leaves the form and its Arguments readable after the dialog
         ' returns.
         Me.Hide()
@@ -92,10 +93,16 @@ Public Class frmPlacePointsOnFeatureLines
 
     Private Sub CreateReturnValues()
 
-        ' A non-numeric interval returns before Arguments is rebuilt, so Arguments keeps its
-        ' earlier value.
-        If rbInterval.Checked = True And Not IsNumeric(txtInterval.Text) Then
+        ' On OK, a non-numeric interval or tolerance returns before Arguments is rebuilt, so
+        ' Arguments keeps its earlier value and the dialog stays open.
+        If ReturnCode = "OK" And rbInterval.Checked = True And Not IsNumeric(txtInterval.Text) Then
             MsgBox("Interval must be a number")
+            ReturnCode = "CANCEL"
+            Exit Sub
+        End If
+        If ReturnCode = "OK" And rbSelectCogo.Checked = True And Not IsNumeric(txtTolerance.Text) Then
+            MsgBox("Tolerance must be a number")
+            ReturnCode = "CANCEL"
             Exit Sub
         End If
 

@@ -360,6 +360,15 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub PointsOnFeatureLinesDialogAsksAgainForAnIntervalOrToleranceThatIsNoNumber()
+        Open("(CE_frmPlacePointsOnFeatureLines nil)", "@click rbInterval", "@set txtInterval abc", "@click cmdOk", "@close ok", "@set txtInterval 5", "@click cmdOk",
+             "(CE_frmPlacePointsOnFeatureLines nil)", "@click rbSelectCogo", "@set txtTolerance abc", "@click cmdOk", "@close ok", "@set txtTolerance 0.5", "@click cmdOk")
+        Dim result = Run()
+        Assert.Contains("(""method"" ""interval"") (""interval"" 5.0)", result)
+        Assert.Contains("(""method"" ""cogo"") (""tolerance"" 0.5)", result)
+    End Sub
+
+    <Fact>
     Public Sub LotLineRowLeavesAValueItWasNotGivenEmpty()
         Open("(CE_LotLine ((""1"" ((""setback"" ""10"") (""redos"" ""5"") (""redlabel"" T))) (""2"" ((""setback"" ""20"")))))", "@click cmdOk")
         Assert.Contains("(""2"" ((""setback"" ""20"") (""redos"" nil) (""redwidth"" nil) (""redlabel"" nil)", Run())
