@@ -59,7 +59,7 @@ Public Class frmReactorProcess
             Dim myDCT As DBDictionary = tran.GetObject(db.NamedObjectsDictionaryId, OpenMode.ForRead, False)
             'handle stores in update dictionary, relationship object stored in reference dictionary,
             'they are linked using the common handle.
-            Dim myUpdateDCT As DBDictionary = tran.GetObject(myDCT.GetAt("ceUpdate"), OpenMode.ForRead, False)
+            Dim myUpdateDCT As DBDictionary = tran.GetObject(myDCT.GetAt("ceReference"), OpenMode.ForRead, False)
             Dim myEntity As DictionaryEntry
             Dim myHandleString As String
             For Each myDCTEntry As DBDictionaryEntry In myUpdateDCT
@@ -89,11 +89,12 @@ Public Class frmReactorProcess
         Finally
             ' The commit runs even after an error. The dictionaries were opened ForRead only.
             tran.Commit()
+            tran.Dispose()
         End Try
         tran = db.TransactionManager.StartTransaction
         Try
             Dim myDCT As DBDictionary = tran.GetObject(db.NamedObjectsDictionaryId, OpenMode.ForRead, False)
-            Dim myUpdateDCT As DBDictionary = tran.GetObject(myDCT.GetAt("ceReference"), OpenMode.ForRead, False)
+            Dim myUpdateDCT As DBDictionary = tran.GetObject(myDCT.GetAt("ceUpdate"), OpenMode.ForRead, False)
             Dim myEntity As DictionaryEntry
             Dim myHandleString As String
             For Each myDCTEntry As DBDictionaryEntry In myUpdateDCT
@@ -127,7 +128,7 @@ Public Class frmReactorProcess
             For Each item As RefElement In myMGDRelationships
                 tmp = item
 
-                dgReference.Rows.Add(tmp.Handle, tmp.Ref, tmp.Upd)
+                dgReference.Rows.Add(HandleToReadableDescription(tmp.Handle), tmp.Handle, tmp.Ref, tmp.Upd)
             Next
         Catch
         End Try

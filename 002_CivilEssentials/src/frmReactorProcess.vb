@@ -89,7 +89,7 @@ Public Class frmReactorProcess
 
         Try
             openUpdNOD = myT.GetObject(db.NamedObjectsDictionaryId, OpenMode.ForRead, False)
-            dgReachUp = myT.GetObject(openUpdNOD.GetAt("ceUpdate"), OpenMode.ForRead, False)
+            dgReachUp = myT.GetObject(openUpdNOD.GetAt("ceReference"), OpenMode.ForRead, False)
             'bound early because LARGE speed increase
             Dim SubEnt As DBDictionaryEntry
             For Each SubEnt In dgReachUp
@@ -113,6 +113,7 @@ Public Class frmReactorProcess
             DebugProc.ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             myT.Commit()
+            myT.Dispose()
         End Try
 
         myT = db.TransactionManager.StartTransaction
@@ -121,7 +122,7 @@ Public Class frmReactorProcess
 
         Try
             openRefNOD = myT.GetObject(db.NamedObjectsDictionaryId, OpenMode.ForRead, False)
-            dgReachRef = myT.GetObject(openRefNOD.GetAt("ceReference"), OpenMode.ForRead, False)
+            dgReachRef = myT.GetObject(openRefNOD.GetAt("ceUpdate"), OpenMode.ForRead, False)
             'bound early because LARGE speed increase
             Dim SubEnt As DBDictionaryEntry
             For Each SubEnt In dgReachRef
@@ -150,7 +151,7 @@ Public Class frmReactorProcess
 
         Try
             For Each myRefElement As RefElement In myHandleStatus
-                dgReference.Rows.Add(myRefElement.Handle, myRefElement.Ref, myRefElement.Upd)
+                dgReference.Rows.Add(CivilEssentials.Global_Relationship.HandleToReadableDescription(myRefElement.Handle), myRefElement.Handle, myRefElement.Ref, myRefElement.Upd)
             Next
         Catch
         End Try

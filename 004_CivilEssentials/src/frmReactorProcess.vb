@@ -95,7 +95,7 @@ Public Class frmReactorProcess
             Dim DocRefDict As Autodesk.AutoCAD.DatabaseServices.DBDictionary
 
             NamedObjDict = tr.GetObject(CurDb.NamedObjectsDictionaryId, OpenMode.ForRead, False)
-            DocRefDict = tr.GetObject(NamedObjDict.GetAt("ceUpdate"), OpenMode.ForRead, False)
+            DocRefDict = tr.GetObject(NamedObjDict.GetAt("ceReference"), OpenMode.ForRead, False)
 
 
             ' Using a foreach statement must done for iterating DBDictionaries now           
@@ -128,6 +128,7 @@ Public Class frmReactorProcess
             ' The commit is in Finally so the read transaction is closed even when the dictionary
             ' lookup throws.
             tr.Commit()
+            tr.Dispose()
         End Try
 
         tr = CurDb.TransactionManager.StartTransaction()
@@ -136,7 +137,7 @@ Public Class frmReactorProcess
             Dim DocUpdDict As Autodesk.AutoCAD.DatabaseServices.DBDictionary
 
             NamedObjDict = tr.GetObject(CurDb.NamedObjectsDictionaryId, OpenMode.ForRead, False)
-            DocUpdDict = tr.GetObject(NamedObjDict.GetAt("ceReference"), OpenMode.ForRead, False)
+            DocUpdDict = tr.GetObject(NamedObjDict.GetAt("ceUpdate"), OpenMode.ForRead, False)
             For Each DictEntry As DBDictionaryEntry In DocUpdDict
                 Dim REKey As DictionaryEntry
                 Dim RE As RefElement
@@ -168,7 +169,7 @@ Public Class frmReactorProcess
 
             For Each item As RefElement In graph
                 mine = CType(item, RefElement)
-                Me.dgReference.Rows.Add(mine.Handle, mine.Ref, mine.Upd)
+                Me.dgReference.Rows.Add(Global_Relationship.HandleToReadableDescription(mine.Handle), mine.Handle, mine.Ref, mine.Upd)
             Next
 
 
