@@ -32,6 +32,8 @@ Public Class frmRelationshipEdit
             Catch
                 Throw New ArgumentException("Invalid XML Definition")
             End Try
+        Else
+            _ceRelationship_Method = Nothing
         End If
         End Using
 

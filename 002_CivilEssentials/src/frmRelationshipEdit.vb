@@ -16,8 +16,11 @@ Public Class frmRelationshipEdit
         Dim rb As ResultBuffer
         _RelationShipKey = RelationshipKey
         rb = Util.Read_From_Dictionary("ceRelationship", RelationshipKey)
-        ' With no stored entry the method stays empty, so Ok writes nothing.
-        If rb Is Nothing Then Exit Sub
+        ' With no stored entry the method is cleared, so Ok writes nothing.
+        If rb Is Nothing Then
+            _ceRelationship_Method = Nothing
+            Exit Sub
+        End If
         Dim data() As TypedValue = rb.AsArray()
         rb.Dispose()
         Dim strXTD As String = data(0).Value

@@ -18,8 +18,9 @@ Public Class frmRelationshipEdit
         'Here we are reading each relationship from the relationship repository
         Dim xRB As ResultBuffer = Util.Read_From_Dictionary("ceRelationship", RelationshipKey)
 
-        ' With no stored entry the method stays unset, so Update writes nothing.
+        ' With no stored entry the method is cleared, so Update writes nothing.
         If xRB Is Nothing Then
+            _ceRelationship_Method = Nothing
             Exit Sub
         End If
 
