@@ -340,6 +340,8 @@ Public Class frmRoadStakeOut
             End If
         End If
 
+        ' A non-numeric adjustment throws here, before the dialog is hidden.
+        Dim elevadj As Double = txtElevationAdjustment.Text
         ' The dialog is hidden before the drawing prompts start, and this method does not show it
         ' again.
         Me.Hide()
@@ -350,7 +352,6 @@ Public Class frmRoadStakeOut
         Dim addsta As Boolean = chkAddStationDesc.Checked
         Dim addoff As Boolean = chkAddOffset.Checked
         ptname = txtNamePrefix.Text
-        Dim elevadj As Double = txtElevationAdjustment.Text
         Dim starter As String = desstart
         Dim endler As String = desendl
         Dim gotsta As String = "Y"
@@ -436,12 +437,11 @@ Public Class frmRoadStakeOut
             ElseIf optRoadElev_Surface.Checked = True Then
                 If lstAECCObject.Text <> "None" And lstAECCObject.Text <> "" Then
                     profelev = Doc.Surfaces(lstAECCObject.Text).FindElevationAtXY(ucs_pt(0), ucs_pt(1))
-                    ' When the surface returns -99999.99, the adjustment value alone becomes the
-                    ' elevation instead of being subtracted from anything.
+                    ' When the surface returns -99999.99, the elevation is 0, as with no object.
                     If profelev <> -99999.99 Then
                         minusfindelev = profelev - elevadj
                     Else
-                        minusfindelev = elevadj
+                        minusfindelev = 0.0
                     End If
                 Else
                     minusfindelev = 0.0
@@ -458,21 +458,23 @@ Public Class frmRoadStakeOut
             End If
 
             ' Stations are written as "thousands+remainder". For example, 5.25 gives "0+005.25",
-            ' 45.1 gives "0+045.10", 250 gives "0+250.00" and 1234.5 gives "1+234.50". Where two
-            ' ranges share a bound, the first matching Case wins. Negative stations and stations
-            ' of 10000 or more fall to Case Else and come out as plain number text.
-            Select Case CL_Dist
-                Case 0.0 To 10.0
-                    myvar = "0+00" & Microsoft.VisualBasic.Strings.Format(CL_Dist, "0.00")
-                Case 10.0 To 100.0
-                    myvar = "0+0" & Microsoft.VisualBasic.Strings.Format(CL_Dist, "0.00")
+            ' 45.1 gives "0+045.10", 250 gives "0+250.00" and 1234.5 gives "1+234.50". The ranges
+            ' are tested from the highest down on the station rounded to two places, so a bound
+            ' such as 10 or 100 takes the upper range. Negative stations and stations above 10000
+            ' fall to Case Else and come out as plain number text.
+            Dim rndsta As Double = Math.Round(CL_Dist, 2, MidpointRounding.AwayFromZero)
+            Select Case rndsta
+                Case 1000.0 To 10000.0
+                    ' The station is between 1000 and 10000 here, so the first character of its
+                    ' text is the thousands digit. For 1234.5 that digit is "1", and 1234.5 - 1000 =
+                    ' 234.5 formats as "234.50"; 1005 gives "1+005.00".
+                    myvar = Mid(rndsta, 1, 1) & "+" & Microsoft.VisualBasic.Strings.Format(rndsta - Mid(rndsta, 1, 1) * 1000, "000.00")
                 Case 100.0 To 1000.0
                     myvar = "0+" & Microsoft.VisualBasic.Strings.Format(CL_Dist, "0.00")
-                Case 1000.0 To 10000.0
-                    ' CL_Dist is between 1000 and 10000 here, so the first character of its text
-                    ' is the thousands digit. For 1234.5 that digit is "1", and 1234.5 - 1000 =
-                    ' 234.5 formats as "234.50".
-                    myvar = Mid(CL_Dist, 1, 1) & "+" & Microsoft.VisualBasic.Strings.Format(CL_Dist - Mid(CL_Dist, 1, 1) * 1000, "0.00")
+                Case 10.0 To 100.0
+                    myvar = "0+0" & Microsoft.VisualBasic.Strings.Format(CL_Dist, "0.00")
+                Case 0.0 To 10.0
+                    myvar = "0+00" & Microsoft.VisualBasic.Strings.Format(CL_Dist, "0.00")
                 Case Else
                     myvar = CL_Dist
             End Select
@@ -546,6 +548,7 @@ Public Class frmRoadStakeOut
                     aeccPtEdit.point = BnPpts
                 End If
                 aeccPtEdit.ShowDialog()
+                aeccPtEdit.Dispose()
 
             End If
 

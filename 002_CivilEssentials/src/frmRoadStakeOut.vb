@@ -262,6 +262,8 @@ Public Class frmRoadStakeOut
                 Exit Sub
             End If
         End If
+        ' A non-numeric adjustment throws here, before the dialog is hidden.
+        adjustment = txtElevationAdjustment.Text
         ' The dialog is hidden so the editor prompts below go to the drawing.
         Me.Hide()
         descpre = txtDescriptionPrefix.Text
@@ -269,7 +271,6 @@ Public Class frmRoadStakeOut
         ptdescsta = chkAddStationDesc.Checked
         ptdescoff = chkAddOffset.Checked
         nameprefix = txtNamePrefix.Text
-        adjustment = txtElevationAdjustment.Text
         ptdescpre = descpre
         ptdescsuf = descsuf
         pttext = "Y"
@@ -356,12 +357,12 @@ Public Class frmRoadStakeOut
                     aeccsurfaces = Doc.Surfaces
                     aeccsurface = aeccsurfaces.Item(lstAECCObject.Text)
                     origelev = aeccsurface.FindElevationAtXY(pt1(0), pt1(1))
-                    ' When the surface returns exactly -99999.99, the elevation is set to the
-                    ' adjustment itself instead of being subtracted from it.
+                    ' When the surface returns exactly -99999.99, the elevation is 0, as with no
+                    ' object.
                     If Not origelev = -99999.99 Then
                         elev = origelev - adjustment
                     Else
-                        elev = adjustment
+                        elev = 0
                     End If
                 Else
                     elev = 0
@@ -375,21 +376,23 @@ Public Class frmRoadStakeOut
             Else
                 lineradialdir = "R"
             End If
-            ' Cases are tested in order, so a station of exactly 10, 100 or 1000 takes the lower
-            ' range. Worked values: 45.2 gives "0+045.20", 345.2 gives "0+345.20", 1234.56 gives
-            ' "1+234.56". Negative stations and those of 10000 or more fall to Case Else and keep
-            ' the plain number text.
-            Select Case n
-                Case 0 To 10
-                    stationng = "0+00" & Format(n, "0.00")
-                Case 10 To 100
-                    stationng = "0+0" & Format(n, "0.00")
-                Case 100 To 1000
-                    stationng = "0+" & Format(n, "0.00")
+            ' Cases are tested from the highest down on the station rounded to two places, so a
+            ' station of 10, 100 or 1000 takes the upper range. Worked values: 45.2 gives
+            ' "0+045.20", 345.2 gives "0+345.20", 1234.56 gives "1+234.56", 1005 gives "1+005.00".
+            ' Negative stations and those above 10000 fall to Case Else and keep the plain number
+            ' text.
+            Dim rndn As Double = Math.Round(n, 2, MidpointRounding.AwayFromZero)
+            Select Case rndn
                 Case 1000 To 10000
                     ' The leading digit of the station's text is the thousands part, so this holds
                     ' only for four-digit stations below 10000.
-                    stationng = Mid(n, 1, 1) & "+" & Format((n - Mid(n, 1, 1) * 1000), "0.00")
+                    stationng = Mid(rndn, 1, 1) & "+" & Format((rndn - Mid(rndn, 1, 1) * 1000), "000.00")
+                Case 100 To 1000
+                    stationng = "0+" & Format(n, "0.00")
+                Case 10 To 100
+                    stationng = "0+0" & Format(n, "0.00")
+                Case 0 To 10
+                    stationng = "0+00" & Format(n, "0.00")
                 Case Else
                     stationng = n
             End Select
@@ -452,6 +455,7 @@ Public Class frmRoadStakeOut
                     frmLotStakeoutPtEdit.point = aeccpt2
                 End If
                 frmLotStakeoutPtEdit.ShowDialog()
+                frmLotStakeoutPtEdit.Dispose()
             End If
             ' The number and the description defaults move on after every point, in edit mode too.
             txtPointNumber.Text = ptnum + 1

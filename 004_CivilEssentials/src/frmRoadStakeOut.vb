@@ -302,6 +302,9 @@ Public Class frmRoadStakeOut
             End If
         End If
 
+        ' This uses the same implicit conversion, so a non-numeric adjustment also throws before
+        ' the form is hidden.
+        elevadjust = txtElevationAdjustment.Text
         ' The form is hidden so the user can pick in the drawing. It stays hidden when the loop
         ' exits.
         Me.Hide()
@@ -310,9 +313,6 @@ Public Class frmRoadStakeOut
         stationdesc = chkAddStationDesc.Checked
         offsetdesc = chkAddOffset.Checked
         nmpre = txtNamePrefix.Text
-        ' This uses the same implicit conversion, so a non-numeric adjustment throws after the
-        ' form is already hidden.
-        elevadjust = txtElevationAdjustment.Text
         usefield_pre = desc_pre
         usefield_suf = desc_suf
         def_numeric = "Y"
@@ -387,7 +387,7 @@ Public Class frmRoadStakeOut
                     If SurfelevAtPt <> -99999.99 Then
                         SurfelevAtPt = SurfelevAtPt - elevadjust
                     Else
-                        SurfelevAtPt = elevadjust
+                        SurfelevAtPt = 0.0#
                     End If
                 Else
                     SurfelevAtPt = 0.0#
@@ -402,19 +402,21 @@ Public Class frmRoadStakeOut
             Else
                 sideoffset = "R"
             End If
-            ' VB takes the first Case that matches, so a boundary value such as 10 or 100 falls
-            ' into the lower range. Examples: 5 gives "0+005.00", 45.2 gives "0+045.20", 250 gives
-            ' "0+250.00", 1234.5 gives "1+234.50". Negative stations and stations of 10000 or more
+            ' VB takes the first Case that matches, and the ranges are tested from the highest
+            ' down, so a boundary value such as 10 or 100 (after rounding to two places) falls into
+            ' the upper range. Examples: 5 gives "0+005.00", 45.2 gives "0+045.20", 250 gives
+            ' "0+250.00", 1234.5 gives "1+234.50". Negative stations and stations above 10000
             ' fall to Case Else and use the plain number.
-            Select Case station
-                Case 0 To 10
-                    stationstring = "0+00" & Format(station, "0.00")
-                Case 10 To 100
-                    stationstring = "0+0" & Format(station, "0.00")
+            Dim rndstation As Double = Math.Round(station, 2, MidpointRounding.AwayFromZero)
+            Select Case rndstation
+                Case 1000 To 10000
+                    stationstring = Mid(rndstation, 1, 1) & "+" & Format(rndstation - Mid(rndstation, 1, 1) * 1000, "000.00")
                 Case 100 To 1000
                     stationstring = "0+" & Format(station, "0.00")
-                Case 1000 To 10000
-                    stationstring = Mid(station, 1, 1) & "+" & Format(station - Mid(station, 1, 1) * 1000, "0.00")
+                Case 10 To 100
+                    stationstring = "0+0" & Format(station, "0.00")
+                Case 0 To 10
+                    stationstring = "0+00" & Format(station, "0.00")
                 Case Else
                     stationstring = station
             End Select
@@ -497,6 +499,7 @@ Public Class frmRoadStakeOut
                     frm.point = newpoint
                 End If
                 frm.ShowDialog()
+                frm.Dispose()
             End If
             ' The number advances in edit mode as well, even though no new point is created.
             txtPointNumber.Text = ptnum + 1

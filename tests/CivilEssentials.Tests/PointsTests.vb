@@ -402,6 +402,17 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub RoadStakeoutPadsAStationPastTheFirstThousand()
+        Dim db = Open(Survey & "Alignment 200" & vbLf & "  Name = Main" & vbLf & "AlignmentLine" & vbLf & "  Start = 0,0" & vbLf & "  End = 1100,0" & vbLf,
+                      "@set txtPointNumber 20", "@set txtDescriptionPrefix CL", "@set txtDescriptionSuffix EP", "@check chkAddStationDesc on", "@check chkAddOffset off",
+                      "@click cmdPickLotPts", "1005,-10", "", "", "N", "*cancel*")
+        Using frm As New frmRoadStakeOut
+            ShowModal(frm)
+        End Using
+        Assert.Equal("CL_1+005.00_EP", Points(db).Single(Function(p) p.PointNumber = 20).RawDescription)
+    End Sub
+
+    <Fact>
     Public Sub AcadConvertTurnsBlocksWithAnElevationAttributeIntoCogoPoints()
         Dim db = Open(Survey, "@select lstAcadObjType 4", "@select lstBlocks MH", "@select lstAtts 0", "@set txtDesc MH", "@set txtName SMH",
                       "@check chkDelete on", "@click cmdConvert", "all", "@close ok", "@close cancel")
