@@ -50,7 +50,12 @@ Public Class PipeImportExportItem
     Public Sub AddPipe(ByRef pipe As PipeRunPipe)
         If ExportPipeGroup.Contains(pipe) = False Then
             ExportPipeGroup.Add(pipe)
-            HasSameProperties()
+            Try
+                HasSameProperties()
+            Catch
+                ExportPipeGroup.Remove(pipe)
+                Throw
+            End Try
 
             ' A new pipe can change which pipe starts or ends the run, so the cached indexes are
             ' cleared. The getters then recompute them on the next read.
@@ -340,7 +345,7 @@ Public Class PipeImportExportItem
         ' Returns the first pipe, in list order, whose start structure is this pipe's end
         ' structure, or Nothing when there is none.
         Dim pipe = (From p In ExportPipeGroup
-                    Where p.pipeAeccObj.StartStructure.ObjectID = startPipe.pipeAeccObj.EndStructure.ObjectID
+                    Where p.pipeAeccObj.StartStructure IsNot Nothing AndAlso p.pipeAeccObj.StartStructure.ObjectID = startPipe.pipeAeccObj.EndStructure.ObjectID
                     Select p).ToList()
 
         If pipe.Count > 0 Then

@@ -45,13 +45,18 @@ Public Class PipeImportExportItem
     End Function
 
     ''' <summary>
-    ''' A pipe already in the group is ignored. A new pipe is added before the check, so if the
-    ''' check throws, the pipe stays in the group.
+    ''' A pipe already in the group is ignored. A new pipe is added before the check, and is taken
+    ''' out again if the check throws.
     ''' </summary>
     Public Sub AddPipe(ByRef pipe As PipeRunPipe)
         If ExportPipeGroup.Contains(pipe) = False Then
             ExportPipeGroup.Add(pipe)
-            HasSameProperties()
+            Try
+                HasSameProperties()
+            Catch
+                ExportPipeGroup.Remove(pipe)
+                Throw
+            End Try
             _StartPipeIndex = -1
             _EndPipeIndex = -1
         End If
@@ -177,7 +182,7 @@ Public Class PipeImportExportItem
             currentPipe.pipeAeccObj.StartPoint.Z = currentElev
             ' The drop is applied to the rounded start, so each end derives from a value passed
             ' through RoundToPipeElevation.
-            currentElev = currentPipe.pipeAeccObj.StartPoint.Z.RoundToPipeElevation - (currentPipe.pipeAeccObj.Length2D * _slope)
+            currentElev = currentPipe.pipeAeccObj.StartPoint.Z.RoundToPipeElevation + (currentPipe.pipeAeccObj.Length2D * _slope)
             currentPipe.pipeAeccObj.EndPoint.Z = currentElev
 
             currentPipe = currentPipe.GetDownStreamPipe(ExportPipeGroup)
@@ -335,7 +340,7 @@ Public Class PipeImportExportItem
     ''' </summary>
     Public Function FindPipeStartToEnd(startPipe As PipeRunPipe) As PipeRunPipe
         Dim probablePipe As List(Of PipeRunPipe) = (From p As PipeRunPipe In ExportPipeGroup
-                                                   Where p.pipeAeccObj.StartStructure.ObjectID = startPipe.pipeAeccObj.EndStructure.ObjectID Select p).ToList
+                                                   Where p.pipeAeccObj.StartStructure IsNot Nothing AndAlso p.pipeAeccObj.StartStructure.ObjectID = startPipe.pipeAeccObj.EndStructure.ObjectID Select p).ToList
         If probablePipe.Count > 0 Then
             Return probablePipe(0)
         Else
@@ -606,7 +611,7 @@ Public Class PipeImportExportItem
             Dim currentPipe As PipeRunPipe = ExportPipeGroup(EndPipeIndex)
             For currentIndex = 0 To ExportPipeGroup.Count
                 currentPipe.pipeAeccObj.HGLDown = currentElev
-                currentElev = currentPipe.pipeAeccObj.HGLDown - currentPipe.pipeAeccObj.Length2D * _slope
+                currentElev = currentPipe.pipeAeccObj.HGLDown + currentPipe.pipeAeccObj.Length2D * _slope
                 currentPipe.pipeAeccObj.HGLUp = currentElev
                 currentPipe = currentPipe.GetUpStreamPipe(ExportPipeGroup)
                 If currentPipe Is Nothing Then Exit For
@@ -633,7 +638,7 @@ Public Class PipeImportExportItem
             Dim currentPipe As PipeRunPipe = ExportPipeGroup(EndPipeIndex)
             For currentIndex = 0 To ExportPipeGroup.Count
                 currentPipe.pipeAeccObj.EGLDown = currentElev
-                currentElev = currentPipe.pipeAeccObj.EGLDown - currentPipe.pipeAeccObj.Length2D * _slope
+                currentElev = currentPipe.pipeAeccObj.EGLDown + currentPipe.pipeAeccObj.Length2D * _slope
                 currentPipe.pipeAeccObj.EGLUp = currentElev
                 currentPipe = currentPipe.GetUpStreamPipe(ExportPipeGroup)
                 If currentPipe Is Nothing Then Exit For
@@ -669,7 +674,7 @@ Public Class PipeImportExportItem
             Dim currentPipe As PipeRunPipe = ExportPipeGroup(StartPipeIndex)
             For currentIndex = 0 To ExportPipeGroup.Count
                 currentPipe.pipeAeccObj.HGLUp = currentElev
-                currentElev = currentPipe.pipeAeccObj.HGLUp - currentPipe.pipeAeccObj.Length2D * _slope
+                currentElev = currentPipe.pipeAeccObj.HGLUp + currentPipe.pipeAeccObj.Length2D * _slope
                 currentPipe.pipeAeccObj.HGLDown = currentElev
                 currentPipe = currentPipe.GetDownStreamPipe(ExportPipeGroup)
                 If currentPipe Is Nothing Then Exit For
@@ -696,7 +701,7 @@ Public Class PipeImportExportItem
             Dim currentPipe As PipeRunPipe = ExportPipeGroup(StartPipeIndex)
             For currentIndex = 0 To ExportPipeGroup.Count
                 currentPipe.pipeAeccObj.EGLUp = currentElev
-                currentElev = currentPipe.pipeAeccObj.EGLUp - currentPipe.pipeAeccObj.Length2D * _slope
+                currentElev = currentPipe.pipeAeccObj.EGLUp + currentPipe.pipeAeccObj.Length2D * _slope
                 currentPipe.pipeAeccObj.EGLDown = currentElev
                 currentPipe = currentPipe.GetDownStreamPipe(ExportPipeGroup)
                 If currentPipe Is Nothing Then Exit For

@@ -54,14 +54,19 @@ Public Class PipeImportExportItem
         Return True
     End Function
     ''' <summary>
-    ''' The pipe is appended before validation, so a mismatch throws with the pipe already in the
-    ''' group. Adding a new pipe clears both cached end indices so they are found again on the next
-    ''' read. A pipe already present changes nothing.
+    ''' The pipe is appended before validation, and a mismatch takes it out again before the
+    ''' exception goes on. Adding a new pipe clears both cached end indices so they are found again
+    ''' on the next read. A pipe already present changes nothing.
     ''' </summary>
     Public Sub AddPipe(ByRef pipe As PipeRunPipe)
         If Not Me.ExportPipeGroup.Contains(pipe) Then
             Me.ExportPipeGroup.Add(pipe)
-            Me.HasSameProperties()
+            Try
+                Me.HasSameProperties()
+            Catch
+                Me.ExportPipeGroup.Remove(pipe)
+                Throw
+            End Try
             _StartPipeIndex = -1
             _EndPipeIndex = -1
         End If
@@ -193,7 +198,7 @@ gotpartsize:
             ' in the group. Each computed end becomes the next pipe's start.
             For index = 0 To Me.ExportPipeGroup.Count
                 curpipe.pipeAeccObj.StartPoint.Z = localZ
-                localZ = curpipe.pipeAeccObj.StartPoint.Z.RoundToPipeElevation - curpipe.pipeAeccObj.Length2D * overallSlope
+                localZ = curpipe.pipeAeccObj.StartPoint.Z.RoundToPipeElevation + curpipe.pipeAeccObj.Length2D * overallSlope
                 curpipe.pipeAeccObj.EndPoint.Z = localZ
                 curpipe = curpipe.GetDownStreamPipe(Me.ExportPipeGroup)
                 If curpipe Is Nothing Then
@@ -335,10 +340,10 @@ gotpartsize:
     End Function
     ''' <summary>
     ''' Returns the first group pipe whose start structure is this pipe's end structure, or Nothing.
-    ''' Every group pipe needs a start structure here, since the comparison reads its ObjectID.
+    ''' A group pipe without a start structure is passed over.
     ''' </summary>
     Public Function FindPipeStartToEnd(ByVal startPipe As PipeRunPipe) As PipeRunPipe
-        Dim collectedPipes = (From p In Me.ExportPipeGroup Where p.pipeAeccObj.StartStructure.ObjectID = startPipe.pipeAeccObj.EndStructure.ObjectID Select p).ToList()
+        Dim collectedPipes = (From p In Me.ExportPipeGroup Where p.pipeAeccObj.StartStructure IsNot Nothing AndAlso p.pipeAeccObj.StartStructure.ObjectID = startPipe.pipeAeccObj.EndStructure.ObjectID Select p).ToList()
         If collectedPipes.Count > 0 Then
             Return collectedPipes(0)
         End If
@@ -600,7 +605,7 @@ gotpartsize:
                 ' Each computed HGLUp becomes the next pipe's HGLDown.
                 For index = 0 To Me.ExportPipeGroup.Count
                     curpipe.pipeAeccObj.HGLDown = localHgl
-                    localHgl = curpipe.pipeAeccObj.HGLDown - curpipe.pipeAeccObj.Length2D * overallSlope
+                    localHgl = curpipe.pipeAeccObj.HGLDown + curpipe.pipeAeccObj.Length2D * overallSlope
                     curpipe.pipeAeccObj.HGLUp = localHgl
                     curpipe = curpipe.GetUpStreamPipe(Me.ExportPipeGroup)
                     If (curpipe Is Nothing) Then
@@ -632,7 +637,7 @@ gotpartsize:
 
                 For index = 0 To Me.ExportPipeGroup.Count
                     curpipe.pipeAeccObj.EGLDown = localHgl
-                    localHgl = curpipe.pipeAeccObj.EGLDown - curpipe.pipeAeccObj.Length2D * overallSlope
+                    localHgl = curpipe.pipeAeccObj.EGLDown + curpipe.pipeAeccObj.Length2D * overallSlope
                     curpipe.pipeAeccObj.EGLUp = localHgl
                     curpipe = curpipe.GetUpStreamPipe(Me.ExportPipeGroup)
                     If (curpipe Is Nothing) Then
@@ -675,7 +680,7 @@ gotpartsize:
 
                 For index = 0 To Me.ExportPipeGroup.Count
                     curpipe.pipeAeccObj.HGLUp = localHgl
-                    localHgl = curpipe.pipeAeccObj.HGLUp - curpipe.pipeAeccObj.Length2D * overallSlope
+                    localHgl = curpipe.pipeAeccObj.HGLUp + curpipe.pipeAeccObj.Length2D * overallSlope
                     curpipe.pipeAeccObj.HGLDown = localHgl
                     curpipe = curpipe.GetDownStreamPipe(Me.ExportPipeGroup)
                     If (curpipe Is Nothing) Then
@@ -705,7 +710,7 @@ gotpartsize:
 
                 For index = 0 To Me.ExportPipeGroup.Count
                     curpipe.pipeAeccObj.EGLUp = localHgl
-                    localHgl = curpipe.pipeAeccObj.EGLUp - curpipe.pipeAeccObj.Length2D * overallSlope
+                    localHgl = curpipe.pipeAeccObj.EGLUp + curpipe.pipeAeccObj.Length2D * overallSlope
                     curpipe.pipeAeccObj.EGLDown = localHgl
                     curpipe = curpipe.GetDownStreamPipe(Me.ExportPipeGroup)
                     If (curpipe Is Nothing) Then

@@ -318,6 +318,40 @@ Pipe 111
         Assert.Equal(97.05, Parts(Of Pipe)(db)(0).StartPoint.Z, 6)
     End Sub
     <Fact>
+    Public Sub ImportFromExcelRegradesARunFromItsNewStartDownToItsKeptEnd()
+        ' P1 and P2 joined at a null structure MH2, which the import walks through as one run
+        Dim db = Open(Storm.Replace("  RimElevation = 99" & vbLf, "  RimElevation = 99" & vbLf & "  PartTypeName = NullStructure" & vbLf).Replace("  EndStructureId = #102", "  EndStructureId = #102" & vbLf & "  HydraulicGradeLineDown = 97.0"))
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelWriteString(16, 2, "P1~~P2")
+        x.ExcelWriteString(16, 7, "97.5")
+        x.ExcelWriteString(16, 19, "96.9")
+        x.ExcelSaveAndClose()
+        Lisp("(NET_SeldadorExportPipesToExcel)")
+        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
+        frm.rbtImportFromExcel.Checked = True
+        frm.txtExcelFile.Text = file
+        frm.cmdTab1Next.PerformClick()
+        frm.txtStartRow.Text = "16"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(6).Cells(1).Value = ""
+        frm.dgPipeData.Rows(14).Cells(1).Value = "g"
+        frm.dgPipeData.Rows(15).Cells(1).Value = ""
+        frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
+        frm.cmdTab2Next.PerformClick()
+        frm.Close()
+        Dim p = Parts(Of Pipe)(db)
+        ' the centre line starts at 97.05 and falls along the run to a kept lower end, pipe after pipe; it does not climb
+        Assert.Equal(97.05, p(0).StartPoint.Z, 6)
+        Assert.Equal(p(0).EndPoint.Z, p(1).StartPoint.Z, 6)
+        Assert.True(p(0).StartPoint.Z > p(0).EndPoint.Z AndAlso p(1).StartPoint.Z > p(1).EndPoint.Z, String.Join(" ", p.Select(Function(q) q.StartPoint.Z & ">" & q.EndPoint.Z)))
+        ' so does the hydraulic grade line from the new 97.5
+        Assert.Equal(97.5, p(0).HydraulicGradeLineUp, 6)
+        Assert.Equal(p(0).HydraulicGradeLineDown, p(1).HydraulicGradeLineUp, 6)
+        Assert.True(p(0).HydraulicGradeLineUp > p(0).HydraulicGradeLineDown AndAlso p(1).HydraulicGradeLineUp > p(1).HydraulicGradeLineDown, String.Join(" ", p.Select(Function(q) q.HydraulicGradeLineUp & ">" & q.HydraulicGradeLineDown)))
+    End Sub
+    <Fact>
     Public Sub CreatePipeTakesTheLargestSizeOfTheFamilyNotAboveTheAskedDiameter()
         Dim db = Open(Storm)
         Using tr = db.TransactionManager.StartTransaction()
