@@ -87,8 +87,8 @@ Public Class frmPipeDepthReport
         ' This lets the status label repaint before the long synchronous work starts.
         System.Windows.Forms.Application.DoEvents()
 
-        Dim GeneralNoteLabelStyleForPlaceOnPlan As String = ComboBoxGeneralNoteLabels.SelectedText
-        Dim GeneralNoteLabelStyleForPlaceMinCover As String = ComboBoxGeneralNoteLabelsMinCover.SelectedText
+        Dim GeneralNoteLabelStyleForPlaceOnPlan As String = ComboBoxGeneralNoteLabels.Text
+        Dim GeneralNoteLabelStyleForPlaceMinCover As String = ComboBoxGeneralNoteLabelsMinCover.Text
 
         ' Note labels are opened through this transaction and are kept only if PipeDepthReport
         ' returns normally. An exception disposes the transaction without Commit, which aborts
