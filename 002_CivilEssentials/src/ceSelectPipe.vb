@@ -816,6 +816,7 @@ Public Class ceSelectPipe
 
         qGL_ProfileViewLsLs.Clear()
         cmbPV_ProfileV.Items.Clear()
+        If i < 0 Then Exit Sub
         For Each q_ProfileView In qGL_AlignmentLs.Item(i).ProfileViews
             qGL_ProfileViewLsLs.Add(q_ProfileView)
             cmbPV_ProfileV.Items.Add(q_ProfileView.Name.ToString)

@@ -845,6 +845,7 @@ Public Class ceSelectPipe
         Dim qL_ProfileView As AeccProfileView
         qGL_ProfileViewLsLs.Clear()
         cmbPV_ProfileV.Items.Clear()
+        If IndexAlign < 0 Then Exit Sub
         ' qGL_AlignmentLs is in the same order as cmbPV_Aign, so the combo index picks the
         ' alignment.
         For Each qL_ProfileView In qGL_AlignmentLs.Item(IndexAlign).ProfileViews
@@ -867,6 +868,7 @@ Public Class ceSelectPipe
         Dim qL_ProfileView As AeccProfileView
         Dim qL_Alignment As AeccAlignment
         qF_PickPipeProfileAndHisAlignment(qL_ProfileView, qL_Alignment)
+        If qL_ProfileView Is Nothing OrElse qL_Alignment Is Nothing Then Exit Sub
         Dim Index As Integer
         Index = cmbPV_Aign.Items.IndexOf(qL_Alignment.Name)
         ' Setting the alignment refills cmbPV_ProfileV through ComboBox1_SelectedIndexChanged, so

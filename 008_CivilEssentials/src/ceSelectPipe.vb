@@ -738,6 +738,7 @@ Public Class ceSelectPipe
         qGL_ProfileViewLsLs.Clear()
 
         cmbPV_ProfileV.Items.Clear()
+        If qL_Alignment_Index < 0 Then Exit Sub
         ' cmbPV_Aign is filled from qGL_AlignmentLs in the same order, so the combo index selects
         ' the alignment.
         For Each i As Autodesk.AECC.Interop.Land.AeccProfileView In qGL_AlignmentLs.Item(qL_Alignment_Index).ProfileViews
