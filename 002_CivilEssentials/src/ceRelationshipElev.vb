@@ -835,8 +835,8 @@ Friend Class ceRelationshipElev
 
         ' Each item's own list is nested under its label, so the result mirrors the reference and
         ' update structure of the XML.
-        AddResultBufferToResult(rb, "reference information", ReferenceItem.ToList)
-        AddResultBufferToResult(rb, "update information", UpdateItem.ToList)
+        If ReferenceItem IsNot Nothing Then AddResultBufferToResult(rb, "reference information", ReferenceItem.ToList)
+        If UpdateItem IsNot Nothing Then AddResultBufferToResult(rb, "update information", UpdateItem.ToList)
 
 
         Return rb

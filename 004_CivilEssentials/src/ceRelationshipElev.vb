@@ -903,10 +903,10 @@ Friend Class ceRelationshipElev
 
 
         ' relationship reference elements
-        AddResultBufferToResult(RelationshipList, "reference information", ReferenceItem.ToList)
+        If ReferenceItem IsNot Nothing Then AddResultBufferToResult(RelationshipList, "reference information", ReferenceItem.ToList)
 
         'relationship updating element
-        AddResultBufferToResult(RelationshipList, "update information", UpdateItem.ToList)
+        If UpdateItem IsNot Nothing Then AddResultBufferToResult(RelationshipList, "update information", UpdateItem.ToList)
 
         Return RelationshipList
     End Function
