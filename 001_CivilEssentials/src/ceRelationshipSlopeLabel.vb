@@ -881,6 +881,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
                     FileName = HostApplicationServices.Current.FindFile(BlockFile, acDoc.Database, FindFileHint.Default)
                 Catch
                     MsgBox("The block " & BlockName & " could not be found. ")
+                    acDb.Dispose()
                     Exit Sub
                 End Try
 
@@ -1153,6 +1154,10 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
                 acTrans.Dispose()
 
             Catch ex As Exception
+                _isRelationshipBroken = True
+                _isRelationshipBrokenReason = _isRelationshipBrokenReason & "  ||  Reference Line can't be measured"
+                Global_Relationship.SuspendEvent = OldSuspend
+                Exit Sub
             End Try
 
         Else
@@ -1510,7 +1515,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         If _optArrow = "T" Then ceResultBuffer.AddStringToResult(TheResultBuffer, "leader arrow handle", Me.UpdateLeaderHandle)
         If _optBlock = "T" Then
             ceResultBuffer.AddStringToResult(TheResultBuffer, "slope block", Me.UpdateBlockHandle)
-            ceResultBuffer.AddStringToResult(TheResultBuffer, "block name", Me.UpdateBlockCOM.Name)
+            If Me.UpdateBlockCOM IsNot Nothing Then ceResultBuffer.AddStringToResult(TheResultBuffer, "block name", Me.UpdateBlockCOM.Name)
         End If
         If Me.ReferenceLineHandle <> "" Then ceResultBuffer.AddStringToResult(TheResultBuffer, "distance pline", Me.ReferenceLineHandle)
 
@@ -1573,12 +1578,16 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         End If
 
         If _optArrow = "T" Then
+            ItemHandle = UpdateLeaderHandle
+            Relationship_Global_Functions.DeleteFromAttachedRelationship("ceUpdate", ItemHandle, Me.RelationshipKey)
             If Me.UpdateLeader IsNot Nothing Then
                 Me.UpdateLeader.Delete()
             End If
         End If
 
         If _optBlock = "T" Then
+            ItemHandle = UpdateBlockHandle
+            Relationship_Global_Functions.DeleteFromAttachedRelationship("ceUpdate", ItemHandle, Me.RelationshipKey)
             If Me.UpdateBlockCOM IsNot Nothing Then
                 Me.UpdateBlockCOM.Delete()
             End If

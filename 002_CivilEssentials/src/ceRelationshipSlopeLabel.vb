@@ -1194,8 +1194,8 @@ Class ceRelationshipSlopeLabel
                 Dim MyTransactionLine As Transaction = acDbTransactionManagerLine.StartTransaction()
 
 
-                ' An entity that is not a Curve, or a handle not in the drawing, throws here and
-                ' lands in the empty Catch, leaving LineADistance at 0.
+                ' An entity that is not a Curve, or a handle not in the drawing, throws here; the
+                ' Catch marks the relationship broken and leaves the label as it is.
                 Dim myDbObjLine As Curve = acDbTransactionManagerLine.GetObject(myObjIDLine, OpenMode.ForRead)
 
 
@@ -1220,7 +1220,10 @@ Class ceRelationshipSlopeLabel
                 MyTransactionLine.Commit()
                 MyTransactionLine.Dispose()
             Catch
-
+                _isRelationshipBroken = True
+                _isRelationshipBrokenReason &= "  ||  Reference Line can't be measured"
+                SuspendEvent = R
+                Exit Sub
             End Try
         Else
 
@@ -1230,8 +1233,8 @@ Class ceRelationshipSlopeLabel
         Dim dZ As Double
         dZ = ReferenceItem1.Z - ReferenceItem2.Z
         Dim SlopeA As Double
-        ' When LineADistance is 0 (both references at the same X and Y, or the polyline step
-        ' failed), the Double division yields Infinity or NaN rather than throwing.
+        ' When LineADistance is 0 (both references at the same X and Y), the Double division
+        ' yields Infinity or NaN rather than throwing.
         SlopeA = dZ / LineADistance
 
 
@@ -1574,7 +1577,7 @@ Class ceRelationshipSlopeLabel
         End If
         If _optBlock = "T" Then
             ceResultBuffer.AddStringToResult(rlist, "slope block", UpdateBlockHandle)
-            ceResultBuffer.AddStringToResult(rlist, "block name", UpdateBlockCOM.Name)
+            If UpdateBlockCOM IsNot Nothing Then ceResultBuffer.AddStringToResult(rlist, "block name", UpdateBlockCOM.Name)
 
         End If
         If ReferenceLineHandle <> "" Then
@@ -1630,11 +1633,13 @@ Class ceRelationshipSlopeLabel
             End If
         End If
         If _optArrow = "T" Then
+            Call Relationship_Global_Functions.DeleteFromAttachedRelationship("ceUpdate", UpdateLeaderHandle, RelationshipKey)
             If UpdateLeader IsNot Nothing Then
                 UpdateLeader.Delete()
             End If
         End If
         If _optBlock = "T" Then
+            Call Relationship_Global_Functions.DeleteFromAttachedRelationship("ceUpdate", UpdateBlockHandle, RelationshipKey)
             If UpdateBlockCOM IsNot Nothing Then
                 UpdateBlockCOM.Delete()
             End If

@@ -1046,6 +1046,10 @@ Class ceRelationshipSlopeLabel
 					tr.Commit()
 				End Using
 			Catch
+				_isRelationshipBroken = True
+				_isRelationshipBrokenReason += "  ||  Reference Line can't be measured"
+				Global_Relationship.SuspendEvent = startSuspentEvent
+				Exit Sub
 			End Try
 		Else : Distance1 = Distance
 		End If
@@ -1358,7 +1362,7 @@ Class ceRelationshipSlopeLabel
 
 		If _optBlock = "T" Then
 			ceResultBuffer.AddStringToResult(resBuf, "slope block", UpdateBlockHandle)
-			ceResultBuffer.AddStringToResult(resBuf, "block name", UpdateBlockCOM.Name)
+			If UpdateBlockCOM IsNot Nothing Then ceResultBuffer.AddStringToResult(resBuf, "block name", UpdateBlockCOM.Name)
 		End If
 
 		If ReferenceLineHandle <> "" Then ceResultBuffer.AddStringToResult(resBuf, "distance pline", ReferenceLineHandle)
@@ -1410,11 +1414,15 @@ Class ceRelationshipSlopeLabel
 			If Not UpdateText Is Nothing Then UpdateText.Delete()
 		End If
 		If _optArrow = "T" Then
+			strCEName = UpdateLeaderHandle
+			Relationship_Global_Functions.DeleteFromAttachedRelationship("ceUpdate", strCEName, RelationshipKey)
 			If Not UpdateLeader Is Nothing Then
 				UpdateLeader.Delete()
 			End If
 		End If
 		If _optBlock = "T" Then
+			strCEName = UpdateBlockHandle
+			Relationship_Global_Functions.DeleteFromAttachedRelationship("ceUpdate", strCEName, RelationshipKey)
 			If Not UpdateBlockCOM Is Nothing Then
 				UpdateBlockCOM.Delete()
 			End If

@@ -154,6 +154,23 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ASlopeLabelKeepsItsTextWhenItsLineIsGoneAndDeletingItDetachesTheLeader()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeLabel #107 #108 T T T T T nil 10.0 1.0 2.5 #109)")
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            tr.GetObject(db.TryGetObjectId(&H109), OpenMode.ForWrite).Erase()
+            tr.Commit()
+        End Using
+        SetElevation(db, &H107, 80)
+        Command("CEUpdateOneRelationshipObject", "107")
+        ' the run along the line cannot be measured: the label is left as it was
+        Assert.Equal("50m @ 100.00%", Item(Of DBText)(db, &H134).TextString)
+        Assert.Equal("(""134-TEXT"")", Lisp("(NETGetListOfRelationshipKeys ""update"" #135)"))
+        Lisp("(NETDeleteARelationship ""134-TEXT"")")
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""update"" #135)"))
+    End Sub
+
+    <Fact>
     Public Sub SurfaceElevationGoesToThePointAndOnlyItsThreeItemsAreTaken()
         Dim db As Database = Open(Ground)
         Assert.Equal("""100-ELEV""", Lisp("(ceAddSurfaceToPointRelationship #140 #100 ""ELEV"")"))
