@@ -274,7 +274,7 @@ Public Class SurfaceLabelsExportImport
             text = ReadFile(drawingLocation)
             Return text
         Catch Ex As Exception
-            Return text
+            Throw
         Finally
             If myStream IsNot Nothing Then
                 myStream.Close()
