@@ -132,9 +132,9 @@ Public Class SurfaceElevationLabelExportImport
     ''' </summary>
     Public Overridable Function GetLabelContentsToWrite(acDocEd As Editor, qiDt As ObjectId, labelContentsToWrite As String) As String Implements ISurfaceLabelImportExport.GetLabelContentsToWrite
         ' Anything thrown here is reported on the active document's command line, and the string
-        ' is returned with whatever was appended before the error. A failure after the StartLabel
-        ' line but before the join leaves that marker without its fields. The GetObject calls need
+        ' is returned as passed in, so no partial record is written. The GetObject calls need
         ' an open transaction.
+        Dim labelContentsOnEntry As String = labelContentsToWrite
         Try
             'Get label object from ObjectId
             Dim surfaceLabel As SurfaceElevationLabel = qiDt.GetObject(OpenMode.ForRead)
@@ -203,6 +203,7 @@ Public Class SurfaceElevationLabelExportImport
             End If
         Catch ex As System.Exception
             Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & ex.Message)
+            labelContentsToWrite = labelContentsOnEntry
         End Try
         Return labelContentsToWrite
     End Function

@@ -109,12 +109,13 @@ Namespace SurfaceLabels
 
         ''' <summary>
         ''' Appends one "StartLabel:" block to labelContentsToWrite and returns it. If any step
-        ''' throws, the message goes to the editor and the text built so far is returned.
+        ''' throws, the message goes to the editor and the text as passed in is returned.
         ''' </summary>
         Public Function GetLabelContentsToWrite(acDocEd As Editor, _
                                                 qiDt As ObjectId, _
                                                 labelContentsToWrite As String) As String _
                                            Implements ISurfaceLabelImportExport.GetLabelContentsToWrite
+            Dim labelContentsOnEntry As String = labelContentsToWrite
             Try
                 Dim slopeLabel As SurfaceSlopeLabel = qiDt.GetObject(OpenMode.ForRead)
                 ' Holds exactly 23 slots, indices 0 to 22, and every one is filled below.
@@ -188,6 +189,7 @@ Namespace SurfaceLabels
 
             Catch ex As System.Exception
                 Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & ex.Message)
+                labelContentsToWrite = labelContentsOnEntry
             End Try
             Return labelContentsToWrite
         End Function

@@ -202,13 +202,14 @@ Public Class SurfaceElevationLabelExportImport
 
     ''' <summary>
     ''' Appends one StartLabel record to the incoming text and returns it. Exceptions are swallowed;
-    ''' the text built so far is returned.
+    ''' the incoming text is returned, with no partial record.
     ''' </summary>
     Public Overridable Function GetLabelContentsToWrite(acDocEd As Editor, qiDt As ObjectId, labelContentsToWrite As String) As String Implements ISurfaceLabelImportExport.GetLabelContentsToWrite
         Dim lblObj As SurfaceElevationLabel
         Dim labelPropertiesToWrite As List(Of String)
         Dim qSurface As Surface
         Dim labelType As String
+        Dim labelContentsOnEntry As String = labelContentsToWrite
         Try
             lblObj = qiDt.GetObject(OpenMode.ForRead)
             ' One empty slot per fixed index 0-19; String.Join emits them in slot order, so the
@@ -265,6 +266,7 @@ Public Class SurfaceElevationLabelExportImport
                 Next
             End If
         Catch ex As Exception
+            labelContentsToWrite = labelContentsOnEntry
         End Try
         Return labelContentsToWrite
     End Function

@@ -126,6 +126,7 @@ Public Class SurfaceSlopeLabelExportImport
     Public Function GetLabelContentsToWrite(ByVal acDocEd As Editor, ByVal qiDt As ObjectId, ByVal labelContentsToWrite As String) As String Implements ISurfaceLabelImportExport.GetLabelContentsToWrite
         '
         'Not to use error handling command given by autodesk but the reason is not known to throw Uncaught exception but handled it
+        Dim labelContentsOnEntry As String = labelContentsToWrite
         Try
             ' The implicit cast throws if the object is not a slope label, and the Catch below
             ' absorbs it.
@@ -212,10 +213,10 @@ Public Class SurfaceSlopeLabelExportImport
                 Next
             End If
         Catch ex As Exception
-
+            labelContentsToWrite = labelContentsOnEntry
         End Try
-        ' The parameter is passed ByVal. If an exception occurs, whatever was appended up to that
-        ' point is returned, which can be a partial record.
+        ' The parameter is passed ByVal. If an exception occurs, the contents as passed in are
+        ' returned, so no partial record is written.
         Return labelContentsToWrite
     End Function
 
