@@ -86,6 +86,7 @@ Partial Public Class frmPondStageStorage
         Dummy = Nothing
 
         ed = cApplication.DocumentManager.MdiActiveDocument.Editor
+        NumberEntries = 0
 
         ' The two options differ only in how the boundary vertices are obtained. A cancelled
         ' prompt returns Nothing and ends the run without output.
@@ -197,14 +198,14 @@ Partial Public Class frmPondStageStorage
             ' Rounding to 8 places removes drift from repeated Double addition before the value
             ' becomes the row's text. For example, 0.1 added three times gives
             ' 0.30000000000000004.
-            AddEntry(Math.Round(CurrElev, 8), SurfaceAreaAtZero, FillVolumeAtZero)
+            AddEntry(Math.Round(CurrElev, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), SurfaceAreaAtZero, FillVolumeAtZero)
             priorElevation = CurrElev
         Next
 
         ' The Double-stepped loop can stop short of ToElev. From 100 to 105 with Increment 2 gives
         ' 100, 102 and 104, so one more row is added at 105. If the loop never ran because From is
         ' above To, priorElevation is still -9999 and only the ToElev row is produced.
-        If (priorElevation < ToElev) Then
+        If (Math.Round(priorElevation, 8) < ToElev) Then
             oT2Point(2) = ToElev - o3DPolyline.Coordinates(2)
             o3DPolyline.Move(oT1Point, oT2Point)
             tmpTINSurface.Update()
@@ -219,7 +220,7 @@ Partial Public Class frmPondStageStorage
                 SurfaceAreaAtZero = 0.0
             End If
 
-            AddEntry(ToElev, SurfaceAreaAtZero, FillVolumeAtZero)
+            AddEntry(ToElev.ToString(System.Globalization.CultureInfo.InvariantCulture), SurfaceAreaAtZero, FillVolumeAtZero)
         End If
 
         'delete temp surface
@@ -677,6 +678,7 @@ Partial Public Class frmPondStageStorage
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
+        _UserClosedwithOKButton = False
         Me.Hide()
     End Sub
 
@@ -905,7 +907,7 @@ Partial Public Class frmPondStageStorage
         ' The Area column is always written and holds 0 when areas were not computed.
         File.WriteLine("Elevation,Volume,Area")
         For i = 0 To NumberEntries - 1
-            File.WriteLine(String.Format("{0},{1},{2}", m_Descriptions(i), Math.Round(m_Volumes(i), dPrecision), Math.Round(m_Areas(i))))
+            File.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", m_Descriptions(i), Math.Round(m_Volumes(i), dPrecision), Math.Round(m_Areas(i))))
         Next
         File.Close()
 
@@ -985,7 +987,7 @@ Partial Public Class frmPondStageStorage
                         ' running total, and the first matching contour gets 0.
                         Volume = (Prior_runArea + Area) / 2 * Increment
                     End If
-                    AddEntry(Math.Round(CurrElev, 8), poly.Area, Volume)
+                    AddEntry(Math.Round(CurrElev, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), poly.Area, Volume)
                     Prior_runArea = Area
                 End If
 
@@ -1107,7 +1109,7 @@ Partial Public Class frmPondStageStorage
             End If
 
             'Write a row in the report
-            AddEntry(Math.Round(CurrElev, 8), ContourAreas, Volume)
+            AddEntry(Math.Round(CurrElev, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), ContourAreas, Volume)
 
             runArea = ContourAreas
 

@@ -72,6 +72,7 @@ Public Class frmPondStageStorage
         dBoundaryPoints = Nothing
 
         Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
+        NumberEntries = 0
 
         If optMinMax.Checked Then
             dBoundaryPoints = GetBoundaryPointsFromSurface(ed)
@@ -186,16 +187,16 @@ Public Class frmPondStageStorage
             End If
 
             ' Rounding to 8 places hides the accumulated drift in the elevation text.
-            AddEntry(CStr(Math.Round(CurrentElevation, 8)), Area, FillVolumeFig)
+            AddEntry(Math.Round(CurrentElevation, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), Area, FillVolumeFig)
 
             PreviousElevation = CurrentElevation
 
         Next
 
         ' Adds a final row when the step does not land on the end. Example: 100 to 105 by 2 gives
-        ' rows for 100, 102 and 104, then 105 here. Drift that leaves the last looped value just
-        ' below Stop_ also adds a row here, close to that one.
-        If PreviousElevation < Stop_ Then
+        ' rows for 100, 102 and 104, then 105 here. The last looped value is compared after the
+        ' same rounding as its row, so drift just below Stop_ adds no second row.
+        If Math.Round(PreviousElevation, 8) < Stop_ Then
             vc_Trans(2) = Stop_ - oBreakline.Coordinates(2)
 
 
@@ -213,7 +214,7 @@ Public Class frmPondStageStorage
                 Area = 0
             End If
             ' Unlike the looped rows, this elevation is not rounded.
-            AddEntry(CStr(Stop_), Area, FillVolumeFig)
+            AddEntry(Stop_.ToString(System.Globalization.CultureInfo.InvariantCulture), Area, FillVolumeFig)
         End If
 
         ' Without a boundary entity to delete, the breakline polyline is deleted instead, and the
@@ -252,8 +253,8 @@ Public Class frmPondStageStorage
             m_Volumes(NumberEntries) = Volume
         End If
 
-        ' NumberEntries returns to 0 only in Load and when the surface choice changes. The arrays
-        ' are kept, and the next run overwrites them from index 0.
+        ' NumberEntries returns to 0 in Load, when the surface choice changes and at the start of
+        ' each run. The arrays are kept, and the next run overwrites them from index 0.
         NumberEntries += 1
 
     End Sub
@@ -634,7 +635,7 @@ Public Class frmPondStageStorage
     End Function
 
     ''' <summary>
-    ''' IsNumeric is the only check, so a zero or negative increment passes.
+    ''' A zero increment is refused. Otherwise IsNumeric is the only check, so a negative increment passes.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
 
@@ -666,7 +667,8 @@ Public Class frmPondStageStorage
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        ' The OK flag stays False, so Formdata returns Nothing.
+        ' The OK flag is cleared, so Formdata returns Nothing.
+        _UserClosedwithOKButton = False
         Me.Hide()
     End Sub
 
@@ -911,7 +913,7 @@ Public Class frmPondStageStorage
         objWriter.WriteLine("Elevation,Volume,Area")
 
         For index As Integer = 0 To NumberEntries - 1
-            objWriter.WriteLine(String.Format("{0},{1},{2}",
+            objWriter.WriteLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}",
                                               m_Descriptions(index),
                                               Math.Round(m_Volumes(index), Precision),
                                               Math.Round(m_Areas(index))
@@ -982,7 +984,7 @@ Public Class frmPondStageStorage
                         Else
                             Volume = (PreviousArea + VolIncrement) / 2 * Increment
                         End If
-                        AddEntry(CStr(Math.Round(v, 8)), pline.Area, Volume)
+                        AddEntry(Math.Round(v, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), pline.Area, Volume)
                         PreviousArea = pline.Area
                     End If
                     pline.Erase()
@@ -1097,7 +1099,7 @@ SkipProcessing:
                 Volume = (PreviousArea + SumAreas) / 2 * Increment
             End If
 
-            AddEntry(CStr(Math.Round(v, 8)), SumAreas, Volume)
+            AddEntry(Math.Round(v, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), SumAreas, Volume)
 
             PreviousArea = SumAreas
         Next

@@ -193,6 +193,25 @@ Polyline 170
         Assert.Equal(2, db.AllObjects.OfType(Of Surface)().Count(Function(s) Not s.IsErased))
         Assert.Equal(5, db.AllObjects.OfType(Of Table)().Single().NumRows)
         f.Dispose()
+        ' steps of 0.1 on a system with a decimal comma: points in the CSV, and no second row at the end
+        Answer("0,0")
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            f = New frmPondStageStorage
+            f.Show()
+            f.cboSurface.SelectedIndex = 0
+            f.txtStart.Text = "100"
+            f.txtEnd.Text = "100,3"
+            f.txtIncrement.Text = "0,1"
+            f.chkExportData2CSV.Checked = True
+            f.txtExportData2CSV.Text = csv
+            f.cmdOk.PerformClick()
+            f.Dispose()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal({"Pond Stage Storage Analysis", "Elevation,Volume,Area", "100,0,0", "100.1,0.62,0", "100.2,5,0", "100.3,16.87,0"}, IO.File.ReadAllLines(csv))
         host.Stop()
     End Sub
 
