@@ -982,6 +982,7 @@ Partial Friend Class frmSubsiteManager
             response = MsgBox("Save Changes?", MsgBoxStyle.YesNoCancel, "Save Changes")
             If response = vbYes Then
                 Call Me.cmdSave_Click(sender, e)
+                If IsDirty Then e.Cancel = True
             ElseIf response = vbCancel Then
                 e.Cancel = True
             End If

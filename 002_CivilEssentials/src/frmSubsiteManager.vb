@@ -909,10 +909,12 @@ Friend Class frmSubsiteManager
 
     Private Sub frmSubsiteManager_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If IsDirty Then
-            ' Yes saves then closes, No closes without saving, Cancel keeps the form open.
+            ' Yes saves then closes (or stays open if nothing was saved), No closes without saving,
+            ' Cancel keeps the form open.
             Select Case MsgBox("Save Changes?", MsgBoxStyle.YesNoCancel, "Save Changes")
                 Case MsgBoxResult.Yes
                     cmdSave_Click(sender, e)
+                    If IsDirty Then e.Cancel = True
                 Case MsgBoxResult.Cancel
                     e.Cancel = True
             End Select

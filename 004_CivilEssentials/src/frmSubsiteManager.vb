@@ -872,11 +872,12 @@ Partial Friend Class frmSubsiteManager
 	
 	Private Sub frmSubsiteManager_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 		If IsDirty Then
-			' Yes saves as Save does (Save As when there is no file yet), Cancel keeps the form open,
-			' and No closes without saving.
+			' Yes saves as Save does (Save As when there is no file yet) and keeps the form open if
+			' nothing was saved, Cancel keeps the form open, and No closes without saving.
 			Dim answer As Integer = MsgBox("Save Changes?", vbYesNoCancel, "Save Changes")
 			If answer = vbYes Then
 				cmdSave_Click(sender, e)
+				If IsDirty Then e.Cancel = True
 			ElseIf answer = vbCancel Then
 				e.Cancel = True
 			End If
