@@ -127,7 +127,9 @@ Partial Public Class frmExportToExcel
         Dim newPipeDia As Decimal
 
         'Get the Pipe Diameter/Width/Height from Excel
-        If (Check_Column(txtDiameter) And ShapeToUse = "circular") Or (Check_Column(txtWidth) And Check_Column(txtHeight) And ShapeToUse = "rectangular") Then
+        ' An empty or non-numeric size cell counts as no size column, so the pipe keeps its size.
+        Dim sizeFromSheet As Boolean = (Check_Column(txtDiameter) And ShapeToUse = "circular" AndAlso IsNumeric(ExcelWorkSheet.Range(txtDiameter & CurrentExcelRow).Value)) Or (Check_Column(txtWidth) And Check_Column(txtHeight) And ShapeToUse = "rectangular" AndAlso IsNumeric(ExcelWorkSheet.Range(txtWidth & CurrentExcelRow).Value) AndAlso IsNumeric(ExcelWorkSheet.Range(txtHeight & CurrentExcelRow).Value))
+        If sizeFromSheet Then
 
 
             If ShapeToUse = "circular" Then
@@ -207,7 +209,7 @@ Partial Public Class frmExportToExcel
                 'If the Size is not correct - the program may have grabbed the wrong part size (for something with nearly the same name)
                 'or the part Size is just too large and not in the catalog
                 '
-                If Check_Column(txtDiameter) And ShapeToUse = "circular" Or Check_Column(txtWidth) And Check_Column(txtHeight) And ShapeToUse = "rectangular" Then
+                If sizeFromSheet Then
                     ' Sizes are read back after the resize to see whether the catalog really
                     ' gave the requested size. These values are also the ones the invert rows
                     ' below use.
@@ -257,7 +259,7 @@ Partial Public Class frmExportToExcel
                             'Second - Have user choose replacement part family and sizes
 
                             'Show the form to change the part Sizes
-                            Dim frm As New frmPartSizes("Pipe size not found: " & currentpipe.Name & Environment.NewLine & "Desired Pipe Size: " & DiameterOrWidthFromExcel, PipeNtwrkPartValues.PartListItems, False, frmPartSizes.PartSizeRequired.PipeOnly, HelpTopic)
+                            Using frm As New frmPartSizes("Pipe size not found: " & currentpipe.Name & Environment.NewLine & "Desired Pipe Size: " & DiameterOrWidthFromExcel, PipeNtwrkPartValues.PartListItems, False, frmPartSizes.PartSizeRequired.PipeOnly, HelpTopic)
                             Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
 
                             ' On cancel, the pipe keeps whatever size the two resize calls
@@ -282,6 +284,7 @@ Partial Public Class frmExportToExcel
 
 
                             End If
+                            End Using
                         End If
                     Else
                         ' The width matched, so nothing is changed here. The user is only told
@@ -490,7 +493,7 @@ Partial Public Class frmExportToExcel
         If aStartStructure IsNot Nothing Then
             DebugProc.ddebug(1, $"StartStructure:name={aStartStructure.Name},rimelev={aStartStructure.RimElevation}, sump={aStartStructure.SumpDepth}")
             'Resize the Start Structure if necessary
-            If Check_Column(txtSMDiameter) Then
+            If Check_Column(txtSMDiameter) AndAlso IsNumeric(ExcelWorkSheet.Range(txtSMDiameter & CurrentExcelRow).Value) Then
 
                 Dim StartStructureTopDiaFromExcel As Double
                 cellname = txtSMDiameter & CurrentExcelRow
@@ -598,7 +601,7 @@ Partial Public Class frmExportToExcel
         If aEndStructure IsNot Nothing Then
             DebugProc.ddebug(1, $"EndStructure:name={aEndStructure.Name},rimelev={aEndStructure.RimElevation}, sump={aEndStructure.SumpDepth}")
             'Resize the end structure if necessary
-            If Check_Column(txtEMDiameter) Then
+            If Check_Column(txtEMDiameter) AndAlso IsNumeric(ExcelWorkSheet.Range(txtEMDiameter & CurrentExcelRow).Value) Then
 
                 Dim EndStructureTopDiaFromExcel As Double
                 cellname = txtEMDiameter & CurrentExcelRow

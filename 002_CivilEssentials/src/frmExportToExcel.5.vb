@@ -105,9 +105,10 @@ Partial Public Class frmExportToExcel
 
         Dim dUnitCheck As Integer = 1
         ' And binds tighter than Or in VB, so this reads as (diameter column and circular) or
-        ' (width and height columns and rectangular). The same test is repeated after the resize,
-        ' and both must stay in step.
-        If Check_Column(txtDiameter) And pipetype = "circular" Or Check_Column(txtWidth) And Check_Column(txtHeight) And pipetype = "rectangular" Then
+        ' (width and height columns and rectangular). The same test is used after the resize. An
+        ' empty or non-numeric size cell counts as no size column, so the pipe keeps its size.
+        Dim sizeFromSheet As Boolean = Check_Column(txtDiameter) And pipetype = "circular" AndAlso IsNumeric(ExcelWorkSheet.Range(txtDiameter & CurrentExcelRow).Value) Or Check_Column(txtWidth) And Check_Column(txtHeight) And pipetype = "rectangular" AndAlso IsNumeric(ExcelWorkSheet.Range(txtWidth & CurrentExcelRow).Value) AndAlso IsNumeric(ExcelWorkSheet.Range(txtHeight & CurrentExcelRow).Value)
+        If sizeFromSheet Then
 
             'get the diameter/width and height of the pipe from the excel file
             If pipetype = "circular" Then
@@ -180,7 +181,7 @@ Partial Public Class frmExportToExcel
                 currentpipe.ResizeByInnerHeight(currentpartfamilyguid, pipeheight, True)
                 currentpipe.ResizeByInnerDiaOrWidth(currentpartfamilyguid, Convert.ToDouble(desired_part_size), True, PipeNtwrkPartValues, dUnitCheck)
 
-                If Check_Column(txtDiameter) And pipetype = "circular" Or Check_Column(txtWidth) And Check_Column(txtHeight) And pipetype = "rectangular" Then
+                If sizeFromSheet Then
 
                     ' The sizes are read back after resizing because the part catalog may not hold
                     ' the requested size. A mismatch falls through to the remembered replacements
@@ -230,6 +231,7 @@ Partial Public Class frmExportToExcel
                                 End If
                                 currentpipe.SwapPartFamilyAndSize(samepipeitem.PartFamily.ObjId, samepipeitem.PartSize.ObjId)
                             End If
+                            frmNewPartSize.Dispose()
 
                         End If
                     ElseIf Not pipeprop_inches_height.ApproximatelyEquals(pipeheight) Then
@@ -385,7 +387,7 @@ Partial Public Class frmExportToExcel
             Dim dMHDiameter As Double
             Dim dcurrentstructrdiameter As Double
 
-            If Check_Column(txtSMDiameter) Then
+            If Check_Column(txtSMDiameter) AndAlso IsNumeric(ExcelWorkSheet.Range(txtSMDiameter & CurrentExcelRow).Value) Then
                 excelcellname = txtSMDiameter & CurrentExcelRow
                 dMHDiameter = ExcelWorkSheet.Range(excelcellname).Value
                 dcurrentstructrdiameter = currentstruct.StructureInnerDiameterOrWidth
@@ -478,7 +480,7 @@ Partial Public Class frmExportToExcel
             Dim dMHDiameter As Double
             Dim dcurrentstructrdiameter As Double
 
-            If Check_Column(txtEMDiameter) Then
+            If Check_Column(txtEMDiameter) AndAlso IsNumeric(ExcelWorkSheet.Range(txtEMDiameter & CurrentExcelRow).Value) Then
                 excelcellname = txtEMDiameter & CurrentExcelRow
                 dMHDiameter = ExcelWorkSheet.Range(excelcellname).Value
                 dcurrentstructrdiameter = currentstruct.StructureInnerDiameterOrWidth

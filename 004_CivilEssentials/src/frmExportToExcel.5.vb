@@ -99,13 +99,13 @@ Partial Public Class frmExportToExcel
 
         mmfactor = 1
         ' And binds tighter than Or in VB, so this reads as (diameter column and circular) or
-        ' (width and height columns and rectangular).
-        If Check_Column(Me.txtDiameter) = True And shapestring = "circular" _
-                Or Check_Column(Me.txtWidth) = True And Check_Column(Me.txtHeight) = True And shapestring = "rectangular" Then
+        ' (width and height columns and rectangular). An empty or non-numeric size cell counts as
+        ' no size column, so the pipe keeps its size.
+        Dim sizeFromSheet As Boolean = Check_Column(Me.txtDiameter) = True And shapestring = "circular" AndAlso IsNumeric(Me.ExcelWorkSheet.Range(Me.txtDiameter & CStr(Me.CurrentExcelRow)).Value) _
+                Or Check_Column(Me.txtWidth) = True And Check_Column(Me.txtHeight) = True And shapestring = "rectangular" AndAlso IsNumeric(Me.ExcelWorkSheet.Range(Me.txtWidth & CStr(Me.CurrentExcelRow)).Value) AndAlso IsNumeric(Me.ExcelWorkSheet.Range(Me.txtHeight & CStr(Me.CurrentExcelRow)).Value)
+        If sizeFromSheet Then
             If shapestring = "circular" Then
 
-                ' CDbl turns an empty cell into 0 and throws on non-numeric text. This read is
-                ' outside the Try below.
                 currentcell = Me.txtDiameter & CStr(Me.CurrentExcelRow)
                 pwidth = CDbl(Me.ExcelWorkSheet.Range(currentcell).Value)
                 pheight = pwidth
@@ -179,8 +179,7 @@ Partial Public Class frmExportToExcel
                 ' the unit is neither mm nor inch.
                 currentpipe.ResizeByInnerDiaOrWidth(partfamilyGuid, pdiawidth, True, Me.PipeNtwrkPartValues, mmfactor)
 
-                If Check_Column(Me.txtDiameter) = True And shapestring = "circular" _
-                    Or Check_Column(Me.txtWidth) = True And Check_Column(Me.txtHeight) = True And shapestring = "rectangular" Then
+                If sizeFromSheet Then
 
                     ' The size is re-read after the resize to see whether the chosen family has a
                     ' size equal to the requested one.
@@ -215,7 +214,7 @@ Partial Public Class frmExportToExcel
                             Dim sMessage As String = "Pipe size not found: " & currentpipe.Name & Environment.NewLine _
                             & "Desired Pipe Size: " & pwidth
 
-                            Dim aform As New frmPartSizes(sMessage, Me.PipeNtwrkPartValues.PartListItems, False, frmPartSizes.PartSizeRequired.PipeOnly,
+                            Using aform As New frmPartSizes(sMessage, Me.PipeNtwrkPartValues.PartListItems, False, frmPartSizes.PartSizeRequired.PipeOnly,
                 HelpTopic)
 
                             Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(aform)
@@ -236,6 +235,7 @@ Partial Public Class frmExportToExcel
                                 currentpipe.SwapPartFamilyAndSize(partreplacementInfo.PartFamily.ObjId, partreplacementInfo.PartSize.ObjId)
 
                             End If
+                            End Using
 
                         Else
                             currentpipe.SwapPartFamilyAndSize(foundpfamsizereplacement.PartFamily.ObjId, foundpfamsizereplacement.PartSize.ObjId)
@@ -438,10 +438,10 @@ Partial Public Class frmExportToExcel
         structure1 = currentpipe.StartStructure
         If Not structure1 Is Nothing Then
             DebugProc.ddebug(1, $"StartStructure:name={structure1.Name},rimelev={structure1.RimElevation}, sump={structure1.SumpDepth}")
-            If Check_Column(Me.txtSMDiameter) = True Then
+            If Check_Column(Me.txtSMDiameter) = True AndAlso IsNumeric(Me.ExcelWorkSheet.Range(Me.txtSMDiameter & CStr(Me.CurrentExcelRow)).Value) Then
 
                 currentcell = Me.txtSMDiameter & CStr(Me.CurrentExcelRow)
-                ' An empty cell gives 0 here; it leaves the structure as it is.
+                ' An empty or non-numeric cell is skipped and leaves the structure as it is.
                 Dim structwidth = CDbl(Me.ExcelWorkSheet.Range(currentcell).Value)
 
                 If IsNumeric(Me.ExcelWorkSheet.Range(currentcell).Value) AndAlso structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
@@ -540,7 +540,7 @@ Partial Public Class frmExportToExcel
         ' names.
         If Not structure1 Is Nothing Then
             DebugProc.ddebug(1, $"EndStructure:name={structure1.Name},rimelev={structure1.RimElevation}, sump={structure1.SumpDepth}")
-            If Check_Column(Me.txtEMDiameter) = True Then
+            If Check_Column(Me.txtEMDiameter) = True AndAlso IsNumeric(Me.ExcelWorkSheet.Range(Me.txtEMDiameter & CStr(Me.CurrentExcelRow)).Value) Then
 
                 currentcell = Me.txtEMDiameter & CStr(Me.CurrentExcelRow)
                 Dim structwidth = CDbl(Me.ExcelWorkSheet.Range(currentcell).Value)

@@ -433,6 +433,34 @@ Pipe 111
     End Sub
 
     <Fact>
+    Public Sub ImportFromExcelAppliesARowWhosePipeAndStructureSizeCellsHoldText()
+        Dim db = Open(Storm)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelWriteString(16, 2, "P1")
+        x.ExcelWriteString(16, 3, "n/a")
+        x.ExcelWriteString(16, 19, "96.9")
+        x.ExcelWriteString(16, 30, "n/a")
+        x.ExcelSaveAndClose()
+        Lisp("(NET_SeldadorExportPipesToExcel)")
+        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
+        frm.rbtImportFromExcel.Checked = True
+        frm.txtExcelFile.Text = file
+        frm.cmdTab1Next.PerformClick()
+        frm.txtStartRow.Text = "16"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(6).Cells(1).Value = "c" ' the diameter column
+        frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
+        frm.dgStartManhole.Rows(1).Cells(1).Value = "ad"
+        frm.cmdTab2Next.PerformClick()
+        frm.Close()
+        Assert.Equal(97.05, Parts(Of Pipe)(db)(0).StartPoint.Z, 6)
+        Assert.Equal("300 mm Concrete Pipe", Parts(Of Pipe)(db)(0).PartSizeName)
+        Assert.Equal("1200 mm dia Concentric Cylindrical Structure", Parts(Of [Structure])(db)(0).PartSizeName)
+    End Sub
+
+    <Fact>
     Public Sub PipeEditorGivesANewPartFamilyAndItsShapeToTheOtherSelectedRows()
         Dim db = Open(Storm)
         Dim family As Object = Nothing, shape As Object = Nothing
