@@ -13,8 +13,8 @@ Public Class frmEnterUDP
                 Return CType(txtPipeUDP.SelectedItem, PipeNetworkUDP)
             End If
             ' A structure was picked, so the pipe UDP is the first pipe list entry whose text
-            ' starts with the structure choice's text, ignoring case; Nothing if none does.
-            Dim intStructureSelectedIndex As Integer = Me.txtPipeUDP.FindString(txtStructureUDP.SelectedItem.ToString())
+            ' equals the structure choice's text, ignoring case; Nothing if none does.
+            Dim intStructureSelectedIndex As Integer = Me.txtPipeUDP.FindStringExact(txtStructureUDP.SelectedItem.ToString())
             If intStructureSelectedIndex > -1 Then
                 Return CType(txtPipeUDP.Items(intStructureSelectedIndex), PipeNetworkUDP)
             End If
@@ -31,8 +31,8 @@ Public Class frmEnterUDP
             If Not WasPipeSelected() Then
                 Return CType(txtStructureUDP.SelectedItem, PipeNetworkUDP)
             End If
-            ' Mirror of UDPPipe: the structure entry is matched by name prefix to the pipe choice.
-            Dim intPipeSelectedIndex As Integer = Me.txtStructureUDP.FindString(txtPipeUDP.SelectedItem.ToString())
+            ' Mirror of UDPPipe: the structure entry is matched by name to the pipe choice.
+            Dim intPipeSelectedIndex As Integer = Me.txtStructureUDP.FindStringExact(txtPipeUDP.SelectedItem.ToString())
             If intPipeSelectedIndex > -1 Then
                 Return CType(txtStructureUDP.Items(intPipeSelectedIndex), PipeNetworkUDP)
             End If

@@ -10,15 +10,15 @@ Public Class frmEnterUDP
 
     ''' <summary>
     ''' Returns the pipe property the user picked. When a structure was picked, it returns the pipe
-    ''' entry whose text starts with the structure choice (FindString is a case-insensitive prefix
-    ''' match), or Nothing if there is none.
+    ''' entry whose text equals the structure choice (FindStringExact ignores case), or Nothing if
+    ''' there is none.
     ''' </summary>
     Public ReadOnly Property UDPPipe As PipeNetworkUDP
         Get
             If WasPipeSelected Then
                 Return txtPipeUDP.SelectedItem
             Else
-                Dim index As Integer = txtPipeUDP.FindString(txtStructureUDP.SelectedItem.ToString)
+                Dim index As Integer = txtPipeUDP.FindStringExact(txtStructureUDP.SelectedItem.ToString)
                 If index > -1 Then
                     Return txtPipeUDP.Items(index)
                 End If
@@ -44,7 +44,7 @@ Public Class frmEnterUDP
             If WasPipeSelected = False Then
                 Return txtStructureUDP.SelectedItem
             Else
-                Dim index As Integer = txtStructureUDP.FindString(txtPipeUDP.SelectedItem.ToString)
+                Dim index As Integer = txtStructureUDP.FindStringExact(txtPipeUDP.SelectedItem.ToString)
                 If index > -1 Then
                     Return txtStructureUDP.Items(index)
                 End If

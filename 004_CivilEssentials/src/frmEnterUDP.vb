@@ -9,13 +9,13 @@ Imports Microsoft.Win32
 Public Class frmEnterUDP
     Public ReadOnly Property UDPPipe() As PipeNetworkUDP
         Get
-            ' When a structure was picked, this returns the first pipe entry whose text starts
-            ' with the chosen structure entry's text, and Nothing if there is none.
+            ' When a structure was picked, this returns the first pipe entry whose text equals
+            ' the chosen structure entry's text, and Nothing if there is none.
             If WasPipeSelected Then
                 Return txtPipeUDP.SelectedItem
             Else
                 ' find in pipe
-                Dim idx = txtPipeUDP.FindString(txtStructureUDP.SelectedItem.ToString())
+                Dim idx = txtPipeUDP.FindStringExact(txtStructureUDP.SelectedItem.ToString())
                 If idx > -1 Then Return txtPipeUDP.Items(idx)
                 Return Nothing
             End If
@@ -31,7 +31,7 @@ Public Class frmEnterUDP
                 Return txtStructureUDP.SelectedItem
             Else
                 ' find in structure
-                Dim idx = txtStructureUDP.FindString(txtPipeUDP.SelectedItem.ToString())
+                Dim idx = txtStructureUDP.FindStringExact(txtPipeUDP.SelectedItem.ToString())
                 If idx > -1 Then Return txtStructureUDP.Items(idx)
                 Return Nothing
             End If
