@@ -291,10 +291,9 @@ Public Class frmBRANORIOElement
         End Using
 
         If ComboBoxEngineer.Items.Count > 0 Then
-            ' FindString matches case-insensitively on the start of an item, so a saved name can
-            ' select a longer name that begins with it. If nothing matches, the first item is
-            ' selected.
-            Dim idx As Integer = ComboBoxEngineer.FindString(EngineerName)
+            ' FindStringExact matches case-insensitively on the whole item. If nothing matches, the
+            ' first item is selected.
+            Dim idx As Integer = ComboBoxEngineer.FindStringExact(EngineerName)
             If idx > -1 Then
                 ComboBoxEngineer.SelectedIndex = idx
             Else
@@ -320,7 +319,9 @@ Public Class frmBRANORIOElement
         ' Entries are written as "A;||;B" so that splitting on ";" gives "A", "||", "B".
         ' GetEngineers drops the "||" tokens, so a name containing ";" comes back as several
         ' names.
-        regKey.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue("BRANORIOEngineers", String.Join(";||;", EngList.ToArray))
+        Using swKey As Microsoft.Win32.RegistryKey = regKey.CreateSubKey("Software"), ceKey As Microsoft.Win32.RegistryKey = swKey.CreateSubKey("Civil Essentials")
+            ceKey.SetValue("BRANORIOEngineers", String.Join(";||;", EngList.ToArray))
+        End Using
     End Sub
 
     Private Sub ButtonRemoveEngineer_Click(ByVal sender As System.Object, ByVal ev As System.EventArgs) Handles ButtonRemoveEngineer.Click

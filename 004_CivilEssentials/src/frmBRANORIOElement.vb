@@ -229,9 +229,9 @@ Public Class frmBRANORIOElement
         End Using
 
         If ComboBoxEngineer.Items.Count > 0 Then
-            ' FindString matches the first item that begins with EngineerName, ignoring case. When
+            ' FindStringExact matches the first item equal to EngineerName, ignoring case. When
             ' nothing matches, the first item is selected.
-            Dim indexSelected As Integer = ComboBoxEngineer.FindString(EngineerName)
+            Dim indexSelected As Integer = ComboBoxEngineer.FindStringExact(EngineerName)
 
             If (indexSelected > -1) Then
                 ComboBoxEngineer.SelectedIndex = indexSelected
@@ -263,7 +263,9 @@ Public Class frmBRANORIOElement
         ' Names are joined with ";||;" so that GetEngineers, which splits on ";" alone, can drop
         ' the "||" pieces. For example, "Ann" and "Bob" are stored as "Ann;||;Bob", which splits
         ' into "Ann", "||", "Bob".
-        rk.CreateSubKey("Software").CreateSubKey("Civil Essentials").SetValue("BRANORIOEngineers", String.Join(";||;", newList.ToArray))
+        Using swKey As Microsoft.Win32.RegistryKey = rk.CreateSubKey("Software"), ceKey As Microsoft.Win32.RegistryKey = swKey.CreateSubKey("Civil Essentials")
+            ceKey.SetValue("BRANORIOEngineers", String.Join(";||;", newList.ToArray))
+        End Using
 
     End Sub
 

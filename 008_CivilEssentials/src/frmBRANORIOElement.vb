@@ -296,9 +296,8 @@ Public Class frmBRANORIOElement
         End Using
 
         If ComboBoxEngineer.Items.Count > 0 Then
-            ' FindString matches the first item that starts with the saved name, ignoring case, so
-            ' a saved name can select a longer entry listed before an exact match.
-            Dim idxOf As Integer = ComboBoxEngineer.FindString(Me.EngineerName)
+            ' FindStringExact matches the first item equal to the saved name, ignoring case.
+            Dim idxOf As Integer = ComboBoxEngineer.FindStringExact(Me.EngineerName)
             If idxOf > -1 Then
                 ComboBoxEngineer.SelectedIndex = idxOf
             Else
@@ -322,8 +321,9 @@ Public Class frmBRANORIOElement
         Next
         ' CreateSubKey opens the key for writing or creates it, so the first save works on a
         ' machine with no stored list.
-        ceRegKey.CreateSubKey("Software").CreateSubKey(
-            "Civil Essentials").SetValue("BRANORIOEngineers", String.Join(";||;", EngineerList.ToArray))
+        Using swKey As RegistryKey = ceRegKey.CreateSubKey("Software"), ceKey As RegistryKey = swKey.CreateSubKey("Civil Essentials")
+            ceKey.SetValue("BRANORIOEngineers", String.Join(";||;", EngineerList.ToArray))
+        End Using
     End Sub
 
     Private Sub ButtonRemoveEngineer_Click(sender As Object, e As EventArgs) Handles ButtonRemoveEngineer.Click
