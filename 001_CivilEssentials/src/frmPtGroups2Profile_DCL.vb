@@ -117,21 +117,20 @@ Public Class frmPtGroups2Profile_DCL
         Dim dlgWindow As New Autodesk.AutoCAD.Windows.OpenFileDialog(strTitle, strDefault, strExt, "DialogName", CType(0, Autodesk.AutoCAD.Windows.OpenFileDialog.OpenFileDialogFlags))
         If (dlgWindow.ShowDialog() = DialogResult.OK) Then
             qGl_Filename = dlgWindow.Filename
+            tb_block.Text = qGl_Filename
         End If
-        tb_block.Text = qGl_Filename
 
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        ' A fresh buffer is built on every press. If validation fails, the dialog stays open and
-        ' the next press rebuilds it.
-        qGl_Arguments = New ResultBuffer
-
+        ' A fresh buffer is built on every valid press. If validation fails, the dialog stays
+        ' open and the incoming arguments are kept.
         ' A point group must be selected before anything is returned.
         If LstBoxPointGroups.SelectedIndex = -1 Then
             MsgBox("Point Groups must be selected", , "Alert")
             Exit Sub
         End If
+        qGl_Arguments = New ResultBuffer
 
         ' Empty fields are left out entirely, so the caller sees no group for them rather than an
         ' empty string.

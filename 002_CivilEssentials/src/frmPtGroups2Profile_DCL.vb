@@ -151,21 +151,21 @@ Public Class frmPtGroups2Profile_DCL
                 CType(0, OpenFileDialog.OpenFileDialogFlags))
 
         rslt = fileDlg.ShowDialog()
-        ' If the file dialog is cancelled, the box still gets qGl_Filename. That is the last file
-        ' picked, or empty if none, so typed text is replaced.
-        If rslt = System.Windows.Forms.DialogResult.OK Then qGl_Filename = fileDlg.Filename
-        tb_block.Text = qGl_Filename
+        ' If the file dialog is cancelled, the box keeps its text.
+        If rslt = System.Windows.Forms.DialogResult.OK Then
+            qGl_Filename = fileDlg.Filename
+            tb_block.Text = qGl_Filename
+        End If
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
 
-        ' The new buffer is made before the selection check. With no group selected, qGl_Arguments
-        ' is left empty rather than Nothing, and the form stays open.
-        qGl_Arguments = New ResultBuffer
-
+        ' The new buffer is made after the selection check. With no group selected, qGl_Arguments
+        ' keeps the incoming settings, and the form stays open.
         If LstBoxPointGroups.SelectedIndex = -1 Then
             MsgBox("Point Groups must be selected", MsgBoxStyle.OkOnly, "Alert")
         Else
+            qGl_Arguments = New ResultBuffer
             If Not LstBoxPointGroups.SelectedItem.ToString = "" Then
                 ceResultBuffer.AddStringToResult(qGl_Arguments, "point_group", LstBoxPointGroups.SelectedItem.ToString)
             End If

@@ -165,20 +165,19 @@ Public Class frmPtGroups2Profile_DCL
         Dim fFil As New OpenFileDialog("Select block", "*.*", "dwg", "DialogName", 0)
         If fFil.ShowDialog() = Windows.Forms.DialogResult.OK Then
             qGl_Filename = fFil.Filename
+            ' The box is only updated when a file is picked, so cancelling keeps any typed text.
+            tb_block.Text = qGl_Filename
         End If
-        ' This runs even when the picker is cancelled. The box then shows the last file picked, or
-        ' is cleared if none was ever picked, which replaces any typed text.
-        tb_block.Text = qGl_Filename
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        ' The buffer is replaced before the selection check. If no group is selected, the incoming
-        ' arguments are gone, and the dialog stays open with an empty buffer.
-        qGl_Arguments = New ResultBuffer
+        ' The buffer is replaced only after the selection check. If no group is selected, the
+        ' incoming arguments are kept, and the dialog stays open.
         ' SelectedIndex is -1 when no group is selected.
         If LstBoxPointGroups.SelectedIndex = -1 Then
             MsgBox("Point Groups must be selected", , "Alert")
         Else
+            qGl_Arguments = New ResultBuffer
             If LstBoxPointGroups.SelectedItem.ToString <> "" Then
                 ceResultBuffer.AddStringToResult(qGl_Arguments, "point_group", LstBoxPointGroups.SelectedItem.ToString)
             End If
