@@ -1565,13 +1565,14 @@ NextError_withOutChanging:
             ' And binds tighter than Or, so the q_HorShift <> 0 test applies only to the
             ' ending-station half. The first selected number is tested against the start and the
             ' last against the end, which assumes the numbers are ascending. Any exception here
-            ' leaves q_Error empty and skips the check.
+            ' stops the move with a message.
             If qGL_Profile.Alignment.StartingStation > (qGL_Profile.PVIs.Item(q_StationIntArr(0) - 1).Station + q_HorShift) _
                 Or qGL_Profile.Alignment.EndingStation < (qGL_Profile.PVIs.Item(q_StationIntArr(q_StationIntArr.Length - 1) - 1).Station + q_HorShift) _
                 And q_HorShift <> 0 Then
                 q_Error = "Horizontal shift is out of Alignment limits." + vbLf + "Please change Shift"
             End If
         Catch ex As Exception
+            q_Error = "Wrong Input for Stations"
         End Try
         Dim q_Wind As String = Nothing
         If q_Error = "" Then

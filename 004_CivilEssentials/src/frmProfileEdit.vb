@@ -1694,7 +1694,7 @@ QuitForLoop:
         Dim q_str_Stations As String
         Dim q_str_forAlert As String
 
-        If Not q_arr Is Nothing Then
+        If q_arr.Length > 0 Then
             q_str_Stations = q_arr(0).ToString
             If q_arr.Length > 1 Then
                 For i As Integer = 1 To q_arr.Length - 1
@@ -1708,7 +1708,7 @@ QuitForLoop:
         If MessageBox.Show("Do you want to delete stations No " & q_str_forAlert, "Alert", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2, MessageBoxOptions.RightAlign, False) = System.Windows.Forms.DialogResult.Yes Then
 
             'Remove Staion from different 
-            If Not q_arr Is Nothing Then
+            If q_arr.Length > 0 Then
                 Dim qLt_PVI_Tobe_Delete As AeccProfilePVI
                 ' Each PVI is removed through the object reference held in qGL_LsPVI_E. That list
                 ' is rebuilt only after the loop, so its indexes stay valid throughout. If one
@@ -1752,7 +1752,7 @@ QuitForLoop:
 
         Dim q_str_Selected As String
         Dim q_arr() As Integer = qF_GetSelectedRowsIndecesUniquePlus1(Me.ProfileDataGridView)
-        If Not q_arr Is Nothing Then
+        If q_arr.Length > 0 Then
             q_str_Selected = q_arr(0).ToString
             If q_arr.Length > 1 Then
                 For i As Integer = 1 To q_arr.Length - 1
@@ -2033,8 +2033,7 @@ QuitForLoop:
 
         Try
             ' And binds tighter than Or, so the shift <> 0 condition applies only to the
-            ' ending-station test. An exception in this check is ignored, and the overlap checks
-            ' follow.
+            ' ending-station test. An exception in this check stops the move with a message.
             If qGL_Profile.Alignment.StartingStation > qGL_Profile.PVIs.Item(q_StationIntArr(0) - 1).Station + q_shift_X _
                 Or qGL_Profile.Alignment.EndingStation < qGL_Profile.PVIs.Item(q_StationIntArr(q_StationIntArr.Length - 1) - 1).Station + q_shift_X _
                 And 0 <> q_shift_X Then
@@ -2042,6 +2041,7 @@ QuitForLoop:
                 q_Message = "Horizontal shift is out of Alignment limits." & vbLf & "Please change Shift"
             End If
         Catch ex As Exception
+            q_Message = "Wrong Input for Stations"
         End Try
 
         If q_Message = "" Then

@@ -359,6 +359,24 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub ProfileEditorRefusesAStationNumberItLacksAndADeleteWithNothingSelected()
+        host = Start()
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "130 40,-150", "@close ok", "@close ok", "")))
+        Dim f As New frmProfileEdit
+        f.qF_Clean_qProfileChange()
+        f.q_GridInit()
+        f.Show()
+        ' the profile has three PVIs: number 9 stops the move with a message
+        Assert.False(f.qF_MoveStations({2, 9}, {0.4, 0}, False))
+        Assert.Equal(80, Named(Of Profile)("Main FG").PVIs(1).Station, 6)
+        f.ProfileDataGridView.ClearSelection()
+        f.btn_DeleteStation.PerformClick()
+        Assert.Equal(3, Named(Of Profile)("Main FG").PVIs.Count)
+        f.Close()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub CorridorFeatureLinePointsByCode()
         host = Start(CorridorDrawing)
         ' the LISP arguments are the corridor's name and its baseline's profile name
