@@ -211,7 +211,8 @@ Public Class frmInstersectByGrade
         End If
         ' Whichever pair was locked, the intersection must lie strictly between the start and end
         ' stations (local 0 to EndStationLocal), so both grades have run, or the result is rejected.
-        If MidStationLocal <= 0 Or MidStationLocal >= EndStationLocal Then
+        ' A station that could not be solved (NaN, from a zero slope with no rise) is rejected too.
+        If Double.IsNaN(MidStationLocal) Or MidStationLocal <= 0 Or MidStationLocal >= EndStationLocal Then
             'invald calculation based on start and end station
             DataIsValid(False)
         End If
@@ -306,16 +307,17 @@ Public Class frmInstersectByGrade
     End Sub
 
     ''' <summary>
-    ''' CDbl on the label and text box contents throws if any of them is empty or not numeric.
+    ''' CDbl on the label contents throws if any of them is empty or not numeric. The four input
+    ''' values are the last numeric ones, so a partly typed entry is not read.
     ''' </summary>
     Public Function SaveFormData() As ResultBuffer
         Dim rbSaveData As New ResultBuffer
         ceResultBuffer.AddStringToResult(rbSaveData, "startstation", CDbl(lblStationStart.Text))
         ceResultBuffer.AddDecimalToResult(rbSaveData, "startelevation", CDbl(lblElevationStart.Text))
-        ceResultBuffer.AddDecimalToResult(rbSaveData, "slope1", CDbl(txtSlope1.Text))
-        ceResultBuffer.AddDecimalToResult(rbSaveData, "midelevation", CDbl(txtElevationMid.Text))
-        ceResultBuffer.AddDecimalToResult(rbSaveData, "midstation", CDbl(txtStationMid.Text))
-        ceResultBuffer.AddDecimalToResult(rbSaveData, "slope2", CDbl(txtSlope2.Text))
+        ceResultBuffer.AddDecimalToResult(rbSaveData, "slope1", Slope1)
+        ceResultBuffer.AddDecimalToResult(rbSaveData, "midelevation", MidElevation)
+        ceResultBuffer.AddDecimalToResult(rbSaveData, "midstation", MidStation)
+        ceResultBuffer.AddDecimalToResult(rbSaveData, "slope2", Slope2)
         ceResultBuffer.AddDecimalToResult(rbSaveData, "endstation", CDbl(lblStationEnd.Text))
         ceResultBuffer.AddDecimalToResult(rbSaveData, "endelevation", CDbl(lblElevationEnd.Text))
         ceResultBuffer.AddStringToResult(rbSaveData, "returncode", ExitCondition)

@@ -272,8 +272,9 @@ Public Class frmInstersectByGrade
         End If
 
         ' The intersection must lie strictly between the start and end stations, so both grades
-        ' have run. Otherwise the warning is shown and OK is disabled.
-        If StaMid <= 0 Or StaMid >= Sta2 Then
+        ' have run, and a station that could not be solved (NaN) is rejected. Otherwise the warning
+        ' is shown and OK is disabled.
+        If Double.IsNaN(StaMid) Or StaMid <= 0 Or StaMid >= Sta2 Then
             DataIsValid(False)
         End If
 
@@ -393,12 +394,13 @@ Public Class frmInstersectByGrade
         Dim formdata As New ResultBuffer
         ceResultBuffer.AddStringToResult(formdata, "startstation", CDbl(lblStationStart.Text))
         ceResultBuffer.AddDecimalToResult(formdata, "startelevation", CDbl(lblElevationStart.Text))
-        ceResultBuffer.AddDecimalToResult(formdata, "slope1", CDbl(txtSlope1.Text))
+        ' The four input values are the last numeric ones, so a partly typed entry is not read.
+        ceResultBuffer.AddDecimalToResult(formdata, "slope1", Slope1)
 
-        ceResultBuffer.AddDecimalToResult(formdata, "midelevation", CDbl(txtElevationMid.Text))
-        ceResultBuffer.AddDecimalToResult(formdata, "midstation", CDbl(txtStationMid.Text))
+        ceResultBuffer.AddDecimalToResult(formdata, "midelevation", MidElevation)
+        ceResultBuffer.AddDecimalToResult(formdata, "midstation", MidStation)
 
-        ceResultBuffer.AddDecimalToResult(formdata, "slope2", CDbl(txtSlope2.Text))
+        ceResultBuffer.AddDecimalToResult(formdata, "slope2", Slope2)
         ceResultBuffer.AddDecimalToResult(formdata, "endstation", CDbl(lblStationEnd.Text))
         ceResultBuffer.AddDecimalToResult(formdata, "endelevation", CDbl(lblElevationEnd.Text))
 

@@ -257,10 +257,10 @@ Public Class frmInstersectByGrade
 
         '1. is the mid station at or before the start
         '2. is the mid station at or beyond the end station
-        If RunSlope <= 0 Or RunSlope >= RunOpp Then
-            ' The meet point must lie between the start and end stations. In the station-locked
-            ' pairs, and when equal slopes are locked, RunSlope still comes from the typed mid
-            ' station.
+        If Double.IsNaN(RunSlope) Or RunSlope <= 0 Or RunSlope >= RunOpp Then
+            ' The meet point must lie between the start and end stations, and a run that could
+            ' not be solved (NaN) is rejected. In the station-locked pairs, and when equal slopes
+            ' are locked, RunSlope still comes from the typed mid station.
             DataIsValid(False)
         End If
 
@@ -361,17 +361,18 @@ Public Class frmInstersectByGrade
     End Sub
 
     ''' <summary>
-    ''' Every field is parsed with CDbl, so each must hold numeric text when this is called. The
-    ''' return code is "cancel" unless OK was clicked.
+    ''' The start and end labels are parsed with CDbl, so each must hold numeric text when this is
+    ''' called; the other fields use their last numeric values. The return code is "cancel" unless
+    ''' OK was clicked.
     ''' </summary>
     Public Function SaveFormData() As ResultBuffer
         Dim rb As New ResultBuffer
         ceResultBuffer.AddStringToResult(rb, "startstation", CStr(CDbl(lblStationStart.Text)))
         ceResultBuffer.AddDecimalToResult(rb, "startelevation", CDec(CDbl(lblElevationStart.Text)))
-        ceResultBuffer.AddDecimalToResult(rb, "slope1", CDec(CDbl(txtSlope1.Text)))
-        ceResultBuffer.AddDecimalToResult(rb, "midelevation", CDec(CDbl(txtElevationMid.Text)))
-        ceResultBuffer.AddDecimalToResult(rb, "midstation", CDec(CDbl(txtStationMid.Text)))
-        ceResultBuffer.AddDecimalToResult(rb, "slope2", CDec(CDbl(txtSlope2.Text)))
+        ceResultBuffer.AddDecimalToResult(rb, "slope1", CDec(Slope1))
+        ceResultBuffer.AddDecimalToResult(rb, "midelevation", CDec(MidElevation))
+        ceResultBuffer.AddDecimalToResult(rb, "midstation", CDec(MidStation))
+        ceResultBuffer.AddDecimalToResult(rb, "slope2", CDec(Slope2))
         ceResultBuffer.AddDecimalToResult(rb, "endstation", CDec(CDbl(lblStationEnd.Text)))
         ceResultBuffer.AddDecimalToResult(rb, "endelevation", CDec(CDbl(lblElevationEnd.Text)))
         ceResultBuffer.AddStringToResult(rb, "returncode", ExitCondition)

@@ -740,6 +740,30 @@ PointGroup 302
     End Sub
 
     <Fact>
+    Public Sub IntersectByGradeRefusesAFlatFirstGradeWithNoRiseAndCancelsWithAHalfTypedGrade()
+        host = Start()
+        Dim args As New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin))
+        For Each v In {("startstation", 100D), ("startelevation", 100D), ("slope1", 2D), ("midelevation", 101D), ("midstation", 150D), ("slope2", -2D), ("endstation", 200D), ("endelevation", 104D)}
+            ceResultBuffer.AddDecimalToResult(args, v.Item1, v.Item2)
+        Next
+        args.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd))
+        Dim f As New frmInstersectByGrade
+        f.LoadFormData(args)
+        f.chkElevation.Checked = True
+        f.chkSlope2.Checked = False
+        f.txtSlope1.Text = "0"
+        ' a level first grade that never leaves the start elevation meets nowhere
+        f.txtElevationMid.Text = "100"
+        Assert.False(f.cmdOk.Enabled)
+        f.txtSlope1.Text = "1.5"
+        f.txtSlope1.Text = "1.5x"
+        Dim saved = f.SaveFormData().AsArray().Select(Function(t) t.Value.ToString()).ToList()
+        Assert.Equal("1.5", saved(saved.IndexOf("slope1") + 1))
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub JoinAlignmentsCopiesACircularCurveAsOnePvi()
         ' Spur's profile rises 6%, then falls 2% past a circular curve of radius 500 at 1050 (BVC 1030, EVC 1070)
         host = Start("Alignment 170
