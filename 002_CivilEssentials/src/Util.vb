@@ -57,9 +57,9 @@ Public Class Util
     ''' record's data is replaced in full.
     ''' </summary>
     Public Shared Sub Write_To_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String, ByVal infoType As String, ByVal dictionaryValue As Object)
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
-        If infoType Is Nothing Or infoType.Length = 0 Then Throw New ArgumentNullException("infoType")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If infoType Is Nothing OrElse infoType.Length = 0 Then Throw New ArgumentNullException("infoType")
         If dictionaryValue Is Nothing Then Throw New ArgumentNullException("dictionaryValue")
 
         Dim modifiedResbf As New ResultBuffer
@@ -124,8 +124,8 @@ Public Class Util
     ''' hold several values.
     ''' </summary>
     Public Shared Sub Write_To_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String, ByVal dataValue As ResultBuffer)
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         If dataValue Is Nothing Then Throw New ArgumentNullException("dictionaryValue")
 
         'Get the current database
@@ -177,8 +177,8 @@ Public Class Util
     ''' </summary>
     Public Shared Sub Write_To_Dictionary(ByVal oid As ObjectId, ByVal dictionaryKey As String, ByVal infoType As String, ByVal dictionaryValue As Object)
         If oid.IsNull Then Throw New ArgumentNullException("Util.Write_To_Dictionary.oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
-        If infoType Is Nothing Or infoType.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.infoType")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
+        If infoType Is Nothing OrElse infoType.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.infoType")
         If dictionaryValue Is Nothing Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryValue")
 
         Dim modifiedResbf As New ResultBuffer
@@ -255,7 +255,7 @@ Public Class Util
     ''' </summary>
     Public Shared Sub Write_To_Dictionary(ByVal oid As ObjectId, ByVal dictionaryKey As String, ByVal dataValue As ResultBuffer)
         If oid.IsNull Then Throw New ArgumentNullException("Util.Write_To_Dictionary.oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
         If dataValue Is Nothing Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dataValue")
 
         'Get the current database
@@ -387,7 +387,7 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_ArrayList_From_Dictionary(ByVal oid As ObjectId, ByVal dictionaryKey As String) As Collection
         If oid.IsNull Then Throw New ArgumentNullException("oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
 
         Dim arrl As New Microsoft.VisualBasic.Collection
 
@@ -434,7 +434,7 @@ Public Class Util
     ''' entities.
     ''' </summary>
     Public Shared Function Read_ArrayList_From_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String) As Collection
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         Dim arrl As New Microsoft.VisualBasic.Collection
 
         'Get the current database
@@ -475,8 +475,8 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_From_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String) As ResultBuffer
 
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
 
         'Get the current database
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
@@ -511,8 +511,8 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_From_Dictionary_Value(ByVal dictionaryName As String, ByVal dictionaryKey As String) As Object
 
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         Dim returnResbufpt As Object
         'Get the current database
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
@@ -597,7 +597,7 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_From_Dictionary(ByVal oid As ObjectId, ByVal dictionaryKey As String, ByVal db As Database) As Object
         If oid.IsNull Then Throw New ArgumentNullException("oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         Dim returnResbufpt As Object = Nothing
 
         ' Start a transaction
@@ -632,7 +632,7 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_From_Dictionary(ByVal ent As Entity, ByVal dictionaryKey As String, ByVal trans As Transaction) As Object
         If ent Is Nothing Then Throw New ArgumentNullException("ent")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         Dim returnResbufpt As Object = Nothing
 
         Try
@@ -861,7 +861,7 @@ Public Class Util
     ''' loading fails, or the file does not contain the name, the result is ObjectId.Null.
     ''' </summary>
     Public Shared Function isLinetypeExisted(ByVal LinetypeName As String, ByVal filenameLinetype As String) As ObjectId
-        If LinetypeName Is Nothing Or LinetypeName.Length = 0 Then Throw New ArgumentNullException("Util.isLinetypeExisted.LinetypeName")
+        If LinetypeName Is Nothing OrElse LinetypeName.Length = 0 Then Throw New ArgumentNullException("Util.isLinetypeExisted.LinetypeName")
 
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
         Dim AcTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
@@ -892,7 +892,7 @@ Public Class Util
     ''' host failure, the area is 0.
     ''' </summary>
     Public Shared Function GetAreaFromPlineHangle(ByVal plineHangle As String, ByRef infoBlkObjId As ObjectId, ByRef optionalValues As PipeImportExportOptionalValues, ByVal nextXDataCoeff As Object) As Double
-        If plineHangle Is Nothing Or plineHangle.Length = 0 Then Throw New ArgumentNullException("Util.GetAreaFromPlineHangle.plineHangle")
+        If plineHangle Is Nothing OrElse plineHangle.Length = 0 Then Throw New ArgumentNullException("Util.GetAreaFromPlineHangle.plineHangle")
         Dim area As Double = 0
         Dim acCurDb As Database = HostApplicationServices.WorkingDatabase
 
@@ -974,22 +974,24 @@ Public Class Util
                     If IsNumeric(strup) Then optionalValues.Ppha = Convert.ToDouble(strup)
             End Select
 
-            ' For polylines the info block found in the XData is required, and its attributes
-            ' override the values set above.
+            ' For polylines the info block found in this entity's XData, when there is one,
+            ' overrides the values set above.
             If TypeOf ent Is Polyline Or TypeOf ent Is Polyline2d Then
-                Dim blkref As BlockReference = infoBlkObjId.GetObject(OpenMode.ForRead)
+                If foundblkSwitch Then
+                    Dim blkref As BlockReference = infoBlkObjId.GetObject(OpenMode.ForRead)
 
-                optionalValues.AreaName = BlockExtensions.GetAttribute(blkref, "AREA#")
-                Dim strup As String = BlockExtensions.GetAttribute(blkref, "PEOPLE")
-                ' A numeric PEOPLE value resets the coefficient to 0. CO-EF is read afterwards so
-                ' it can still set one.
-                If IsNumeric(strup) Then
-                    optionalValues.People = Convert.ToDouble(strup)
-                    optionalValues.Coeff = 0
+                    optionalValues.AreaName = BlockExtensions.GetAttribute(blkref, "AREA#")
+                    Dim strup As String = BlockExtensions.GetAttribute(blkref, "PEOPLE")
+                    ' A numeric PEOPLE value resets the coefficient to 0. CO-EF is read afterwards so
+                    ' it can still set one.
+                    If IsNumeric(strup) Then
+                        optionalValues.People = Convert.ToDouble(strup)
+                        optionalValues.Coeff = 0
+                    End If
+                    strup = BlockExtensions.GetAttribute(blkref, "CO-EF")
+
+                    If IsNumeric(strup) Then optionalValues.Coeff = Convert.ToDouble(strup)
                 End If
-                strup = BlockExtensions.GetAttribute(blkref, "CO-EF")
-
-                If IsNumeric(strup) Then optionalValues.Coeff = Convert.ToDouble(strup)
                 ' PPHA never applies to polyline areas.
                 optionalValues.Ppha = 0
 

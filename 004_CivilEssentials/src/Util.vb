@@ -29,7 +29,7 @@ Public Class Util
         Try
             Dim edActive As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
 
-            If message.Substring(0, 1) <> vbCrLf Then message = vbCrLf & message
+            If Not message.StartsWith(vbCrLf, StringComparison.Ordinal) Then message = vbCrLf & message
 
             edActive.WriteMessage(message)
         Catch earx As Autodesk.AutoCAD.Runtime.Exception
@@ -72,9 +72,9 @@ Public Class Util
     ''' record has its whole data replaced.
     ''' </summary>
     Public Shared Sub Write_To_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String, ByVal infoType As String, ByVal dictionaryValue As Object)
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
-        If infoType Is Nothing Or infoType.Length = 0 Then Throw New ArgumentNullException("infoType")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If infoType Is Nothing OrElse infoType.Length = 0 Then Throw New ArgumentNullException("infoType")
         If dictionaryValue Is Nothing Then Throw New ArgumentNullException("dictionaryValue")
 
         Dim rbValue As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
@@ -131,7 +131,6 @@ Public Class Util
             trans.Abort()
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
     End Sub
 
@@ -140,8 +139,8 @@ Public Class Util
     ''' values.
     ''' </summary>
     Public Shared Sub Write_To_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String, ByVal dataValue As Autodesk.AutoCAD.DatabaseServices.ResultBuffer)
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         If dataValue Is Nothing Then Throw New ArgumentNullException("dictionaryValue")
 
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
@@ -180,7 +179,6 @@ Public Class Util
             trans.Abort()
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
     End Sub
 
@@ -191,8 +189,8 @@ Public Class Util
     ''' </summary>
     Public Shared Sub Write_To_Dictionary(ByVal oid As Autodesk.AutoCAD.DatabaseServices.ObjectId, ByVal dictionaryKey As String, ByVal infoType As String, ByVal dictionaryValue As Object)
         If oid.IsNull Then Throw New ArgumentNullException("Util.Write_To_Dictionary.oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
-        If infoType Is Nothing Or infoType.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.infoType")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
+        If infoType Is Nothing OrElse infoType.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.infoType")
         If dictionaryValue Is Nothing Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryValue")
 
         Dim rbValue As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
@@ -252,13 +250,12 @@ Public Class Util
             trans.Abort()
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
     End Sub
 
     Public Shared Sub Write_To_Dictionary(ByVal oid As Autodesk.AutoCAD.DatabaseServices.ObjectId, ByVal dictionaryKey As String, ByVal dataValue As Autodesk.AutoCAD.DatabaseServices.ResultBuffer)
         If oid.IsNull Then Throw New ArgumentNullException("Util.Write_To_Dictionary.oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dictionaryKey")
         If dataValue Is Nothing Then Throw New ArgumentNullException("Util.Write_To_Dictionary.dataValue")
 
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
@@ -289,7 +286,6 @@ Public Class Util
             trans.Abort()
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
     End Sub
 
@@ -332,7 +328,6 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
         Return ValueCollection
     End Function
@@ -369,7 +364,6 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary", ex)
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
         Return ValueCollection
     End Function
@@ -381,7 +375,7 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_ArrayList_From_Dictionary(ByVal oid As Autodesk.AutoCAD.DatabaseServices.ObjectId, ByVal dictionaryKey As String) As Collection
         If oid.IsNull Then Throw New ArgumentNullException("oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
 
         Dim ValueCollection As New Collection
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
@@ -411,14 +405,13 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary:", ex)
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
 
         Return ValueCollection
     End Function
 
     Public Shared Function Read_ArrayList_From_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String) As Collection
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
 
         Dim ValueCollection As New Collection
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
@@ -445,7 +438,6 @@ Public Class Util
             DebugProc.ddebug(1, "Util.Read_From_Dictionary:", ex)
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
 
         Return ValueCollection
@@ -456,8 +448,8 @@ Public Class Util
     ''' is missing.
     ''' </summary>
     Public Shared Function Read_From_Dictionary(ByVal dictionaryName As String, ByVal dictionaryKey As String) As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
 
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
         Dim trans As Autodesk.AutoCAD.DatabaseServices.Transaction = db.TransactionManager.StartTransaction
@@ -483,7 +475,6 @@ Public Class Util
         Finally
             trans.Dispose()
             nameDictionary.Dispose()
-            db.Dispose()
         End Try
     End Function
 
@@ -492,8 +483,8 @@ Public Class Util
     ''' dictionary. Returns Nothing when the dictionary, the key or the record data is missing.
     ''' </summary>
     Public Shared Function Read_From_Dictionary_Value(ByVal dictionaryName As String, ByVal dictionaryKey As String) As Object
-        If dictionaryName Is Nothing Or dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryName Is Nothing OrElse dictionaryName.Length = 0 Then Throw New ArgumentNullException("dictionaryName")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
 
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
         Dim trans As Autodesk.AutoCAD.DatabaseServices.Transaction = db.TransactionManager.StartTransaction
@@ -522,7 +513,6 @@ Public Class Util
         Finally
             trans.Dispose()
             nameDictionary.Dispose()
-            db.Dispose()
         End Try
     End Function
 
@@ -559,7 +549,7 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_From_Dictionary(ByVal oid As ObjectId, ByVal dictionaryKey As String, ByVal db As Database) As Object
         If oid.IsNull Then Throw New ArgumentNullException("oid")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         Dim result As Object = Nothing
 
         Dim trans As Transaction = db.TransactionManager.StartTransaction
@@ -590,7 +580,7 @@ Public Class Util
     ''' </summary>
     Public Shared Function Read_From_Dictionary(ByVal ent As Autodesk.AutoCAD.DatabaseServices.Entity, ByVal dictionaryKey As String, ByVal trans As Autodesk.AutoCAD.DatabaseServices.Transaction) As Object
         If ent Is Nothing Then Throw New ArgumentNullException("ent")
-        If dictionaryKey Is Nothing Or dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
+        If dictionaryKey Is Nothing OrElse dictionaryKey.Length = 0 Then Throw New ArgumentNullException("dictionaryKey")
         Read_From_Dictionary = Nothing
         Try
             DebugProc.ddebug(1, "Util.Read_From_Dictionary" & GetType(Autodesk.AutoCAD.DatabaseServices.Entity).ToString)
@@ -629,7 +619,6 @@ Public Class Util
             trans.Abort()
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
 
     End Sub
@@ -709,7 +698,6 @@ Public Class Util
             trans.Abort()
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
 
     End Sub
@@ -755,7 +743,6 @@ Public Class Util
             trans.Abort()
         Finally
             trans.Dispose()
-            db.Dispose()
         End Try
 
     End Sub
@@ -808,7 +795,7 @@ Public Class Util
     ''' </summary>
     Public Shared Function isLinetypeExisted(ByVal LinetypeName As String, ByVal filenameLinetype As String) As ObjectId
         'isLinetypeExisted is used to check whether the linetype is loaded to db or not
-        If LinetypeName Is Nothing Or LinetypeName.Length = 0 Then Throw New ArgumentNullException("Util.isLinetypeExisted.LinetypeName")
+        If LinetypeName Is Nothing OrElse LinetypeName.Length = 0 Then Throw New ArgumentNullException("Util.isLinetypeExisted.LinetypeName")
 
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
         Dim trans As Autodesk.AutoCAD.DatabaseServices.Transaction = db.TransactionManager.StartTransaction
@@ -847,7 +834,7 @@ Public Class Util
         'BMPPOLY |Str| None, 1 or "Yes"
 
         'get area from xdata of C3D parcel or AutoCAD polyline
-        If plineHangle Is Nothing Or plineHangle.Length = 0 Then Throw New ArgumentNullException("Util.GetAreaFromPlineHangle.plineHangle")
+        If plineHangle Is Nothing OrElse plineHangle.Length = 0 Then Throw New ArgumentNullException("Util.GetAreaFromPlineHangle.plineHangle")
         Dim area As Double = 0
 
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
@@ -931,16 +918,18 @@ Public Class Util
             If TypeOf ent Is Autodesk.AutoCAD.DatabaseServices.Polyline Or TypeOf ent Is Autodesk.AutoCAD.DatabaseServices.Polyline2d Then
                 Dim strValue As String
                 Dim BlockObj As Autodesk.AutoCAD.DatabaseServices.BlockReference
-                BlockObj = infoBlkObjId.GetObject(OpenMode.ForRead)
-                optionalValues.AreaName = BlockObj.GetAttribute("AREA#")
-                strValue = BlockObj.GetAttribute("PEOPLE")
-                If IsNumeric(strValue) Then
-                    optionalValues.People = Convert.ToDouble(strValue)
-                    optionalValues.Coeff = 0
-                End If
-                strValue = BlockObj.GetAttribute("CO-EF")
-                If IsNumeric(strValue) Then
-                    optionalValues.Coeff = Convert.ToDouble(strValue)
+                If linetypeFound Then
+                    BlockObj = infoBlkObjId.GetObject(OpenMode.ForRead)
+                    optionalValues.AreaName = BlockObj.GetAttribute("AREA#")
+                    strValue = BlockObj.GetAttribute("PEOPLE")
+                    If IsNumeric(strValue) Then
+                        optionalValues.People = Convert.ToDouble(strValue)
+                        optionalValues.Coeff = 0
+                    End If
+                    strValue = BlockObj.GetAttribute("CO-EF")
+                    If IsNumeric(strValue) Then
+                        optionalValues.Coeff = Convert.ToDouble(strValue)
+                    End If
                 End If
                 ' Polylines never carry a pressure pipe density, so any Ppha passed in is cleared.
                 optionalValues.Ppha = 0

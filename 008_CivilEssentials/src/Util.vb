@@ -25,7 +25,7 @@ Public Class Util
         ' A runtime error while writing is swallowed. Other exceptions reach the caller.
         Try
             Dim ed As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor
-            If message.Substring(0, 1) <> vbCrLf Then
+            If Not message.StartsWith(vbCrLf, StringComparison.Ordinal) Then
                 message = vbCrLf & message
             End If
             ed.WriteMessage(message)

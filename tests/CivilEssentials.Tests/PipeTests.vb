@@ -269,6 +269,52 @@ Pipe 111
         Assert.Equal("1", CStr(y.ExcelRead("Z16")))
     End Sub
     <Fact>
+    Public Sub ExportToExcelWeighsEachAreaWithItsOwnCoefficient()
+        ' P1 drains two areas: 201 (100, its info block gives CO-EF 0.9) and 202 (300, no info block, coefficient 0.7)
+        Open(Storm.Replace("  EndStructureId = #102" & vbLf, "  EndStructureId = #102" & vbLf & "  XDataByApp = LDS_PIPE=1001:LDS_PIPE\;1000:201\;1040:0.5\;1000:202\;1040:0.7" & vbLf) &
+"Polyline 201
+  Vertices = 0,0; 10,0; 10,10; 0,10
+  Bulges = 0; 0; 0; 0
+  Closed = True
+  XDataByApp = LDS=1001:LDS\;1000:301
+Polyline 202
+  Vertices = 20,0; 50,0; 50,10; 20,10
+  Bulges = 0; 0; 0; 0
+  Closed = True
+BlockTableRecord 300
+  Name = AREAINFO
+BlockReference 301
+  BlockTableRecord = #300
+  Position = 5,5,0
+AttributeReference
+  Tag = CO-EF
+  TextString = 0.9
+")
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim x As New ceExcel
+        Assert.True(x.ExcelCreateNew(file))
+        x.ExcelSaveAndClose()
+        Lisp("(NET_SeldadorExportPipesToExcel)")
+        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
+        frm.rdbExport2Excel.Checked = True
+        frm.txtExcelFile.Text = file
+        frm.cmdTab1Next.PerformClick()
+        frm.txtStartRow.Text = "16"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(13).Cells(1).Value = "c"
+        frm.cmdTab2Next.PerformClick()
+        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
+        frm.cmdExport.PerformClick()
+        Dim book As Object = GetType(frmExportToExcel).GetField("ExcelWorkBook", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
+        book.Save()
+        frm.Close()
+        Dim y As New ceExcel
+        Assert.True(y.ExcelOpen(file))
+        Assert.Equal("P1", y.ExcelRead("B16"))
+        Assert.Equal(0.75, CDbl(y.ExcelRead("C16")), 6)
+    End Sub
+
+    <Fact>
     Public Sub ExportToExcelWritesTheInvertBelowThePipeCentreWithoutADiameterColumn()
         Open(Storm)
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
