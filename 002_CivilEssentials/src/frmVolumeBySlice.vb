@@ -175,23 +175,23 @@ Public Class frmVolumeBySlice
         'input from the txtFrom Control
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtFrom"))
-        qGL_RetVal.Add(New TypedValue(5001, Me.txtFrom.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(Me.txtFrom.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
 
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtTo"))
-        qGL_RetVal.Add(New TypedValue(5001, Me.txtTo.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(Me.txtTo.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtIncrement"))
-        qGL_RetVal.Add(New TypedValue(5001, Me.txtIncrement.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(Me.txtIncrement.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtGridSpacing"))
-        qGL_RetVal.Add(New TypedValue(5001, Me.txtGridSpacing.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(Me.txtGridSpacing.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
         qGL_RetVal.Add(New TypedValue(5016, -1))

@@ -100,11 +100,11 @@ Public Class frmZfromCL
             ' The designer ranges allow -1000000 to 1000000 with two decimals. In the Decimal
             ' constructor's fourth element, -2147483648 is the sign bit, which makes the minimum
             ' -1000000.
-            qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtPercentGrade.Value))
+            qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtPercentGrade.Value)))
             qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
             qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'txtDeltaElevation
             qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtDeltaElevation"))
-            qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtDeltaElevation.Value))
+            qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtDeltaElevation.Value)))
             qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
             qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'txtAddDescriptor
             qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtAddDescriptor"))
@@ -136,7 +136,7 @@ Public Class frmZfromCL
             qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
             qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'txtScaleFactor
             qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtScaleFactor"))
-            qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtScaleFactor.Value))
+            qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtScaleFactor.Value)))
             qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
             qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1)) 'Control Returns
             ' The form closes without a DialogResult, so callers tell OK from cancel by the T or

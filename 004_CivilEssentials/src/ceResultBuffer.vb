@@ -351,7 +351,7 @@ Public Class ceResultBuffer
         MyBuff.Add(New TypedValue(LispDataType.ListBegin, -1))
         MyBuff.Add(New TypedValue(LispDataType.Text, FieldName))
 
-        MyBuff.Add(New TypedValue(LispDataType.Double, FieldValue))
+        MyBuff.Add(New TypedValue(LispDataType.Double, CDbl(FieldValue)))
         MyBuff.Add(New TypedValue(LispDataType.ListEnd, -1))
 
     End Sub

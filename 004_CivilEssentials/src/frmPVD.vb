@@ -59,11 +59,11 @@ Public Class frmPVD
     qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
     qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
     qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtDist"))
-    qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtDist.Value))
+    qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtDist.Value)))
     qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
     qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
     qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtAng"))
-    qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtAng.Value))
+    qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtAng.Value)))
     qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
     qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 

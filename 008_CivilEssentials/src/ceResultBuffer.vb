@@ -265,7 +265,7 @@ Public Class ceResultBuffer
         MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin, -1))
         MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, FieldName))
         ' Decimal shares the Double code, so a reader cannot tell it from a Double group.
-        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, FieldValue))
+        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, CDbl(FieldValue)))
         MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, -1))
     End Sub
 
