@@ -154,7 +154,7 @@ Public Class SelectionSetHelper
         If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then
             typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
             For Each ColorIndex In ColorIndexes
-                typeVals.Add(New TypedValue(DxfCode.Color, ColorIndex))
+                typeVals.Add(New TypedValue(DxfCode.Color, CShort(ColorIndex)))
             Next
             typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
         End If
@@ -349,7 +349,7 @@ Public Class SelectionSetHelper
         For Each ElevationVal As String In ElevationValues
 
             Dim dashAt As Integer = If(ElevationVal.Length > 1, ElevationVal.IndexOf("-"c, 1), -1)
-            If dashAt > 0 Then
+            If dashAt > 0 AndAlso Not ElevationVal.Contains("<") AndAlso Not ElevationVal.Contains(">") Then
 
                 'This is a range
                 Dim vals As List(Of String) = {ElevationVal.Substring(0, dashAt), ElevationVal.Substring(dashAt + 1)}.Where(Function(v) v.Length > 0).ToList

@@ -163,7 +163,7 @@ Public Class SelectionSetHelper
         If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then
             tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
             For Each n As String In ColorIndexes
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Color, n))
+                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Color, CShort(n)))
             Next
             tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
         End If
@@ -343,10 +343,10 @@ Public Class SelectionSetHelper
         For Each elev As String In ElevationValues
 
             Dim dashAt As Integer = If(elev.Length > 1, elev.IndexOf("-"c, 1), -1)
-            If dashAt > 0 Then
-                ' An entry with a "-" after its first character is read as a range split at that
-                ' "-", and this check runs before "<" and ">". For example, "100-120" becomes
-                ' >= 100 and <= 120, and "-5--2" >= -5 and <= -2; a leading "-" is a sign.
+            If dashAt > 0 AndAlso Not elev.Contains("<") AndAlso Not elev.Contains(">") Then
+                ' An entry without "<" or ">" that holds a "-" after its first character is read as
+                ' a range split at that "-". For example, "100-120" becomes >= 100 and <= 120, and
+                ' "-5--2" >= -5 and <= -2; a leading "-" is a sign.
                 Dim elevVals = {elev.Substring(0, dashAt), elev.Substring(dashAt + 1)}.Where(Function(v) v.Length > 0).ToList
                 If elevVals.Count > 1 Then
                     ' The two bounds are wrapped in their own <or ... or> group, so the range
@@ -365,20 +365,20 @@ Public Class SelectionSetHelper
 
                 If elev.Contains("=") Then
                     typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<="))
-                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.ToDouble))
+                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.Replace("<", "").Replace("=", "").ToDouble))
                 Else
                     typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<"))
-                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.ToDouble))
+                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.Replace("<", "").ToDouble))
                 End If
 
             ElseIf elev.Contains(">") Then
 
                 If elev.Contains("=") Then
                     typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, ">="))
-                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.ToDouble))
+                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.Replace(">", "").Replace("=", "").ToDouble))
                 Else
                     typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, ">"))
-                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.ToDouble))
+                    typeVals.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Elevation, elev.Replace(">", "").ToDouble))
                 End If
 
             Else

@@ -286,6 +286,11 @@ Public Class DrawingDataTests
     End Sub
 
     <Fact>
+    Public Sub SelectionSetElevationAboveANegativeValueComparesWithThatValue()
+        Assert.Equal("Roads: 2 objects selected! 101,102", SelectByLayerAndElevation(">-5"))
+    End Sub
+
+    <Fact>
     Public Sub SelectionSetInAndModeTakesTheObjectsOfEitherPickedLayer()
         Assert.Equal("Roads,Walks: 4 objects selected! 101,102,103,104", SelectByLayerAndElevation("", "101 103"))
     End Sub
