@@ -19,7 +19,7 @@ Public Class frmAbout
 
         asm = System.Reflection.Assembly.GetExecutingAssembly.GetName
         strFile = asm.CodeBase
-        strFile = strFile.Substring(8)
+        strFile = New System.Uri(strFile).LocalPath
 
         strDetails = "Filename: " & strFile & vbCrLf & _
         "Version:" & asm.Version.ToString & vbCrLf & _
@@ -90,7 +90,7 @@ Public Class frmAbout
             End While
             asm = System.Reflection.Assembly.GetExecutingAssembly.GetName()
             strFile = asm.CodeBase
-            strFile = strFile.Substring(8)
+            strFile = New System.Uri(strFile).LocalPath
             ' The executing assembly is always added as the last row, after the passed-in modules.
             lvNew = New ListViewItem(strFile, 0)
             CopyText = CopyText & strFile & " "

@@ -7,7 +7,7 @@ Public Class frmAboutDealer
         Dim myAsm As System.Reflection.AssemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName
         Dim fileLocation As String
         fileLocation = myAsm.CodeBase
-        fileLocation = fileLocation.Substring(8)
+        fileLocation = New System.Uri(fileLocation).LocalPath
         Dim veByVession As String
         Dim modDate As String
         veByVession = myAsm.Version.ToString
@@ -58,7 +58,7 @@ Public Class frmAboutDealer
         Dim myAsm As System.Reflection.AssemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName
         Dim fileLocation As String
         fileLocation = myAsm.CodeBase
-        fileLocation = fileLocation.Substring(8)
+        fileLocation = New System.Uri(fileLocation).LocalPath
         modulename = New ListViewItem(fileLocation, 0)
         CopyText = CopyText + fileLocation + " "
         modulename.SubItems.Add(IO.File.GetLastWriteTime(fileLocation).ToString)

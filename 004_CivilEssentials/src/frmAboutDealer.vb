@@ -11,7 +11,7 @@ Public Class frmAboutDealer
         'version info
         AsmName = System.Reflection.Assembly.GetExecutingAssembly().GetName
         FullName = AsmName.CodeBase
-        FileName = FullName.Substring(8)
+        FileName = New System.Uri(FullName).LocalPath
 
         Dim verstr As String = "Filename: " & FileName & vbCrLf & _
         "Version:" & AsmName.Version.ToString & vbCrLf & _
@@ -60,7 +60,7 @@ Public Class frmAboutDealer
             'version info
             AsmName = System.Reflection.Assembly.GetExecutingAssembly().GetName
             FullName = AsmName.CodeBase
-            FileName = FullName.Substring(8)
+            FileName = New System.Uri(FullName).LocalPath
             Item1 = New System.Windows.Forms.ListViewItem(FileName, 0)
             CopyText = CopyText & FileName & " "
             Item1.SubItems.Add(System.IO.File.GetLastWriteTime(FileName))
