@@ -121,7 +121,7 @@ Public Class frmMenuSettings
         Next
 
         'Select the first one and force value changed event
-        lstSection.SelectedIndex = 0
+        If lstSection.Items.Count > 0 Then lstSection.SelectedIndex = 0
         UpdateKeysListfromDatainFile(Tempstr)
     End Sub
 

@@ -148,8 +148,8 @@ Public Class frmMenuSettings
         Next
 
         ' Setting SelectedIndex raises lstSection_SelectedIndexChanged, which loads that section's
-        ' keys. An empty section list makes this throw.
-        lstSection.SelectedIndex = 0
+        ' keys. An empty section list selects nothing.
+        If lstSection.Items.Count > 0 Then lstSection.SelectedIndex = 0
 
         Call UpdateKeysListfromDatainFile(FirstSection)
 

@@ -114,7 +114,7 @@ Public Class frmMenuSettings
             End If
         Next
 
-        lstSection.SelectedIndex = 0
+        If lstSection.Items.Count > 0 Then lstSection.SelectedIndex = 0
 
         UpdateKeysListfromDatainFile(seccname)
 

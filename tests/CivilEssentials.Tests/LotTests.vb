@@ -338,6 +338,15 @@ AttributeDefinition 102
         Assert.Empty(Live(Of Table)(db))
     End Sub
 
+    <Fact>
+    Public Sub MenuSettingsDialogOpensOnAToolSetWithoutTools()
+        Open("@select lstCategory 1", "@show", "@close cancel")
+        Dim ini = Path.Combine(folder, "menusettings.ini")
+        File.WriteAllText(ini, String.Join(vbCrLf, "[orginization]", "categories=Empty,Roads", "Empty=", "Roads=Curb", "Curb=Height", "[Curb]", "Height=0.15"))
+        Assert.Equal("T", Lisp.Print(host.CallLisp("(NET_frmMenuSettings """ & ini.Replace("\", "\\") & """)")))
+        Assert.Contains("DataGridView1 (DataGridView): 1 rows: Height;0.15", output.ToString())
+    End Sub
+
     ''' <summary>After a dialog that fails in its Load (frmInput without its gutter flag), the next dialogs still open and take their lines.</summary>
     <Fact>
     Public Sub ListPickHandsBackThePickedTextOrNil()
