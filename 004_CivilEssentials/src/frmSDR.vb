@@ -111,7 +111,7 @@ Public Class frmSDR
 
         basePath = txtFile.Text
         If basePath = "" Then
-            basePath = Application.GetSystemVariable("DWGPREFIX").ToString & IO.Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) & qGL_ExtIn
+            basePath = Application.GetSystemVariable("DWGPREFIX").ToString & IO.Path.GetFileNameWithoutExtension(Application.GetSystemVariable("DWGNAME").ToString) & "." & qGL_ExtIn
         End If
 
         Using ofd As New OpenFileDialog
