@@ -68,6 +68,7 @@ Public Class frmInput
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim qLayer As String
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qLayer = "qGL_FileIn"
@@ -375,72 +376,63 @@ Public Class frmInput
                 txtL4O.Text = qGL_InitArrray(0).ToString
                 txtL4E.Text = qGL_InitArrray(1).ToString
                 qlayer = qGL_InitArrray(2).ToString
-                ' A stored layer that still exists is added again at the end of the list and
-                ' selected. A layer no longer in the drawing keeps the current-layer selection.
+                ' A stored layer that still exists is selected in the list. A layer no longer in
+                ' the drawing keeps the current-layer selection.
                 If qResList.Contains(qlayer) Then
-                    txtL4L.Items.Add(qlayer)
-                    txtL4L.SelectedIndex = txtL4L.Items.Count - 1
+                    txtL4L.SelectedIndex = txtL4L.Items.IndexOf(qlayer)
                 End If
                 txtL3O.Text = qGL_InitArrray(3).ToString
                 txtL3E.Text = qGL_InitArrray(4).ToString
                 qlayer = qGL_InitArrray(5).ToString
                 If qResList.Contains(qlayer) Then
-                    txtL3L.Items.Add(qlayer)
-                    txtL3L.SelectedIndex = txtL3L.Items.Count - 1
+                    txtL3L.SelectedIndex = txtL3L.Items.IndexOf(qlayer)
                 End If
                 txtL2O.Text = qGL_InitArrray(6).ToString
                 txtL2E.Text = qGL_InitArrray(7).ToString
                 qlayer = qGL_InitArrray(8).ToString
                 If qResList.Contains(qlayer) Then
-                    txtL2L.Items.Add(qlayer)
-                    txtL2L.SelectedIndex = txtL2L.Items.Count - 1
+                    txtL2L.SelectedIndex = txtL2L.Items.IndexOf(qlayer)
                 End If
                 txtL1O.Text = qGL_InitArrray(9).ToString
                 txtL1E.Text = qGL_InitArrray(10).ToString
                 qlayer = qGL_InitArrray(11).ToString
                 If qResList.Contains(qlayer) Then
-                    txtL1L.Items.Add(qlayer)
-                    txtL1L.SelectedIndex = txtL1L.Items.Count - 1
+                    txtL1L.SelectedIndex = txtL1L.Items.IndexOf(qlayer)
                 End If
 
                 txtCLO.Text = qGL_InitArrray(12).ToString
                 txtCLE.Text = qGL_InitArrray(13).ToString
                 qlayer = qGL_InitArrray(14).ToString
                 If qResList.Contains(qlayer) Then
-                    txtCLL.Items.Add(qlayer)
-                    txtCLL.SelectedIndex = txtCLL.Items.Count - 1
+                    txtCLL.SelectedIndex = txtCLL.Items.IndexOf(qlayer)
                 End If
 
                 txtR1O.Text = qGL_InitArrray(15).ToString
                 txtR1E.Text = qGL_InitArrray(16).ToString
                 qlayer = qGL_InitArrray(17).ToString
                 If qResList.Contains(qlayer) Then
-                    txtR1L.Items.Add(qlayer)
-                    txtR1L.SelectedIndex = txtR1L.Items.Count - 1
+                    txtR1L.SelectedIndex = txtR1L.Items.IndexOf(qlayer)
                 End If
 
                 txtR2O.Text = qGL_InitArrray(18).ToString
                 txtR2E.Text = qGL_InitArrray(19).ToString
                 qlayer = qGL_InitArrray(20).ToString
                 If qResList.Contains(qlayer) Then
-                    txtR2L.Items.Add(qlayer)
-                    txtR2L.SelectedIndex = txtR2L.Items.Count - 1
+                    txtR2L.SelectedIndex = txtR2L.Items.IndexOf(qlayer)
                 End If
 
                 txtR3O.Text = qGL_InitArrray(21).ToString
                 txtR3E.Text = qGL_InitArrray(22).ToString
                 qlayer = qGL_InitArrray(23).ToString
                 If qResList.Contains(qlayer) Then
-                    txtR3L.Items.Add(qlayer)
-                    txtR3L.SelectedIndex = txtR3L.Items.Count - 1
+                    txtR3L.SelectedIndex = txtR3L.Items.IndexOf(qlayer)
                 End If
 
                 txtR4O.Text = qGL_InitArrray(24).ToString
                 txtR4E.Text = qGL_InitArrray(25).ToString
                 qlayer = qGL_InitArrray(26).ToString
                 If qResList.Contains(qlayer) Then
-                    txtR4L.Items.Add(qlayer)
-                    txtR4L.SelectedIndex = txtR4L.Items.Count - 1
+                    txtR4L.SelectedIndex = txtR4L.Items.IndexOf(qlayer)
                 End If
 
                 ' Indices 27 to 35 hold the row flags in the order btnOK_Click writes them: 27

@@ -86,6 +86,7 @@ Public Class frmInput
     ''' </summary>
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "qGL_FileIn"))
@@ -321,73 +322,63 @@ Public Class frmInput
                 txtL4O.Text = qGL_InitArrray(0).ToString
                 txtL4E.Text = qGL_InitArrray(1).ToString
                 Dim newLay As String = qGL_InitArrray(2).ToString
-                ' A saved layer that exists in the drawing is appended again and selected, so it
-                ' appears twice in the list. A layer that is not in the drawing leaves the CLAYER
-                ' selection in place.
+                ' A saved layer that exists in the drawing is selected in the list. A layer that is
+                ' not in the drawing leaves the CLAYER selection in place.
                 If listLayers.Contains(newLay) Then
-                    txtL4L.Items.Add(newLay)
-                    txtL4L.SelectedIndex = (txtL4L.Items.Count - 1)
+                    txtL4L.SelectedIndex = txtL4L.Items.IndexOf(newLay)
                 End If
                 txtL3O.Text = qGL_InitArrray(3).ToString
                 txtL3E.Text = qGL_InitArrray(4).ToString
                 newLay = qGL_InitArrray(5).ToString
                 If listLayers.Contains(newLay) Then
-                    txtL3L.Items.Add(newLay)
-                    txtL3L.SelectedIndex = (txtL3L.Items.Count - 1)
+                    txtL3L.SelectedIndex = txtL3L.Items.IndexOf(newLay)
                 End If
                 txtL2O.Text = qGL_InitArrray(6).ToString
                 txtL2E.Text = qGL_InitArrray(7).ToString
                 newLay = qGL_InitArrray(8).ToString
                 If listLayers.Contains(newLay) Then
-                    txtL2L.Items.Add(newLay)
-                    txtL2L.SelectedIndex = (txtL2L.Items.Count - 1)
+                    txtL2L.SelectedIndex = txtL2L.Items.IndexOf(newLay)
                 End If
                 txtL1O.Text = qGL_InitArrray(9).ToString
                 txtL1E.Text = qGL_InitArrray(10).ToString
                 newLay = qGL_InitArrray(11).ToString
                 If listLayers.Contains(newLay) Then
-                    txtL1L.Items.Add(newLay)
-                    txtL1L.SelectedIndex = (txtL1L.Items.Count - 1)
+                    txtL1L.SelectedIndex = txtL1L.Items.IndexOf(newLay)
                 End If
 
                 txtCLO.Text = qGL_InitArrray(12).ToString
                 txtCLE.Text = qGL_InitArrray(13).ToString
                 newLay = qGL_InitArrray(14).ToString
                 If listLayers.Contains(newLay) Then
-                    txtCLL.Items.Add(newLay)
-                    txtCLL.SelectedIndex = (txtCLL.Items.Count - 1)
+                    txtCLL.SelectedIndex = txtCLL.Items.IndexOf(newLay)
                 End If
 
                 txtR1O.Text = qGL_InitArrray(15).ToString
                 txtR1E.Text = qGL_InitArrray(16).ToString
                 newLay = qGL_InitArrray(17).ToString
                 If listLayers.Contains(newLay) Then
-                    txtR1L.Items.Add(newLay)
-                    txtR1L.SelectedIndex = (txtR1L.Items.Count - 1)
+                    txtR1L.SelectedIndex = txtR1L.Items.IndexOf(newLay)
                 End If
 
                 txtR2O.Text = qGL_InitArrray(18).ToString
                 txtR2E.Text = qGL_InitArrray(19).ToString
                 newLay = qGL_InitArrray(20).ToString
                 If listLayers.Contains(newLay) Then
-                    txtR2L.Items.Add(newLay)
-                    txtR2L.SelectedIndex = (txtR2L.Items.Count - 1)
+                    txtR2L.SelectedIndex = txtR2L.Items.IndexOf(newLay)
                 End If
 
                 txtR3O.Text = qGL_InitArrray(21).ToString
                 txtR3E.Text = qGL_InitArrray(22).ToString
                 newLay = qGL_InitArrray(23).ToString
                 If listLayers.Contains(newLay) Then
-                    txtR3L.Items.Add(newLay)
-                    txtR3L.SelectedIndex = (txtR3L.Items.Count - 1)
+                    txtR3L.SelectedIndex = txtR3L.Items.IndexOf(newLay)
                 End If
 
                 txtR4O.Text = qGL_InitArrray(24).ToString
                 txtR4E.Text = qGL_InitArrray(25).ToString
                 newLay = qGL_InitArrray(26).ToString
                 If listLayers.Contains(newLay) Then
-                    txtR4L.Items.Add(newLay)
-                    txtR4L.SelectedIndex = (txtR4L.Items.Count - 1)
+                    txtR4L.SelectedIndex = txtR4L.Items.IndexOf(newLay)
                 End If
 
                 ' Only True values set a checkbox; anything else leaves the row as it is.

@@ -87,6 +87,7 @@ Public Class frmInput
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
 
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
 
         ' 5016 and 5017 are the LISP list-begin and list-end codes. 5005 is a string, 5019 is nil
         ' and 5021 is T. This opens the outer list that the final Add closes. Each section inside
@@ -448,11 +449,9 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(2).ToString      ' layer     
 
             ' A saved layer that no longer exists in the drawing is skipped, and the current-layer
-            ' default stays. Otherwise the saved layer is appended and the new last item is
-            ' selected.
+            ' default stays. Otherwise the saved layer is selected in the list.
             If qLayers.Contains(q_ClayerStr) Then
-                txtL4L.Items.Add(q_ClayerStr)
-                txtL4L.SelectedIndex = txtL4L.Items.Count - 1
+                txtL4L.SelectedIndex = txtL4L.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtL3O.Text = Me.qGL_InitArrray(3).ToString     ' offset    
@@ -460,8 +459,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(5).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtL3L.Items.Add(q_ClayerStr)
-                txtL3L.SelectedIndex = txtL3L.Items.Count - 1
+                txtL3L.SelectedIndex = txtL3L.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtL2O.Text = Me.qGL_InitArrray(6).ToString     ' offset    
@@ -469,8 +467,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(8).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtL2L.Items.Add(q_ClayerStr)
-                txtL2L.SelectedIndex = txtL2L.Items.Count - 1
+                txtL2L.SelectedIndex = txtL2L.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtL1O.Text = Me.qGL_InitArrray(9).ToString     ' offset    
@@ -478,8 +475,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(11).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtL1L.Items.Add(q_ClayerStr)
-                txtL1L.SelectedIndex = txtL1L.Items.Count - 1
+                txtL1L.SelectedIndex = txtL1L.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtCLO.Text = Me.qGL_InitArrray(12).ToString     ' offset    
@@ -487,8 +483,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(14).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtCLL.Items.Add(q_ClayerStr)
-                txtCLL.SelectedIndex = txtCLL.Items.Count - 1
+                txtCLL.SelectedIndex = txtCLL.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtR1O.Text = Me.qGL_InitArrray(15).ToString     ' offset    
@@ -496,8 +491,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(17).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtR1L.Items.Add(q_ClayerStr)
-                txtR1L.SelectedIndex = txtR1L.Items.Count - 1
+                txtR1L.SelectedIndex = txtR1L.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtR2O.Text = Me.qGL_InitArrray(18).ToString     ' offset    
@@ -505,8 +499,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(20).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtR2L.Items.Add(q_ClayerStr)
-                txtR2L.SelectedIndex = txtR2L.Items.Count - 1
+                txtR2L.SelectedIndex = txtR2L.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtR3O.Text = Me.qGL_InitArrray(21).ToString     ' offset    
@@ -514,8 +507,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(23).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtR3L.Items.Add(q_ClayerStr)
-                txtR3L.SelectedIndex = txtR3L.Items.Count - 1
+                txtR3L.SelectedIndex = txtR3L.Items.IndexOf(q_ClayerStr)
             End If
 
             Me.txtR4O.Text = Me.qGL_InitArrray(24).ToString     ' offset    
@@ -523,8 +515,7 @@ Public Class frmInput
             q_ClayerStr = Me.qGL_InitArrray(26).ToString      ' layer     
 
             If qLayers.Contains(q_ClayerStr) Then
-                Me.txtR4L.Items.Add(q_ClayerStr)
-                txtR4L.SelectedIndex = txtR4L.Items.Count - 1
+                txtR4L.SelectedIndex = txtR4L.Items.IndexOf(q_ClayerStr)
             End If
 
             ' A value that does not equal True leaves the row unchecked. Checking a row runs its

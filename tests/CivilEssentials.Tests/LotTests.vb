@@ -405,4 +405,13 @@ AttributeDefinition 102
         ' L4 L3 L2 L1, the centre row (no block), R1 R2 R3 R4
         Assert.EndsWith("(""BlockAtEnd"" 0.0 0.0 0.0 0.0 nil 1.0 0.0 0.0 0.0))", result)
     End Sub
+
+    <Fact>
+    Public Sub OffsetPolylineDialogMirrorsARestoredLayerToTheRightRow()
+        Open("@click cmdMirror", "@click cmdOK")
+        Dim saved = "(""pelriren_3d_pl_default_more"" ""a"" 0.0 0.0 ""X"" 0.0 0.0 ""X"" 0.0 0.0 ""X"" 5.0 1.0 ""LOTS"" 0.0 0.0 ""X"" 0.0 0.0 ""X"" 0.0 0.0 ""X"" 0.0 0.0 ""X"" 0.0 0.0 ""X"" 0 0 0 0 0 0 0 0 0 ""z"")"
+        Dim result As String = Lisp.Print(host.CallLisp("(net_frmInput ((""qGL_FileIn"" """") (""qGL_FileOut"" """") (""isGutter"" 0) " & saved & "))"))
+        ' L1, the centre row, then R1 with the mirrored layer
+        Assert.Contains("""5.000"" ""1.000"" ""LOTS"" ""0.000"" ""0.000"" ""0"" ""5.000"" ""1.000"" ""LOTS""", result)
+    End Sub
 End Class
