@@ -195,7 +195,12 @@ Partial Public Class frmChangeStyle
         surfname = dgSurfaces.CurrentRow.Cells(0).Value
         Dim osurf As AeccSurface
         osurf = CType(oSurfs.Item(surfname), AeccSurface)
-        osurf.Style = StylName
+        Try
+            osurf.Style = StylName
+        Catch ex As Exception
+            MsgBox("You must pick a surface style first")
+            Exit Sub
+        End Try
         MsgBox("Done Changing Style Names!", vbInformation, "Civil Essentials 3 Message")
     End Sub
 End Class

@@ -235,7 +235,12 @@ Public Class frmChangeStyle
         sSurfName = dgSurfaces.CurrentRow.Cells.Item(0).Value
         oSurface = oSurfaces.Item(sSurfName)
 
-        oSurface.Style = sNewSurfStyleName
+        Try
+            oSurface.Style = sNewSurfStyleName
+        Catch ex As Exception
+            MsgBox("You must pick a surface style first")
+            Exit Sub
+        End Try
 
         MsgBox("Done Changing Style Names!", vbOKOnly + vbInformation, "Civil Essentials 3 Message")
 

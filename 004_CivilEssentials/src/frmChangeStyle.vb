@@ -193,7 +193,12 @@ Public Class frmChangeStyle
             Exit Sub
         End If
         sSetName = dgSurfaces.CurrentRow.Cells.Item(0).Value
-        osurfs(sSetName).Style = sStyle
+        Try
+            osurfs(sSetName).Style = sStyle
+        Catch ex As Exception
+            MsgBox("You must pick a surface style first")
+            Exit Sub
+        End Try
 
         MsgBox("Done Changing Style Names!", MsgBoxStyle.Information, "Civil Essentials 3 Message")
 

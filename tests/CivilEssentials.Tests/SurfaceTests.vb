@@ -276,6 +276,20 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub ChangeStyleDialogKeepsTheStyleWhenTheTypedNameIsNoStyle()
+        Dim db = Start("@click OK")
+        Dim f As New frmChangeStyle
+        f.Show()
+        Dim style = Named(Of TinSurface)(db, "EG").Style
+        f.dgSurfaces.CurrentCell = f.dgSurfaces.Rows(0).Cells(0)
+        f.lstSurfStyles.Text = "No Such Style"
+        f.cmdChangeStyles.PerformClick()
+        Assert.Equal(style, Named(Of TinSurface)(db, "EG").Style)
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub CatchmentAndWatershedJobsReadTheDrawing()
         Start("@show", "@close cancel")
         Assert.Equal("(""C-1"" ""north lot"" ""1000.00"" ""10763.91"" """" """" """" ""EG"" ""0.550"" ""User-Defined"" ""12.500"")", Lisp("(NET_SeldadorCatchmentInformation #150)"))
