@@ -33,7 +33,7 @@ Module PolylineExtensions
         Dim region1_resBoolIntersect As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
         region1_resBoolIntersect.BooleanOperation(acaDb.BooleanOperationType.BoolIntersect, region2)
 
-        isIntersect = isInterSect2.Area <> unionRegion.Area
+        isIntersect = isInterSect2.Area <> areaOrig
         intersectArea = region1_resBoolIntersect.Area
 
         region2Unite.Dispose()

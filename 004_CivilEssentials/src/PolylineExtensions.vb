@@ -34,7 +34,7 @@ Friend Module PolylineExtensions
 
         Dim reg3 As Region = TryCast(pReg.Clone(), Region)
         reg3.BooleanOperation(BooleanOperationType.BoolIntersect, cpReg)
-        isIntersect = reg2.Area <> reg1.Area
+        isIntersect = reg2.Area <> ar2
         intersectArea = reg3.Area
 
         cpRegUnite.Dispose()
