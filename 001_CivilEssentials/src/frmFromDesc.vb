@@ -40,9 +40,8 @@ Public Class frmFromDesc
 
         If qPathMade = True Then
             OpenFileDialog1.Filter = "Debug Log Files (*.txt)|*.txt|All Files (*.*)|*.*"
-            OpenFileDialog1.ShowDialog()
-            ' A cancelled dialog returns an empty FileName, which clears the text box.
-            Me.txtFile.Text = OpenFileDialog1.FileName
+            ' A cancelled dialog leaves the text box as it was.
+            If OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then Me.txtFile.Text = OpenFileDialog1.FileName
         End If
 
     End Sub

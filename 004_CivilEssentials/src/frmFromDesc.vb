@@ -28,8 +28,7 @@ Public Class frmFromDesc
         End If
         If bFolderExists Then
             qFdialog.Filter = "Debug Log Files (*.txt)|*.txt|All Files (*.*)|*.*"
-            qFdialog.ShowDialog()
-            txtFile.Text = qFdialog.FileName
+            If qFdialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then txtFile.Text = qFdialog.FileName
         End If
     End Sub
 
