@@ -146,7 +146,7 @@ Partial Public Class PipeEdit
                 Dim DistanceToAdjust As Double = 0
                 PipeLengthBetweenStructureCenters = PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius - PrevInfo.pipeEditEndStructRadius
                 PipeSlope = (PrevInfo.pipeEditStartInvertProjected - NewInfo.pipeEditEndInvertProjected) / PipeLengthBetweenStructureCenters
-                DistanceToAdjust = PipeSlope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius)
+                DistanceToAdjust = PipeSlope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditEndStructRadius)
                 NewInfo.pipeEditStartInvert = NewInfo.pipeEditEndInvertProjected + DistanceToAdjust
                 DistanceToAdjust = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert
                 NewInfo.pipeEditStartObvert = PrevInfo.pipeEditStartObvert + DistanceToAdjust

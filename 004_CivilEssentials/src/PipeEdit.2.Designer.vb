@@ -208,7 +208,7 @@ Partial Public Class PipeEdit
                     Dim Drop As Double = 0
                     Dim tempval As Double = PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius - PrevInfo.pipeEditEndStructRadius
                     NewSlope = (PrevInfo.pipeEditStartInvertProjected - NewInfo.pipeEditEndInvertProjected) / tempval
-                    Drop = NewSlope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius)
+                    Drop = NewSlope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditEndStructRadius)
                     '-Apply slope and change to projections
                     NewInfo.pipeEditStartInvert = NewInfo.pipeEditEndInvertProjected + Drop
                     Drop = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert

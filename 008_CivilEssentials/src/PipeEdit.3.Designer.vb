@@ -167,7 +167,7 @@ Partial Public Class PipeEdit
                     Dim diff As Double = 0
                     len = PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius - PrevInfo.pipeEditEndStructRadius
                     slope = (PrevInfo.pipeEditStartInvertProjected - NewInfo.pipeEditEndInvertProjected) / len
-                    diff = slope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius)
+                    diff = slope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditEndStructRadius)
                     NewInfo.pipeEditStartInvert = NewInfo.pipeEditEndInvertProjected + diff
                     diff = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert
                     NewInfo.pipeEditStartObvert = PrevInfo.pipeEditStartObvert + diff

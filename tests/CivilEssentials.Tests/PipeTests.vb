@@ -149,6 +149,18 @@ Pipe 111
         Assert.Equal(p(1).StartInvert - 0.9, Parts(Of [Structure])(db)(1).SumpElevation, 6) ' MH2 keeps its sump depth under P2
     End Sub
     <Fact>
+    Public Sub PipeEditorGivesThePipeTheShownSlopeWhenTheEndInvertAtALargerStructureIsEdited()
+        Dim db = Open(Storm.Replace("SumpElevation = 95.5" & vbLf & "  SizeName = 1200", "SumpElevation = 95.5" & vbLf & "  SizeName = 1500")) ' MH2 wider than MH1
+        Dim slope As Double
+        Editor(db, Sub(frm)
+                       frm.DataGridViewPipes.Rows(0).Cells(frm.EndinvertprojectedDataGridViewTextBoxColumn.Index).Value = Row(frm, 0).pipeEditEndInvertProjected - 0.1
+                       slope = Row(frm, 0).pipeEditSlope
+                       frm.cmdOk.PerformClick()
+                   End Sub, &H110)
+        Assert.True(slope > 1.1) ' the end at MH2 0.1 lower, the start held
+        Assert.Equal(slope / 100, Parts(Of Pipe)(db)(0).Slope, 6)
+    End Sub
+    <Fact>
     Public Sub PipeEditorTakesTheStructuresEndOfARisingDrawingPipeForTheDrop()
         Dim db = Open(Storm.Replace("EndPoint = 50,0,96.65", "EndPoint = 50,0,97.65")) ' P1 rises from MH1 to MH2
         Dim drop As Object = Nothing
