@@ -431,10 +431,10 @@ Partial Public Class PipeEdit
                     TempRow.pipeEditStartInvert = TempRow.pipeEditStartInvert + AdjustAmount
                     TempRow.pipeEditStartInvertProjected = TempRow.pipeEditStartInvertProjected + AdjustAmount
                     TempRow.pipeEditStartObvert = TempRow.pipeEditStartObvert + AdjustAmount
-                    ' Sump elevation moves only when the row has a structure name, and sump depth
-                    ' keeps its value.
-                    If TempRow.pipeEditStartStructname <> "" Then TempRow.pipeEditStartStructSumpelev = TempRow.pipeEditStartStructSumpelev + AdjustAmount
-                    If TempRow.pipeEditEndStructName <> "" Then TempRow.pipeEditEndStructSumpElev = TempRow.pipeEditEndStructSumpElev + AdjustAmount
+                    ' Sump elevation moves only when structures are adjusted and the row has a
+                    ' structure name, and sump depth keeps its value.
+                    If DoStructures And TempRow.pipeEditStartStructname <> "" Then TempRow.pipeEditStartStructSumpelev = TempRow.pipeEditStartStructSumpelev + AdjustAmount
+                    If DoStructures And TempRow.pipeEditEndStructName <> "" Then TempRow.pipeEditEndStructSumpElev = TempRow.pipeEditEndStructSumpElev + AdjustAmount
                     AllowProcessRowChangedEvent = True
 
 
@@ -506,7 +506,7 @@ Partial Public Class PipeEdit
                         If pipeInV <> pipeInCurrent Or pipeWidthV <> pipeWidthCurrent Or pipeHeightV <> pipeHeightCurrent Or pipeFamilyNew <> pipeFamilyOld Then
                             ' Resizes only when size or family differs, so an unchanged pipe keeps
                             ' its part.
-                            AdjustPipeSize(TempPipe, TempRow, pipeFamilyNew, pipeFamilyOld, pipeWidthV, pipeInV)
+                            AdjustPipeSize(TempPipe, TempRow, pipeFamilyNew, pipeFamilyOld, pipeWidthV, If(ShapeType = 3, pipeHeightV, pipeInV))
                         End If
                         If TempPipe.Description <> TempRow.pipeEditPipeDescription Then
                             TempPipe.Description = TempRow.pipeEditPipeDescription
@@ -588,7 +588,7 @@ Partial Public Class PipeEdit
                 ' mismatch is appended to ListOfErrors. Entries sit at 1..NumberOfErrors, because
                 ' the counter is raised before the ReDim, so index 0 is never filled.
                 If Pipe.SweptShape = 3 Then
-                    If TempPipeID <> NewPipeDiaSize Then
+                    If TempPipeID <> NewPipeWidthSize Then
                         NumberOfErrors += 1
                         ReDim Preserve ListOfErrors(NumberOfErrors)
                         ListOfErrors(NumberOfErrors) = "Warning - Pipe:" + Pipe.Name + " not changed. Check for existance of Part Family."

@@ -415,10 +415,10 @@ Partial Public Class PipeEdit
                     TempRow.pipeEditStartInvert = TempRow.pipeEditStartInvert + AdjustAmount
                     TempRow.pipeEditStartInvertProjected = TempRow.pipeEditStartInvertProjected + AdjustAmount
                     TempRow.pipeEditStartObvert = TempRow.pipeEditStartObvert + AdjustAmount
-                    If TempRow.pipeEditStartStructname <> "" Then
+                    If DoStructures And TempRow.pipeEditStartStructname <> "" Then
                         TempRow.pipeEditStartStructSumpelev = TempRow.pipeEditStartStructSumpelev + AdjustAmount
                     End If
-                    If TempRow.pipeEditEndStructName <> "" Then
+                    If DoStructures And TempRow.pipeEditEndStructName <> "" Then
                         TempRow.pipeEditEndStructSumpElev = TempRow.pipeEditEndStructSumpElev + AdjustAmount
                     End If
                     AllowProcessRowChangedEvent = True
@@ -467,7 +467,7 @@ Partial Public Class PipeEdit
                         End If
 
                         If NPDS <> PDS Or NPWS <> PWS Or NPHS <> PHS Or CPF <> PPF Then
-                            AdjustPipeSize(CurrentPipe, CurrentRow, CPF, PPF, NPWS, NPDS)
+                            AdjustPipeSize(CurrentPipe, CurrentRow, CPF, PPF, NPWS, If(NPType = 3, NPHS, NPDS))
                         End If
 
                         If CurrentPipe.Description <> CurrentRow.pipeEditPipeDescription Then
@@ -540,7 +540,7 @@ Partial Public Class PipeEdit
                 End If
 
                 If Pipe.SweptShape = 3 Then
-                    If NewPipeNumeric <> NewPipeDiaSize Then
+                    If NewPipeNumeric <> NewPipeWidthSize Then
                         NumberOfErrors += 1
                         ReDim Preserve ListOfErrors(NumberOfErrors)
                         ListOfErrors(NumberOfErrors) = "Warning - Pipe:" + Pipe.Name + " not changed. Check for existance of Part Family."

@@ -59,7 +59,7 @@ Partial Public Class PipeEdit
                             OldPipeHeight = CurrentPipe.InnerHeight * 12
                         End If
                         If (MyNewPipeDiameter <> OldPipeDia) Or (MyNewPipeWidth <> OldPipeWidth) Or (MyNewPipeHeight <> OldPipeHeight) Or (NewPartFamily <> OldPartFamily) Then
-                            AdjustPipeSize(CurrentPipe, CurrentRowData, NewPartFamily, OldPartFamily, MyNewPipeWidth, MyNewPipeDiameter)
+                            AdjustPipeSize(CurrentPipe, CurrentRowData, NewPartFamily, OldPartFamily, MyNewPipeWidth, If(MyNewPipeShape = 3, MyNewPipeHeight, MyNewPipeDiameter))
                         End If
 
                         If CurrentPipe.Description <> CurrentRowData.pipeEditPipeDescription Then
@@ -126,7 +126,7 @@ Partial Public Class PipeEdit
                 End If
 
                 If Pipe.SweptShape = 3 Then 'N.B. This is for BOX Pipes
-                    If (NewPipeSize <> NewPipeDiaSize) Then
+                    If (NewPipeSize <> NewPipeWidthSize) Then
                         NumberOfErrors += 1
                         ReDim Preserve ListOfErrors(NumberOfErrors)
                         ListOfErrors(NumberOfErrors) = "Warning - Pipe:" & Pipe.Name & " not changed. Check for existance of Part Family."

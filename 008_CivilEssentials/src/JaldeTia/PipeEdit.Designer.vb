@@ -432,11 +432,11 @@ Partial Public Class PipeEdit
                     LoopTemp.pipeEditStartObvert = LoopTemp.pipeEditStartObvert + AdjustAmount
 
 
-                    If LoopTemp.pipeEditStartStructname <> "" Then
+                    If DoStructures And LoopTemp.pipeEditStartStructname <> "" Then
                         LoopTemp.pipeEditStartStructSumpelev = LoopTemp.pipeEditStartStructSumpelev + AdjustAmount
                     End If
 
-                    If LoopTemp.pipeEditEndStructName <> "" Then
+                    If DoStructures And LoopTemp.pipeEditEndStructName <> "" Then
                         LoopTemp.pipeEditEndStructSumpElev = LoopTemp.pipeEditEndStructSumpElev + AdjustAmount
                     End If
                     AllowProcessRowChangedEvent = True
