@@ -137,7 +137,7 @@ Public Class frmPartSizes
             For Each [structure] As PartFamilyItem In thisPartList.StructureList
                 ComboBoxStructurePartFamily.Items.Add([structure])
             Next
-            If ComboBoxStructurePartFamily.Items.Count > 0 Then ComboBoxStructurePartFamily.SelectedIndex = 0
+            If ComboBoxStructurePartFamily.Items.Count > 0 Then ComboBoxStructurePartFamily.SelectedIndex = 0 Else ComboBoxStructurePartFamily_SelectedIndexChanged(ComboBoxStructurePartFamily, EventArgs.Empty)
         End If
 
     End Sub
@@ -166,6 +166,7 @@ Public Class frmPartSizes
     Private Sub ComboBoxStructurePartFamily_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxStructurePartFamily.SelectedIndexChanged
         Dim thisPartFamily As PartFamilyItem = TryCast(ComboBoxStructurePartFamily.SelectedItem, PartFamilyItem)
         StructureFamilyToUse = thisPartFamily
+        StructureSizeToUse = Nothing
         ComboBoxStructurePartSize.Items.Clear()
 
         If thisPartFamily IsNot Nothing Then

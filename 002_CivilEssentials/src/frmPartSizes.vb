@@ -144,6 +144,9 @@ Public Class frmPartSizes
         Next
         If Me.ComboBoxStructurePartFamily.Items.Count > 0 Then
             Me.ComboBoxStructurePartFamily.SelectedIndex = 0
+        Else
+            ' Clearing the list raises no event, so the handler is run to empty the structure choice.
+            ComboBoxStructurePartFamily_SelectedIndexChanged(Me.ComboBoxStructurePartFamily, EventArgs.Empty)
         End If
 
     End Sub
@@ -175,6 +178,7 @@ Public Class frmPartSizes
     Private Sub ComboBoxStructurePartFamily_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxStructurePartFamily.SelectedIndexChanged
         Dim SelectedItem As PartFamilyItem = TryCast(Me.ComboBoxStructurePartFamily.SelectedItem, PartFamilyItem)
         StructureFamilyToUse = SelectedItem
+        StructureSizeToUse = Nothing
         ' Sizes are cleared before the Nothing check, so a list with no structures leaves no sizes
         ' to pick.
         Me.ComboBoxStructurePartSize.Items.Clear()

@@ -173,6 +173,9 @@ Public Class frmPartSizes
                 'Set this to first item - this triggers the 
                 ''SelectedIndexChanged event Which calls the code To update the data
                 ComboBoxStructurePartFamily.SelectedIndex = 0
+            Else
+                ' Clearing the list raises no event, so the handler is run to empty the structure choice.
+                ComboBoxStructurePartFamily_SelectedIndexChanged(ComboBoxStructurePartFamily, EventArgs.Empty)
             End If
         End If
     End Sub
@@ -205,6 +208,7 @@ Public Class frmPartSizes
         Dim mPrt As PartFamilyItem = TryCast(ComboBoxStructurePartFamily.SelectedItem, PartFamilyItem)
         ' Here a null family is stored as Nothing and the size list is emptied.
         StructureFamilyToUse = mPrt
+        StructureSizeToUse = Nothing
         ComboBoxStructurePartSize.Items.Clear()
         If mPrt IsNot Nothing Then
             For Each mSize As PartSizeItem In mPrt.Sizes
