@@ -56,14 +56,18 @@ Public Class frmPipePartExplorer
 
 
         networks = doc.PipeNetworks
-        ' Requires at least one pipe network in the active drawing, and that network must have at
-        ' least one pipe.
+        ' A drawing without a pipe network, or whose first network has no pipes, lists nothing here.
+        If networks.Count = 0 Then Exit Sub
         network = networks.Item(0)
 
         Dim myName As String
         myName = network.Name
         AddToTextbox(myName, 0)
 
+        If network.Pipes.Count = 0 Then
+            TextBox1.Text = TextBox1.Text & string1
+            Exit Sub
+        End If
         pipe = network.Pipes.Item(0)
 
         AddToTextbox(pipe.Name, 2)
@@ -400,15 +404,15 @@ Public Class frmPipePartExplorer
                             ' Called before the node is created, so the field node's tooltip ends
                             ' with its own summary line.
                             AddToTextbox2(nodeText, 28)
-                            ' A field node is added only when every read in this Try succeeds. A
-                            ' failing field adds no node, and its partly written lines stay in
-                            ' nodeToolTip until the next reset.
+                            ' A failing field is logged in the Catch, which adds its node there.
                             Dim l4node As TreeNode = l3Node.Nodes.Add(nodeText)
                             l4node.ToolTipText = nodeToolTip
                             nodeToolTip = ""
 
                         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+                            AddToTextbox2("Exception in Part Data Field", 32)
+                            l3Node.Nodes.Add(nodeText).ToolTipText = nodeToolTip
+                            nodeToolTip = ""
                         End Try
                     Next
                 Next '...of that PartFamily

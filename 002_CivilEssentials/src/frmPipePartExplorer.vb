@@ -69,6 +69,7 @@ Public Class frmPipePartExplorer
         Dim nw As Autodesk.AECC.Interop.Pipe.AeccPipeNetwork
         ' Only the first network and its first pipe are listed. Any later networks or pipes are
         ' not read.
+        If doc.PipeNetworks.Count = 0 Then Exit Sub
         nw = doc.PipeNetworks.Item(0) 'indexing starts at 0
         Dim PipeNetworkName As String
         PipeNetworkName = nw.Name
@@ -78,6 +79,10 @@ Public Class frmPipePartExplorer
 
         ' Get the first pipe
         Dim pipe As AeccPipe
+        If nw.Pipes.Count = 0 Then
+            TextBox1.Text = TextBox1.Text & string1
+            Exit Sub
+        End If
         pipe = nw.Pipes.Item(0) 'indexing starts at 0
 
         ' Get the partdatarecord
@@ -488,7 +493,9 @@ Public Class frmPipePartExplorer
                             nodeToolTip = ""
 
                         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+                            AddToTextbox2("Exception in Part Data Field", 32)
+                            list3.Nodes.Add(answer).ToolTipText = nodeToolTip
+                            nodeToolTip = ""
                         End Try
 
                     Next

@@ -43,12 +43,17 @@ Public Class frmPipePartExplorer
         doc = ceApp.PipeCOMApp.ActiveDocument
 
         ' Only the first network and the first pipe in that network are shown.
+        If doc.PipeNetworks.Count = 0 Then Exit Sub
         CurrentPipeNetwork = doc.PipeNetworks.Item(0)
         AddToTextbox(CurrentPipeNetwork.Name, 0)
 
         'Now lets also load information about some other parts: pipe, fitting, structure, etc.
 
         Dim CurrentPipe As Pipe.AeccPipe
+        If CurrentPipeNetwork.Pipes.Count = 0 Then
+            TextBox1.Text += string1
+            Exit Sub
+        End If
         CurrentPipe = CurrentPipeNetwork.Pipes.Item(0)
         AddToTextbox(CurrentPipe.Name, 2)
         AddToTextbox("Parttype: " & CurrentPipe.PartType.ToString, 2)
@@ -359,15 +364,17 @@ Public Class frmPipePartExplorer
 
 
                             Dim S4 As TreeNode
-                            ' A field whose properties throw reaches the empty Catch before this
-                            ' line, so it gets no tree node. Its partial lines stay in the text
-                            ' dump.
+                            ' A field whose properties throw reaches the Catch before this
+                            ' line, which logs the error and adds its node there. Its partial
+                            ' lines stay in the text dump.
                             S4 = S3.Nodes.Add(ST)
                             S4.ToolTipText = nodeToolTip
                             nodeToolTip = ""
 
                         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+                            AddToTextbox2("Exception in Part Data Field", 32)
+                            S3.Nodes.Add(ST).ToolTipText = nodeToolTip
+                            nodeToolTip = ""
                         End Try
 
                     Next
