@@ -140,6 +140,7 @@ Public Class PipeNetworkPartValues
                     ' drawing here; only SaveValues stores values.
                     StructureFamilyId = ObjectId.Null
                 End If
+                frm.Dispose()
             End If
         Else
             ' An existing buffer replaces all defaults, and the dialog is not shown.
@@ -203,7 +204,6 @@ Public Class PipeNetworkPartValues
         Else
             DistanceAboveExistingPipe = 0
             DistanceAboveExistingTakenFrom = "Center"
-            PipeInnerDiameterOrHeight = 0
             PrioritySlopeOrDistance = "slope"
             ' Without stored break-pipe values, the break pipe copies the structure name, family
             ' and size.
@@ -437,10 +437,9 @@ Public Class PipeNetworkPartValues
 
             End If
 
-            ' All candidates here share hiLi's height, so this ordering does not change their
-            ' order. The first item in list order that is wide enough is returned. If none at that
-            ' height is wide enough, the result is Nothing and no other height is tried.
-            Dim largerShortergerWidthItem As PartSizeItem = (prtSizeItems.Where(Function(n) n.Height = hiLi.Height).Where(Function(n) n.InnerWidth >= innerWidth).OrderBy(Function(n) Math.Abs(n.Height - innerHeight))).FirstOrDefault
+            ' Of the sizes at hiLi's height that are wide enough, the nearest width is returned. If
+            ' none at that height is wide enough, the result is Nothing and no other height is tried.
+            Dim largerShortergerWidthItem As PartSizeItem = (prtSizeItems.Where(Function(n) n.Height = hiLi.Height).Where(Function(n) n.InnerWidth >= innerWidth).OrderBy(Function(n) Math.Abs(n.InnerWidth - innerWidth))).FirstOrDefault
             If largerShortergerWidthItem IsNot Nothing Then Return largerShortergerWidthItem
 
             Return Nothing

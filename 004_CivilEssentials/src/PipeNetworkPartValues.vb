@@ -115,6 +115,7 @@ Public Class PipeNetworkPartValues
                     ' can test that to see the dialog was dismissed.
                     StructureFamilyId = ObjectId.Null
                 End If
+                newfrm.Dispose()
 
             End If
         Else
@@ -189,7 +190,6 @@ Public Class PipeNetworkPartValues
         Else
             DistanceAboveExistingPipe = 0.0#
             DistanceAboveExistingTakenFrom = "Center"
-            PipeInnerDiameterOrHeight = 0.0#
             PrioritySlopeOrDistance = "slope"
             StructureBreakPipeNameDefault = StructureNameDefault
             StructureBreakPipeFamilyId = StructureFamilyId
@@ -427,7 +427,7 @@ Public Class PipeNetworkPartValues
 
             Dim ht As Double = height.Height
 
-            Dim closeItem As PartSizeItem = prtSizeItems.Where(Function(n) n.Height = ht).Where(Function(n) n.InnerWidth >= innerWidth).OrderBy(Function(n) Math.Abs(n.Height - innerHeight)).FirstOrDefault()
+            Dim closeItem As PartSizeItem = prtSizeItems.Where(Function(n) n.Height = ht).Where(Function(n) n.InnerWidth >= innerWidth).OrderBy(Function(n) Math.Abs(n.InnerWidth - innerWidth)).FirstOrDefault()
 
             If Not closeItem Is Nothing Then
                 Return closeItem

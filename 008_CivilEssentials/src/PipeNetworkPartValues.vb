@@ -107,6 +107,7 @@ Public Class PipeNetworkPartValues
                     ' SaveValues must be called to store the choices.
                     StructureFamilyId = ObjectId.Null
                 End If
+                frm.Dispose()
             End If
 
         Else
@@ -180,9 +181,8 @@ Public Class PipeNetworkPartValues
         Else
             DistanceAboveExistingPipe = 0
             DistanceAboveExistingTakenFrom = "Center"
-            ' For drawings with fewer than 12 values, this resets the diameter derived from the
-            ' pipe size to 0.
-            PipeInnerDiameterOrHeight = 0
+            ' For drawings with fewer than 12 values, the diameter derived from the pipe size
+            ' above is kept.
             PrioritySlopeOrDistance = "slope"
             StructureBreakPipeNameDefault = StructureNameDefault
             StructureBreakPipeFamilyId = StructureFamilyId
