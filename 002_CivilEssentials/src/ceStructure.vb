@@ -402,7 +402,7 @@ Public Class ceStructure
                     tr.Commit()
                 End Using
             Catch ex As Exception
-
+                DebugProc.ddebug(1, "Exception occured on ResizeStructure: " & ex.Message)
             End Try
         End If
         DebugProc.ddebug(1, String.Format("Update_Diameter_after :name={0},Old Diameter={1}, to={2}", _
@@ -484,7 +484,7 @@ Public Class ceStructure
         Dim found As Integer = -1
         Dim myPipe As Autodesk.AECC.Interop.Pipe.AeccPipe = Nothing
         Dim k As Integer = 0
-        While found <> index
+        While found <> index AndAlso k < myStructure.ConnectedPipesCount
             Try
 
                 myPipe = myStructure.Item(k)
@@ -494,6 +494,7 @@ Public Class ceStructure
             End Try
             k += 1
         End While
+        If found <> index Then myPipe = Nothing
 
         Return myPipe
 

@@ -356,7 +356,7 @@ Public Class ceStructure
                     trans.Commit()
                 End Using
             Catch ex As Exception
-
+                DebugProc.ddebug(1, "Exception occured on ResizeStructure: " & ex.Message)
             End Try
         End If
         DebugProc.ddebug(1, String.Format("Update_Diameter_after :name={0},Old Diameter={1}, to={2}", myStructure.Name, myStructure.StructureInnerDiameterOrWidth, NewDiameter))
@@ -418,7 +418,7 @@ Public Class ceStructure
         Dim i As Integer = -1
         Dim retPipe As AECC.Interop.Pipe.AeccPipe = Nothing
         Dim ii = 0
-        While i <> index
+        While i <> index AndAlso ii < myStructure.ConnectedPipesCount
             Try
                 retPipe = myStructure.Item(ii)
                 i = i + 1
@@ -426,6 +426,7 @@ Public Class ceStructure
             End Try
             ii = ii + 1
         End While
+        If i <> index Then retPipe = Nothing
         Return retPipe
     End Function
     ''' <summary>

@@ -353,7 +353,7 @@ Public Class ceStructure
 
     ''' <summary>
     ''' Resizes through the managed Structure object. The comparison is exact, so any difference
-    ''' triggers a resize. Failures are ignored, and the diameter read afterwards shows the
+    ''' triggers a resize. Failures are logged, and the diameter read afterwards shows the
     ''' outcome.
     ''' </summary>
     Public Shared Sub Update_Diameter(ByVal myStructure As AeccStructure, ByVal NewDiameter As Double)
@@ -371,6 +371,7 @@ Public Class ceStructure
                     tr.Commit()
                 End Using
             Catch ex As System.Exception
+                DebugProc.ddebug(1, "Exception occured on ResizeStructure: " & ex.Message)
             End Try
         End If
         DebugProc.ddebug(1, String.Format("Update_Diameter_after :name={0},Old Diameter={1}, to={2}", myStructure.Name, myStructure.StructureInnerDiameterOrWidth, NewDiameter))
@@ -439,8 +440,8 @@ Public Class ceStructure
     ''' <summary>
     ''' Returns the index-th pipe among the raw slots that can be read, skipping slots that
     ''' throw ArgumentException. Example: if slot 1 throws, index 1 returns slot 2. Other
-    ''' exceptions pass to the caller. The loop ends only if index is below the number of
-    ''' readable slots.
+    ''' exceptions pass to the caller. Nothing is returned when index is not reached within
+    ''' ConnectedPipesCount slots.
     ''' </summary>
     Shared Function ConnectedPipe(ByVal myStructure As AeccStructure, ByVal index As Integer) As AeccPipe
         Dim pipetemp As AeccPipe
@@ -449,7 +450,7 @@ Public Class ceStructure
         pipetemp = Nothing
         j = 0
         ' i starts at -1, so the first readable slot matches index 0.
-        Do While i <> index
+        Do While i <> index AndAlso j < myStructure.ConnectedPipesCount
             Try
                 pipetemp = myStructure.ConnectedPipe(j)
                 i = i + 1
@@ -458,6 +459,7 @@ Public Class ceStructure
             End Try
             j = j + 1
         Loop
+        If i <> index Then pipetemp = Nothing
         Return pipetemp
     End Function
     ''' <summary>
