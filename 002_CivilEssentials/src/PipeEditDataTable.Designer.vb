@@ -8,7 +8,7 @@ Partial Public Class PipeEdit
         Public Settings_HoldGrade As String
         Public Settings_ResizeOther As String
         
-        Private SizeDescriptions As Collection
+        Private SizeDescriptions As New Collection
         
         Private Sub AdjustPipeEditHeightValue(ByRef columnName As String, ByRef PrevInfo As PipeEditTableStructureRowInfo, ByRef NewInfo As PipeEditTableStructureRowInfo)
             If columnName <> "pipeEditPipeHeightValue" Then Return

@@ -14,7 +14,7 @@ Partial Public Class PipeEdit
 
         Public Settings_ResizeOther As String
         
-        Private SizeDescriptions As Collection
+        Private SizeDescriptions As New Collection
         
         Private Sub AdjustPipeEditHeightValue(ByRef columnName As String, ByRef PrevInfo As PipeEditTableStructureRowInfo, ByRef NewInfo As PipeEditTableStructureRowInfo)
             'This sub handles resizing the pipe

@@ -131,6 +131,16 @@ Pipe 111
     End Function
 
     <Fact>
+    Public Sub PipeEditorTakesADiameterEdit()
+        Dim db = Open(Storm)
+        Editor(db, Sub(frm)
+                       frm.DataGridViewPipes.Rows(0).Cells(frm.pipeEditPipeDiameterValue.Index).Value = 0.375
+                       frm.cmdOk.PerformClick()
+                   End Sub, &H110)
+        Assert.Equal("375 mm Concrete Pipe", Parts(Of Pipe)(db)(0).PartSizeName)
+    End Sub
+
+    <Fact>
     Public Sub PipeEditorShowsTheSelectedPipesAndSavesAGridEditToTheDrawing()
         Dim db = Open(Storm)
         Lisp("(CE_UpdatePipeInfo #111 ""STARTPOINT"" (50.0 0.0 96.25))") ' P2 lowered by 0.3 at MH2 before the editor opens
