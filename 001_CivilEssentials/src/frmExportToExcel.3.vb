@@ -503,7 +503,7 @@ Partial Public Class frmExportToExcel
 
                 StartStructureTopDia = aStartStructure.StructureInnerDiameterOrWidth
 
-                If IsNumeric(ExcelWorkSheet.Range(cellname).Value) AndAlso Not StartStructureTopDiaFromExcel.ApproximatelyEquals(StartStructureTopDia) Then
+                If Not StartStructureTopDiaFromExcel.ApproximatelyEquals(StartStructureTopDia) Then
                     ' The structure arrives as a COM object. Its ObjectId is opened for write
                     ' so the managed resize can run, which needs a transaction open around
                     ' this call.
@@ -609,7 +609,7 @@ Partial Public Class frmExportToExcel
 
                 EndStructureTopDia = aEndStructure.StructureInnerDiameterOrWidth
 
-                If IsNumeric(ExcelWorkSheet.Range(cellname).Value) AndAlso Not EndStructureTopDiaFromExcel.ApproximatelyEquals(EndStructureTopDia) Then
+                If Not EndStructureTopDiaFromExcel.ApproximatelyEquals(EndStructureTopDia) Then
                     Dim objId As ObjectId = DBObject.FromAcadObject(aEndStructure)
                     Dim dbObj As DBObject = objId.GetObject(OpenMode.ForWrite)
                     CType(dbObj, Civil.DatabaseServices.Structure).ResizeStructure(PipeNtwrkPartValues, EndStructureTopDiaFromExcel)

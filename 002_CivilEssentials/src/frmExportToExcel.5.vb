@@ -391,7 +391,7 @@ Partial Public Class frmExportToExcel
                 excelcellname = txtSMDiameter & CurrentExcelRow
                 dMHDiameter = ExcelWorkSheet.Range(excelcellname).Value
                 dcurrentstructrdiameter = currentstruct.StructureInnerDiameterOrWidth
-                If IsNumeric(ExcelWorkSheet.Range(excelcellname).Value) AndAlso Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
+                If Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
                     ' The resize is done on the .NET Structure, opened for write from the COM
                     ' object's id.
                     Dim oId As ObjectId = DBObject.FromAcadObject(currentstruct)
@@ -484,7 +484,7 @@ Partial Public Class frmExportToExcel
                 excelcellname = txtEMDiameter & CurrentExcelRow
                 dMHDiameter = ExcelWorkSheet.Range(excelcellname).Value
                 dcurrentstructrdiameter = currentstruct.StructureInnerDiameterOrWidth
-                If IsNumeric(ExcelWorkSheet.Range(excelcellname).Value) AndAlso Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
+                If Not dMHDiameter.ApproximatelyEquals(dcurrentstructrdiameter) Then
                     Dim oId As ObjectId = DBObject.FromAcadObject(currentstruct)
                     Dim oStructure As Autodesk.Civil.DatabaseServices.Structure = oId.GetObject(OpenMode.ForWrite)
                     oStructure.ResizeStructure(PipeNtwrkPartValues, dMHDiameter)

@@ -444,7 +444,7 @@ Partial Public Class frmExportToExcel
                 ' An empty or non-numeric cell is skipped and leaves the structure as it is.
                 Dim structwidth = CDbl(Me.ExcelWorkSheet.Range(currentcell).Value)
 
-                If IsNumeric(Me.ExcelWorkSheet.Range(currentcell).Value) AndAlso structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
+                If structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
 
                     ' The resize goes through the .NET Structure, opened for write from the COM
                     ' object. The rim, sump and UDP edits that follow go through the COM object.
@@ -545,7 +545,7 @@ Partial Public Class frmExportToExcel
                 currentcell = Me.txtEMDiameter & CStr(Me.CurrentExcelRow)
                 Dim structwidth = CDbl(Me.ExcelWorkSheet.Range(currentcell).Value)
 
-                If IsNumeric(Me.ExcelWorkSheet.Range(currentcell).Value) AndAlso structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
+                If structwidth.ApproximatelyEquals(structure1.StructureInnerDiameterOrWidth) = False Then
 
                     CType(DBObject.FromAcadObject(structure1).GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Structure).ResizeStructure(PipeNtwrkPartValues, structwidth)
 
