@@ -182,7 +182,6 @@ Partial Public Class frmExportToExcel
             ' Without size columns for this shape, the current inner size is kept in drawing
             ' units, with the multiplier left at 1.
             newPipeDia = currentpipe.InnerDiameterOrWidth
-            currentPipeHeight = currentpipe.InnerHeight
         End If
 
 
@@ -211,8 +210,7 @@ Partial Public Class frmExportToExcel
                 '
                 If sizeFromSheet Then
                     ' Sizes are read back after the resize to see whether the catalog really
-                    ' gave the requested size. These values are also the ones the invert rows
-                    ' below use.
+                    ' gave the requested size.
                     currentPipeWidthOrDia = currentpipe.InnerDiameterOrWidth
                     currentPipeHeight = currentpipe.InnerHeight
 

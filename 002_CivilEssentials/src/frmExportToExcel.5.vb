@@ -163,7 +163,6 @@ Partial Public Class frmExportToExcel
             ' matches dUnitCheck staying 1 in this path. It is only used when a new part family
             ' was chosen.
             desired_part_size = CDec(currentpipe.InnerDiameterOrWidth)
-            currentpipeheight = currentpipe.InnerHeight
         End If
 
         If bresizepipe Then

@@ -156,7 +156,6 @@ Partial Public Class frmExportToExcel
             ' Without size columns the width stays at the drawing value and pheight stays 0. Both
             ' are still passed on if a family change set updatepipe.
             pdiawidth = CDec(currentpipe.InnerDiameterOrWidth)
-            drawingheight = currentpipe.InnerHeight
         End If
 
 
