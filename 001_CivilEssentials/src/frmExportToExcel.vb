@@ -202,10 +202,9 @@ Partial Public Class frmExportToExcel
         ' ExportPipeGroup must hold at least one pipe, since Item(0) throws on an empty group.
         pipeRunPipe = CurrentPipe.ExportPipeGroup.Item(0)
         If pipeRunPipe IsNot Nothing Then
-            Dim pipeProcessItem As PipeImportExportProcessItem = FindPipeProcessItem(CType(pipeRunPipe.pipeAeccObj, Autodesk.AECC.Interop.Pipe.IAeccPipe).Name)
-            pipeProcessItem.IsLoaded = True
-
             While pipeRunPipe IsNot Nothing
+                Dim pipeProcessItem As PipeImportExportProcessItem = FindPipeProcessItem(CType(pipeRunPipe.pipeAeccObj, Autodesk.AECC.Interop.Pipe.IAeccPipe).Name)
+                pipeProcessItem.IsLoaded = True
                 CurrentPipe.AddPipe(pipeRunPipe)
                 ' Removing each visited pipe from the candidate list means the walk cannot return
                 ' to a pipe it already added, so a loop in the network still ends the run.
@@ -214,10 +213,6 @@ Partial Public Class frmExportToExcel
                     pipeRunPipe = pipeRunPipe.GetDownStreamPipe(shortPipeList)
                 Else
                     pipeRunPipe = pipeRunPipe.GetUpStreamPipe(shortPipeList)
-                End If
-                If pipeRunPipe IsNot Nothing Then
-                    pipeProcessItem = FindPipeProcessItem(CType(pipeRunPipe.pipeAeccObj, Autodesk.AECC.Interop.Pipe.IAeccPipe).Name)
-                    pipeProcessItem.IsLoaded = True
                 End If
             End While
 
@@ -235,10 +230,9 @@ Partial Public Class frmExportToExcel
 
         pipeRunPipe = CurrentPipe.ExportPipeGroup.Item(0)
         If pipeRunPipe IsNot Nothing Then
-            Dim pipeProcessItem As PipeImportExportProcessItem = FindPipeProcessItem(pipeRunPipe.PipeName)
-            pipeProcessItem.IsLoaded = True
-
             While pipeRunPipe IsNot Nothing
+                Dim pipeProcessItem As PipeImportExportProcessItem = FindPipeProcessItem(pipeRunPipe.PipeName)
+                pipeProcessItem.IsLoaded = True
                 CurrentPipe.AddPipe(pipeRunPipe)
                 RemovePipeByName(shortPipeList, pipeRunPipe.PipeName)
 
@@ -246,10 +240,6 @@ Partial Public Class frmExportToExcel
                     pipeRunPipe = pipeRunPipe.GetUpStreamPipe(shortPipeList)
                 Else
                     pipeRunPipe = pipeRunPipe.GetDownStreamPipe(shortPipeList)
-                End If
-                If pipeRunPipe IsNot Nothing Then
-                    pipeProcessItem = FindPipeProcessItem(pipeRunPipe.PipeName)
-                    pipeProcessItem.IsLoaded = True
                 End If
             End While
 

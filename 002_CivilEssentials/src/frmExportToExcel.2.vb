@@ -176,9 +176,9 @@ Partial Public Class frmExportToExcel
         ' as it is.
         pipeFitting = CurrentPipe.ExportPipeGroup(0)
         If Not pipeFitting Is Nothing Then
-            Dim CPItem As PipeImportExportProcessItem = FindPipeProcessItem(pipeFitting.pipeAeccObj.Name)
-            CPItem.IsLoaded = True
             Do
+                Dim CPItem As PipeImportExportProcessItem = FindPipeProcessItem(pipeFitting.pipeAeccObj.Name)
+                CPItem.IsLoaded = True
                 CurrentPipe.AddPipe(pipeFitting)
                 ' The pipe just added is removed from the candidates, so the next lookup
                 ' cannot return it again and the loop ends once no unused neighbour is left.
@@ -187,10 +187,6 @@ Partial Public Class frmExportToExcel
                     pipeFitting = pipeFitting.GetDownStreamPipe(shortPipeList)
                 Else
                     pipeFitting = pipeFitting.GetUpStreamPipe(shortPipeList)
-                End If
-                If Not pipeFitting Is Nothing Then
-                    CPItem = FindPipeProcessItem(pipeFitting.pipeAeccObj.Name)
-                    CPItem.IsLoaded = True
                 End If
             Loop Until pipeFitting Is Nothing
         End If
@@ -202,9 +198,9 @@ Partial Public Class frmExportToExcel
                                   ByVal GoDownStream As Boolean)
         Dim pipeFitting As PipeRunPipe = CurrentPipe.ExportPipeGroup(0)
         If Not pipeFitting Is Nothing Then
-            Dim CPItem As PipeImportExportProcessItem = FindPipeProcessItem(pipeFitting.PipeName)
-            CPItem.IsLoaded = True
             Do
+                Dim CPItem As PipeImportExportProcessItem = FindPipeProcessItem(pipeFitting.PipeName)
+                CPItem.IsLoaded = True
                 CurrentPipe.AddPipe(pipeFitting)
                 ' shortPipeList is ByRef and is changed in place, so a pipe taken into this
                 ' run stays removed for the caller and for later runs that share the list.
@@ -215,10 +211,6 @@ Partial Public Class frmExportToExcel
                     pipeFitting = pipeFitting.GetUpStreamPipe(shortPipeList)
                 Else
                     pipeFitting = pipeFitting.GetDownStreamPipe(shortPipeList)
-                End If
-                If Not pipeFitting Is Nothing Then
-                    CPItem = FindPipeProcessItem(pipeFitting.PipeName)
-                    CPItem.IsLoaded = True
                 End If
             Loop Until pipeFitting Is Nothing
         End If
