@@ -198,7 +198,7 @@ Partial Public Class frmPondStageStorage
             ' Rounding to 8 places removes drift from repeated Double addition before the value
             ' becomes the row's text. For example, 0.1 added three times gives
             ' 0.30000000000000004.
-            AddEntry(Math.Round(CurrElev, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), SurfaceAreaAtZero, FillVolumeAtZero)
+            AddEntry(Math.Round(CurrElev, 8), SurfaceAreaAtZero, FillVolumeAtZero)
             priorElevation = CurrElev
         Next
 
@@ -220,7 +220,7 @@ Partial Public Class frmPondStageStorage
                 SurfaceAreaAtZero = 0.0
             End If
 
-            AddEntry(ToElev.ToString(System.Globalization.CultureInfo.InvariantCulture), SurfaceAreaAtZero, FillVolumeAtZero)
+            AddEntry(ToElev, SurfaceAreaAtZero, FillVolumeAtZero)
         End If
 
         'delete temp surface
@@ -245,9 +245,10 @@ Partial Public Class frmPondStageStorage
     End Sub
 
     ''' <summary>
-    ''' Description arrives as a rounded elevation converted to text.
+    ''' The elevation is stored as invariant-culture text.
     ''' </summary>
-    Sub AddEntry(ByVal Description As String, ByVal Area As Double, ByVal Volume As Double)
+    Sub AddEntry(ByVal Elevation As Double, ByVal Area As Double, ByVal Volume As Double)
+        Dim Description As String = Elevation.ToString(System.Globalization.CultureInfo.InvariantCulture)
         ' Each call grows the three parallel arrays by one slot at index NumberEntries. After
         ' NumberEntries is reset to 0, the next call shrinks them back to one slot and refills.
         ReDim Preserve m_Descriptions(NumberEntries)
@@ -987,7 +988,7 @@ Partial Public Class frmPondStageStorage
                         ' running total, and the first matching contour gets 0.
                         Volume = (Prior_runArea + Area) / 2 * Increment
                     End If
-                    AddEntry(Math.Round(CurrElev, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), poly.Area, Volume)
+                    AddEntry(Math.Round(CurrElev, 8), poly.Area, Volume)
                     Prior_runArea = Area
                 End If
 
@@ -1109,7 +1110,7 @@ Partial Public Class frmPondStageStorage
             End If
 
             'Write a row in the report
-            AddEntry(Math.Round(CurrElev, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), ContourAreas, Volume)
+            AddEntry(Math.Round(CurrElev, 8), ContourAreas, Volume)
 
             runArea = ContourAreas
 

@@ -187,7 +187,7 @@ Public Class frmPondStageStorage
             End If
 
             ' Rounding to 8 places hides the accumulated drift in the elevation text.
-            AddEntry(Math.Round(CurrentElevation, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), Area, FillVolumeFig)
+            AddEntry(Math.Round(CurrentElevation, 8), Area, FillVolumeFig)
 
             PreviousElevation = CurrentElevation
 
@@ -214,7 +214,7 @@ Public Class frmPondStageStorage
                 Area = 0
             End If
             ' Unlike the looped rows, this elevation is not rounded.
-            AddEntry(Stop_.ToString(System.Globalization.CultureInfo.InvariantCulture), Area, FillVolumeFig)
+            AddEntry(Stop_, Area, FillVolumeFig)
         End If
 
         ' Without a boundary entity to delete, the breakline polyline is deleted instead, and the
@@ -237,8 +237,10 @@ Public Class frmPondStageStorage
     ''' <summary>
     ''' Each call grows the three parallel arrays by one. Imperial drawings convert square feet to
     ''' square yards (/9) and cubic feet to cubic yards (/27). Example: 2700 cu ft is stored as 100.
+    ''' The elevation is stored as invariant-culture text.
     ''' </summary>
-    Public Sub AddEntry(ByVal Description As String, ByVal Area As Double, ByVal Volume As Double)
+    Public Sub AddEntry(ByVal Elevation As Double, ByVal Area As Double, ByVal Volume As Double)
+        Dim Description As String = Elevation.ToString(System.Globalization.CultureInfo.InvariantCulture)
         ReDim Preserve m_Descriptions(NumberEntries)
         ReDim Preserve m_Volumes(NumberEntries)
         ReDim Preserve m_Areas(NumberEntries)
@@ -984,7 +986,7 @@ Public Class frmPondStageStorage
                         Else
                             Volume = (PreviousArea + VolIncrement) / 2 * Increment
                         End If
-                        AddEntry(Math.Round(v, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), pline.Area, Volume)
+                        AddEntry(Math.Round(v, 8), pline.Area, Volume)
                         PreviousArea = pline.Area
                     End If
                     pline.Erase()
@@ -1099,7 +1101,7 @@ SkipProcessing:
                 Volume = (PreviousArea + SumAreas) / 2 * Increment
             End If
 
-            AddEntry(Math.Round(v, 8).ToString(System.Globalization.CultureInfo.InvariantCulture), SumAreas, Volume)
+            AddEntry(Math.Round(v, 8), SumAreas, Volume)
 
             PreviousArea = SumAreas
         Next
