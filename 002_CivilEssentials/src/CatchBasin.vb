@@ -377,23 +377,19 @@ Public Class CatchBasin
 
     End Function
     ''' <summary>
-    ''' Returns True on OK and throws otherwise, so it never returns False. AlreadyHadForm keeps the
-    ''' form from being added a second time under the same document name, since Dictionary.Add
-    ''' throws on a duplicate key.
+    ''' Returns True on OK and throws otherwise, so it never returns False. Any form it gets is
+    ''' already in CatchBasinFormDict, because HasCatchBasinFormInDict stores a new form on OK and
+    ''' leaves CatchBasinForm as Nothing on cancel.
     ''' </summary>
     Private Shared Function GetCatchBasinInfo(hlpTopic As String) As Boolean
         Dim priorForm As frmCatchBasin = Nothing
         If CatchBasinFormDict IsNot Nothing Then CatchBasinFormDict.TryGetValue(Application.DocumentManager.MdiActiveDocument.Name, priorForm)
-        Dim AlreadyHadForm As Boolean = HasCatchBasinFormInDict(hlpTopic)
+        HasCatchBasinFormInDict(hlpTopic)
         If CatchBasinForm Is Nothing Then Throw New Exception("Catch Basin Info Error")
         ' A form that HasCatchBasinFormInDict has just shown is not shown again.
         If CatchBasinForm Is priorForm Then Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(CatchBasinForm)
         If CatchBasinForm.DialogResult = System.Windows.Forms.DialogResult.OK Then
             SurfObjId = CatchBasinForm.SurfaceObjId
-            If Not AlreadyHadForm Then
-                Dim docname As String = Application.DocumentManager.MdiActiveDocument.Name
-                CatchBasinFormDict.Add(docname, CatchBasinForm)
-            End If
             Return True
         Else
             Throw New Exception("Catch Basin Info Error")

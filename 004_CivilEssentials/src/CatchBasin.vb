@@ -472,18 +472,12 @@ Public Class CatchBasin
     Private Shared Function GetCatchBasinInfo(hlpTopic As String) As Boolean
         Dim priorForm As frmCatchBasin = Nothing
         If CatchBasinFormDict IsNot Nothing Then CatchBasinFormDict.TryGetValue(Application.DocumentManager.MdiActiveDocument.Name, priorForm)
-        Dim errorFound As Boolean = HasCatchBasinFormInDict(hlpTopic)
+        HasCatchBasinFormInDict(hlpTopic)
         If CatchBasinForm Is Nothing Then Throw New System.Exception("Catch Basin Info Error")
         ' A form that HasCatchBasinFormInDict has just shown is not shown again.
         If CatchBasinForm Is priorForm Then Application.ShowModalDialog(CatchBasinForm)
         If CatchBasinForm.DialogResult = Windows.Forms.DialogResult.OK Then
             SurfObjId = CatchBasinForm.SurfaceObjId
-            'add form to the dictionary
-            If Not errorFound Then
-                Dim currentDocName As String = Application.DocumentManager.MdiActiveDocument.Name
-                CatchBasinFormDict.Add(currentDocName, CatchBasinForm)
-            End If
-
             Return True
         Else
             Throw New System.Exception("Catch Basin Info Error")
