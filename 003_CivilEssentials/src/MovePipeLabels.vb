@@ -110,11 +110,7 @@ Public Class MovePipeLabels
                     End Try
                 Next
                 profTrans.Commit()
-                SelectAgain = True
             End Using
-            If SelectAgain = False Then
-                Util.Print_To_Command_Line(vbLf & "Invalid response: Requires a pipe in the profile.")
-            End If
             Exit Do
         Loop
         Return True

@@ -14,8 +14,8 @@ Imports Autodesk.AutoCAD.Geometry
 Public Class MovePipeLabels
 
     ''' <summary>
-    ''' Keeps asking for picks until the user cancels the pick, or until the crossing selection
-    ''' returns an error.
+    ''' Asks for one label pick and moves the labels on its layer in the picked profile view.
+    ''' Returns False when the pick is cancelled or the crossing selection returns an error.
     ''' </summary>
     Public Function Pick_From_Profile(ThePrompt As String) As Boolean
 
@@ -107,9 +107,6 @@ Public Class MovePipeLabels
 
 
             End Using
-            If Not Finished Then
-                Util.Print_To_Command_Line(vbLf + "Invalid response: Requires a pipe in the profile.")
-            End If
 
         Loop
         Return True
