@@ -126,7 +126,7 @@ Public Class ceStructure
             Dim inv As Double
             ' 999999 marks "no invert found yet", so any real pipe invert is lower than it.
             Dim minelev As Double = 999999
-            While i < ConnectedPipesCount(myStructure)
+            For i = 0 To ConnectedPipesCount(myStructure) - 1
                 mypipe = ConnectedPipe(myStructure, i)
                 ' A pipe counts as starting here only when its start structure has this handle.
                 ' Every other pipe is measured at its end point.
@@ -138,8 +138,7 @@ Public Class ceStructure
                     inv = mypipe.EndPoint.Z - mypipe.InnerDiameterOrWidth / 2
                 End If
                 If inv < minelev Then minelev = inv
-                i += 1
-            End While
+            Next
 
 
             DebugProc.ddebug(1, String.Format("Before_Update_SumpDepth:name={0},SumpElevation= {1}, SumpDepth={2}, ToElev={3}, RimElev={4}, ControlBy={5}, MinPipeInvert={6}", myStructure.Name, myStructure.SumpElevation, myStructure.SumpDepth, SumpElevation, myStructure.RimElevation, myStructure.ControlSumpBy, minelev))
