@@ -258,10 +258,7 @@ Public Class ceResultBuffer
     End Sub
 
     Public Shared Sub AddDecimalToResult(ByRef MyBuff As ResultBuffer, ByVal FieldName As String, ByVal FieldValue As Decimal)
-        MyBuff.Add(New TypedValue(5016, -1))
-        MyBuff.Add(New TypedValue(5005, FieldName))
-        MyBuff.Add(New TypedValue(5001, CDbl(FieldValue)))
-        MyBuff.Add(New TypedValue(5017, -1))
+        AddDoubleToResult(MyBuff, FieldName, CDbl(FieldValue))
     End Sub
 
     Public Shared Sub AddStringToResult(ByRef MyBuff As ResultBuffer, ByVal FieldName As String, ByVal FieldValue As String)

@@ -348,12 +348,7 @@ Public Class ceResultBuffer
     ''' <remarks></remarks>
     Public Shared Sub AddDecimalToResult(ByRef MyBuff As ResultBuffer, ByVal FieldName As String, _
                                       ByVal FieldValue As Decimal)
-        MyBuff.Add(New TypedValue(LispDataType.ListBegin, -1))
-        MyBuff.Add(New TypedValue(LispDataType.Text, FieldName))
-
-        MyBuff.Add(New TypedValue(LispDataType.Double, CDbl(FieldValue)))
-        MyBuff.Add(New TypedValue(LispDataType.ListEnd, -1))
-
+        AddDoubleToResult(MyBuff, FieldName, CDbl(FieldValue))
     End Sub
 
     ''' <summary>

@@ -262,11 +262,8 @@ Public Class ceResultBuffer
         MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, -1))
     End Sub
     Public Shared Sub AddDecimalToResult(ByRef MyBuff As ResultBuffer, ByVal FieldName As String, ByVal FieldValue As Decimal)
-        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin, -1))
-        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Text, FieldName))
         ' Decimal shares the Double code, so a reader cannot tell it from a Double group.
-        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.Double, CDbl(FieldValue)))
-        MyBuff.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, -1))
+        AddDoubleToResult(MyBuff, FieldName, CDbl(FieldValue))
     End Sub
 
     Public Shared Sub AddStringToResult(ByRef MyBuff As ResultBuffer, ByVal FieldName As String, ByVal FieldValue As String)
