@@ -263,19 +263,38 @@ Pipe 111
         Assert.Equal(db.GetObjectId(False, New Handle(&H102), 0), lead.EndStructureId)
         Assert.Equal({lead.ObjectId, cb.ObjectId}, ids)
     End Sub
-    <Fact>
-    Public Sub ExportToExcelFormWritesTheChosenPipesIntoTheWorksheet()
-        Open(Storm)
+    ''' <summary>Writes a new workbook in the temp folder with the given cells (row, column, text) and returns its path.</summary>
+    Private Shared Function Workbook(ParamArray cells As (Row As Integer, Column As Integer, Text As String)()) As String
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
         Dim x As New ceExcel
         Assert.True(x.ExcelCreateNew(file))
+        For Each c In cells
+            x.ExcelWriteString(c.Row, c.Column, c.Text)
+        Next
         x.ExcelSaveAndClose()
+        Return file
+    End Function
+
+    ''' <summary>Opens the Excel dialog through (NET_SeldadorExportPipesToExcel), chooses import or export of the workbook, goes on to the columns page and sets the start row to 16.</summary>
+    Private Shared Function ExcelDialog(file As String, import As Boolean) As frmExportToExcel
         Lisp("(NET_SeldadorExportPipesToExcel)")
         Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
-        frm.rdbExport2Excel.Checked = True
+        If import Then
+            frm.rbtImportFromExcel.Checked = True
+        Else
+            frm.rdbExport2Excel.Checked = True
+        End If
         frm.txtExcelFile.Text = file
         frm.cmdTab1Next.PerformClick()
         frm.txtStartRow.Text = "16"
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub ExportToExcelFormWritesTheChosenPipesIntoTheWorksheet()
+        Open(Storm)
+        Dim file As String = Workbook()
+        Dim frm = ExcelDialog(file, False)
         frm.dgPipeData.Rows(0).Cells(1).Value = "a"
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(5).Cells(1).Value = "z"
@@ -312,16 +331,8 @@ AttributeReference
   Tag = CO-EF
   TextString = 0.9
 ")
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
-        Dim x As New ceExcel
-        Assert.True(x.ExcelCreateNew(file))
-        x.ExcelSaveAndClose()
-        Lisp("(NET_SeldadorExportPipesToExcel)")
-        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
-        frm.rdbExport2Excel.Checked = True
-        frm.txtExcelFile.Text = file
-        frm.cmdTab1Next.PerformClick()
-        frm.txtStartRow.Text = "16"
+        Dim file As String = Workbook()
+        Dim frm = ExcelDialog(file, False)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(13).Cells(1).Value = "c"
         frm.cmdTab2Next.PerformClick()
@@ -339,16 +350,8 @@ AttributeReference
     <Fact>
     Public Sub ExportToExcelWritesTheInvertBelowThePipeCentreWithoutADiameterColumn()
         Open(Storm)
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
-        Dim x As New ceExcel
-        Assert.True(x.ExcelCreateNew(file))
-        x.ExcelSaveAndClose()
-        Lisp("(NET_SeldadorExportPipesToExcel)")
-        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
-        frm.rdbExport2Excel.Checked = True
-        frm.txtExcelFile.Text = file
-        frm.cmdTab1Next.PerformClick()
-        frm.txtStartRow.Text = "16"
+        Dim file As String = Workbook()
+        Dim frm = ExcelDialog(file, False)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(6).Cells(1).Value = ""
         frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
@@ -366,18 +369,8 @@ AttributeReference
     <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
-        Dim x As New ceExcel
-        Assert.True(x.ExcelCreateNew(file))
-        x.ExcelWriteString(16, 2, "P1")
-        x.ExcelWriteString(16, 19, "96.9")
-        x.ExcelSaveAndClose()
-        Lisp("(NET_SeldadorExportPipesToExcel)")
-        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
-        frm.rbtImportFromExcel.Checked = True
-        frm.txtExcelFile.Text = file
-        frm.cmdTab1Next.PerformClick()
-        frm.txtStartRow.Text = "16"
+        Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
+        Dim frm = ExcelDialog(file, True)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(6).Cells(1).Value = ""
         frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
@@ -389,19 +382,8 @@ AttributeReference
     Public Sub ImportFromExcelRegradesARunFromItsNewStartDownToItsKeptEnd()
         ' P1 and P2 joined at a null structure MH2, which the import walks through as one run
         Dim db = Open(Storm.Replace("  RimElevation = 99" & vbLf, "  RimElevation = 99" & vbLf & "  PartTypeName = NullStructure" & vbLf).Replace("  EndStructureId = #102", "  EndStructureId = #102" & vbLf & "  HydraulicGradeLineDown = 97.0"))
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
-        Dim x As New ceExcel
-        Assert.True(x.ExcelCreateNew(file))
-        x.ExcelWriteString(16, 2, "P1~~P2")
-        x.ExcelWriteString(16, 7, "97.5")
-        x.ExcelWriteString(16, 19, "96.9")
-        x.ExcelSaveAndClose()
-        Lisp("(NET_SeldadorExportPipesToExcel)")
-        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
-        frm.rbtImportFromExcel.Checked = True
-        frm.txtExcelFile.Text = file
-        frm.cmdTab1Next.PerformClick()
-        frm.txtStartRow.Text = "16"
+        Dim file As String = Workbook((16, 2, "P1~~P2"), (16, 7, "97.5"), (16, 19, "96.9"))
+        Dim frm = ExcelDialog(file, True)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(6).Cells(1).Value = ""
         frm.dgPipeData.Rows(14).Cells(1).Value = "g"
@@ -481,17 +463,8 @@ AttributeReference
     <Fact>
     Public Sub ImportFromExcelLeavesAStructureWhoseDiameterCellIsBlank()
         Dim db = Open(Storm)
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
-        Dim x As New ceExcel
-        Assert.True(x.ExcelCreateNew(file))
-        x.ExcelWriteString(16, 2, "P1")
-        x.ExcelSaveAndClose()
-        Lisp("(NET_SeldadorExportPipesToExcel)")
-        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
-        frm.rbtImportFromExcel.Checked = True
-        frm.txtExcelFile.Text = file
-        frm.cmdTab1Next.PerformClick()
-        frm.txtStartRow.Text = "16"
+        Dim file As String = Workbook((16, 2, "P1"))
+        Dim frm = ExcelDialog(file, True)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(6).Cells(1).Value = ""
         frm.dgStartManhole.Rows(1).Cells(1).Value = "ad" ' the start manhole's diameter column, empty in row 16
@@ -503,20 +476,8 @@ AttributeReference
     <Fact>
     Public Sub ImportFromExcelAppliesARowWhosePipeAndStructureSizeCellsHoldText()
         Dim db = Open(Storm)
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xlsx")
-        Dim x As New ceExcel
-        Assert.True(x.ExcelCreateNew(file))
-        x.ExcelWriteString(16, 2, "P1")
-        x.ExcelWriteString(16, 3, "n/a")
-        x.ExcelWriteString(16, 19, "96.9")
-        x.ExcelWriteString(16, 30, "n/a")
-        x.ExcelSaveAndClose()
-        Lisp("(NET_SeldadorExportPipesToExcel)")
-        Dim frm = Application.OpenForms.OfType(Of frmExportToExcel)().Last()
-        frm.rbtImportFromExcel.Checked = True
-        frm.txtExcelFile.Text = file
-        frm.cmdTab1Next.PerformClick()
-        frm.txtStartRow.Text = "16"
+        Dim file As String = Workbook((16, 2, "P1"), (16, 3, "n/a"), (16, 19, "96.9"), (16, 30, "n/a"))
+        Dim frm = ExcelDialog(file, True)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(6).Cells(1).Value = "c" ' the diameter column
         frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
