@@ -208,9 +208,6 @@ Partial Module Global_Relationship
             ' The next event runs the check again on the same handles.
             If CheckForCircular() Then
                 ddebug(11, "ReactorQueue.ProcessQueue circular reference found - aborting")
-                ddebug(11, "E--------------------------------------------------------------------------------------------")
-                ddebug(11, "E--------------------------------------------------------------------------------------------")
-                _CurrentlyClearingQueue = False
                 Exit Sub
             End If
 
@@ -275,10 +272,11 @@ Partial Module Global_Relationship
         End Sub
 
         ''' <summary>
-        ''' Returns True when any handle would be reached twice, starting from the queued handles
-        ''' and following UpdateItems of each handle's ceReference relationships breadth-first. With
-        ''' queue [A], A updating B and B updating A, B is appended and then A is found again, so
-        ''' the result is True. Two queued handles updating the same C also return True.
+        ''' Returns True when the links form a loop. Starting from the queued handles, it follows
+        ''' UpdateItems of each handle's ceReference relationships breadth-first, visiting each
+        ''' handle once, and returns True at the first updated handle that leads back, through the
+        ''' links read so far, to the handle updating it. With queue [A], A updating B and B
+        ''' updating A, the result is True. Two queued handles updating the same C return False.
         ''' </summary>
         Private Function CheckForCircular() As Boolean
             'checks for circular reference

@@ -165,9 +165,6 @@ Module Global_Relationship
             ' every later trigger repeats the check against the same set.
             If CheckForCircular() Then
                 ddebug(11, String.Format("ReactorQueue.ProcessQueue circular reference found - aborting"))
-                ddebug(11, String.Format("E--------------------------------------------------------------------------------------------"))
-                ddebug(11, String.Format("E--------------------------------------------------------------------------------------------"))
-                _CurrentlyClearingQueue = False
                 Exit Sub
             End If
             ItemsAddedWhileClearingQueue.Clear()

@@ -785,9 +785,6 @@ Module Global_Relationship
             ' change.
             If Me.CheckForCircular Then
                 DebugProc.ddebug(11, "ReactorQueue.ProcessQueue circular reference found - aborting")
-                DebugProc.ddebug(11, "E--------------------------------------------------------------------------------------------")
-                DebugProc.ddebug(11, "E--------------------------------------------------------------------------------------------")
-                _CurrentlyClearingQueue = False
                 Exit Sub
             End If
 
