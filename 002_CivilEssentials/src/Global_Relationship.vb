@@ -208,6 +208,42 @@ Partial Module Global_Relationship
     End Sub
 
     ''' <summary>
+    ''' True when TypeName, the ToString of a modified or erased object, is one of the type
+    ''' names whose objects callback_ObjectModified and callback_ObjectErased queue. The match
+    ''' is exact: Select Case compares like =, here case-sensitive, and trailing spaces count.
+    ''' </summary>
+    Private Function IsQueuedTypeName(ByVal TypeName As String) As Boolean
+        Select Case TypeName
+            Case "Autodesk.AutoCAD.DatabaseServices.ImpEntity", _
+                 "Autodesk.AutoCAD.DatabaseServices.BlockReference", _
+                 "Autodesk.AutoCAD.DatabaseServices.ImpCurve", _
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline", _
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline2d", _
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline3d", _
+                 "Autodesk.Civil.Land.DatabaseServices.Alignment", _
+                 "Autodesk.Civil.Land.DatabaseServices.Profile", _
+                 "Autodesk.Civil.Land.DatabaseServices.TinSurface", _
+                 "Autodesk.Civil.Land.DatabaseServices.DBObject", _
+                 "Autodesk.Civil.Land.DatabaseServices.PointEntity", _
+                 "Autodesk.Civil.Land.DatabaseServices.FeatureLine", _
+                 "Autodesk.Civil.Land.DatabaseServices.CogoPoint", _
+                 "Autodesk.Civil.Land.DatabaseServices.Parcel", _
+                 "Autodesk.Civil.DatabaseServices.Alignment", _
+                 "Autodesk.Civil.DatabaseServices.Profile", _
+                 "Autodesk.Civil.DatabaseServices.TinSurface", _
+                 "Autodesk.Civil.DatabaseServices.DBObject", _
+                 "Autodesk.Civil.DatabaseServices.PointEntity", _
+                 "Autodesk.Civil.DatabaseServices.FeatureLine", _
+                 "Autodesk.Civil.DatabaseServices.CogoPoint", _
+                 "Autodesk.Civil.DatabaseServices.Parcel", _
+                 "AeccDbAlignment", _
+                 "AeccDbSurfaceTin"
+                Return True
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Updates the AutoCAD reactor queue
     ''' </summary>
     ''' <param name="sender">used by AutoCAD to send events</param>
@@ -231,28 +267,10 @@ Partial Module Global_Relationship
             ddebug(14, "callback_ObjectModified - past first filter")
         End If
 
-        ' Only objects whose ToString equals one of these strings exactly are queued; anything
-        ' else is ignored. The comparison is case-sensitive and includes any trailing space.
-        If e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpEntity" Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpCurve" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Alignment" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Profile" Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.TinSurface" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.DBObject" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" _
-            Or e.DBObject.ToString = "AeccDbAlignment" _
-            Or e.DBObject.ToString = "AeccDbSurfaceTin" Then
+        ' Only objects whose ToString equals one of the names in IsQueuedTypeName exactly are
+        ' queued; anything else is ignored. The comparison is case-sensitive and includes any
+        ' trailing space.
+        If IsQueuedTypeName(e.DBObject.ToString) Then
             ' pass
 
 
@@ -292,28 +310,8 @@ Partial Module Global_Relationship
             ddebug(14, "callback_ObjectErased - past first filter")
         End If
 
-        ' This list is kept apart from the one in callback_ObjectModified. Changing one leaves the
-        ' other as it is.
-        If e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpEntity" Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpCurve" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Alignment" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Profile" Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.TinSurface" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.DBObject" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d" _
-            Or e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" _
-            Or e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" _
-            Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" Or e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" _
-            Or e.DBObject.ToString = "AeccDbAlignment" _
-            Or e.DBObject.ToString = "AeccDbSurfaceTin" Then
+        ' The same type names as in callback_ObjectModified, from IsQueuedTypeName.
+        If IsQueuedTypeName(e.DBObject.ToString) Then
             ' pass
 
 

@@ -923,6 +923,42 @@ Module Global_Relationship
         DocumentsWithEvents.Add(tstring)
 
     End Sub
+    ''' <summary>
+    ''' True when TypeName, the ToString of a modified or erased object, is one of the type
+    ''' names whose objects callback_ObjectModified and callback_ObjectErased queue. The match
+    ''' is exact: Select Case compares like =, here case-sensitive, and trailing spaces count.
+    ''' </summary>
+    Private Function IsQueuedTypeName(ByVal TypeName As String) As Boolean
+        Select Case TypeName
+            Case "Autodesk.AutoCAD.DatabaseServices.ImpEntity",
+                 "Autodesk.AutoCAD.DatabaseServices.BlockReference",
+                 "Autodesk.AutoCAD.DatabaseServices.ImpCurve",
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline",
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline2d",
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline3d",
+                 "Autodesk.Civil.Land.DatabaseServices.Alignment",
+                 "Autodesk.Civil.Land.DatabaseServices.Profile",
+                 "Autodesk.Civil.Land.DatabaseServices.TinSurface",
+                 "Autodesk.Civil.Land.DatabaseServices.DBObject",
+                 "Autodesk.Civil.Land.DatabaseServices.PointEntity",
+                 "Autodesk.Civil.Land.DatabaseServices.FeatureLine",
+                 "Autodesk.Civil.Land.DatabaseServices.CogoPoint",
+                 "Autodesk.Civil.Land.DatabaseServices.Parcel",
+                 "Autodesk.Civil.DatabaseServices.Alignment",
+                 "Autodesk.Civil.DatabaseServices.Profile",
+                 "Autodesk.Civil.DatabaseServices.TinSurface",
+                 "Autodesk.Civil.DatabaseServices.DBObject",
+                 "Autodesk.Civil.DatabaseServices.PointEntity",
+                 "Autodesk.Civil.DatabaseServices.FeatureLine",
+                 "Autodesk.Civil.DatabaseServices.CogoPoint",
+                 "Autodesk.Civil.DatabaseServices.Parcel",
+                 "AeccDbAlignment",
+                 "AeccDbSurfaceTin"
+                Return True
+        End Select
+        Return False
+    End Function
+
     Public Sub callback_ObjectModified(ByVal sender As Object, ByVal e As ObjectEventArgs)
         ddebug(14, String.Format("callback_ObjectModified - starting - {0} {1}", e.DBObject.ToString, e.DBObject.Handle.ToString))
 
@@ -943,33 +979,10 @@ Module Global_Relationship
             Exit Sub
         End If
         ddebug(14, "callback_ObjectModified - past first filter")
-        ' Only the exact type names listed are queued. The test is a string comparison on
-        ' ToString, so a type missing from this list is never tracked, whatever relationships it
-        ' has.
-        If (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpEntity" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpCurve" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Alignment" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Profile" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.TinSurface" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.DBObject" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" Or
-           e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" Or
-           e.DBObject.ToString = "AeccDbAlignment" Or
-           e.DBObject.ToString = "AeccDbSurfaceTin") = False Then
+        ' Only the exact type names listed in IsQueuedTypeName are queued, here and in
+        ' callback_ObjectErased. The test is a string comparison on ToString, so a type missing
+        ' from that list is never tracked, whatever relationships it has.
+        If IsQueuedTypeName(e.DBObject.ToString) = False Then
             ddebug(14, "callback_ObjectModified second filter detected - exiting")
             Exit Sub
         End If
@@ -997,30 +1010,7 @@ Module Global_Relationship
             Exit Sub
         End If
         ddebug(14, "callback_ObjectErased - past first filter")
-        If (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpEntity" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpCurve" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Alignment" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Profile" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.TinSurface" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.DBObject" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d" Or
-            e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint" Or
-            e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface" Or
-            e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile" Or
-            e.DBObject.ToString = "AeccDbAlignment" Or
-            e.DBObject.ToString = "AeccDbSurfaceTin") = False Then
+        If IsQueuedTypeName(e.DBObject.ToString) = False Then
             ddebug(14, "callback_ObjectErased second filter detected - exiting")
             Exit Sub
         End If

@@ -211,6 +211,42 @@ Module Global_Relationship
 
     End Sub
     ''' <summary>
+    ''' True when TypeName, the ToString of a modified or erased object, is one of the type
+    ''' names whose objects callback_ObjectModified and callback_ObjectErased queue. Select
+    ''' Case compares like =, so under Option Compare Text the match ignores case.
+    ''' </summary>
+    Private Function IsQueuedTypeName(ByVal TypeName As String) As Boolean
+        Select Case TypeName
+            Case "Autodesk.AutoCAD.DatabaseServices.ImpEntity", _
+                 "Autodesk.AutoCAD.DatabaseServices.BlockReference", _
+                 "Autodesk.AutoCAD.DatabaseServices.ImpCurve", _
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline", _
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline2d", _
+                 "Autodesk.AutoCAD.DatabaseServices.Polyline3d", _
+                 "Autodesk.Civil.Land.DatabaseServices.Alignment", _
+                 "Autodesk.Civil.Land.DatabaseServices.Profile", _
+                 "Autodesk.Civil.Land.DatabaseServices.TinSurface", _
+                 "Autodesk.Civil.Land.DatabaseServices.DBObject", _
+                 "Autodesk.Civil.Land.DatabaseServices.PointEntity", _
+                 "Autodesk.Civil.Land.DatabaseServices.FeatureLine", _
+                 "Autodesk.Civil.Land.DatabaseServices.CogoPoint", _
+                 "Autodesk.Civil.Land.DatabaseServices.Parcel", _
+                 "Autodesk.Civil.DatabaseServices.Alignment", _
+                 "Autodesk.Civil.DatabaseServices.Profile", _
+                 "Autodesk.Civil.DatabaseServices.TinSurface", _
+                 "Autodesk.Civil.DatabaseServices.DBObject", _
+                 "Autodesk.Civil.DatabaseServices.PointEntity", _
+                 "Autodesk.Civil.DatabaseServices.FeatureLine", _
+                 "Autodesk.Civil.DatabaseServices.CogoPoint", _
+                 "Autodesk.Civil.DatabaseServices.Parcel", _
+                 "AeccDbAlignment", _
+                 "AeccDbSurfaceTin"
+                Return True
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Only queues the handle. The update itself runs later from a command, Lisp, quiescent or
     ''' object-closed event.
     ''' </summary>
@@ -235,35 +271,12 @@ Module Global_Relationship
             Exit Sub
         End If
 
-        ' Only the type names listed below are queued, so a new linked object type must be added
-        ' here and in callback_ObjectErased. Under Option Compare Text the match ignores case.
+        ' Only the type names listed in IsQueuedTypeName are queued; callback_ObjectErased uses
+        ' the same list. Under Option Compare Text the match ignores case.
         DebugProc.ddebug(14, "callback_ObjectModified - past first filter")
 
         'limit response level
-        If Not ((e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpEntity") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpCurve") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Alignment") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Profile") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.TinSurface") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.DBObject") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel") _
-        Or (e.DBObject.ToString = "AeccDbAlignment") _
-        Or (e.DBObject.ToString = "AeccDbSurfaceTin")) Then
+        If Not IsQueuedTypeName(e.DBObject.ToString) Then
 
             DebugProc.ddebug(14, "callback_ObjectModified second filter detected - exiting")
             Exit Sub
@@ -295,35 +308,12 @@ Module Global_Relationship
             Exit Sub
         End If
 
-        ' The erase filter keeps its own list of type names, separate from the one in
-        ' callback_ObjectModified.
+        ' The erase filter uses the same type names as callback_ObjectModified, from
+        ' IsQueuedTypeName.
         DebugProc.ddebug(14, "callback_ObjectErased - past first filter")
 
         'limit response level
-        If Not ((e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpEntity") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.ImpCurve") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Alignment") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Profile") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.TinSurface") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.DBObject") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.PointEntity") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.FeatureLine") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline2d") _
-        Or (e.DBObject.ToString = "Autodesk.AutoCAD.DatabaseServices.Polyline3d") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.CogoPoint") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.Land.DatabaseServices.Parcel") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.DBObject") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.PointEntity") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.FeatureLine") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.CogoPoint") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Parcel") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Alignment") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.TinSurface") _
-        Or (e.DBObject.ToString = "Autodesk.Civil.DatabaseServices.Profile") _
-        Or (e.DBObject.ToString = "AeccDbAlignment") _
-        Or (e.DBObject.ToString = "AeccDbSurfaceTin")) Then
+        If Not IsQueuedTypeName(e.DBObject.ToString) Then
 
             DebugProc.ddebug(14, "callback_ObjectErased second filter detected - exiting")
 
