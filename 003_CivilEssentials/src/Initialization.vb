@@ -32,10 +32,7 @@ Public Class Initialization
             Dim db As Database = doc.Database
             ' The constructor has already hooked the active drawing, so its handlers are removed
             ' first to be attached once.
-            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
-            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
-            RemoveHandler db.BeginSave, AddressOf OnBeginSave
-            RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
+            DetachHandlers(Me, doc)
             AddHandler db.ObjectModified, AddressOf OnObjectModified
             AddHandler db.ObjectErased, AddressOf OnObjectErased
             AddHandler db.BeginSave, AddressOf OnBeginSave
@@ -50,22 +47,23 @@ Public Class Initialization
     Public Sub RemoveHandlers()
         Try
             Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
-            Dim db As Database = doc.Database
-            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
-            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
-            RemoveHandler db.BeginSave, AddressOf OnBeginSave
-            RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
+            DetachHandlers(Me, doc)
             ' The extension instance holds the handlers attached by Initialize.
             If s_extension IsNot Nothing AndAlso s_extension IsNot Me Then
-                RemoveHandler db.ObjectModified, AddressOf s_extension.OnObjectModified
-                RemoveHandler db.ObjectErased, AddressOf s_extension.OnObjectErased
-                RemoveHandler db.BeginSave, AddressOf s_extension.OnBeginSave
-                RemoveHandler doc.CommandEnded, AddressOf s_extension.OnCommandEnded
+                DetachHandlers(s_extension, doc)
             End If
         Catch ex As Exception
 
         End Try
 
+    End Sub
+
+    Private Shared Sub DetachHandlers(ByVal target As Initialization, ByVal doc As Document)
+        Dim db As Database = doc.Database
+        RemoveHandler db.ObjectModified, AddressOf target.OnObjectModified
+        RemoveHandler db.ObjectErased, AddressOf target.OnObjectErased
+        RemoveHandler db.BeginSave, AddressOf target.OnBeginSave
+        RemoveHandler doc.CommandEnded, AddressOf target.OnCommandEnded
     End Sub
 
     Public Sub onDocumentActivated(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
@@ -140,11 +138,7 @@ Public Class Initialization
         Try
             Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
             If doc Is Nothing Then Return
-            Dim db As Database = doc.Database
-            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
-            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
-            RemoveHandler db.BeginSave, AddressOf OnBeginSave
-            RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
+            DetachHandlers(Me, doc)
         Catch ex As Exception
 
         Finally

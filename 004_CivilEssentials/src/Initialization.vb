@@ -46,10 +46,7 @@ Public Class Initialization
             Dim db As Database = Doc.Database
             ' The constructor has already hooked the active drawing, so its handlers are removed
             ' first to be attached once.
-            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
-            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
-            RemoveHandler db.BeginSave, AddressOf OnBeginSave
-            RemoveHandler Doc.CommandEnded, AddressOf OnCommandEnded
+            DetachHandlers(Me, Doc)
             AddHandler db.ObjectModified, AddressOf OnObjectModified
             AddHandler db.ObjectErased, AddressOf OnObjectErased
             AddHandler db.BeginSave, AddressOf OnBeginSave
@@ -60,12 +57,8 @@ Public Class Initialization
     Public Sub RemoveHandlers()
         Try
             Dim doc As Document = Application.DocumentManager.MdiActiveDocument
-            Dim db As Database = doc.Database
             ' Remove the handlers
-            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
-            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
-            RemoveHandler db.BeginSave, AddressOf OnBeginSave
-            RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
+            DetachHandlers(Me, doc)
             ' The extension instance holds the handlers attached by Initialize.
             If s_extension IsNot Nothing AndAlso s_extension IsNot Me Then
                 DetachHandlers(s_extension, doc)
@@ -149,12 +142,8 @@ Public Class Initialization
             Dim doc As Document = Application.DocumentManager.MdiActiveDocument
             If doc Is Nothing Then Exit Sub
 
-            Dim db As Database = doc.Database
             ' Remove the handlers
-            RemoveHandler db.ObjectModified, AddressOf OnObjectModified
-            RemoveHandler db.ObjectErased, AddressOf OnObjectErased
-            RemoveHandler db.BeginSave, AddressOf OnBeginSave
-            RemoveHandler doc.CommandEnded, AddressOf OnCommandEnded
+            DetachHandlers(Me, doc)
         Catch ex As System.Exception
         End Try
     End Sub
