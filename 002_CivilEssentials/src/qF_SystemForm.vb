@@ -3,7 +3,6 @@ Module qF_SystemForm
     '''When Form is open,returns Control from its name (as String). Provides an approach to act on any form’s control from its name
     ''' </summary>
     Public Function solleRen_GetControlByName(ByRef containerObj As Object, ByVal name As String) As Windows.Forms.Control
-        Dim containerForm As Windows.Forms.Form = TryCast(containerObj, Windows.Forms.Form)
         ' Only controls collected by solleRen_GetAllFormsControls can be found. An unnamed control, or
         ' one inside an unnamed container, is never returned.
         Dim tCtrlTEST() As Windows.Forms.Control = qF_SystemForm.solleRen_GetAllFormsControls(DirectCast(containerObj, Windows.Forms.Control))

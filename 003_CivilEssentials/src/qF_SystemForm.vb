@@ -16,7 +16,6 @@ Module qF_SystemForm
     ''' control is returned. Returns Nothing when no name matches.
     ''' </summary>
     Function solleRen_GetControlByName(ByRef containerObj As Object, ByVal name As String) As Control
-        Dim q_Form As System.Windows.Forms.Form = TryCast(containerObj, Form)
         Dim AllControl As Control() = solleRen_GetAllFormsControls(CType(containerObj, Control))
         Try
             For Each c As Control In AllControl
