@@ -261,10 +261,6 @@ Public Shared Function ceDeleteAllRelationships(ByVal args As ResultBuffer) As R
 
     <CommandMethod("ce_Clear_Reactor_Queue")> _
 Public Shared Sub ceClearReactorQueue()
-        ceClearReactorQueue(Nothing)
-    End Sub
-
-Public Shared Sub ceClearReactorQueue(ByVal args As ResultBuffer)
         Global_Relationship.callback_UserInitiated()
     End Sub
 
