@@ -250,8 +250,9 @@ Class ceRelationshipFeatureLineLabel
                 Pt3d = myCurve.EndPoint
                 Dim Length2D As Double = CType(myCurve, Autodesk.Civil.DatabaseServices.FeatureLine).Length2D
                 Dim FlatCurve As Curve = myCurve.GetOrthoProjectedCurve(New Geometry.Plane(Geometry.Point3d.Origin, Geometry.Vector3d.ZAxis))
+                Dim FlatLength As Double = FlatCurve.GetDistanceAtParameter(FlatCurve.EndParam)
                 Do Until currntDist > Length2D
-                    Pt3d = myCurve.GetClosestPointTo(FlatCurve.GetPointAtDist(Math.Min(currntDist, FlatCurve.GetDistanceAtParameter(FlatCurve.EndParam))), Geometry.Vector3d.ZAxis, False)
+                    Pt3d = myCurve.GetClosestPointTo(FlatCurve.GetPointAtDist(Math.Min(currntDist, FlatLength)), Geometry.Vector3d.ZAxis, False)
                     ListofPoints.Add(Pt3d)
                     currntDist += _Interval
                 Loop
