@@ -1360,7 +1360,6 @@ Public Class GradeTool
         Me.Block_2_3_Grade = Me.Grade2_3Field.Grade
         Me.Block_3.Elevation = Me.Block_2.Elevation
         Me.Block_3.Location = Me.Block_2.Location
-        Me.Block_3.ObjId = Me.Block_2.ObjId
         ' A null block 2 id makes UpdateTheBlocks create a new block 2 through MakeBlock2.
         Me.Block_2.ObjId = ObjectId.Null
 

@@ -1020,7 +1020,6 @@ Public Class GradeTool
     Block_2_3_Grade = Grade2_3Field.Grade
     Block_3.Elevation = Block_2.Elevation
     Block_3.Location = Block_2.Location
-    Block_3.ObjId = Block_2.ObjId
     Block_2.ObjId = ObjectId.Null
     If Block_1_2_Distance = Original_Distance Then
       Block_1_2_Distance = Default_Distance
