@@ -806,24 +806,15 @@ Partial Public Class frmUC_DrawRect
             'We'll pass Points along if they are the array types we need them to be.'
             'We'll force changes in the parameter values if they are not:
             temLst.Add(pts111)
-            Try
-                ' Nothing makes GetType throw, which picks the default color for the highlight
-                ' state.
-                Dim typeC As Type = LColor1.GetType()
-                If typeC.FullName = "System.Drawing.Color" Then
-                    temLst.Add(LColor1)
-                ElseIf HL Then
-                    temLst.Add(PLineColorHL)
-                Else
-                    temLst.Add(PLineColor)
-                End If
-            Catch ex As Exception
-                If HL Then
-                    temLst.Add(PLineColorHL)
-                Else
-                    temLst.Add(PLineColor)
-                End If
-            End Try
+            ' Anything but a Color, including Nothing, picks the default color for the highlight
+            ' state.
+            If TypeOf LColor1 Is Color Then
+                temLst.Add(LColor1)
+            ElseIf HL Then
+                temLst.Add(PLineColorHL)
+            Else
+                temLst.Add(PLineColor)
+            End If
             temLst.Add(HL)
             Try
                 ' A Nothing or non-numeric width ends in the Catch and takes the default width for

@@ -556,7 +556,8 @@ Public Class frmUC_DrawRect
 #Region "Format Main Array List"
     ''' <summary>
     ''' Only a PointF() in pts111 adds a line; anything else adds nothing. A Nothing argument falls
-    ''' back to the defaults through the NullReferenceException raised by GetType.
+    ''' back to the defaults: a colour through the TypeOf test, the others through the
+    ''' NullReferenceException raised by GetType.
     ''' </summary>
     Public Sub FormatMainArrayList(ByVal pts111, ByVal LColor1, ByVal Highlighted, ByVal Width, ByVal SelectedPts)
         Dim hl As Boolean = False
@@ -573,23 +574,15 @@ Public Class frmUC_DrawRect
         If TypeOf pts111 Is PointF() Then
             a.Add(pts111)
             'Adding Color & HL
-            Try
-                If LColor1.GetType.FullName = "System.Drawing.Color" Then
-                    a.Add(LColor1)
-                ElseIf hl Then
-                    a.Add(Me.PLineColorHL)
-                Else
-                    a.Add(Me.PLineColor)
-                End If
-            Catch ex As Exception
-                ' The highlight colour and width are defaults only. A colour or width passed in is
-                ' used as given, even for a highlighted line.
-                If hl Then
-                    a.Add(Me.PLineColorHL)
-                Else
-                    a.Add(Me.PLineColor)
-                End If
-            End Try
+            ' The highlight colour and width are defaults only. A colour or width passed in is
+            ' used as given, even for a highlighted line.
+            If TypeOf LColor1 Is Color Then
+                a.Add(LColor1)
+            ElseIf hl Then
+                a.Add(Me.PLineColorHL)
+            Else
+                a.Add(Me.PLineColor)
+            End If
             a.Add(hl)
             'Adding Width
             Try
