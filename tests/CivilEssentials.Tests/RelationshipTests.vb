@@ -76,6 +76,14 @@ Public Class RelationshipTests
         End Using
     End Sub
 
+    ''' <summary>A user's erase: the object erased in a transaction.</summary>
+    Private Shared Sub EraseObject(db As Database, handle As Long)
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            tr.GetObject(db.TryGetObjectId(handle), OpenMode.ForWrite).Erase()
+            tr.Commit()
+        End Using
+    End Sub
+
     ''' <summary>Points the reactor tracker at a new, empty file of its own.</summary>
     Private Shared Sub NewReactorFile()
         Dim file As String = Path.Combine(Path.GetTempPath(), "ReactorTracker_" & Guid.NewGuid.ToString("N") & ".xml")
@@ -157,10 +165,7 @@ Public Class RelationshipTests
     Public Sub ASlopeLabelKeepsItsTextWhenItsLineIsGoneAndDeletingItDetachesTheLeader()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeLabel #107 #108 T T T T T nil 10.0 1.0 2.5 #109)")
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
-            tr.GetObject(db.TryGetObjectId(&H109), OpenMode.ForWrite).Erase()
-            tr.Commit()
-        End Using
+        EraseObject(db, &H109)
         SetElevation(db, &H107, 80)
         Command("CEUpdateOneRelationshipObject", "107")
         ' the run along the line cannot be measured: the label is left as it was
@@ -269,10 +274,7 @@ Public Class RelationshipTests
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
         Command("CE_Add_Event")
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
-            tr.GetObject(db.TryGetObjectId(&H100), OpenMode.ForWrite).Erase()
-            tr.Commit()
-        End Using
+        EraseObject(db, &H100)
         Command("CE_Restart_Event")
         Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""update"" #101)"))
         Assert.Equal("""Relationship is Broken / Doesn't Exist """, Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
@@ -360,10 +362,7 @@ Public Class RelationshipTests
         Dim db As Database = Open(Ground)
         Lisp("(ceAddFeatureLineToPointSlopeAndDeltaRelationship #150 #101 0.1 1)")
         Command("CE_Add_Event")
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
-            tr.GetObject(db.TryGetObjectId(&H150), OpenMode.ForWrite).Erase()
-            tr.Commit()
-        End Using
+        EraseObject(db, &H150)
         Command("CE_Restart_Event")
         Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""update"" #101)"))
     End Sub

@@ -34,14 +34,7 @@ Public Class StartTests
     <Fact>
     Public Sub Links_saved_with_the_drawing_are_loaded_and_a_changed_parent_is_queued()
         Dim db = NewDrawing()
-        Dim parent, child As ObjectId
-        Using tr = db.TransactionManager.StartTransaction()
-            Dim ms = CType(tr.GetObject(db.ModelSpaceId, OpenMode.ForWrite), BlockTableRecord)
-            parent = ms.AppendEntity(New Line(New Autodesk.AutoCAD.Geometry.Point3d(0, 0, 0), New Autodesk.AutoCAD.Geometry.Point3d(1, 0, 0)))
-            child = ms.AppendEntity(New MText())
-            tr.Commit()
-        End Using
-        Initialization.m_linkManager.CreateLink(New PipeInterferenceLinkedItem With {.Type = LinkedItem.LinkType.PipeInterferenceLabel, .ParentObjId = parent, .ChildObjId = child, .LabelObjectId = child})
+        Dim parent = LinkedLine(db)
         ' saving writes the links of the plug-in's link manager into the drawing (BeginSave)
         Dim drawingFile = Path.Combine(Path.GetTempPath(), "links_" & Guid.NewGuid().ToString("N") & ".dwg")
         db.SaveAs(drawingFile, DwgVersion.Current)
