@@ -82,28 +82,24 @@ Public Class frmPlacePointsOnFeatureLines
     End Sub
 
 	Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
+        ' Validation runs before Arguments is rebuilt, so a non-numeric interval or tolerance
+        ' leaves Arguments as it was and the dialog stays open.
+        If rbInterval.Checked = True And Not IsNumeric(txtInterval.Text) = True Then
+            MsgBox("Interval must be a number")
+            Exit Sub
+        End If
+        If rbSelectCogo.Checked = True And Not IsNumeric(txtTolerance.Text) = True Then
+            MsgBox("Tolerance must be a number")
+            Exit Sub
+        End If
         ' Must be set before CreateReturnValues, which branches on it.
         ReturnCode = "OK"
         Call CreateReturnValues()
-        If ReturnCode <> "OK" Then Exit Sub
         ' The form is hidden rather than disposed, so the caller can still read Arguments.
         Me.Hide()
 
     End Sub
     Private Sub CreateReturnValues()
-
-        ' On OK, validation runs before Arguments is rebuilt, so a non-numeric interval or
-        ' tolerance leaves Arguments as it was before this call and the dialog stays open.
-        If ReturnCode = "OK" And rbInterval.Checked = True And Not IsNumeric(txtInterval.Text) = True Then
-            MsgBox("Interval must be a number")
-            ReturnCode = "CANCEL"
-            Exit Sub
-        End If
-        If ReturnCode = "OK" And rbSelectCogo.Checked = True And Not IsNumeric(txtTolerance.Text) = True Then
-            MsgBox("Tolerance must be a number")
-            ReturnCode = "CANCEL"
-            Exit Sub
-        End If
 
         Arguments = New ResultBuffer
 

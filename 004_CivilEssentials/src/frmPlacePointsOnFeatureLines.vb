@@ -82,29 +82,25 @@ Public Class frmPlacePointsOnFeatureLines
     End Sub
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
+        ' A non-numeric interval or tolerance returns before Arguments is rebuilt, so Arguments
+        ' keeps its earlier value and the dialog stays open.
+        If rbInterval.Checked = True And Not IsNumeric(txtInterval.Text) Then
+            MsgBox("Interval must be a number")
+            Exit Sub
+        End If
+        If rbSelectCogo.Checked = True And Not IsNumeric(txtTolerance.Text) Then
+            MsgBox("Tolerance must be a number")
+            Exit Sub
+        End If
         ' ReturnCode must be set before CreateReturnValues, which branches on it.
         ReturnCode = "OK"
         CreateReturnValues()
-        If ReturnCode <> "OK" Then Exit Sub
         ' Hiding instead of closing leaves the form and its Arguments readable after the dialog
         ' returns.
         Me.Hide()
     End Sub
 
     Private Sub CreateReturnValues()
-
-        ' On OK, a non-numeric interval or tolerance returns before Arguments is rebuilt, so
-        ' Arguments keeps its earlier value and the dialog stays open.
-        If ReturnCode = "OK" And rbInterval.Checked = True And Not IsNumeric(txtInterval.Text) Then
-            MsgBox("Interval must be a number")
-            ReturnCode = "CANCEL"
-            Exit Sub
-        End If
-        If ReturnCode = "OK" And rbSelectCogo.Checked = True And Not IsNumeric(txtTolerance.Text) Then
-            MsgBox("Tolerance must be a number")
-            ReturnCode = "CANCEL"
-            Exit Sub
-        End If
 
         Arguments = New ResultBuffer
 
