@@ -366,8 +366,7 @@ Public Class frmPipePartExplorer
 
                     AddToTextbox2("SizeFilter has " & countPartDataFields & " part data fields", 24)
 
-                    ' Holds the lines from "Obtained SizeFilter" through the field count, plus any
-                    ' leftovers from a field in the previous filter that failed.
+                    ' Holds the lines from "Obtained SizeFilter" through the field count.
                     l3Node.ToolTipText = nodeToolTip
                     nodeToolTip = ""
 
@@ -404,16 +403,14 @@ Public Class frmPipePartExplorer
                             ' Called before the node is created, so the field node's tooltip ends
                             ' with its own summary line.
                             AddToTextbox2(nodeText, 28)
-                            ' A failing field is logged in the Catch, which adds its node there.
-                            Dim l4node As TreeNode = l3Node.Nodes.Add(nodeText)
-                            l4node.ToolTipText = nodeToolTip
-                            nodeToolTip = ""
 
                         Catch ex As Autodesk.AutoCAD.Runtime.Exception
                             AddToTextbox2("Exception in Part Data Field", 32)
-                            l3Node.Nodes.Add(nodeText).ToolTipText = nodeToolTip
-                            nodeToolTip = ""
                         End Try
+                        ' Every field gets a node, a failing one after its error line is logged.
+                        Dim l4node As TreeNode = l3Node.Nodes.Add(nodeText)
+                        l4node.ToolTipText = nodeToolTip
+                        nodeToolTip = ""
                     Next
                 Next '...of that PartFamily
             Next 'of that PartList

@@ -459,9 +459,9 @@ Public Class frmPipePartExplorer
                         ' The node label reads "4 : <description> : <name> : <tag> :  (context
                         ' <context>)" for field 4. Note the two spaces before the bracket.
                         answer = i4 & " : "
-                        ' Only AutoCAD runtime exceptions are caught here. A field that fails gets
-                        ' no tree node, but the lines appended before the failure stay in the text
-                        ' output.
+                        ' Only AutoCAD runtime exceptions are caught here. A field that fails is
+                        ' logged and still gets a tree node, and the lines appended before the
+                        ' failure stay in the text output.
                         Try
                             ' The reset sits inside the Try, so the "Obtained Part Data Field"
                             ' line reaches only the text and not the field node's tooltip.
@@ -482,21 +482,18 @@ Public Class frmPipePartExplorer
                             answer = answer & pdf.Tag.ToString & " :  (context " & pdf.Context.ToString & ")"
                             AddToTextbox2(answer, 28)
 
-
-                            ' Add the new node in the treeview
-                            Dim list4 As TreeNode = list3.Nodes.Add(answer)
-
-                            ' Set the treenode's tooltip to the data in the current node for levels 3 and higher
-                            list4.ToolTipText = nodeToolTip
-
-                            ' Reset the tooltip
-                            nodeToolTip = ""
-
                         Catch ex As Autodesk.AutoCAD.Runtime.Exception
                             AddToTextbox2("Exception in Part Data Field", 32)
-                            list3.Nodes.Add(answer).ToolTipText = nodeToolTip
-                            nodeToolTip = ""
                         End Try
+
+                        ' Add the new node in the treeview
+                        Dim list4 As TreeNode = list3.Nodes.Add(answer)
+
+                        ' Set the treenode's tooltip to the data in the current node for levels 3 and higher
+                        list4.ToolTipText = nodeToolTip
+
+                        ' Reset the tooltip
+                        nodeToolTip = ""
 
                     Next
                 Next

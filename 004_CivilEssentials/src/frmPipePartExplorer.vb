@@ -362,20 +362,16 @@ Public Class frmPipePartExplorer
                             ST &= CurrentPipePartDataField.Tag.ToString & " :  (context " & CurrentPipePartDataField.Context.ToString & ")"
                             AddToTextbox2(ST, 28)
 
-
-                            Dim S4 As TreeNode
-                            ' A field whose properties throw reaches the Catch before this
-                            ' line, which logs the error and adds its node there. Its partial
-                            ' lines stay in the text dump.
-                            S4 = S3.Nodes.Add(ST)
-                            S4.ToolTipText = nodeToolTip
-                            nodeToolTip = ""
-
                         Catch ex As Autodesk.AutoCAD.Runtime.Exception
                             AddToTextbox2("Exception in Part Data Field", 32)
-                            S3.Nodes.Add(ST).ToolTipText = nodeToolTip
-                            nodeToolTip = ""
                         End Try
+
+                        Dim S4 As TreeNode
+                        ' A field whose properties throw gets its node too, after the Catch has
+                        ' logged the error. Its partial lines stay in the text dump.
+                        S4 = S3.Nodes.Add(ST)
+                        S4.ToolTipText = nodeToolTip
+                        nodeToolTip = ""
 
                     Next
                 Next
