@@ -36,30 +36,40 @@ Public Class frmPtGroups2Profile_DCL
                 pg = Group.AsArray()(i).Value.ToString
                 LstBoxPointGroups.Items.Add(pg)
             Next
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "profile_vert_ex")
         ' Only the first value of a group is used for a text box.
-        If Not Group Is Nothing Then tb_profile_vert_ex.Text = Group.AsArray()(0).Value.ToString
+        If Not Group Is Nothing Then
+            tb_profile_vert_ex.Text = Group.AsArray()(0).Value.ToString
+            Group.Dispose()
+        End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "text_height")
-        If Not Group Is Nothing Then tb_text_height.Text = Group.AsArray()(0).Value.ToString
+        If Not Group Is Nothing Then
+            tb_text_height.Text = Group.AsArray()(0).Value.ToString
+            Group.Dispose()
+        End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "offset_suffix")
-        If Not Group Is Nothing Then tb_offset_suffix.Text = Group.AsArray()(0).Value.ToString
+        If Not Group Is Nothing Then
+            tb_offset_suffix.Text = Group.AsArray()(0).Value.ToString
+            Group.Dispose()
+        End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "block_scale")
-        If Not Group Is Nothing Then tb_block_scale.Text = Group.AsArray()(0).Value.ToString
+        If Not Group Is Nothing Then
+            tb_block_scale.Text = Group.AsArray()(0).Value.ToString
+            Group.Dispose()
+        End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "block")
-        If Not Group Is Nothing Then tb_block.Text = Group.AsArray()(0).Value.ToString
+        If Not Group Is Nothing Then
+            tb_block.Text = Group.AsArray()(0).Value.ToString
+            Group.Dispose()
+        End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "station_option")
         If Not Group Is Nothing Then
             ' Options are stored as the strings "True"/"False", as written by btnOK_Click. Any
@@ -69,9 +79,9 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_station_option.Checked = False
             End If
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "elevation_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -79,9 +89,9 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_elevation_option.Checked = False
             End If
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "descriptor_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -89,9 +99,9 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_descriptor_option.Checked = False
             End If
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "point_number_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -99,9 +109,9 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_point_number_option.Checked = False
             End If
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "offset_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -109,9 +119,9 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_offset_option.Checked = False
             End If
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "on_point_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -119,9 +129,9 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_on_point_option.Checked = False
             End If
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "lt_rt_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -129,9 +139,9 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_lt_rt_option.Checked = False
             End If
+            Group.Dispose()
         End If
 
-        If Not Group Is Nothing Then Group.Dispose()
         Group = ceResultBuffer.GetGroup(qGl_Arguments, "general_note_option")
         If Not Group Is Nothing Then
             If Group.AsArray()(0).Value.ToString = "True" Then
@@ -139,9 +149,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_general_note_option.Checked = False
             End If
+            Group.Dispose()
         End If
-
-        If Not Group Is Nothing Then Group.Dispose()
     End Sub
 
     Private Sub btnGetDwgFile_Click(sender As Object, e As EventArgs) Handles btnGetDwgFile.Click

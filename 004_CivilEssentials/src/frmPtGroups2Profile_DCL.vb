@@ -40,38 +40,38 @@ Public Class frmPtGroups2Profile_DCL
                 sVal = rb.AsArray(i).Value.ToString
                 LstBoxPointGroups.Items.Add(sVal)
             Next
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "profile_vert_ex")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_profile_vert_ex.Text = sVal
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "text_height")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_text_height.Text = sVal
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "offset_suffix")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_offset_suffix.Text = sVal
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "block_scale")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_block_scale.Text = sVal
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "block")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
             tb_block.Text = sVal
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "station_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -83,8 +83,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_station_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "elevation_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -93,8 +93,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_elevation_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "descriptor_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -103,8 +103,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_descriptor_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "point_number_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -113,8 +113,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_point_number_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "offset_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -123,8 +123,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_offset_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "on_point_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -133,8 +133,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_on_point_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "lt_rt_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -143,8 +143,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_lt_rt_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         rb = ceResultBuffer.GetGroup(qGl_Arguments, "general_note_option")
         If Not rb Is Nothing Then
             sVal = rb.AsArray(0).Value.ToString
@@ -153,8 +153,8 @@ Public Class frmPtGroups2Profile_DCL
             Else
                 chb_general_note_option.Checked = False
             End If
+            rb.Dispose()
         End If
-        If Not rb Is Nothing Then rb.Dispose()
         Return
     End Sub
 
