@@ -273,8 +273,6 @@ Public Class SurfaceLabelsExportImport
         Try
             text = ReadFile(drawingLocation)
             Return text
-        Catch Ex As Exception
-            Throw
         Finally
             If myStream IsNot Nothing Then
                 myStream.Close()
