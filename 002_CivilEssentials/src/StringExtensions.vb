@@ -75,10 +75,9 @@ Module StringExtensions
         Try
             Dim d As Double
             Dim negate As Integer = 1
-            ' Parentheses mark a negative grade, e.g. "(2.00%)" gives -0.02.
-            If strIn.Contains("(") And strIn.Contains(")") Then
-                negate = -1
-            ElseIf strIn.Contains("-") Then
+            ' Parentheses or a minus sign mark a negative grade, e.g. "(2.00%)" and "-2.00%" give
+            ' -0.02.
+            If (strIn.Contains("(") And strIn.Contains(")")) Or strIn.Contains("-") Then
                 negate = -1
             End If
             ' Both branches divide by 100, so "2" and "2%" both give 0.02.

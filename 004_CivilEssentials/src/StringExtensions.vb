@@ -51,17 +51,14 @@ Module StringExtensions
     End Function
 
     ''' <summary>
-    ''' Only parentheses make a grade negative; a minus sign is stripped and leaves it positive. The
-    ''' value is divided by 100 whether or not "%" is present: "(2.5%)" gives -0.025 and "1.2" gives
-    ''' 0.012.
+    ''' Parentheses or a minus sign make a grade negative. The value is divided by 100 whether or
+    ''' not "%" is present: "(2.5%)" gives -0.025 and "1.2" gives 0.012.
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
     Public Function ToPipeGrade(ByVal strIn As String) As Double
         Try
             Dim posNeg As Integer = 1
-            If strIn.Contains("(") And strIn.Contains(")") Then
-                posNeg = -1
-            ElseIf strIn.Contains("-") Then
+            If (strIn.Contains("(") And strIn.Contains(")")) Or strIn.Contains("-") Then
                 posNeg = -1
             End If
 
