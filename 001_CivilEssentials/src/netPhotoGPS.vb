@@ -42,20 +42,12 @@ Public Class netPhotoGPS
                     If pi.Id = CDbl("2") Then 'latitude = 2
                         ' for pi.Id = 2
                         ' unit is degrees
-                        Dim deg As UInt32 = BitConverter.ToUInt32(pi.Value, 0)
-                        Dim min As UInt32 = BitConverter.ToUInt32(pi.Value, 8)
-                        Dim sec As UInt32 = BitConverter.ToUInt32(pi.Value, 16)
-                        Dim secc As UInt32 = BitConverter.ToUInt32(pi.Value, 20)
-                        ' Each rational is numerator over denominator; minutes are sixtieths and
-                        ' seconds 3600ths of a degree.
-                        lat = deg / BitConverter.ToUInt32(pi.Value, 4) + min / BitConverter.ToUInt32(pi.Value, 12) / 60.0 + sec / secc / 3600.0
+                        lat = RationalDegrees(pi.Value)
                     End If
 
                     If pi.Id = CDbl("4") Then ' longitude = 4
                         ' for pi.Id = 4
-                        Dim deg As UInt32 = BitConverter.ToUInt32(pi.Value, 0)
-                        Dim min As UInt32 = BitConverter.ToUInt32(pi.Value, 8)
-                        lon = deg / BitConverter.ToUInt32(pi.Value, 4) + min / BitConverter.ToUInt32(pi.Value, 12) / 60.0 + BitConverter.ToUInt32(pi.Value, 16) / BitConverter.ToUInt32(pi.Value, 20) / 3600.0
+                        lon = RationalDegrees(pi.Value)
                     End If
 
                     If pi.Id = CDbl("1") Then 'lat ref = 1
@@ -151,6 +143,15 @@ Public Class netPhotoGPS
             Next filename
         End If
     End Sub
+
+    ''' <summary>
+    ''' Reads an EXIF GPS latitude or longitude value, three 8-byte rationals (degrees, minutes,
+    ''' seconds) each stored as numerator then denominator, as decimal degrees.
+    ''' </summary>
+    Private Shared Function RationalDegrees(value As Byte()) As Double
+        ' Minutes are sixtieths and seconds 3600ths of a degree.
+        Return BitConverter.ToUInt32(value, 0) / BitConverter.ToUInt32(value, 4) + BitConverter.ToUInt32(value, 8) / BitConverter.ToUInt32(value, 12) / 60.0 + BitConverter.ToUInt32(value, 16) / BitConverter.ToUInt32(value, 20) / 3600.0
+    End Function
 
     Public Function ConvertPointCoordinate(ll84pnt As Autodesk.AutoCAD.Geometry.Point3d) As Autodesk.AutoCAD.Geometry.Point3d
         Dim resultCoord As OSGeo.MapGuide.MgCoordinate = Nothing

@@ -61,19 +61,11 @@ Public Class netPhotoGPS
                     ' the values. Each value is three rationals of two UInt32 (numerator,
                     ' denominator), so offsets 0 and 8 are the first two numerators.
                     If propItem.Id = "2" Then
-                        Dim degach As UInt32 = BitConverter.ToUInt32(propItem.Value, 0)
-                        Dim degahc As UInt32 = BitConverter.ToUInt32(propItem.Value, 8)
-                        Dim minach As UInt32 = BitConverter.ToUInt32(propItem.Value, 16)
-                        Dim minahc As UInt32 = BitConverter.ToUInt32(propItem.Value, 20)
-                        ' Each rational is numerator over denominator; minutes are sixtieths and
-                        ' seconds 3600ths of a degree.
-                        latDD = degach / BitConverter.ToUInt32(propItem.Value, 4) + degahc / BitConverter.ToUInt32(propItem.Value, 12) / 60 + minach / minahc / 3600
+                        latDD = RationalDegrees(propItem.Value)
                     End If
 
                     If propItem.Id = "4" Then
-                        Dim degach As UInt32 = BitConverter.ToUInt32(propItem.Value, 0)
-                        Dim degahc As UInt32 = BitConverter.ToUInt32(propItem.Value, 8)
-                        lonDD = degach / BitConverter.ToUInt32(propItem.Value, 4) + degahc / BitConverter.ToUInt32(propItem.Value, 12) / 60 + BitConverter.ToUInt32(propItem.Value, 16) / BitConverter.ToUInt32(propItem.Value, 20) / 3600
+                        lonDD = RationalDegrees(propItem.Value)
                     End If
 
                     ' The reference text is ASCII with a trailing null, so as read it never equals
@@ -149,6 +141,15 @@ Public Class netPhotoGPS
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Reads an EXIF GPS latitude or longitude value, three 8-byte rationals (degrees, minutes,
+    ''' seconds) each stored as numerator then denominator, as decimal degrees.
+    ''' </summary>
+    Private Shared Function RationalDegrees(value As Byte()) As Double
+        ' Minutes are sixtieths and seconds 3600ths of a degree.
+        Return BitConverter.ToUInt32(value, 0) / BitConverter.ToUInt32(value, 4) + BitConverter.ToUInt32(value, 8) / BitConverter.ToUInt32(value, 12) / 60 + BitConverter.ToUInt32(value, 16) / BitConverter.ToUInt32(value, 20) / 3600
+    End Function
 
     ''' <summary>
     ''' Converts an LL84 longitude/latitude point to the drawing's coordinate system; a NaN Z uses

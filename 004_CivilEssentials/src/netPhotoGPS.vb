@@ -49,15 +49,11 @@ Public Class netPhotoGPS
                     ' The value holds three 8-byte rationals (degrees, minutes, seconds), each
                     ' numerator over denominator.
                     If p.Id = "2" Then
-                        Dim dblDegreesLat As Double = System.BitConverter.ToUInt32(p.Value, 0)
-                        Dim dblsecondsLat As Double = System.BitConverter.ToUInt32(p.Value, 8)
-                        longitude = dblDegreesLat / System.BitConverter.ToUInt32(p.Value, 4) + dblsecondsLat / System.BitConverter.ToUInt32(p.Value, 12) / 60 + System.BitConverter.ToUInt32(p.Value, 16) / System.BitConverter.ToUInt32(p.Value, 20) / 3600
+                        longitude = RationalDegrees(p.Value)
                     End If
 
                     If p.Id = "4" Then
-                        Dim dblDegrees As Double = System.BitConverter.ToUInt32(p.Value, 0)
-                        Dim dblminutes As Double = System.BitConverter.ToUInt32(p.Value, 8)
-                        latitude = dblDegrees / System.BitConverter.ToUInt32(p.Value, 4) + dblminutes / System.BitConverter.ToUInt32(p.Value, 12) / 60 + System.BitConverter.ToUInt32(p.Value, 16) / System.BitConverter.ToUInt32(p.Value, 20) / 3600
+                        latitude = RationalDegrees(p.Value)
                     End If
 
                     ' The ASCII text may hold more than the letter. The loops below reduce it to a
@@ -139,6 +135,14 @@ Public Class netPhotoGPS
             Next
         End If
     End Sub
+    ''' <summary>
+    ''' Reads an EXIF GPS latitude or longitude value, three 8-byte rationals (degrees, minutes,
+    ''' seconds) each stored as numerator then denominator, as decimal degrees.
+    ''' </summary>
+    Private Shared Function RationalDegrees(value As Byte()) As Double
+        ' Minutes are sixtieths and seconds 3600ths of a degree.
+        Return System.BitConverter.ToUInt32(value, 0) / System.BitConverter.ToUInt32(value, 4) + System.BitConverter.ToUInt32(value, 8) / System.BitConverter.ToUInt32(value, 12) / 60 + System.BitConverter.ToUInt32(value, 16) / System.BitConverter.ToUInt32(value, 20) / 3600
+    End Function
     ''' <summary>
     ''' Uses the 3D transform unless Z is NaN. PhotoBlocks always passes Z = 0.
     ''' </summary>
