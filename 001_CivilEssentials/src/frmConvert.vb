@@ -324,6 +324,7 @@ Public Class frmConvert
         ' and the line is read as the first record.
         If (IsNumeric(line) = True) Then
             NumberOfRecords = CInt(line)
+            line = sr.ReadLine()
         Else
             NumberOfRecords = 100
         End If
@@ -332,8 +333,6 @@ Public Class frmConvert
         ProgressBar1.Minimum = 0
         ProgressBar1.Maximum = NumberOfRecords
         ProgressBar1.Value = 0
-
-        If IsNumeric(line) = True Then line = sr.ReadLine()
 
         AddMessage("Starting ....")
         Do Until line Is Nothing

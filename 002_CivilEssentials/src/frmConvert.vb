@@ -357,6 +357,7 @@ Public Class frmConvert
         strPointLayer = objFSO.ReadLine
         If IsNumeric(strPointLayer) = True Then
             intMax = CInt(strPointLayer)
+            strPointLayer = objFSO.ReadLine
         Else
             intMax = 100
         End If
@@ -367,7 +368,6 @@ Public Class frmConvert
         ProgressBar1.Maximum = intMax
         ProgressBar1.Value = 0
 
-        If IsNumeric(strPointLayer) = True Then strPointLayer = objFSO.ReadLine
         AddMessage("Starting ....")
 
         ' ReadLine returns Nothing at end of file, which ends the loop.

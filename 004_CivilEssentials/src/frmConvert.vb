@@ -327,6 +327,7 @@ Public Class frmConvert
         Dim InLine As String = sr.ReadLine()
         If IsNumeric(InLine) = True Then
             iRecordCount = CType(InLine, Integer)
+            InLine = sr.ReadLine()
         Else
             iRecordCount = 100
         End If
@@ -334,7 +335,6 @@ Public Class frmConvert
         ProgressBar1.Maximum = iRecordCount
         ProgressBar1.Value = 0
 
-        If IsNumeric(InLine) = True Then InLine = sr.ReadLine()
         Dim rowdata() As String
         AddMessage("Starting ....")
         While Not InLine Is Nothing
