@@ -49,22 +49,21 @@ Public Class DropPipe
                 Dim ptDropPipeStart As Point3d
 
                 If Not (alreadPromptDlgDropPipe) Then
-                    Dim DlgDropPipe As New frmDropPipe
-                    DlgDropPipe.txtDropSize.Text = thePipe.MyPipe.InnerDiameterOrWidth
-                    DlgDropPipe.txtDropOffset.Text = "1"
-                    DlgDropPipe.txtDepth.Text = "1"
-                    Select Case Util.ShowModalDialog(DlgDropPipe)
-                        Case DialogResult.Cancel
-                            DlgDropPipe.Dispose()
-                            Exit Do
-                        Case Else
-                    End Select
-                    dropPipeDiameter = DlgDropPipe.dropSize
-                    dropPipeOffset = DlgDropPipe.dropOffset
-                    dropPipeOption = DlgDropPipe.opt
-                    dropPipeDepth = DlgDropPipe.depth
-                    dropPipeElevation = DlgDropPipe.elevation
-                    DlgDropPipe.Dispose()
+                    Using DlgDropPipe As New frmDropPipe
+                        DlgDropPipe.txtDropSize.Text = thePipe.MyPipe.InnerDiameterOrWidth
+                        DlgDropPipe.txtDropOffset.Text = "1"
+                        DlgDropPipe.txtDepth.Text = "1"
+                        Select Case Util.ShowModalDialog(DlgDropPipe)
+                            Case DialogResult.Cancel
+                                Exit Do
+                            Case Else
+                        End Select
+                        dropPipeDiameter = DlgDropPipe.dropSize
+                        dropPipeOffset = DlgDropPipe.dropOffset
+                        dropPipeOption = DlgDropPipe.opt
+                        dropPipeDepth = DlgDropPipe.depth
+                        dropPipeElevation = DlgDropPipe.elevation
+                    End Using
                     alreadPromptDlgDropPipe = True
                 End If
 

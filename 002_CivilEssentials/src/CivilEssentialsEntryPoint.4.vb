@@ -161,26 +161,25 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunction("CE_PipeThicknessTable")>
     Public Function ce_PipeThicknessTable(args As ResultBuffer) As ResultBuffer
 
-        Dim frm4Selection As New frmPipeThcknessTable
+        Using frm4Selection As New frmPipeThcknessTable
 
-        '~~~~~~~~~~~~~Get Input From Lisp~~~~~~~~~~~~~~~~
-        Dim i As Integer = 0
-        ' Example: ((a b) (c d)) becomes a 2 x 2 array, with row 0 = a, b.
-        frm4Selection.DataArray = MoveResultBufferListTo2DimensionalStringArray(args, i)
+            '~~~~~~~~~~~~~Get Input From Lisp~~~~~~~~~~~~~~~~
+            Dim i As Integer = 0
+            ' Example: ((a b) (c d)) becomes a 2 x 2 array, with row 0 = a, b.
+            frm4Selection.DataArray = MoveResultBufferListTo2DimensionalStringArray(args, i)
 
-        '~~~~~~~~~~~Show Dialog~~~~~~~~~~~~~~~~~~~~~~~~~~~~
-        Application.ShowModalDialog(frm4Selection)
+            '~~~~~~~~~~~Show Dialog~~~~~~~~~~~~~~~~~~~~~~~~~~~~
+            Application.ShowModalDialog(frm4Selection)
 
-        '~~~~~~~~~~~~~~~Convert Data to Pass to Lisp~~~~~~~~~~~~~~~~~~~~~~~~~~~~
-        'If Command was "OK" then export Selected Data
-        Dim result As ResultBuffer = Nothing
-        If frm4Selection.ExitMethod = "OK" Then
-            result = Move2DimensionalStringArraytoResultBuffer(frm4Selection.DataArray)
-        End If
-        frm4Selection.Dispose()
+            '~~~~~~~~~~~~~~~Convert Data to Pass to Lisp~~~~~~~~~~~~~~~~~~~~~~~~~~~~
+            'If Command was "OK" then export Selected Data
+            If frm4Selection.ExitMethod = "OK" Then
+                Return (Move2DimensionalStringArraytoResultBuffer(frm4Selection.DataArray))
+            End If
+        End Using
 
         'if the Exit Method is Cancel, then exit and return no list.
-        Return result
+        Return Nothing
 
     End Function
 #End Region

@@ -28,23 +28,22 @@ Public Class DropPipe
                 Exit Sub
             End If
             If firstLoop = False Then
-                Dim myInputTemp As New frmDropPipe
-                ' The drop size defaults to the picked pipe's inner diameter. Offset and depth
-                ' default to 1.
-                myInputTemp.txtDropSize.Text = myRefPipe.MyPipe.InnerDiameterOrWidth
-                myInputTemp.txtDropOffset.Text = 1
-                myInputTemp.txtDepth.Text = 1
-                Dim result As DialogResult = Util.ShowModalDialog(myInputTemp)
-                If result = DialogResult.Cancel Then
-                    myInputTemp.Dispose()
-                    Exit Sub
-                End If
-                dropSize = myInputTemp.dropSize
-                dropOffset = myInputTemp.dropOffset
-                opt = myInputTemp.opt
-                depth = myInputTemp.depth
-                elevation = myInputTemp.elevation
-                myInputTemp.Dispose()
+                Using myInputTemp As New frmDropPipe
+                    ' The drop size defaults to the picked pipe's inner diameter. Offset and depth
+                    ' default to 1.
+                    myInputTemp.txtDropSize.Text = myRefPipe.MyPipe.InnerDiameterOrWidth
+                    myInputTemp.txtDropOffset.Text = 1
+                    myInputTemp.txtDepth.Text = 1
+                    Dim result As DialogResult = Util.ShowModalDialog(myInputTemp)
+                    If result = DialogResult.Cancel Then
+                        Exit Sub
+                    End If
+                    dropSize = myInputTemp.dropSize
+                    dropOffset = myInputTemp.dropOffset
+                    opt = myInputTemp.opt
+                    depth = myInputTemp.depth
+                    elevation = myInputTemp.elevation
+                End Using
                 firstLoop = True
             End If
             'find high/low point of pipe
