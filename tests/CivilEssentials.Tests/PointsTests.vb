@@ -460,7 +460,7 @@ PointCreationSettings 1A0
     Public Sub AcadConvertPutsLeftJustifiedTextAtItsInsertionPointInAttachmentPointMode()
         Dim db = Open(Survey, "@select lstAcadObjType 2", "@click cmdConvert", "all", "@close ok", "@close cancel")
         Using frm As New frmACADConvert
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
+            ShowModal(frm)
         End Using
         Dim made = Points(db).Single(Function(p) p.PointNumber > 5)
         Assert.Equal({5.0, 5.0, 100.5}, {made.Easting, made.Northing, made.Elevation})
