@@ -181,11 +181,10 @@ Partial Public Class frmExportToExcel
         CivilPipeNames = qGL_SelectedPipes.Except(qGL_LsOfUsedPipes).ToList()
         ANewPipe = CurrentPipe.ExportPipeGroup(0)
         If Not (ANewPipe Is Nothing) Then
-            Dim TempPipeInfo As PipeImportExportProcessItem = FindPipeProcessItem(ANewPipe.pipeAeccObj.Name)
-            TempPipeInfo.IsLoaded = True
-
             ' The walk ends when no connected pipe is found among the remaining candidates.
             Do Until ANewPipe Is Nothing
+                Dim TempPipeInfo As PipeImportExportProcessItem = FindPipeProcessItem(ANewPipe.pipeAeccObj.Name)
+                TempPipeInfo.IsLoaded = True
                 CurrentPipe.AddPipe(ANewPipe)
                 ' The pipe just added is dropped from the candidate list before looking for its
                 ' neighbour.
@@ -195,10 +194,6 @@ Partial Public Class frmExportToExcel
                 Else
                     ANewPipe = ANewPipe.GetUpStreamPipe(CivilPipeNames)
                 End If
-                If Not (ANewPipe Is Nothing) Then
-                    TempPipeInfo = FindPipeProcessItem(ANewPipe.pipeAeccObj.Name)
-                    TempPipeInfo.IsLoaded = True
-                End If
             Loop
         End If
     End Sub
@@ -207,20 +202,15 @@ Partial Public Class frmExportToExcel
         Dim ANewPipe As PipeRunPipe
         ANewPipe = CurrentPipe.ExportPipeGroup(0)
         If Not (ANewPipe Is Nothing) Then
-            Dim TempPipeInfo As PipeImportExportProcessItem = FindPipeProcessItem(ANewPipe.PipeName)
-            TempPipeInfo.IsLoaded = True
-
             Do Until ANewPipe Is Nothing
+                Dim TempPipeInfo As PipeImportExportProcessItem = FindPipeProcessItem(ANewPipe.PipeName)
+                TempPipeInfo.IsLoaded = True
                 CurrentPipe.AddPipe(ANewPipe)
                 RemovePipeByName(shortPipeList, ANewPipe.PipeName)
                 If GoDownStream Then
                     ANewPipe = ANewPipe.GetUpStreamPipe(shortPipeList)
                 Else
                     ANewPipe = ANewPipe.GetDownStreamPipe(shortPipeList)
-                End If
-                If Not (ANewPipe Is Nothing) Then
-                    TempPipeInfo = FindPipeProcessItem(ANewPipe.PipeName)
-                    TempPipeInfo.IsLoaded = True
                 End If
             Loop
         End If
