@@ -111,61 +111,19 @@ Public Class SelectionSetHelper
             typeVals.Add(New TypedValue(DxfCode.Operator, "<and"))
         End If
 
-        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then
-            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
-            For Each Dxf In DxfNames
-                typeVals.Add(New TypedValue(DxfCode.Start, Dxf))
-            Next
-            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.Start, DxfNames)
 
-        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then
-            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
-            For Each Layer In LayerNames
-                typeVals.Add(New TypedValue(DxfCode.LayerName, Layer))
-            Next
-            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.LayerName, LayerNames)
 
-        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then
-            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
-            For Each BlockName In BlockNames
-                typeVals.Add(New TypedValue(DxfCode.BlockName, BlockName))
-            Next
-            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.BlockName, BlockNames)
 
-        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then
-            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
-            For Each TextStyle In TextStyleNames
-                typeVals.Add(New TypedValue(DxfCode.TextStyleName, TextStyle))
-            Next
-            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.TextStyleName, TextStyleNames)
 
-        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then
-            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
-            For Each DimStyle In DimensionStyleNames
-                typeVals.Add(New TypedValue(DxfCode.DimStyleName, DimStyle))
-            Next
-            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.DimStyleName, DimensionStyleNames)
 
-        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then
-            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
-            For Each ColorIndex In ColorIndexes
-                typeVals.Add(New TypedValue(DxfCode.Color, CShort(ColorIndex)))
-            Next
-            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then AddAnyOf(typeVals, DxfCode.Color, ColorIndexes.Select(Function(ColorIndex) CShort(ColorIndex)))
 
-        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then
-            typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
-            For Each Linetype In LinetypeNames
-                typeVals.Add(New TypedValue(DxfCode.LinetypeName, Linetype))
-            Next
-            typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.LinetypeName, LinetypeNames)
 
         'Special handling for Names.. Oh my, what an arse
         If ShouldPickName Then GetNamesAnalyze(nameObjIds)
@@ -215,6 +173,17 @@ Public Class SelectionSetHelper
         End If
 
     End Function
+    ''' <summary>
+    ''' Adds the values, in order and each under the given type code, inside one &lt;or ... or&gt;
+    ''' group, so they make a single term in which any one value is enough.
+    ''' </summary>
+    Private Shared Sub AddAnyOf(Of T)(typeVals As List(Of TypedValue), typeCode As Integer, values As IEnumerable(Of T))
+        typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
+        For Each v As T In values
+            typeVals.Add(New TypedValue(typeCode, v))
+        Next
+        typeVals.Add(New TypedValue(DxfCode.Operator, "or>"))
+    End Sub
     ''' <summary>
     ''' COGO point criteria are resolved through a point group query rather than the selection
     ''' filter. The resulting point numbers are turned back into object ids.

@@ -108,74 +108,33 @@ Public Class SelectionSetHelper
         'Modifer For OR selection
         If UseOrBetweenCriteria Then
             ' Each kind of value added below becomes one term in this group, in which any one of its
-            ' values is enough. With AND, an object has to satisfy every kind; with OR, any one.
+            ' values is enough; elevations are the exception, each elevation entry being a term of
+            ' its own. With AND, an object has to satisfy every term; with OR, any one.
             tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
         Else
             tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<and"))
         End If
 
         'object names
-        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
-            For Each n As String In DxfNames
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Start, n))
-            Next
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then AddAnyOf(tvs, DxfCode.Start, DxfNames)
 
         'layer name filter
-        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
-            For Each n As String In LayerNames
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.LayerName, n))
-            Next
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then AddAnyOf(tvs, DxfCode.LayerName, LayerNames)
 
         'block name filter
-        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
-            For Each n As String In BlockNames
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.BlockName, n))
-            Next
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then AddAnyOf(tvs, DxfCode.BlockName, BlockNames)
 
         'Text style filter
-        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
-            For Each n As String In TextStyleNames
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.TextStyleName, n))
-            Next
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then AddAnyOf(tvs, DxfCode.TextStyleName, TextStyleNames)
 
         'Dim style filter
-        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
-            For Each n As String In DimensionStyleNames
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(3, n))
-            Next
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then AddAnyOf(tvs, 3, DimensionStyleNames)
 
         'Color filter
-        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
-            For Each n As String In ColorIndexes
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Color, CShort(n)))
-            Next
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then AddAnyOf(tvs, DxfCode.Color, ColorIndexes.Select(Function(n) CShort(n)))
 
         'Linetype filter
-        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
-            For Each n As String In LinetypeNames
-                tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.LinetypeName, n))
-            Next
-            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
-        End If
+        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then AddAnyOf(tvs, DxfCode.LinetypeName, LinetypeNames)
 
         'Names stuff
         If ShouldPickName Then GetNamesAnalyze(namesToSelect)
@@ -226,6 +185,18 @@ Public Class SelectionSetHelper
         Return "No objects selected."
 
     End Function
+
+    ''' <summary>
+    ''' Adds the values, in order and each under the given type code, inside one &lt;or ... or&gt;
+    ''' group, so they make a single term in which any one value is enough.
+    ''' </summary>
+    Private Shared Sub AddAnyOf(Of T)(tvs As List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue), typeCode As Integer, values As IEnumerable(Of T))
+        tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
+        For Each v As T In values
+            tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(typeCode, v))
+        Next
+        tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "or>"))
+    End Sub
 
     Private Shared Sub getCogoPtsAnalyze(ByRef cogoPtIds As List(Of Autodesk.AutoCAD.DatabaseServices.ObjectId))
 
