@@ -29,7 +29,6 @@ Module PolylineExtensions
         Dim region2Subtract As acaDb.Region = TryCast(region2.Clone, acaDb.Region)
         isInterSect2.BooleanOperation(acaDb.BooleanOperationType.BoolSubtract, region2Subtract)
 
-        Dim isEqual_2 As Boolean = (areaOrig = isInterSect2.Area)
         Dim region1_resBoolIntersect As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
         region1_resBoolIntersect.BooleanOperation(acaDb.BooleanOperationType.BoolIntersect, region2)
 
