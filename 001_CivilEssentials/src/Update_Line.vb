@@ -22,8 +22,10 @@ Class Update_Line
         _EndStation = EndStation
         _3dpoly = UpdateLine
 
-        For i = 0 To UBound(_3dpoly.Coordinates) Step 3
-            Dim ThePoint() As Double = New Double() {_3dpoly.Coordinates(i), _3dpoly.Coordinates(i + 1), _3dpoly.Coordinates(i + 2)}
+        ' Each read of Coordinates returns the whole array, so it is read once.
+        Dim coords As Object = _3dpoly.Coordinates
+        For i = 0 To UBound(coords) Step 3
+            Dim ThePoint() As Double = New Double() {coords(i), coords(i + 1), coords(i + 2)}
             _ElevPoints.Add(ThePoint)
         Next
 

@@ -22,9 +22,11 @@ Friend Class Update_Line
 		_EndStation = EndStation
 		_3dpoly = UpdateLine
 
-		For i As Integer = 0 To UBound(_3dpoly.Coordinates) Step 3
+		' Each read of Coordinates returns the whole array, so it is read once.
+		Dim coords As Object = _3dpoly.Coordinates
+		For i As Integer = 0 To UBound(coords) Step 3
 			Dim MyPoint As Double()
-			MyPoint = New Double() {_3dpoly.Coordinates(i), _3dpoly.Coordinates(i + 1), _3dpoly.Coordinates(i + 2)}
+			MyPoint = New Double() {coords(i), coords(i + 1), coords(i + 2)}
 			_ElevPoints.Add(MyPoint)
 
 		Next
