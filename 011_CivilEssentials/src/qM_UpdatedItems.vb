@@ -148,8 +148,9 @@ Module qM_UpdatedItems
 				vertexsS.Clear()
 				For Each tmpPVI As Autodesk.AECC.Interop.Land.AeccProfilePVI In Entity.PVIs
 					Dim curElev As Double = tmpPVI.Elevation
-					If vertexsS.ContainsKey((tmpPVI.Station - Entity.StartingStation) / totLength * 100) = False Then
-						vertexsS.Add((tmpPVI.Station - Entity.StartingStation) / totLength * 100, curElev)
+					Dim perD As Double = (tmpPVI.Station - Entity.StartingStation) / totLength * 100
+					If vertexsS.ContainsKey(perD) = False Then
+						vertexsS.Add(perD, curElev)
 					End If
 				Next
 				Return vertexsS
@@ -208,8 +209,9 @@ Module qM_UpdatedItems
 					leStation += solleRen_GetDist2D({polyVertices(tmpI), polyVertices(tmpI + 1)}, {polyVertices(tmpI + 3), polyVertices(tmpI + 4)})
 					' Two consecutive vertices sharing a plan position repeat a key; the first
 					' elevation is kept.
-					If vertexsS.ContainsKey(leStation / totLength * 100) = False Then
-						vertexsS.Add(leStation / totLength * 100, polyVertices(tmpI + 5))
+					Dim perD As Double = leStation / totLength * 100
+					If vertexsS.ContainsKey(perD) = False Then
+						vertexsS.Add(perD, polyVertices(tmpI + 5))
 					End If
 				Next
 
