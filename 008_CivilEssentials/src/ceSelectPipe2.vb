@@ -170,13 +170,12 @@ Public Class ceSelectPipe2
         Dim CurrentPipeIndex = lstPipe.Items.Count
         Dim CurrentPipeName As String = PipeStart.Name
         CurrentPipe = PipeStart
+        ' The start pipe is added here; each pipe after it is added as the loop steps to it.
+        qGL_SelectedPipes.Add(PipeStart)
         Dim NextDownStreamPipe As AeccPipe
         Do While CurrentPipe Is Nothing = False
             lstPipe.Items.Add("     " & CurrentPipe.Name)
             SelectedPipesList.Add(CurrentPipe)
-            If CurrentPipe Is PipeStart Then
-                qGL_SelectedPipes.Add(CurrentPipe)
-            End If
             SelectedPipesIdx = Find_Index_From_Pipe_Name(CurrentPipe.Name)
             qd_PipeIsLoaded(SelectedPipesIdx) = True ' so we don't come here a second time
 
