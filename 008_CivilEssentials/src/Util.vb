@@ -888,14 +888,10 @@ Public Class Util
                     Exit Sub
                 End Try
 
-                Dim kvp As DBDictionaryEntry
-                Dim entries As New List(Of DBDictionaryEntry)
-                For Each de As DBDictionaryEntry In GisDictionary
-                    entries.Add(de)
-                Next
-                For Each de As DBDictionaryEntry In entries
-                    kvp = de
-                    Dim key As String = kvp.Key.ToString()
+                ' The entries are copied to a list first, so removing them does not change the
+                ' collection being walked.
+                For Each de As DBDictionaryEntry In GisDictionary.Cast(Of DBDictionaryEntry)().ToList()
+                    Dim key As String = de.Key.ToString()
                     GisDictionary.GetAt(key)
                     Dim rec As Xrecord = DirectCast(currTrans.GetObject(GisDictionary.GetAt(key), OpenMode.ForWrite), Xrecord)
                     ' DBDictionary.Remove only detaches an entry, so each record is erased before
