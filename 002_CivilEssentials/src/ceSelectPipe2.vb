@@ -142,14 +142,13 @@ Public Class ceSelectPipe2
         Dim sRunName As String = BranchStartPipe.Name
         Dim PreviousPipe As AeccPipe
         CurrentPipe = BranchStartPipe
+        ' The start pipe is added here; each pipe after it is added as the loop steps to it.
+        qGL_SelectedPipes.Add(BranchStartPipe)
         While Not CurrentPipe Is Nothing
             ' The leading spaces mark a pipe row. cmdRename tells pipe rows from run headers by
             ' the first four characters.
             lstPipe.Items.Add("     " + CurrentPipe.Name)
             SelectedPipesList.Add(CurrentPipe)
-            If CurrentPipe Is BranchStartPipe Then
-                qGL_SelectedPipes.Add(CurrentPipe)
-            End If
             Index = Find_Index_From_Pipe_Name(CurrentPipe.Name)
             ' The loaded flag keeps the downstream walk and the outer loop in ListSelectedPipes
             ' from listing a pipe twice.

@@ -180,12 +180,11 @@ Public Class ceSelectPipe2
             FirstItemIndex = Me.lstPipe.Items.Count
             RunName = RunStartPipe.Name
             CurrentPipe = RunStartPipe
+            ' The start pipe is added here; each pipe after it is added as the loop steps to it.
+            Me.qGL_SelectedPipes.Add(RunStartPipe)
             Do Until CurrentPipe Is Nothing
                 Me.lstPipe.Items.Add("     " & CurrentPipe.Name)
                 SelectedPipesList.Add(CurrentPipe)
-                If CurrentPipe Is RunStartPipe Then
-                    Me.qGL_SelectedPipes.Add(CurrentPipe)
-                End If
 
                 ' Never -1 here: the start comes from the selection and each step down only
                 ' follows pipes found in PipeNames.
