@@ -154,22 +154,22 @@ Public Class frmVolumeBySlice
 
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtFrom"))
-        qGL_RetVal.Add(New TypedValue(5001, txtFrom.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtFrom.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtTo"))
-        qGL_RetVal.Add(New TypedValue(5001, txtTo.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtTo.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtIncrement"))
-        qGL_RetVal.Add(New TypedValue(5001, txtIncrement.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtIncrement.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
         qGL_RetVal.Add(New TypedValue(5016, -1))
         qGL_RetVal.Add(New TypedValue(5005, "txtGridSpacing"))
-        qGL_RetVal.Add(New TypedValue(5001, txtGridSpacing.Value))
+        qGL_RetVal.Add(New TypedValue(5001, CDbl(txtGridSpacing.Value)))
         qGL_RetVal.Add(New TypedValue(5017, -1))
 
         qGL_RetVal.Add(New TypedValue(5016, -1))

@@ -168,22 +168,22 @@ Public Class frmVolumeBySlice
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtFrom"))
         ' Decimal control values are returned as Lisp reals.
-        qGL_RetVal.Add(New TypedValue(LispDataType.Real, txtFrom.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Real, CDbl(txtFrom.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtTo"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Real, txtTo.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Real, CDbl(txtTo.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtIncrement"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Real, txtIncrement.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Real, CDbl(txtIncrement.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtGridSpacing"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Real, txtGridSpacing.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Real, CDbl(txtGridSpacing.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
