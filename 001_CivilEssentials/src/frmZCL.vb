@@ -7,7 +7,13 @@ Imports Autodesk.AutoCAD.Runtime
 ''' </summary>
 Public Class frmZCL
     Public ReturnValue As New ResultBuffer()
+    Private confirmed As Boolean = False
     Private Sub frmZCL_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    End Sub
+
+    Private Sub frmZCL_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If Not confirmed Then ReturnValue = Nothing
+        confirmed = False
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
@@ -27,6 +33,7 @@ Public Class frmZCL
         ceResultBuffer.AddBooleanToResult(ReturnValue, "adddescriptor", chkAddDescriptor.Checked)
         ceResultBuffer.AddBooleanToResult(ReturnValue, "addoffset", chkAddOffset.Checked)
         ceResultBuffer.AddStringToResult(ReturnValue, "returncode", "OK")
+        confirmed = True
         Me.Close()
     End Sub
     ''' <summary>

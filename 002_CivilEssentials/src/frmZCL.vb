@@ -2,13 +2,19 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Public Class frmZCL
 
     ''' <summary>
-    ''' Nothing after Cancel; a new tagged buffer after OK. Closing the window any other way leaves
-    ''' whatever the caller set.
+    ''' Nothing after Cancel or any other close; a new tagged buffer after OK.
     ''' </summary>
     Public ReturnValue As New ResultBuffer
 
+    Private confirmed As Boolean = False
+
     Private Sub frmZCL_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
+    End Sub
+
+    Private Sub frmZCL_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If Not confirmed Then ReturnValue = Nothing
+        confirmed = False
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
@@ -27,6 +33,7 @@ Public Class frmZCL
         Call ceResultBuffer.AddBooleanToResult(ReturnValue, "adddescriptor", chkAddDescriptor.Checked)
         Call ceResultBuffer.AddBooleanToResult(ReturnValue, "addoffset", chkAddOffset.Checked)
         Call ceResultBuffer.AddStringToResult(ReturnValue, "returncode", "OK")
+        confirmed = True
         Me.Close()
     End Sub
 

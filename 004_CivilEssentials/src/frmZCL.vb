@@ -12,9 +12,16 @@ Public Class frmZCL
     ''' </summary>
     Public ReturnValue As New acdb.ResultBuffer
 
+    Private confirmed As Boolean = False
+
 
     Private Sub frmZCL_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
+    End Sub
+
+    Private Sub frmZCL_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If Not confirmed Then ReturnValue = Nothing
+        confirmed = False
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
@@ -40,6 +47,7 @@ Public Class frmZCL
         ' Written only on OK, so it marks the buffer as a confirmed result.
         ceResultBuffer.AddStringToResult(ReturnValue, "returncode", "OK")
 
+        confirmed = True
         Me.Close()
 
     End Sub

@@ -666,6 +666,17 @@ PointGroup 302
     End Sub
 
     <Fact>
+    Public Sub ZFromCentrelineDialogClosedWithoutOkGivesNil()
+        host = Start()
+        ' the earlier confirmed answers come back in; the window is closed, not confirmed
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@close cancel", "")))
+        Assert.Equal("nil", Lisp("(net_frmZCL (""returncode"" ""OK"") (""deltagrade"" 2.0))"))
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "@click cmdOk", "")))
+        Assert.Contains("(""returncode"" ""OK"")", Lisp("(net_frmZCL (""deltagrade"" 2.0))"))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub ProfileStationsAreClassifiedAlongTangentsAndCurves()
         host = Start()
         Dim fg = Named(Of Profile)("Main FG")
