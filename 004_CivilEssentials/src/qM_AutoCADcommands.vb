@@ -106,7 +106,7 @@ Module qM_AutoCADcommands
         getPointOptions.UseBasePoint = True
         getPointOptions.BasePoint = q_ptBase
 
-        getPointOptions.Message = vbLf & "Enter the start point of the line: "
+        getPointOptions.Message = vbLf & q_Message
 
         Dim ptRes As PromptPointResult = acDoc.Editor.GetPoint(getPointOptions)
         Dim ptWcsLl As Point3d = ptRes.Value
