@@ -64,6 +64,7 @@ Module RegistryFunctions
             ErrorDetails = ex
             strKeyData = Nothing
         Finally
+            If Not moSubKey Is Nothing Then moSubKey.Close()
         End Try
 
         Return strKeyData
@@ -97,7 +98,7 @@ Module RegistryFunctions
         End If
 
         Try
-            moSubKey = moRegKey.OpenSubKey(strRegKeyPath)
+            moSubKey = moRegKey.OpenSubKey(strRegKeyPath, True)
             If moSubKey Is Nothing Then
                 ' CreateSubKey builds any missing keys along the path, so a first write can create
                 ' the whole path.
@@ -113,16 +114,18 @@ Module RegistryFunctions
             ErrorDetails = ex
             blnRecorded = False
         Finally
+            If Not moSubKey Is Nothing Then moSubKey.Close()
         End Try
 
     End Sub
 
     ''' <summary>
-    ''' Every result other than Vista or 7, including "Failed" and "", selects HKEY_LOCAL_MACHINE.
+    ''' Every result other than Vista, 7 or 10, including "Failed" and "", selects
+    ''' HKEY_LOCAL_MACHINE.
     ''' </summary>
     Public Function GetFlexLMRootLocation() As String
 
-        If getVersion() = "Windows Vista" Or getVersion() = "Windows 7" Then
+        If getVersion() = "Windows Vista" Or getVersion() = "Windows 7" Or getVersion() = "Windows 10" Then
             Return "HKEY_CURRENT_USER"
         Else
             Return "HKEY_LOCAL_MACHINE"
@@ -155,12 +158,15 @@ Module RegistryFunctions
                         If os.Version.Minor = 0 Then Return "Windows 2000"
                         If os.Version.Minor = 1 Then Return "Windows XP"
                         Return "Windows Server 2003"
-                    ' Any major version 6 gives "Windows Vista", so every 6.x system uses
-                    ' HKEY_CURRENT_USER.
+                    ' Version 6.1 gives "Windows 7" and any other major version 6 gives
+                    ' "Windows Vista", so every 6.x system uses HKEY_CURRENT_USER.
                     Case 6
+                        If os.Version.Minor = 1 Then Return "Windows 7"
                         Return "Windows Vista"
                     Case 7
                         Return "Windows 7"
+                    Case Is >= 10
+                        Return "Windows 10"
                 End Select
             ' Non-Windows platforms return "Failed", while unmatched Windows versions return "".
             Case Else

@@ -96,9 +96,9 @@ Module RegistryFunctions
     End Sub
 
     Public Function GetFlexLMRootLocation() As String
-        ' Any NT 6.x reports "Windows Vista" from getVersion, so Vista, 7, 8 and 8.1 all give
-        ' HKEY_CURRENT_USER; everything else gives HKEY_LOCAL_MACHINE.
-        If getVersion() = "Windows Vista" Or getVersion() = "Windows 7" Then
+        ' NT 6.1 reports "Windows 7", any other NT 6.x "Windows Vista" and NT 10 "Windows 10", so
+        ' Vista, 7, 8, 8.1 and 10 give HKEY_CURRENT_USER; everything else gives HKEY_LOCAL_MACHINE.
+        If getVersion() = "Windows Vista" Or getVersion() = "Windows 7" Or getVersion() = "Windows 10" Then
             Return "HKEY_CURRENT_USER"
         Else
             Return "HKEY_LOCAL_MACHINE"
@@ -129,8 +129,11 @@ Module RegistryFunctions
                             Return "Windows Server 2003"
                         ' All 6.x versions land here. Without an application manifest, later
                         ' Windows also reports 6.2 through Environment.OSVersion.
-                        Case 6 : Return "Windows Vista"
+                        Case 6
+                            If .Version.Minor = 1 Then Return "Windows 7"
+                            Return "Windows Vista"
                         Case 7 : Return "Windows 7"
+                        Case Is >= 10 : Return "Windows 10"
                     End Select
                 Case Else : Return "Failed"
             End Select
