@@ -24,7 +24,7 @@ Module RegistryFunctions
 
     Public Function GetRegistryString(ByVal strRootKey As String, ByVal strRegKeyPath As String, ByVal ValueName As String) As String
         Dim objKey As RegistryKey 'instance of the registry base object object
-        Dim objSubKey As RegistryKey
+        Dim objSubKey As RegistryKey = Nothing
         Dim objRootKey As RegistryKey 'base root key
 
         'set root key
@@ -55,11 +55,12 @@ Module RegistryFunctions
         Catch ex As Exception 'UnauthorizedAccessException
             Return Nothing
         Finally
+            If Not objSubKey Is Nothing Then objSubKey.Close()
         End Try
     End Function
 
     Public Sub WriteRegistryString(ByVal strRootKey As String, ByVal strRegKeyPath As String, ByVal strRegSubKey As String, ByRef varRegData As String)
-        Dim objKey As RegistryKey
+        Dim objKey As RegistryKey = Nothing
         Dim objRootKey As RegistryKey 'base root key
 
         'set root key
@@ -75,9 +76,9 @@ Module RegistryFunctions
             objRootKey = Registry.CurrentConfig
         End If
 
-        ' Every failure, including access denied, ends silently with no signal to the caller.
+        ' Failures, including access denied, are passed on to the caller.
         Try
-            objKey = objRootKey.OpenSubKey(strRegKeyPath)
+            objKey = objRootKey.OpenSubKey(strRegKeyPath, True)
             If objKey Is Nothing Then
                 ' CreateSubKey also creates any missing parent keys.
                 objKey = objRootKey.CreateSubKey(strRegKeyPath)
@@ -90,8 +91,9 @@ Module RegistryFunctions
                 Return
             End If
         Catch ex As Exception
-            Return
+            Throw
         Finally
+            If Not objKey Is Nothing Then objKey.Close()
         End Try
     End Sub
 
