@@ -421,6 +421,7 @@ Partial Public Class PipeEdit
             Me.Rows.Clear()
             If SelectForm Is Nothing Then
                 MsgBox("Error - the select form has not been set inside the PipeEditor. Please contact support")
+                AllowProcessRowChangedEvent = True
                 Exit Sub
             End If
             If doc Is Nothing Then

@@ -514,6 +514,7 @@ Partial Public Class PipeEdit
 
             If SelectForm Is Nothing Then
                 MsgBox("Error - the select form has not been set inside the PipeEditor. Please contact support")
+                AllowProcessRowChangedEvent = True
                 Exit Sub
             End If
 
