@@ -142,9 +142,9 @@ Module StructureExtensions
     ''' <remarks></remarks>
     Public Function GetPipeSpanWithNullStructures(ByVal oStructure As [Structure], ByRef rsBuffer As ResultBuffer, ByRef currentPipeNum As Integer, ByVal isUpStream As Boolean) As ResultBuffer
 
-        ' The first matching pipe is keyed "Pipe" & currentPipeNum and every later one "Pipe" &
-        ' currentPipeNum + 1. With currentPipeNum 3, the first inflowing pipe is Pipe3 and any
-        ' others are Pipe4.
+        ' The first matching pipe is keyed "Pipe" & currentPipeNum and each later one takes the
+        ' next number. With currentPipeNum 3, the first inflowing pipe is Pipe3 and the others
+        ' are Pipe4, Pipe5 and so on.
         Dim one = True
         If isUpStream Then
             For i As Integer = 0 To oStructure.ConnectedPipesCount - 1
@@ -162,9 +162,9 @@ Module StructureExtensions
                     Else
                         If oStructure.IsConnectedPipeFlowingIn(i) Then
                             Dim oPipe As Pipe = CType(oStructure.ConnectedPipe(i).GetObject(OpenMode.ForRead), Pipe)
-                            ' & binds looser than +, so this is "Pipe" & (currentPipeNum + 1).
-                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum + 1), oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, (currentPipeNum + 1), isUpStream)
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum), oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -180,8 +180,9 @@ Module StructureExtensions
                     Else
                         If oStructure.IsConnectedPipeFlowingOut(i) Then
                             Dim oPipe As Pipe = CType(oStructure.ConnectedPipe(i).GetObject(OpenMode.ForRead), Pipe)
-                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum + 1), oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, (currentPipeNum + 1), isUpStream)
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum), oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -219,8 +220,9 @@ Module StructureExtensions
                         one = False
                     Else
                         If oStructure.IsConnectedPipeFlowingIn(i) Then
-                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum + 1), oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, (currentPipeNum + 1), isUpStream)
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum), oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -235,8 +237,9 @@ Module StructureExtensions
                         one = False
                     Else
                         If oStructure.IsConnectedPipeFlowingOut(i) Then
-                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum + 1), oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, (currentPipeNum + 1), isUpStream)
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, ("Pipe" & currentPipeNum), oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If

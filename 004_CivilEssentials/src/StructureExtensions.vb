@@ -118,8 +118,8 @@ Module StructureExtensions
     <System.Runtime.CompilerServices.Extension()>
     Public Function GetPipeSpanWithNullStructures(ByVal oStructure As [Structure], ByRef rsBuffer As ResultBuffer, ByRef currentPipeNum As Integer, ByVal isUpStream As Boolean) As ResultBuffer
 
-        ' Only the first matching pipe is keyed with currentPipeNum. Every later matching pipe is
-        ' keyed with currentPipeNum + 1, and currentPipeNum itself is never changed here.
+        ' Only the first matching pipe is keyed with currentPipeNum. Each later matching pipe takes
+        ' the next number, and the caller's counter advances with it.
         Dim firstPipeFound As Boolean = True
         ' Up stream follows pipes flowing into the structure; down stream follows pipes flowing
         ' out.
@@ -138,8 +138,9 @@ Module StructureExtensions
                         If oStructure.IsConnectedPipeFlowingIn(i) Then
                             Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
                             Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            currentPipeNum += 1
+                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -158,8 +159,9 @@ Module StructureExtensions
                         If oStructure.IsConnectedPipeFlowingOut(i) Then
                             Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
                             Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            currentPipeNum += 1
+                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
 
                         End If
                     End If
@@ -193,8 +195,9 @@ Module StructureExtensions
                     Else
                         If oStructure.IsConnectedPipeFlowingIn(i) Then
 
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            currentPipeNum += 1
+                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -212,8 +215,9 @@ Module StructureExtensions
                     Else
                         If oStructure.IsConnectedPipeFlowingOut(i) Then
 
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            currentPipeNum += 1
+                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
 
                         End If
                     End If

@@ -135,11 +135,11 @@ Module StructureExtensions
                             Dim oPipe As Pipe
                             oPipe = CType(oPipeId.GetObject(OpenMode.ForRead), Pipe)
 
-                            ' Concatenation binds looser than addition, so this is "Pipe" & (n +
-                            ' 1). With currentPipeNum = 3 the key is "Pipe4". Every later matching
-                            ' pipe gets that same number, and the caller's counter is not changed.
-                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            ' Each later matching pipe takes the next number, and the caller's
+                            ' counter advances with it.
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -161,8 +161,9 @@ Module StructureExtensions
                             Dim oPipe As Pipe
                             oPipe = CType(oPipeId.GetObject(OpenMode.ForRead), Pipe)
 
-                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -192,8 +193,9 @@ Module StructureExtensions
                         IsFirstPipe = False
                     Else
                         If oStructure.IsConnectedPipeFlowingIn(i) Then
-                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If
@@ -210,8 +212,9 @@ Module StructureExtensions
                         IsFirstPipe = False
                     Else
                         If oStructure.IsConnectedPipeFlowingOut(i) Then
-                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum + 1, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum + 1, isUpStream)
+                            currentPipeNum += 1
+                            ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                         End If
                     End If
                 End If

@@ -193,6 +193,26 @@ Pipe 111
         Assert.Equal(96.8, p(1).HydraulicGradeLineUp)
         Assert.Equal("0", Lisp("(CE_UpdatePipeInfo #101 ""ENDPOINT"" (50.0 0.0 96.85))"))
     End Sub
+    <Fact>
+    Public Sub PipeSpanUpStreamNumbersEachPipeFlowingIntoTheStructure()
+        ' MH2 takes P1 from MH1 and two pipes from open ends
+        Open(Storm & "Pipe 112
+  Name = P3
+  NetworkId = #100
+  StartPoint = 50,30,97.0
+  EndPoint = 50,0,96.7
+  EndStructureId = #102
+  SizeName = 300 mm Concrete Pipe
+Pipe 113
+  Name = P4
+  NetworkId = #100
+  StartPoint = 50,-30,97.0
+  EndPoint = 50,0,96.7
+  EndStructureId = #102
+  SizeName = 300 mm Concrete Pipe
+")
+        Assert.Equal("((""StartStructure"" <Entity name: 102>) (""Pipe1"" <Entity name: 110>) (""EndStructure1"" <Entity name: 101>) (""Pipe2"" <Entity name: 112>) (""Pipe3"" <Entity name: 113>))", Lisp("(ce_pipeSpanningUpStream ""MH2"")"))
+    End Sub
 
     <Fact>
     Public Sub ResizeBySwapPartTakesTheFamilySizeThatFitsAndKeepsTheInverts()
