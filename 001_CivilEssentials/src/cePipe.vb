@@ -231,7 +231,7 @@ Public Class cePipe
                 ddebug(1, $"cePipe.New unrecognize object.")
             End If
         Catch ex As System.Exception
-            ddebug(1, $"cePipe.New Error:{ex.Message}\n\r{ex.StackTrace}")
+            ddebug(1, $"cePipe.New Error:{ex.Message}{ControlChars.CrLf}{ex.StackTrace}")
             Throw ex
         End Try
 

@@ -252,7 +252,7 @@ Public Class cePipe
                 DebugProc.ddebug(1, $"cePipe.New unrecognize object.")
             End If
         Catch ex As System.Exception
-            DebugProc.ddebug(1, $"cePipe.New Error:{ex.Message}\n\r{ex.StackTrace}")
+            DebugProc.ddebug(1, $"cePipe.New Error:{ex.Message}{ControlChars.CrLf}{ex.StackTrace}")
             Throw ex
         End Try
         DebugProc.ddebug(1, $">cePipe.New")

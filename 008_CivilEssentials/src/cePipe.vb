@@ -178,7 +178,7 @@ Public Class cePipe
                 DebugProc.ddebug(1, String.Format("cePipe.New unrecognize object."))
             End If
         Catch ex As Exception
-            DebugProc.ddebug(1, String.Format("cePipe.New Error:{0}\n\r{1}", ex.Message, ex.StackTrace))
+            DebugProc.ddebug(1, String.Format("cePipe.New Error:{0}" & ControlChars.CrLf & "{1}", ex.Message, ex.StackTrace))
             Throw ex
         End Try
         DebugProc.ddebug(1, String.Format(">cePipe.New"))
