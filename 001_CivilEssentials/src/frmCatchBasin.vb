@@ -60,10 +60,10 @@ Public Class frmCatchBasin
         For Each partfamilyitem In thePartList.StructureList
             Me.ComboBoxStructurePartFamily.Items.Add(partfamilyitem)
         Next
-        ' Setting index 0 throws if the parts list has no structure families. Every later
+        ' A parts list with no structure families leaves both boxes empty. Every later
         ' TryCast(...).ObjId in cmdOk_Click depends on this cascade having selected an item in
         ' each family and size box.
-        Me.ComboBoxStructurePartFamily.SelectedIndex = 0
+        If Me.ComboBoxStructurePartFamily.Items.Count > 0 Then Me.ComboBoxStructurePartFamily.SelectedIndex = 0
 
         ' Both structure family boxes hold the same PartFamilyItem objects. Sizes loaded for one
         ' family are therefore already cached when the same family is picked in the other box.
@@ -72,7 +72,7 @@ Public Class frmCatchBasin
         For Each partfamilyitem2 In thePartList.StructureList
             Me.ComboBoxStructurePartFamilyBreak.Items.Add(partfamilyitem2)
         Next
-        Me.ComboBoxStructurePartFamilyBreak.SelectedIndex = 0
+        If Me.ComboBoxStructurePartFamilyBreak.Items.Count > 0 Then Me.ComboBoxStructurePartFamilyBreak.SelectedIndex = 0
 
     End Sub
 

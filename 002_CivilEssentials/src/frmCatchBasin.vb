@@ -67,18 +67,18 @@ Public Class frmCatchBasin
 
         Dim selectedItem As PartsListItem = TryCast(ComboBoxStructurePartsList.SelectedItem, PartsListItem)
         ComboBoxStructurePartFamily.Items.Clear()
-        ' Both structure family combos are filled from one parts list. Setting index 0 needs at
-        ' least one structure family and cascades into the size handler.
+        ' Both structure family combos are filled from one parts list. Setting index 0 cascades
+        ' into the size handler; a parts list with no structure families leaves them empty.
         For Each myPartFamilyItem As PartFamilyItem In selectedItem.StructureList
             ComboBoxStructurePartFamily.Items.Add(myPartFamilyItem)
         Next
-        ComboBoxStructurePartFamily.SelectedIndex = 0
+        If ComboBoxStructurePartFamily.Items.Count > 0 Then ComboBoxStructurePartFamily.SelectedIndex = 0
 
         ComboBoxStructurePartFamilyBreak.Items.Clear()
         For Each myPartFamilyItem As PartFamilyItem In selectedItem.StructureList
             ComboBoxStructurePartFamilyBreak.Items.Add(myPartFamilyItem)
         Next
-        ComboBoxStructurePartFamilyBreak.SelectedIndex = 0
+        If ComboBoxStructurePartFamilyBreak.Items.Count > 0 Then ComboBoxStructurePartFamilyBreak.SelectedIndex = 0
 
     End Sub
 

@@ -24,8 +24,8 @@ Public Class frmNetworkPartValues
             ComboBoxPipePartList.Items.Add(list)
         Next
         ' Setting index 0 raises SelectedIndexChanged, which fills the family and size boxes in
-        ' turn. So partsLists needs at least one item, each list needs at least one family, and
-        ' each family needs at least one size, or a SelectedIndex = 0 throws.
+        ' turn. So partsLists needs at least one item, each list needs at least one pipe family,
+        ' and each family needs at least one size, or a SelectedIndex = 0 throws.
         ComboBoxStructurePartsList.SelectedIndex = 0
         ComboBoxPipePartList.SelectedIndex = 0
     End Sub
@@ -38,7 +38,7 @@ Public Class frmNetworkPartValues
         For Each part In partsList.StructureList
             ComboBoxStructurePartFamily.Items.Add(part)
         Next
-        ComboBoxStructurePartFamily.SelectedIndex = 0
+        If ComboBoxStructurePartFamily.Items.Count > 0 Then ComboBoxStructurePartFamily.SelectedIndex = 0
     End Sub
     Private Sub ComboBoxPipePartList_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxPipePartList.SelectedIndexChanged
         'Update list of pipe part family

@@ -78,15 +78,15 @@ Public Class frmCatchBasin
         For Each i As PartFamilyItem In li.StructureList
             ComboBoxStructurePartFamily.Items.Add(i)
         Next
-        ' Every family and size combo takes index 0 after a refill, so a parts list, family or
-        ' size list with no entries throws here.
-        ComboBoxStructurePartFamily.SelectedIndex = 0
+        ' Every family and size combo takes index 0 after a refill, so a family or size list with
+        ' no entries throws here; a parts list with no structure families leaves them empty.
+        If ComboBoxStructurePartFamily.Items.Count > 0 Then ComboBoxStructurePartFamily.SelectedIndex = 0
 
         ComboBoxStructurePartFamilyBreak.Items.Clear()
         For Each i As PartFamilyItem In li.StructureList
             ComboBoxStructurePartFamilyBreak.Items.Add(i)
         Next
-        ComboBoxStructurePartFamilyBreak.SelectedIndex = 0
+        If ComboBoxStructurePartFamilyBreak.Items.Count > 0 Then ComboBoxStructurePartFamilyBreak.SelectedIndex = 0
 
     End Sub
 

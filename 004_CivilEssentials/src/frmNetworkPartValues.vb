@@ -33,9 +33,8 @@ Public Class frmNetworkPartValues
         For Each partFamilyItem In partsList.StructureList
             ComboBoxStructurePartFamily.Items.Add(partFamilyItem)
         Next
-        ' Selecting the first family refills the size box through its handler. A parts list with
-        ' no structure families throws here.
-        ComboBoxStructurePartFamily.SelectedIndex = 0
+        ' Selecting the first family refills the size box through its handler.
+        If ComboBoxStructurePartFamily.Items.Count > 0 Then ComboBoxStructurePartFamily.SelectedIndex = 0
 
     End Sub
 

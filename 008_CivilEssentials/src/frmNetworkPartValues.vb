@@ -35,7 +35,7 @@ Public Class frmNetworkPartValues
         For Each structureItem As PartFamilyItem In selectedItem.StructureList
             ComboBoxStructurePartFamily.Items.Add(structureItem)
         Next
-        ComboBoxStructurePartFamily.SelectedIndex = 0
+        If ComboBoxStructurePartFamily.Items.Count > 0 Then ComboBoxStructurePartFamily.SelectedIndex = 0
     End Sub
 
     Private Sub ComboBoxPipePartList_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxPipePartList.SelectedIndexChanged

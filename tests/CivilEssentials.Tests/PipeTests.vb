@@ -448,6 +448,33 @@ AttributeReference
     End Sub
 
     <Fact>
+    Public Sub CatchBasinOpensOnAPartsListWithoutStructures()
+        Open("PartsList 140
+  Name = Pipes Only
+PartFamily 141
+  Name = Concrete Pipe
+  Domain = Pipe
+  Shape = Circular
+  Guid = B1B2C3D4-0001-4000-8000-000000000001
+PartSize 142
+  Name = 300 mm Concrete Pipe
+PartsList 150
+  Name = Full
+PartFamily 153
+  Name = Concentric Cylindrical Structure
+  Domain = Structure
+  Shape = Cylindrical
+  Guid = B1B2C3D4-0004-4000-8000-000000000004
+PartSize 154
+  Name = 1200 mm dia Concentric Cylindrical Structure
+TinSurface 120
+  Name = EG
+  Vertices = -10,-10,101; 110,-10,101; 110,10,101; -10,10,101
+" & Storm, "@select ComboBoxStructurePartsList 1", "@select ComboBoxPipePartFamily 0", "@select ComboBoxStructurePartFamily 0", "@select cboSurface EG", "@click cmdOk", "@close cancel")
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorCatchBasinPipeAndStructureCmd """")"))
+    End Sub
+
+    <Fact>
     Public Sub PipeEditorListsEachPipeOnceWhenTheSelectionHoldsAStructure()
         Dim db = Open(Storm)
         Dim names As New List(Of String)
