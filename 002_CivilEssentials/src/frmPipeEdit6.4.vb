@@ -78,10 +78,9 @@ Partial Public Class frmPipeEdit6
     End Sub
 
     Private Sub cmdBulkAdjust_Click(sender As Object, e As EventArgs) Handles cmdBulkAdjust.Click
-        Dim a3dForm As frmPipeEditRaiseNetwork
         Dim Percent As Double
         Dim bStructs As Boolean
-        a3dForm = New frmPipeEditRaiseNetwork
+        Using a3dForm As New frmPipeEditRaiseNetwork
         a3dForm.ShowDialog()
         ' The network is changed only when the dialog returns OK.
         If a3dForm.ReturnCode = "OK" Then
@@ -89,6 +88,7 @@ Partial Public Class frmPipeEdit6
             bStructs = a3dForm.AdjustStructures
             PipeEdit.PipeEditTable.RaiseOrLowerNetwork(Percent, bStructs)
         End If
+        End Using
     End Sub
 
     Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl1.SelectedIndexChanged
@@ -144,8 +144,7 @@ Partial Public Class frmPipeEdit6
             End Try
 
             ' These sentinels let the first pipe set both the maximum and the minimum. With no
-            ' connected pipes they stay in place, and the stored drop is MinValue minus MaxValue,
-            ' which overflows to negative infinity.
+            ' connected pipes they stay in place, and the drops below are set to zero.
             MaxDropProjecte = Double.MinValue
             MinDropProjected = Double.MaxValue
             MaxDropCenter = Double.MinValue
@@ -233,8 +232,13 @@ Partial Public Class frmPipeEdit6
             Debug.WriteLine("Min Invert Center: " + MinDropCenter.ToString("0.0000"))
             Debug.WriteLine("Max Invert Projected: " + MaxDropProjecte.ToString("0.0000"))
             Debug.WriteLine("Min Invert Projected: " + MinDropProjected.ToString("0.0000"))
-            row.Cells(structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = MaxDropCenter - MinDropCenter
-            row.Cells(structureEditStartStructDropDGVTextBoxColumn.Index).Value = MaxDropProjecte - MinDropProjected
+            If MaxDropCenter < MinDropCenter Then
+                row.Cells(structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = 0
+                row.Cells(structureEditStartStructDropDGVTextBoxColumn.Index).Value = 0
+            Else
+                row.Cells(structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = MaxDropCenter - MinDropCenter
+                row.Cells(structureEditStartStructDropDGVTextBoxColumn.Index).Value = MaxDropProjecte - MinDropProjected
+            End If
         Next
 
     End Sub

@@ -76,13 +76,14 @@ Partial Public Class frmPipeEdit6
 
     Private Sub cmdBulkAdjust_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBulkAdjust.Click
 
-        Dim frmPipeEditRaiseNetwork1 As frmPipeEditRaiseNetwork = New frmPipeEditRaiseNetwork
+        Using frmPipeEditRaiseNetwork1 As frmPipeEditRaiseNetwork = New frmPipeEditRaiseNetwork
 
         frmPipeEditRaiseNetwork1.ShowDialog()
         ' The network is changed only when the dialog returns "OK".
         If frmPipeEditRaiseNetwork1.ReturnCode = "OK" Then
             Me.PipeEdit.PipeEditTable.RaiseOrLowerNetwork(frmPipeEditRaiseNetwork1.AdjustAmount, frmPipeEditRaiseNetwork1.AdjustStructures)
         End If
+        End Using
     End Sub
 
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
@@ -132,8 +133,7 @@ Partial Public Class frmPipeEdit6
             End Try
 
             ' The maximum starts at the lowest double and the minimum at the highest, so the first
-            ' pipe sets both. With no connected pipes, the cells receive Double.MinValue -
-            ' Double.MaxValue, which overflows to negative infinity.
+            ' pipe sets both. With no connected pipes, the drops below are set to zero.
             Dim MaximumStructureProjectedInvertDrop As Double = Double.MinValue
             Dim MinimumStructureProjectedInvertDrop As Double = Double.MaxValue
 
@@ -197,8 +197,13 @@ Partial Public Class frmPipeEdit6
             Next
             ' Drop is the spread between the highest and lowest connected invert. Example: inverts
             ' of 100.50, 100.20 and 100.35 give 0.30.
-            row.Cells(Me.structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = MaximumStructureCenterInvertDrop - MinimumStructureCenterInvertDrop
-            row.Cells(Me.structureEditStartStructDropDGVTextBoxColumn.Index).Value = MaximumStructureProjectedInvertDrop - MinimumStructureProjectedInvertDrop
+            If MaximumStructureCenterInvertDrop < MinimumStructureCenterInvertDrop Then
+                row.Cells(Me.structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = 0
+                row.Cells(Me.structureEditStartStructDropDGVTextBoxColumn.Index).Value = 0
+            Else
+                row.Cells(Me.structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = MaximumStructureCenterInvertDrop - MinimumStructureCenterInvertDrop
+                row.Cells(Me.structureEditStartStructDropDGVTextBoxColumn.Index).Value = MaximumStructureProjectedInvertDrop - MinimumStructureProjectedInvertDrop
+            End If
         Next
     End Sub
     Private Shared Sub CheckForMinMaxValues(ByVal pipeInvertCenter As Double, ByVal pipeInvertProjected As Double, _

@@ -165,7 +165,7 @@ Partial Public Class frmPipeEdit6
 #Region "Show Inv Elev Form"
     Private Sub cmdBulkAdjust_Click(sender As Object, e As EventArgs) Handles cmdBulkAdjust.Click
 
-        Dim frmrs As New frmPipeEditRaiseNetwork
+        Using frmrs As New frmPipeEditRaiseNetwork
 
         frmrs.ShowDialog()
 
@@ -179,6 +179,7 @@ Partial Public Class frmPipeEdit6
             RaiseStructures = frmrs.AdjustStructures
             PipeEdit.PipeEditTable.RaiseOrLowerNetwork(ElevationChangeAmount, RaiseStructures)
         End If
+        End Using
     End Sub
 #End Region
 
@@ -235,7 +236,7 @@ Partial Public Class frmPipeEdit6
             Dim TempPipeName As String
             Dim FoundInTable As Boolean
             ' These are seeded with opposite extremes so the first checked pipe sets each range.
-            ' If no pipe is checked, the subtraction below gives negative infinity.
+            ' If no pipe is checked, the drops below are set to zero.
             Dim MaxInvertProjected As Double = Double.MinValue
             Dim MinInvertProjected As Double = Double.MaxValue
             Dim MaxInvertCenter As Double = Double.MinValue
@@ -291,8 +292,13 @@ Partial Public Class frmPipeEdit6
             Next
             ' The drop is the spread of inverts where pipes meet this structure. For example,
             ' inverts 98.5, 99.2 and 97.9 give 1.3.
-            row.Cells(structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = MaxInvertCenter - MinInvertCenter
-            row.Cells(structureEditStartStructDropDGVTextBoxColumn.Index).Value = MaxInvertProjected - MinInvertProjected
+            If MaxInvertCenter < MinInvertCenter Then
+                row.Cells(structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = 0
+                row.Cells(structureEditStartStructDropDGVTextBoxColumn.Index).Value = 0
+            Else
+                row.Cells(structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value = MaxInvertCenter - MinInvertCenter
+                row.Cells(structureEditStartStructDropDGVTextBoxColumn.Index).Value = MaxInvertProjected - MinInvertProjected
+            End If
         Next
 
 

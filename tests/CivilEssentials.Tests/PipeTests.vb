@@ -182,6 +182,17 @@ Pipe 111
         Assert.Equal(1.1, CDbl(drop), 6) ' P1 ends at MH2 at 97.50, P2 starts there at 96.40
     End Sub
     <Fact>
+    Public Sub PipeEditorShowsADropOfZeroAtAPipeEndWithoutAStructure()
+        Dim db = Open(Storm.Replace("  StartStructureId = #101" & vbLf, "")) ' P1 starts at no structure
+        Dim drops As Object() = Nothing
+        Editor(db, Sub(frm)
+                       frm.TabControl1.SelectedIndex = 1
+                       Dim r = frm.DataGridViewStructures.Rows(0) ' P1's start: no structure, so no connected pipes
+                       drops = {r.Cells(frm.structureEditStartStructDropCenterDGVTextBoxColumn.Index).Value, r.Cells(frm.structureEditStartStructDropDGVTextBoxColumn.Index).Value}
+                   End Sub, &H110)
+        Assert.Equal({0.0, 0.0}, drops.Select(Function(d) CDbl(d)))
+    End Sub
+    <Fact>
     Public Sub PipeApiMovesAPipeEndSetsGradeLinesAndWalksTheRun()
         Dim db = Open(Storm)
         Assert.Equal("1", Lisp("(CE_UpdatePipeInfo #110 ""ENDPOINT"" (50.0 0.0 96.85))"))
