@@ -651,12 +651,12 @@ Partial Public Class frmPipeEdit6
         If TypeOf column Is DataGridViewComboBoxColumn And DataGridViewPipes.IsCurrentCellDirty Then
             DataGridViewPipes.CommitEdit(DataGridViewDataErrorContexts.Commit)
             Dim x As System.Windows.Forms.DataGridViewComboBoxCell =
-            DataGridViewPipes.SelectedCells(0)
+            DataGridViewPipes.CurrentCell
             Dim SelectedValue = x.Value.ToString
             If column.Index = pipeEditPipePartFamilyDropDown.Index Then
-                DataGridViewPipes.Rows(DataGridViewPipes.SelectedCells(0).RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index).Value = SelectedValue
+                DataGridViewPipes.Rows(DataGridViewPipes.CurrentCell.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index).Value = SelectedValue
             ElseIf column.Index = pipeEditPipeDiameterDropDown.Index Then
-                DataGridViewPipes.Rows(DataGridViewPipes.SelectedCells(0).RowIndex).Cells(pipeEditPipeDiameterDropDown.Index).Value = SelectedValue
+                DataGridViewPipes.Rows(DataGridViewPipes.CurrentCell.RowIndex).Cells(pipeEditPipeDiameterDropDown.Index).Value = SelectedValue
             End If
             x.Value = SelectedValue
             DataGridViewPipes.EndEdit()

@@ -583,15 +583,15 @@ Partial Public Class frmPipeEdit6
         'https://www.codeproject.com/Questions/730069/combobox-in-datagridview
         Dim l As DataGridViewColumn = DataGridViewPipes.Columns(DataGridViewPipes.CurrentCell.ColumnIndex)
         ' Committing right away lets a combo selection take effect without the user leaving the
-        ' cell. The first selected cell is assumed to be the combo cell that was just edited.
+        ' cell. The combo cell that was just edited is the grid's current cell.
         If TypeOf (l) Is DataGridViewComboBoxColumn And DataGridViewPipes.IsCurrentCellDirty = True Then
             DataGridViewPipes.CommitEdit(DataGridViewDataErrorContexts.Commit)
-            Dim cbs As System.Windows.Forms.DataGridViewComboBoxCell = DataGridViewPipes.SelectedCells.Item(0)
+            Dim cbs As System.Windows.Forms.DataGridViewComboBoxCell = DataGridViewPipes.CurrentCell
             Dim s As String = cbs.Value.ToString
             If l.Index = Me.pipeEditPipePartFamilyDropDown.Index Then
-                DataGridViewPipes.Rows(DataGridViewPipes.SelectedCells.Item(0).RowIndex).Cells(Me.pipeEditPipePartFamilyDropDown.Index).Value = s
+                DataGridViewPipes.Rows(DataGridViewPipes.CurrentCell.RowIndex).Cells(Me.pipeEditPipePartFamilyDropDown.Index).Value = s
             ElseIf l.Index = Me.pipeEditPipeDiameterDropDown.Index Then
-                DataGridViewPipes.Rows(DataGridViewPipes.SelectedCells.Item(0).RowIndex).Cells(Me.pipeEditPipeDiameterDropDown.Index).Value = s
+                DataGridViewPipes.Rows(DataGridViewPipes.CurrentCell.RowIndex).Cells(Me.pipeEditPipeDiameterDropDown.Index).Value = s
             End If
             cbs.Value = s 'Gather data to edit all fields in a sigle column
             DataGridViewPipes.EndEdit()

@@ -142,9 +142,8 @@ Partial Public Class frmPipeEdit6
     End Sub
 
     ''' <summary>
-    ''' Commits a combo box pick as soon as it is made instead of when the cell is left. This
-    ''' assumes the first selected cell is the combo cell being edited, because the cast fails
-    ''' otherwise.
+    ''' Commits a combo box pick as soon as it is made instead of when the cell is left. The
+    ''' combo cell being edited is taken from the grid's current cell.
     ''' </summary>
     Private Sub DataGridViewPipes_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles DataGridViewPipes.CurrentCellDirtyStateChanged
         ' Exit if the current cell isn't in a DataGridViewComboBoxColumn.
@@ -155,13 +154,13 @@ Partial Public Class frmPipeEdit6
             DataGridViewPipes.CommitEdit(DataGridViewDataErrorContexts.Commit)
 
             Dim cValue As DataGridViewComboBoxCell
-            cValue = CType(DataGridViewPipes.SelectedCells.Item(0), DataGridViewComboBoxCell)
+            cValue = CType(DataGridViewPipes.CurrentCell, DataGridViewComboBoxCell)
             Dim val = cValue.Value.ToString
             If currentColumn.Index = pipeEditPipePartFamilyDropDown.Index Then
-                DataGridViewPipes.Rows(DataGridViewPipes.SelectedCells.Item(0).RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index).Value = val
+                DataGridViewPipes.Rows(DataGridViewPipes.CurrentCell.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index).Value = val
 
             ElseIf currentColumn.Index = pipeEditPipeDiameterDropDown.Index Then
-                DataGridViewPipes.Rows(DataGridViewPipes.SelectedCells.Item(0).RowIndex).Cells(pipeEditPipeDiameterDropDown.Index).Value = val
+                DataGridViewPipes.Rows(DataGridViewPipes.CurrentCell.RowIndex).Cells(pipeEditPipeDiameterDropDown.Index).Value = val
 
             End If
             cValue.Value = val
