@@ -27,6 +27,7 @@ Public Class frmPipeSelection
     Private Sub ButtonAddPipeRun_Click(sender As Object, e As EventArgs)
         Dim frm As New frmPipeEdit4SelectRun(Me.helpTopic)
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
+        frm.Dispose()
     End Sub
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click

@@ -44,6 +44,7 @@ Public Class frmPipeSelection
 
         Dim frm As New frmPipeEdit4SelectRun(Me.helpTopic)
         Application.ShowModalDialog(frm)
+        frm.Dispose()
     End Sub
     ''' <summary>
     ''' Setting DialogResult before Close lets the caller of the modal dialog read OK once it

@@ -36,6 +36,7 @@ Public Class frmPipeSelection
         Dim FormAddPipeRun As Form = New frmPipeEdit4SelectRun(helpTopic)
 
         AutoCAD.ApplicationServices.Application.ShowModalDialog(FormAddPipeRun)
+        FormAddPipeRun.Dispose()
 
     End Sub
 

@@ -43,8 +43,9 @@ Public Class frmPipeSelection
     End Sub
 
     Private Sub ButtonAddPipeRun_Click(sender As Object, e As EventArgs)
-        Dim selectRunForm = New frmPipeEdit4SelectRun(Me.helpTopic)
-        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(selectRunForm)
+        Using selectRunForm = New frmPipeEdit4SelectRun(Me.helpTopic)
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(selectRunForm)
+        End Using
 
     End Sub
 
