@@ -170,12 +170,12 @@ Public Class frmSurfaceBorehole
         dir_vec2(2) = p3(2) - p1(2)
 
         ' result1 = dir_vec1 X dir_vec2;
-        result1(0) = dir_vec1(1) * dir_vec2(2) - dir_vec1(2) * dir_vec1(1)
+        result1(0) = dir_vec1(1) * dir_vec2(2) - dir_vec1(2) * dir_vec2(1)
         result1(1) = dir_vec1(2) * dir_vec2(0) - dir_vec1(0) * dir_vec2(2)
         result1(2) = dir_vec1(0) * dir_vec2(1) - dir_vec1(1) * dir_vec2(0)
 
         ' result2 = dir_vec2 X dir_vec1;
-        result2(0) = dir_vec2(1) * dir_vec1(2) - dir_vec2(2) * dir_vec2(1)
+        result2(0) = dir_vec2(1) * dir_vec1(2) - dir_vec2(2) * dir_vec1(1)
         result2(1) = dir_vec2(2) * dir_vec1(0) - dir_vec2(0) * dir_vec1(2)
         result2(2) = dir_vec2(0) * dir_vec1(1) - dir_vec2(1) * dir_vec1(0)
 
