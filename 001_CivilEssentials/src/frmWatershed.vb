@@ -4,7 +4,8 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Public Class frmWatershed
 
     ''' <summary>
-    ''' Stays Nothing when the watershed list is empty.
+    ''' Stays Nothing when the watershed list is empty; the pick, select polyline and zoom buttons
+    ''' then do nothing.
     ''' </summary>
     Public Property CurrentWatershed As Watershed
 
@@ -91,6 +92,7 @@ Public Class frmWatershed
     End Sub
 
     Private Sub ButtonSurfacePick_Click(sender As Object, e As EventArgs) Handles ButtonSurfacePick.Click
+        If CurrentWatershed Is Nothing Then Exit Sub
         WatershedAreaDelineation.GetSurfaceFromUser(CurrentWatershed)
         ' The combo is matched to the picked surface by exact name. When no entry matches, the
         ' current selection stays as it was. Setting SelectedIndex raises the handler above, which
@@ -102,6 +104,7 @@ Public Class frmWatershed
     End Sub
 
     Private Sub ButtonWatershedSelectPolyline_Click(sender As Object, e As EventArgs) Handles ButtonWatershedSelectPolyline.Click
+        If CurrentWatershed Is Nothing Then Exit Sub
         Dim pid As ObjectId = WatershedAreaDelineation.GetPolylineFromUser("Select Sub Watershed Polyline: ")
         CurrentWatershed.AddSubAreaByPolyline(pid)
     End Sub
@@ -111,6 +114,7 @@ Public Class frmWatershed
     End Sub
 
     Private Sub ButtonWatershedZoomTo_Click(sender As Object, e As EventArgs) Handles ButtonWatershedZoomTo.Click
+        If CurrentWatershed Is Nothing Then Exit Sub
         CurrentWatershed.ZoomTo()
     End Sub
 

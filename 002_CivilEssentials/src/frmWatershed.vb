@@ -2,8 +2,8 @@ Imports Autodesk.AutoCAD.DatabaseServices
 
 Public Class frmWatershed
     ''' <summary>
-    ''' Stays Nothing until a watershed is selected in the combo box, so handlers that use it assume
-    ''' the list was not empty.
+    ''' Stays Nothing until a watershed is selected in the combo box; the pick, select polyline and
+    ''' zoom buttons then do nothing.
     ''' </summary>
     Property CurrentWatershed As Watershed
     Sub New(ByRef surfList As List(Of AcadListItem), _
@@ -96,6 +96,7 @@ Public Class frmWatershed
     Private Sub ButtonSurfacePick_Click(ByVal sender As System.Object, _
                                         ByVal e As System.EventArgs) _
                                         Handles ButtonSurfacePick.Click
+        If CurrentWatershed Is Nothing Then Exit Sub
         WatershedAreaDelineation.GetSurfaceFromUser(CurrentWatershed)
         ' The match is on display text. If the name is not found, the selection and SurfObjId stay
         ' unchanged. Setting the index runs the surface handler, which stores the id.
@@ -106,6 +107,7 @@ Public Class frmWatershed
     Private Sub ButtonWatershedSelectPolyline_Click(ByVal sender As System.Object, _
                                                     ByVal e As System.EventArgs) _
                                                     Handles ButtonWatershedSelectPolyline.Click
+        If CurrentWatershed Is Nothing Then Exit Sub
         Dim plId As Object = WatershedAreaDelineation.GetPolylineFromUser("Select Sub Watershed Polyline: ")
         CurrentWatershed.AddSubAreaByPolyline(plId)
     End Sub
@@ -119,6 +121,7 @@ Public Class frmWatershed
     Private Sub ButtonWatershedZoomTo_Click(ByVal sender As System.Object, _
                                             ByVal e As System.EventArgs) _
                                             Handles ButtonWatershedZoomTo.Click
+        If CurrentWatershed Is Nothing Then Exit Sub
         CurrentWatershed.ZoomTo()
     End Sub
 

@@ -124,6 +124,7 @@ Public Class frmWatershed
     ''' <param name="sender">unused</param>
     ''' <param name="e">unused</param>
     Private Sub ButtonSurfacePick_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSurfacePick.Click
+        If Me.CurrentWatershed Is Nothing Then Exit Sub
         Call WatershedAreaDelineation.GetSurfaceFromUser(Me.CurrentWatershed)
         ' FindStringExact ignores case; if no match is found, the combo box keeps its old
         ' selection.
@@ -141,6 +142,7 @@ Public Class frmWatershed
     ''' <param name="sender">unused</param>
     ''' <param name="e">unused</param>
     Private Sub ButtonWatershedSelectPolyline_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonWatershedSelectPolyline.Click
+        If Me.CurrentWatershed Is Nothing Then Exit Sub
         Dim anId As Object = WatershedAreaDelineation.GetPolylineFromUser("Select Sub Watershed Polyline: ")
         Me.CurrentWatershed.AddSubAreaByPolyline(anId)
     End Sub
@@ -160,6 +162,7 @@ Public Class frmWatershed
     ''' <param name="sender">unused</param>
     ''' <param name="e">unused</param>
     Private Sub ButtonWatershedZoomTo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonWatershedZoomTo.Click
+        If Me.CurrentWatershed Is Nothing Then Exit Sub
         Me.CurrentWatershed.ZoomTo()
     End Sub
 

@@ -300,6 +300,15 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub WatershedButtonsWaitForAWatershed()
+        ' the dialog opens with no watershed: zoom does nothing
+        Start("@click ButtonWatershedZoomTo", "@close cancel")
+        WatershedAreaDelineation.RunCommand()
+        Assert.DoesNotContain("; error:", output.ToString())
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub ElevationOutsideTheDatumCountsAsOver()
         Dim db = Start()
         Using tr = db.TransactionManager.StartTransaction()
