@@ -71,10 +71,10 @@ Partial Public Class frmSurface
                 If lstParcel.Items.Count > 0 Then
                     For Each i In lstParcel.Items
                         If Len(i) > 0 Then
-                            ' The first 27 characters hold the padded ID, so trimming them gives
-                            ' back the ID. The match ignores case, so IDs differing only in case
-                            ' count as duplicates.
-                            Dim str As String = Trim(Strings.Left(CStr(i), 27))
+                            ' The text before "|" holds the padded ID, so trimming it gives back
+                            ' the ID. The match ignores case, so IDs differing only in case count
+                            ' as duplicates.
+                            Dim str As String = Trim(Split(CStr(i), "|")(0))
                             If UCase(str) = UCase(strParcelID) Then
                                 Chck = True
                                 Exit For
@@ -86,8 +86,8 @@ Partial Public Class frmSurface
                 If Chck = False Then
                     ' Each entry is the parcel ID padded with spaces to 27 characters, then "|  "
                     ' and the depth. For example, ID "P12" with depth 5 gives "P12", 24 spaces,
-                    ' then "|  5".
-                    lstParcel.Items.Add(strParcelID & Space(27 - Len(strParcelID)) & "|  " & txtDepth.Text)
+                    ' then "|  5". A longer ID is kept whole without padding.
+                    lstParcel.Items.Add(strParcelID & Space(Math.Max(27 - Len(strParcelID), 0)) & "|  " & txtDepth.Text)
                 Else
                     MsgBox(strParcelID & " already in the list")
                 End If

@@ -69,9 +69,8 @@ Partial Public Class frmSurface
         If txtOutputSurf.Text <> "" Then
             If lstParcel.Items.Count > 0 Then
                 If chkProcessOverallParcel.Checked Then
-                    ' The overall parcel must not have the same name as the one shown in
-                    ' cboParcel.
-                    If cboOverallParcel.Text = cboParcel.Text Then GoTo OverallSiteSame
+                    ' The overall parcel must come from a site other than the listed parcels'.
+                    If cboOverallSite.Text = cboSite.Text Then GoTo OverallSiteSame
                 End If
                 Dim Overallpi As ParcelInfo
                 Dim SurfOutName As String = txtOutputSurf.Text
@@ -170,14 +169,14 @@ Partial Public Class frmSurface
                 If ExistingPt Is Nothing Then GoTo SufaceNotBuildAsNoPoints
                 ' Progress runs over array indexes, and lngcnt advances by 3 per point.
                 maxlngcnt = UBound(ExistingPt)
-                objcls.Maximum = maxlngcnt
+                objcls.Maximum = Math.Max(maxlngcnt, 0)
                 objcls.Minimum = 0
                 objcls.Value = 0
                 Dim pcinfos As Collection = GetAllParcelInfos(lstParcel, ParcelCount)
                 ' The parcel list is saved before processing, even if the build fails later.
                 WriteDefaultPF(ParcelSurfFileName, lstParcel)
-                ' A single-element array is treated as holding no points.
-                If UBound(ExistingPt) = 0 Then GoTo SufaceNotBuildAsNoPoints
+                ' An empty or single-element array is treated as holding no points.
+                If UBound(ExistingPt) <= 0 Then GoTo SufaceNotBuildAsNoPoints
                 Dim tpt(2) As Double
                 lngcnt = 0
                 ' ExistingPt is flat: index n is X, n+1 is Y and n+2 is Z.
@@ -247,6 +246,7 @@ Partial Public Class frmSurface
                     TIN = Sfs.AddTinSurface(TinData)
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     MsgBox("Create Surface: " & txtOutputSurf.Text & " Error. Reason: " & Err.Description)
+                    GoTo skipend
                 End Try
 
                 If rbCreateAeccPoints.Checked Then

@@ -166,11 +166,10 @@ Partial Public Class frmSurface
             Exit Sub
         End Try
 
-        ' Entries are read as fixed-width text: the name is in the first 27 characters and the
-        ' depth starts at column 31.
-        v = Trim(Mid(val, 1, 27))
+        ' The name is the text before the first "|" and the depth the text after it.
+        v = Trim(Split(val, "|")(0))
         DisplayPopupListbox(cboParcel, v)
-        key = Trim(Mid(val, 31))
+        key = Trim(Mid(val, InStr(val, "|") + 1))
 
         Me.txtDepth.Text = CDbl(key)
 

@@ -97,9 +97,9 @@ Public Class frmSurface
 
     ''' <summary>
     ''' A row holds the parcel name padded to 27 characters, then "|" and two spaces, then the
-    ''' depth, so the depth starts at column 31. For example, "Lot 5" with 2.50 gives "Lot 5" + 22
-    ''' spaces + "|  2.50". lstParcel_SelectedIndexChanged reads the name from columns 1-27 and the
-    ''' depth from column 31.
+    ''' depth, so the depth starts at column 31. A longer name is kept whole without padding. For
+    ''' example, "Lot 5" with 2.50 gives "Lot 5" + 22 spaces + "|  2.50".
+    ''' lstParcel_SelectedIndexChanged reads the name before the "|" and the depth after it.
     ''' </summary>
     Private Sub cmdAppend_Click(sender As System.Object, e As System.EventArgs) Handles cmdAppend.Click
         Dim fnd As Boolean
@@ -111,7 +111,7 @@ Public Class frmSurface
                         If Len(Jk) > 0 Then
                             ' A parcel that is already in the list, matched by name without regard
                             ' to case, is not added twice.
-                            If UCase(Trim(Microsoft.VisualBasic.Left(Jk, 27))) = UCase(LettoAdd) Then
+                            If UCase(Trim(Split(Jk, "|")(0))) = UCase(LettoAdd) Then
                                 fnd = True
                                 Exit For
                             End If
@@ -119,7 +119,7 @@ Public Class frmSurface
                     Next
                 End If
                 If fnd = False Then
-                    lstParcel.Items.Add(LettoAdd & Space(27 - Len(LettoAdd)) & "|  " & txtDepth.Text)
+                    lstParcel.Items.Add(LettoAdd & Space(Math.Max(27 - Len(LettoAdd), 0)) & "|  " & txtDepth.Text)
                 Else
                     MsgBox(LettoAdd & " already in the list")
                 End If
@@ -249,7 +249,7 @@ Public Class frmSurface
                 Exit Sub
             End If
             If chkProcessOverallParcel.Checked Then
-                If cboOverallParcel.Text = cboParcel.Text Then
+                If cboOverallSite.Text = cboSite.Text Then
                     MsgBox("The overall site and the site for the parcels must be different")
                     Exit Sub
                 End If
@@ -366,16 +366,17 @@ jump1:
             objclsLabel.Text = "Adjusting Surface Points..."
             Application.DoEvents()
             maxlngcnt = UBound(sfInputPts)
-            objcls.Maximum = maxlngcnt
+            objcls.Maximum = Math.Max(maxlngcnt, 0)
             objcls.Minimum = 0
             objcls.Value = 0
             PLLst = GetAllParcelInfos(lstParcel, PointCount)
             ' Saves the current list to ParcelSurfFileName before any surface work, so the
             ' template on disk matches what this run used even if the build fails later.
             WriteDefaultPF(ParcelSurfFileName, lstParcel)
-            ' GetListofPointsonSurface returns a single slot when it finds nothing, so a UBound of
-            ' 0 is treated as no sampled points.
-            If UBound(sfInputPts) <> 0 Then
+            ' GetListofPointsonSurface returns a single slot and GetListofPointsonSurface2 an
+            ' empty array when they find nothing, so a UBound of 0 or less is treated as no
+            ' sampled points.
+            If UBound(sfInputPts) > 0 Then
                 '  to add mean value for depth
                 Dim pInside As Boolean
                 Dim newD As Double
@@ -455,6 +456,7 @@ jump1:
 
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     MsgBox("Create Surface: " & txtOutputSurf.Text & " Error. " & "Reason: " & Err.Description)
+                    Exit Sub
                 End Try
 
                 If rbCreateAeccPoints.Checked Then
@@ -2084,8 +2086,8 @@ xp2:
 
 
     ''' <summary>
-    ''' Shows the selected row's parcel and depth in the editors, using the 27-column name and the
-    ''' depth from column 31 as written by cmdAppend.
+    ''' Shows the selected row's parcel and depth in the editors, using the name before the "|" and
+    ''' the depth after it as written by cmdAppend.
     ''' </summary>
     Private Sub lstParcel_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles lstParcel.SelectedIndexChanged
         Dim curLst As Object
@@ -2096,9 +2098,9 @@ xp2:
         Catch ex As Exception
             Exit Sub
         End Try
-        TtL = Trim(Mid(curLst, 1, 27))
+        TtL = Trim(Split(curLst, "|")(0))
         DisplayPopupListbox(cboParcel, TtL)
-        depth = Trim(Mid(curLst, 31))
+        depth = Trim(Mid(curLst, InStr(curLst, "|") + 1))
         txtDepth.Text = CDbl(depth)
     End Sub
 

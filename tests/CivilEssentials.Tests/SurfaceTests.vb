@@ -247,6 +247,44 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub SurfaceDialogListsAParcelWithALongNameOnce()
+        Dim db = Start("@click OK")
+        db.AllObjects.OfType(Of Parcel)().Single().Name = "Lot 1 of the North Phase Subdivision"
+        Dim f As New frmSurface
+        f.Show()
+        f.txtDepth.Text = "-2"
+        f.cmdAppend.PerformClick()
+        ' appending it again is refused with a message
+        f.txtDepth.Text = "5"
+        f.cmdAppend.PerformClick()
+        Assert.Equal({"Lot 1 of the North Phase Subdivision|  -2.00"}, f.lstParcel.Items.Cast(Of String)())
+        f.lstParcel.SelectedIndex = 0
+        Assert.Equal(-2, CDbl(f.txtDepth.Text))
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SurfaceDialogSaysSoWhenTheGridMissesTheSurface()
+        Dim db = Start("@click OK")
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim tiny = CType(tr.GetObject(TinSurface.Create("Tiny", Named(Of TinSurface)(db, "EG").StyleId), OpenMode.ForWrite), TinSurface)
+            tiny.AddVertices(New Autodesk.AutoCAD.Geometry.Point3dCollection({New Autodesk.AutoCAD.Geometry.Point3d(0.2, 0.2, 100), New Autodesk.AutoCAD.Geometry.Point3d(0.8, 0.2, 100), New Autodesk.AutoCAD.Geometry.Point3d(0.5, 0.8, 100)}))
+            tr.Commit()
+        End Using
+        Dim f As New frmSurface
+        f.Show()
+        ' sampling only the grid, whose one position (0,0) is off the small surface
+        f.cboSurf.SelectedItem = "Tiny"
+        f.cmdAppend.PerformClick()
+        f.txtOutputSurf.Text = "Pregrade"
+        f.cmdOK.PerformClick()
+        Assert.DoesNotContain(db.AllObjects.OfType(Of TinSurface)(), Function(s) s.Name = "Pregrade")
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub SurfaceDialogFindsAPointInAParcelWiderThanTheRayMargin()
         Dim f As New frmSurface
         ' a parcel 2000 long, as Parcel2PL gives it: x,y pairs, closed
