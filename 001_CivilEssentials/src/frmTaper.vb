@@ -307,6 +307,7 @@ Public Class frmTaper
         ' The buffer is rebuilt here, so the nil placed at load only reaches the caller when the
         ' form closes by Cancel.
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         Dim qL_ListLs As List(Of String()) = qF_GetContentOfListView(ListBox1)
         ' Result shape: (("frmTaperIncrement" inc) ("frmTaperList" (sta width 0.0) ...)). For
         ' example, increment 5 and rows 0/0 and 100/3.5 give (("frmTaperIncrement" 5.0)

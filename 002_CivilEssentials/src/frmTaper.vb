@@ -297,6 +297,7 @@ Public Class frmTaper
     ''' </summary>
     Private Sub cmdOk_Click(sender As System.Object, e As System.EventArgs) Handles cmdOk.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         Dim qLL_Rez As List(Of String()) = qF_GetContentOfListView(ListBox1)
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'open main list
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1)) 'open list of increment

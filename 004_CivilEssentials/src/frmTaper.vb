@@ -272,6 +272,7 @@ Public Class frmTaper
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         qGL_RetVal.Dispose()
+        qGL_RetVal = New ResultBuffer
         Dim lsa_content As List(Of String()) = qF_GetContentOfListView(ListBox1)
         ' Codes are AutoCAD LispDataType values: 5016 opens a list, 5017 closes it, 5005 is text
         ' and 5001 is a real.
