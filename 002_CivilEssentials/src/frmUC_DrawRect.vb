@@ -44,14 +44,13 @@ Partial Public Class frmUC_DrawRect
     ''' <remarks></remarks>
     Public Hscr As Integer
     ''' <summary>
-    ''' Used exactly for the bounding box and the labels, but rounded to whole numbers when points
-    ''' are placed.
+    ''' Used for the bounding box, the labels and the placed points.
     ''' </summary>
     Public RealWorldExaggerateX As Double = 1 'factor (input) to multiply x values by
     Public VerticalExaggeration As Double = 1 'factor (input) to multiply y values by
     ''' <summary>
-    ''' Four pixel margins: 0 and 1 are taken off the width and 2 and 3 off the height. 0 and 1 are
-    ''' also added to the x and y shift.
+    ''' Four pixel margins: 0 and 1 are taken off the width and 2 and 3 off the height. 0 or 1 is
+    ''' also added to the shift of the axis that fills the control.
     ''' </summary>
     Public ScreenOffset() As Integer = {16, 16, 16, 16}  ''(input) offset to show border properly
     Private ScreenShiftForNextTime As PointF
@@ -110,7 +109,7 @@ Partial Public Class frmUC_DrawRect
                     LinePen.DashStyle = Drawing2D.DashStyle.Solid
                 End If
                 ' DrawLines needs at least two points in each polyline.
-                e.Graphics.DrawLines(LinePen, pline.Item(0))
+                If CType(pline.Item(0), Point()).Length > 1 Then e.Graphics.DrawLines(LinePen, pline.Item(0))
                 LinePen.Dispose()
             Next
         End If
@@ -215,7 +214,12 @@ Partial Public Class frmUC_DrawRect
             If MainArrayList.Item(i).Item(5) = nPline Then
                 Dim index As Integer = i
                 MainArrayList.RemoveAt(index)
-                TransformToScr()
+                If MainArrayList.Count > 0 Then
+                    TransformToScr()
+                Else
+                    MainArrayListScr.Clear()
+                    CrossPtLsScr.Clear()
+                End If
                 Exit For
             End If
         Next
@@ -316,7 +320,7 @@ Partial Public Class frmUC_DrawRect
 
     Public Sub TransformToScr()
         ' Needs at least one polyline. qF_GetBBL reads the first item of its sorted lists, which
-        ' throws when there are none, so deleting the last line also throws here.
+        ' throws when there are none.
         Dim bb() As Double = qF_GetBBL(MainArrayList)
         Me.MinX = bb(0) * Me.RealWorldExaggerateX
         Me.MinY = bb(1) * Me.VerticalExaggeration
@@ -351,7 +355,7 @@ Partial Public Class frmUC_DrawRect
         ' both ways. The looser axis is then centered in the control.
         If GoToRealWorldVal4 > GoToRealWorldVal2 Then
             scr2grK = New PointF(GoToRealWorldVal2, GoToRealWorldVal2)
-            scr2grShift = New PointF(-scr2grK.X * MinX + Me.ScreenOffset(0), Me.Hscr / 2 - ((MaxY - MinY) / 2 + MinY) * scr2grK.X + Me.ScreenOffset(1)) 'NOTE: this shifts the mesh up into the center of the available GDI space
+            scr2grShift = New PointF(-scr2grK.X * MinX + Me.ScreenOffset(0), Me.Hscr / 2 - ((MaxY - MinY) / 2 + MinY) * scr2grK.X) 'NOTE: this shifts the mesh up into the center of the available GDI space
             ' The first operator on the next lines transforms the user control coordinate system back to the real one:
             GoToRealWorldVal1 = MinX / Me.RealWorldExaggerateX
             GoToRealWorldVal3 = MaxX / Me.RealWorldExaggerateX
@@ -363,7 +367,7 @@ Partial Public Class frmUC_DrawRect
             tScrn = 1
         Else
             scr2grK = New PointF(GoToRealWorldVal4, GoToRealWorldVal4)
-            scr2grShift = New PointF(Me.Wscr / 2 - ((MaxX - MinX) / 2 + MinX) * scr2grK.X + Me.ScreenOffset(0), -scr2grK.X * MinY + Me.ScreenOffset(1))  'NOTE: this shifts the mesh over into the center of the available GDI space
+            scr2grShift = New PointF(Me.Wscr / 2 - ((MaxX - MinX) / 2 + MinX) * scr2grK.X, -scr2grK.X * MinY + Me.ScreenOffset(1))  'NOTE: this shifts the mesh over into the center of the available GDI space
             ' The first operator on the next lines transforms the user control coordinate system back to the real one:
             GoToRealWorldVal1 = (MinX + (MaxX - MinX) / 2 - Me.Wscr / 2 / scr2grK.X) / Me.RealWorldExaggerateX
             GoToRealWorldVal3 = (MinX + (MaxX - MinX) / 2 + Me.Wscr / 2 / scr2grK.X) / Me.RealWorldExaggerateX
@@ -409,12 +413,12 @@ Partial Public Class frmUC_DrawRect
                 ' real-world points on every transform.
                 Dim Temp As ArrayList = qF_CloneArray(pline)
 
-                ' Real world to screen: scale by scr2grK, multiply by the exaggeration factors
-                ' rounded to whole numbers by CInt (2.5 becomes 2, 1.5 becomes 2), add the
-                ' centering shift, round to pixels, then mirror through Hscr so y grows upward.
+                ' Real world to screen: scale by scr2grK, multiply by the exaggeration factors,
+                ' add the centering shift, round to pixels, then mirror through Hscr so y grows
+                ' upward.
                 ' Example: scale 2, shift (16,16), Hscr 200 and point (10,5) give (36,26), then
                 ' (36,174).
-                Dim ScrPts() As Point = solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(Temp.Item(0), scr2grK), New Point(CInt(Me.RealWorldExaggerateX), CInt(Me.VerticalExaggeration))), scr2grShift)))
+                Dim ScrPts() As Point = solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(Temp.Item(0), scr2grK), New PointF(CSng(Me.RealWorldExaggerateX), CSng(Me.VerticalExaggeration))), scr2grShift)))
                 Temp.RemoveAt(0)
                 Temp.Insert(0, ScrPts)
 
@@ -437,7 +441,7 @@ Partial Public Class frmUC_DrawRect
         ' border.
         If Not CrossPtLsSelected Is Nothing Then
             For Each pt As PointF In CrossPtLsSelected
-                CrossPtLsScr.Add(solleRen_ConvertPTF2PT(solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(pt, scr2grK), New Point(CInt(Me.RealWorldExaggerateX), CInt(Me.VerticalExaggeration))), scr2grShift)))))
+                CrossPtLsScr.Add(solleRen_ConvertPTF2PT(solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(pt, scr2grK), New PointF(CSng(Me.RealWorldExaggerateX), CSng(Me.VerticalExaggeration))), scr2grShift)))))
             Next
         End If
 

@@ -88,7 +88,7 @@ Public Class frmUC_DrawRect
                     pn.DashStyle = Drawing2D.DashStyle.Solid
                 End If
 
-                e.Graphics.DrawLines(pn, CType(PLine(0), Point()))
+                If CType(PLine(0), Point()).Length > 1 Then e.Graphics.DrawLines(pn, CType(PLine(0), Point()))
                 pn.Dispose()
             Next
         End If
@@ -172,7 +172,12 @@ Public Class frmUC_DrawRect
             If Me.MainArrayList(i)(5) = nPline Then
                 PositionOfItemWithIndexPline = i
                 Me.MainArrayList.RemoveAt(PositionOfItemWithIndexPline)
-                Me.TransformToScr()
+                If Me.MainArrayList.Count > 0 Then
+                    Me.TransformToScr()
+                Else
+                    Me.MainArrayListScr.Clear()
+                    Me.CrossPtLsScr.Clear()
+                End If
                 ' RemoveAt shortens the list, but the For bound was fixed at the start. Leaving
                 ' the loop here avoids indexing past the new end.
                 Exit For
@@ -269,7 +274,7 @@ Public Class frmUC_DrawRect
         If kGY > kGX Then
             kG = New PointF(kGX, kGX)
 
-            ScreenShift = New PointF(CSng(-1 * kG.X * MinX + ScreenOffset(0)), CSng(Hscr / 2 - ((MaxY - MinY) / 2 + MinY) * kG.X + ScreenOffset(1)))
+            ScreenShift = New PointF(CSng(-1 * kG.X * MinX + ScreenOffset(0)), CSng(Hscr / 2 - ((MaxY - MinY) / 2 + MinY) * kG.X))
 
             RealWorldMinX = MinX / RealWorldExaggerateX
             RealWorldMaxX = MaxX / RealWorldExaggerateX
@@ -281,7 +286,7 @@ Public Class frmUC_DrawRect
         Else
             kG = New PointF(kGY, kGY)
 
-            ScreenShift = New PointF(CSng(Wscr / 2 - ((MaxX - MinX) / 2 + MinX) * kG.X + ScreenOffset(0)), CSng(-1 * kG.X * MinY + ScreenOffset(1)))
+            ScreenShift = New PointF(CSng(Wscr / 2 - ((MaxX - MinX) / 2 + MinX) * kG.X), CSng(-1 * kG.X * MinY + ScreenOffset(1)))
 
             RealWorldMinX = (MinX + (MaxX - MinX) / 2 - Wscr / 2 / kG.X) / RealWorldExaggerateX
             RealWorldMaxX = (MinX + (MaxX - MinX) / 2 + Wscr / 2 / kG.X) / RealWorldExaggerateX
@@ -316,7 +321,7 @@ Public Class frmUC_DrawRect
                 ' change arrays in place, and without the copy they would overwrite the real-world
                 ' points in MainArrayList.
                 Dim pts2 As ArrayList = qF_CloneArray(PLine)
-                Dim pt As Point() = solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(pts2(0), kG), New Point(CInt(RealWorldExaggerateX), CInt(VerticalExaggeration))), ScreenShift)))
+                Dim pt As Point() = solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(pts2(0), kG), New PointF(CSng(RealWorldExaggerateX), CSng(VerticalExaggeration))), ScreenShift)))
                 pts2.RemoveAt(0)
                 pts2.Insert(0, pt)
                 Me.MainArrayListScr.Add(pts2)
@@ -334,7 +339,7 @@ Public Class frmUC_DrawRect
         ' as the lines.
         If CrossPtLsSelected IsNot Nothing Then
             For Each i In CrossPtLsSelected
-                Me.CrossPtLsScr.Add(solleRen_ConvertPTF2PT(solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(i, kG), New Point(CInt(RealWorldExaggerateX), CInt(VerticalExaggeration))), ScreenShift)))))
+                Me.CrossPtLsScr.Add(solleRen_ConvertPTF2PT(solleRen_ScrD(solleRen_ConvertPTF2PT(solleRen_Add(solleRen_Multiply(solleRen_Multiply(i, kG), New PointF(CSng(RealWorldExaggerateX), CSng(VerticalExaggeration))), ScreenShift)))))
             Next
         End If
         ScreenShiftForNextTime = ScreenShift

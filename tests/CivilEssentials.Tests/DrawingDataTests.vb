@@ -219,6 +219,34 @@ Public Class DrawingDataTests
         Assert.Equal(1, c.AddLine(pts))
     End Sub
 
+    ''' <summary>The rows of the painted graph control that hold its line colour.</summary>
+    Private Shared Function LineRows(c As frmUC_DrawRect) As List(Of Integer)
+        Dim rows As New List(Of Integer)
+        Using bmp As New System.Drawing.Bitmap(c.Wscr, c.Hscr)
+            c.DrawToBitmap(bmp, New System.Drawing.Rectangle(0, 0, c.Wscr, c.Hscr))
+            For y = 0 To bmp.Height - 1
+                If Enumerable.Range(0, bmp.Width).Any(Function(x) bmp.GetPixel(x, y).ToArgb() = c.PLineColor.ToArgb()) Then rows.Add(y)
+            Next
+        End Using
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub GraphControlCentresItsLinesAtTheTypedExaggerationAndLetsTheLastBeDeleted()
+        Dim c As New frmUC_DrawRect With {.Size = New System.Drawing.Size(200, 200), .Wscr = 200, .Hscr = 200, .VerticalExaggeration = 2.5}
+        ' A wide line 10 high: the width fills the control, the 25 exaggerated units of height
+        ' (42 pixels) are centred on row 100; a single-point line draws nothing.
+        Dim id = c.AddLine({0.0, 100.0, 100.0, 110.0})
+        Dim dot = c.AddLine({50.0, 105.0})
+        c.TransformToScr()
+        Dim rows = LineRows(c)
+        Assert.InRange(rows.Max - rows.Min, 40, 44)
+        Assert.InRange((rows.Max + rows.Min) / 2, 98, 102)
+        c.DeleteLine(dot)
+        c.DeleteLine(id)
+        Assert.Empty(LineRows(c))
+    End Sub
+
     <Fact>
     Public Sub PurgeStylesDeletesTheUnusedStylesOfEveryKindButStandard()
         Const S = "Autodesk.Civil.DatabaseServices.Styles."
