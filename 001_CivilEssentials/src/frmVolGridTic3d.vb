@@ -342,6 +342,8 @@ Public Class frmVolGridTic3d
                 Me.cboSite.SelectedIndex = -1
             End If
 
+        Else
+            qD_dialog.Dispose()
         End If
     End Sub
 

@@ -330,6 +330,8 @@ Public Class frmVolGridTic3d
 
                 End If
 
+            Else
+                openFileDialog1.Dispose()
             End If
 
         End If

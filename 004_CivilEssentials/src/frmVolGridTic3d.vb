@@ -266,6 +266,8 @@ Public Class frmVolGridTic3d
                 Else
                     cboSite.SelectedIndex = -1
                 End If
+            Else
+                openFileDialog2.Dispose()
             End If
         End If
     End Sub
