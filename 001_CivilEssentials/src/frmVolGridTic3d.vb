@@ -233,7 +233,11 @@ Public Class frmVolGridTic3d
 
         ' Every line is returned, including the site line at index 0. Callers strip it.
         For Each qS_dummy As String In System.IO.File.ReadAllLines(q_PathFile)
-            qLL_result.Add(qS_dummy.Split(qS_SplitCol))
+            Dim qS_Fields() As String = qS_dummy.Split(qS_SplitCol)
+            If qS_SplitCol = " " AndAlso qS_Fields.Length > 3 Then
+                qS_Fields = {String.Join(" ", qS_Fields, 0, qS_Fields.Length - 2), qS_Fields(qS_Fields.Length - 2), qS_Fields(qS_Fields.Length - 1)}
+            End If
+            qLL_result.Add(qS_Fields)
         Next
 
         Return qLL_result

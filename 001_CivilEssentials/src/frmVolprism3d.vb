@@ -179,7 +179,8 @@ Public Class frmVolprism3d
         Dim Qt_Del As String
 
         ' CSV files split on semicolons and anything else on single spaces. "Lot1;0.15;0.30" gives
-        ' three fields, while two spaces in a row give an empty field.
+        ' three fields, while two spaces in a row give an empty field. With spaces, a line of more
+        ' than three fields keeps its last two and joins the rest as the name ("Lot 7 0.15 0.30").
         If IO.Path.GetExtension(q_PathFile).ToUpper = ".CSV" Then
             Qt_Del = ";"
         Else
@@ -192,6 +193,9 @@ Public Class frmVolprism3d
             Dim Qt_Data As String
             For Each Qt_Data In fileReader
                 Dim s = Qt_Data.Split(Qt_Del)
+                If Qt_Del = " " AndAlso s.Length > 3 Then
+                    s = {String.Join(" ", s, 0, s.Length - 2), s(s.Length - 2), s(s.Length - 1)}
+                End If
                 qL_Dataread.Add(s)
             Next
         End If
@@ -413,18 +417,21 @@ Public Class frmVolprism3d
 
             If cboSite.Text <> "" Then
                 Dim q_TextWriter As TextWriter = File.CreateText(q_FileName)
-                q_TextWriter.WriteLine(cboSite.Text)
-                Dim q_Row As Integer
-                For q_Row = 0 To dgParcel.Rows.Count - 1
-                    ' Every cell must hold a value, since ToString is called on each. Rows are
-                    ' name, topsoil and pregrade joined by the same delimiter the reader splits
-                    ' on.
-                    Dim q_Line As String = dgParcel.Rows(q_Row).Cells(0).Value.ToString & q_Del & dgParcel.Rows(q_Row).Cells(1).Value.ToString & q_Del & dgParcel.Rows(q_Row).Cells(2).Value.ToString
-                    q_TextWriter.WriteLine(q_Line)
-                Next
+                Try
+                    q_TextWriter.WriteLine(cboSite.Text)
+                    Dim q_Row As Integer
+                    For q_Row = 0 To dgParcel.Rows.Count - 1
+                        ' Every cell must hold a value, since ToString is called on each. Rows are
+                        ' name, topsoil and pregrade joined by the same delimiter the reader splits
+                        ' on.
+                        Dim q_Line As String = dgParcel.Rows(q_Row).Cells(0).Value.ToString & q_Del & dgParcel.Rows(q_Row).Cells(1).Value.ToString & q_Del & dgParcel.Rows(q_Row).Cells(2).Value.ToString
+                        q_TextWriter.WriteLine(q_Line)
+                    Next
 
-                q_TextWriter.Flush()
-                q_TextWriter.Close()
+                    q_TextWriter.Flush()
+                Finally
+                    q_TextWriter.Close()
+                End Try
                 WriteGridVolTicSettings = True
             Else
                 WriteGridVolTicSettings = False

@@ -192,8 +192,9 @@ Public Class frmVolGridTic3d
 
     ''' <summary>
     ''' Splits each line on ";" for .csv and on a space otherwise, the same rule
-    ''' WriteGridVolTicSettings writes with. With spaces, a parcel name containing a space shifts
-    ''' the columns. For example, "Lot 5 0.3 0.1" reads as name "Lot", top soil "5", pregrade "0.3".
+    ''' WriteGridVolTicSettings writes with. With spaces, a line of more than three fields keeps its
+    ''' last two as the depths and joins the rest as the name, so "Lot 5 0.3 0.1" reads as name
+    ''' "Lot 5", top soil "0.3", pregrade "0.1".
     ''' </summary>
     Function ReadGridVolTics3DSettings(ByVal q_PathFile As String) As Generic.List(Of String())
         Dim lines As String()
@@ -208,7 +209,11 @@ Public Class frmVolGridTic3d
 
         'Read in lines of the array one line at a time.
         For Each q_Line As String In lines
-            q_List.Add(q_Line.Split(q_Delim))
+            Dim q_Fields() As String = q_Line.Split(q_Delim)
+            If q_Delim = " " AndAlso q_Fields.Length > 3 Then
+                q_Fields = {String.Join(" ", q_Fields, 0, q_Fields.Length - 2), q_Fields(q_Fields.Length - 2), q_Fields(q_Fields.Length - 1)}
+            End If
+            q_List.Add(q_Fields)
         Next q_Line
         Return q_List
 

@@ -206,8 +206,8 @@ Public Class frmVolprism3d
         Dim q_SplitString As String
         Dim listOfLists As New List(Of String())
         ' Reader and writer must use the same rule: .csv splits on ';', every other extension on a
-        ' single space. With spaces, a parcel name like Lot 7 splits into two fields and shifts
-        ' the depths one column; double spaces yield empty fields.
+        ' single space. With spaces, a line of more than three fields keeps its last two as the
+        ' depths and joins the rest as the name, so a parcel name like Lot 7 stays whole.
         If IO.Path.GetExtension(q_PathFile).ToUpper = ".CSV" Then
             q_SplitString = ";"
         Else
@@ -221,6 +221,9 @@ Public Class frmVolprism3d
 
             For Each line As String In lineArray
                 Dim splittedLine() As String = line.Split(CChar(q_SplitString))
+                If q_SplitString = " " AndAlso splittedLine.Length > 3 Then
+                    splittedLine = {String.Join(" ", splittedLine, 0, splittedLine.Length - 2), splittedLine(splittedLine.Length - 2), splittedLine(splittedLine.Length - 1)}
+                End If
                 listOfLists.Add(splittedLine)
             Next
 
@@ -469,15 +472,18 @@ Public Class frmVolprism3d
                 ' CreateText overwrites an existing file. The format is the site name on the first
                 ' line, then one name, topsoil, pregrade line per grid row, e.g. P12;0.5;1.0.
                 Dim sw As IO.TextWriter = IO.File.CreateText(q_FileName)
-                sw.WriteLine(cboSite.Text)
-                For i As Integer = 0 To dgParcel.Rows.Count - 1
-                    Dim q_linestring As String = dgParcel.Rows(i).Cells(0).Value.ToString() & q_delimChar & _
-                                                dgParcel.Rows(i).Cells(1).Value.ToString & q_delimChar & _
-                                                dgParcel.Rows(i).Cells(2).Value.ToString
-                    sw.WriteLine(q_linestring)
-                Next
-                sw.Flush()
-                sw.Close()
+                Try
+                    sw.WriteLine(cboSite.Text)
+                    For i As Integer = 0 To dgParcel.Rows.Count - 1
+                        Dim q_linestring As String = dgParcel.Rows(i).Cells(0).Value.ToString() & q_delimChar & _
+                                                    dgParcel.Rows(i).Cells(1).Value.ToString & q_delimChar & _
+                                                    dgParcel.Rows(i).Cells(2).Value.ToString
+                        sw.WriteLine(q_linestring)
+                    Next
+                    sw.Flush()
+                Finally
+                    sw.Close()
+                End Try
                 Return True
             Else
                 Return False

@@ -153,9 +153,9 @@ Public Class frmVolGridTic3d
     ''' <summary>
     ''' Returns one string array per line, including the site line at index 0. A .csv extension (any
     ''' case) uses ";" as the separator and anything else uses a space. Example: "Lot1;0.15;0.3"
-    ''' gives {"Lot1","0.15","0.3"}. A parcel name that contains the separator splits into extra
-    ''' fields. File.ReadAllLines throws if the file is missing, and an empty file gives an empty
-    ''' list.
+    ''' gives {"Lot1","0.15","0.3"}. With a space, a line of more than three fields keeps its last
+    ''' two as the depths and joins the rest as the name. File.ReadAllLines throws if the file is
+    ''' missing, and an empty file gives an empty list.
     ''' </summary>
     Public Function ReadGridVolTics3DSettings(ByVal q_PathFile As String) As Generic.List(Of String())
         Dim qFL_SO As String
@@ -168,6 +168,9 @@ Public Class frmVolGridTic3d
         Dim lines As String() = File.ReadAllLines(q_PathFile)
         For Each line As String In lines
             Dim arrStr As String() = line.Split(qFL_SO)
+            If qFL_SO = " " AndAlso arrStr.Length > 3 Then
+                arrStr = {String.Join(" ", arrStr, 0, arrStr.Length - 2), arrStr(arrStr.Length - 2), arrStr(arrStr.Length - 1)}
+            End If
             gridvolTicListList.Add(arrStr)
         Next
         Return gridvolTicListList

@@ -170,8 +170,9 @@ Public Class frmVolprism3d
 
     ''' <summary>
     ''' Reads a settings file as one string array per line, header included. A .CSV file splits on
-    ''' ";" and anything else on a space, so names with spaces break into extra fields in non-CSV
-    ''' files. A missing file gives an empty list.
+    ''' ";" and anything else on a space. In non-CSV files a line with more than three fields keeps
+    ''' its last two fields and joins the rest with spaces as the name. A missing file gives an
+    ''' empty list.
     ''' </summary>
     Function ReadGridVolTics3DSettings(ByVal q_PathFile As String) As List(Of String())
 
@@ -185,7 +186,11 @@ Public Class frmVolprism3d
         If System.IO.File.Exists(q_PathFile) = True Then
             Dim objReader() As String = System.IO.File.ReadAllLines(q_PathFile)
             For Each ln In objReader
-                qListToReturn.Add(ln.Split(dirtyFileChar))
+                Dim qFields() As String = ln.Split(dirtyFileChar)
+                If (dirtyFileChar = " " AndAlso qFields.Length > 3) Then
+                    qFields = New String() {String.Join(" ", qFields, 0, qFields.Length - 2), qFields(qFields.Length - 2), qFields(qFields.Length - 1)}
+                End If
+                qListToReturn.Add(qFields)
             Next
         End If
         Return qListToReturn
@@ -404,19 +409,22 @@ Public Class frmVolprism3d
             End If
             If Me.cboSite.Text <> "" Then
                 Dim writer As TextWriter = File.CreateText(q_FileName)
-                writer.WriteLine(Me.cboSite.Text)
-                Dim mI As Integer = Me.dgParcel.Rows.Count - 1
-                Dim mO As Integer = 0
+                Try
+                    writer.WriteLine(Me.cboSite.Text)
+                    Dim mI As Integer = Me.dgParcel.Rows.Count - 1
+                    Dim mO As Integer = 0
 
-                For mO = 0 To mI
-                    Dim mD1 = Me.dgParcel.Rows(mO).Cells(0)
-                    Dim mD2 = Me.dgParcel.Rows(mO).Cells(1)
-                    Dim mD3 = Me.dgParcel.Rows(mO).Cells(2)
-                    Dim mDx As String = mD1.Value.ToString + dirtyFileChar + mD2.Value.ToString + dirtyFileChar + mD3.Value.ToString
-                    writer.WriteLine(mDx)
-                Next
-                writer.Flush()
-                writer.Close()
+                    For mO = 0 To mI
+                        Dim mD1 = Me.dgParcel.Rows(mO).Cells(0)
+                        Dim mD2 = Me.dgParcel.Rows(mO).Cells(1)
+                        Dim mD3 = Me.dgParcel.Rows(mO).Cells(2)
+                        Dim mDx As String = mD1.Value.ToString + dirtyFileChar + mD2.Value.ToString + dirtyFileChar + mD3.Value.ToString
+                        writer.WriteLine(mDx)
+                    Next
+                    writer.Flush()
+                Finally
+                    writer.Close()
+                End Try
                 mOS = True
             Else
                 mOS = False

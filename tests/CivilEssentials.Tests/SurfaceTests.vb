@@ -392,6 +392,16 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub VolumeDialogsReadAParcelNameWithASpaceFromASpaceSeparatedSettingsFile()
+        Dim settings = Path.Combine(Path.GetTempPath(), "prism-" & Guid.NewGuid().ToString("N") & ".in")
+        File.WriteAllLines(settings, {"Lots", "Lot 1 0.5 1.0"})
+        Start("@click cmdOK", "@click cmdOK")
+        Assert.Contains("(""frmVolGridTic3dReturnList"" ((""Lot 1"" ""0.5"" ""1.0"")))", Lisp("(net_frmVolprism3d ((""SettingsFile"" """ & settings & """)))"))
+        Assert.Contains("(""frmVolGridTic3dReturnList"" ((""Lot 1"" ""0.5"" ""1.0"")))", Lisp("(net_frmVolGridTic3d ((""SettingsFile"" """ & settings & """)))"))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub LabelExportWritesTheColourOfTheLabelsLayer()
         Dim db = Start("all")
         Using tr = db.TransactionManager.StartTransaction()
