@@ -9,8 +9,8 @@ Public Class netPhotoGPS
         Dim acadEditor As Autodesk.AutoCAD.EditorInput.Editor = acadAppDoc.Editor
         Dim acadDb As Autodesk.AutoCAD.DatabaseServices.Database = acadAppDoc.Database
 
-        ' This is declared outside the file loop, so the block name is asked for once, on the
-        ' first photo, and reused for every later photo.
+        ' This is declared outside the file loop, so the block name is asked for on the first
+        ' photo (again while the answer is empty) and reused for every later photo.
         Dim _blockname As String = Nothing
 
         'prompt for pictures to use for placement on the planviews
@@ -107,7 +107,7 @@ Public Class netPhotoGPS
                     Try
                         Dim coll As New Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
                         Dim activespace As String = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("ctab").ToString
-                        If _blockname Is Nothing Then
+                        If String.IsNullOrEmpty(_blockname) Then
                             _blockname = CStr(acadEditor.GetString("Enter block name: ").StringResult)
                         End If
 

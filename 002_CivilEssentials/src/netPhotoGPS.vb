@@ -116,8 +116,9 @@ Public Class netPhotoGPS
                     Try
                         Dim colObjectIDs As New ObjectIdCollection()
                         Dim Space As String = AcApp.GetSystemVariable("ctab").ToString()
-                        ' Asked on the first photo only and reused for the rest.
-                        If blockname Is Nothing Then
+                        ' Asked on the first photo (again while the answer is empty) and reused
+                        ' for the rest.
+                        If String.IsNullOrEmpty(blockname) Then
                             blockname = acEd.GetString("Enter block name: ").StringResult
                         End If
                         Dim oBlockTable As BlockTable = lclTrans.GetObject(acDb.BlockTableId, OpenMode.ForRead)

@@ -24,7 +24,8 @@ Public Class netPhotoGPS
         Dim ThisDbDoc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim objEd As Editor = ThisDbDoc.Editor
         Dim ThisDb As Database = ThisDbDoc.Database
-        ' Asked for only once, on the first photo, and reused for all the other files.
+        ' Asked for on the first photo (again while the answer is empty) and reused for all the
+        ' other files.
         Dim photoBlockName As String = Nothing
 
         'here will be designation of photoGPS block reference legend entity and ltype
@@ -82,8 +83,8 @@ Public Class netPhotoGPS
                         Next
 
 
-                        If NorS = "S" Then latitude = 1.0 - latitude
-                        If EorW = "W" Then longitude = 1.0 - longitude
+                        If NorS = "S" Then longitude = -longitude
+                        If EorW = "W" Then latitude = -latitude
 
                         ptMove = New Autodesk.AutoCAD.Geometry.Point3d(latitude, longitude, 0.0)
                         gpsFound = True
@@ -106,7 +107,7 @@ Public Class netPhotoGPS
                         'read the active layout tab
                         Dim activetab As String = (Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("ctab")).ToString()
 
-                        If photoBlockName Is Nothing Then
+                        If String.IsNullOrEmpty(photoBlockName) Then
                             photoBlockName = objEd.GetString("Enter block name: ").StringResult
                         End If
 

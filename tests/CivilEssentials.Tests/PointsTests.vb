@@ -356,6 +356,23 @@ PointCreationSettings 1A0
     End Sub
 
     <Fact>
+    Public Sub PhotoGpsAsksForTheBlockNameAgainAfterACancelledAnswer()
+        Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "photos_" & Guid.NewGuid().ToString("N"))).FullName
+        Photo(dir, "a.jpg", "N"c, 45, 3075, "W"c, 97, 1530)
+        Photo(dir, "b.jpg", "N"c, 45, 3075, "W"c, 97, 1530)
+        ' the first photo's name prompt is cancelled (its block fails with a message), the second's is answered
+        Dim db = Open(Survey & "SettingsUnitZone 1D0" & vbLf & "  CoordinateSystemCode = UTM84-14N" & vbLf,
+                      "@set ComboBox#1 " & dir, "@click Open", "@set ComboBox#1 ""a.jpg"" ""b.jpg""", "@click Open", "*cancel*", "@close ok", "MH")
+        ' a message box that no answer closes (the second photo's, if it is not asked for) is closed after 10 s
+        Using t As New Timer With {.Interval = 10000}
+            AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form)().LastOrDefault()?.Close()
+            t.Start()
+            Call New netPhotoGPS().PhotoBlocks()
+        End Using
+        Assert.Equal(1, db.AllObjects.OfType(Of BlockReference)().Where(Function(r) r.Handle.Value > &H1D0).Count())
+    End Sub
+
+    <Fact>
     Public Sub PhotoGpsPlacesNothingInADrawingWithoutACoordinateSystem()
         Dim dir As String = Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "photos_" & Guid.NewGuid().ToString("N"))).FullName
         Dim a = Photo(dir, "a.jpg", "S"c, 33, 5200, "E"c, 151, 1250)
