@@ -12,10 +12,10 @@ Public Class pts2Profile
     Public Shared Sub Start()
         Dim curdwg As Database = ceDatabase.GetCurDwg
 
-        Dim frm As New frmPts2Profile
+        Using frm As New frmPts2Profile
         If Util.ShowModalDialog(frm) = DialogResult.OK Then
             Dim pfv As ceProfileView
-            Dim frm2 As New frmSelectProfileView
+            Using frm2 As New frmSelectProfileView
             If Util.ShowModalDialog(frm2) = DialogResult.OK Then
                 pfv = frm2.SelectItem
                 Dim TextHeight As Double = frm.TextHeight
@@ -171,10 +171,10 @@ Public Class pts2Profile
 
             End If
             ' frm2 exists only after the first dialog returns OK, so only that branch disposes it.
-            frm2.Dispose()
+            End Using
 
         End If
-        frm.Dispose()
+        End Using
 
     End Sub
 

@@ -20,10 +20,10 @@ Public Class pts2Profile
 
         Dim db As Database = ceDatabase.GetCurDwg
 
-        Dim sf As New frmPts2Profile()
+        Using sf As New frmPts2Profile()
         If Util.ShowModalDialog(sf) = DialogResult.OK Then
             'first, select the ceProfileView, that is needed for both vertical and offset
-            Dim spvForm As New frmSelectProfileView()
+            Using spvForm As New frmSelectProfileView()
             If Util.ShowModalDialog(spvForm) = DialogResult.OK Then
                 Dim sPV As ceProfileView = spvForm.SelectItem
                 Dim tH As Double = sf.TextHeight 'do not correct for drawing scale
@@ -187,9 +187,9 @@ Public Class pts2Profile
                     Next pt
                 End With
             End If
-            spvForm.Dispose()
+            End Using
         End If
-        sf.Dispose()
+        End Using
     End Sub
 
 #End Region

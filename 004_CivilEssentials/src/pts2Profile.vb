@@ -29,6 +29,7 @@ Public Class pts2Profile
             frmGT.Dispose()
             Exit Sub
         End If
+        Try
         Dim p As ceProfileView = frmSelect.SelectItem
 
         Dim dblTextHeight As Double = frmGT.TextHeight
@@ -170,7 +171,9 @@ Public Class pts2Profile
         Next pnt
         p = Nothing
 
+        Finally
         frmSelect.Dispose()
         frmGT.Dispose()
+        End Try
     End Sub
 End Class
