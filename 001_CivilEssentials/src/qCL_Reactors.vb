@@ -5,7 +5,7 @@ Public Class qCL_Reactors
 #Region "Variables"
     ''' <summary>
     ''' Set False before the handler is hooked, so the first ObjectClosed call only arms it and
-    ''' later calls rewrite point descriptions.
+    ''' the next call unhooks it and rewrites point descriptions.
     ''' </summary>
     Public q_OnceCloseUp As Boolean
 
@@ -91,9 +91,10 @@ Public Class qCL_Reactors
     Public Sub qF_ObjectClosed(senderObj As Object, evtArgs As Autodesk.AutoCAD.DatabaseServices.ObjectClosedEventArgs)
         'first modified is set to true, then objectClosed event is fired
         MsgBox("qF_ObjectClosedStarted")
-        ' The first call skips this block and only sets the flag below. Later calls pick a COGO
-        ' point on screen twice, and each Update writes its new description.
+        ' The first call skips this block and only sets the flag below. The next call unhooks the
+        ' handler, picks a COGO point on screen twice, and each Update writes its new description.
         If q_OnceCloseUp = True Then 'CloseUp event to change
+            RemoveHandler DirectCast(senderObj, Autodesk.AutoCAD.DatabaseServices.DBObject).ObjectClosed, AddressOf qF_ObjectClosed
             Dim qA_PointObj As New Object
             Dim qObj_Point As Object = qM_PickAndConvert.solleRen_ObjOnScr("AECC_COGO_POINT", "COGO")
 

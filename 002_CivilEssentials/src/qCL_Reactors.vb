@@ -7,8 +7,8 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Public Class qCL_Reactors
 
     ''' <summary>
-    ''' False after setup. The first ObjectClosed call only sets it to True, and the point updates
-    ''' run from the second call onward.
+    ''' False after setup. The first ObjectClosed call only sets it to True, and the second call
+    ''' unhooks the handler and runs the point updates.
     ''' </summary>
     Public q_OnceCloseUp As Boolean
 
@@ -113,7 +113,7 @@ Public Class qCL_Reactors
 
 
     ''' <summary>
-    ''' Handler for the picked point's close event. After the first call, each call asks the user to
+    ''' Handler for the picked point's close event. The second call unhooks it, asks the user to
     ''' pick two points and writes a fixed raw description to each.
     ''' </summary>
     Public Sub qF_ObjectClosed(ByVal senderObj As Object, ByVal evtArgs As Autodesk.AutoCAD.DatabaseServices.ObjectClosedEventArgs)
@@ -122,6 +122,8 @@ Public Class qCL_Reactors
 
         ' Skipped on the first call because the flag is only set at the end of this method.
         If q_OnceCloseUp Then
+
+            RemoveHandler DirectCast(senderObj, DBObject).ObjectClosed, AddressOf qF_ObjectClosed
 
             '-------------------------------------------------
             '-- PART2: Update a COGOpoint 

@@ -99,13 +99,16 @@ Public Class qCL_Reactors
 
     ''' <summary>
     ''' Runs on every close of the hooked object. The first call after AddPlObjEvent1 only sets
-    ''' q_OnceCloseUp, and later calls pick two points and write a fixed description into each.
+    ''' q_OnceCloseUp, and the next call unhooks the handler, picks two points and writes a fixed
+    ''' description into each.
     ''' </summary>
     Public Sub qF_ObjectClosed(ByVal senderObj As Object, ByVal evtArgs As ObjectClosedEventArgs)
 
         MsgBox("qF_ObjectClosedStarted")
 
         If q_OnceCloseUp = True Then
+
+            RemoveHandler DirectCast(senderObj, DBObject).ObjectClosed, AddressOf qF_ObjectClosed
 
             Dim oResult As Object
             oResult = New Object()
