@@ -218,7 +218,7 @@ Module qM_GeomUtility
         Else If solleRen_GetDist2D(q_pt2, q_pt3) <= q_Precision Then solleRen_IsPointBelongToLine = 3 _
         Else If Round(q_pt3.X - q_pt2.X, 6) = 0 And Round((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y), 6) >= 0 Then solleRen_IsPointBelongToLine = 1 _
         Else If Round(q_pt3.Y - q_pt2.Y, 6) = 0 And Round((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X), 6) >= 0 Then solleRen_IsPointBelongToLine = 1 _
-        Else If ((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)) >= 0 And ((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y) >= 0) AndAlso (((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)) = ((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y)) Or Round(((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)), 6) = Round(((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)), 6)) Then solleRen_IsPointBelongToLine = 1 Else solleRen_IsPointBelongToLine = 0
+        Else If ((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)) >= 0 And ((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y) >= 0) AndAlso (((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)) = ((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y)) Or Round(((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)), 6) = Round(((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y)), 6)) Then solleRen_IsPointBelongToLine = 1 Else solleRen_IsPointBelongToLine = 0
 
     End Function
     ''' <summary>

@@ -318,7 +318,7 @@ Module qM_GeomUtility
         ElseIf Round(q_pt3.Y - q_pt2.Y, 6) = 0.0# And (Round((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X), 6) >= 0.0#) Then
             solleRen_IsPointBelongToLine = 1
         ElseIf ((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X) >= 0.0#) And (((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y)) >= 0.0#) Then
-            If ((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)) = ((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y)) Or Round((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X), 6) = Round((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X), 6) Then solleRen_IsPointBelongToLine = 1
+            If ((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X)) = ((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y)) Or Round((q_pt1.X - q_pt3.X) / (q_pt3.X - q_pt2.X), 6) = Round((q_pt1.Y - q_pt3.Y) / (q_pt3.Y - q_pt2.Y), 6) Then solleRen_IsPointBelongToLine = 1
         Else
             solleRen_IsPointBelongToLine = 0
         End If

@@ -706,6 +706,13 @@ PointGroup 302
     End Sub
 
     <Fact>
+    Public Sub APointInsideTheSegmentsBoxButOffItsLineIsNotOnTheLine()
+        Dim p0 As New Autodesk.AutoCAD.Geometry.Point3d(0, 0, 0), p4 As New Autodesk.AutoCAD.Geometry.Point3d(4, 4, 0)
+        Assert.Equal(0, qM_GeomUtility.solleRen_IsPointBelongToLine(p0, p4, New Autodesk.AutoCAD.Geometry.Point3d(1, 2, 0)))
+        Assert.Equal(1, qM_GeomUtility.solleRen_IsPointBelongToLine(p0, p4, New Autodesk.AutoCAD.Geometry.Point3d(1, 1, 0)))
+    End Sub
+
+    <Fact>
     Public Sub LinkSlopeFallsAwayFromTheAxisOnEitherSide()
         Dim left As New CorridorLinkData
         left.LinkPointsSOE.AddRange({New Autodesk.AutoCAD.Geometry.Point3d(10, -2, 10), New Autodesk.AutoCAD.Geometry.Point3d(10, -5, 9.7)})
