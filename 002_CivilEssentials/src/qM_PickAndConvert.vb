@@ -408,7 +408,7 @@ Module qM_PickAndConvert
         Dim Id As ObjectId = acDB.GetObjectId(False, h, 0)
         Dim acObj As DBObject = Nothing
         Using acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
-            acObj = acTrans.GetObject(Id, OpenMode.ForNotify)
+            acObj = acTrans.GetObject(Id, OpenMode.ForRead)
         End Using
         Return acObj
     End Function

@@ -488,8 +488,7 @@ Module qM_PickAndConvert
         Dim acObjId As ObjectId = AcurDb.GetObjectId(False, acHand, 0)
         Dim acEnt As DBObject = Nothing
         Using acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
-            ' ForNotify is the open mode used here, rather than ForRead.
-            acEnt = acTrans.GetObject(acObjId, ForNotify)
+            acEnt = acTrans.GetObject(acObjId, ForRead)
         End Using
         Return acEnt
 

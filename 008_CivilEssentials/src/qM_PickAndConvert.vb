@@ -500,7 +500,7 @@ Module qM_PickAndConvert
         Dim obj As DBObject = Nothing
 
         Using tr As Transaction = doc.TransactionManager.StartTransaction
-            obj = tr.GetObject(id, OpenMode.ForNotify)
+            obj = tr.GetObject(id, OpenMode.ForRead)
 
         End Using
 
