@@ -105,6 +105,7 @@ Module qM_UpdatedItems
             'List of variables for the new PI, if required
             '----------
             Dim PreviousStationBulge As Double = 0
+            Dim PreviousStationBulge_E As Double = 0
 
             'Tolerance check
             Dim ToleranceForNewStation As Double = q_ToleranceForNewStation * 0.01 * Len
@@ -145,7 +146,7 @@ Module qM_UpdatedItems
                     Dim BulgeAtPoint_E As Double = (fLine.Get2dDistanceBetweenPoints(Pt1, Pt2) - qDiffDist1) * BulgeAtPoint / fLine.Get2dDistanceBetweenPoints(Pt1, Pt2)
 
                     PreviousStationBulge = Math.Tan(BulgeAtPoint_S / 4)
-                    Dim PreviousStationBulge_E As Double = Math.Tan(BulgeAtPoint_E / 4)
+                    PreviousStationBulge_E = Math.Tan(BulgeAtPoint_E / 4)
 
 
                     Dim HalfChordDist As Double = (solleRen_GetDist2D(Pt1, Pt2) / 2)
@@ -186,6 +187,7 @@ Module qM_UpdatedItems
                     ' The new PI divides the arc, so the bulge stored at Pt1 must be cut down to
                     ' the first part's share.
                     fLine.SetBulgeAtPoint(Pt1, PreviousStationBulge)
+                    fLine.SetBulgeAtPoint(ChosenPt, PreviousStationBulge_E)
                 End If
 
                 fLine.Update() 'Required to inject the new point.
@@ -362,7 +364,6 @@ Module qM_UpdatedItems
                                 currPVI.Position = New Autodesk.AutoCAD.Geometry.Point3d(TempStationDef(0), TempStationDef(1), q_Elev)
                             Else
                                 'Else we need to create a new vertex and add it into the mix on the new line.
-                                Dim _NewPVI As New PolylineVertex3d(New Autodesk.AutoCAD.Geometry.Point3d(TempStationDef(0), TempStationDef(1), q_Elev))
                                 Dim actPL As Polyline3d = tr.GetObject(Entity.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
                                 Dim newPVI As New PolylineVertex3d(New Autodesk.AutoCAD.Geometry.Point3d(TempStationDef(0), TempStationDef(1), q_Elev))
                                 ' The new vertex goes in after oldPVI, between p1 and p2, and it

@@ -100,6 +100,7 @@ Module qM_UpdatedItems
 
             Dim differenceStartPoint As Double = Math.Abs(Entity.Get2dDistanceAtPoint(xystart) - TargetLengthIn2D)
             BulgeArr = 0.0
+            Dim bulgeEnd As Double = 0.0
             Dim newPIReq As Boolean = False
             Dim CurvedUpdate() As Double
             ' The start vertex is tested first, so when both ends fall within tolerance the start
@@ -136,7 +137,7 @@ Module qM_UpdatedItems
                     ' After the insert, the start vertex carries only the first part of the arc,
                     ' so its bulge becomes tan(d1/4).
                     BulgeArr = Math.Tan(d1 / 4)
-                    Dim bulgeEnd = Math.Tan(d2 / 4)
+                    bulgeEnd = Math.Tan(d2 / 4)
 
                     'update PI
 
@@ -160,6 +161,7 @@ Module qM_UpdatedItems
 
                 If BulgeArr <> 0.0 Then
                     Entity.SetBulgeAtPoint(xystart, BulgeArr)
+                    Entity.SetBulgeAtPoint(CurvedUpdate, bulgeEnd)
                 End If
                 Entity.Update()
             End If
@@ -301,7 +303,6 @@ Module qM_UpdatedItems
                             ElseIf solleRen_GetDist2D(newPt, endPt) <= targetTolerance Then
                                 vertex.Position = New Geometry.Point3d(newPt(0), newPt(1), q_Elev)
                             Else
-                                Dim pVert = New AutoCAD.DatabaseServices.PolylineVertex3d(New AutoCAD.Geometry.Point3d(newPt(0), newPt(1), q_Elev))
                                 Dim PL3d As Polyline3d = tr.GetObject(Entity.ObjectId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
                                 Dim pVert2 As AutoCAD.DatabaseServices.PolylineVertex3d
                                 pVert2 = New AutoCAD.DatabaseServices.PolylineVertex3d(New AutoCAD.Geometry.Point3d(newPt(0), newPt(1), q_Elev))

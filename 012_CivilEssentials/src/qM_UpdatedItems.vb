@@ -113,6 +113,7 @@ Module qM_UpdatedItems
             Dim lcLO1_Dist As Double = Math.Abs(Entity.Get2dDistanceAtPoint(lcLO1) - q_Station)
 
             Dim lcBulgeLeftArc As Double = 0
+            Dim lcBulgeRightArc As Double = 0
 
             Dim lcShowProcess As Boolean = False
 
@@ -153,6 +154,7 @@ Module qM_UpdatedItems
                     ' The first part of the split arc gets its own bulge from the swept angle. It
                     ' is applied to LO1 after insertion.
                     lcBulgeLeftArc = Math.Tan(lcParcelArcLength1 / 4)
+                    lcBulgeRightArc = Math.Tan((lcSegmentAngle - lcParcelArcLength1) / 4)
 
                     Dim lcAng As Double = solleRen_GetAngle(lcNode1, lcNode2)
 
@@ -179,6 +181,7 @@ Module qM_UpdatedItems
 
                 If lcBulgeLeftArc <> 0 Then
                     Entity.SetBulgeAtPoint(lcLO1, lcBulgeLeftArc)
+                    Entity.SetBulgeAtPoint(lcTargetData, lcBulgeRightArc)
                 End If
                 Entity.Update()
 
