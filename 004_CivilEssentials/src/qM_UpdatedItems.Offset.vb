@@ -193,7 +193,7 @@ Module qM_UpdatedItems
 
                 ListOfStations.Clear()
                 For Each PVI As Land.AeccProfilePVI In Entity.PVIs
-                    If Not ListOfStations.ContainsKey(PVI.Station / TotalLength * 100.0 / TotalLength * 100.0) Then
+                    If Not ListOfStations.ContainsKey((PVI.Station - Entity.StartingStation) / TotalLength * 100.0) Then
                         ListOfStations.Add((PVI.Station - Entity.StartingStation) / TotalLength * 100.0, PVI.Elevation)
                     End If
                 Next

@@ -74,6 +74,7 @@ Module qM_UpdatedItems
 			Dim ToleranceRad As Double = q_ToleranceForNewStation * 0.01 * allLength
 			Dim diffWhetherInTolerance As Double = Math.Abs(Entity.Get2dDistanceAtPoint(p0) - allElev)
 			Dim theTan As Double = 0
+			Dim theNewPISegment As Double = 0
 			Dim theNewPIInsert As Boolean = False
 			Dim newVertex() As Double
 			If diffWhetherInTolerance < ToleranceRad Then
@@ -104,7 +105,7 @@ Module qM_UpdatedItems
 					Dim A1 As Object = chordLen / 2 / Math.Tan(ang1 / 2)
 					Dim dd As Object = chordLen / 2 / Math.Sin(ang1 / 2)
 					theTan = Math.Tan(arc1 / 4)
-					Dim theNewPISegment As Double = Math.Tan(arc2 / 4)
+					theNewPISegment = Math.Tan(arc2 / 4)
 					Dim theAngleOfSegment As Double = solleRen_GetAngle(p0_3d, p1_3d)
 					Dim len As Object = chordLen / 2 / Math.Tan(ang1 / 2)
 					' The arc centre lies off the chord midpoint by half the chord / tan(angle /
@@ -125,6 +126,7 @@ Module qM_UpdatedItems
 				' bulge.
 				If theTan Then
 					Entity.SetBulgeAtPoint(p0, theTan)
+					Entity.SetBulgeAtPoint(newVertex, theNewPISegment)
 				End If
 				Entity.Update()
 			End If
@@ -257,7 +259,6 @@ Module qM_UpdatedItems
 								'Distance is less than the tolerance
 								v.Position = New Point3d(newVertexTBA(0), newVertexTBA(1), q_Elev)
 							Else
-								Dim testV As New PolylineVertex3d(New Point3d(newVertexTBA(0), newVertexTBA(1), q_Elev))
 								Dim xline As Polyline3d = (DirectCast(trans.GetObject(Entity.ObjectId, OpenMode.ForWrite), Polyline3d))
 								Dim newV As New PolylineVertex3d(New Point3d(newVertexTBA(0), newVertexTBA(1), q_Elev))
 								' The new vertex goes after prevVertex and must be added to the
