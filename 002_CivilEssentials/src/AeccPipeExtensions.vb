@@ -61,9 +61,9 @@ Module AeccPipeExtensions
             ' A level pipe gives False here, so its start structure becomes the reference.
             Dim pipeIsTurnedAtHighEndStructure As Boolean = pipe.StartPoint.Z > pipe.EndPoint.Z
 
-            If Not pipeIsTurnedAtHighEndStructure And pipe.EndStructure Is Nothing Then
+            If Not pipeIsTurnedAtHighEndStructure And pipe.StartStructure Is Nothing Then
                 Return "N/A"
-            ElseIf pipe.StartStructure Is Nothing Then
+            ElseIf pipeIsTurnedAtHighEndStructure And pipe.EndStructure Is Nothing Then
                 Return "N/A"
             End If
 

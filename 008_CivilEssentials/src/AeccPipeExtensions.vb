@@ -60,11 +60,11 @@ Module AeccPipeExtensions
             ' both branches structToUse is the lower-end structure, (x1, y1) is the upper end and
             ' (x2, y3) is the lower end.
             Dim startIsLowest As Boolean = pipe.StartPoint.Z > pipe.EndPoint.Z
-            If startIsLowest = False And pipe.EndStructure Is Nothing Then
+            If startIsLowest = False And pipe.StartStructure Is Nothing Then
                 Return "N/A"
             End If
-            ' A missing start structure returns N/A whichever end is lower.
-            If pipe.StartStructure Is Nothing Then
+            ' A missing structure at the lower end returns N/A.
+            If startIsLowest And pipe.EndStructure Is Nothing Then
                 Return "N/A"
             End If
 

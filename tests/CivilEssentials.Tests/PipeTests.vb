@@ -398,6 +398,32 @@ AttributeReference
         Assert.Equal(97.0, CDbl(y.ExcelRead("S16")), 6)
     End Sub
     <Fact>
+    Public Sub ExportToExcelWritesTheDeflectionAngleOfAPipeRisingFromAStructureToAnOpenEnd()
+        ' P3 leaves MH2 uphill to an open end; P2 leaves MH2 downhill at a right angle to it
+        Open(Storm & "Pipe 112
+  Name = P3
+  NetworkId = #100
+  StartPoint = 50,0,96.7
+  EndPoint = 50,30,97.0
+  StartStructureId = #102
+  SizeName = 300 mm Concrete Pipe
+")
+        Dim file As String = Workbook()
+        Dim frm = ExcelDialog(file, False)
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(19).Cells(1).Value = "y"
+        frm.cmdTab2Next.PerformClick()
+        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
+        frm.cmdExport.PerformClick()
+        Dim book As Object = GetType(frmExportToExcel).GetField("ExcelWorkBook", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
+        book.Save()
+        frm.Close()
+        Dim y As New ceExcel
+        Assert.True(y.ExcelOpen(file))
+        Dim row As Integer = Enumerable.Range(16, 3).Single(Function(r) CStr(y.ExcelRead("B" & r)) = "P3")
+        Assert.Equal("90.0000", CStr(y.ExcelRead("Y" & row)))
+    End Sub
+    <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
