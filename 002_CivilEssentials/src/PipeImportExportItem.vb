@@ -864,8 +864,8 @@ Public Class PipeImportExportItem
     End Property
 
     Public Function GetPointAtParam(param As Double) As Point3d
-        ' For param 1 or above no value is assigned, so the default Point3d (0,0,0) is returned.
-        If param < 1 Then
+        ' For param above 1 no value is assigned, so the default Point3d (0,0,0) is returned.
+        If param <= 1 Then
 
             Return ExportPipeGroup(0).pipeAeccObj.GetNETPipe().GetPointAtParam(param)
 

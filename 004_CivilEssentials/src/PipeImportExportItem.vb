@@ -777,7 +777,7 @@ Public Class PipeImportExportItem
     End Property
 
     Public Function GetPointAtParam(param As Double) As Autodesk.AutoCAD.Geometry.Point3d
-        If param < 1 Then
+        If param <= 1 Then
             Return ExportPipeGroup(0).pipeAeccObj.GetNETPipe.GetPointAtParam(param)
         End If
     End Function

@@ -786,11 +786,11 @@ gotpartsize:
         End Get
     End Property
     ''' <summary>
-    ''' Only the first pipe in the list is used. For a param of 1 or more no Return runs, so the
+    ''' Only the first pipe in the list is used. For a param above 1 no Return runs, so the
     ''' result is the default Point3d at the origin.
     ''' </summary>
     Public Function GetPointAtParam(ByVal param As Double) As Autodesk.AutoCAD.Geometry.Point3d
-        If param < 1 Then
+        If param <= 1 Then
             Return Me.ExportPipeGroup.Item(0).pipeAeccObj.GetNETPipe().GetPointAtParam(param)
         End If
     End Function
