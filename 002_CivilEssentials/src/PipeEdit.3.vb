@@ -213,7 +213,7 @@ Partial Public Class PipeEdit
                 TempSortOrder = TempSortOrder + 1
 
                 'add previous pipes to datarow
-                TempStructure = PipeStartStructure(Currentpipe)
+                TempStructure = PipeEndStructure(Currentpipe)
                 If Not TempStructure Is Nothing Then
                     Dim counter As Integer = 1
                     Dim NewColName As String

@@ -211,7 +211,7 @@ Partial Public Class PipeEdit
                 TempSortOrder = TempSortOrder + 1
 
                 ' Pipe connections
-                PipeStartXstructure = PipeStartStructure(Currentpipe)
+                PipeStartXstructure = PipeEndStructure(Currentpipe)
                 If Not PipeStartXstructure Is Nothing Then
                     Dim ConnectedPipe1 As Autodesk.AECC.Interop.Pipe.AeccPipe
                     Dim numPipesConn1 As Integer

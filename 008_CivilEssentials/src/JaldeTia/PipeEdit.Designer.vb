@@ -251,7 +251,7 @@ Partial Public Class PipeEdit
                 Dim Count As Integer
                 Dim count2 As Integer = 1
 
-                TempStartStruct = PipeStartStructure(Currentpipe)
+                TempStartStruct = PipeEndStructure(Currentpipe)
                 If Not (TempStartStruct Is Nothing) Then
 
                     ConnectedPipesCount = ceStructure.ConnectedPipesCount(TempStartStruct)
