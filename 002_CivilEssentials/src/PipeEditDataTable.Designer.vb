@@ -96,6 +96,7 @@ Partial Public Class PipeEdit
                 PipeSlope = (NewInfo.pipeEditStartInvertProjected - PrevInfo.pipeEditEndInvertProjected) / PipeLengthBetweenStructureCenters
                 DistanceToAdjust = PipeSlope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius)
                 NewInfo.pipeEditEndInvert = NewInfo.pipeEditStartInvertProjected - DistanceToAdjust
+                NewInfo.pipeEditEndObvert = PrevInfo.pipeEditEndObvert + (NewInfo.pipeEditEndInvert - PrevInfo.pipeEditEndInvert)
                 DistanceToAdjust = PipeSlope * PrevInfo.pipeEditPipeStartStructRadius
                 NewInfo.pipeEditStartInvert = NewInfo.pipeEditStartInvertProjected + DistanceToAdjust
                 DistanceToAdjust = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert
@@ -152,6 +153,7 @@ Partial Public Class PipeEdit
                 NewInfo.pipeEditStartObvert = PrevInfo.pipeEditStartObvert + DistanceToAdjust
                 DistanceToAdjust = PipeSlope * PrevInfo.pipeEditEndStructRadius
                 NewInfo.pipeEditEndInvert = NewInfo.pipeEditEndInvertProjected - DistanceToAdjust
+                NewInfo.pipeEditEndObvert = PrevInfo.pipeEditEndObvert + (NewInfo.pipeEditEndInvert - PrevInfo.pipeEditEndInvert)
                 NewInfo.pipeEditSlope = PipeSlope * 100
             End If
         End Sub
@@ -279,6 +281,8 @@ Partial Public Class PipeEdit
                 Else
                     If NewInfo.pipeEditPipeDiameterValue < backupOrig.pipeEditPipeDiameterValue Then
                         backupForUpdating.pipeEditPipeDiameterValue = NewInfo.pipeEditPipeDiameterValue
+                        backupForUpdating.pipeEditPipeWidthValue = backupForUpdating.pipeEditPipeDiameterValue
+                        backupForUpdating.pipeEditPipeHeightValue = backupForUpdating.pipeEditPipeDiameterValue
                         backupForUpdating.pipeEditPipeDiameterDropDown = NewInfo.pipeEditPipeDiameterDropDown
                         backupForUpdating.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeDiameterValue.ToString)
                         AdjustInvertObvertAfterResize(backupForUpdating, backupOrig)

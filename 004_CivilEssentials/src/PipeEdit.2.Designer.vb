@@ -134,6 +134,7 @@ Partial Public Class PipeEdit
 
                     '-Apply slope and change to projections
                     NewInfo.pipeEditEndInvert = NewInfo.pipeEditStartInvertProjected - Drop
+                    NewInfo.pipeEditEndObvert = PrevInfo.pipeEditEndObvert + (NewInfo.pipeEditEndInvert - PrevInfo.pipeEditEndInvert)
                     Drop = NewSlope * PrevInfo.pipeEditPipeStartStructRadius
                     NewInfo.pipeEditStartInvert = NewInfo.pipeEditStartInvertProjected + Drop
                     Drop = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert
@@ -216,6 +217,7 @@ Partial Public Class PipeEdit
                     NewInfo.pipeEditStartObvert = PrevInfo.pipeEditStartObvert + Drop
                     Drop = NewSlope * PrevInfo.pipeEditEndStructRadius
                     NewInfo.pipeEditEndInvert = NewInfo.pipeEditEndInvertProjected - Drop
+                    NewInfo.pipeEditEndObvert = PrevInfo.pipeEditEndObvert + (NewInfo.pipeEditEndInvert - PrevInfo.pipeEditEndInvert)
                     NewInfo.pipeEditSlope = (NewSlope * 100)
                 End If
             End If
@@ -363,6 +365,8 @@ Partial Public Class PipeEdit
                 Else
                     If Val(NewInfo.pipeEditPipeDiameterValue) < Val(prevInfo_row.pipeEditPipeDiameterValue) Then
                         newInfo_row.pipeEditPipeDiameterValue = NewInfo.pipeEditPipeDiameterValue
+                        newInfo_row.pipeEditPipeWidthValue = newInfo_row.pipeEditPipeDiameterValue
+                        newInfo_row.pipeEditPipeHeightValue = newInfo_row.pipeEditPipeDiameterValue
                         newInfo_row.pipeEditPipeDiameterDropDown = NewInfo.pipeEditPipeDiameterDropDown
                         newInfo_row.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeDiameterValue.ToString)
                         AdjustInvertObvertAfterResize(newInfo_row, prevInfo_row)

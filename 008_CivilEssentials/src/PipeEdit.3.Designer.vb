@@ -112,6 +112,7 @@ Partial Public Class PipeEdit
                     slope = (NewInfo.pipeEditStartInvertProjected - PrevInfo.pipeEditEndInvertProjected) / len
                     diff = slope * (PrevInfo.pipeEditPipeLength - PrevInfo.pipeEditPipeStartStructRadius)
                     NewInfo.pipeEditEndInvert = NewInfo.pipeEditStartInvertProjected - diff
+                    NewInfo.pipeEditEndObvert = PrevInfo.pipeEditEndObvert + (NewInfo.pipeEditEndInvert - PrevInfo.pipeEditEndInvert)
                     diff = slope * PrevInfo.pipeEditPipeStartStructRadius
                     NewInfo.pipeEditStartInvert = NewInfo.pipeEditStartInvertProjected + diff
                     diff = NewInfo.pipeEditStartInvert - PrevInfo.pipeEditStartInvert
@@ -173,6 +174,7 @@ Partial Public Class PipeEdit
                     NewInfo.pipeEditStartObvert = PrevInfo.pipeEditStartObvert + diff
                     diff = slope * PrevInfo.pipeEditEndStructRadius
                     NewInfo.pipeEditEndInvert = NewInfo.pipeEditEndInvertProjected - diff
+                    NewInfo.pipeEditEndObvert = PrevInfo.pipeEditEndObvert + (NewInfo.pipeEditEndInvert - PrevInfo.pipeEditEndInvert)
                     NewInfo.pipeEditSlope = slope * 100
 
                 End If
@@ -304,6 +306,8 @@ Partial Public Class PipeEdit
                 Else
                     If Val(NewInfo.pipeEditPipeDiameterValue) < Val(OriginalInfo.pipeEditPipeDiameterValue) Then
                         UpdatedInfo.pipeEditPipeDiameterValue = NewInfo.pipeEditPipeDiameterValue
+                        UpdatedInfo.pipeEditPipeWidthValue = UpdatedInfo.pipeEditPipeDiameterValue
+                        UpdatedInfo.pipeEditPipeHeightValue = UpdatedInfo.pipeEditPipeDiameterValue
                         UpdatedInfo.pipeEditPipeDiameterDropDown = NewInfo.pipeEditPipeDiameterDropDown
                         UpdatedInfo.pipeEditPipeDescription = GetPipeDescriptionToMatchPipeSize(NewInfo.pipeEditPipeDiameterValue.ToString())
                         AdjustInvertObvertAfterResize(UpdatedInfo, OriginalInfo)

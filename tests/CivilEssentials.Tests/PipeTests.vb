@@ -171,6 +171,19 @@ Pipe 111
         Assert.Equal(slope / 100, Parts(Of Pipe)(db)(0).Slope, 6)
     End Sub
     <Fact>
+    Public Sub PipeEditorKeepsTheObvertOverTheInvertWhenAProjectedInvertIsEdited()
+        Dim db = Open(Storm)
+        Dim rises As New List(Of Double)
+        Editor(db, Sub(frm)
+                       frm.DataGridViewPipes.Rows(0).Cells(frm.EndinvertprojectedDataGridViewTextBoxColumn.Index).Value = Row(frm, 0).pipeEditEndInvertProjected - 0.1
+                       rises.Add(Row(frm, 0).pipeEditEndObvert - Row(frm, 0).pipeEditEndInvert)
+                       frm.PipeEdit.PipeEditTable.Settings_HoldGrade = "Upstream"
+                       frm.DataGridViewPipes.Rows(0).Cells(frm.pipeEditStartInvertProjectedDataGridViewTextBoxColumn.Index).Value = Row(frm, 0).pipeEditStartInvertProjected + 0.1
+                       rises.Add(Row(frm, 0).pipeEditEndObvert - Row(frm, 0).pipeEditEndInvert)
+                   End Sub, &H110)
+        Assert.Equal({0.3, 0.3}, rises.Select(Function(r) Math.Round(r, 6)))
+    End Sub
+    <Fact>
     Public Sub PipeEditorTakesTheStructuresEndOfARisingDrawingPipeForTheDrop()
         Dim db = Open(Storm.Replace("EndPoint = 50,0,96.65", "EndPoint = 50,0,97.65")) ' P1 rises from MH1 to MH2
         Dim drop As Object = Nothing
