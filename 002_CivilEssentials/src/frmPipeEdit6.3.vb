@@ -222,7 +222,7 @@ Partial Public Class frmPipeEdit6
                 Dim DestRowData As PipeEdit.PipeEditTableRow
                 DestRowData = CType(DataGridViewPipes.Rows(ri).DataBoundItem.Row, PipeEdit.PipeEditTableRow)
                 DestRowData.pipeEditEndStructDrop = ThisRowData.pipeEditEndStructDrop
-                AdjustNextPipeElevationsFromDrop(rowIndex, ThisRowData)
+                AdjustNextPipeElevationsFromDrop(ri, DestRowData)
             Next
         End If
     End Sub
@@ -307,9 +307,10 @@ Partial Public Class frmPipeEdit6
 
     Private Sub cmdHere_Click(sender As Object, e As EventArgs) Handles cmdHere.Click
         ' A new error list form is built on each click and shown modally.
-        Dim ErrorListForm As New frmPipeEdit2ErrorList
-        ErrorListForm.SetList(PipeEdit.PipeEditTable.ListOfErrors)
-        ErrorListForm.ShowDialog()
+        Using ErrorListForm As New frmPipeEdit2ErrorList
+            ErrorListForm.SetList(PipeEdit.PipeEditTable.ListOfErrors)
+            ErrorListForm.ShowDialog()
+        End Using
     End Sub
 
     Public Sub qF_SaveTabSettingsToDictonary()

@@ -356,11 +356,12 @@ Partial Public Class frmPipeEdit6
     End Sub
 
     Private Sub cmdHere_Click(sender As Object, e As System.EventArgs) Handles cmdHere.Click
-        Dim formList As New frmPipeEdit2ErrorList
+        Using formList As New frmPipeEdit2ErrorList
 
 
         formList.SetList(PipeEdit.PipeEditTable.ListOfErrors)
         formList.ShowDialog()
+        End Using
 
     End Sub
 

@@ -276,7 +276,7 @@ Partial Public Class frmPipeEdit6
 
 
                 DirectCast(DataGridViewPipes.Rows(i).DataBoundItem.Row, PipeEdit.PipeEditTableRow).pipeEditEndStructDrop = dataSource.pipeEditEndStructDrop
-                AdjustNextPipeElevationsFromDrop(rowIndex, dataSource)
+                AdjustNextPipeElevationsFromDrop(i, DirectCast(DataGridViewPipes.Rows(i).DataBoundItem.Row, PipeEdit.PipeEditTableRow))
             Next
 
         End If
@@ -375,9 +375,10 @@ Partial Public Class frmPipeEdit6
     ''' Opens the error list as a modal dialog over this form.
     ''' </summary>
     Private Sub cmdHere_Click(sender As Object, e As System.EventArgs) Handles cmdHere.Click
-        Dim f As New frmPipeEdit2ErrorList()
-        f.SetList(PipeEdit.PipeEditTable.ListOfErrors)
-        f.ShowDialog()
+        Using f As New frmPipeEdit2ErrorList()
+            f.SetList(PipeEdit.PipeEditTable.ListOfErrors)
+            f.ShowDialog()
+        End Using
     End Sub
     Sub qF_SaveTabSettingsToDictonary()
 
