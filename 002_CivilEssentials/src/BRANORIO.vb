@@ -224,14 +224,14 @@ Public Class BRANORIO
                                     ' on both the outline and the line count.
                                     structPoly.IntersectWith(structCheckLine, Intersect.OnBothOperands, intersectPointsColl, Nothing, Nothing)
                                     ' When the pipe never crosses the outline, direction is taken
-                                    ' from the high end along the outline's tangent at the
-                                    ' nearest point.
+                                    ' from the high end across the outline, its tangent at the
+                                    ' nearest point turned a quarter turn as below.
                                     If intersectPointsColl.Count = 0 Then
                                         Dim highPt As Point2d = currentPipe.GetHighEndPoint2d
                                         Dim closestPt = structPoly.GetClosestPointTo(highPt.ToPoint3d, True)
                                         Dim slope = (structPoly.GetFirstDerivative(closestPt)).AngleOnPlane(New Plane())
                                         directionStartPt = highPt
-                                        directionEndPt = PolarPoint(highPt.ToPoint3d, slope, 1).ToPoint2d
+                                        directionEndPt = PolarPoint(highPt.ToPoint3d, slope + Math.PI / 2, 1).ToPoint2d
                                     Else
                                         Dim closestPt = structPoly.GetClosestPointTo(intersectPointsColl(0), True)
                                         Dim slope = (structPoly.GetFirstDerivative(closestPt)).AngleOnPlane(New Plane())
@@ -627,6 +627,7 @@ Public Class BRANORIO
                        yPier6_____56to60.PadLeft(5) &
                        yPier7_____61to65.PadLeft(5) &
                        yPier8_____66to70.PadLeft(5) &
+                       yPier9_____71to75.PadLeft(5) &
                        yPier10____76to80.PadLeft(5)
 
     End Function

@@ -303,14 +303,14 @@ Public Class BRANORIO
 
                                         ' When the pipe line does not cross the outline, the
                                         ' direction starts at the pipe's high end. Otherwise it
-                                        ' starts at the first crossing, with the outline tangent
-                                        ' turned a quarter turn.
+                                        ' starts at the first crossing. Either way it is the
+                                        ' outline tangent turned a quarter turn.
                                         If point3dLst.Count = 0 Then
                                             pt1 = p.GetHighEndPoint2d()
                                             Dim highEndPtPlineGetClosesPt As Point3d = poly.GetClosestPointTo(pt1.ToPoint3d(), True)
                                             Dim derivAtPt As Vector3d = poly.GetFirstDerivative(highEndPtPlineGetClosesPt)
                                             Dim deltaAngle As Double = derivAtPt.AngleOnPlane(New Plane)
-                                            pt2 = PolarPoint(pt1.ToPoint3d(), deltaAngle, 1).ToPoint2d()
+                                            pt2 = PolarPoint(pt1.ToPoint3d(), deltaAngle + Math.PI / 2, 1).ToPoint2d()
                                         Else
                                             Dim highEndPtPlineGetClosesPt As Point3d = poly.GetClosestPointTo(point3dLst.Item(0), True)
                                             Dim derivAtPt As Vector3d = poly.GetFirstDerivative(highEndPtPlineGetClosesPt)
@@ -689,7 +689,7 @@ Public Class BRANORIO
 
     Private Shared Function GetCDPunchCardString(ByVal cardCode___01to03 As String, ByVal xSecIdNo___04to07 As String, ByVal chanType___08to10 As String, ByVal noPiers____11to14 As String, ByVal avgWidth___15to21 As String, ByVal heigthOrDi_22to28 As String, ByVal baseWidth__29to35 As String, ByVal zL_________36to40 As String, ByVal zR_________41to45 As String, ByVal invCross___46to50 As String, ByVal yPier5_____51to55 As String, ByVal yPier6_____56to60 As String, ByVal yPier7_____61to65 As String, ByVal yPier8_____66to70 As String, ByVal yPier9_____71to75 As String, ByVal yPier10____76to80 As String) As String
 
-        Return String.Join("", cardCode___01to03.PadRight(3), xSecIdNo___04to07.PadLeft(4), chanType___08to10.PadLeft(3), noPiers____11to14.PadLeft(4), avgWidth___15to21.PadLeft(7), heigthOrDi_22to28.PadLeft(7), baseWidth__29to35.PadLeft(7), zL_________36to40.PadLeft(5), zR_________41to45.PadLeft(5), invCross___46to50.PadLeft(5), yPier5_____51to55.PadLeft(5), yPier6_____56to60.PadLeft(5), yPier7_____61to65.PadLeft(5), yPier8_____66to70.PadLeft(5), yPier10____76to80.PadLeft(5))
+        Return String.Join("", cardCode___01to03.PadRight(3), xSecIdNo___04to07.PadLeft(4), chanType___08to10.PadLeft(3), noPiers____11to14.PadLeft(4), avgWidth___15to21.PadLeft(7), heigthOrDi_22to28.PadLeft(7), baseWidth__29to35.PadLeft(7), zL_________36to40.PadLeft(5), zR_________41to45.PadLeft(5), invCross___46to50.PadLeft(5), yPier5_____51to55.PadLeft(5), yPier6_____56to60.PadLeft(5), yPier7_____61to65.PadLeft(5), yPier8_____66to70.PadLeft(5), yPier9_____71to75.PadLeft(5), yPier10____76to80.PadLeft(5))
 
     End Function
 

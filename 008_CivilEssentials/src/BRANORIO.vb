@@ -229,8 +229,8 @@ Public Class BRANORIO
                                     Dim ptOutlineThruCenter As Point2d
                                     Dim vecFirstDeriv As Vector3d
                                     ' With no hit, the test direction comes from the outline's
-                                    ' tangent at the point nearest the pipe's high end.
-                                    ' No 90° turn is added here.
+                                    ' tangent at the point nearest the pipe's high end,
+                                    ' turned 90° as in the branch below.
                                     If (intersecPtsLnPlyMhOutline.Count = 0) Then
                                         'if it does not then use the pipe
                                         ptOutlineThruCenter = p.GetHighEndPoint2d
@@ -238,7 +238,7 @@ Public Class BRANORIO
                                         vecFirstDeriv = plyMhOutline.GetFirstDerivative(ptClosestToEndOfPipe)
                                         Dim angle As Double = vecFirstDeriv.AngleOnPlane(New Plane())
                                         pointLowEnd = ptOutlineThruCenter
-                                        pointHighEnd = PolarPoint(ptOutlineThruCenter.ToPoint3d, angle, 1).ToPoint2d
+                                        pointHighEnd = PolarPoint(ptOutlineThruCenter.ToPoint3d, angle + (90 * (Math.PI / 180)), 1).ToPoint2d
                                     Else
 
                                         Dim ptIntersecOutlineThruCenter = plyMhOutline.GetClosestPointTo(intersecPtsLnPlyMhOutline(0), True)
@@ -325,7 +325,7 @@ Public Class BRANORIO
                     If highEndStr IsNot Nothing Then
                         dMHWidth = Math.Round(highEndStr.StructureDiameterOrWidth, 2)
 
-                        dMH2MHStat = lowEndStr.GetStation(AeccAlign, dSOStationing)
+                        dMH2MHStat = highEndStr.GetStation(AeccAlign, dSOStationing)
 
                         'if Alignment doesn't exist and not a box
                         If highEndStr.Alignment Is Nothing AndAlso highEndStr.PartType <> 101 Then
@@ -496,7 +496,7 @@ Public Class BRANORIO
     Private Shared Function GetCDPunchCardString(ByVal cardCode___01to03 As String, ByVal xSecIdNo___04to07 As String, ByVal chanType___08to10 As String, ByVal noPiers____11to14 As String, ByVal avgWidth___15to21 As String, ByVal heigthOrDi_22to28 As String, ByVal baseWidth__29to35 As String, ByVal zL_________36to40 As String, ByVal zR_________41to45 As String, ByVal invCross___46to50 As String, ByVal yPier5_____51to55 As String, ByVal yPier6_____56to60 As String, ByVal yPier7_____61to65 As String, ByVal yPier8_____66to70 As String, ByVal yPier9_____71to75 As String, ByVal yPier10____76to80 As String) As String
         ' Each field is padded to the width its name gives. A longer value is kept whole and moves
         ' the fields after it.
-        Return String.Join("", {cardCode___01to03.PadRight(3), xSecIdNo___04to07.PadLeft(4), chanType___08to10.PadLeft(3), noPiers____11to14.PadLeft(4), avgWidth___15to21.PadLeft(7), heigthOrDi_22to28.PadLeft(7), baseWidth__29to35.PadLeft(7), zL_________36to40.PadLeft(5), zR_________41to45.PadLeft(5), invCross___46to50.PadLeft(5), yPier5_____51to55.PadLeft(5), yPier6_____56to60.PadLeft(5), yPier7_____61to65.PadLeft(5), yPier8_____66to70.PadLeft(5), yPier10____76to80.PadLeft(5)})
+        Return String.Join("", {cardCode___01to03.PadRight(3), xSecIdNo___04to07.PadLeft(4), chanType___08to10.PadLeft(3), noPiers____11to14.PadLeft(4), avgWidth___15to21.PadLeft(7), heigthOrDi_22to28.PadLeft(7), baseWidth__29to35.PadLeft(7), zL_________36to40.PadLeft(5), zR_________41to45.PadLeft(5), invCross___46to50.PadLeft(5), yPier5_____51to55.PadLeft(5), yPier6_____56to60.PadLeft(5), yPier7_____61to65.PadLeft(5), yPier8_____66to70.PadLeft(5), yPier9_____71to75.PadLeft(5), yPier10____76to80.PadLeft(5)})
     End Function
 
     ''' <summary>

@@ -565,6 +565,34 @@ Pipe 162
     End Sub
 
     <Fact>
+    Public Sub StormSewerExportWritesNoBendForALastPipeRunningStraightAtABoxItStopsShortOf()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        ' P0, the last pipe, runs north from just short of catch basin CB0's north wall into MH1
+        Start("Structure 154
+  Name = CB0
+  NetworkId = #150
+  Location = 10,-51.5,101
+  RimElevation = 101.5
+  SumpElevation = 97
+  SizeName = 900 x 600 mm Rectangular Catch Basin
+Pipe 162
+  Name = P0
+  NetworkId = #150
+  StartPoint = 10,-50,98
+  EndPoint = 10,0,97.3
+  StartStructureId = #154
+  EndStructureId = #151
+  SizeName = 300 mm Concrete Pipe
+", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
+              "@click ButtonCreateFile", "@close ok")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        ' its R card carries no angle point (the outline's tangent alone gave -90)
+        Dim d10 = File.ReadAllLines(f & ".D10")
+        Assert.Equal("R     154.00  97.85  4      .013", d10(d10.Length - 4).TrimEnd())
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub StormSewerExportWritesTheAngleOfASingleLateralInTheFirstLateralsColumn()
         Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
         ' P0, P1 and P2 are picked; L1, outside the selection, comes into MH2 from the north
