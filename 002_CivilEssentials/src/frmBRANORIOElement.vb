@@ -281,9 +281,9 @@ Public Class frmBRANORIOElement
             Dim EL As List(Of String) = ES.Split({";"c}).ToList
 
             For Each E As String In EL
-                ' An empty or missing registry value splits into one empty string, which is added
-                ' as an item.
-                If E <> "||" Then
+                ' An empty or missing registry value splits into one empty string, which is
+                ' skipped like the "||" pieces.
+                If E <> "||" AndAlso E <> "" Then
                     ComboBoxEngineer.Items.Add(E)
                 End If
             Next

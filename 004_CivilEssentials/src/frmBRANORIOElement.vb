@@ -220,8 +220,9 @@ Public Class frmBRANORIOElement
                 ceKey.GetValue("BRANORIOEngineers", "").ToString.Split(";"c).ToList
 
             For Each e As String In LoadPoints
-                ' Skips the "||" separators written by SaveEngineers.
-                If e <> "||" Then
+                ' Skips the "||" separators written by SaveEngineers, and the empty piece of an
+                ' empty list.
+                If e <> "||" AndAlso e <> "" Then
                     ComboBoxEngineer.Items.Add(e)
                 End If
             Next

@@ -286,9 +286,9 @@ Public Class frmBRANORIOElement
             ' with.
             Dim BRANORIOEngineersList As List(Of String) = ceKey.GetValue("BRANORIOEngineers", "").ToString.Split(";||;").ToList
             For Each BRANORIOEngineersListItem In BRANORIOEngineersList
-                ' Pieces equal to "||" are skipped so separator fragments never become engineer
-                ' names.
-                If BRANORIOEngineersListItem <> "||" Then
+                ' Pieces equal to "||" or empty are skipped so separator fragments never become
+                ' engineer names.
+                If BRANORIOEngineersListItem <> "||" AndAlso BRANORIOEngineersListItem <> "" Then
                     ComboBoxEngineer.Items.Add(BRANORIOEngineersListItem)
                 End If
             Next

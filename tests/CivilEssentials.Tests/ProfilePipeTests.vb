@@ -593,6 +593,29 @@ Pipe 162
     End Sub
 
     <Fact>
+    Public Sub StormSewerExportKeepsNoEmptyEngineerFromAnEmptyStoredList()
+        Dim name = "Software\Civil Essentials"
+        Dim stored As Object
+        Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(name)
+            stored = key.GetValue("BRANORIOEngineers")
+            key.SetValue("BRANORIOEngineers", "")
+        End Using
+        Try
+            ' with no empty entry listed and selected, the typed name is added and saved alone
+            Start("", "@set ComboBoxEngineer Ann", "@click ButtonAdd", "@click ButtonCancel")
+            Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+            Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(name)
+                Assert.Equal("Ann", key.GetValue("BRANORIOEngineers"))
+            End Using
+        Finally
+            Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(name)
+                If stored Is Nothing Then key.DeleteValue("BRANORIOEngineers", False) Else key.SetValue("BRANORIOEngineers", stored)
+            End Using
+            host.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub StormSewerExportWritesTheAngleOfASingleLateralInTheFirstLateralsColumn()
         Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
         ' P0, P1 and P2 are picked; L1, outside the selection, comes into MH2 from the north
