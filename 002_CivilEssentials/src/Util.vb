@@ -807,8 +807,9 @@ Public Class Util
             Next
 
             ' Once its records are gone, the dictionary is unlinked from the named objects
-            ' dictionary.
+            ' dictionary and erased, as Remove only detaches it.
             acDatabTable.Remove(strDictionaryName)
+            acReleaseDict.Erase()
 
             myT.Commit()
 

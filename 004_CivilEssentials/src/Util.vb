@@ -709,7 +709,7 @@ Public Class Util
     ''' <remarks></remarks>
     Public Shared Sub Delete_A_Dictionary(ByVal strDictionaryName As String)
         ' Each record is erased and its key removed before the dictionary itself is removed from
-        ' the named objects dictionary, all in one transaction.
+        ' the named objects dictionary and erased, all in one transaction.
         If strDictionaryName Is Nothing OrElse strDictionaryName.Length = 0 Then Throw New ArgumentNullException("Util.Remove_From_Dictionary.strDictionaryName")
 
         Dim db As Autodesk.AutoCAD.DatabaseServices.Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
@@ -736,6 +736,7 @@ Public Class Util
                 GardenDictionary.Remove(key)
             Next
             nameDictionary.Remove(strDictionaryName)
+            GardenDictionary.Erase()
             trans.Commit()
 
         Catch ex As Exception

@@ -901,6 +901,7 @@ Public Class Util
                 Next
 
                 dictCMEDctnry.Remove(strDictionaryName)
+                GisDictionary.Erase()
 
                 currTrans.Commit()
 

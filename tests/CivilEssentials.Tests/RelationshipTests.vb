@@ -296,12 +296,18 @@ Public Class RelationshipTests
         Dim db As Database = Open()
         Lisp("(ceAddBlockToBlockSlopeAndDeltaRelationship #111 ""ELEV"" #113 ""ELEV"" 0.01 1)")
         Assert.Equal("""113-ELEV""", Lisp("(NETGetListOfRelationshipKeys ""both"" #111)").Trim("("c, ")"c))
+        Dim dictionary As ObjectId
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            dictionary = DirectCast(tr.GetObject(db.NamedObjectsDictionaryId, OpenMode.ForRead), DBDictionary).GetAt("ceRelationship")
+        End Using
         Lisp("(ceDeleteAllRelationships)")
         Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""both"" #111)"))
         Using tr As Transaction = db.TransactionManager.StartTransaction()
             Dim nod As DBDictionary = DirectCast(tr.GetObject(db.NamedObjectsDictionaryId, OpenMode.ForRead), DBDictionary)
             Assert.False(nod.Contains("ceRelationship") Or nod.Contains("ceUpdate") Or nod.Contains("ceReference"))
         End Using
+        ' the removed dictionary is erased, not left in the drawing without an owner
+        Assert.True(dictionary.IsErased)
     End Sub
 
     <Fact>
