@@ -737,16 +737,22 @@ PointGroup 302
         host.Stop()
     End Sub
 
-    <Fact>
-    Public Sub IntersectByGradeRefusesAMidStationAtTheStart()
-        host = Start()
+    ''' <summary>The intersect-by-grade dialog loaded with stations 100/150/200, elevations 100/101/104, first grade 2 and the given second grade.</summary>
+    Private Shared Function IntersectByGrade(slope2 As Decimal) As frmInstersectByGrade
         Dim args As New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin))
-        For Each v In {("startstation", 100D), ("startelevation", 100D), ("slope1", 2D), ("midelevation", 101D), ("midstation", 150D), ("slope2", 2D), ("endstation", 200D), ("endelevation", 104D)}
+        For Each v In {("startstation", 100D), ("startelevation", 100D), ("slope1", 2D), ("midelevation", 101D), ("midstation", 150D), ("slope2", slope2), ("endstation", 200D), ("endelevation", 104D)}
             ceResultBuffer.AddDecimalToResult(args, v.Item1, v.Item2)
         Next
         args.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd))
         Dim f As New frmInstersectByGrade
         f.LoadFormData(args)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub IntersectByGradeRefusesAMidStationAtTheStart()
+        host = Start()
+        Dim f = IntersectByGrade(2D)
         f.chkStation.Checked = True
         f.chkElevation.Checked = True
         f.chkSlope1.Checked = False
@@ -760,13 +766,7 @@ PointGroup 302
     <Fact>
     Public Sub IntersectByGradeRefusesAFlatFirstGradeWithNoRiseAndCancelsWithAHalfTypedGrade()
         host = Start()
-        Dim args As New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin))
-        For Each v In {("startstation", 100D), ("startelevation", 100D), ("slope1", 2D), ("midelevation", 101D), ("midstation", 150D), ("slope2", -2D), ("endstation", 200D), ("endelevation", 104D)}
-            ceResultBuffer.AddDecimalToResult(args, v.Item1, v.Item2)
-        Next
-        args.Add(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd))
-        Dim f As New frmInstersectByGrade
-        f.LoadFormData(args)
+        Dim f = IntersectByGrade(-2D)
         f.chkElevation.Checked = True
         f.chkSlope2.Checked = False
         f.txtSlope1.Text = "0"

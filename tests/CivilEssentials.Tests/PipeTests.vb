@@ -334,14 +334,8 @@ Pipe 113
         Return frm
     End Function
 
-    <Fact>
-    Public Sub ExportToExcelFormWritesTheChosenPipesIntoTheWorksheet()
-        Open(Storm)
-        Dim file As String = Workbook()
-        Dim frm = ExcelDialog(file, False)
-        frm.dgPipeData.Rows(0).Cells(1).Value = "a"
-        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
-        frm.dgPipeData.Rows(5).Cells(1).Value = "z"
+    ''' <summary>Goes on to the pipes page, exports every pipe, saves the workbook, closes the dialog and opens the workbook to read.</summary>
+    Private Shared Function Exported(frm As frmExportToExcel, file As String) As ceExcel
         frm.cmdTab2Next.PerformClick()
         frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
         frm.cmdExport.PerformClick()
@@ -350,6 +344,18 @@ Pipe 113
         frm.Close()
         Dim y As New ceExcel
         Assert.True(y.ExcelOpen(file))
+        Return y
+    End Function
+
+    <Fact>
+    Public Sub ExportToExcelFormWritesTheChosenPipesIntoTheWorksheet()
+        Open(Storm)
+        Dim file As String = Workbook()
+        Dim frm = ExcelDialog(file, False)
+        frm.dgPipeData.Rows(0).Cells(1).Value = "a"
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(5).Cells(1).Value = "z"
+        Dim y = Exported(frm, file)
         Assert.Equal({"Storm", "P1", "Storm", "P2"}, {y.ExcelRead("A16"), y.ExcelRead("B16"), y.ExcelRead("A17"), y.ExcelRead("B17")})
         Assert.Equal("1", CStr(y.ExcelRead("Z16")))
     End Sub
@@ -379,14 +385,7 @@ AttributeReference
         Dim frm = ExcelDialog(file, False)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(13).Cells(1).Value = "c"
-        frm.cmdTab2Next.PerformClick()
-        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
-        frm.cmdExport.PerformClick()
-        Dim book As Object = GetType(frmExportToExcel).GetField("ExcelWorkBook", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
-        book.Save()
-        frm.Close()
-        Dim y As New ceExcel
-        Assert.True(y.ExcelOpen(file))
+        Dim y = Exported(frm, file)
         Assert.Equal("P1", y.ExcelRead("B16"))
         Assert.Equal(0.75, CDbl(y.ExcelRead("C16")), 6)
     End Sub
@@ -399,14 +398,7 @@ AttributeReference
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(6).Cells(1).Value = ""
         frm.dgPipeStartInvert.Rows(0).Cells(1).Value = "s"
-        frm.cmdTab2Next.PerformClick()
-        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
-        frm.cmdExport.PerformClick()
-        Dim book As Object = GetType(frmExportToExcel).GetField("ExcelWorkBook", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
-        book.Save()
-        frm.Close()
-        Dim y As New ceExcel
-        Assert.True(y.ExcelOpen(file))
+        Dim y = Exported(frm, file)
         Assert.Equal("P1", y.ExcelRead("B16"))
         Assert.Equal(97.0, CDbl(y.ExcelRead("S16")), 6)
     End Sub
@@ -425,14 +417,7 @@ AttributeReference
         Dim frm = ExcelDialog(file, False)
         frm.dgPipeData.Rows(2).Cells(1).Value = "b"
         frm.dgPipeData.Rows(19).Cells(1).Value = "y"
-        frm.cmdTab2Next.PerformClick()
-        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
-        frm.cmdExport.PerformClick()
-        Dim book As Object = GetType(frmExportToExcel).GetField("ExcelWorkBook", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
-        book.Save()
-        frm.Close()
-        Dim y As New ceExcel
-        Assert.True(y.ExcelOpen(file))
+        Dim y = Exported(frm, file)
         Dim row As Integer = Enumerable.Range(16, 3).Single(Function(r) CStr(y.ExcelRead("B" & r)) = "P3")
         Assert.Equal("90.0000", CStr(y.ExcelRead("Y" & row)))
     End Sub

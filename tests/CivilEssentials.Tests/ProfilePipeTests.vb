@@ -553,41 +553,26 @@ Pipe 162
   SizeName = 300 mm Concrete Pipe
 "
 
+    ''' <summary>Runs the storm sewer export (run RUN A, 10-year storm) on the drawing with the extra objects and the pipes the given dialog line chooses; returns the lines of its .D10 file.</summary>
+    Private Function StormSewerD10(extra As String, Optional pipes As String = "@check chkSelectAll on") As String()
+        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
+        Start(extra, pipes, "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A", "@click ButtonCreateFile", "@close ok")
+        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Return File.ReadAllLines(f & ".D10")
+    End Function
+
     <Fact>
     Public Sub StormSewerExportWritesABendAsItsDeflectionNotAFullTurnBack()
-        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
         ' P0 comes into MH1 from MH0 to the south, so P1 turns a quarter turn into it
-        Start(PipeFromTheSouth, "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
-              "@click ButtonCreateFile", "@close ok")
-        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
-        Assert.EndsWith(".00090.000 0", File.ReadAllLines(f & ".D10")(8).TrimEnd())
+        Assert.EndsWith(".00090.000 0", StormSewerD10(PipeFromTheSouth)(8).TrimEnd())
         host.Stop()
     End Sub
 
     <Fact>
     Public Sub StormSewerExportWritesNoBendForALastPipeRunningStraightAtABoxItStopsShortOf()
-        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
         ' P0, the last pipe, runs north from just short of catch basin CB0's north wall into MH1
-        Start("Structure 154
-  Name = CB0
-  NetworkId = #150
-  Location = 10,-51.5,101
-  RimElevation = 101.5
-  SumpElevation = 97
-  SizeName = 900 x 600 mm Rectangular Catch Basin
-Pipe 162
-  Name = P0
-  NetworkId = #150
-  StartPoint = 10,-50,98
-  EndPoint = 10,0,97.3
-  StartStructureId = #154
-  EndStructureId = #151
-  SizeName = 300 mm Concrete Pipe
-", "@check chkSelectAll on", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
-              "@click ButtonCreateFile", "@close ok")
-        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
+        Dim d10 = StormSewerD10(PipeFromTheSouth.Replace("MH0", "CB0").Replace("10,-50,101", "10,-51.5,101").Replace("1200 mm dia Concentric Cylindrical Structure", "900 x 600 mm Rectangular Catch Basin"))
         ' its R card carries no angle point (the outline's tangent alone gave -90)
-        Dim d10 = File.ReadAllLines(f & ".D10")
         Assert.Equal("R     154.00  97.85  4      .013", d10(d10.Length - 4).TrimEnd())
         host.Stop()
     End Sub
@@ -617,9 +602,8 @@ Pipe 162
 
     <Fact>
     Public Sub StormSewerExportWritesTheAngleOfASingleLateralInTheFirstLateralsColumn()
-        Dim f = IO.Path.Combine(IO.Path.GetTempPath(), "branorio-" & Guid.NewGuid().ToString("N"))
         ' P0, P1 and P2 are picked; L1, outside the selection, comes into MH2 from the north
-        Start(PipeFromTheSouth & "Structure 155
+        Dim jx = StormSewerD10(PipeFromTheSouth & "Structure 155
   Name = MH4
   NetworkId = #150
   Location = 60,40,100
@@ -634,10 +618,7 @@ Pipe 163
   StartStructureId = #155
   EndStructureId = #152
   SizeName = 300 mm Concrete Pipe
-", "@select lstPipes 0,1,2", "@set TextBoxFileName " & f, "@check CheckBoxUse10Year on", "@set TextBoxPipeRunName RUN A",
-              "@click ButtonCreateFile", "@close ok")
-        Assert.Equal("Success", BRANORIO.RunBRANORIO("help"))
-        Dim jx = File.ReadAllLines(f & ".D10").Single(Function(l) l.StartsWith("JX")).PadRight(80)
+", "@select lstPipes 0,1,2").Single(Function(l) l.StartsWith("JX")).PadRight(80)
         Assert.NotEqual("", jx.Substring(62, 6).Trim())
         Assert.Equal("", jx.Substring(68, 6).Trim())
         host.Stop()

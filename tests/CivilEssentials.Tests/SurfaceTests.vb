@@ -175,19 +175,25 @@ Polyline 170
         host.Stop()
     End Sub
 
+    ''' <summary>Runs the pond storage dialog on the first surface from the start to the end elevation by the increment, exporting to the CSV file; returns the dialog.</summary>
+    Private Shared Function PondStorage(start As String, [end] As String, increment As String, csv As String) As frmPondStageStorage
+        Dim f As New frmPondStageStorage
+        f.Show()
+        f.cboSurface.SelectedIndex = 0
+        f.txtStart.Text = start
+        f.txtEnd.Text = [end]
+        f.txtIncrement.Text = increment
+        f.chkExportData2CSV.Checked = True
+        f.txtExportData2CSV.Text = csv
+        f.cmdOk.PerformClick()
+        Return f
+    End Function
+
     <Fact>
     Public Sub PondStorageTabulatesTheVolumeBelowEachElevation()
         Dim db = Start("0,0")
         Dim csv = IO.Path.GetTempFileName()
-        Dim f As New frmPondStageStorage
-        f.Show()
-        f.cboSurface.SelectedIndex = 0
-        f.txtStart.Text = "100"
-        f.txtEnd.Text = "104"
-        f.txtIncrement.Text = "2"
-        f.chkExportData2CSV.Checked = True
-        f.txtExportData2CSV.Text = csv
-        f.cmdOk.PerformClick()
+        Dim f = PondStorage("100", "104", "2", csv)
         Assert.Equal({"Pond Stage Storage Analysis", "Elevation,Volume,Area", "100,0,0", "102,4111.11,0", "104,17666.67,0"}, IO.File.ReadAllLines(csv))
         ' the temporary surfaces are gone, the table stays
         Assert.Equal(2, db.AllObjects.OfType(Of Surface)().Count(Function(s) Not s.IsErased))
@@ -198,16 +204,7 @@ Polyline 170
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Try
-            f = New frmPondStageStorage
-            f.Show()
-            f.cboSurface.SelectedIndex = 0
-            f.txtStart.Text = "100"
-            f.txtEnd.Text = "100,3"
-            f.txtIncrement.Text = "0,1"
-            f.chkExportData2CSV.Checked = True
-            f.txtExportData2CSV.Text = csv
-            f.cmdOk.PerformClick()
-            f.Dispose()
+            PondStorage("100", "100,3", "0,1", csv).Dispose()
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
