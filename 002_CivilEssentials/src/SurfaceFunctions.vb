@@ -312,6 +312,7 @@ Module SurfaceFunctions
 		Dim t As Integer
 
 		Dim vertList As New List(Of Double())
+		Dim seen As New HashSet(Of Tuple(Of Double, Double, Double))
 
 		t = UBound(out)
 		Do Until (j + 2) >= t
@@ -319,7 +320,7 @@ Module SurfaceFunctions
 			pt(0) = out(j)
 			pt(1) = out(j + 1)
 			pt(2) = out(j + 2)
-			If vertList.Any(Function(q) q.SequenceEqual(pt)) = False Then
+			If seen.Add(Tuple.Create(pt(0), pt(1), pt(2))) Then
 				vertList.Add(pt)
 			End If
 			j = j + 3
