@@ -947,9 +947,6 @@ Public Class ceSelectPipe
             Rect2 = pUpperRight
 
             'Look through all the pipes
-            Dim page_pNetworkParts As AeccPipeNetworks
-            page_pNetworkParts = PipeDoc.PipeNetworks
-
             For Each page_pNetworkPart As AeccGraphProfileNetworkPart In GraphProfileNetworkPartLsLs
                 Dim PipeLowerLeft As Object
                 Dim PipeUpperRight As Object
@@ -961,15 +958,12 @@ Public Class ceSelectPipe
 
                 'Check to see if a corner of the pipe is inside the rectangle of the profile view
                 If ((Rect1(0) <= Rect3(0) And Rect3(0) <= Rect2(0)) And (Rect1(1) < Rect3(1) And Rect3(1) < Rect2(1))) Or ((Rect1(0) <= Rect4(0) And Rect4(0) <= Rect2(0)) And (Rect1(1) < Rect4(1) And Rect4(1) < Rect2(1))) Then
-                    Dim myPipeNetworkParts As AeccPipeNetwork
                     ' Graph parts carry only a name, so they are matched back to pipes by name
                     ' within the current network.
-                    For Each myPipeNetworkParts In page_pNetworkParts
-                        For Each myPipeNetworkPart As AeccPipe In myPipeNetworkParts.Pipes
-                            If page_pNetworkPart.Name = myPipeNetworkPart.Name AndAlso myPipeNetworkParts.Name = PipeNetwork.Name Then
-                                q_PipeLs.Add(myPipeNetworkPart)
-                            End If
-                        Next
+                    For Each myPipeNetworkPart As AeccPipe In PipeNetwork.Pipes
+                        If page_pNetworkPart.Name = myPipeNetworkPart.Name Then
+                            q_PipeLs.Add(myPipeNetworkPart)
+                        End If
                     Next
                 End If
             Next
