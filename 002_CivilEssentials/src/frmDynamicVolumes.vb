@@ -97,21 +97,25 @@ Public Class frmDynamicVolumes
         Dim ThisDoc As AUI.AeccDocument = ceApp.AeccCOMApp.ActiveDocument
         Dim ThisDb As AECC.AeccDatabase = ceApp.AeccCOMApp.ActiveDocument.Database
         Dim str As String
+        Dim udpNames As ArrayList = Nothing
         For i = 0 To ThisDoc.Sites.Count - 1
             For j = 0 To ThisDoc.Sites.Item(i).Parcels.Count - 1
                 str = ThisDoc.Sites(i).Parcels(j).Name
                 If Not lstNotSelected.Items.Contains(str) And Not lstSelected.Items.Contains(str) Then
                     lstNotSelected.Items.Add(str)
                 End If
-                Dim myarraylist = GetUDPProperties(ThisDoc.Sites.Item(i).Parcels.Item(j))
-                For Each col As String In myarraylist
-                    ' Both depth lists are filled together, so checking only cboTopsoil keeps them
-                    ' identical.
-                    If Not cboTopsoil.Items.Contains(col) Then
-                        cboTopsoil.Items.Add(col)
-                        cboDepth.Items.Add(col)
-                    End If
-                Next
+                ' The names are the same for every parcel, so they are read at the first one.
+                If udpNames Is Nothing Then
+                    udpNames = GetUDPProperties()
+                    For Each col As String In udpNames
+                        ' Both depth lists are filled together, so checking only cboTopsoil keeps
+                        ' them identical.
+                        If Not cboTopsoil.Items.Contains(col) Then
+                            cboTopsoil.Items.Add(col)
+                            cboDepth.Items.Add(col)
+                        End If
+                    Next
+                End If
             Next
         Next
     End Sub
@@ -199,7 +203,7 @@ Public Class frmDynamicVolumes
         End If
     End Sub
 
-    Private Function GetUDPProperties(MyParcel As AECC.AeccParcel) As ArrayList
+    Private Function GetUDPProperties() As ArrayList
 
         Dim idatabase As AECC.IAeccDatabase = ceApp.AeccCOMApp.ActiveDocument.Database
         Dim ps As AECC.AeccUserDefinedProperty
@@ -210,7 +214,6 @@ Public Class frmDynamicVolumes
         Dim x As Integer
         Dim n As Integer
         Dim pList As New ArrayList
-        Dim myvariant As Object
         Dim thisare As Object
 
         While j < i
@@ -220,8 +223,8 @@ Public Class frmDynamicVolumes
             thisare = pc.Name
             While x < n
                 ps = pc.UserDefinedProperties.Item(x)
-                ' Names come from every classification, whatever the parcel, so each parcel yields
-                ' the same list; LoadParcelNames drops the repeats.
+                ' Names come from every classification, whatever the parcel, so LoadParcelNames
+                ' reads them once.
                 pList.Add(ps.Name)
                 x = x + 1
             End While
