@@ -897,7 +897,6 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grade1_2
 
                     Case "txtGrade1_2"
-                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = (Grade1_2 / 100) * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -940,7 +939,6 @@ Public Class frmGradeTool
                         Recalc_Grade_2_3_and_Delta_2_3_using_Elev_2_and_Elev3(Elev2, Dist2_3, Elev3)
 
                     Case "txtGrade1_2"
-                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -969,7 +967,6 @@ Public Class frmGradeTool
                         txtElev3.Text = Math.Round(Elev3, ElevRounding).ToString
 
                     Case "txtGrade2_3"
-                        Grade2_3 = Grade2_3Field.Grade
                         Grade2_3Field.Grade = Grade2_3
                         Delta2_3 = Dist2_3 * (Grade2_3 / 100)
                         txtDelta2_3.Text = Math.Round(Delta2_3, ElevRounding).ToString
@@ -1025,7 +1022,6 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grade2_3
                     Case "txtGrade1_2"
 
-                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString

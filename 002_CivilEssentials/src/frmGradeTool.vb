@@ -939,8 +939,8 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grade1_2
 
                     Case "txtGrade1_2"
-                        ' Read through the Grade property, which uses the typed text only when the user changed it.
-                        Grade1_2 = Grade1_2Field.Grade
+                        ' Grade1_2 was read above through the Grade property, which uses the typed text only
+                        ' when the user changed it.
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -979,7 +979,6 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grade1_2
                         Recalc_Grade_2_3_and_Delta_2_3_using_Elev_2_and_Elev3(Elev2, Dist2_3, Elev3)
                     Case "txtGrade1_2"
-                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -1000,7 +999,6 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grade2_3
                         txtElev3.Text = Math.Round(Elev3, ElevRounding).ToString
                     Case "txtGrade2_3"
-                        Grade2_3 = Grade2_3Field.Grade
                         Grade2_3Field.Grade = Grade2_3
                         Delta2_3 = Dist2_3 * (Grade2_3 / 100)
                         txtDelta2_3.Text = Math.Round(Delta2_3, ElevRounding).ToString
@@ -1061,7 +1059,6 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grade2_3
 
                     Case "txtGrade1_2"
-                        Grade1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grade1_2
                         Delta1_2 = Grade1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString

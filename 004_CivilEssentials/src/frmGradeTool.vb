@@ -1062,7 +1062,6 @@ Public Class frmGradeTool
                         Grd1_2 = (Delta1_2 / Dist1_2) * 100
                         Grade1_2Field.Grade = Grd1_2
                     Case Is = "txtGrade1_2"     ' Changed Grade 1 to 2
-                        Grd1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grd1_2
                         Delta1_2 = Grd1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -1101,7 +1100,6 @@ Public Class frmGradeTool
                         Grade1_2Field.Grade = Grd1_2
                         Recalc_Grade_2_3_and_Delta_2_3_using_Elev_2_and_Elev3(Elev2, Dist2_3, Elev3)
                     Case Is = "txtGrade1_2"  ' Changed Grade 1 to 2
-                        Grd1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grd1_2
                         Delta1_2 = Grd1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
@@ -1122,7 +1120,6 @@ Public Class frmGradeTool
                         Grade2_3Field.Grade = Grd2_3
                         txtElev3.Text = Math.Round(Elev3, ElevRounding).ToString
                     Case Is = "txtGrade2_3"  ' Changed Grade 2 to 3
-                        Grd2_3 = Grade2_3Field.Grade
                         Grade2_3Field.Grade = Grd2_3
                         Delta2_3 = Dist2_3 * (Grd2_3 / 100)
                         txtDelta2_3.Text = Math.Round(Delta2_3, ElevRounding).ToString
@@ -1177,7 +1174,6 @@ Public Class frmGradeTool
                         Grd2_3 = (Delta2_3 / Dist2_3) * 100
                         Grade2_3Field.Grade = Grd2_3
                     Case Is = "txtGrade1_2"  ' Changed Grade 1 to 2
-                        Grd1_2 = Grade1_2Field.Grade
                         Grade1_2Field.Grade = Grd1_2
                         Delta1_2 = Grd1_2 / 100 * Dist1_2
                         txtDelta1_2.Text = Math.Round(Delta1_2, ElevRounding).ToString
