@@ -111,19 +111,19 @@ Public Class SelectionSetHelper
             typeVals.Add(New TypedValue(DxfCode.Operator, "<and"))
         End If
 
-        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.Start, DxfNames)
+        If ShouldPickObjectName Then AddAnyOf(typeVals, DxfCode.Start, DxfNames)
 
-        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.LayerName, LayerNames)
+        If ShouldPickLayerName Then AddAnyOf(typeVals, DxfCode.LayerName, LayerNames)
 
-        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.BlockName, BlockNames)
+        If ShouldPickBlockName Then AddAnyOf(typeVals, DxfCode.BlockName, BlockNames)
 
-        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.TextStyleName, TextStyleNames)
+        If ShouldPickTextStyle Then AddAnyOf(typeVals, DxfCode.TextStyleName, TextStyleNames)
 
-        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.DimStyleName, DimensionStyleNames)
+        If ShouldPickDimensionStyle Then AddAnyOf(typeVals, DxfCode.DimStyleName, DimensionStyleNames)
 
-        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then AddAnyOf(typeVals, DxfCode.Color, ColorIndexes.Select(Function(ColorIndex) CShort(ColorIndex)))
+        If ShouldPickColor Then AddAnyOf(typeVals, DxfCode.Color, ColorIndexes.Select(Function(ColorIndex) CShort(ColorIndex)))
 
-        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then AddAnyOf(typeVals, DxfCode.LinetypeName, LinetypeNames)
+        If ShouldPickLinetype Then AddAnyOf(typeVals, DxfCode.LinetypeName, LinetypeNames)
 
         'Special handling for Names.. Oh my, what an arse
         If ShouldPickName Then GetNamesAnalyze(nameObjIds)
@@ -175,9 +175,11 @@ Public Class SelectionSetHelper
     End Function
     ''' <summary>
     ''' Adds the values, in order and each under the given type code, inside one &lt;or ... or&gt;
-    ''' group, so they make a single term in which any one value is enough.
+    ''' group, so they make a single term in which any one value is enough. An empty list adds
+    ''' nothing.
     ''' </summary>
     Private Shared Sub AddAnyOf(Of T)(typeVals As List(Of TypedValue), typeCode As Integer, values As IEnumerable(Of T))
+        If Not values.Any() Then Return
         typeVals.Add(New TypedValue(DxfCode.Operator, "<or"))
         For Each v As T In values
             typeVals.Add(New TypedValue(typeCode, v))

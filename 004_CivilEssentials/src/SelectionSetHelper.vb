@@ -116,25 +116,25 @@ Public Class SelectionSetHelper
         End If
 
         'object names
-        If ShouldPickObjectName AndAlso DxfNames.Count > 0 Then AddAnyOf(tvs, DxfCode.Start, DxfNames)
+        If ShouldPickObjectName Then AddAnyOf(tvs, DxfCode.Start, DxfNames)
 
         'layer name filter
-        If ShouldPickLayerName AndAlso LayerNames.Count > 0 Then AddAnyOf(tvs, DxfCode.LayerName, LayerNames)
+        If ShouldPickLayerName Then AddAnyOf(tvs, DxfCode.LayerName, LayerNames)
 
         'block name filter
-        If ShouldPickBlockName AndAlso BlockNames.Count > 0 Then AddAnyOf(tvs, DxfCode.BlockName, BlockNames)
+        If ShouldPickBlockName Then AddAnyOf(tvs, DxfCode.BlockName, BlockNames)
 
         'Text style filter
-        If ShouldPickTextStyle AndAlso TextStyleNames.Count > 0 Then AddAnyOf(tvs, DxfCode.TextStyleName, TextStyleNames)
+        If ShouldPickTextStyle Then AddAnyOf(tvs, DxfCode.TextStyleName, TextStyleNames)
 
         'Dim style filter
-        If ShouldPickDimensionStyle AndAlso DimensionStyleNames.Count > 0 Then AddAnyOf(tvs, 3, DimensionStyleNames)
+        If ShouldPickDimensionStyle Then AddAnyOf(tvs, 3, DimensionStyleNames)
 
         'Color filter
-        If ShouldPickColor AndAlso ColorIndexes.Count > 0 Then AddAnyOf(tvs, DxfCode.Color, ColorIndexes.Select(Function(n) CShort(n)))
+        If ShouldPickColor Then AddAnyOf(tvs, DxfCode.Color, ColorIndexes.Select(Function(n) CShort(n)))
 
         'Linetype filter
-        If ShouldPickLinetype AndAlso LinetypeNames.Count > 0 Then AddAnyOf(tvs, DxfCode.LinetypeName, LinetypeNames)
+        If ShouldPickLinetype Then AddAnyOf(tvs, DxfCode.LinetypeName, LinetypeNames)
 
         'Names stuff
         If ShouldPickName Then GetNamesAnalyze(namesToSelect)
@@ -188,9 +188,11 @@ Public Class SelectionSetHelper
 
     ''' <summary>
     ''' Adds the values, in order and each under the given type code, inside one &lt;or ... or&gt;
-    ''' group, so they make a single term in which any one value is enough.
+    ''' group, so they make a single term in which any one value is enough. An empty list adds
+    ''' nothing.
     ''' </summary>
     Private Shared Sub AddAnyOf(Of T)(tvs As List(Of Autodesk.AutoCAD.DatabaseServices.TypedValue), typeCode As Integer, values As IEnumerable(Of T))
+        If Not values.Any() Then Return
         tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Operator, "<or"))
         For Each v As T In values
             tvs.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(typeCode, v))
