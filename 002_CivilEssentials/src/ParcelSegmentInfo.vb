@@ -100,7 +100,8 @@ Public Class ParcelSegmentInfo
             Next
 
             ' Removal runs only after all additions, and only if the site accepted every one.
-            Dim parcelSegsToRemove = From p In parcelSegmentInfos Where p.ShouldDelete And Not didAddFail Select p
+            If didAddFail Then Return False
+            Dim parcelSegsToRemove = From p In parcelSegmentInfos Where p.ShouldDelete Select p
             For Each seg In parcelSegsToRemove
                 Try
                     siteToUseCOM.ParcelSegments.Remove(seg.ParcelSeg)
@@ -109,7 +110,7 @@ Public Class ParcelSegmentInfo
             Next
         End If
 
-        Return didRemoveSegments AndAlso Not didAddFail
+        Return didRemoveSegments
     End Function
 
     Private Shared Sub GetNewStartAndEndPoints(ByRef parcelSegmentToAdd As ParcelSegmentInfo, ByRef parcelInfoMatch As ParcelSegmentInfo, ByRef parcelSegInfo As ParcelSegmentInfo, ByRef didRemoveSegments As Boolean)

@@ -110,10 +110,12 @@ Public Class ParcelSegmentInfo
                     End Try
                 End If
             Next
+            ' With a failed add no segment is removed and no merge is reported.
+            If didAddFail Then Return False
             ' Removal runs after all adds and covers every segment marked for deletion, including
             ' IsSingleSegment ones that the earlier query left out.
             Dim parcelSegsToDelete = From p As ParcelSegmentInfo In parcelSegmentInfos
-                                       Where p.ShouldDelete = True And Not didAddFail
+                                       Where p.ShouldDelete = True
                                        Select p
             For Each parcelSegInfo As ParcelSegmentInfo In parcelSegsToDelete
                 Try
@@ -126,7 +128,7 @@ Public Class ParcelSegmentInfo
             Next
         End If
         ' True means a merge was found and every add succeeded.
-        Return didRemoveSegments AndAlso Not didAddFail
+        Return didRemoveSegments
     End Function
     Private Shared Sub GetNewStartAndEndPoints(ByRef parcelSegmentToAdd As ParcelSegmentInfo, ByRef parcelInfoMatch As ParcelSegmentInfo, ByRef parcelSegInfo As ParcelSegmentInfo, ByRef didRemoveSegments As Boolean)
         ' Only these three endpoint pairings merge; any other touch exits with no flags set.
