@@ -127,44 +127,25 @@ Module StructureExtensions
             For i = 0 To oStructure.ConnectedPipesCount - 1
 
                 If oStructure.IsConnectedPipeFlowingIn(i) Then
-                    If firstPipeFound Then
-                        Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                        Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                        ' rsBuffer is appended to in place, and the same buffer is returned.
-                        Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                        ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                        firstPipeFound = False
-                    Else
-                        If oStructure.IsConnectedPipeFlowingIn(i) Then
-                            Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                            Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                            currentPipeNum += 1
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                        End If
-                    End If
+                    Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
+                    Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
+                    If Not firstPipeFound Then currentPipeNum += 1
+                    firstPipeFound = False
+                    ' rsBuffer is appended to in place, and the same buffer is returned.
+                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                 End If
             Next
         Else
             For i = 0 To oStructure.ConnectedPipesCount - 1
 
                 If oStructure.IsConnectedPipeFlowingOut(i) Then
-                    If firstPipeFound Then
-                        Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                        Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                        Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                        ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                        firstPipeFound = False
-                    Else
-                        If oStructure.IsConnectedPipeFlowingOut(i) Then
-                            Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                            Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                            currentPipeNum += 1
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-
-                        End If
-                    End If
+                    Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
+                    Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
+                    If Not firstPipeFound Then currentPipeNum += 1
+                    firstPipeFound = False
+                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                 End If
             Next
         End If
@@ -187,19 +168,10 @@ Module StructureExtensions
                 Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
 
                 If oStructure.IsConnectedPipeFlowingIn(i) And (oPipe.EndStructureId = SecondStructure.ObjectId Or oPipe.StartStructureId = SecondStructure.ObjectId) Then
-                    If firstPipeFound Then
-
-                        Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                        ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                        firstPipeFound = False
-                    Else
-                        If oStructure.IsConnectedPipeFlowingIn(i) Then
-
-                            currentPipeNum += 1
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                        End If
-                    End If
+                    If Not firstPipeFound Then currentPipeNum += 1
+                    firstPipeFound = False
+                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                 End If
             Next
         Else
@@ -208,19 +180,10 @@ Module StructureExtensions
                 Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
 
                 If oStructure.IsConnectedPipeFlowingOut(i) And (oPipe.EndStructureId = SecondStructure.ObjectId Or oPipe.StartStructureId = SecondStructure.ObjectId) Then
-                    If firstPipeFound Then
-                        Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                        ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                        firstPipeFound = False
-                    Else
-                        If oStructure.IsConnectedPipeFlowingOut(i) Then
-
-                            currentPipeNum += 1
-                            Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                            ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-
-                        End If
-                    End If
+                    If Not firstPipeFound Then currentPipeNum += 1
+                    firstPipeFound = False
+                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
                 End If
             Next
         End If
