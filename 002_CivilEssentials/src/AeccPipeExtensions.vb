@@ -61,12 +61,6 @@ Module AeccPipeExtensions
             ' A level pipe gives False here, so its start structure becomes the reference.
             Dim pipeIsTurnedAtHighEndStructure As Boolean = pipe.StartPoint.Z > pipe.EndPoint.Z
 
-            If Not pipeIsTurnedAtHighEndStructure And pipe.StartStructure Is Nothing Then
-                Return "N/A"
-            ElseIf pipeIsTurnedAtHighEndStructure And pipe.EndStructure Is Nothing Then
-                Return "N/A"
-            End If
-
             Dim referenceStructure As AeccStructure
             Dim ax As Double
             Dim ay As Double
@@ -93,6 +87,7 @@ Module AeccPipeExtensions
                 bx = pipe.StartPoint.X
                 by = pipe.StartPoint.Y
             End If
+            If referenceStructure Is Nothing Then Return "N/A"
 
             ' get the other pipe connected to the structure, and not this pipe
             Dim objID As ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe)

@@ -60,13 +60,6 @@ Module AeccPipeExtensions
             ' both branches structToUse is the lower-end structure, (x1, y1) is the upper end and
             ' (x2, y3) is the lower end.
             Dim startIsLowest As Boolean = pipe.StartPoint.Z > pipe.EndPoint.Z
-            If startIsLowest = False And pipe.StartStructure Is Nothing Then
-                Return "N/A"
-            End If
-            ' A missing structure at the lower end returns N/A.
-            If startIsLowest And pipe.EndStructure Is Nothing Then
-                Return "N/A"
-            End If
 
             Dim structToUse As AeccStructure
             Dim x1, y1, x2, y3 As Double
@@ -83,6 +76,8 @@ Module AeccPipeExtensions
                 x2 = pipe.StartPoint.X
                 y3 = pipe.StartPoint.Y
             End If
+            ' A missing structure at the lower end returns N/A.
+            If structToUse Is Nothing Then Return "N/A"
             Dim oIDptr As ObjectId = Autodesk.AutoCAD.DatabaseServices.DBObject.FromAcadObject(pipe)
             Dim oPipe As Pipe = oIDptr.GetObject(OpenMode.ForRead)
             For i As Integer = 0 To structToUse.ConnectedPipesCount - 1
