@@ -275,8 +275,9 @@ Partial Public Class frmPipeEdit6
             For Each i As Integer In Me.SelectedCellRows
 
 
-                DirectCast(DataGridViewPipes.Rows(i).DataBoundItem.Row, PipeEdit.PipeEditTableRow).pipeEditEndStructDrop = dataSource.pipeEditEndStructDrop
-                AdjustNextPipeElevationsFromDrop(i, DirectCast(DataGridViewPipes.Rows(i).DataBoundItem.Row, PipeEdit.PipeEditTableRow))
+                Dim rowData As PipeEdit.PipeEditTableRow = DirectCast(DataGridViewPipes.Rows(i).DataBoundItem.Row, PipeEdit.PipeEditTableRow)
+                rowData.pipeEditEndStructDrop = dataSource.pipeEditEndStructDrop
+                AdjustNextPipeElevationsFromDrop(i, rowData)
             Next
 
         End If
