@@ -125,7 +125,8 @@ Module RegistryFunctions
     ''' </summary>
     Public Function GetFlexLMRootLocation() As String
 
-        If getVersion() = "Windows Vista" Or getVersion() = "Windows 7" Or getVersion() = "Windows 10" Then
+        Dim version As String = getVersion()
+        If version = "Windows Vista" Or version = "Windows 7" Or version = "Windows 10" Then
             Return "HKEY_CURRENT_USER"
         Else
             Return "HKEY_LOCAL_MACHINE"

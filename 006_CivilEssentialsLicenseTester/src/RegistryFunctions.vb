@@ -90,8 +90,6 @@ Module RegistryFunctions
                 'error
                 Return
             End If
-        Catch ex As Exception
-            Throw
         Finally
             If Not objKey Is Nothing Then objKey.Close()
         End Try
@@ -100,7 +98,8 @@ Module RegistryFunctions
     Public Function GetFlexLMRootLocation() As String
         ' NT 6.1 reports "Windows 7", any other NT 6.x "Windows Vista" and NT 10 "Windows 10", so
         ' Vista, 7, 8, 8.1 and 10 give HKEY_CURRENT_USER; everything else gives HKEY_LOCAL_MACHINE.
-        If getVersion() = "Windows Vista" Or getVersion() = "Windows 7" Or getVersion() = "Windows 10" Then
+        Dim version As String = getVersion()
+        If version = "Windows Vista" Or version = "Windows 7" Or version = "Windows 10" Then
             Return "HKEY_CURRENT_USER"
         Else
             Return "HKEY_LOCAL_MACHINE"
