@@ -29,11 +29,10 @@ Public Class ceAlignmentListBox
         Set(value As ArrayList)
             ' A null list is ignored, and any earlier binding stays in place; an empty list unbinds.
             If Not value Is Nothing Then
+                _AlignmentCollection = value
                 If value.Count = 0 Then
-                    _AlignmentCollection = value
                     Me.DataSource = Nothing
                 Else
-                    _AlignmentCollection = value
                     Me.DataSource = _AlignmentCollection
                     ' The elements must expose Name and COMAlignment properties, or the binding
                     ' fails.
