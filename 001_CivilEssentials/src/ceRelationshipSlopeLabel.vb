@@ -1165,8 +1165,8 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         End If
 
         loc_ElevationDifference = ReferenceItem1.Z - ReferenceItem2.Z   '- on next line does the abs
-        ' Both points at the same XY with no polyline, or a failed polyline lookup, give a zero
-        ' divisor here. Double division then yields infinity or NaN rather than throwing.
+        ' Both points at the same XY with no polyline give a zero divisor here. Double division
+        ' then yields infinity or NaN rather than throwing.
         loc_Slope = loc_ElevationDifference / loc_DistanceAlongPline
         ' The ratio becomes a percentage rounded to the slope precision, and Abs makes it
         ' non-negative. For example, Z 102.5 and 100.0 over 50 units gives 2.5 / 50 = 0.05, so the
