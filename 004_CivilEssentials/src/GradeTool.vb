@@ -393,8 +393,8 @@ Public Class GradeTool
     If GradeOption = "Interpolate" Or GradeOption = "Hold Distance" Or GradeOption = "Hold Elevation" Then
       GetBlockOrAeccPointInformation(Block_3)
     End If
-    tempNorthing = Block_2.Elevation
     If GradeOption = "No Break" Then
+      tempNorthing = Block_2.Elevation
       GetBlockOrAeccPointInformation(Block_2)
       Block_2.Elevation = tempNorthing
       Block_2.Elevation = Math.Round(tempNorthing, ElevRounding)
