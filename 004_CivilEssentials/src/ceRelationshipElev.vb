@@ -586,7 +586,7 @@ Friend Class ceRelationshipElev
                 Dim myRefProfile As AeccProfile = CType(myObject, AeccProfile)
                 iArg = iArg + 1
                 MyArg = RelationshipInfo.AsArray()(iArg)
-                If Not CBool(CShort(MyArg.TypeCode = 5001 Or MyArg.TypeCode = 5003 Or MyArg.TypeCode = 5010)) AndAlso (MyArg.TypeCode <> 5002) Then
+                If Not (MyArg.TypeCode = 5001 Or MyArg.TypeCode = 5003 Or MyArg.TypeCode = 5010) AndAlso (MyArg.TypeCode <> 5002) Then
                     strErrorMessage = "Argument " & (iArg + 1).ToString & " should be either a station or a 2D point (x,y) for the reference profile"
                 End If
             End If
