@@ -359,13 +359,7 @@ Public Class Pipe3DPoly
                     Else
                         Dim prevPipePtIdx = ptList.Count - 1
                         FillPipeEndInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
-                        Dim thisPipePtIdx = Math.Min(prevPipePtIdx + 1, ptList.Count - 1)
-                        ' A feature line keeps a curved pipe as its end points with a bulge. The
-                        ' bulge sits on the last high-end point, the vertex that starts the arc
-                        ' segment to the first low-end point. 3D polylines hold no bulges, so for
-                        ' them the curve is sampled instead.
-                        Dim bulge As Object = PressuePipeFeatureLines.GetArcBulge(ptList(prevPipePtIdx).Location, pipeToUseNET.GetPointAtParam((pipeToUseNET.StartParam + pipeToUseNET.EndParam) / 2), ptList(thisPipePtIdx).Location)
-                        ptList(prevPipePtIdx).Bulge = CDbl(bulge)
+                        SetArcBulge(ptList, prevPipePtIdx, pipeToUseNET)
                     End If
                 Else
                     FillPipeEndInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
@@ -379,15 +373,25 @@ Public Class Pipe3DPoly
                     Else
                         Dim prevPipePtIdx = ptList.Count - 1
                         FillPipeStartInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
-                        Dim thisPipePtIdx = Math.Min(prevPipePtIdx + 1, ptList.Count - 1)
-                        Dim bulge As Object = PressuePipeFeatureLines.GetArcBulge(ptList(prevPipePtIdx).Location, pipeToUseNET.GetPointAtParam((pipeToUseNET.StartParam + pipeToUseNET.EndParam) / 2), ptList(thisPipePtIdx).Location)
-                        ptList(prevPipePtIdx).Bulge = CDbl(bulge)
+                        SetArcBulge(ptList, prevPipePtIdx, pipeToUseNET)
                     End If
                 Else
                     FillPipeStartInformation(True, pipeToUseNET, pipeToUseCOM, ptList, pipe3DPolyFrm.CommandSettings)
                 End If
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' A feature line keeps a curved pipe as its end points with a bulge. The bulge sits on the
+    ''' last point before the pipe's own points (prevPipePtIdx), the vertex that starts the arc
+    ''' segment to the pipe's first point. 3D polylines hold no bulges, so for them the curve is
+    ''' sampled instead.
+    ''' </summary>
+    Private Shared Sub SetArcBulge(ptList As List(Of PipePointData), prevPipePtIdx As Integer, pipe As Pipe)
+        Dim thisPipePtIdx = Math.Min(prevPipePtIdx + 1, ptList.Count - 1)
+        Dim bulge As Object = PressuePipeFeatureLines.GetArcBulge(ptList(prevPipePtIdx).Location, pipe.GetPointAtParam((pipe.StartParam + pipe.EndParam) / 2), ptList(thisPipePtIdx).Location)
+        ptList(prevPipePtIdx).Bulge = CDbl(bulge)
     End Sub
 
     ''' <summary>
