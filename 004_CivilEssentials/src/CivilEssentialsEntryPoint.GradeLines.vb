@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Runtime
 
 ''' <summary>
-''' Entry points that only part 004 has, taken out of its CivilEssentialsEntryPoint.11.vb (whose other members are repeats of 002's pieces).
+''' Entry points that only part 004 has, taken out of its CivilEssentialsEntryPoint.PipeLayersAndFileUtilities.vb (whose other members are repeats of 002's pieces).
 ''' </summary>
 Partial Public Class CivilEssentialsEntryPoint
 

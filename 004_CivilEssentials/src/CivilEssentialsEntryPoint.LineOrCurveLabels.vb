@@ -9,7 +9,7 @@ Imports Autodesk.Civil.DatabaseServices
 Imports Autodesk.Civil.Settings
 
 ''' <summary>
-''' Entry points that only part 004 has, taken out of its CivilEssentialsEntryPoint.18.vb (whose other members are repeats of 002's pieces).
+''' Entry points that only part 004 has, taken out of its CivilEssentialsEntryPoint.LabelsAndReactorTracking.vb (whose other members are repeats of 002's pieces).
 ''' </summary>
 Partial Public Class CivilEssentialsEntryPoint
 

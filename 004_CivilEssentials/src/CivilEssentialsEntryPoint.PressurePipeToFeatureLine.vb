@@ -16,7 +16,7 @@ Imports Autodesk.AutoCAD.Colors
 Imports System.Security.Permissions
 
 ''' <summary>
-''' Entry points that only part 004 has, taken out of its CivilEssentialsEntryPoint.16.vb (whose other members are repeats of 002's pieces).
+''' Entry points that only part 004 has, taken out of its CivilEssentialsEntryPoint.DialogFormsAndRotation.vb (whose other members are repeats of 002's pieces).
 ''' </summary>
 Partial Public Class CivilEssentialsEntryPoint
 
