@@ -162,7 +162,7 @@ Partial Public Class frmExportToExcel
 
     ''' <summary>
     ''' Declared Auto, so on Windows the Unicode entry point is used and pszText is marshalled as
-    ''' UTF-16. The message constants (frmExportToExcel.11.vb) must therefore be the wide-character ones. lParam is
+    ''' UTF-16. The message constants (frmExportToExcel.PipeListAndSavedRuns.vb) must therefore be the wide-character ones. lParam is
     ''' ByRef so the control receives a pointer to the structure, not a copy of its fields.
     ''' </summary>
     Private Declare Auto Function SendMessage Lib "user32.dll" _
