@@ -26,10 +26,10 @@ Public Class SurfaceLabelsExportImport
         ' Group code -4 with "<OR" and "OR>" brackets the two class tests, so the selection
         ' accepts either elevation or slope labels.
         Dim criteria(3) As TypedValue
-        criteria.SetValue(New TypedValue(-4, "<OR"), 0)
+        criteria.SetValue(New TypedValue(DxfCode.Operator, "<OR"), 0)
         criteria.SetValue(New TypedValue(DxfCode.Start, "AECC_SURFACE_ELEVATION_LABEL"), 1)
         criteria.SetValue(New TypedValue(DxfCode.Start, "AECC_SURFACE_SLOPE_LABEL"), 2)
-        criteria.SetValue(New TypedValue(-4, "OR>"), 3)
+        criteria.SetValue(New TypedValue(DxfCode.Operator, "OR>"), 3)
         Dim filter As SelectionFilter = New SelectionFilter(criteria)
         Dim result As PromptSelectionResult = ed.GetSelection(filter)
         If result.Status = PromptStatus.OK Then
