@@ -269,10 +269,8 @@ Public Class SurfaceLabelsExportImport
                 Return ""
             End If
         End If
-        Dim text As String
         Try
-            text = ReadFile(drawingLocation)
-            Return text
+            Return ReadFile(drawingLocation)
         Finally
             If myStream IsNot Nothing Then
                 myStream.Close()
