@@ -71,7 +71,7 @@ Public Class frmSelectProfileDrawTangent
 
         tempresbuff = ceResultBuffer.GetGroup(MyResBuff, "frmSelectProfile_AllProfileList")
         If tempresbuff IsNot Nothing Then
-            AllNamesList = CType(tempresbuff.AsArray(), TypedValue())
+            AllNamesList = tempresbuff.AsArray()
         End If
         Call EnableDisableFields()
 
