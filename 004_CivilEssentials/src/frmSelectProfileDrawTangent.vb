@@ -51,7 +51,7 @@ Public Class frmSelectProfileDrawTangent
         For Each tempvalue In tempresbuff.AsArray()
             ' Only entries with type code 5005 are listed as profile names; other entries in the
             ' group are skipped.
-            If tempvalue.TypeCode = CInt(5005) Then
+            If tempvalue.TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Text Then
                 ListBox1.Items.Add(tempvalue.Value)
                 ZeroProfiles = ZeroProfiles + 1
 
