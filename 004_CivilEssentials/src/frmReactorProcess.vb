@@ -168,7 +168,7 @@ Public Class frmReactorProcess
             Dim mine As New RefElement
 
             For Each item As RefElement In graph
-                mine = CType(item, RefElement)
+                mine = item
                 Me.dgReference.Rows.Add(Global_Relationship.HandleToReadableDescription(mine.Handle), mine.Handle, mine.Ref, mine.Upd)
             Next
 
