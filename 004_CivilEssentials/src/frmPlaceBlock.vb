@@ -169,12 +169,12 @@ Public Class frmPlaceBlock
         If TempRes Is Nothing = False Then
             ' Only the two numeric type codes and the string code are read. Any other type, or a
             ' missing field, gives 0.
-            If TempRes.AsArray(0).TypeCode = 5003 Or TempRes.AsArray(0).TypeCode = 5001 Then
+            If TempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Int16 Or TempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Double Then
                 If Not IsNumeric(TempRes.AsArray(0).Value) Then
                     Return 0
                 End If
                 Return CDbl(TempRes.AsArray(0).Value)
-            ElseIf TempRes.AsArray(0).TypeCode = 5005 Then 'String value
+            ElseIf TempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Text Then 'String value
                 If TempRes.AsArray(0).Value <> "" Then  'String is not empty
                     ' Non-numeric text makes CDbl throw InvalidCastException here instead of
                     ' returning 0.
@@ -188,13 +188,13 @@ Public Class frmPlaceBlock
         Dim TempRes As ResultBuffer
         TempRes = ceResultBuffer.GetGroup(MyResBuff, FieldName)
         If TempRes Is Nothing = False Then
-            If TempRes.AsArray(0).TypeCode = 5003 Then
+            If TempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Int16 Then
                 If Not IsNumeric(TempRes.AsArray(0).Value) Then
                     Return DefaultValue
                 End If
                 ' CInt rounds half to even, so 2.5 becomes 2 and 3.5 becomes 4.
                 Return CInt(TempRes.AsArray(0).Value)
-            ElseIf TempRes.AsArray(0).TypeCode = 5005 Then 'String value
+            ElseIf TempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Text Then 'String value
                 If TempRes.AsArray(0).Value <> "" Then  'String is not empty
                     Return CInt(TempRes.AsArray(0).Value)
                 End If
@@ -208,9 +208,9 @@ Public Class frmPlaceBlock
         If TempRes Is Nothing = False Then
             ' One type code gives True and the other gives False. Anything else, or a missing
             ' field, returns DefaultValue.
-            If TempRes.AsArray(0).TypeCode = 5021 Then
+            If TempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.T_atom Then
                 Return True
-            ElseIf TempRes.AsArray(0).TypeCode = 5019 Then
+            ElseIf TempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Nil Then
                 Return False
             End If
         End If
@@ -220,11 +220,11 @@ Public Class frmPlaceBlock
         Dim tempRes As ResultBuffer
         tempRes = ceResultBuffer.GetGroup(MyResBuff, FieldName)
         If tempRes Is Nothing = False Then
-            If tempRes.AsArray(0).TypeCode = 5003 Or tempRes.AsArray(0).TypeCode = 5001 Then
+            If tempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Int16 Or tempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Double Then
                 ' Math.Round rounds half to even, so 2.125 at two places shows as 2.12.
                 Mycontrol.Text = Math.Round(tempRes.AsArray(0).Value, RoundPrecision).ToString
             End If
-            If tempRes.AsArray(0).TypeCode = 5005 Then 'String value
+            If tempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Text Then 'String value
                 If tempRes.AsArray(0).Value <> "" Then  'String is not empty
                     Mycontrol.Text = CStr(tempRes.AsArray(0).Value)
                 End If
@@ -241,7 +241,7 @@ Public Class frmPlaceBlock
         tempRes = ceResultBuffer.GetGroup(MyResBuff, FieldName)
         If tempRes Is Nothing = False Then
             ' Any other type code leaves the box as it was.
-            If tempRes.AsArray(0).TypeCode = 5021 Then
+            If tempRes.AsArray(0).TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.T_atom Then
                 Mycontrol.Checked = CBool(tempRes.AsArray(0).Value)
             End If
         End If
