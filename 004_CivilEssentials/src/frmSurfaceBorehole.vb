@@ -70,11 +70,11 @@ Public Class frmSurfaceBorehole
         Dim val As TypedValue
         For i = 0 To UBnd
             val = args.AsArray()(i)
-            If val.TypeCode = 5005 Then
+            If val.TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Text Then
                 cboattorsurf.Items.Add(val.Value)
-            ElseIf val.TypeCode = 5003 Then
+            ElseIf val.TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Int16 Then
                 cboattorsurf.Items.Add((CStr(val.Value)))
-            ElseIf val.TypeCode = 5001 Then
+            ElseIf val.TypeCode = Autodesk.AutoCAD.Runtime.LispDataType.Double Then
                 cboattorsurf.Items.Add(CStr(val.Value))
             End If
         Next
