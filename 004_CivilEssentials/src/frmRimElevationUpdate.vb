@@ -280,7 +280,7 @@ Public Class frmRimElevationUpdate
         Dim sFltr(0) As TypedValue
 
         ' DXF code 0 filters on entity type, so only pipe entities can be picked.
-        sFltr(0) = New TypedValue(0, "AECC_PIPE")
+        sFltr(0) = New TypedValue(DxfCode.Start, "AECC_PIPE")
         Dim selFilter As SelectionFilter = New SelectionFilter(sFltr)
 
         Dim Ops As PromptSelectionOptions = New PromptSelectionOptions
