@@ -165,7 +165,7 @@ Public Class XREFLayer
         Dim filList(0) As TypedValue
         ' DXF code 0 is the entity type. "INSERT" also admits ordinary block references, which
         ' GetSelectedXREFNames removes.
-        filList.SetValue(New TypedValue(0, "INSERT"), 0)
+        filList.SetValue(New TypedValue(DxfCode.Start, "INSERT"), 0)
         Dim filter As New SelectionFilter(filList)
         Dim pso As New PromptSelectionOptions()
         pso.MessageForAdding = "Select XREFs:"
