@@ -29,23 +29,23 @@ Public Class frmPVD
     qGL_RetVal.Dispose()
     ' Start with a single nil so that Cancel or the window close button hands nil back to LISP.
     qGL_RetVal.Add(New TypedValue(LispDataType.Nil))
-    Dim lArrayList1 As New ArrayList
-    lArrayList1.Clear()
+    Dim lValues As New ArrayList
+    lValues.Clear()
 
     ' Only the first value is used; no entry keeps the designer default. Values outside ±1000000
     ' throw.
-    lArrayList1 = solleRen_FilterAndData.solleRen_CleanAssoc(qGL_Data, "txtDist")
-    If lArrayList1.Count > 0 Then
-      If lArrayList1.Item(0) IsNot Nothing Then
-        txtDist.Value = lArrayList1.Item(0)
+    lValues = solleRen_FilterAndData.solleRen_CleanAssoc(qGL_Data, "txtDist")
+    If lValues.Count > 0 Then
+      If lValues.Item(0) IsNot Nothing Then
+        txtDist.Value = lValues.Item(0)
       End If
     End If
 
-    lArrayList1.Clear()
-    lArrayList1 = solleRen_FilterAndData.solleRen_CleanAssoc(qGL_Data, "txtAng")
-    If lArrayList1.Count > 0 Then
-      If lArrayList1.Item(0) IsNot Nothing Then
-        txtAng.Value = lArrayList1.Item(0)
+    lValues.Clear()
+    lValues = solleRen_FilterAndData.solleRen_CleanAssoc(qGL_Data, "txtAng")
+    If lValues.Count > 0 Then
+      If lValues.Item(0) IsNot Nothing Then
+        txtAng.Value = lValues.Item(0)
       End If
     End If
 
