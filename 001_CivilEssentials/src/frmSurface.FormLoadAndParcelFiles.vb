@@ -216,13 +216,13 @@ Partial Public Class frmSurface
                 ' entries.
                 Do While minusOne2 = False And (i < control.Items.Count())
                     If Pc.Name < control.Items(i) Then
-                        control.Items.Insert(CInt(i), CType(Pc.Name, String))
+                        control.Items.Insert(CInt(i), Pc.Name)
                         minusOne2 = True
                     End If
                     i = i + 1
                 Loop
                 If minusOne2 = False Then
-                    control.Items.Add(CType(Pc.Name, String))
+                    control.Items.Add(Pc.Name)
                 End If
             Next
 
@@ -235,14 +235,14 @@ Partial Public Class frmSurface
                 i = 0
                 Do While minusOne2 = False And (i < controlLb.Items.Count())
                     If Pc.Name < controlLb.Items(i) Then
-                        controlLb.Items.Insert(CInt(i), CType(Pc.Name, String))
+                        controlLb.Items.Insert(CInt(i), Pc.Name)
                         minusOne2 = True
                     End If
                     i = i + 1
                 Loop
 
                 If minusOne2 = False Then
-                    controlLb.Items.Add(CType(Pc.Name, String))
+                    controlLb.Items.Add(Pc.Name)
                 End If
 
             Next
@@ -259,7 +259,7 @@ Partial Public Class frmSurface
             ' Every line is read, and blank lines are kept.
             Do While reader.Peek() >= 0
                 TextLine = reader.ReadLine
-                lstParcel.Items.Add(CType(TextLine, Object))
+                lstParcel.Items.Add(TextLine)
             Loop
             reader.Close() : reader.Dispose()
 
