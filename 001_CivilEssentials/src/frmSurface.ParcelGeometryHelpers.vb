@@ -315,11 +315,11 @@ extract:
                     Case 0
                         cboSurface.Items.Add(objSurface.Name)
                     Case 1
-                        If objSurface.Type = 2 Then
+                        If objSurface.Type = AeccSurfaceType.aecckTinSurface Then
                             cboSurface.Items.Add(objSurface.Name)
                         End If
                     Case 2
-                        If objSurface.Type = 3 Or objSurface.Type = 4 Then
+                        If objSurface.Type = AeccSurfaceType.aecckGridVolumeSurface Or objSurface.Type = AeccSurfaceType.aecckTinVolumeSurface Then
                             cboSurface.Items.Add(objSurface.Name)
                         End If
                 End Select
@@ -335,11 +335,11 @@ extract:
                     Case 0
                         lstsurface.Items.Add(objSurface.Name)
                     Case 1
-                        If objSurface.Type = 2 Then
+                        If objSurface.Type = AeccSurfaceType.aecckTinSurface Then
                             lstsurface.Items.Add(objSurface.Name)
                         End If
                     Case 2
-                        If objSurface.Type = 3 Or objSurface.Type = 4 Then
+                        If objSurface.Type = AeccSurfaceType.aecckGridVolumeSurface Or objSurface.Type = AeccSurfaceType.aecckTinVolumeSurface Then
                             lstsurface.Items.Add(objSurface.Name)
                         End If
                 End Select
