@@ -159,7 +159,7 @@ Class Text_XYZ
                     ' Left-aligned text is placed by its insertion point, other text by its
                     ' alignment point.
                     Dim BasePoint() As Double = TextEntity.TextAlignmentPoint
-                    If TextEntity.Alignment = 0 Then BasePoint = TextEntity.InsertionPoint
+                    If TextEntity.Alignment = Autodesk.AutoCAD.Interop.Common.AcAlignment.acAlignmentLeft Then BasePoint = TextEntity.InsertionPoint
                     Dim NewLocation(2) As Double
                     NewLocation(0) = BasePoint(0)
                     NewLocation(1) = BasePoint(1)
