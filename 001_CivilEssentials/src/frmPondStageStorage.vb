@@ -820,7 +820,7 @@ Partial Public Class frmPondStageStorage
         ceResultBuffer.AddDecimalToResult(_FormData, "fromelevation", CDec(txtStart.Text))
         ceResultBuffer.AddDecimalToResult(_FormData, "toelevation", CDec(txtEnd.Text))
         ceResultBuffer.AddDecimalToResult(_FormData, "elevationincrement", CDec(txtIncrement.Text))
-        ceResultBuffer.AddBooleanToResult(_FormData, "includesurfacearea", CBool(chkInclSurfaceArea.Checked))
+        ceResultBuffer.AddBooleanToResult(_FormData, "includesurfacearea", chkInclSurfaceArea.Checked)
 
         If optSelPline.Checked Then
             ceResultBuffer.AddStringToResult(_FormData, "pondboundarymethod", "selectpline")
@@ -830,7 +830,7 @@ Partial Public Class frmPondStageStorage
             ceResultBuffer.AddStringToResult(_FormData, "pondboundarysurface", cboSurface2.Text)
         End If
 
-        ceResultBuffer.AddBooleanToResult(_FormData, "exportdatatocsv", CBool(chkExportData2CSV.Checked))
+        ceResultBuffer.AddBooleanToResult(_FormData, "exportdatatocsv", chkExportData2CSV.Checked)
         ceResultBuffer.AddStringToResult(_FormData, "exportdatatocsvfile", txtExportData2CSV.Text)
     End Sub
 
