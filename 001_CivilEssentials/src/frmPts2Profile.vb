@@ -30,7 +30,7 @@ Public Class frmPts2Profile
     End Property
     Public ReadOnly Property TextPrefix As String
         Get
-            Return CStr(Me.txtOffsetSuffix.Text)
+            Return Me.txtOffsetSuffix.Text
         End Get
     End Property
 
