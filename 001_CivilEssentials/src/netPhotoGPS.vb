@@ -108,7 +108,7 @@ Public Class netPhotoGPS
                         Dim coll As New Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
                         Dim activespace As String = Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("ctab").ToString
                         If String.IsNullOrEmpty(_blockname) Then
-                            _blockname = CStr(acadEditor.GetString("Enter block name: ").StringResult)
+                            _blockname = acadEditor.GetString("Enter block name: ").StringResult
                         End If
 
 
