@@ -1,6 +1,6 @@
 ''' <summary>
 ''' A window that lists pipe part data in TextBox1 and the drawing's parts lists in TreeView2 and
-''' TextBox2. Text is gathered in string1 and string2 and written to the boxes in one step.
+''' TextBox2. Text is gathered in textBox1Buffer and textBox2Buffer and written to the boxes in one step.
 ''' </summary>
 Public Class frmPipePartExplorer
 
@@ -11,11 +11,11 @@ Public Class frmPipePartExplorer
     ''' <summary>
     ''' Buffer for TextBox2, filled by AddToTextbox2.
     ''' </summary>
-    Dim string2 As String
+    Dim textBox2Buffer As String
     ''' <summary>
     ''' Buffer for TextBox1, filled by AddToTextbox.
     ''' </summary>
-    Dim string1 As String
+    Dim textBox1Buffer As String
 
     ''' <summary>
     ''' Holds every line passed to AddToTextbox2 since its last reset. Each tree node takes the
@@ -46,7 +46,7 @@ Public Class frmPipePartExplorer
 
 
         TextBox1.Clear()
-        string1 = ""
+        textBox1Buffer = ""
 
         doc = ceApp.PipeCOMApp.ActiveDocument
 
@@ -65,7 +65,7 @@ Public Class frmPipePartExplorer
         AddToTextbox(myName, 0)
 
         If network.Pipes.Count = 0 Then
-            TextBox1.Text = TextBox1.Text & string1
+            TextBox1.Text = TextBox1.Text & textBox1Buffer
             Exit Sub
         End If
         pipe = network.Pipes.Item(0)
@@ -86,7 +86,7 @@ Public Class frmPipePartExplorer
                 AddToTextbox("Processing PartDtataField " & i & " from Part Data Record", 8)
                 Dim aPartDataField As Autodesk.AECC.Interop.Pipe.AeccPartDataField
                 ' Only Autodesk.AutoCAD.Runtime.Exception is absorbed. Any other exception type
-                ' leaves the method, and lines already added for this field stay in string1.
+                ' leaves the method, and lines already added for this field stay in textBox1Buffer.
                 Try
                     aPartDataField = aPartDataRecord2.Item(i)
 
@@ -112,7 +112,7 @@ Public Class frmPipePartExplorer
 
         ' TextBox1 was cleared above, so this replaces its contents. Nothing appears until the
         ' whole listing is built.
-        TextBox1.Text = TextBox1.Text & string1
+        TextBox1.Text = TextBox1.Text & textBox1Buffer
     End Sub
 
     Private Sub LoadAPipe()
@@ -143,7 +143,7 @@ Public Class frmPipePartExplorer
             ' myPipe is assigned only when the COM object is a pipe.
             If TypeOf oDbObj Is Autodesk.AECC.Interop.Pipe.AeccPipe Then myPipe = oDbObj
             TextBox1.Clear()
-            string1 = ""
+            textBox1Buffer = ""
 
             doc = ceApp.PipeCOMApp.ActiveDocument
 
@@ -227,7 +227,7 @@ Public Class frmPipePartExplorer
             End If
 
 
-            TextBox1.Text = TextBox1.Text & string1
+            TextBox1.Text = TextBox1.Text & textBox1Buffer
         End If
 
     End Sub
@@ -240,7 +240,7 @@ Public Class frmPipePartExplorer
     Private Sub DisplayDrawingParts()
 
 
-        string2 = ""
+        textBox2Buffer = ""
         TreeView2.Nodes.Clear()
 
         Dim partlists As Autodesk.AECC.Interop.Pipe.AeccPartLists
@@ -418,9 +418,9 @@ Public Class frmPipePartExplorer
         Next ' of the Partslists collection
 
 
-        ' Replaces TextBox2's contents. string2 was reset at the start, so each run shows only the
+        ' Replaces TextBox2's contents. textBox2Buffer was reset at the start, so each run shows only the
         ' current pass.
-        TextBox2.Text = string2
+        TextBox2.Text = textBox2Buffer
     End Sub
 
     Public Sub ProcessNetwork(ByVal PipeNetwork As Autodesk.AECC.Interop.Pipe.AeccPipeNetwork)
@@ -428,7 +428,7 @@ Public Class frmPipePartExplorer
     End Sub
 
     ''' <summary>
-    ''' Adds a line to string1, with indent spaces and a CRLF. With indent 4, "Name" becomes "
+    ''' Adds a line to textBox1Buffer, with indent spaces and a CRLF. With indent 4, "Name" becomes "
     ''' Name". An indent of 0 or less adds no spaces.
     ''' </summary>
     Sub AddToTextbox(ByVal thetext As String, ByVal indent As Integer)
@@ -437,11 +437,11 @@ Public Class frmPipePartExplorer
         For i = 1 To indent
             indents = indents & " "
         Next
-        string1 = string1 & indents & thetext & vbCrLf
+        textBox1Buffer = textBox1Buffer & indents & thetext & vbCrLf
     End Sub
 
     ''' <summary>
-    ''' Works like AddToTextbox but writes to string2, and also adds the unindented text to
+    ''' Works like AddToTextbox but writes to textBox2Buffer, and also adds the unindented text to
     ''' nodeToolTip for the next tree node.
     ''' </summary>
     Sub AddToTextbox2(ByVal thetext As String, ByVal indent As Integer)
@@ -450,7 +450,7 @@ Public Class frmPipePartExplorer
         For i = 1 To indent
             indents = indents & " "
         Next
-        string2 = string2 & indents & thetext & vbCrLf
+        textBox2Buffer = textBox2Buffer & indents & thetext & vbCrLf
         nodeToolTip = nodeToolTip & thetext & vbCrLf
     End Sub
 

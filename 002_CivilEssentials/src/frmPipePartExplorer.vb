@@ -16,11 +16,11 @@ Public Class frmPipePartExplorer
     ''' <summary>
     ''' Buffer for TextBox2 output. It is emptied at the start of each full parts listing.
     ''' </summary>
-    Dim string2 As String
+    Dim textBox2Buffer As String
     ''' <summary>
     ''' Buffer for TextBox1 output. It is emptied at the start of each pipe listing.
     ''' </summary>
-    Dim string1 As String
+    Dim textBox1Buffer As String
     Dim nodeToolTip As String  ' Stores the tooltip text for a treenode
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
@@ -53,7 +53,7 @@ Public Class frmPipePartExplorer
 
 
         TextBox1.Clear()
-        string1 = ""
+        textBox1Buffer = ""
 
 
         ' ADDTEXTBOX INDENT LEVEL
@@ -80,7 +80,7 @@ Public Class frmPipePartExplorer
         ' Get the first pipe
         Dim pipe As AeccPipe
         If nw.Pipes.Count = 0 Then
-            TextBox1.Text = TextBox1.Text & string1
+            TextBox1.Text = TextBox1.Text & textBox1Buffer
             Exit Sub
         End If
         pipe = nw.Pipes.Item(0) 'indexing starts at 0
@@ -142,7 +142,7 @@ Public Class frmPipePartExplorer
 
         ' TextBox1 was cleared at the start, so this replaces its text with the buffered output in
         ' a single assignment.
-        TextBox1.Text = TextBox1.Text & string1
+        TextBox1.Text = TextBox1.Text & textBox1Buffer
 
 
     End Sub
@@ -185,7 +185,7 @@ Public Class frmPipePartExplorer
 
 
         TextBox1.Clear()
-        string1 = ""
+        textBox1Buffer = ""
 
 
         ' ADDTEXTBOX INDENT LEVEL
@@ -290,7 +290,7 @@ Public Class frmPipePartExplorer
 
         ' As in Load_Pipe_Networks_List, TextBox1 is set once from the buffer after it was
         ' cleared.
-        TextBox1.Text = TextBox1.Text & string1
+        TextBox1.Text = TextBox1.Text & textBox1Buffer
 
 
     End Sub
@@ -305,7 +305,7 @@ Public Class frmPipePartExplorer
         ' Dump through the Part stuff to explore it.
         ' Populates my textbox and treeview    
 
-        string2 = ""
+        textBox2Buffer = ""
         TreeView2.Nodes.Clear()
 
         ' Get a pointer to the Pipe Network Settings
@@ -501,7 +501,7 @@ Public Class frmPipePartExplorer
         Next
 
         ' Show What we got
-        TextBox2.Text = string2
+        TextBox2.Text = textBox2Buffer
 
     End Sub
 
@@ -512,7 +512,7 @@ Public Class frmPipePartExplorer
 
     ''' <summary>
     ''' This prepends indent spaces, so 12 gives twelve spaces before the text. It writes only to
-    ''' string1, and TextBox1 changes only when a caller assigns the buffer.
+    ''' textBox1Buffer, and TextBox1 changes only when a caller assigns the buffer.
     ''' </summary>
     Sub AddToTextbox(thetext As String, indent As Integer)
 
@@ -526,12 +526,12 @@ Public Class frmPipePartExplorer
         outtext = outtext & thetext & vbCrLf
 
         ' append to the global textbox text
-        string1 = string1 & outtext
+        textBox1Buffer = textBox1Buffer & outtext
 
     End Sub
 
     ''' <summary>
-    ''' Each line goes to string2 with its indent and to nodeToolTip without it. A tree node's
+    ''' Each line goes to textBox2Buffer with its indent and to nodeToolTip without it. A tree node's
     ''' tooltip is therefore every line written since nodeToolTip was last emptied.
     ''' </summary>
     Sub AddToTextbox2(thetext As String, indent As Integer)
@@ -546,7 +546,7 @@ Public Class frmPipePartExplorer
         outtext = outtext & thetext & vbCrLf
 
         ' append to the global textbox text
-        string2 = string2 & outtext
+        textBox2Buffer = textBox2Buffer & outtext
 
         ' Append to the node tooltip
         nodeToolTip = nodeToolTip & thetext & vbCrLf

@@ -13,11 +13,11 @@ Public Class frmPipePartExplorer
     ''' Buffer for TextBox2, filled by AddToTextbox2 and written in one assignment at the end of
     ''' DisplayDrawingParts.
     ''' </summary>
-    Dim string2 As String
+    Dim textBox2Buffer As String
     ''' <summary>
     ''' Buffer for TextBox1, filled by AddToTextbox and appended to the box at the end of each load.
     ''' </summary>
-    Dim string1 As String
+    Dim textBox1Buffer As String
     ''' <summary>
     ''' The tooltip for the next node that will be added. It gets filled up and we set it to ""
     ''' </summary>
@@ -39,7 +39,7 @@ Public Class frmPipePartExplorer
         Dim CurrentPipeNetwork As Pipe.AeccPipeNetwork
 
         TextBox1.Clear()
-        string1 = ""
+        textBox1Buffer = ""
         doc = ceApp.PipeCOMApp.ActiveDocument
 
         ' Only the first network and the first pipe in that network are shown.
@@ -51,7 +51,7 @@ Public Class frmPipePartExplorer
 
         Dim CurrentPipe As Pipe.AeccPipe
         If CurrentPipeNetwork.Pipes.Count = 0 Then
-            TextBox1.Text += string1
+            TextBox1.Text += textBox1Buffer
             Exit Sub
         End If
         CurrentPipe = CurrentPipeNetwork.Pipes.Item(0)
@@ -88,9 +88,9 @@ Public Class frmPipePartExplorer
             Next
         End If
 
-        ' Text is collected in string1 and written once, so the text box is updated a single time
+        ' Text is collected in textBox1Buffer and written once, so the text box is updated a single time
         ' per load instead of once per line.
-        TextBox1.Text += string1
+        TextBox1.Text += textBox1Buffer
         Exit Sub
 
     End Sub
@@ -126,7 +126,7 @@ Public Class frmPipePartExplorer
             ' The box and its buffer are both emptied, so the += at the end writes only this
             ' pipe's report.
             TextBox1.Clear()
-            string1 = ""
+            textBox1Buffer = ""
             doc = ceApp.PipeCOMApp.ActiveDocument
             Dim Tstring As String = doc.PipeNetworks.Item(0).Name
             AddToTextbox(SelectedEntityType.Name, 2)
@@ -184,7 +184,7 @@ Public Class frmPipePartExplorer
                 Next
             End If
 
-            TextBox1.Text += string1
+            TextBox1.Text += textBox1Buffer
         End If
     End Sub
 
@@ -210,7 +210,7 @@ Public Class frmPipePartExplorer
 
         Dim ST As String
 
-        string2 = ""
+        textBox2Buffer = ""
         TreeView2.Nodes.Clear()
         PartListsRoot = ceApp.PipeCOMApp.ActiveDocument.Settings
         XPartsLists = PartListsRoot.PartLists
@@ -381,9 +381,9 @@ Public Class frmPipePartExplorer
 
         Next
 
-        ' string2 was emptied at the start, and this assignment replaces the box text. The tree,
+        ' textBox2Buffer was emptied at the start, and this assignment replaces the box text. The tree,
         ' by contrast, keeps nodes from earlier runs.
-        TextBox2.Text = string2
+        TextBox2.Text = textBox2Buffer
 
     End Sub
 
@@ -401,7 +401,7 @@ Public Class frmPipePartExplorer
             spacing = spacing & " "
         Next
         spacing = spacing & thetext & vbNewLine
-        string1 += spacing
+        textBox1Buffer += spacing
     End Sub
 
     ''' <summary>
@@ -416,7 +416,7 @@ Public Class frmPipePartExplorer
         Next
         spacing = spacing & thetext & vbNewLine
 
-        string2 += spacing
+        textBox2Buffer += spacing
         ' Tooltip lines carry no indent, unlike the text-box copy, so each tooltip reads flush
         ' left in txtToolTip.
         nodeToolTip += thetext & vbNewLine
