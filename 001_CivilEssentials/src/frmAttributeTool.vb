@@ -23,21 +23,21 @@ Public Class frmAttributeTool
         acDoc = ceApp.AeccCOMApp.ActiveDocument
 
         'get the point groups if exists and add it to combobox
-        Dim col2 As Autodesk.AECC.Interop.Land.AeccPointGroups
+        Dim pointGroups As Autodesk.AECC.Interop.Land.AeccPointGroups
 
-        col2 = acDoc.PointGroups
+        pointGroups = acDoc.PointGroups
 
         Dim ptgrp As Autodesk.AECC.Interop.Land.AeccPointGroup
         ' Only names are listed; the chosen name is returned as text.
-        For Each ptgrp In col2
+        For Each ptgrp In pointGroups
             cboPointGroup.Items.Add(ptgrp.Name)
         Next
 
         'get the list of point styles if any available
-        Dim col3 As Autodesk.AECC.Interop.Land.AeccPointStyles
-        col3 = acDoc.PointStyles
+        Dim pointStyles As Autodesk.AECC.Interop.Land.AeccPointStyles
+        pointStyles = acDoc.PointStyles
         Dim pntstyle As Autodesk.AECC.Interop.Land.AeccPointStyle
-        For Each pntstyle In col3
+        For Each pntstyle In pointStyles
             cboPointStyle.Items.Add(pntstyle.Name)
         Next
 
