@@ -22,9 +22,9 @@ Public Class frmLotPt_DCL_ldd
             Dim Group_Results As ResultBuffer = ceResultBuffer.GetGroup(Arguments, "entity_sel")
             If Group_Results Is Nothing = False Then
                 Dim result As String = Group_Results.AsArray()(0).Value.ToString()
-                Dim dbl As Double = CDbl(result)
+                Dim selectionMode As Double = CDbl(result)
                 ' Only 1 selects Layer; any other number selects Select.
-                If dbl = 1 Then
+                If selectionMode = 1 Then
                     rbLayer.Checked = True
                     rbSelect.Checked = False
                 Else
@@ -48,16 +48,16 @@ Public Class frmLotPt_DCL_ldd
             Group_Results = ceResultBuffer.GetGroup(Arguments, "copy_elev")
             If Group_Results Is Nothing = False Then
                 Dim result As String = Group_Results.AsArray()(0).Value.ToString()
-                Dim dbl As Double = CDbl(result)
+                Dim copyElevMode As Double = CDbl(result)
                 ' 1 is elevation, 0 is none and 2 is descriptor; any other value checks none of
                 ' the three.
-                If dbl = 1 Then
+                If copyElevMode = 1 Then
                     rbAddElevation.Checked = True
                     txtDescriptor.Enabled = False
-                ElseIf dbl = 0 Then
+                ElseIf copyElevMode = 0 Then
                     rbNone.Checked = True
                     txtDescriptor.Enabled = False
-                ElseIf dbl = 2 Then
+                ElseIf copyElevMode = 2 Then
                     rbAddDescriptor.Checked = True
                     txtDescriptor.Enabled = True
                 End If
