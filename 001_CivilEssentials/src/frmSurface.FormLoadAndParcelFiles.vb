@@ -200,7 +200,7 @@ Partial Public Class frmSurface
     Public Sub LoadParcelBySiteName(ByVal control1 As Object, ByVal SiteName As String)
         Dim controlLb As ListBox
         Dim Pc As AeccParcel
-        Dim minusOne2 As Boolean
+        Dim inserted As Boolean
         Dim i As Long
         If TypeOf control1 Is System.Windows.Forms.ComboBox Then
             Dim control As ComboBox = CType(control1, ComboBox)
@@ -210,18 +210,18 @@ Partial Public Class frmSurface
             gSite = gDocument.Sites.Item(SiteName)
             Pcs = gSite.Parcels
             For Each Pc In Pcs
-                minusOne2 = False
+                inserted = False
                 i = 0
                 ' Names are inserted in sorted order. An equal name goes after the existing
                 ' entries.
-                Do While minusOne2 = False And (i < control.Items.Count())
+                Do While inserted = False And (i < control.Items.Count())
                     If Pc.Name < control.Items(i) Then
                         control.Items.Insert(CInt(i), Pc.Name)
-                        minusOne2 = True
+                        inserted = True
                     End If
                     i = i + 1
                 Loop
-                If minusOne2 = False Then
+                If inserted = False Then
                     control.Items.Add(Pc.Name)
                 End If
             Next
@@ -231,17 +231,17 @@ Partial Public Class frmSurface
             ' there.
             controlLb = CType(control1, ListBox)
             For Each Pc In Pcs
-                minusOne2 = False
+                inserted = False
                 i = 0
-                Do While minusOne2 = False And (i < controlLb.Items.Count())
+                Do While inserted = False And (i < controlLb.Items.Count())
                     If Pc.Name < controlLb.Items(i) Then
                         controlLb.Items.Insert(CInt(i), Pc.Name)
-                        minusOne2 = True
+                        inserted = True
                     End If
                     i = i + 1
                 Loop
 
-                If minusOne2 = False Then
+                If inserted = False Then
                     controlLb.Items.Add(Pc.Name)
                 End If
 
