@@ -31,7 +31,7 @@ Public Class SurveyUDPClass
         ' 5016 opens the outer list, and 5017 at the end closes it. With no readable properties
         ' the result is just these two.
         ResultBufferUDP = New ResultBuffer(New TypedValue() _
-                                                   {New TypedValue(5016)})
+                                                   {New TypedValue(LispDataType.ListBegin)})
 
         Dim ClassifList As Autodesk.Civil.DatabaseServices.UDPClassificationCollection = curDoc.PointUDPClassifications
 
@@ -51,12 +51,12 @@ Public Class SurveyUDPClass
                                     ' buffer unchanged, so no half-written sublist remains.
                                     Dim bolCurUDPValue As Boolean = cPoint.GetUDPValue(tmpBoolUDP)
 
-                                    ResultBufferUDP.Add(New TypedValue(5016))
-                                    ResultBufferUDP.Add(New TypedValue(5005, CType(tmpBoolUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListBegin))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, CType(tmpBoolUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
                                     ' Booleans go out as the text of ToString, not as a LISP true
                                     ' or nil.
-                                    ResultBufferUDP.Add(New TypedValue(5005, bolCurUDPValue.ToString))
-                                    ResultBufferUDP.Add(New TypedValue(5017))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, bolCurUDPValue.ToString))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListEnd))
                                 Catch ex As Exception
 
                                 End Try
@@ -65,10 +65,10 @@ Public Class SurveyUDPClass
                                 Try
                                     Dim tmpStringUDP As Autodesk.Civil.DatabaseServices.UDPString = iTmpUDP
                                     Dim strCurUDPValue As String = cPoint.GetUDPValue(tmpStringUDP)
-                                    ResultBufferUDP.Add(New TypedValue(5016))
-                                    ResultBufferUDP.Add(New TypedValue(5005, CType(tmpStringUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
-                                    ResultBufferUDP.Add(New TypedValue(5005, strCurUDPValue))
-                                    ResultBufferUDP.Add(New TypedValue(5017))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListBegin))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, CType(tmpStringUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, strCurUDPValue))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListEnd))
                                 Catch ex As Exception
 
                                 End Try
@@ -77,11 +77,11 @@ Public Class SurveyUDPClass
                                 Try
                                     Dim tmpIntegerUDP As Autodesk.Civil.DatabaseServices.UDPInteger = iTmpUDP
                                     Dim iCurUDPValue As Integer = cPoint.GetUDPValue(tmpIntegerUDP)
-                                    ResultBufferUDP.Add(New TypedValue(5016))
-                                    ResultBufferUDP.Add(New TypedValue(5005, CType(tmpIntegerUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListBegin))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, CType(tmpIntegerUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
                                     ' 5010 carries the value as a 32-bit integer.
                                     ResultBufferUDP.Add(New TypedValue(5010, iCurUDPValue))
-                                    ResultBufferUDP.Add(New TypedValue(5017))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListEnd))
                                 Catch ex As Exception
 
                                 End Try
@@ -90,11 +90,11 @@ Public Class SurveyUDPClass
                                 Try
                                     Dim tmpDoubleUDP As Autodesk.Civil.DatabaseServices.UDPDouble = iTmpUDP
                                     Dim dblCurUDPValue As Double = cPoint.GetUDPValue(tmpDoubleUDP)
-                                    ResultBufferUDP.Add(New TypedValue(5016))
-                                    ResultBufferUDP.Add(New TypedValue(5005, CType(tmpDoubleUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListBegin))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, CType(tmpDoubleUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
                                     ' 5001 carries the value as a real.
-                                    ResultBufferUDP.Add(New TypedValue(5001, dblCurUDPValue))
-                                    ResultBufferUDP.Add(New TypedValue(5017))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Double, dblCurUDPValue))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListEnd))
                                 Catch ex As Exception
 
                                 End Try
@@ -103,11 +103,11 @@ Public Class SurveyUDPClass
                                 Try
                                     Dim tmpEnumUDP As Autodesk.Civil.DatabaseServices.UDPEnumeration = iTmpUDP
                                     Dim strCurUDPValue As String = cPoint.GetUDPValue(tmpEnumUDP)
-                                    ResultBufferUDP.Add(New TypedValue(5016))
-                                    ResultBufferUDP.Add(New TypedValue(5005, CType(tmpEnumUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListBegin))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, CType(tmpEnumUDP, Global.Autodesk.Civil.DatabaseServices.UDP).Name))
                                     ' Enumeration values go out as their text.
-                                    ResultBufferUDP.Add(New TypedValue(5005, strCurUDPValue))
-                                    ResultBufferUDP.Add(New TypedValue(5017))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.Text, strCurUDPValue))
+                                    ResultBufferUDP.Add(New TypedValue(LispDataType.ListEnd))
                                 Catch ex As Exception
 
                                 End Try
@@ -122,7 +122,7 @@ Public Class SurveyUDPClass
             End Try
         Next
         ' This closes the outer list opened at the start.
-        ResultBufferUDP.Add(New TypedValue(5017))
+        ResultBufferUDP.Add(New TypedValue(LispDataType.ListEnd))
         Return ResultBufferUDP
     End Function
 
