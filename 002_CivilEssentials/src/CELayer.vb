@@ -245,9 +245,9 @@ Public Class CELayer
         ' The comparison uses the upper-cased name, so "Defpoints" is rejected while "ROAD-EDGE"
         ' passes.
         Dim array As String() = New String() {"0", "DEFPOINTS"}
-        Dim str2 As String = str.ToUpper()
+        Dim upperName As String = str.ToUpper()
         For i As Integer = 0 To array.Length - 1
-            If str2 = array(i) Then
+            If upperName = array(i) Then
                 Return False
             End If
         Next
