@@ -397,8 +397,8 @@ Public Class ceStructure
                     ' Maps the COM object to its ObjectId. The open happens inside the transaction
                     ' started above.
                     Dim objid As ObjectId = DBObject.FromAcadObject(myStructure)
-                    Dim str1 As Autodesk.Civil.DatabaseServices.Structure = CType(objid.GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Structure)
-                    StructureExtensions.ResizeStructure(str1, PipeNetworkPartVals, NewDiameter)
+                    Dim civilStructure As Autodesk.Civil.DatabaseServices.Structure = CType(objid.GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Structure)
+                    StructureExtensions.ResizeStructure(civilStructure, PipeNetworkPartVals, NewDiameter)
                     tr.Commit()
                 End Using
             Catch ex As Exception
