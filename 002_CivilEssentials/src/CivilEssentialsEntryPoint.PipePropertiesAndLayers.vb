@@ -108,11 +108,11 @@ Partial Public Class CivilEssentialsEntryPoint
                 Using docLock As DocumentLock = doc.LockDocument
                     'Figure out if a Civ2 structure or pipe
                     If civ2Str.ObjectClass.DxfName.ToUpper = "AECC_STRUCTURE" Then 'It is a Civil3D structure
-                        Dim str2 As Civil2.Structure = TryCast(civ2Str.GetObject(OpenMode.ForRead), Civil2.Structure)
-                        Return str2.GetProperties
+                        Dim civStructure As Civil2.Structure = TryCast(civ2Str.GetObject(OpenMode.ForRead), Civil2.Structure)
+                        Return civStructure.GetProperties
                     Else 'it is a Civil3D pipe
-                        Dim str2 As Civil2.Pipe = TryCast(civ2Str.GetObject(OpenMode.ForRead), Civil2.Pipe)
-                        Return str2.GetProperties
+                        Dim civPipe As Civil2.Pipe = TryCast(civ2Str.GetObject(OpenMode.ForRead), Civil2.Pipe)
+                        Return civPipe.GetProperties
                     End If
                 End Using
             End Using
@@ -121,9 +121,9 @@ Partial Public Class CivilEssentialsEntryPoint
         End Try
         ' Lisp gets nil from every path that did not return properties, including any exception
         ' caught above after its message is printed.
-        Dim val2 As New ResultBuffer(New TypedValue(RTNIL))
+        Dim nilResult As New ResultBuffer(New TypedValue(RTNIL))
 
-        Return val2
+        Return nilResult
     End Function
 
 
