@@ -393,16 +393,16 @@ Partial Public Class CivilEssentialsEntryPoint
     ''' </summary>
     <LispFunction("NET_PasteSurface")>
     Public Function NET_PasteSurface(args As ResultBuffer) As ResultBuffer
-        Dim copysurface_name, newsurface_name, str2 As String
+        Dim copysurface_name, newsurface_name, paste_result As String
 
         Dim TYPEDVALUEArgs = args.AsArray()(0)
         copysurface_name = TYPEDVALUEArgs.Value
         Dim TYPEDVALUEArgs_1 = args.AsArray()(1)
         newsurface_name = TYPEDVALUEArgs_1.Value
-        str2 = SurfaceFunctions.PasteSurface(copysurface_name, newsurface_name)
+        paste_result = SurfaceFunctions.PasteSurface(copysurface_name, newsurface_name)
         Dim s_results = New ResultBuffer
         ' The string from PasteSurface goes back as one string item.
-        s_results.Add(New TypedValue(CivilEssentialsEntryPoint.RTSTR, str2))
+        s_results.Add(New TypedValue(CivilEssentialsEntryPoint.RTSTR, paste_result))
 
         Return s_results
     End Function
