@@ -193,8 +193,8 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
                 Dim q1 As Autodesk.AECC.Interop.Land.AeccSites = Me.g_oCivil3DDb.Sites
                 Dim q_Algs As New List(Of Autodesk.AECC.Interop.Land.AeccAlignment)
                 For Each oSite As Autodesk.AECC.Interop.Land.AeccSite In q1
-                    For Each obj2 As Autodesk.AECC.Interop.Land.AeccAlignment In oSite.Alignments
-                        q_Algs.Add(obj2)
+                    For Each oSiteAlign As Autodesk.AECC.Interop.Land.AeccAlignment In oSite.Alignments
+                        q_Algs.Add(oSiteAlign)
 
                     Next
                 Next
