@@ -419,23 +419,23 @@ Public Class FrmMultipliAlignmentOffset2FeatureLines
         LayerLeft1.Items.AddRange(qStr)
         ' If the current layer is not in the list, IndexOf returns -1 and the combo is left with
         ' no selection.
-        LayerLeft1.SelectedIndex = LayerLeft1.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerLeft1.SelectedIndex = LayerLeft1.Items.IndexOf(qCurrentLayerName)
         LayerLeft2.Items.AddRange(qStr)
-        LayerLeft2.SelectedIndex = LayerLeft2.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerLeft2.SelectedIndex = LayerLeft2.Items.IndexOf(qCurrentLayerName)
         LayerLeft3.Items.AddRange(qStr)
-        LayerLeft3.SelectedIndex = LayerLeft3.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerLeft3.SelectedIndex = LayerLeft3.Items.IndexOf(qCurrentLayerName)
         LayerLeft4.Items.AddRange(qStr)
-        LayerLeft4.SelectedIndex = LayerLeft4.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerLeft4.SelectedIndex = LayerLeft4.Items.IndexOf(qCurrentLayerName)
         LayerCenter.Items.AddRange(qStr)
-        LayerCenter.SelectedIndex = LayerCenter.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerCenter.SelectedIndex = LayerCenter.Items.IndexOf(qCurrentLayerName)
         LayerRight1.Items.AddRange(qStr)
-        LayerRight1.SelectedIndex = LayerRight1.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerRight1.SelectedIndex = LayerRight1.Items.IndexOf(qCurrentLayerName)
         LayerRight2.Items.AddRange(qStr)
-        LayerRight2.SelectedIndex = LayerRight2.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerRight2.SelectedIndex = LayerRight2.Items.IndexOf(qCurrentLayerName)
         LayerRight3.Items.AddRange(qStr)
-        LayerRight3.SelectedIndex = LayerRight3.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerRight3.SelectedIndex = LayerRight3.Items.IndexOf(qCurrentLayerName)
         LayerRight4.Items.AddRange(qStr)
-        LayerRight4.SelectedIndex = LayerRight4.Items.IndexOf(CStr(qCurrentLayerName))
+        LayerRight4.SelectedIndex = LayerRight4.Items.IndexOf(qCurrentLayerName)
 
         Return True
     End Function
