@@ -143,7 +143,7 @@ Public Class frmMHSandInverts
                         If rbSump.Checked = True Then
                             elev = [Structure].SumpElevation
                         End If
-                        Size = CDbl([Structure].StructureInnerDiameterOrWidth)
+                        Size = [Structure].StructureInnerDiameterOrWidth
                         ' For example, "mh MH1 1.2".
                         StructureDesc = "mh " + [Structure].Name + " " + Size.ToString
 
