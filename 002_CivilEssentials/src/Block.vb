@@ -36,8 +36,7 @@ Public Class Block
         Using blkTrans As Transaction = dwg.TransactionManager.StartTransaction
             blkRef = TryCast(blkTrans.GetObject(m_ObjId, OpenMode.ForRead),  _
                 BlockReference)
-            Dim blkPosition As Point3d = blkRef.Position
-            Return blkPosition
+            Return blkRef.Position
         End Using
     End Function
     ''' <Summary>Adds a hyperlink to a blockRef</Summary>
