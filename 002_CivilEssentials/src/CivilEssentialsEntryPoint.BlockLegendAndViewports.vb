@@ -488,8 +488,7 @@ Partial Public Class CivilEssentialsEntryPoint
 
                 ' The transaction is never committed, so anything changed inside it is rolled back
                 ' when it is disposed.
-                Dim collToRet As ResultBuffer = SurveyUDPClass.ProcessCogoPointsForUDP(oId)
-                Return collToRet
+                Return SurveyUDPClass.ProcessCogoPointsForUDP(oId)
 
             End Using
 
