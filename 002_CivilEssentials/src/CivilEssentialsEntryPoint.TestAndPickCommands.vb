@@ -110,8 +110,7 @@ Partial Public Class CivilEssentialsEntryPoint
     <LispFunctionAttribute("CET_test")>
     Public Function MyHello(args As ResultBuffer) As ResultBuffer
         Dim resultbuff As New ResultBuffer
-        Dim myresultbuff = ceResultBuffer.GetGroup(args, "test")
-        Return myresultbuff
+        Return ceResultBuffer.GetGroup(args, "test")
 
     End Function
     <CommandMethod("cet_hello")>
