@@ -337,8 +337,8 @@ Partial Public Class CivilEssentialsEntryPoint
                 Else
                     Dim Pipe2 As New PipeInformation
                     Pipe2.Name = listargs(i).Value.ToString
-                    Pipe2.MH_Start = listargs(i + 1).Value.ToString.ToString
-                    Pipe2.MH_End = listargs(i + 2).Value.ToString.ToString
+                    Pipe2.MH_Start = listargs(i + 1).Value.ToString
+                    Pipe2.MH_End = listargs(i + 2).Value.ToString
                     Pipe2.PipeSize = listargs(i + 3).Value.ToString.ToDouble
                     Pipe2.InvStart = listargs(i + 4).Value.ToString.ToDouble
                     Pipe2.InvEnd = listargs(i + 5).Value.ToString.ToDouble
