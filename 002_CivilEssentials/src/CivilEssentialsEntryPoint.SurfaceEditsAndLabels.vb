@@ -539,7 +539,7 @@ Partial Public Class CivilEssentialsEntryPoint
 			Return Nothing
 		End If
 		Dim i As Integer
-		Dim i2 As Integer
+		Dim startIndex As Integer
 		Dim strMessage As String
 		Dim strCallType As String = ""
 		Try
@@ -549,12 +549,12 @@ Partial Public Class CivilEssentialsEntryPoint
 				'Call type matters
 
 				strMessage = args.AsArray(0).Value
-				i2 = 1
+				startIndex = 1
 			Else
-				i2 = 0
+				startIndex = 0
 			End If
 
-			For i = i2 To UBound(args.AsArray)
+			For i = startIndex To UBound(args.AsArray)
 				' A string is taken as the call type only at index 1. Entity names at any index
 				' are collected.
 				If args.AsArray(i).TypeCode = RTSTR And i = 1 Then
