@@ -67,11 +67,11 @@ Public Class frmExportToExcelEnterUDP
 
         If _Pipe_or_Structure = "structure" Then
             If TypeOf thePipeOrStruct Is Autodesk.AECC.Interop.Pipe.AeccStructure Then
-                GUDPs = CType(CType(thePipeOrStruct, Autodesk.AECC.Interop.Pipe.AeccStructure).PartDataRecord, Autodesk.AECC.Interop.Pipe.AeccPartDataRecord)
+                GUDPs = CType(thePipeOrStruct, Autodesk.AECC.Interop.Pipe.AeccStructure).PartDataRecord
             End If
         Else
             If TypeOf thePipeOrStruct Is Autodesk.AECC.Interop.Pipe.AeccPipe Then
-                GUDPs = CType(CType(thePipeOrStruct, Autodesk.AECC.Interop.Pipe.AeccPipe).PartDataRecord, Autodesk.AECC.Interop.Pipe.AeccPartDataRecord)
+                GUDPs = CType(thePipeOrStruct, Autodesk.AECC.Interop.Pipe.AeccPipe).PartDataRecord
             End If
         End If
 
