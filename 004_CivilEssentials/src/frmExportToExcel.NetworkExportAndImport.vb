@@ -100,26 +100,26 @@ Partial Public Class frmExportToExcel
     ''' Matching ignores case (Option Compare Text), and an empty PipeName never matches.
     ''' </summary>
     Private Function FindAPipeinExcel(ByVal PipeName As String, ByRef ReturnedRow As Integer) As Boolean
-        Dim TempCounter As Integer = 0
-        Dim TempCounter1 As Integer
+        Dim BlankCellCtr As Integer = 0
+        Dim CheckingRow As Integer
         Dim QuitRow As Integer = -1
         Dim PipeFound As Boolean = False
         Dim TempExcelVal As String
 
-        TempCounter1 = CInt(txtStartRow.Text)
-        While PipeFound = False And TempCounter <= 10
-            Dim ExcelCell As String = txtPipeName & CStr(TempCounter1)
+        CheckingRow = CInt(txtStartRow.Text)
+        While PipeFound = False And BlankCellCtr <= 10
+            Dim ExcelCell As String = txtPipeName & CStr(CheckingRow)
             TempExcelVal = CStr(ExcelWorkSheet.Range(ExcelCell).Value)
             If TempExcelVal = "" Then
-                TempCounter += 1
-                If QuitRow = -1 Then QuitRow = TempCounter1
-                TempCounter1 += 1
+                BlankCellCtr += 1
+                If QuitRow = -1 Then QuitRow = CheckingRow
+                CheckingRow += 1
             ElseIf TempExcelVal = PipeName Then
                 PipeFound = True
             Else
-                TempCounter1 += 1
+                CheckingRow += 1
                 QuitRow = -1
-                TempCounter = 0
+                BlankCellCtr = 0
             End If
         End While
 
@@ -127,7 +127,7 @@ Partial Public Class frmExportToExcel
             ReturnedRow = QuitRow
             FindAPipeinExcel = False
         Else
-            ReturnedRow = TempCounter1
+            ReturnedRow = CheckingRow
             FindAPipeinExcel = True
         End If
 
