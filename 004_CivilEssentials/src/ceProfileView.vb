@@ -60,10 +60,10 @@ Public Class ceProfileView
     ''' </summary>
     Public ReadOnly Property baseX As Double
         Get
-            Dim out As Double
-            Dim out2 As Double
-            _COMProfileView.FindXYAtStationAndElevation(_COMProfileView.StationStart, _COMProfileView.ElevationMin, out, out2)
-            Return out
+            Dim X As Double
+            Dim Y As Double
+            _COMProfileView.FindXYAtStationAndElevation(_COMProfileView.StationStart, _COMProfileView.ElevationMin, X, Y)
+            Return X
         End Get
     End Property
     ''' <summary>
@@ -71,10 +71,10 @@ Public Class ceProfileView
     ''' </summary>
     Public ReadOnly Property baseZ As Double
         Get
-            Dim out1 As Double
-            Dim out As Double
-            _COMProfileView.FindXYAtStationAndElevation(_COMProfileView.StationStart, _COMProfileView.ElevationMin, out1, out)
-            Return out
+            Dim X As Double
+            Dim Y As Double
+            _COMProfileView.FindXYAtStationAndElevation(_COMProfileView.StationStart, _COMProfileView.ElevationMin, X, Y)
+            Return Y
         End Get
     End Property
     ''' <summary>
