@@ -447,8 +447,7 @@ Partial Public Class frmExportToExcel
 
                     ' The resize goes through the .NET Structure, opened for write from the COM
                     ' object. The rim, sump and UDP edits that follow go through the COM object.
-                    Dim objid1 As ObjectId = DBObject.FromAcadObject(structure1)
-                    CType(objid1.GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Structure).ResizeStructure(PipeNtwrkPartValues, structwidth)
+                    CType(DBObject.FromAcadObject(structure1).GetObject(OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Structure).ResizeStructure(PipeNtwrkPartValues, structwidth)
 
                 End If
             End If
