@@ -219,7 +219,7 @@ Public Class ceSelectPipe2
         Dim UpStreamPipeSuspect As AeccPipe
         Dim StructSuspect As AeccStructure
         Dim PipeCnt As Integer
-        Dim PipeCn2 As Integer
+        Dim ConnectedPipeCount As Integer
         PipeCnt = 0
         UpStreamPipe = Nothing
         Dim CurrentStructure As AeccStructure
@@ -229,8 +229,8 @@ Public Class ceSelectPipe2
             Return CurrentPipe
             'look for a pipe
         ElseIf ConnectedPipesCount(CurrentStructure, True) >= 2 Then
-            PipeCn2 = ConnectedPipesCount(CurrentStructure, False)
-            Do While PipeCnt < PipeCn2
+            ConnectedPipeCount = ConnectedPipesCount(CurrentStructure, False)
+            Do While PipeCnt < ConnectedPipeCount
                 ' Scans every connection; when several pipes qualify, the last one found is
                 ' followed.
                 UpStreamPipeSuspect = ceStructure.ConnectedPipe(CurrentStructure, PipeCnt, CurrentPipeNetwork)
