@@ -9,9 +9,7 @@ Public Class frmAbout
     ''' </summary>
     Public Property ToolsVersion() As String
         Get
-            Dim version As String
-            version = lblAbout.Text
-            Return version
+            Return lblAbout.Text
         End Get
         Set(ByVal value As String)
             lblAbout.Text = value
