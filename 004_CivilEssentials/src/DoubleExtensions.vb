@@ -97,8 +97,7 @@ Module DoubleExtensions
                     mainString = ToStringRound(run, precision) & ":1"
             End Select
 
-            Dim finalString As String = preString & mainString & postString
-            Return finalString
+            Return preString & mainString & postString
         Catch
             Return String.Empty
         End Try
