@@ -58,10 +58,10 @@ Partial Public Class CivilEssentialsEntryPoint
         Dim finalresults As ResultBuffer = New ResultBuffer
         ' This returns a list of lines then curves, both tagged as reals, so LISP receives
         ' floating-point values.
-        finalresults.Add(New TypedValue(5016))
-        finalresults.Add(New TypedValue(5001, civdoc.Settings.TagSettings.Creation.LinesStartingNumber))
-        finalresults.Add(New TypedValue(5001, civdoc.Settings.TagSettings.Creation.CurvesStartingNumber))
-        finalresults.Add(New TypedValue(5017))
+        finalresults.Add(New TypedValue(LispDataType.ListBegin))
+        finalresults.Add(New TypedValue(LispDataType.Double, civdoc.Settings.TagSettings.Creation.LinesStartingNumber))
+        finalresults.Add(New TypedValue(LispDataType.Double, civdoc.Settings.TagSettings.Creation.CurvesStartingNumber))
+        finalresults.Add(New TypedValue(LispDataType.ListEnd))
 
         Return finalresults
 
