@@ -540,17 +540,17 @@ Public Class CatchBasin
         Dim resultBuffer As New ResultBuffer()
         If PipeEditorPipeHighestInv1 > PipeEditorPipeHighestInv2 Then
             If Not PipeEditorPipeObjId1 = Nothing Then
-                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5006, PipeEditorPipeObjId1))
+                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ObjectId, PipeEditorPipeObjId1))
             End If
             If Not PipeEditorPipeObjId2 = Nothing Then
-                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5006, PipeEditorPipeObjId2))
+                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ObjectId, PipeEditorPipeObjId2))
             End If
         Else
             If Not PipeEditorPipeObjId2 = Nothing Then
-                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5006, PipeEditorPipeObjId2))
+                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ObjectId, PipeEditorPipeObjId2))
             End If
             If Not PipeEditorPipeObjId1 = Nothing Then
-                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(5006, PipeEditorPipeObjId1))
+                resultBuffer.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ObjectId, PipeEditorPipeObjId1))
             End If
         End If
 
