@@ -47,31 +47,31 @@ Public Class frmAbout
         Dim lwi As ListViewItem = Nothing
         If args.AsArray.Length >= 1 Then
             Dim len As Integer = args.AsArray.Length - 1
-            Dim temp As Integer = 0
+            Dim argIndex As Integer = 0
             Dim val As TypedValue
             If args.AsArray(0).TypeCode = LispDataType.Text Then
                 val = args.AsArray(0)
                 lblAbout.Text = val.Value
                 CopyText = val.Value & vbCrLf
-                temp = 1
+                argIndex = 1
             End If
             If len > 1 Then
                 If (args.AsArray(0).TypeCode = LispDataType.ListBegin) And (args.AsArray(1).TypeCode = LispDataType.Text) Then
                     val = args.AsArray(1)
                     lblAbout.Text = val.Value
                     CopyText = val.Value & vbCrLf
-                    temp = 2
+                    argIndex = 2
                 End If
             End If
-            While temp <= len
-                val = args.AsArray(temp)
+            While argIndex <= len
+                val = args.AsArray(argIndex)
                 If val.TypeCode = LispDataType.ListBegin Then
                     lwi = Nothing
                     ' Stops at the group's ListEnd or at the last element, so an unclosed group
                     ' never reads past the array.
-                    While (Not (val.TypeCode = LispDataType.ListEnd)) And temp < len
-                        temp = temp + 1
-                        val = args.AsArray(temp)
+                    While (Not (val.TypeCode = LispDataType.ListEnd)) And argIndex < len
+                        argIndex = argIndex + 1
+                        val = args.AsArray(argIndex)
                         ' The first string of a group becomes the module name; any later strings
                         ' become extra columns, such as the date.
                         If lwi Is Nothing And val.TypeCode = LispDataType.Text Then
@@ -87,7 +87,7 @@ Public Class frmAbout
                     End If
 
                 End If
-                temp = temp + 1
+                argIndex = argIndex + 1
             End While
 
 
