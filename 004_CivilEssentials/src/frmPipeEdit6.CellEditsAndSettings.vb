@@ -218,7 +218,7 @@ Partial Public Class frmPipeEdit6
                         If Not cell.RowIndex = e.RowIndex And (cell.ColumnIndex = pipeEditPipePartFamilyDropDown.Index) Then
                             Dim comboCell As DataGridViewComboBoxCell
                             comboCell = Me.DataGridViewPipes.Rows(cell.RowIndex).Cells(pipeEditPipePartFamilyDropDown.Index)
-                            Dim tableRowPipe = CType(Me.DataGridViewPipes.Rows(CInt(cell.RowIndex)).DataBoundItem.Row, PipeEdit.PipeEditTableRow)
+                            Dim tableRowPipe = CType(Me.DataGridViewPipes.Rows(cell.RowIndex).DataBoundItem.Row, PipeEdit.PipeEditTableRow)
 
                             cell.Value = CurrentCellValue
                             PipeDiameterCombo(comboCell.RowIndex)
