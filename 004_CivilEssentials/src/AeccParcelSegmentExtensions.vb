@@ -33,7 +33,7 @@ Module AeccParcelSegmentExtensions
                 segInfo.EndPoint = New Point3d(parcelSegmentLine.EndX, parcelSegmentLine.EndY, parcelSegmentLine.EndZ)
                 segInfo.Vector = parcelSegmentLine.GetVector2d
                 ' This is true only when the owning parcel segment has exactly one element.
-                segInfo.IsSingleSegment = CBool(element.ParcelSegment.Count = 1)
+                segInfo.IsSingleSegment = element.ParcelSegment.Count = 1
                 segInfo.ShouldDelete = False
                 segInfo.ParcelSeg = parcelSegmentLine.ParcelSegment
                 segInfo.ShouldIgnore = False
@@ -47,7 +47,7 @@ Module AeccParcelSegmentExtensions
                 segInfo.Index = segmentList.Count
                 segInfo.StartPoint = New Point3d(parcelSegmentCurve.StartX, parcelSegmentCurve.StartY, parcelSegmentCurve.StartZ)
                 segInfo.EndPoint = New Point3d(parcelSegmentCurve.EndX, parcelSegmentCurve.EndY, parcelSegmentCurve.EndZ)
-                segInfo.IsSingleSegment = CBool(element.ParcelSegment.Count = 1)
+                segInfo.IsSingleSegment = element.ParcelSegment.Count = 1
                 segInfo.ShouldDelete = False
                 segInfo.ParcelSeg = parcelSegmentCurve.ParcelSegment
                 segInfo.ShouldIgnore = False
