@@ -107,12 +107,12 @@ Friend Class ceLineElevationtoLineElevation
         'ADD RELATIONSHIP DICTIONARY KEY TO REFERENCE HANDLE EXTENSION DICTIONARY
 
         Dim _OldHandle As String = OldRefHandle
-        Dim _StringBuilder2 As String = ReferenceHandle
+        Dim _NewHandle As String = ReferenceHandle
         Dim DictionaryName As String = "ceReference"
         Dim _OldKey As String = OldKey
-        Dim _StringBuilder1 As String = RelationShipKey
+        Dim _NewKey As String = RelationShipKey
         ' Passes both the old and the current handle and key, each as a separate pair.
-        WriteListOfAttachedRelationships(DictionaryName, _OldHandle, _StringBuilder2, _OldKey, _StringBuilder1)
+        WriteListOfAttachedRelationships(DictionaryName, _OldHandle, _NewHandle, _OldKey, _NewKey)
 
     End Sub
 
@@ -121,11 +121,11 @@ Friend Class ceLineElevationtoLineElevation
         'ADD RELATIONSHIP DICTIONARY KEY TO UPDATE HANDLE EXTENSION DICTIONARY
 
         Dim _OldHandle As String = OldUpdateHandle
-        Dim _StringBuilder2 As String = UpdateHandle
+        Dim _NewHandle As String = UpdateHandle
         Dim DictionaryName As String = "ceUpdate"
         Dim _OldKey As String = OldKey
-        Dim _StringBuilder1 As String = RelationShipKey
-        WriteListOfAttachedRelationships(DictionaryName, _OldHandle, _StringBuilder2, _OldKey, _StringBuilder1)
+        Dim _NewKey As String = RelationShipKey
+        WriteListOfAttachedRelationships(DictionaryName, _OldHandle, _NewHandle, _OldKey, _NewKey)
 
     End Sub
 
