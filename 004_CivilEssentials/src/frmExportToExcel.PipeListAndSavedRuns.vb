@@ -30,9 +30,9 @@ Partial Public Class frmExportToExcel
 
         ' The run name box is filled only when the first selected name contains a dash. The text
         ' before the first dash is used.
-        Dim tmpArray1 As String() = SelectPipe(0).Name.Split("-")
-        If UBound(tmpArray1) > 0 Then
-            mfrmPipeEdit4RenmPpes.txtRunName.Text = tmpArray1(0).Trim
+        Dim nameParts As String() = SelectPipe(0).Name.Split("-")
+        If UBound(nameParts) > 0 Then
+            mfrmPipeEdit4RenmPpes.txtRunName.Text = nameParts(0).Trim
         End If
 
         If Application.ShowModalDialog(mfrmPipeEdit4RenmPpes) = DialogResult.OK Then
