@@ -71,9 +71,9 @@ Partial Public Class frmExportToExcel
             If String.IsNullOrEmpty(pfam) Then pfam = ""
             If currentpipe.PartFamily.Name <> pfam Then
 
-                Dim fams2 = PipeNetwork.ReferencePartList
-                For jspec = 0 To fams2.Count - 1
-                    Dim thefamily = fams2.Item(jspec)
+                Dim families = PipeNetwork.ReferencePartList
+                For jspec = 0 To families.Count - 1
+                    Dim thefamily = families.Item(jspec)
                     If thefamily.Domain = Autodesk.AECC.Interop.Pipe.AeccPipeNetworkDomain.aeccDomPipe Then
                         ' Families are matched by exact name within the pipe domain only. If names
                         ' repeat, the last match's Guid wins.
