@@ -449,8 +449,7 @@ Public Class GoogleMapsModel
 
             Try
                 ' Download the string
-                Dim str As String = client.DownloadString(requestUrl)
-                Return str
+                Return client.DownloadString(requestUrl)
 
             Catch ex As Exception
                 Return Nothing
