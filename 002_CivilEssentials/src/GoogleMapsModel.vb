@@ -545,8 +545,7 @@ Public Class GoogleMapsModel
         Using softwareKey = userRoot.OpenSubKey("Software")
             Using essentialsKey = softwareKey.OpenSubKey("Civil Essentials")
                 If essentialsKey IsNot Nothing Then
-                    Dim filePath = essentialsKey.GetValue("GoogleMapsAPIKey", "").ToString()
-                    Return filePath
+                    Return essentialsKey.GetValue("GoogleMapsAPIKey", "").ToString()
                 Else
                     Return ""
                 End If
