@@ -571,15 +571,13 @@ Public Class Initialization
     ''' </summary>
     Public Shared ReadOnly Property UDPPipeValues() As List(Of PipeNetworkUDP)
         Get
-            Dim r = (From p As PipeNetworkUDP In UDPValues Where p.IsPipeUDP = True Select p).ToList()
-            Return r
+            Return (From p As PipeNetworkUDP In UDPValues Where p.IsPipeUDP = True Select p).ToList()
         End Get
 
     End Property
     Public Shared ReadOnly Property UDPStructureValues() As List(Of PipeNetworkUDP)
         Get
-            Dim r = (From p As PipeNetworkUDP In UDPValues Where p.IsStructureUDP = True Select p).ToList()
-            Return r
+            Return (From p As PipeNetworkUDP In UDPValues Where p.IsStructureUDP = True Select p).ToList()
         End Get
 
     End Property
