@@ -198,7 +198,7 @@ Public Class ModifyPipeNetworkUDP
     ''' 64 bits.
     ''' </summary>
     Private Shared Function GetCOMObjId(ByRef objId As ObjectId) As Long
-        Return CType(CType(objId.OldIdPtr, System.IntPtr).ToInt64(), Long)
+        Return objId.OldIdPtr.ToInt64()
     End Function
     Private Shared Function GetUDPValueToUse(ByVal objName As String) As String
         Dim acDoc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
