@@ -40,7 +40,7 @@ Partial Public Class PipeEdit
             ' Stores the shape as its numeric value in text. Rows with value 3 take separate paths
             ' in resize and save.
             currentRow1.pipeEditPipeShapeType = CType(Currentpipe.SweptShape, String)
-            If Currentpipe.SweptShape = 3 Then
+            If Currentpipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                 currentRow1.pipeEditPipeDiameterValue = Currentpipe.InnerDiameterOrWidth
                 currentRow1.pipeEditPipeWidthValue = Currentpipe.InnerDiameterOrWidth
                 currentRow1.pipeEditPipeHeightValue = Currentpipe.InnerHeight
@@ -563,7 +563,7 @@ Partial Public Class PipeEdit
                         Pipe.ResizeByInnerDiaOrWidth(Guid, NewPipeDiaSize, True)
                     End If
                 Else
-                    If Pipe.SweptShape = 3 Then
+                    If Pipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                         Pipe.ResizeByInnerDiaOrWidthViaSwapPart(NewPipeWidthSize, True, NewPipeDiaSize)
                     Else
                         Pipe.ResizeByInnerDiaOrWidthViaSwapPart(NewPipeDiaSize, True, 0)
@@ -587,7 +587,7 @@ Partial Public Class PipeEdit
                 ' Reads the size back in part units and compares it with the requested size. A
                 ' mismatch is appended to ListOfErrors. Entries sit at 1..NumberOfErrors, because
                 ' the counter is raised before the ReDim, so index 0 is never filled.
-                If Pipe.SweptShape = 3 Then
+                If Pipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                     If TempPipeID <> NewPipeWidthSize Then
                         NumberOfErrors += 1
                         ReDim Preserve ListOfErrors(NumberOfErrors)
@@ -609,7 +609,7 @@ Partial Public Class PipeEdit
 
             ' Runs whether or not the resize succeeded, so the row always ends up holding the
             ' pipe's actual size.
-            If Pipe.SweptShape = 3 Then
+            If Pipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                 EditedRow.pipeEditPipeHeightValue = Pipe.InnerHeight
                 EditedRow.pipeEditPipeWidthValue = Pipe.InnerDiameterOrWidth
                 EditedRow.pipeEditPipeDiameterValue = Pipe.InnerDiameterOrWidth

@@ -42,7 +42,7 @@ Partial Public Class PipeEdit
             NewRowtoadd.pipeEditMaterial = Currentpipe.Material
             NewRowtoadd.pipeEditNetworkName = CurrentPipeNetwork.Name
             NewRowtoadd.pipeEditPipeShapeType = CInt(Currentpipe.SweptShape)
-            If Currentpipe.SweptShape = 3 Then
+            If Currentpipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                 NewRowtoadd.pipeEditPipeDiameterValue = CStr(Currentpipe.InnerDiameterOrWidth)
                 NewRowtoadd.pipeEditPipeWidthValue = CStr(Currentpipe.InnerDiameterOrWidth)
                 NewRowtoadd.pipeEditPipeHeightValue = CStr(Currentpipe.InnerHeight)
@@ -524,7 +524,7 @@ Partial Public Class PipeEdit
                     End If
                 Else
                     ' This is for resizing the pipe and there is a problem as the function accounts for '''.
-                    If Pipe.SweptShape = 3 Then
+                    If Pipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                         AeccPipeExtensions.ResizeByInnerDiaOrWidthViaSwapPart(Pipe, NewPipeWidthSize, True, NewPipeDiaSize)
                     Else
                         AeccPipeExtensions.ResizeByInnerDiaOrWidthViaSwapPart(Pipe, NewPipeDiaSize, True, 0)
@@ -539,7 +539,7 @@ Partial Public Class PipeEdit
                     NewPipeNumeric = Pipe.InnerDiameterOrWidth * 12
                 End If
 
-                If Pipe.SweptShape = 3 Then
+                If Pipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                     If NewPipeNumeric <> NewPipeWidthSize Then
                         NumberOfErrors += 1
                         ReDim Preserve ListOfErrors(NumberOfErrors)
@@ -563,7 +563,7 @@ Partial Public Class PipeEdit
             ' * We do this after the resize because AutoCAD
             ' * may either round or truncate the depth and
             ' * we don't want the table to override what it did.
-            If Pipe.SweptShape = 3 Then
+            If Pipe.SweptShape = Autodesk.AECC.Interop.Pipe.AeccSweptShape.eShapeBox Then
                 EditedRow.pipeEditPipeHeightValue = CStr(Pipe.InnerHeight)
                 EditedRow.pipeEditPipeWidthValue = CStr(Pipe.InnerDiameterOrWidth)
                 EditedRow.pipeEditPipeDiameterValue = CStr(Pipe.InnerDiameterOrWidth)
