@@ -128,12 +128,12 @@ Partial Public Class PipeEdit
 
                 ' The row has only eleven previous and eleven next pipe columns. Only the first
                 ' eleven connected pipes are scanned, so matches beyond them are not listed.
-                Dim num As Integer = ceStructure.ConnectedPipesCount(mystruct)
-                If num > 11 Then
-                    MsgBox("Structure " + mystruct.Name + " has " + num.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
-                    num = 11
+                Dim pipeCount As Integer = ceStructure.ConnectedPipesCount(mystruct)
+                If pipeCount > 11 Then
+                    MsgBox("Structure " + mystruct.Name + " has " + pipeCount.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
+                    pipeCount = 11
                 End If
-                For i = 0 To num - 1
+                For i = 0 To pipeCount - 1
                     TempPipe = ceStructure.ConnectedPipe(mystruct, i, CurrentPipeNetwork)
 
                     If Not PipeEndStructure(TempPipe) Is Nothing Then
@@ -156,12 +156,12 @@ Partial Public Class PipeEdit
                 Dim TempPipe As Autodesk.AECC.Interop.Pipe.AeccPipe
                 Dim i As Integer
 
-                Dim num As Integer = ceStructure.ConnectedPipesCount(mystruct)
-                If num > 11 Then
-                    MsgBox("Structure " + mystruct.Name + " has " + num.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
-                    num = 11
+                Dim pipeCount As Integer = ceStructure.ConnectedPipesCount(mystruct)
+                If pipeCount > 11 Then
+                    MsgBox("Structure " + mystruct.Name + " has " + pipeCount.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
+                    pipeCount = 11
                 End If
-                For i = 0 To num - 1
+                For i = 0 To pipeCount - 1
                     TempPipe = ceStructure.ConnectedPipe(mystruct, i, CurrentPipeNetwork)
                     If Not PipeStartStructure(TempPipe) Is Nothing Then
                         ' A connected pipe counts as next only when it flows out of this
@@ -219,12 +219,12 @@ Partial Public Class PipeEdit
                     Dim NewColName As String
                     Dim TempPipe As Autodesk.AECC.Interop.Pipe.AeccPipe
                     Dim i As Integer
-                    Dim num As Integer = ceStructure.ConnectedPipesCount(TempStructure)
-                    If num > 11 Then
-                        MsgBox("Structure " + TempStructure.Name + " has " + num.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
-                        num = 11
+                    Dim pipeCount As Integer = ceStructure.ConnectedPipesCount(TempStructure)
+                    If pipeCount > 11 Then
+                        MsgBox("Structure " + TempStructure.Name + " has " + pipeCount.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
+                        pipeCount = 11
                     End If
-                    For i = 0 To num - 1
+                    For i = 0 To pipeCount - 1
                         TempPipe = ceStructure.ConnectedPipe(TempStructure, i, CurrentPipeNetwork)
                         If Not PipeEndStructure(TempPipe) Is Nothing Then
                             If PipeEndStructure(TempPipe).ObjectID = TempStructure.ObjectID And TempPipe.ObjectID <> Currentpipe.ObjectID Then
@@ -241,12 +241,12 @@ Partial Public Class PipeEdit
                     Dim NewColName As String
                     Dim TempPipe As Autodesk.AECC.Interop.Pipe.AeccPipe
                     Dim i As Integer
-                    Dim num As Integer = ceStructure.ConnectedPipesCount(TempStructure)
-                    If num > 11 Then
-                        MsgBox("Structure " + TempStructure.Name + " has " + num.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
-                        num = 11
+                    Dim pipeCount As Integer = ceStructure.ConnectedPipesCount(TempStructure)
+                    If pipeCount > 11 Then
+                        MsgBox("Structure " + TempStructure.Name + " has " + pipeCount.ToString + " pipes connected. Only 11 can be handled by the pipe editor")
+                        pipeCount = 11
                     End If
-                    For i = 0 To num - 1
+                    For i = 0 To pipeCount - 1
                         TempPipe = ceStructure.ConnectedPipe(TempStructure, i, CurrentPipeNetwork)
                         If Not PipeStartStructure(TempPipe) Is Nothing Then
                             If PipeStartStructure(TempPipe).ObjectID = TempStructure.ObjectID And TempPipe.ObjectID <> Currentpipe.ObjectID Then
