@@ -928,8 +928,8 @@ Public Class GradeTool
     ''' (INSERT) combinations create a relationship; any other pair does nothing.
     ''' </summary>
     Public Sub AddRelationship(ByRef firstPtObjId As ObjectId, ByRef secondPtObjId As ObjectId, ByRef relSlope As Double, ByRef relDelta As Double)
-        Dim ssName As String = CStr(firstPtObjId.ObjectClass.DxfName)
-        Dim stName As String = CStr(secondPtObjId.ObjectClass.DxfName)
+        Dim ssName As String = firstPtObjId.ObjectClass.DxfName
+        Dim stName As String = secondPtObjId.ObjectClass.DxfName
         Dim DecGradeFromPercent As Double = relSlope / 100.0
         If ssName = "AECC_COGO_POINT" And stName = "AECC_COGO_POINT" Then
             Dim source As AeccPoint = firstPtObjId.GetObject(OpenMode.ForWrite).AcadObject
