@@ -25,20 +25,20 @@ Module PolylineExtensions
         ' Areas are compared exactly, with no tolerance.
         Dim isEqual As Boolean = (areaOrig = unionRegion.Area)
 
-        Dim isInterSect2 As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
+        Dim subtractRegion As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
         Dim region2Subtract As acaDb.Region = TryCast(region2.Clone, acaDb.Region)
-        isInterSect2.BooleanOperation(acaDb.BooleanOperationType.BoolSubtract, region2Subtract)
+        subtractRegion.BooleanOperation(acaDb.BooleanOperationType.BoolSubtract, region2Subtract)
 
         Dim region1_resBoolIntersect As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
         region1_resBoolIntersect.BooleanOperation(acaDb.BooleanOperationType.BoolIntersect, region2)
 
-        isIntersect = isInterSect2.Area <> areaOrig
+        isIntersect = subtractRegion.Area <> areaOrig
         intersectArea = region1_resBoolIntersect.Area
 
         region2Unite.Dispose()
         region2Subtract.Dispose()
         region1_resBoolIntersect.Dispose()
-        isInterSect2.Dispose()
+        subtractRegion.Dispose()
         unionRegion.Dispose()
         region2.Dispose()
         region1.Dispose()
