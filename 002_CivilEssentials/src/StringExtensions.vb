@@ -43,9 +43,9 @@ Module StringExtensions
             ' The handle text is read as hexadecimal, e.g. "1A3" gives 419. Bad text or a failed
             ' lookup yields ObjectId.Null.
             Dim valueL As Long = Convert.ToInt64(handle, 16)
-            Dim result2 As New Handle(valueL)
+            Dim dbHandle As New Handle(valueL)
             ' The lookup is in the working database, which need not be the active document's.
-            result = db.GetObjectId(False, result2, 0)
+            result = db.GetObjectId(False, dbHandle, 0)
         Catch ex As Exception
 
             result = ObjectId.Null
