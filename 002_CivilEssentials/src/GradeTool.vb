@@ -454,7 +454,6 @@ Public Class GradeTool
         Dim Block_2_elev As Double
         Dim Block_2_pt As Point3d
         If Not foundData Is Nothing Then
-            Dim rb1 As ResultBuffer = foundData
             Me.UnloadParametersForDialog(foundData)
 
             If (Me.GradeOption = "Interpolate" Or Me.GradeOption = "Hold Distance" Or Me.GradeOption = "Hold Elevation") Then
