@@ -265,8 +265,8 @@ Module SurfaceFunctions
 		Dim j As Integer = 0
 		Dim t As Integer
 		t = UBound(out)
-		Dim RawCode As TypedValue = New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin, CInt(-1))
-		Dim RawCode2 As TypedValue = New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, CInt(-1))
+		Dim RawCode As TypedValue = New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin, -1)
+		Dim RawCode2 As TypedValue = New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListEnd, -1)
 		' Each vertex becomes its own (x y z) list, and triangles are consecutive runs of three
 		' lists. With 9 doubles, t = 8 and j takes 0, 3 and 6, giving 3 lists; a trailing group of
 		' fewer than 3 doubles is dropped.
