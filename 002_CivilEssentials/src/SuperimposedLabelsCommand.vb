@@ -67,7 +67,7 @@ Public Class SuperimposedLabelsCommand
                         Select Case pvi.PVIType
 
                             'Vertical curves
-                            Case CType(258, ProfileEntityType), CType(259, ProfileEntityType), CType(260, ProfileEntityType)
+                            Case ProfileEntityType.Circular, ProfileEntityType.ParabolaSymmetric, ProfileEntityType.ParabolaAsymmetric
 
                                 'Labels BVC
                                 If cmdSettings.shouldLabelBVC Then
@@ -156,7 +156,7 @@ Public Class SuperimposedLabelsCommand
 
                             ' Grade breaks use the PVI's own station and the profile's elevation
                             ' there.
-                            Case CType(257, ProfileEntityType), CType(262, ProfileEntityType) 'Grade Break
+                            Case ProfileEntityType.Tangent, CType(262, ProfileEntityType) 'Grade Break
 
                                 'Label Grade Break
                                 If cmdSettings.shouldLabelGB Then
