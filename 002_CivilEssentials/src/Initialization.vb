@@ -254,7 +254,7 @@ Public Class Initialization
         Try
             'update all objects that need to be updated
             For Each id As ObjectId In m_entitiesToUpdate
-                Dim linkedId As ObjectId = CType(id, ObjectId)
+                Dim linkedId As ObjectId = id
 
                 ' If this class is not registered, the handler returns before the queue is
                 ' cleared, so queued ids wait for a later command.
