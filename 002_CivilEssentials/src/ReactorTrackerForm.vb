@@ -36,14 +36,14 @@ Public Class ReactorTrackerForm
     Private Sub lstReactors_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles lstReactors.ItemCheck
         If _Filling Then Exit Sub
         ' ItemCheck comes before the item changes, so the new value is counted from the event.
-        Dim enabled As Integer = If(e.NewValue = CheckState.Checked, 1, 0)
+        Dim enabledCount As Integer = If(e.NewValue = CheckState.Checked, 1, 0)
         For i As Integer = 0 To lstReactors.Items.Count - 1
-            If i <> e.Index AndAlso lstReactors.GetItemChecked(i) Then enabled += 1
+            If i <> e.Index AndAlso lstReactors.GetItemChecked(i) Then enabledCount += 1
         Next
         _Filling = True
-        If enabled = lstReactors.Items.Count Then
+        If enabledCount = lstReactors.Items.Count Then
             chkAll.CheckState = CheckState.Checked
-        ElseIf enabled = 0 Then
+        ElseIf enabledCount = 0 Then
             chkAll.CheckState = CheckState.Unchecked
         Else
             chkAll.CheckState = CheckState.Indeterminate
