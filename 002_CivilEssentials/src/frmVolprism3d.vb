@@ -347,21 +347,21 @@ Public Class frmVolprism3d
 
     Private Sub cmdSaveAs_Click(sender As Object, e As EventArgs) Handles cmdSaveAs.Click
 
-        Dim xx As String = lblSettingsFile.Text
+        Dim defaultValue As String = lblSettingsFile.Text
         Dim qL_VolExt As String
         ' Save As keeps .csv for a CSV settings file and uses .in for anything else, which the
         ' writer fills space-delimited. A label of C:\x\job.asc gives the drawing folder + job.in.
         ' With no label the drawing name is used, so Site.dwg gives Site.in.
-        If IO.Path.GetExtension(xx).ToUpper.ToString = ".CSV" Then
+        If IO.Path.GetExtension(defaultValue).ToUpper.ToString = ".CSV" Then
             qL_VolExt = ".csv"
         Else
             qL_VolExt = ".in"
         End If
 
-        If xx = "" Then
-            xx = CStr(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("DWGNAME")).ToString
+        If defaultValue = "" Then
+            defaultValue = CStr(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("DWGNAME")).ToString
         End If
-        Dim q_DefaultExportFileName As String = CStr(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("DWGPREFIX")).ToString & IO.Path.GetFileNameWithoutExtension(xx) & qL_VolExt
+        Dim q_DefaultExportFileName As String = CStr(Autodesk.AutoCAD.ApplicationServices.Core.Application.GetSystemVariable("DWGPREFIX")).ToString & IO.Path.GetFileNameWithoutExtension(defaultValue) & qL_VolExt
 
         Dim saveFileDialog1 As New SaveFileDialog
         saveFileDialog1.InitialDirectory = q_DefaultExportFileName
