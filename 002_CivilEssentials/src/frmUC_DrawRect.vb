@@ -874,9 +874,9 @@ Partial Public Class frmUC_DrawRect
 
     Public Function DblArr2PtfArr(ByVal Inn As Double()) As PointF()
         ' Flat x,y pairs: 6 values give 3 points, and an empty array gives an empty result.
-        Dim tmp As Integer = CInt(Inn.Length / 2 - 1)
-        Dim outll(tmp) As PointF
-        For i As Integer = 0 To tmp
+        Dim lastIndex As Integer = CInt(Inn.Length / 2 - 1)
+        Dim outll(lastIndex) As PointF
+        For i As Integer = 0 To lastIndex
             outll(i) = New PointF(Inn(i * 2), Inn(i * 2 + 1))
         Next
         Return outll
