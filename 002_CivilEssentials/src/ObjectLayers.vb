@@ -64,11 +64,11 @@ Module ObjectLayers
 
         Dim db As Database = HostApplicationServices.WorkingDatabase
         Dim civdoc As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
-        Dim myint As TypedValue() = myLispArgs.AsArray
+        Dim args As TypedValue() = myLispArgs.AsArray
         ' Only the first argument is used, and a value of any type is turned into its text. An
         ' empty buffer makes ElementAt throw here, before the Try, so that error reaches the
         ' caller.
-        Dim layerName As String = myint.ElementAt(0).Value.ToString
+        Dim layerName As String = args.ElementAt(0).Value.ToString
         Try
             ' If assigning the name throws, the transaction is disposed without Commit and so is
             ' aborted.
@@ -90,9 +90,9 @@ Module ObjectLayers
 
         Dim db As Database = HostApplicationServices.WorkingDatabase
         Dim civdoc As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
-        Dim myint As TypedValue() = myLispArgs.AsArray
+        Dim args As TypedValue() = myLispArgs.AsArray
         ' Argument handling is the same as in _Setpipe. This writes setting 26.
-        Dim layerName As String = myint.ElementAt(0).Value.ToString
+        Dim layerName As String = args.ElementAt(0).Value.ToString
         Try
             Using t As Transaction = db.TransactionManager.StartTransaction
                 Dim setdoc As Autodesk.Civil.Settings.SettingsDrawing = civdoc.Settings.DrawingSettings
@@ -110,9 +110,9 @@ Module ObjectLayers
 
         Dim db As Database = HostApplicationServices.WorkingDatabase
         Dim civdoc As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
-        Dim myint As TypedValue() = myLispArgs.AsArray
+        Dim args As TypedValue() = myLispArgs.AsArray
         ' Argument handling is the same as in _Setpipe. This writes setting 43.
-        Dim layerName As String = myint.ElementAt(0).Value.ToString
+        Dim layerName As String = args.ElementAt(0).Value.ToString
         Try
             Using t As Transaction = db.TransactionManager.StartTransaction
                 Dim setdoc As Autodesk.Civil.Settings.SettingsDrawing = civdoc.Settings.DrawingSettings
@@ -130,9 +130,9 @@ Module ObjectLayers
 
         Dim db As Database = HostApplicationServices.WorkingDatabase
         Dim civdoc As Autodesk.Civil.ApplicationServices.CivilDocument = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
-        Dim myint As TypedValue() = myLispArgs.AsArray
+        Dim args As TypedValue() = myLispArgs.AsArray
         ' Argument handling is the same as in _Setpipe. This writes setting 44.
-        Dim layerName As String = myint.ElementAt(0).Value.ToString
+        Dim layerName As String = args.ElementAt(0).Value.ToString
         Try
             Using t As Transaction = db.TransactionManager.StartTransaction
                 Dim setdoc As Autodesk.Civil.Settings.SettingsDrawing = civdoc.Settings.DrawingSettings
