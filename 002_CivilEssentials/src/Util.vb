@@ -920,11 +920,11 @@ Public Class Util
                     ' The flag is re-evaluated at every application-name group. Only 1000 strings
                     ' following an "LDS" group, compared case-insensitively, are read as the hex
                     ' handle of the info block, and the last one wins.
-                    If rbItem.TypeCode = 1001 Then
+                    If rbItem.TypeCode = DxfCode.ExtendedDataRegAppName Then
                         foundldsXdata = (rbItem.Value.ToString.ToUpper = "LDS")
                     End If
 
-                    If rbItem.TypeCode = 1000 And foundldsXdata Then
+                    If rbItem.TypeCode = DxfCode.ExtendedDataAsciiString And foundldsXdata Then
 
                         Dim objIDI As Handle = New Handle(Long.Parse(rbItem.Value, NumberStyles.HexNumber))
                         infoBlkObjId = acCurDb.GetObjectId(False, objIDI, 0)
