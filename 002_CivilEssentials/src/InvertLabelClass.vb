@@ -176,7 +176,7 @@ Public Class InvertLabelLinkedItem
         End If
 
         Dim linkobj As InvertLabelLinkedItem = TryCast(obj, InvertLabelLinkedItem)
-        If TryCast(linkobj, InvertLabelLinkedItem) Is Nothing Then
+        If linkobj Is Nothing Then
             Return False
         Else
             ' InvertLabelInfo is not compared, so links to the same objects with different options
