@@ -15,14 +15,14 @@ Public Class LinkedItem
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
         If obj Is Nothing Then Return False
-        Dim test = TryCast(obj, LinkedItem)
-        If test Is Nothing Then Return False
+        Dim other = TryCast(obj, LinkedItem)
+        If other Is Nothing Then Return False
 
-        If ((test.ParentObjId = ParentObjId And test.ChildObjId = ChildObjId And
-             test.Type = Type)) Then
+        If ((other.ParentObjId = ParentObjId And other.ChildObjId = ChildObjId And
+             other.Type = Type)) Then
             Return True
-        ElseIf ((test.ParentObjId = ChildObjId And test.ChildObjId = ParentObjId And
-                 test.Type = Type)) Then
+        ElseIf ((other.ParentObjId = ChildObjId And other.ChildObjId = ParentObjId And
+                 other.Type = Type)) Then
             Return True
         End If
         Return False
