@@ -414,13 +414,13 @@ Partial Public Class GoogleMapsModel
 
         ' Haversine distance on a sphere of radius 6376500 m. For example, 1° of longitude at the
         ' equator comes to about 111291 m.
-        Dim d1 = latitude * (Math.PI / 180.0)
-        Dim num1 = longitude * (Math.PI / 180.0)
-        Dim d2 = otherLatitude * (Math.PI / 180.0)
-        Dim num2 = otherLongitude * (Math.PI / 180.0) - num1
-        Dim d3 = Math.Pow(Math.Sin((d2 - d1) / 2.0), 2.0) + Math.Cos(d1) * Math.Cos(d2) * Math.Pow(Math.Sin(num2 / 2.0), 2.0)
+        Dim lat1 = latitude * (Math.PI / 180.0)
+        Dim lon1 = longitude * (Math.PI / 180.0)
+        Dim lat2 = otherLatitude * (Math.PI / 180.0)
+        Dim deltaLon = otherLongitude * (Math.PI / 180.0) - lon1
+        Dim haversine = Math.Pow(Math.Sin((lat2 - lat1) / 2.0), 2.0) + Math.Cos(lat1) * Math.Cos(lat2) * Math.Pow(Math.Sin(deltaLon / 2.0), 2.0)
 
-        Return 6376500.0 * (2.0 * Math.Atan2(Math.Sqrt(d3), Math.Sqrt(1.0 - d3)))
+        Return 6376500.0 * (2.0 * Math.Atan2(Math.Sqrt(haversine), Math.Sqrt(1.0 - haversine)))
 
     End Function
 
