@@ -271,18 +271,16 @@ Module qF_SystemForm
                 objListOfControls.Add(ctrl)
                 '<Deep research of all direct children with control informations>()
                 If ctrl.Controls.Count > 0 Then
-                    ' Descent happens when any child is named. Unnamed children are skipped
+                    ' Descends into every child list; unnamed children are skipped
                     ' by the recursive call itself.
-                    If ctrl.Controls.Cast(Of Windows.Forms.Control)().Any(Function(c) c.Name <> "") Then
-                        ' This is mutual recursion through solleRen_GetAllFormsControls, which calls
-                        ' back into this function one nesting level down.
-                        retArrayList.AddRange(
-                        solleRen_GetAllFormsControls(ctrl))
-                        '</Add deep research array to array of direct children control with informations>()
-                        For Each elemsiConList As Windows.Forms.Control In retArrayList
-                            objListOfControls.Add(elemsiConList)
-                        Next
-                    End If
+                    ' This is mutual recursion through solleRen_GetAllFormsControls, which calls
+                    ' back into this function one nesting level down.
+                    retArrayList.AddRange(
+                    solleRen_GetAllFormsControls(ctrl))
+                    '</Add deep research array to array of direct children control with informations>()
+                    For Each elemsiConList As Windows.Forms.Control In retArrayList
+                        objListOfControls.Add(elemsiConList)
+                    Next
                 End If
                 '</Deep research of all direct children with control informations>()
             End If

@@ -263,16 +263,14 @@ Module qF_SystemForm
                 aloResult.Add(tempControl)
                 ControlList.Add(tempControl)
                 If ((tempControl.Controls.Count > 0)) Then
-                    ' Descends when any child has a name. Unnamed children are skipped by the
+                    ' Descends into every child list; unnamed children are skipped by the
                     ' recursive call itself.
-                    If tempControl.Controls.Cast(Of Control)().Any(Function(c) c.Name <> "") Then
-                        ' Recursion goes through solleRen_GetAllFormsControls, which calls back into
-                        ' this function for the subtree.
-                        aloResult.AddRange(solleRen_GetAllFormsControls(tempControl))
-                        For Each c As Control In aloResult
-                            ControlList.Add(c)
-                        Next
-                    End If
+                    ' Recursion goes through solleRen_GetAllFormsControls, which calls back into
+                    ' this function for the subtree.
+                    aloResult.AddRange(solleRen_GetAllFormsControls(tempControl))
+                    For Each c As Control In aloResult
+                        ControlList.Add(c)
+                    Next
                 End If
             End If
 
