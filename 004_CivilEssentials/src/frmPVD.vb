@@ -57,14 +57,8 @@ Public Class frmPVD
     ' Builds (("txtDist" dist) ("txtAng" ang)); the keys must match those read on load so saved
     ' settings round-trip.
     qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
-    qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
-    qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtDist"))
-    qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtDist.Value)))
-    qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
-    qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
-    qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtAng"))
-    qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtAng.Value)))
-    qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
+    ceResultBuffer.AddDecimalToResult(qGL_RetVal, "txtDist", txtDist.Value)
+    ceResultBuffer.AddDecimalToResult(qGL_RetVal, "txtAng", txtAng.Value)
     qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
 
