@@ -123,32 +123,18 @@ Module StructureExtensions
         Dim firstPipeFound As Boolean = True
         ' Up stream follows pipes flowing into the structure; down stream follows pipes flowing
         ' out.
-        If isUpStream Then
-            For i = 0 To oStructure.ConnectedPipesCount - 1
+        For i = 0 To oStructure.ConnectedPipesCount - 1
 
-                If oStructure.IsConnectedPipeFlowingIn(i) Then
-                    Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                    Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                    If Not firstPipeFound Then currentPipeNum += 1
-                    firstPipeFound = False
-                    ' rsBuffer is appended to in place, and the same buffer is returned.
-                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                End If
-            Next
-        Else
-            For i = 0 To oStructure.ConnectedPipesCount - 1
-
-                If oStructure.IsConnectedPipeFlowingOut(i) Then
-                    Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                    Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-                    If Not firstPipeFound Then currentPipeNum += 1
-                    firstPipeFound = False
-                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                End If
-            Next
-        End If
+            If If(isUpStream, oStructure.IsConnectedPipeFlowingIn(i), oStructure.IsConnectedPipeFlowingOut(i)) Then
+                Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
+                Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
+                If Not firstPipeFound Then currentPipeNum += 1
+                firstPipeFound = False
+                ' rsBuffer is appended to in place, and the same buffer is returned.
+                Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
+            End If
+        Next
 
         Return rsBuffer
 
@@ -162,31 +148,17 @@ Module StructureExtensions
         ' followed. Every connected pipe is opened before the flow test. Past the first pipe, the
         ' walk uses the first overload, so SecondStructure no longer filters.
         Dim firstPipeFound As Boolean = True
-        If isUpStream Then
-            For i = 0 To oStructure.ConnectedPipesCount - 1
-                Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
+        For i = 0 To oStructure.ConnectedPipesCount - 1
+            Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
+            Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
 
-                If oStructure.IsConnectedPipeFlowingIn(i) And (oPipe.EndStructureId = SecondStructure.ObjectId Or oPipe.StartStructureId = SecondStructure.ObjectId) Then
-                    If Not firstPipeFound Then currentPipeNum += 1
-                    firstPipeFound = False
-                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                End If
-            Next
-        Else
-            For i = 0 To oStructure.ConnectedPipesCount - 1
-                Dim pipeId As ObjectId = oStructure.ConnectedPipe(i)
-                Dim oPipe = CType(pipeId.GetObject(OpenMode.ForRead), Pipe)
-
-                If oStructure.IsConnectedPipeFlowingOut(i) And (oPipe.EndStructureId = SecondStructure.ObjectId Or oPipe.StartStructureId = SecondStructure.ObjectId) Then
-                    If Not firstPipeFound Then currentPipeNum += 1
-                    firstPipeFound = False
-                    Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
-                    ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
-                End If
-            Next
-        End If
+            If If(isUpStream, oStructure.IsConnectedPipeFlowingIn(i), oStructure.IsConnectedPipeFlowingOut(i)) And (oPipe.EndStructureId = SecondStructure.ObjectId Or oPipe.StartStructureId = SecondStructure.ObjectId) Then
+                If Not firstPipeFound Then currentPipeNum += 1
+                firstPipeFound = False
+                Call ceResultBuffer.AddObjectToResult(rsBuffer, "Pipe" & currentPipeNum, oPipe.ObjectId)
+                ProcessNextStructure(oPipe, rsBuffer, currentPipeNum, isUpStream)
+            End If
+        Next
 
         Return rsBuffer
 
