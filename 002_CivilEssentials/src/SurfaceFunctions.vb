@@ -147,20 +147,12 @@ Module SurfaceFunctions
 		' Sized to the full input because the unique vertices can never exceed it; c counts the
 		' doubles filled so far and is always a multiple of 3.
 		Dim outpts(UBound(out)) As Double
-		Dim exists As Boolean
-		Dim p As Long = 0
+		Dim seen As New HashSet(Of Tuple(Of Double, Double, Double))
 		Dim c As Long = 0
 		' OutputTriangles is a flat array of x, y, z doubles, three vertices per triangle, so
 		' shared vertices repeat; each vertex is kept only once before being added to the target.
 		For j = 0 To UBound(out) Step 3
-			exists = False
-			For p = 0 To c - 3 Step 3
-				If outpts(p) = out(j) And outpts(p + 1) = out(j + 1) And outpts(p + 2) = out(j + 2) Then
-					exists = True
-				End If
-			Next
-
-			If exists = False Then
+			If seen.Add(Tuple.Create(out(j), out(j + 1), out(j + 2))) Then
 				outpts(c) = out(j)
 				outpts(c + 1) = out(j + 1)
 				outpts(c + 2) = out(j + 2)
