@@ -58,6 +58,28 @@ Class ceLineElevationtoLineElevation
 
         Dim xmlNodeMethod As Xml.XmlElement = xmlDoc.CreateElement("METHOD")
 
+        ' The key comes from the update item, as in the other point-to-point relationships.
+        Dim referenceItem As New Reference_ItemXYZ(ReferencePoint, "ELEV")
+        ReferenceHandle = referenceItem.ItemHandle
+        Dim updateItem As New Update_ItemXYZ(UpdatePoint, "ELEV")
+        UpdateHandle = updateItem.ItemHandle
+        RelationShipKey = updateItem.UpdateKey
+
+        xmlNodeMethod.InnerText = "SLOPEANDDELTA"
+        xmlDoc.FirstChild.AppendChild(xmlNodeMethod)
+        Dim xmlNodeSlope As Xml.XmlElement = xmlDoc.CreateElement("SLOPE")
+        xmlNodeSlope.InnerText = Grade.ToString
+        xmlDoc.FirstChild.AppendChild(xmlNodeSlope)
+        Dim xmlNodeDelta As Xml.XmlElement = xmlDoc.CreateElement("DELTA")
+        xmlNodeDelta.InnerText = Delta.ToString
+        xmlDoc.FirstChild.AppendChild(xmlNodeDelta)
+        Dim xmlNodeReference As Xml.XmlElement = xmlDoc.CreateElement("REFERENCE_ITEM")
+        xmlNodeReference.InnerXml = referenceItem.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(xmlNodeReference)
+        Dim xmlNodeUpdate As Xml.XmlElement = xmlDoc.CreateElement("UPDATE_ITEM")
+        xmlNodeUpdate.InnerXml = updateItem.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(xmlNodeUpdate)
+
         xmlDefinition = xmlDoc.FirstChild
 
         Global_Relationship.SuspendEvent = oldCheckEvent

@@ -50,6 +50,25 @@ Class ceLineElevationtoLineElevation
         xmlDoc = New Xml.XmlDocument()
         xmlDoc.LoadXml(MyRelString)
         Dim xmlelement_Method As Xml.XmlElement = xmlDoc.CreateElement("METHOD")
+        Dim RefItem As New Reference_ItemXYZ(ReferencePoint, "ELEV")
+        ReferenceHandle = RefItem.ItemHandle
+        Dim UpdItem As New Update_ItemXYZ(UpdatePoint, "ELEV")
+        UpdateHandle = UpdItem.ItemHandle
+        RelationShipKey = UpdItem.UpdateKey
+        xmlelement_Method.InnerText = "SLOPEANDDELTA"
+        xmlDoc.FirstChild.AppendChild(xmlelement_Method)
+        Dim xmlelement_Slope As Xml.XmlElement = xmlDoc.CreateElement("SLOPE")
+        xmlelement_Slope.InnerText = Grade.ToString
+        xmlDoc.FirstChild.AppendChild(xmlelement_Slope)
+        Dim xmlelement_Delta As Xml.XmlElement = xmlDoc.CreateElement("DELTA")
+        xmlelement_Delta.InnerText = Delta.ToString
+        xmlDoc.FirstChild.AppendChild(xmlelement_Delta)
+        Dim xmlelement_Reference As Xml.XmlElement = xmlDoc.CreateElement("REFERENCE_ITEM")
+        xmlelement_Reference.InnerXml = RefItem.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(xmlelement_Reference)
+        Dim xmlelement_Update As Xml.XmlElement = xmlDoc.CreateElement("UPDATE_ITEM")
+        xmlelement_Update.InnerXml = UpdItem.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(xmlelement_Update)
 
         xmlDefinition = xmlDoc.FirstChild
         Global_Relationship.SuspendEvent = ReactorStatus

@@ -58,6 +58,36 @@ Friend Class ceLineElevationtoLineElevation
         Dim eleMethod As System.Xml.XmlElement
         eleMethod = xmlDoc.CreateElement("METHOD")
 
+        ' The relationship key comes from the update item.
+        Dim RefItem As New Reference_ItemXYZ(ReferencePoint, "ELEV")
+        ReferenceHandle = RefItem.ItemHandle
+        Dim UpdItem As New Update_ItemXYZ(UpdatePoint, "ELEV")
+        UpdateHandle = UpdItem.ItemHandle
+        RelationShipKey = UpdItem.UpdateKey
+
+        eleMethod.InnerText = "SLOPEANDDELTA"
+        xmlDoc.FirstChild.AppendChild(eleMethod)
+
+        Dim eleSlope As System.Xml.XmlElement
+        eleSlope = xmlDoc.CreateElement("SLOPE")
+        eleSlope.InnerText = Grade.ToString
+        xmlDoc.FirstChild.AppendChild(eleSlope)
+
+        Dim eleDelta As System.Xml.XmlElement
+        eleDelta = xmlDoc.CreateElement("DELTA")
+        eleDelta.InnerText = Delta.ToString
+        xmlDoc.FirstChild.AppendChild(eleDelta)
+
+        Dim eleReference As System.Xml.XmlElement
+        eleReference = xmlDoc.CreateElement("REFERENCE_ITEM")
+        eleReference.InnerXml = RefItem.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(eleReference)
+
+        Dim eleUpdate As System.Xml.XmlElement
+        eleUpdate = xmlDoc.CreateElement("UPDATE_ITEM")
+        eleUpdate.InnerXml = UpdItem.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(eleUpdate)
+
         xmlDefinition = xmlDoc.FirstChild
 
         Global_Relationship.SuspendEvent = CurrentSuspendEvent

@@ -57,6 +57,33 @@ Friend Class ceLineElevationtoLineElevation
 
         Dim myMethod As Xml.XmlElement = xmlDoc.CreateElement("METHOD")
 
+        'REFERENCE AND UPDATE ITEMS - THE KEY COMES FROM THE UPDATE ITEM
+
+        Dim myReference As New Reference_ItemXYZ(ReferencePoint, "ELEV")
+        ReferenceHandle = myReference.ItemHandle
+        Dim myUpdate As New Update_ItemXYZ(UpdatePoint, "ELEV")
+        UpdateHandle = myUpdate.ItemHandle
+        RelationShipKey = myUpdate.UpdateKey
+
+        myMethod.InnerText = "SLOPEANDDELTA"
+        xmlDoc.FirstChild.AppendChild(myMethod)
+
+        Dim mySlope As Xml.XmlElement = xmlDoc.CreateElement("SLOPE")
+        mySlope.InnerText = Grade.ToString
+        xmlDoc.FirstChild.AppendChild(mySlope)
+
+        Dim myDelta As Xml.XmlElement = xmlDoc.CreateElement("DELTA")
+        myDelta.InnerText = Delta.ToString
+        xmlDoc.FirstChild.AppendChild(myDelta)
+
+        Dim myReferenceNode As Xml.XmlElement = xmlDoc.CreateElement("REFERENCE_ITEM")
+        myReferenceNode.InnerXml = myReference.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(myReferenceNode)
+
+        Dim myUpdateNode As Xml.XmlElement = xmlDoc.CreateElement("UPDATE_ITEM")
+        myUpdateNode.InnerXml = myUpdate.XMLNodeDefinition.InnerXml
+        xmlDoc.FirstChild.AppendChild(myUpdateNode)
+
         xmlDefinition = xmlDoc.FirstChild
 
         Global_Relationship.SuspendEvent = BR_Suspend_CRM_Changed

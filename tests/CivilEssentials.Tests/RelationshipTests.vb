@@ -112,6 +112,18 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ALineElevationRelationshipOfTwoPointsIsWrittenUnderTheTargetsKeyAndDeleted()
+        Open()
+        Dim doc = CivilEssentials.ceApp.AeccCOMApp.ActiveDocument
+        Dim relationship As New CivilEssentials.ceLineElevationtoLineElevation(doc.HandleToObject("100"), doc.HandleToObject("101"), 0.02, 0.5)
+        relationship.WriteRelationShip()
+        Assert.Equal("(""101-ELEV"")", Lisp("(NETGetListOfRelationshipKeys ""reference"" #100)"))
+        Assert.Contains("(""slope"" 0.02) (""delta"" 0.5)", Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
+        relationship.Delete()
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""both"" #101)"))
+    End Sub
+
+    <Fact>
     Public Sub WithAutoUpdateOnAnEditOfTheReferenceUpdatesTheTargetsInTurn()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
