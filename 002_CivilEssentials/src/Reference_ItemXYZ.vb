@@ -22,6 +22,7 @@ Friend Class Reference_ItemXYZ
     Private My_Text_XYZ As Text_XYZ
     Private My_Update_Profile_Station As Update_Profile_Station
     Private My_FeatureLine_XYZ As FeatureLine_XYZ
+    Private My_Surface_Point As Point2d
 
 #Region "Constructors"
     Public Sub New(ByVal XMLInfo As Xml.XmlNode)
@@ -74,8 +75,9 @@ Friend Class Reference_ItemXYZ
     End Sub
     Public Sub New(ByVal NewAeccCogo As Autodesk.AECC.Interop.Land.AeccSurface, ByVal New2dPoint As Point2d, ByVal NewElevationMethod As String)
         Reference_Item_Type = "SURFACEXYZ"
-        My_AeccCogo_XYZ = New AeccCogo_XYZ(NewAeccCogo, NewElevationMethod)
-        Reference_Item_Node = My_AeccCogo_XYZ.XMLNodeDefinition
+        My_Surface_Point = New2dPoint
+        My_ReferenceSurface_XYZ = New Reference_Surface(NewAeccCogo, New2dPoint.X, New2dPoint.Y)
+        Reference_Item_Node = My_ReferenceSurface_XYZ.XMLNodeDefinition
         CreateXMLDefinition()
     End Sub
     Public Sub New(ByVal NewBlock As AcadBlockReference)
@@ -134,6 +136,8 @@ Friend Class Reference_ItemXYZ
                 NewXYZNode.InnerXml = My_Update_Profile_Station.XMLNodeDefinition.OuterXml
             Case "FEATURELINEXYZ"
                 NewXYZNode.InnerXml = My_FeatureLine_XYZ.XMLNodeDefinition.OuterXml
+            Case "SURFACEXYZ"
+                NewXYZNode.InnerXml = My_ReferenceSurface_XYZ.XMLNodeDefinition.OuterXml
             Case Else
                 ' A type that is not listed leaves XMLDefinition as it was.
                 Exit Sub
@@ -161,6 +165,8 @@ Friend Class Reference_ItemXYZ
                     Return My_Update_Profile_Station.X
                 Case "FEATURELINEXYZ"
                     Return My_FeatureLine_XYZ.X
+                Case "SURFACEXYZ"
+                    Return My_Surface_Point.X
                 Case Else
                     Return 0
             End Select
@@ -179,6 +185,8 @@ Friend Class Reference_ItemXYZ
                     Return My_Update_Profile_Station.Y
                 Case "FEATURELINEXYZ"
                     Return My_FeatureLine_XYZ.Y
+                Case "SURFACEXYZ"
+                    Return My_Surface_Point.Y
                 Case Else
                     Return 0
             End Select
@@ -197,6 +205,8 @@ Friend Class Reference_ItemXYZ
                     Return My_Update_Profile_Station.Z
                 Case "FEATURELINEXYZ"
                     Return My_FeatureLine_XYZ.Z
+                Case "SURFACEXYZ"
+                    Return My_ReferenceSurface_XYZ.Elevation
                 Case Else
                     Return 0
             End Select
@@ -292,6 +302,8 @@ Friend Class Reference_ItemXYZ
                     If Not My_Update_Profile_Station Is Nothing Then Return My_Update_Profile_Station.ItemHandle
                 Case "FEATURELINEXYZ"
                     If Not My_FeatureLine_XYZ Is Nothing Then Return My_FeatureLine_XYZ.ItemHandle
+                Case "SURFACEXYZ"
+                    Return My_ReferenceSurface_XYZ.ItemHandle
                 Case Else
             End Select
             Return ""
@@ -324,6 +336,8 @@ Friend Class Reference_ItemXYZ
                 If Not My_Update_Profile_Station Is Nothing Then MyString &= My_Update_Profile_Station.ToDescription(NewIndent)
             Case "FEATURELINEXYZ"
                 If Not My_FeatureLine_XYZ Is Nothing Then MyString &= My_FeatureLine_XYZ.ToDescription(NewIndent)
+            Case "SURFACEXYZ"
+                MyString &= My_ReferenceSurface_XYZ.ToDescription(NewIndent)
             Case Else
                 ' A type that is not listed throws instead of returning partial text.
                 Throw New ArgumentException("Invalid XML Definition")
@@ -346,13 +360,15 @@ Friend Class Reference_ItemXYZ
                 Return "Reference=" & My_Update_Profile_Station.ToString
             Case "FEATURELINEXYZ"
                 Return "Reference=" & My_FeatureLine_XYZ.ToString
+            Case "SURFACEXYZ"
+                Return "Reference=" & My_ReferenceSurface_XYZ.ToString
             Case Else
                 Throw New ArgumentException("Invalid XML Definition")
         End Select
     End Function
     ''' <summary>
     ''' Returns a "reference type" pair first, then the child's own list. The type string in the
-    ''' pair is always one of the five known types. A type that is not listed throws.
+    ''' pair is always one of the six known types. A type that is not listed throws.
     ''' </summary>
     Public Function ToList() As ResultBuffer
         Dim RetBuff As New ResultBuffer
@@ -376,6 +392,10 @@ Friend Class Reference_ItemXYZ
             Case "FEATURELINEXYZ"
                 ceResultBuffer.AddStringToResult(RetBuff, "reference type", "FEATURELINEXYZ")
                 ceResultBuffer.AddResultBufferToResult(RetBuff, My_FeatureLine_XYZ.ToList)
+                Return RetBuff
+            Case "SURFACEXYZ"
+                ceResultBuffer.AddStringToResult(RetBuff, "reference type", "SURFACEXYZ")
+                ceResultBuffer.AddResultBufferToResult(RetBuff, My_ReferenceSurface_XYZ.ToList)
                 Return RetBuff
             Case Else
                 Throw New ArgumentException("Invalid XML Definition")

@@ -13,7 +13,7 @@ Imports System.Windows.Controls
 Imports System.Xml
 
 ''' <summary>
-''' Wraps exactly one of five item references, chosen by Reference_Item_Type, and saves it as a
+''' Wraps exactly one of six item references, chosen by Reference_Item_Type, and saves it as a
 ''' REFERENCE_ITEM element holding REFERENCE_ITEM_TYPE and REFERENCE_ITEM_OBJECT. Only the field for
 ''' the current type is set; the others stay Nothing.
 ''' </summary>
@@ -43,6 +43,7 @@ Friend Class Reference_ItemXYZ
     Private My_Text_XYZ As Text_XYZ
     Private My_Update_Profile_Station As Update_Profile_Station
     Private My_FeatureLine_XYZ As FeatureLine_XYZ
+    Private My_Surface_Point As Point2d
 
 
 
@@ -108,8 +109,9 @@ Friend Class Reference_ItemXYZ
     Public Sub New(ByVal NewAeccCogo As Autodesk.AECC.Interop.Land.AeccSurface, ByVal New2dPoint As Autodesk.AutoCAD.Geometry.Point2d, ByVal NewElevationMethod As String)
 
         Reference_Item_Type = "SURFACEXYZ"
-        My_AeccCogo_XYZ = New AeccCogo_XYZ(NewAeccCogo, NewElevationMethod)
-        Reference_Item_Node = My_AeccCogo_XYZ.XMLNodeDefinition
+        My_Surface_Point = New2dPoint
+        My_ReferenceSurface_XYZ = New Reference_Surface(NewAeccCogo, New2dPoint.X, New2dPoint.Y)
+        Reference_Item_Node = My_ReferenceSurface_XYZ.XMLNodeDefinition
 
         CreateXMLDefinition()
     End Sub
@@ -188,6 +190,8 @@ Friend Class Reference_ItemXYZ
                 Element3.InnerXml = My_Update_Profile_Station.XMLNodeDefinition.OuterXml
             Case "FEATURELINEXYZ"
                 Element3.InnerXml = My_FeatureLine_XYZ.XMLNodeDefinition.OuterXml
+            Case "SURFACEXYZ"
+                Element3.InnerXml = My_ReferenceSurface_XYZ.XMLNodeDefinition.OuterXml
             Case Else
                 ' Returns before anything is appended, so XMLDefinition keeps its previous value.
                 Exit Sub
@@ -222,6 +226,8 @@ Friend Class Reference_ItemXYZ
                     X = My_Update_Profile_Station.X
                 Case "FEATURELINEXYZ"
                     X = My_FeatureLine_XYZ.X
+                Case "SURFACEXYZ"
+                    X = My_Surface_Point.X
                 Case Else
                     X = 0
             End Select
@@ -241,6 +247,8 @@ Friend Class Reference_ItemXYZ
                     y = My_Update_Profile_Station.Y
                 Case "FEATURELINEXYZ"
                     y = My_FeatureLine_XYZ.Y
+                Case "SURFACEXYZ"
+                    y = My_Surface_Point.Y
                 Case Else
                     y = 0
             End Select
@@ -260,6 +268,8 @@ Friend Class Reference_ItemXYZ
                     Z = My_Update_Profile_Station.Z
                 Case "FEATURELINEXYZ"
                     Z = My_FeatureLine_XYZ.Z
+                Case "SURFACEXYZ"
+                    Z = My_ReferenceSurface_XYZ.Elevation
                 Case Else
                     Z = 0
             End Select
@@ -392,6 +402,9 @@ Friend Class Reference_ItemXYZ
                         ItemHandle = ""
                     End If
 
+                Case "SURFACEXYZ"
+                    ItemHandle = My_ReferenceSurface_XYZ.ItemHandle
+
                 Case Else
                     ItemHandle = ""
             End Select
@@ -427,6 +440,8 @@ Friend Class Reference_ItemXYZ
                 If Not My_Update_Profile_Station Is Nothing Then ToDescription = ToDescription & My_Update_Profile_Station.ToDescription(indent2)
             Case "FEATURELINEXYZ"
                 If Not My_FeatureLine_XYZ Is Nothing Then ToDescription = ToDescription & My_FeatureLine_XYZ.ToDescription(indent2)
+            Case "SURFACEXYZ"
+                ToDescription = ToDescription & My_ReferenceSurface_XYZ.ToDescription(indent2)
             Case Else
                 Throw New System.ArgumentException("Invalid XML Definition")
         End Select
@@ -446,6 +461,8 @@ Friend Class Reference_ItemXYZ
                 ToString = "Reference=" & My_Update_Profile_Station.ToString
             Case "FEATURELINEXYZ"
                 ToString = "Reference=" & My_FeatureLine_XYZ.ToString
+            Case "SURFACEXYZ"
+                ToString = "Reference=" & My_ReferenceSurface_XYZ.ToString
             Case Else
                 Throw New System.ArgumentException("Invalid XML Definition")
         End Select
@@ -475,6 +492,9 @@ Friend Class Reference_ItemXYZ
             Case "FEATURELINEXYZ"
                 ceResultBuffer.AddStringToResult(ToList, "reference type", "FEATURELINEXYZ")
                 ceResultBuffer.AddResultBufferToResult(ToList, My_FeatureLine_XYZ.ToList)
+            Case "SURFACEXYZ"
+                ceResultBuffer.AddStringToResult(ToList, "reference type", "SURFACEXYZ")
+                ceResultBuffer.AddResultBufferToResult(ToList, My_ReferenceSurface_XYZ.ToList)
             Case Else
                 Throw New System.ArgumentException("Invalid XML Definition")
         End Select

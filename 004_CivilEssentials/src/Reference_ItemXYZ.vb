@@ -35,6 +35,7 @@ Friend Class Reference_ItemXYZ
     Private My_Text_XYZ As Text_XYZ
     Private My_Update_Profile_Station As Update_Profile_Station
     Private My_FeatureLine_XYZ As FeatureLine_XYZ
+    Private My_Surface_Point As Point2d
 
     Sub New(ByVal XMLInfo As XmlNode)
         'This object needs a node from the xmlnodedefinition
@@ -107,8 +108,9 @@ Friend Class Reference_ItemXYZ
     Sub New(ByVal NewAeccCogo As Autodesk.AECC.Interop.Land.AeccSurface, ByVal New2dPoint As Autodesk.AutoCAD.Geometry.Point2d, ByVal NewElevationMethod As String)
 
         Reference_Item_Type = "SURFACEXYZ"
-        My_AeccCogo_XYZ = New AeccCogo_XYZ(NewAeccCogo, NewElevationMethod)
-        Reference_Item_Node = My_AeccCogo_XYZ.XMLNodeDefinition
+        My_Surface_Point = New2dPoint
+        My_ReferenceSurface_XYZ = New Reference_Surface(NewAeccCogo, New2dPoint.X, New2dPoint.Y)
+        Reference_Item_Node = My_ReferenceSurface_XYZ.XMLNodeDefinition
 
         CreateXMLDefinition()
 
@@ -181,6 +183,8 @@ Friend Class Reference_ItemXYZ
                 TheReferenceItemObjectNode.InnerXml = My_Update_Profile_Station.XMLNodeDefinition.OuterXml
             Case "FEATURELINEXYZ"
                 TheReferenceItemObjectNode.InnerXml = My_FeatureLine_XYZ.XMLNodeDefinition.OuterXml
+            Case "SURFACEXYZ"
+                TheReferenceItemObjectNode.InnerXml = My_ReferenceSurface_XYZ.XMLNodeDefinition.OuterXml
             Case Else
                 ' Any other type leaves XMLDefinition as it was before the call.
                 Exit Sub
@@ -210,6 +214,8 @@ Friend Class Reference_ItemXYZ
                     Return My_Update_Profile_Station.X
                 Case "FEATURELINEXYZ"
                     Return My_FeatureLine_XYZ.X
+                Case "SURFACEXYZ"
+                    Return My_Surface_Point.X
 
                 Case Else
                     Return 0.0
@@ -229,6 +235,8 @@ Friend Class Reference_ItemXYZ
                     Return My_Update_Profile_Station.Y
                 Case "FEATURELINEXYZ"
                     Return My_FeatureLine_XYZ.Y
+                Case "SURFACEXYZ"
+                    Return My_Surface_Point.Y
 
                 Case Else
                     Return 0.0
@@ -248,6 +256,8 @@ Friend Class Reference_ItemXYZ
                     Return My_Update_Profile_Station.Z
                 Case "FEATURELINEXYZ"
                     Return My_FeatureLine_XYZ.Z
+                Case "SURFACEXYZ"
+                    Return My_ReferenceSurface_XYZ.Elevation
 
 
                 Case Else
@@ -369,6 +379,9 @@ Friend Class Reference_ItemXYZ
                     If My_FeatureLine_XYZ Is Nothing = False Then
                         Return My_FeatureLine_XYZ.ItemHandle
                     End If
+
+                Case "SURFACEXYZ"
+                    Return My_ReferenceSurface_XYZ.ItemHandle
             End Select
             Return ""
         End Get
@@ -402,6 +415,8 @@ Friend Class Reference_ItemXYZ
                 If Not My_Update_Profile_Station Is Nothing Then RStr += My_Update_Profile_Station.ToDescription(SPRef)
             Case "FEATURELINEXYZ"
                 If Not My_FeatureLine_XYZ Is Nothing Then RStr += My_FeatureLine_XYZ.ToDescription(SPRef)
+            Case "SURFACEXYZ"
+                RStr += My_ReferenceSurface_XYZ.ToDescription(SPRef)
             Case Else
                 Throw New ArgumentException("Invalid XML Definition")
         End Select
@@ -427,6 +442,9 @@ Friend Class Reference_ItemXYZ
 
             Case "FEATURELINEXYZ"
                 Return "Reference=" & My_FeatureLine_XYZ.ToString
+
+            Case "SURFACEXYZ"
+                Return "Reference=" & My_ReferenceSurface_XYZ.ToString
 
             Case Else
                 Throw New ArgumentException("Invalid XML Definition")
@@ -463,6 +481,10 @@ Friend Class Reference_ItemXYZ
             Case "FEATURELINEXYZ"
                 ceResultBuffer.AddStringToResult(RItem, "reference type", "FEATURELINEXYZ")
                 ceResultBuffer.AddResultBufferToResult(RItem, My_FeatureLine_XYZ.ToList)
+                Return RItem
+            Case "SURFACEXYZ"
+                ceResultBuffer.AddStringToResult(RItem, "reference type", "SURFACEXYZ")
+                ceResultBuffer.AddResultBufferToResult(RItem, My_ReferenceSurface_XYZ.ToList)
                 Return RItem
             Case Else
                 Throw New ArgumentException("Invalid XML Definition")

@@ -197,6 +197,18 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ASurfaceReferenceItemTakesTheSurfaceElevationAtItsPlanPoint()
+        Open(Ground)
+        Dim surface = CivilEssentials.ceApp.AeccCOMApp.ActiveDocument.HandleToObject("140")
+        Dim reference As New CivilEssentials.Reference_ItemXYZ(surface, New Autodesk.AutoCAD.Geometry.Point2d(20, 30), "ELEV")
+        ' z = 100 + x/10 at (20,30)
+        Assert.Equal({20.0, 30.0, 102.0}, {reference.X, reference.y, Math.Round(reference.Z, 6)})
+        Assert.Equal("140", reference.ItemHandle)
+        Assert.Equal("Reference=Reference::Surface=EG", reference.ToString)
+        Assert.Contains("<HANDLE>140</HANDLE>", reference.XMLNodeDefinition.OuterXml)
+    End Sub
+
+    <Fact>
     Public Sub FeatureLineReferenceAppliesTheSlopeToTheOffsetFromItInPlan()
         Dim db As Database = Open(Ground)
         Assert.Equal("""101-ELEV""", Lisp("(ceAddFeatureLineToPointSlopeAndDeltaRelationship #150 #101 0.1 1)"))
