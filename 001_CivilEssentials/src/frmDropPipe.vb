@@ -126,6 +126,7 @@ Public Class frmDropPipe
         ' chosen.
         If depthOk Then _depth = newDepth
         If elevationOk Then _elevation = newElevation
+        Me.DialogResult = DialogResult.OK
         ' Hiding leaves the form alive so the caller can read the properties afterwards.
         Me.Hide()
     End Sub

@@ -151,7 +151,7 @@ Partial Class frmDropPipe
         '
         'cmdOK
         '
-        Me.cmdOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.cmdOK.DialogResult = System.Windows.Forms.DialogResult.None
         Me.cmdOK.Location = New System.Drawing.Point(35, 221)
         Me.cmdOK.Name = "cmdOK"
         Me.cmdOK.Size = New System.Drawing.Size(75, 23)

@@ -126,6 +126,7 @@ Public Class frmDropPipe
                     ' number.
                     If depthOk Then _depth = newDepth
                     If elevationOk Then _elevation = newElevation
+                    Me.DialogResult = System.Windows.Forms.DialogResult.OK
                     Me.Hide()
                 End If
             End If

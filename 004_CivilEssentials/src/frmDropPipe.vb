@@ -123,6 +123,7 @@ Public Class frmDropPipe
         ' Both values are stored whichever option is chosen, when their box holds a number.
         If depthOk Then _depth = newDepth
         If elevationOk Then _elevation = newElevation
+        Me.DialogResult = DialogResult.OK
         Me.Hide()
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click

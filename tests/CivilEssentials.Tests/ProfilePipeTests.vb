@@ -215,6 +215,15 @@ PressurePipeStyle 1F6
     End Sub
 
     <Fact>
+    Public Sub DropPipeDialogAsksAgainForAnEmptyDropSize()
+        Dim db = Start("", "140", "184", "181", "@set txtDropSize", "@set txtDropOffset 2", "@check optSpecifyDepth on", "@click cmdOK",
+                       "@close ok", "@set txtDropSize 0.2", "@click cmdOK", "*cancel*")
+        Call New DropPipe().MakeDropPipe()
+        Assert.Equal("62.725,-136.2725 62.725,-146.0725 60.725,-146.0725 60.725,-148.0725 62.925,-148.0725 62.925,-136.2925", Vertices(Live(Of Polyline3d)(db).Single()))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub DropPipeMatchesTheLowestObvertAtTheStructure()
         ' P3 comes into MH2 from MH4 at station 40, from 98.3 down to 98.0 (centre): rising 0.015 per m away from MH2.
         Dim db = Start("Structure 154
