@@ -82,7 +82,8 @@ Public Class z_TestFrm4_UC
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        ' CDbl throws on empty or non-numeric text, and nothing here catches it.
+        ' CDbl throws on empty or non-numeric text, so such text leaves the exaggeration as it was.
+        If Not IsNumeric(TextBox3.Text) Then Exit Sub
         MyControl.VerticalExaggeration = CDbl(TextBox3.Text)
 
         MyControl.TransformToScr()

@@ -115,8 +115,9 @@ Public Class z_TestFrm4_UC
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        ' CDbl parses with the current culture. Empty or non-numeric text raises
-        ' InvalidCastException.
+        ' CDbl parses with the current culture. Empty or non-numeric text, which would raise
+        ' InvalidCastException, leaves the exaggeration as it was.
+        If Not IsNumeric(TextBox3.Text) Then Exit Sub
         MyControl.VerticalExaggeration = CDbl(TextBox3.Text)
 
         MyControl.TransformToScr()

@@ -212,6 +212,19 @@ Public Class DrawingDataTests
     End Sub
 
     <Fact>
+    Public Sub TestGraphFormKeepsItsExaggerationForAnEmptyBox()
+        Dim frm As New z_TestFrm4_UC
+        Dim result As String = Nothing
+        OnDialog(Of z_TestFrm4_UC)(Sub(f)
+                                       f.Button2.PerformClick()
+                                       result = f.Controls.OfType(Of frmUC_DrawRect).Single().VerticalExaggeration.ToString(Globalization.CultureInfo.InvariantCulture)
+                                       f.Close()
+                                   End Sub)
+        frm.ShowDialog()
+        Assert.Equal("1", result)
+    End Sub
+
+    <Fact>
     Public Sub GraphControlTakesItsDefaultColourForAColourGivenAsNumber()
         Dim c As New frmUC_DrawRect
         Dim pts = {New System.Drawing.PointF(0, 0), New System.Drawing.PointF(10, 5)}
