@@ -369,6 +369,12 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub LddLotPointsDialogAsksAgainForAnEmptyDistance()
+        Open("(CE_frmLotPT_DCL_ldd ((""ptnumber"" 100) (""search_window"" 5.0)))", "@set txtDistance", "@click cmdOk", "@close ok", "@set txtDistance 7", "@click cmdOk")
+        Assert.Contains("(""ptnumber"" 100.0) (""search_window"" 7.0)", Run())
+    End Sub
+
+    <Fact>
     Public Sub PointsOnFeatureLinesDialogAsksAgainForAnIntervalOrToleranceThatIsNoNumber()
         Open("(CE_frmPlacePointsOnFeatureLines nil)", "@click rbInterval", "@set txtInterval abc", "@click cmdOk", "@close ok", "@set txtInterval 5", "@click cmdOk",
              "(CE_frmPlacePointsOnFeatureLines nil)", "@click rbSelectCogo", "@set txtTolerance abc", "@click cmdOk", "@close ok", "@set txtTolerance 0.5", "@click cmdOk")
