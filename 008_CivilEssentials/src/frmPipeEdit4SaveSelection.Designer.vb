@@ -46,7 +46,7 @@ Partial Class frmPipeEdit4SaveSelection
         '
         'cmdOk
         '
-        Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.None
         Me.cmdOk.Location = New System.Drawing.Point(64, 46)
         Me.cmdOk.Name = "cmdOk"
         Me.cmdOk.Size = New System.Drawing.Size(68, 31)

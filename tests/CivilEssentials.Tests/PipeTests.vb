@@ -543,6 +543,15 @@ TinSurface 120
     End Sub
 
     <Fact>
+    Public Sub SaveSelectionDialogAsksAgainForABlankName()
+        Open(Storm, "@click cmdOk", "@close ok", "@set txtSavedSelectionName Run1", "@click cmdOk")
+        Using frm As New frmPipeEdit4SaveSelection
+            Assert.Equal(DialogResult.OK, AcApp.ShowModalDialog(frm))
+            Assert.Equal("Run1", frm.txtSavedSelectionName.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImportFromExcelLeavesAStructureWhoseDiameterCellIsBlank()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"))
