@@ -431,7 +431,6 @@ Public Class frm3dPline
 
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         ' Ok and Cancel both call Close; Ok sets CloseIt first so it skips the Closing prompt.
-        ' Ok also has DialogResult set in the designer.
         ISGUTTER = 1
 
         InternalReturnCode = 1

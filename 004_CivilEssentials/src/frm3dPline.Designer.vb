@@ -687,7 +687,7 @@ Partial Class frm3dPline
         '
         'cmdOk
         '
-        Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.None
         Me.cmdOk.Location = New System.Drawing.Point(99, 588)
         Me.cmdOk.Name = "cmdOk"
         Me.cmdOk.Size = New System.Drawing.Size(74, 31)

@@ -310,6 +310,13 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub MultiplePolylineOkClosesWithoutAskingToDiscardTheChanges()
+        Dim rows = String.Join(" ", Enumerable.Repeat("0 """" """" """" 0", 4))
+        Open("(NET_frm3dPline 0 " & rows & " 1 ""0"" ""0"" ""CL"" " & rows & ")", "@click cmdOk", "@forms", "@click Yes")
+        Assert.DoesNotContain("Civil Essentials - Confirm", Run())
+    End Sub
+
+    <Fact>
     Public Sub BlockLegendTabulatesEveryBlockDefinition()
         Dim db = Open("BlockLegendManual", "200,200")
         Run()
