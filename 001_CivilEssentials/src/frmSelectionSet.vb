@@ -80,7 +80,7 @@ Public Class frmSelectionSet
         Using acTrans As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction
             Dim PtGrpColl As PointGroupCollection = doc.PointGroups
 
-            Dim GrpObj As PointGroup
+            Dim GrpObj As PointGroup = acTrans.GetObject(PtGrpColl.Item(CStr(sender.SelectedItem)), OpenMode.ForRead)
 
             Dim ptIDs As New ObjectIdCollection
             Dim qry As New StandardPointGroupQuery

@@ -120,7 +120,7 @@ Private ssGrp As SelectionSet
         Dim selectedPointGrp As Autodesk.Civil.DatabaseServices.PointGroup
         Using tr As Transaction = db.TransactionManager.StartTransaction()
             allPointGrp = civDoc.PointGroups
-
+            selectedPointGrp = tr.GetObject(allPointGrp.Item(CStr(sender.SelectedItem)), OpenMode.ForRead)
 
             Dim newDGCoPts As ObjectIdCollection = New ObjectIdCollection()
             Dim sQuery As StandardPointGroupQuery = New StandardPointGroupQuery()

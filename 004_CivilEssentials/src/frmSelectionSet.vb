@@ -111,7 +111,7 @@ Public Class frmSelectionSet
         Using acT As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
 
             Dim PointGroupCollection As Autodesk.Civil.DatabaseServices.PointGroupCollection = ndDoc.PointGroups
-            Dim PointsGrp As Autodesk.Civil.DatabaseServices.PointGroup
+            Dim PointsGrp As Autodesk.Civil.DatabaseServices.PointGroup = acT.GetObject(PointGroupCollection.Item(CStr(sender.SelectedItem)), OpenMode.ForRead)
             Dim objIDs As ObjectIdCollection = New ObjectIdCollection
             Dim query As Autodesk.Civil.DatabaseServices.StandardPointGroupQuery = New Autodesk.Civil.DatabaseServices.StandardPointGroupQuery
 

@@ -336,6 +336,19 @@ Public Class DrawingDataTests
         Assert.Equal("Roads,Walks: 4 objects selected! 101,102,103,104", SelectByLayerAndElevation("", "101 103"))
     End Sub
 
+    <Fact>
+    Public Sub SelectionSetOfAChosenPointGroupHoldsItsPoints()
+        Open("grp.dwg", "PointGroup 100", "  Name = Trees", "  IncludeNumbers = 1,3",
+             "CogoPoint 101", "  PointNumber = 1", "CogoPoint 102", "  PointNumber = 2", "CogoPoint 103", "  PointNumber = 3")
+        Dim f As New frmSelectionSet("help")
+        Dim groups As New ComboBox
+        groups.Items.AddRange({"_All Points", "Trees"})
+        groups.SelectedIndex = 1
+        f.PointGrps_SelectionChanged(groups)
+        Assert.Equal({"101", "103"}, f.GetSelection().GetObjectIds().Select(Function(i) i.Handle.ToString()).ToArray())
+        f.Dispose()
+    End Sub
+
     Private Shared host As HostStart.Host
 
     ''' <summary>A LISP call through the start program's host (the plug-in loaded once), on the active drawing.</summary>
