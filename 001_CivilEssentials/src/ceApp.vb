@@ -68,7 +68,7 @@ Public Class ceApp
             If _ActiveSite Is Nothing Then
                 Dim AeccSites As AECC.Interop.Land.AeccSites = (DirectCast(AeccCOMApp.ActiveDocument, AECC.Interop.UiLand.AeccDocument)).Sites
                 If AeccSites.Count > 0 Then
-                    _ActiveSite = AeccSites.Item(0)
+                    _ActiveSite = New ceSite(AeccSites.Item(0))
                 End If
             End If
             Return _ActiveSite

@@ -63,7 +63,7 @@ Public Class ceApp
                 Dim currentCivilDoc As AECC.Interop.UiLand.AeccDocument = AeccCOMApp.ActiveDocument
                 Dim currentsites As AECC.Interop.Land.AeccSites = currentCivilDoc.Sites
                 If currentsites.Count > 0 Then
-                    _ActiveSite = currentsites.Item(0)
+                    _ActiveSite = New ceSite(currentsites.Item(0))
                 End If
             End If
             Return _ActiveSite

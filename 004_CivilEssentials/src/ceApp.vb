@@ -66,7 +66,7 @@ Public Class ceApp
                 ' If the document has no sites, _ActiveSite stays Nothing and the next read tries
                 ' again.
                 If oComSites.Count > 0 Then
-                    _ActiveSite = oComSites.Item(0)
+                    _ActiveSite = New ceSite(oComSites.Item(0))
                 End If
             End If
             Return _ActiveSite

@@ -737,6 +737,13 @@ PointGroup 302
         host.Stop()
     End Sub
 
+    <Fact>
+    Public Sub ActiveSiteFallsBackToTheDrawingsFirstSite()
+        host = Start(LabelDrawing)
+        Assert.Equal("Site 1", New ceApp().ActiveSite.Name)
+        host.Stop()
+    End Sub
+
     ''' <summary>The intersect-by-grade dialog loaded with stations 100/150/200, elevations 100/101/104, first grade 2 and the given second grade.</summary>
     Private Shared Function IntersectByGrade(slope2 As Decimal) As frmInstersectByGrade
         Dim args As New ResultBuffer(New TypedValue(Autodesk.AutoCAD.Runtime.LispDataType.ListBegin))
