@@ -51,7 +51,7 @@ Public Class PipeRunPipe
 			' structure, matched by name, so only branches draining into this junction count.
 			For i As Integer = 0 To lowEndStructure.ConnectedPipesCount - 1
 				'Did this to filter afterwards, but it did NOT work. There were exceptions thrown on certain 'AeccPipe' objects saying that the RX object was unavailable. The only way to grab objects was to use the AeccStructure.ConnectedPipes property.
-				If Not lowEndStructure.ConnectedPipes(i).GetLowEndStructure Is Nothing AndAlso Not pipeToUse.Name = lowEndStructure.ConnectedPipes(i).Name And lowEndStructure.Name = lowEndStructure.ConnectedPipes(i).GetLowEndStructure.Name Then
+				If Not lowEndStructure.ConnectedPipes(i).GetLowEndStructure Is Nothing AndAlso Not pipeToUse.Name = lowEndStructure.ConnectedPipes(i).Name AndAlso lowEndStructure.Name = lowEndStructure.ConnectedPipes(i).GetLowEndStructure.Name Then
 					upstreamBranchPipes.Add(lowEndStructure.ConnectedPipes(i))
 				End If
 			Next

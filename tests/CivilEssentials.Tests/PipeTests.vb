@@ -422,6 +422,23 @@ AttributeReference
         Assert.Equal("90.0000", CStr(y.ExcelRead("Y" & row)))
     End Sub
     <Fact>
+    Public Sub ExportToExcelWritesTheRunIntoAStructureWhoseOtherPipeFallsToAnOpenEnd()
+        ' P3 leaves MH3, the low end of P2, downhill to an open end
+        Open(Storm & "Pipe 112
+  Name = P3
+  NetworkId = #100
+  StartPoint = 100,0,95.95
+  EndPoint = 150,0,95.5
+  StartStructureId = #103
+  SizeName = 300 mm Concrete Pipe
+")
+        Dim file As String = Workbook()
+        Dim frm = ExcelDialog(file, False)
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        Dim y = Exported(frm, file)
+        Assert.Equal({"P1", "P2", "P3"}, {y.ExcelRead("B16"), y.ExcelRead("B17"), y.ExcelRead("B18")})
+    End Sub
+    <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
