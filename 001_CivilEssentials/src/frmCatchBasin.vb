@@ -171,7 +171,7 @@ Public Class frmCatchBasin
         If ps.IsRoundPipeOrStructure Then
             pipeNtwkPartValues.PipeInnerDiameterOrHeight = ps.InnerDia / metric
         Else
-            pipeNtwkPartValues.PipeInnerDiameterOrHeight = ps.InnerWidth / metric
+            pipeNtwkPartValues.PipeInnerDiameterOrHeight = ps.Height / metric
         End If
 
         ' cboPriority is an editable combo, so typed text leaves SelectedIndex at -1. That case is

@@ -200,11 +200,11 @@ Public Class frmCatchBasin
         Dim metricFactor As Double = 1
         If myCivDoc.IsMetricDrawing Then metricFactor = 1000
         Dim mysPartSize As PartSizeItem = TryCast(ComboBoxPipePartSize.SelectedItem, PartSizeItem)
-        ' Non-round pipes store InnerWidth in PipeInnerDiameterOrHeight.
+        ' Non-round pipes store Height in PipeInnerDiameterOrHeight.
         If mysPartSize.IsRoundPipeOrStructure Then
             pipeNtwkPartValues.PipeInnerDiameterOrHeight = mysPartSize.InnerDia / metricFactor
         Else 'rectangular pipe
-            pipeNtwkPartValues.PipeInnerDiameterOrHeight = mysPartSize.InnerWidth / metricFactor
+            pipeNtwkPartValues.PipeInnerDiameterOrHeight = mysPartSize.Height / metricFactor
         End If
 
         'save the last selected priority

@@ -190,11 +190,11 @@ Public Class frmCatchBasin
         ' is stored as 0.6.
         If doc.IsMetricDrawing = True Then SizeFactor = 1000
         Dim mypipesize As PartSizeItem = TryCast(ComboBoxPipePartSize.SelectedItem, PartSizeItem)
-        ' Round parts store their inner diameter; other shapes store their inner width.
+        ' Round parts store their inner diameter; other shapes store their inner height.
         If mypipesize.IsRoundPipeOrStructure Then
             pipeNtwkPartValues.PipeInnerDiameterOrHeight = mypipesize.InnerDia / SizeFactor
         Else
-            pipeNtwkPartValues.PipeInnerDiameterOrHeight = mypipesize.InnerWidth / SizeFactor
+            pipeNtwkPartValues.PipeInnerDiameterOrHeight = mypipesize.Height / SizeFactor
         End If
 
         If cboPriority.SelectedIndex = 0 Then

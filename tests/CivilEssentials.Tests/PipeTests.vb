@@ -500,6 +500,18 @@ AttributeReference
     End Sub
 
     <Fact>
+    Public Sub CatchBasinBringsABoxCulvertUpToTheLowestObvertAtTheStructure()
+        ' a 900 x 600 box culvert from a catch basin at 10,15 to MH2, where P2's obvert 96.7 is the lowest
+        Dim db = Open(Storm & "TinSurface 120
+  Name = EG
+  Vertices = -10,-30,101; 130,-30,99.5; 130,30,99.5; -10,30,101
+", "@select ComboBoxPipePartFamily 2", "@select ComboBoxStructurePartFamily 0", "@select cboSurface EG", "@click cmdOk", "10,15", "102", "")
+        Lisp("(NET_SeldadorCatchBasinPipeAndStructureCmd """")")
+        Dim lead = Parts(Of Pipe)(db).Single(Function(p) p.EndStructureId = db.GetObjectId(False, New Handle(&H102), 0) AndAlso p.Name <> "P1")
+        Assert.Equal(96.7, lead.EndPoint.Z + lead.InnerHeight / 2, 6)
+    End Sub
+
+    <Fact>
     Public Sub CatchBasinOpensOnAPartsListWithoutStructures()
         Open("PartsList 140
   Name = Pipes Only
