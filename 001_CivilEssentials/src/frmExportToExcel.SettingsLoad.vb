@@ -367,11 +367,11 @@ Partial Public Class frmExportToExcel
 
             txtCoefficent = regaccess.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("AverageCoefficent", "g").ToString
 
-            ' Both HGL columns default to "g", the same letter as the average coefficient column.
-            ' That holds both here and when the key exists but these values were never saved.
-            txtHGLUp = regaccess.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLUp", "g").ToString
+            ' Both HGL columns default to blank when these values were never saved, as they stay
+            ' when the key is absent.
+            txtHGLUp = regaccess.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLUp", "").ToString
 
-            txtHGLDown = regaccess.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLDown", "g").ToString
+            txtHGLDown = regaccess.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLDown", "").ToString
 
             txtHandle = regaccess.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("Handle", "").ToString
 

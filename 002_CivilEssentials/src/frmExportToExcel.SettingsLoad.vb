@@ -269,9 +269,9 @@ Partial Public Class frmExportToExcel
 
         txtCoefficent = apphkcu.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("AverageCoefficent", "g").ToString
 
-        txtHGLUp = apphkcu.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLUp", "g").ToString
+        txtHGLUp = apphkcu.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLUp", "").ToString
 
-        txtHGLDown = apphkcu.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLDown", "g").ToString
+        txtHGLDown = apphkcu.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLDown", "").ToString
 
         txtHandle = apphkcu.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("Handle", "").ToString
 

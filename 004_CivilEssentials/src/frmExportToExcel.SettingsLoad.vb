@@ -278,10 +278,10 @@ Partial Public Class frmExportToExcel
 
             txtTotalArea = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("TotalArea", "f").ToString
             txtCoefficent = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("AverageCoefficent", "g").ToString
-            ' The HGL columns fall back to "g" on this path, but the no-key defaults below leave
+            ' The HGL columns fall back to blank on this path, as the no-key defaults below leave
             ' them unset.
-            txtHGLUp = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLUp", "g").ToString
-            txtHGLDown = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLDown", "g").ToString
+            txtHGLUp = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLUp", "").ToString
+            txtHGLDown = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("HGLDown", "").ToString
             txtHandle = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("Handle", "").ToString
             txtBedding = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("Bedding", "").ToString
             txtPPHA = regPath.OpenSubKey("Software").OpenSubKey("Civil Essentials").GetValue("PPHA", "").ToString

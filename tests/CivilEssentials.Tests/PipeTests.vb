@@ -360,6 +360,31 @@ Pipe 113
         Assert.Equal("1", CStr(y.ExcelRead("Z16")))
     End Sub
     <Fact>
+    Public Sub ExportToExcelWritesNoHglWhenTheStoredSettingsNameNoHglColumns()
+        ' the settings key is there (other tools write to it) without HGL columns; P1's HGL down is 97
+        Open(Storm.Replace("  EndStructureId = #102" & vbLf, "  EndStructureId = #102" & vbLf & "  HydraulicGradeLineDown = 97.0" & vbLf))
+        Dim name = "Software\Civil Essentials"
+        Dim stored As Object()
+        Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(name)
+            stored = {key.GetValue("HGLUp"), key.GetValue("HGLDown")}
+            key.DeleteValue("HGLUp", False)
+            key.DeleteValue("HGLDown", False)
+        End Using
+        Try
+            Dim file As String = Workbook()
+            Dim frm = ExcelDialog(file, False)
+            frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+            Dim y = Exported(frm, file)
+            Assert.Equal("P1", y.ExcelRead("B16"))
+            Assert.Null(y.ExcelRead("G16")) ' the coefficient's column, empty without areas
+        Finally
+            Using key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(name)
+                If stored(0) Is Nothing Then key.DeleteValue("HGLUp", False) Else key.SetValue("HGLUp", stored(0))
+                If stored(1) Is Nothing Then key.DeleteValue("HGLDown", False) Else key.SetValue("HGLDown", stored(1))
+            End Using
+        End Try
+    End Sub
+    <Fact>
     Public Sub ExportToExcelWeighsEachAreaWithItsOwnCoefficient()
         ' P1 drains two areas: 201 (100, its info block gives CO-EF 0.9) and 202 (300, no info block, coefficient 0.7)
         Open(Storm.Replace("  EndStructureId = #102" & vbLf, "  EndStructureId = #102" & vbLf & "  XDataByApp = LDS_PIPE=1001:LDS_PIPE\;1000:201\;1040:0.5\;1000:202\;1040:0.7" & vbLf) &
