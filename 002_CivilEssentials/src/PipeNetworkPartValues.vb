@@ -128,9 +128,9 @@ Public Class PipeNetworkPartValues
                     PipeFamilyId = frm.PipeFamilyId
                     PipeSizeId = frm.PipeSizeId
                     Dim pPSize As PartSizeItem = CType(frm.ComboBoxPipePartSize.SelectedItem, PartSizeItem)
-                    ' In metric drawings the catalogue diameter is divided by 1000. For example,
-                    ' 450 becomes 0.45.
-                    PipeInnerDiameterOrHeight = pPSize.InnerDia / scaleFactor
+                    ' In metric drawings the catalogue diameter, or height for a non-round size, is
+                    ' divided by 1000. For example, 450 becomes 0.45.
+                    PipeInnerDiameterOrHeight = If(pPSize.IsRoundPipeOrStructure, pPSize.InnerDia, pPSize.Height) / scaleFactor
 
                     'Should Add Structure
                     ShouldAddStructure = Not frm.CheckBoxDontAddStructure.Checked
@@ -163,7 +163,12 @@ Public Class PipeNetworkPartValues
 
         Dim pPSize As PartSize = CType(PipeSizeId.GetObject(OpenMode.ForRead), PartSize)
         ' Both branches below overwrite this value, either with stored index 14 or with 0.
-        PipeInnerDiameterOrHeight = CDbl(pPSize.SizeDataRecord.GetDataFieldBy(PartContextType.PipeInnerDiameter).Value) / scaleFactor
+        ' A size without an inner diameter is not round and gives its inner height.
+        Try
+            PipeInnerDiameterOrHeight = CDbl(pPSize.SizeDataRecord.GetDataFieldBy(PartContextType.PipeInnerDiameter).Value) / scaleFactor
+        Catch
+            PipeInnerDiameterOrHeight = CDbl(pPSize.SizeDataRecord.GetDataFieldBy(PartContextType.PipeInnerHeight).Value) / scaleFactor
+        End Try
         ' Each Count gate lets shorter buffers from earlier saves load, with the remaining fields
         ' left at defaults.
         If passedValues.Count > 4 Then

@@ -108,7 +108,7 @@ Public Class PipeNetworkPartValues
                     PipeFamilyId = newfrm.PipeFamilyId
                     PipeSizeId = newfrm.PipeSizeId
                     Dim s As PartSizeItem = CType(newfrm.ComboBoxPipePartSize.SelectedItem, PartSizeItem)
-                    PipeInnerDiameterOrHeight = s.InnerDia / conversionFactor
+                    PipeInnerDiameterOrHeight = If(s.IsRoundPipeOrStructure, s.InnerDia, s.Height) / conversionFactor
                     ShouldAddStructure = Not newfrm.CheckBoxDontAddStructure.Checked
                 Else
                     ' On cancel, StructureFamilyId is ObjectId.Null and nothing is saved. Callers
@@ -145,7 +145,12 @@ Public Class PipeNetworkPartValues
         PipeFamilyId = passedValues(2).Value
         PipeSizeId = passedValues(3).Value
         PartSize = PipeSizeId.GetObject(OpenMode.ForRead)
-        PipeInnerDiameterOrHeight = CDbl(PartSize.SizeDataRecord.GetDataFieldBy(Autodesk.Civil.DatabaseServices.PartContextType.PipeInnerDiameter).Value) / conversionFactor
+        ' A size without an inner diameter is not round and gives its inner height.
+        Try
+            PipeInnerDiameterOrHeight = CDbl(PartSize.SizeDataRecord.GetDataFieldBy(Autodesk.Civil.DatabaseServices.PartContextType.PipeInnerDiameter).Value) / conversionFactor
+        Catch
+            PipeInnerDiameterOrHeight = CDbl(PartSize.SizeDataRecord.GetDataFieldBy(Autodesk.Civil.DatabaseServices.PartContextType.PipeInnerHeight).Value) / conversionFactor
+        End Try
 
         If passedValues.Count > 4 Then
             Cover = passedValues(4).Value

@@ -98,9 +98,9 @@ Public Class PipeNetworkPartValues
                     PipeFamilyId = frm.PipeFamilyId
                     PipeSizeId = frm.PipeSizeId
                     Dim sz As PartSizeItem = frm.ComboBoxPipePartSize.SelectedItem
-                    ' The form's InnerDia is divided by 1000 in a metric drawing, which matches
-                    ' the scaling used when reading stored values.
-                    PipeInnerDiameterOrHeight = sz.InnerDia / metricMultiplier
+                    ' The form's InnerDia, or Height for a non-round size, is divided by 1000 in a
+                    ' metric drawing, which matches the scaling used when reading stored values.
+                    PipeInnerDiameterOrHeight = If(sz.IsRoundPipeOrStructure, sz.InnerDia, sz.Height) / metricMultiplier
                     ShouldAddStructure = Not frm.CheckBoxDontAddStructure.Checked
                 Else
                     ' A Null StructureFamilyId marks a cancelled form. Nothing is saved here;
@@ -135,8 +135,13 @@ Public Class PipeNetworkPartValues
         ' GetObject opens the size through the current top transaction, so the caller must have
         ' one open.
         Dim sz As PartSize = PipeSizeId.GetObject(OpenMode.ForRead)
-        ' In a metric drawing the part's inner diameter is divided by 1000, so 300 becomes 0.3.
-        PipeInnerDiameterOrHeight = CDbl(sz.SizeDataRecord.GetDataFieldBy(PartContextType.PipeInnerDiameter).Value) / metricMultiplier
+        ' In a metric drawing the part's inner diameter, or a non-round part's inner height, is
+        ' divided by 1000, so 300 becomes 0.3. A size without an inner diameter is not round.
+        Try
+            PipeInnerDiameterOrHeight = CDbl(sz.SizeDataRecord.GetDataFieldBy(PartContextType.PipeInnerDiameter).Value) / metricMultiplier
+        Catch
+            PipeInnerDiameterOrHeight = CDbl(sz.SizeDataRecord.GetDataFieldBy(PartContextType.PipeInnerHeight).Value) / metricMultiplier
+        End Try
         If passedValues.Count > 4 Then
             Cover = passedValues(4).Value
 
@@ -171,8 +176,8 @@ Public Class PipeNetworkPartValues
             DistanceAboveExistingPipe = passedValues(11).Value
             DistanceAboveExistingTakenTo = passedValues(12).Value
             DistanceAboveExistingTakenFrom = passedValues(13).Value
-            ' When this group is stored, the stored value replaces the diameter read from the pipe
-            ' size above.
+            ' When this group is stored, the stored value replaces the diameter or height read from
+            ' the pipe size above.
             PipeInnerDiameterOrHeight = passedValues(14).Value
             PrioritySlopeOrDistance = passedValues(15).Value
             StructureBreakPipeNameDefault = passedValues(16).Value
@@ -181,8 +186,8 @@ Public Class PipeNetworkPartValues
         Else
             DistanceAboveExistingPipe = 0
             DistanceAboveExistingTakenFrom = "Center"
-            ' For drawings with fewer than 12 values, the diameter derived from the pipe size
-            ' above is kept.
+            ' For drawings with fewer than 12 values, the diameter or height derived from the pipe
+            ' size above is kept.
             PrioritySlopeOrDistance = "slope"
             StructureBreakPipeNameDefault = StructureNameDefault
             StructureBreakPipeFamilyId = StructureFamilyId

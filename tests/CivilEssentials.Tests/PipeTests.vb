@@ -537,6 +537,17 @@ AttributeReference
     End Sub
 
     <Fact>
+    Public Sub CatchBasinRunsAgainInTheSavedDrawingWhoseSettingsHoldABoxCulvert()
+        ' the box culvert chosen above is stored in the drawing's settings, read back when it is opened again
+        CatchBasinBringsABoxCulvertUpToTheLowestObvertAtTheStructure()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".dwg")
+        AcApp.DocumentManager.MdiActiveDocument.Database.SaveAs(path, DwgVersion.Current)
+        CommandLine.SetInput(New StringReader(String.Join(vbLf, "@click cmdOk", "")))
+        AcApp.DocumentManager.Open(path)
+        Assert.Equal("""Success""", Lisp("(NET_SeldadorCatchBasinPipeAndStructureCmd """")"))
+    End Sub
+
+    <Fact>
     Public Sub CatchBasinOpensOnAPartsListWithoutStructures()
         Open("PartsList 140
   Name = Pipes Only
