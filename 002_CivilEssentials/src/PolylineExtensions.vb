@@ -22,8 +22,8 @@ Module PolylineExtensions
         Dim region2Unite As acaDb.Region = TryCast(region2.Clone, acaDb.Region)
         unionRegion.BooleanOperation(acaDb.BooleanOperationType.BoolUnite, region2Unite)
 
-        ' Areas are compared exactly, with no tolerance.
-        Dim isEqual As Boolean = (areaOrig = unionRegion.Area)
+        ' Areas are compared to a millionth, so round-off in the union's area does not count.
+        Dim isEqual As Boolean = Relationship_Global_Functions.AlmostEquals(areaOrig, unionRegion.Area)
 
         Dim subtractRegion As acaDb.Region = TryCast(region1.Clone, acaDb.Region)
         Dim region2Subtract As acaDb.Region = TryCast(region2.Clone, acaDb.Region)

@@ -25,8 +25,8 @@ Friend Module PolylineExtensions
         Dim reg1 As Region = TryCast(pReg.Clone(), Region)
         Dim cpRegUnite As Region = TryCast(cpReg.Clone(), Region)
         reg1.BooleanOperation(BooleanOperationType.BoolUnite, cpRegUnite)
-        ' If the union adds no area, comparePoly lies wholly within poly.
-        Dim inside As Boolean = ar2 = reg1.Area
+        ' If the union adds no area (to a millionth, for round-off), comparePoly lies wholly within poly.
+        Dim inside As Boolean = Relationship_Global_Functions.AlmostEquals(ar2, reg1.Area)
 
         Dim reg2 As Region = TryCast(pReg.Clone(), Region)
         Dim cpRegSubtract As Region = TryCast(cpReg.Clone(), Region)
