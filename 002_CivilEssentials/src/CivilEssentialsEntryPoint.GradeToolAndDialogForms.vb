@@ -601,9 +601,7 @@ Partial Public Class CivilEssentialsEntryPoint
         Try
             Dim typedValueList As List(Of TypedValue) = args.AsArray.ToList()
             Dim id As ObjectId = DirectCast(typedValueList.Item(0).Value, ObjectId)
-            ' DirectCast only unboxes a real Double. An integer sent from Lisp fails the cast, and
-            ' the error goes to the Catch below.
-            Dim rotation As Double = DirectCast(typedValueList.Item(1).Value, Double)
+            Dim rotation As Double = CDbl(typedValueList.Item(1).Value)
 
             Dim doc As Document = AcadApplication.DocumentManager.MdiActiveDocument
             Dim db As Database = doc.Database

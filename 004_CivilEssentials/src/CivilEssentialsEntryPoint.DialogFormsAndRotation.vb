@@ -290,7 +290,7 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim myargs = args.AsArray.ToList
 
             Dim labelId As ObjectId = DirectCast(myargs(0).Value, ObjectId)
-            Dim newAngle As Double = DirectCast(myargs(1).Value, Double)
+            Dim newAngle As Double = CDbl(myargs(1).Value)
             Using tr As Transaction = ACAD_APP.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
 
                 ' TryCast gives Nothing for anything that is not a Civil label, and that case

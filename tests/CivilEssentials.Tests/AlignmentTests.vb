@@ -498,6 +498,14 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub LabelIsRotatedByAWholeNumberFromLisp()
+        host = Start(LabelDrawing)
+        Lisp("(NET_SeldadorRotateLabel #210 1)")
+        Assert.Equal(1.0, CType(Db.GetObjectId(False, New Handle(&H210), 0).GetObject(OpenMode.ForRead), Label).RotationAngle)
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub LabelOnAStraightSegmentWhoseMidpointRoundsIsALine()
         ' (0.1 + 0.7) / 2 and 0.1 + 0.6 / 2 differ in the last bit
         host = Start(LabelDrawing & "Polyline 300
