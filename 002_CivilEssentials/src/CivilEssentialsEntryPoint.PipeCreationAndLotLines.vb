@@ -138,9 +138,7 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim values As List(Of TypedValue) = args.AsArray().ToList()
             Dim partName As String = values(0).Value.ToString()
             Dim networkId As ObjectId = DirectCast(values(1).Value, ObjectId)
-            ' DirectCast to Double needs a LISP real. An integer argument throws
-            ' InvalidCastException and ends in the nil result.
-            Dim pipeSize As Double = DirectCast(values(2).Value, Double)
+            Dim pipeSize As Double = CDbl(values(2).Value)
             Dim startPoint As Point3d = DirectCast(values(3).Value, Point3d)
             Dim endPoint As Point3d = DirectCast(values(4).Value, Point3d)
             ' A nil argument becomes ObjectId.Null instead of failing the cast.
@@ -167,12 +165,12 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim values As List(Of TypedValue) = args.AsArray().ToList()
             Dim partName As String = values(0).Value.ToString()
             Dim networkId As ObjectId = DirectCast(values(1).Value, ObjectId)
-            Dim structureSize As Double = DirectCast(values(2).Value, Double)
+            Dim structureSize As Double = CDbl(values(2).Value)
             Dim location As Point3d = DirectCast(values(3).Value, Point3d)
-            Dim value1 As Double = DirectCast(values(4).Value, Double)
-            Dim value2 As Double = DirectCast(values(5).Value, Double)
-            Dim value3 As Double = DirectCast(values(6).Value, Double)
-            Dim value4 As Double = DirectCast(values(7).Value, Double)
+            Dim value1 As Double = CDbl(values(4).Value)
+            Dim value2 As Double = CDbl(values(5).Value)
+            Dim value3 As Double = CDbl(values(6).Value)
+            Dim value4 As Double = CDbl(values(7).Value)
             Dim connectedId1 As ObjectId = If(IsNothing(values(8).Value), ObjectId.Null, DirectCast(values(8).Value, ObjectId))
             Dim connectedId2 As ObjectId = If(IsNothing(values(9).Value), ObjectId.Null, DirectCast(values(9).Value, ObjectId))
             Dim connectedId3 As ObjectId = If(IsNothing(values(10).Value), ObjectId.Null, DirectCast(values(10).Value, ObjectId))

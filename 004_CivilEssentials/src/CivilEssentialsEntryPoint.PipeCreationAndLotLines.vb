@@ -80,7 +80,7 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim Data = args.AsArray.ToList
             Dim NetworkName As String = Data(0).Value.ToString
             Dim PartId As ObjectId = DirectCast(Data(1).Value, ObjectId)
-            Dim Slope As Double = DirectCast(Data(2).Value, Double)
+            Dim Slope As Double = CDbl(Data(2).Value)
             Dim P1, P2 As Point3d
             P1 = DirectCast(Data(3).Value, Point3d)
             P2 = DirectCast(Data(4).Value, Point3d)
@@ -110,13 +110,13 @@ Partial Public Class CivilEssentialsEntryPoint
             Dim Data = args.AsArray.ToList
             Dim NetworkName As String = Data(0).Value.ToString
             Dim PartId As ObjectId = DirectCast(Data(1).Value, ObjectId)
-            Dim SurfaceOD As Double = DirectCast(Data(2).Value, Double)
+            Dim SurfaceOD As Double = CDbl(Data(2).Value)
             Dim P1 As Point3d
             P1 = DirectCast(Data(3).Value, Point3d)
-            Dim DD As Double = DirectCast(Data(4).Value, Double)
-            Dim PD As Double = DirectCast(Data(5).Value, Double)
-            Dim SOD As Double = DirectCast(Data(6).Value, Double)
-            Dim SDD As Double = DirectCast(Data(7).Value, Double)
+            Dim DD As Double = CDbl(Data(4).Value)
+            Dim PD As Double = CDbl(Data(5).Value)
+            Dim SOD As Double = CDbl(Data(6).Value)
+            Dim SDD As Double = CDbl(Data(7).Value)
             Dim StructureOD As ObjectId = If(Not IsNothing(Data(8).Value), DirectCast(Data(8).Value, ObjectId), ObjectId.Null)
             Dim StructureDD As ObjectId = If(Not IsNothing(Data(9).Value), DirectCast(Data(9).Value, ObjectId), ObjectId.Null)
             Dim ContainingObject As ObjectId = If(Not IsNothing(Data(10).Value), DirectCast(Data(10).Value, ObjectId), ObjectId.Null)

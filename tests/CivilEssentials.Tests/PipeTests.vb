@@ -508,6 +508,17 @@ AttributeReference
         End Using
     End Sub
     <Fact>
+    Public Sub CreatePipeAndStructureFromLispTakeWholeNumbers()
+        Dim db = Open(Storm)
+        Dim lists = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument.GetPartsLists()(0)
+        Dim pipeFamily = lists.PipeList.First(Function(f) f.Name = "Concrete Pipe").ObjId.Handle.ToString()
+        Dim structureFamily = lists.StructureList.First(Function(f) f.Name = "Concentric Cylindrical Structure").ObjId.Handle.ToString()
+        Assert.NotEqual("nil", Lisp("(NET_SeldadorCreatePipe ""Storm"" #" & pipeFamily & " 500 (0.0 20.0 98.0) (50.0 20.0 97.5) nil nil)"))
+        Assert.NotEqual("nil", Lisp("(NET_SeldadorCreateStructure ""Storm"" #" & structureFamily & " 0 (20.0 20.0 99.0) 0 1500 99 95 nil nil nil)"))
+        Assert.Equal("450 mm Concrete Pipe", Parts(Of Pipe)(db).Single(Function(q) q.StartPoint.Y = 20).PartSizeName)
+        Assert.Equal(95.0, Parts(Of [Structure])(db).Single(Function(s) s.Location.X = 20).SumpElevation, 6)
+    End Sub
+    <Fact>
     Public Sub CatchBasinGivesTheNetworkBackItsOwnStructureNameTemplate()
         Dim db = Open(Storm.Replace("  Name = Storm" & vbLf, "  Name = Storm" & vbLf & "  StructureNameTemplate = MH(<[Next Counter(CP)]>)" & vbLf),
                       "@select ComboBoxPipePartFamily 0", "@select ComboBoxStructurePartFamily 0", "@click cmdOk")
