@@ -41,6 +41,10 @@ Class ceLineElevationtoLineElevation
 
         xmlDefinition = xmlDoc.FirstChild
         Dim xmlNodeMethod As Xml.XmlNode = xmlDefinition.SelectSingleNode("METHOD")
+        ReferenceHandle = New Reference_ItemXYZ(xmlDefinition.SelectSingleNode("REFERENCE_ITEM")).ItemHandle
+        OldRefHandle = ReferenceHandle
+        UpdateHandle = New Update_ItemXYZ(xmlDefinition.SelectSingleNode("UPDATE_ITEM")).ItemHandle
+        OldUpdateHandle = UpdateHandle
 
     End Sub
     Public Sub New(ByVal ReferencePoint As AeccDb.AeccPoint, ByVal UpdatePoint As AeccDb.AeccPoint, ByVal Grade As Double, ByVal Delta As Double)

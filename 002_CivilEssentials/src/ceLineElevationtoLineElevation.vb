@@ -36,6 +36,10 @@ Class ceLineElevationtoLineElevation
         xmlDefinition = xmlDoc.FirstChild
 
         Dim xmlChildNode = xmlDefinition.SelectSingleNode("METHOD")
+        ReferenceHandle = New Reference_ItemXYZ(xmlDefinition.SelectSingleNode("REFERENCE_ITEM")).ItemHandle
+        OldRefHandle = ReferenceHandle
+        UpdateHandle = New Update_ItemXYZ(xmlDefinition.SelectSingleNode("UPDATE_ITEM")).ItemHandle
+        OldUpdateHandle = UpdateHandle
 
     End Sub
 

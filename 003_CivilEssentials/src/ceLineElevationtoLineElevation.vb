@@ -39,6 +39,10 @@ Friend Class ceLineElevationtoLineElevation
         xmlDefinition = xmlDoc.FirstChild
         Dim xmlnode As System.Xml.XmlNode
         xmlnode = xmlDefinition.SelectSingleNode("METHOD") 'Labeling method
+        ReferenceHandle = New Reference_ItemXYZ(xmlDefinition.SelectSingleNode("REFERENCE_ITEM")).ItemHandle
+        OldRefHandle = ReferenceHandle
+        UpdateHandle = New Update_ItemXYZ(xmlDefinition.SelectSingleNode("UPDATE_ITEM")).ItemHandle
+        OldUpdateHandle = UpdateHandle
     End Sub
 
     ''' <summary>

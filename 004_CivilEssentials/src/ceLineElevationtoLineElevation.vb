@@ -32,6 +32,10 @@ Friend Class ceLineElevationtoLineElevation
         ' an XML declaration, before it.
         xmlDefinition = xmlDoc.FirstChild
         Dim myInnerNode As Xml.XmlNode = xmlDefinition.SelectSingleNode("METHOD")
+        ReferenceHandle = New Reference_ItemXYZ(xmlDefinition.SelectSingleNode("REFERENCE_ITEM")).ItemHandle
+        OldRefHandle = ReferenceHandle
+        UpdateHandle = New Update_ItemXYZ(xmlDefinition.SelectSingleNode("UPDATE_ITEM")).ItemHandle
+        OldUpdateHandle = UpdateHandle
 
     End Sub
 

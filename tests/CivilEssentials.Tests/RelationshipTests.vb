@@ -124,6 +124,19 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ALineElevationRelationshipRebuiltFromTheDrawingIsDetachedFromItsPointsWhenDeleted()
+        Open()
+        Dim doc = CivilEssentials.ceApp.AeccCOMApp.ActiveDocument
+        Call New CivilEssentials.ceLineElevationtoLineElevation(doc.HandleToObject("100"), doc.HandleToObject("101"), 0.02, 0.5).WriteRelationShip()
+        Dim stored As New Xml.XmlDocument
+        stored.LoadXml(CivilEssentials.Util.Read_From_Dictionary("ceRelationship", "101-ELEV").AsArray()(0).Value)
+        Dim relationship As New CivilEssentials.ceLineElevationtoLineElevation(stored, "101-ELEV")
+        relationship.Delete()
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""both"" #100)"))
+        Assert.Equal("nil", Lisp("(NETGetListOfRelationshipKeys ""both"" #101)"))
+    End Sub
+
+    <Fact>
     Public Sub WithAutoUpdateOnAnEditOfTheReferenceUpdatesTheTargetsInTurn()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
