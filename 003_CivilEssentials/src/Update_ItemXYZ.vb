@@ -416,15 +416,15 @@ Friend Class Update_ItemXYZ
         Get
             Select Case Reference_Item_Type.ToUpper
                 Case "BLOCKXYZ"
-                    Return My_Block_XYZ.Key
+                    Return If(My_Block_XYZ Is Nothing, "", My_Block_XYZ.Key)
                 Case "AECCCOGOXYZ"
-                    Return My_AeccCogo_XYZ.Key
+                    Return If(My_AeccCogo_XYZ Is Nothing, "", My_AeccCogo_XYZ.Key)
                 Case "TEXTXYZ"
-                    Return My_Text_XYZ.Key
+                    Return If(My_Text_XYZ Is Nothing, "", My_Text_XYZ.Key)
                 Case "PROFILESTATION"
-                    Return My_Update_Profile_Station.Key
+                    Return If(My_Update_Profile_Station Is Nothing, "", My_Update_Profile_Station.Key)
                 Case "FEATURELINEXYZ"
-                    Return My_FeatureLine_XYZ.Key
+                    Return If(My_FeatureLine_XYZ Is Nothing, "", My_FeatureLine_XYZ.Key)
                 Case Else
                     Return ""
             End Select
@@ -435,15 +435,15 @@ Friend Class Update_ItemXYZ
         Get
             Select Case Reference_Item_Type.ToUpper
                 Case "BLOCKXYZ"
-                    Return My_Block_XYZ.ItemHandle
+                    Return If(My_Block_XYZ Is Nothing, "", My_Block_XYZ.ItemHandle)
                 Case "AECCCOGOXYZ"
-                    Return My_AeccCogo_XYZ.ItemHandle
+                    Return If(My_AeccCogo_XYZ Is Nothing, "", My_AeccCogo_XYZ.ItemHandle)
                 Case "TEXTXYZ"
-                    Return My_Text_XYZ.ItemHandle
+                    Return If(My_Text_XYZ Is Nothing, "", My_Text_XYZ.ItemHandle)
                 Case "PROFILESTATION"
-                    Return My_Update_Profile_Station.ItemHandle
+                    Return If(My_Update_Profile_Station Is Nothing, "", My_Update_Profile_Station.ItemHandle)
                 Case "FEATURELINEXYZ"
-                    Return My_FeatureLine_XYZ.ItemHandle
+                    Return If(My_FeatureLine_XYZ Is Nothing, "", My_FeatureLine_XYZ.ItemHandle)
                 Case Else
                     Return ""
             End Select
@@ -489,15 +489,15 @@ Friend Class Update_ItemXYZ
     Public Overrides Function ToString() As String
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                Return "Update=" & My_Block_XYZ.ToString
+                Return "Update=" & If(My_Block_XYZ Is Nothing, "", My_Block_XYZ.ToString)
             Case "AECCCOGOXYZ"
-                Return "Update=" & My_AeccCogo_XYZ.ToString
+                Return "Update=" & If(My_AeccCogo_XYZ Is Nothing, "", My_AeccCogo_XYZ.ToString)
             Case "TEXTXYZ"
-                Return "Update=" & My_Text_XYZ.ToString
+                Return "Update=" & If(My_Text_XYZ Is Nothing, "", My_Text_XYZ.ToString)
             Case "PROFILESTATION"
-                Return "Update=" & My_Update_Profile_Station.ToString
+                Return "Update=" & If(My_Update_Profile_Station Is Nothing, "", My_Update_Profile_Station.ToString)
             Case "FEATURELINEXYZ"
-                Return "Update=" & My_FeatureLine_XYZ.ToString
+                Return "Update=" & If(My_FeatureLine_XYZ Is Nothing, "", My_FeatureLine_XYZ.ToString)
             Case Else
                 Return "Error"
         End Select
@@ -512,26 +512,26 @@ Friend Class Update_ItemXYZ
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
                 ceResultBuffer.AddStringToResult(Results, "update type", "BLOCKXYZ")
-                ceResultBuffer.AddResultBufferToResult(Results, My_Block_XYZ.ToList)
+                If My_Block_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(Results, My_Block_XYZ.ToList)
                 Return Results
 
             Case "AECCCOGOXYZ"
                 ceResultBuffer.AddStringToResult(Results, "update type", "AECCCOGOXYZ")
-                ceResultBuffer.AddResultBufferToResult(Results, My_AeccCogo_XYZ.ToList)
+                If My_AeccCogo_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(Results, My_AeccCogo_XYZ.ToList)
                 Return Results
 
             Case "TEXTXYZ"
                 ceResultBuffer.AddStringToResult(Results, "update type", "TEXTXYZ")
-                ceResultBuffer.AddResultBufferToResult(Results, My_Text_XYZ.ToList)
+                If My_Text_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(Results, My_Text_XYZ.ToList)
                 Return Results
 
             Case "PROFILESTATION"
                 ceResultBuffer.AddStringToResult(Results, "update type", "PROFILESTATION")
-                ceResultBuffer.AddResultBufferToResult(Results, My_Update_Profile_Station.ToList)
+                If My_Update_Profile_Station IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(Results, My_Update_Profile_Station.ToList)
                 Return Results
             Case "FEATURELINEXYZ"
                 ceResultBuffer.AddStringToResult(Results, "update type", "FEATURELINEXYZ")
-                ceResultBuffer.AddResultBufferToResult(Results, My_FeatureLine_XYZ.ToList)
+                If My_FeatureLine_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(Results, My_FeatureLine_XYZ.ToList)
                 Return Results
 
         End Select
