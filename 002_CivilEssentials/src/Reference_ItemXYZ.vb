@@ -351,15 +351,15 @@ Friend Class Reference_ItemXYZ
     Public Overrides Function ToString() As String
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                Return "Reference=" & My_Block_XYZ.ToString
+                Return "Reference=" & If(My_Block_XYZ Is Nothing, "", My_Block_XYZ.ToString)
             Case "AECCCOGOXYZ"
-                Return "Reference=" & My_AeccCogo_XYZ.ToString
+                Return "Reference=" & If(My_AeccCogo_XYZ Is Nothing, "", My_AeccCogo_XYZ.ToString)
             Case "TEXTXYZ"
-                Return "Reference=" & My_Text_XYZ.ToString
+                Return "Reference=" & If(My_Text_XYZ Is Nothing, "", My_Text_XYZ.ToString)
             Case "PROFILESTATION"
-                Return "Reference=" & My_Update_Profile_Station.ToString
+                Return "Reference=" & If(My_Update_Profile_Station Is Nothing, "", My_Update_Profile_Station.ToString)
             Case "FEATURELINEXYZ"
-                Return "Reference=" & My_FeatureLine_XYZ.ToString
+                Return "Reference=" & If(My_FeatureLine_XYZ Is Nothing, "", My_FeatureLine_XYZ.ToString)
             Case "SURFACEXYZ"
                 Return "Reference=" & My_ReferenceSurface_XYZ.ToString
             Case Else
@@ -375,23 +375,23 @@ Friend Class Reference_ItemXYZ
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
                 ceResultBuffer.AddStringToResult(RetBuff, "reference type", "BLOCKXYZ")
-                ceResultBuffer.AddResultBufferToResult(RetBuff, My_Block_XYZ.ToList)
+                If My_Block_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RetBuff, My_Block_XYZ.ToList)
                 Return RetBuff
             Case "AECCCOGOXYZ"
                 ceResultBuffer.AddStringToResult(RetBuff, "reference type", "AECCCOGOXYZ")
-                ceResultBuffer.AddResultBufferToResult(RetBuff, My_AeccCogo_XYZ.ToList)
+                If My_AeccCogo_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RetBuff, My_AeccCogo_XYZ.ToList)
                 Return RetBuff
             Case "TEXTXYZ"
                 ceResultBuffer.AddStringToResult(RetBuff, "reference type", "TEXTXYZ")
-                ceResultBuffer.AddResultBufferToResult(RetBuff, My_Text_XYZ.ToList)
+                If My_Text_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RetBuff, My_Text_XYZ.ToList)
                 Return RetBuff
             Case "PROFILESTATION"
                 ceResultBuffer.AddStringToResult(RetBuff, "reference type", "PROFILESTATION")
-                ceResultBuffer.AddResultBufferToResult(RetBuff, My_Update_Profile_Station.ToList)
+                If My_Update_Profile_Station IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RetBuff, My_Update_Profile_Station.ToList)
                 Return RetBuff
             Case "FEATURELINEXYZ"
                 ceResultBuffer.AddStringToResult(RetBuff, "reference type", "FEATURELINEXYZ")
-                ceResultBuffer.AddResultBufferToResult(RetBuff, My_FeatureLine_XYZ.ToList)
+                If My_FeatureLine_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RetBuff, My_FeatureLine_XYZ.ToList)
                 Return RetBuff
             Case "SURFACEXYZ"
                 ceResultBuffer.AddStringToResult(RetBuff, "reference type", "SURFACEXYZ")

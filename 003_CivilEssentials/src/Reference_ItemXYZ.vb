@@ -452,15 +452,15 @@ Friend Class Reference_ItemXYZ
     Public Overrides Function ToString() As String
         Select Case (Reference_Item_Type.ToUpper)
             Case "BLOCKXYZ"
-                ToString = "Reference=" & My_Block_XYZ.ToString
+                ToString = "Reference=" & If(My_Block_XYZ Is Nothing, "", My_Block_XYZ.ToString)
             Case "AECCCOGOXYZ"
-                ToString = "Reference=" & My_AeccCogo_XYZ.ToString
+                ToString = "Reference=" & If(My_AeccCogo_XYZ Is Nothing, "", My_AeccCogo_XYZ.ToString)
             Case "TEXTXYZ"
-                ToString = "Reference=" & My_Text_XYZ.ToString
+                ToString = "Reference=" & If(My_Text_XYZ Is Nothing, "", My_Text_XYZ.ToString)
             Case "PROFILESTATION"
-                ToString = "Reference=" & My_Update_Profile_Station.ToString
+                ToString = "Reference=" & If(My_Update_Profile_Station Is Nothing, "", My_Update_Profile_Station.ToString)
             Case "FEATURELINEXYZ"
-                ToString = "Reference=" & My_FeatureLine_XYZ.ToString
+                ToString = "Reference=" & If(My_FeatureLine_XYZ Is Nothing, "", My_FeatureLine_XYZ.ToString)
             Case "SURFACEXYZ"
                 ToString = "Reference=" & My_ReferenceSurface_XYZ.ToString
             Case Else
@@ -479,19 +479,19 @@ Friend Class Reference_ItemXYZ
         Select Case (Reference_Item_Type.ToUpper)
             Case "BLOCKXYZ"
                 ceResultBuffer.AddStringToResult(ToList, "reference type", "BLOCKXYZ")
-                ceResultBuffer.AddResultBufferToResult(ToList, My_Block_XYZ.ToList)
+                If My_Block_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(ToList, My_Block_XYZ.ToList)
             Case "AECCCOGOXYZ"
                 ceResultBuffer.AddStringToResult(ToList, "reference type", "AECCCOGOXYZ")
-                ceResultBuffer.AddResultBufferToResult(ToList, My_AeccCogo_XYZ.ToList)
+                If My_AeccCogo_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(ToList, My_AeccCogo_XYZ.ToList)
             Case "TEXTXYZ"
                 ceResultBuffer.AddStringToResult(ToList, "reference type", "TEXTXYZ")
-                ceResultBuffer.AddResultBufferToResult(ToList, My_Text_XYZ.ToList)
+                If My_Text_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(ToList, My_Text_XYZ.ToList)
             Case "PROFILESTATION"
                 ceResultBuffer.AddStringToResult(ToList, "reference type", "PROFILESTATION")
-                ceResultBuffer.AddResultBufferToResult(ToList, My_Update_Profile_Station.ToList)
+                If My_Update_Profile_Station IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(ToList, My_Update_Profile_Station.ToList)
             Case "FEATURELINEXYZ"
                 ceResultBuffer.AddStringToResult(ToList, "reference type", "FEATURELINEXYZ")
-                ceResultBuffer.AddResultBufferToResult(ToList, My_FeatureLine_XYZ.ToList)
+                If My_FeatureLine_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(ToList, My_FeatureLine_XYZ.ToList)
             Case "SURFACEXYZ"
                 ceResultBuffer.AddStringToResult(ToList, "reference type", "SURFACEXYZ")
                 ceResultBuffer.AddResultBufferToResult(ToList, My_ReferenceSurface_XYZ.ToList)

@@ -431,17 +431,17 @@ Friend Class Reference_ItemXYZ
     Public Overrides Function ToString() As String
         Select Case Reference_Item_Type.ToUpper
             Case "BLOCKXYZ"
-                Return "Reference=" & My_Block_XYZ.ToString
+                Return "Reference=" & If(My_Block_XYZ Is Nothing, "", My_Block_XYZ.ToString)
             Case "AECCCOGOXYZ"
-                Return "Reference=" & My_AeccCogo_XYZ.ToString
+                Return "Reference=" & If(My_AeccCogo_XYZ Is Nothing, "", My_AeccCogo_XYZ.ToString)
             Case "TEXTXYZ"
-                Return "Reference=" & My_Text_XYZ.ToString
+                Return "Reference=" & If(My_Text_XYZ Is Nothing, "", My_Text_XYZ.ToString)
 
             Case "PROFILESTATION"
-                Return "Reference=" & My_Update_Profile_Station.ToString
+                Return "Reference=" & If(My_Update_Profile_Station Is Nothing, "", My_Update_Profile_Station.ToString)
 
             Case "FEATURELINEXYZ"
-                Return "Reference=" & My_FeatureLine_XYZ.ToString
+                Return "Reference=" & If(My_FeatureLine_XYZ Is Nothing, "", My_FeatureLine_XYZ.ToString)
 
             Case "SURFACEXYZ"
                 Return "Reference=" & My_ReferenceSurface_XYZ.ToString
@@ -463,24 +463,24 @@ Friend Class Reference_ItemXYZ
             Case "BLOCKXYZ"
                 ceResultBuffer.AddStringToResult(RItem, "reference type", "BLOCKXYZ")
                 ' The child's list is appended after the type entry, not nested under it.
-                ceResultBuffer.AddResultBufferToResult(RItem, My_Block_XYZ.ToList)
+                If My_Block_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RItem, My_Block_XYZ.ToList)
                 Return RItem
             Case "AECCCOGOXYZ"
                 ceResultBuffer.AddStringToResult(RItem, "reference type", "AECCCOGOXYZ")
-                ceResultBuffer.AddResultBufferToResult(RItem, My_AeccCogo_XYZ.ToList)
+                If My_AeccCogo_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RItem, My_AeccCogo_XYZ.ToList)
                 Return RItem
 
             Case "TEXTXYZ"
                 ceResultBuffer.AddStringToResult(RItem, "reference type", "TEXTXYZ")
-                ceResultBuffer.AddResultBufferToResult(RItem, My_Text_XYZ.ToList)
+                If My_Text_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RItem, My_Text_XYZ.ToList)
                 Return RItem
             Case "PROFILESTATION"
                 ceResultBuffer.AddStringToResult(RItem, "reference type", "PROFILESTATION")
-                ceResultBuffer.AddResultBufferToResult(RItem, My_Update_Profile_Station.ToList)
+                If My_Update_Profile_Station IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RItem, My_Update_Profile_Station.ToList)
                 Return RItem
             Case "FEATURELINEXYZ"
                 ceResultBuffer.AddStringToResult(RItem, "reference type", "FEATURELINEXYZ")
-                ceResultBuffer.AddResultBufferToResult(RItem, My_FeatureLine_XYZ.ToList)
+                If My_FeatureLine_XYZ IsNot Nothing Then ceResultBuffer.AddResultBufferToResult(RItem, My_FeatureLine_XYZ.ToList)
                 Return RItem
             Case "SURFACEXYZ"
                 ceResultBuffer.AddStringToResult(RItem, "reference type", "SURFACEXYZ")
