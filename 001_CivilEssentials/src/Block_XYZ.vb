@@ -39,8 +39,8 @@ Class Block_XYZ
         Dim ent As Autodesk.AutoCAD.Interop.Common.AcadEntity
         Try
             ' HandleToObject throws when the handle no longer resolves in the active drawing. The
-            ' link is then marked broken and blk stays Nothing, so only ToDescription and the
-            ' stored fields can still be used.
+            ' link is then marked broken and blk stays Nothing, so only ToDescription, ToString,
+            ' ToList and the stored fields can still be used.
             ent = doc.HandleToObject(BlockHandle)
         Catch
             _IsRelationshipBroken = True

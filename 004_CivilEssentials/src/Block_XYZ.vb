@@ -28,7 +28,7 @@ Class Block_XYZ
     ''' <summary>
     ''' HANDLE and ELEVATION_METHOD are required, and ATTRIBUTE_NAME too for "ATTRIBUTE". When the
     ''' handle does not resolve, the constructor stops early and blk stays Nothing. The geometry
-    ''' members, ToString, ToList and Delete need a resolved block, so check IsBroken first.
+    ''' members and Delete need a resolved block, so check IsBroken first.
     ''' </summary>
     Sub New(ByVal XMLInfo As XmlNode)
         XMLDefinition = XMLInfo
