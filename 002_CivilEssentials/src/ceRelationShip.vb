@@ -560,11 +560,10 @@ Public Sub New(ByVal ReferencePoint As Autodesk.AECC.Interop.Land.AeccPoint, _
     End Function
 
     ''' <summary>
-    ''' This checks only the stored flag, not IsBroken. A relationship that broke since it was
-    ''' loaded still gets updated unless IsBroken was read first.
+    ''' Reads IsBroken first, so a relationship whose items no longer resolve is not updated.
     ''' </summary>
     Public Sub UpdateTarget()
-        If _Is_Relationship_Broken Then Exit Sub
+        If IsBroken Then Exit Sub
         If _ceRelationship_Method = "SLOPEANDDELTA" Then
             MyCeRelationshipElev.UpdateTarget()
         ElseIf _ceRelationship_Method = "SURFACEELEVATION" Then

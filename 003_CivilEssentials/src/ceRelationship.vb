@@ -477,9 +477,7 @@ Public Class ceRelationShip
     ' will update all the different items of the relationship (based on the Method through which it has been created)
     Public Sub UpdateTarget()
 
-        ' Checks only the cached flag, not IsBroken, so a specific relationship that has broken
-        ' since the last IsBroken call is still asked to update.
-        If _Is_Relationship_Broken Then Exit Sub
+        If IsBroken Then Exit Sub
 
 
         If _ceRelationship_Method = "SLOPEANDDELTA" Then

@@ -330,12 +330,10 @@ Public Class ceRelationShip
     End Function
 
     ''' <summary>
-    ''' Skips all work once the field is set. The field is set by loading, by the slope label
-    ''' lookup, or by reading IsBroken. Breakage inside a sub-object is not seen here until IsBroken
-    ''' has been read.
+    ''' Reads IsBroken first, so a relationship whose items no longer resolve is not updated.
     ''' </summary>
     Sub UpdateTarget()
-        If _Is_Relationship_Broken = True Then Exit Sub
+        If IsBroken = True Then Exit Sub
         If _ceRelationship_Method = "SLOPEANDDELTA" Then
             MyCeRelationshipElev.UpdateTarget()
         ElseIf _ceRelationship_Method = "SURFACEELEVATION" Then

@@ -137,6 +137,22 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub UpdatingAPointPassesOverARelationshipWhoseTargetBlockWasErased()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToBlockSlopeAndDeltaRelationship #100 #113 ""ELEV"" 0.01 1)")
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
+        EraseObject(db, &H113)
+        Dim saved As String = Path.Combine(Path.GetTempPath(), "relations_" & Guid.NewGuid.ToString("N") & ".dwg")
+        db.SaveAs(saved, DwgVersion.Current)
+
+        db = AcApp.DocumentManager.Open(saved).Database
+        Assert.Equal("(""113-ELEV"" ""101-ELEV"")", Lisp("(NETGetListOfRelationshipKeys ""reference"" #100)"))
+        SetElevation(db, &H100, 90)
+        Command("CEUpdateOneRelationshipObject", "100")
+        Assert.Equal(91.5, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
+
+    <Fact>
     Public Sub WithAutoUpdateOnAnEditOfTheReferenceUpdatesTheTargetsInTurn()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
