@@ -1236,7 +1236,7 @@ Public Class frmProfileEdit
                                                         + 0.2 * Math.Abs(qGL_LsPVI_E(qLocal_StNumberInt - 2).StObj.Elevation - qGL_LsPVI_E(qLocal_StNumberInt - 1).StObj.Elevation))
                     If qLocal_Prof.rbtn_Asymmetric.Checked = True Then
                         Try
-                            qGL_Profile.PVIs.Add(qLocal_StationIP, qLocal_ElevationIP, AeccProfilePVICurveType.aeccAsymetric, Convert.ToDouble(qLocal_Prof.numB_Length1.Value), Convert.ToDouble(qLocal_Prof.numB_Length1.Value))
+                            qGL_Profile.PVIs.Add(qLocal_StationIP, qLocal_ElevationIP, AeccProfilePVICurveType.aeccAsymetric, Convert.ToDouble(qLocal_Prof.numB_Length1.Value), Convert.ToDouble(qLocal_Prof.numB_Length2.Value))
                             CurveParamAdded = False
                             Exit Try
                         Catch ex As Exception

@@ -1591,7 +1591,7 @@ Public Class frmProfileEdit
                     '1>------------------>
                     If q_AddStationF.rbtn_Asymmetric.Checked Then
                         Try
-                            qGL_Profile.PVIs.Add(q_NewStationFromUser_Station, q_NewStationFromUser_Elevation, AeccProfilePVICurveType.aeccAsymmetric, CDbl(q_AddStationF.numB_Length1.Value), CDbl(q_AddStationF.numB_Length1.Value))
+                            qGL_Profile.PVIs.Add(q_NewStationFromUser_Station, q_NewStationFromUser_Elevation, AeccProfilePVICurveType.aeccAsymmetric, CDbl(q_AddStationF.numB_Length1.Value), CDbl(q_AddStationF.numB_Length2.Value))
                             q_Fl = False
                             GoTo QuitForLoop
                         Catch ex As Exception

@@ -377,6 +377,24 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub ProfileEditorAddsAnAsymmetricPviWithBothLengths()
+        host = Start()
+        StandIn.CommandLine.SetInput(New IO.StringReader(String.Join(vbLf, "130 40,-150", "@set numB_StationNumber 3", "@check rbtn_Asymmetric on",
+                                                                     "@set numB_Length1 20", "@set numB_Length2 30", "@click btn_OK", "")))
+        Dim f As New frmProfileEdit
+        f.qF_Clean_qProfileChange()
+        f.q_GridInit()
+        f.Show()
+        f.BTN_AddStation.PerformClick()
+        ' midway between the PVIs at 80 and 178: 20 m of curve before it, 30 m after
+        Dim pvi = Named(Of Profile)("Main FG").PVIs.Cast(Of ProfilePVI).Single(Function(p) p.Station = 129)
+        Assert.Equal(20, pvi.Length1, 6)
+        Assert.Equal(30, pvi.Length2, 6)
+        f.Close()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub CorridorFeatureLinePointsByCode()
         host = Start(CorridorDrawing)
         ' the LISP arguments are the corridor's name and its baseline's profile name
