@@ -607,7 +607,6 @@ Public Class frmVolGridTic3d
         returnVal.Add(New TypedValue(LispDataType.ListEnd))
 
         returnVal.Add(New TypedValue(LispDataType.ListEnd))
-        returnVal.Add(New TypedValue(LispDataType.ListEnd))
 
         Return returnVal
     End Function
