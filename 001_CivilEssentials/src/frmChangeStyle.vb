@@ -90,8 +90,8 @@ Partial Public Class frmChangeStyle
         surfname = dgSurfaces.CurrentRow.Cells(0).Value
         Dim osurf As AeccSurface
         osurf = CType(oSurfs.Item(surfname), AeccSurface)
-        ' From here every COM error is ignored, so a failed region update still ends with the
-        ' "Done" message.
+        ' From here COM errors are skipped; one still left after the last pass ends with an error
+        ' message instead of the "Done" message.
         On Error Resume Next
         osurf.SurfaceAnalysis.ElevationAnalysis.CalculateElevationRegions(CInt(divnumvis), True)
 
@@ -102,8 +102,9 @@ Partial Public Class frmChangeStyle
         minelevorig = elevs.Item(0).MinimumElevation
         maxelevorig = elevs.Item(divnumreal1).MaximumElevation
         ' All minima are written before any maxima or colours, and the whole sequence runs six
-        ' times.
+        ' times, each with Err cleared first.
         For thecount = 0 To 5 'Necessary because Autodesk sucks at programming
+            Err.Clear()
             Dim tempcnt As Long = 0
             For Each elev In elevs
                 elev.MinimumElevation = CDbl(vsInts.Rows(tempcnt).Cells(0).Value)
@@ -129,6 +130,10 @@ Partial Public Class frmChangeStyle
 
         If maxelevorig > elevs.Item(divnumreal1).MaximumElevation Then
             elevs.Item(divnumreal1).MaximumElevation = maxelevorig
+        End If
+        If Err.Number <> 0 Then
+            MsgBox("Error changing elevation intervals" & vbCrLf & Err.Description)
+            Exit Sub
         End If
         Err.Clear()
         Err.Number = 0

@@ -165,9 +165,11 @@ Public Class frmChangeStyle
         i = 0
 
         ' Under Resume Next a failed assignment is skipped silently; repeating the passes tries it
-        ' again after the other limits have moved.
+        ' again after the other limits have moved. Each pass starts with Err cleared, so only a
+        ' failure in the last pass or in the widening below is left in Err.
         For i = 0 To 5
 
+            Err.Clear()
             Dim Cnt As Long = 0
             For Each oRegion In oRegions
                 oRegion.MinimumElevation = CDbl(vsInts.Rows.Item(Cnt).Cells.Item(0).Value)
@@ -197,6 +199,11 @@ Public Class frmChangeStyle
         If MINVAR > oRegions(nSteps - 1).MaximumElevation Then
             ' Same for the last region at the top.
             oRegions(nSteps - 1).MaximumElevation = MINVAR
+        End If
+
+        If Err.Number <> 0 Then
+            MsgBox("Error changing elevation intervals" & vbCrLf & Err.Description)
+            Exit Sub
         End If
 
         ' Leaves no stale error in Err once normal error handling resumes.

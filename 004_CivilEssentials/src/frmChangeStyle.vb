@@ -122,7 +122,8 @@ Public Class frmChangeStyle
         sName = dgSurfaces.CurrentRow.Cells.Item(0).Value
         osurf = osurfs(sName)
 
-        ' From here on, failing calls are skipped silently and the "Done" message still shows.
+        ' From here on, failing calls are skipped; one still failing in the last pass shows an error
+        ' instead of the "Done" message.
         On Error Resume Next
 
         osurf.SurfaceAnalysis.ElevationAnalysis.CalculateElevationRegions(iNumberOfRegions, True)
@@ -134,6 +135,7 @@ Public Class frmChangeStyle
         dMaxElev = oregions.Item(iNumberOfRegions - 1).MaximumElevation
 
         For lCnt = 0 To 5
+            Err.Clear()
             Dim lRowIdx As Long = 0
 
             For Each oregion In oregions
@@ -163,6 +165,10 @@ Public Class frmChangeStyle
         End If
         If dMaxElev > oregions.Item(iNumberOfRegions - 1).MaximumElevation Then
             oregions.Item(iNumberOfRegions - 1).MaximumElevation = dMaxElev
+        End If
+        If Err.Number <> 0 Then
+            MsgBox("Error changing elevation intervals" & vbCrLf & Err.Description)
+            Exit Sub
         End If
 
         ' Restores normal error raising for code after this point.

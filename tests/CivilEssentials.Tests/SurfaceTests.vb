@@ -311,6 +311,24 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub ChangeStyleDialogReportsABandThatCannotBeApplied()
+        Start("@show", "@click OK")
+        Dim f As New frmChangeStyle
+        f.Show()
+        f.dgSurfaces.CurrentCell = f.dgSurfaces.Rows(0).Cells(0)
+        f.txtIntervals.Text = "4"
+        f.txtIntDepth.Text = "1"
+        f.cmdReset.PerformClick()
+        ' a colour typed as a word cannot be given to its region: the error shows, not the success message
+        f.vsInts.Rows(1).Cells(2).Value = "red"
+        f.cmdChange.PerformClick()
+        Assert.Contains("Error changing elevation intervals", output.ToString())
+        Assert.DoesNotContain("Done Changing Elevation Intervals!", output.ToString())
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub ChangeStyleDialogKeepsTheStyleWhenTheTypedNameIsNoStyle()
         Dim db = Start("@click OK")
         Dim f As New frmChangeStyle
