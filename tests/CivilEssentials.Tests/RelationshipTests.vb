@@ -153,6 +153,22 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ARelationshipWhoseLinkedBlockIsGoneIsListedAsBroken()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToBlockSlopeAndDeltaRelationship #101 #113 ""ELEV"" 0.01 1)")
+        EraseObject(db, &H113)
+        Dim saved As String = Path.Combine(Path.GetTempPath(), "relations_" & Guid.NewGuid.ToString("N") & ".dwg")
+        db.SaveAs(saved, DwgVersion.Current)
+
+        AcApp.DocumentManager.Open(saved)
+        Dim info As String = Lisp("(NETGetRelationshipInfo ""113-ELEV"")")
+        Assert.StartsWith("(""Relationship is Broken / Doesn't Exist """, info)
+        ' the block link is listed with no block name to give, and its handle
+        Assert.Contains("(""update type"" ""BLOCKXYZ"") (""Insert Block"" """")", info)
+        Assert.Contains("(""Block Handle"" ""113"")", info)
+    End Sub
+
+    <Fact>
     Public Sub WithAutoUpdateOnAnEditOfTheReferenceUpdatesTheTargetsInTurn()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
