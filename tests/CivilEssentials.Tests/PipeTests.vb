@@ -463,6 +463,34 @@ AttributeReference
         Dim y = Exported(frm, file)
         Assert.Equal({"P1", "P2", "P3"}, {y.ExcelRead("B16"), y.ExcelRead("B17"), y.ExcelRead("B18")})
     End Sub
+    ''' <summary>Answers the next file dialog (Mono's own open or save window) with the path, from a timer of the thread that opens it.</summary>
+    Private Shared Sub FileDialogAnswer(path As String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                               If f Is Nothing Then Return
+                               t.Dispose()
+                               f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                               f.AcceptButton.PerformClick()
+                           End Sub
+        t.Start()
+    End Sub
+    <Fact>
+    Public Sub ExportToExcelSettingsFileKeepsTheStartManholeUdpTotalColumns()
+        Open(Storm)
+        Dim frm = ExcelDialog(Workbook(), False)
+        Dim xml As String = IO.Path.Combine(IO.Path.GetTempPath(), "pipes_" & Guid.NewGuid().ToString("N") & ".xml")
+        For i = 0 To 3 ' the UDP total rows, after name, diameter, rim, sump and UDP1-4
+            frm.dgStartManhole.Rows(8 + i).Cells(1).Value = "W" & i
+        Next
+        FileDialogAnswer(xml)
+        frm.cmdSaveSettings.PerformClick()
+        FileDialogAnswer(xml)
+        frm.cmdLoadSettings.PerformClick()
+        Dim loaded = Enumerable.Range(8, 4).Select(Function(r) CStr(frm.dgStartManhole.Rows(r).Cells(1).Value)).ToArray()
+        frm.Close()
+        Assert.Equal({"W0", "W1", "W2", "W3"}, loaded)
+    End Sub
     <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
