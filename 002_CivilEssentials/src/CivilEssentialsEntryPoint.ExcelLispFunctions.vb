@@ -318,7 +318,7 @@ Partial Public Class CivilEssentialsEntryPoint
     End Function
 
     <LispFunction("ce_ListToExcel")>
-    Public Function ce_ListToExcel(ByVal args As ResultBuffer) As String
+    Public Function ce_ListToExcel(ByVal args As ResultBuffer) As Integer
         Dim rb As ResultBuffer
         Dim vT1 As TypedValue
         Dim theCol As Integer
@@ -332,7 +332,6 @@ Partial Public Class CivilEssentialsEntryPoint
         If vT1.TypeCode = "5001" Or vT1.TypeCode = "5003" Then
             theCol = vT1.Value
         Else
-            ' This function returns a String, so False reaches LISP as the text "False".
             Return False
         End If
         'path
@@ -347,8 +346,7 @@ Partial Public Class CivilEssentialsEntryPoint
         For i = 3 To UBound(args.AsArray) - 1
             rb.Add(args.AsArray(i))
         Next
-        o_excel.ExcelWrite(theCol, theText, rb)
-        Return theReturn
+        Return o_excel.ExcelWrite(theCol, theText, rb)
     End Function
 
     'read from Excel

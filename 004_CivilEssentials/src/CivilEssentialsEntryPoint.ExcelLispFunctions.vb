@@ -274,7 +274,7 @@ Partial Public Class CivilEssentialsEntryPoint
         ce_ExcelreadMulti = rb
     End Function
     <LispFunction("ce_ListToExcel")>
-    Public Function ce_ListToExcel(args As ResultBuffer) As String
+    Public Function ce_ListToExcel(args As ResultBuffer) As Integer
         If o_excel Is Nothing Then Return Nothing
         Dim tv As TypedValue = args.AsArray()(0)
         Dim direction As Integer
@@ -298,8 +298,7 @@ Partial Public Class CivilEssentialsEntryPoint
         For cnt As Integer = 3 To (UBound(args.AsArray()) - 1)
             rb.Add(args.AsArray()(cnt))
         Next
-        Call o_excel.ExcelWrite(direction, sheet, rb)
-        Return temprange
+        Return o_excel.ExcelWrite(direction, sheet, rb)
     End Function
     <LispFunction("ce_ExcelRead")>
     Public Function ce_Excelread(args As ResultBuffer) As String

@@ -428,4 +428,16 @@ Public Class DrawingDataTests
         Assert.Equal("nil", Lisp("(ce_ExcelRead ""A1"")"))
         Assert.Equal("0", Lisp("(ce_ExcelWrite ""A"" ""P-1"" ""E"" (""x""))"))
     End Sub
+
+    <Fact>
+    Public Sub ExcelListToExcelReturnsTheWrittenRowOrZero()
+        Dim file = PipesWorkbook()
+        Open("xl.dwg")
+        Lisp("(ce_ExcelOpen2 """ & file & """ ""Pipes"")")
+        Assert.Equal("5", Lisp("(ce_ListToExcel 5 ""A"" (""P-4"" ""Storm""))"))
+        Assert.Equal("0", Lisp("(ce_ListToExcel ""5"" ""A"" (""P-5""))"))
+        Assert.Equal("0", Lisp("(ce_ListToExcel 6 ""A"" ""P-6"")"))
+        Assert.Equal("((""A5"" ""P-4"") (""B5"" ""Storm"") (""A6"" nil))", Lisp("(ce_ExcelReadMulti ((""A5"") (""B5"") (""A6"")))"))
+        Lisp("(ce_ExcelClose)")
+    End Sub
 End Class
