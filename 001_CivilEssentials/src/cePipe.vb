@@ -150,7 +150,7 @@ Public Class cePipe
 
         Dim PipeNetworks As AeccPipeNetworks
 
-        ' Keeps prompting until the picked profile part names a pipe. Cancelling or any other
+        ' Keeps prompting until the picked profile part draws a pipe. Cancelling or any other
         ' non-OK status returns False, so True always means both fields are set.
         While res = False
             Dim ed = Application.DocumentManager.MdiActiveDocument.Editor
@@ -164,13 +164,16 @@ Public Class cePipe
             Dim entId As ObjectId = per.ObjectId
             ' OldIdPtr turns the ObjectId into the id form the COM document expects.
             Dim mypnp As AeccGraphProfileNetworkPart = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(entId.OldIdPtr)
+            Dim modelPartId As ObjectId
+            Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                modelPartId = CType(tr.GetObject(entId, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+            End Using
 
             PipeNetworks = CivilEssentials.ceApp.PipeCOMApp.ActiveDocument.PipeNetworks
             For Each PipeNetwork As AeccPipeNetwork In PipeNetworks
                 For Each Pipe As AeccPipe In PipeNetwork.Pipes
-                    ' Only the name is compared, so the first pipe with that name in any network
-                    ' is taken.
-                    If Pipe.Name = mypnp.Name Then
+                    ' The pipe drawn by the picked part, not another network's pipe of that name.
+                    If Pipe.ObjectID = modelPartId.OldIdPtr.ToInt64 Then
                         _myProfilePipe = mypnp
                         _myPipe = Pipe
                         res = True
@@ -207,12 +210,16 @@ Public Class cePipe
             ElseIf TypeOf ent Is AeccGraphProfileNetworkPart Then
                 ddebug(1, $"cePipe.New AeccGraphProfileNetworkPart")
                 Dim myProfilePipe As AeccGraphProfileNetworkPart = CType(ent, AeccGraphProfileNetworkPart)
+                Dim modelPartId As ObjectId
+                Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                    modelPartId = CType(tr.GetObject(HostApplicationServices.WorkingDatabase.GetObjectId(False, New Handle(Convert.ToInt64(handle, 16)), 0), OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+                End Using
                 Dim PipeNetworks As AeccPipeNetworks
                 PipeNetworks = CivilEssentials.ceApp.PipeCOMApp.ActiveDocument.PipeNetworks
                 Dim res As Boolean = False
                 For Each PipeNetwork As AeccPipeNetwork In PipeNetworks
                     For Each Pipe As AeccPipe In PipeNetwork.Pipes
-                        If Pipe.Name = myProfilePipe.Name Then
+                        If Pipe.ObjectID = modelPartId.OldIdPtr.ToInt64 Then
                             _myProfilePipe = myProfilePipe
                             _myPipe = Pipe
                             res = True

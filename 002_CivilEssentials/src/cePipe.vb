@@ -165,7 +165,7 @@ Public Class cePipe
     End Function
 
     ''' <summary>
-    ''' Keeps prompting until the picked profile part matches a pipe. Returns False only when the
+    ''' Keeps prompting until the picked profile part draws a pipe. Returns False only when the
     ''' prompt ends without an OK status, for example on cancel.
     ''' </summary>
     Private Function Pick_From_Profile_core(ThePrompt As String) As Boolean
@@ -186,14 +186,17 @@ Public Class cePipe
             Dim ObjectId As ObjectId
             ObjectId = prEntRes.ObjectId
             Dim GraphProfile_Pipe As AeccDb.AeccGraphProfileNetworkPart = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(ObjectId.OldIdPtr)
+            Dim modelPartId As ObjectId
+            Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                modelPartId = CType(tr.GetObject(ObjectId, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+            End Using
             Dim pipes_AeccCOMApp As AeccUi.IAeccPipeDocument = ceApp.PipeCOMApp.ActiveDocument
             Dim networks As AeccDb.AeccPipeNetworks = pipes_AeccCOMApp.PipeNetworks
 
             For Each network As AeccDb.AeccPipeNetwork In networks
                 For Each Apipe As AeccDb.AeccPipe In network.Pipes
-                    ' Matching is by name only, so the first pipe of that name in network order is
-                    ' taken.
-                    If (Apipe.Name = GraphProfile_Pipe.Name) Then
+                    ' The pipe drawn by the picked part, not another network's pipe of that name.
+                    If (Apipe.ObjectID = modelPartId.OldIdPtr.ToInt64) Then
                         _myProfilePipe = GraphProfile_Pipe
                         _myPipe = Apipe
                         myfound = True
@@ -229,13 +232,17 @@ Public Class cePipe
             ElseIf (TypeOf (xxx) Is AeccDb.AeccGraphProfileNetworkPart) Then
                 DebugProc.ddebug(1, $"cePipe.New AeccGraphProfileNetworkPart")
                 Dim GraphProfile_Pipe As AeccDb.AeccGraphProfileNetworkPart = xxx
+                Dim modelPartId As ObjectId
+                Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                    modelPartId = CType(tr.GetObject(HostApplicationServices.WorkingDatabase.GetObjectId(False, New Handle(Convert.ToInt64(handle, 16)), 0), OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+                End Using
                 Dim pipes_AeccCOMApp As AeccUi.IAeccPipeDocument = ceApp.PipeCOMApp.ActiveDocument
                 Dim networks As AeccDb.AeccPipeNetworks = pipes_AeccCOMApp.PipeNetworks
                 Dim myfound As Boolean = False
                 For Each network As AeccDb.AeccPipeNetwork In networks
                     For Each Apipe As AeccDb.AeccPipe In network.Pipes
-                        ' Like the interactive pick, this matches by name and takes the first hit.
-                        If (Apipe.Name = GraphProfile_Pipe.Name) Then
+                        ' Like the interactive pick, this takes the pipe the part draws.
+                        If (Apipe.ObjectID = modelPartId.OldIdPtr.ToInt64) Then
                             _myProfilePipe = GraphProfile_Pipe
                             _myPipe = Apipe
                             myfound = True

@@ -146,9 +146,8 @@ Public Class cePipe
     End Function
 
     ''' <summary>
-    ''' Keeps prompting until the picked profile part matches a pipe by name. Cancelling or any
-    ''' other non-OK status returns False. The first pipe with that name across all networks is
-    ''' taken.
+    ''' Keeps prompting until the picked profile part draws a pipe. Cancelling or any other non-OK
+    ''' status returns False.
     ''' </summary>
     Private Function Pick_From_Profile_core(ThePrompt As String) As Boolean
         Dim GoodSelection As Boolean = False
@@ -164,10 +163,14 @@ Public Class cePipe
             Dim ent As ObjectId = PromptResEnt.ObjectId
             ' The COM lookup takes the numeric id, so the ObjectId pointer is passed as a Long.
             Dim oGraphPart As AeccGraphProfileNetworkPart = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(CLng(ent.OldIdPtr))
+            Dim modelPartId As ObjectId
+            Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                modelPartId = CType(tr.GetObject(ent, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+            End Using
             Dim pipeNetworks As AeccPipeNetworks = CType(ceApp.PipeCOMApp.ActiveDocument, IAeccPipeDocument).PipeNetworks
             For Each pipeNetwork As AeccPipeNetwork In pipeNetworks
                 For Each pipeBefore As AeccPipe In pipeNetwork.Pipes
-                    If pipeBefore.Name = oGraphPart.Name Then
+                    If pipeBefore.ObjectID = CLng(modelPartId.OldIdPtr) Then
                         _myProfilePipe = oGraphPart
                         _myPipe = pipeBefore
                         GoodSelection = True
@@ -204,13 +207,16 @@ Public Class cePipe
             ElseIf TypeOf h Is AeccGraphProfileNetworkPart Then
                 DebugProc.ddebug(1, String.Format("cePipe.New AeccGraphProfileNetworkPart"))
                 Dim graphprofilenpart As AeccGraphProfileNetworkPart = CType(h, AeccGraphProfileNetworkPart)
+                Dim modelPartId As ObjectId
+                Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                    modelPartId = CType(tr.GetObject(HostApplicationServices.WorkingDatabase.GetObjectId(False, New Handle(Convert.ToInt64(handle, 16)), 0), OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+                End Using
                 Dim pipeNetworks As AeccPipeNetworks = CType(ceApp.PipeCOMApp.ActiveDocument, IAeccPipeDocument).PipeNetworks
                 Dim Found As Boolean = False
                 For Each pipeNetwork As AeccPipeNetwork In pipeNetworks
                     For Each pipeBefore As AeccPipe In pipeNetwork.Pipes
-                        ' The profile part is matched to a pipe by name only, and the first match
-                        ' across all networks wins.
-                        If pipeBefore.Name = graphprofilenpart.Name Then
+                        ' The profile part is matched to the pipe it draws.
+                        If pipeBefore.ObjectID = CLng(modelPartId.OldIdPtr) Then
                             _myProfilePipe = graphprofilenpart
                             _myPipe = pipeBefore
                             Found = True

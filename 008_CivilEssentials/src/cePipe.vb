@@ -99,7 +99,7 @@ Public Class cePipe
         Return Pick_From_Profile_core(ControlChars.Lf & "Please pick a pipe in profile: ")
     End Function
     ''' <summary>
-    ''' Repeats until the picked profile part matches a pipe by name. Returns False only when the
+    ''' Repeats until the picked profile part draws a pipe. Returns False only when the
     ''' pick does not end with OK, such as on cancel. Otherwise it returns True with MyPipe and
     ''' MyProfilePipe set.
     ''' </summary>
@@ -118,14 +118,17 @@ Public Class cePipe
             Dim mygraphpart As AeccGraphProfileNetworkPart
             ' OldIdPtr gives the raw object id that the COM ObjectIdToObject call expects.
             mygraphpart = ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(getobjectID.OldIdPtr)
+            Dim modelPartId As Autodesk.AutoCAD.DatabaseServices.ObjectId
+            Using tr As Autodesk.AutoCAD.DatabaseServices.Transaction = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                modelPartId = CType(tr.GetObject(getobjectID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+            End Using
 
             Dim mypipenetworks As AeccPipeNetworks
             mypipenetworks = ceApp.PipeCOMApp.ActiveDocument.PipeNetworks
             For Each mypipenetwork As AeccPipeNetwork In mypipenetworks
                 For Each somepipe As AeccPipe In mypipenetwork.Pipes
-                    ' Matching is by name only. The first pipe with that name, in network order,
-                    ' wins.
-                    If somepipe.Name = mygraphpart.Name Then
+                    ' The pipe drawn by the picked part, not another network's pipe of that name.
+                    If somepipe.ObjectID = modelPartId.OldIdPtr.ToInt64 Then
                         Me.MyProfilePipe = mygraphpart
                         Me.MyPipe = somepipe
                         done = True
@@ -145,7 +148,7 @@ Public Class cePipe
     End Sub
     ''' <summary>
     ''' Accepts the handle of a pipe or of a pipe part in a profile view. The latter is resolved to
-    ''' its pipe by name. Any other object leaves MyPipe Nothing and is only logged. Errors are
+    ''' the pipe it draws. Any other object leaves MyPipe Nothing and is only logged. Errors are
     ''' logged and rethrown.
     ''' </summary>
     Public Sub New(ByVal handle As String)
@@ -160,11 +163,15 @@ Public Class cePipe
                 DebugProc.ddebug(1, String.Format("cePipe.New AeccGraphProfileNetworkPart"))
                 Dim mygraphpart As AeccGraphProfileNetworkPart
                 mygraphpart = myobject
+                Dim modelPartId As Autodesk.AutoCAD.DatabaseServices.ObjectId
+                Using tr As Autodesk.AutoCAD.DatabaseServices.Transaction = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                    modelPartId = CType(tr.GetObject(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase.GetObjectId(False, New Autodesk.AutoCAD.DatabaseServices.Handle(Convert.ToInt64(handle, 16)), 0), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart).ModelPartId
+                End Using
                 Dim mypipenetworks As AeccPipeNetworks = ceApp.PipeCOMApp.ActiveDocument.PipeNetworks
                 Dim done As Boolean = False
                 For Each mypipenetwork As AeccPipeNetwork In mypipenetworks
                     For Each somepipe As AeccPipe In mypipenetwork.Pipes
-                        If somepipe.Name = mygraphpart.Name Then
+                        If somepipe.ObjectID = modelPartId.OldIdPtr.ToInt64 Then
                             Me.MyProfilePipe = mygraphpart
                             Me.MyPipe = somepipe
                             done = True

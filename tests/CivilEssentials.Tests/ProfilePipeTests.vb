@@ -362,6 +362,36 @@ MarkerStyle 1C1
     End Sub
 
     <Fact>
+    Public Sub CrossingLabelTakesThePickedPipeOfTheSecondNetworkWhenTheFirstHasOneOfTheSameName()
+        ' Sanitary's own P1 crosses P2 at station 75; Storm's P1 (listed first) only meets P2 at MH2
+        Dim db = Start("Pipe 172
+  Name = P1
+  NetworkId = #170
+  StartPoint = 75,-20,95.2
+  EndPoint = 75,20,95.0
+  SizeName = 300 mm Concrete Pipe
+ProfileViewPart 187
+  ModelPartId = #172
+  ProfileViewId = #140
+", "140", "181", "187", "140", "181")
+        host.Execute("(NET_Label_Pipe_Crossing)")
+        ' at station 75 P2's centre is at 96.40 and Sanitary P1's at 95.10; both are 0.4 m high outside
+        Dim label = Live(Of MText)(db).Single(Function(m) m.Contents.StartsWith("Difference"))
+        Assert.Equal("Difference is 0.90", label.Contents)
+        Assert.True(New Point3d(75, -200 + ((96.4 + 95.1) / 2 - 90) * 10, 0).IsEqualTo(label.Location))
+        ' Sanitary P1 is lowered by 0.5 m: updating from P2 rebuilds the label with the linked pipe
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim p1 = Obj(Of Pipe)(db, &H172)
+            p1.UpgradeOpen()
+            p1.TransformBy(Matrix3d.Displacement(New Vector3d(0, 0, -0.5)))
+            tr.Commit()
+        End Using
+        Call New LabelPipeCrossing().UpdateLabelPipeCrossing()
+        Assert.Equal("Difference is 1.40", Live(Of MText)(db).Single(Function(m) m.Contents.StartsWith("Difference")).Contents)
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub PipeOverrideInAProfileViewIsKeptByTheViewForThatPipe()
         Dim db = Start("")
         ' NET_SeldadorPipeProfileView's work on a gravity pipe: the override of the pipe named in the view
