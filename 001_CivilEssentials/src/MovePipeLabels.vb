@@ -82,8 +82,8 @@ Public Class MovePipeLabels
                 acTrans = acTransMgr.StartTransaction
                 Try
                     For Each acObjId As ObjectId In objIds
-                        ' Objects are opened for write, with erased objects included.
-                        Dim acEnt As Entity = acTransMgr.GetObject(acObjId, OpenMode.ForWrite, True)
+                        ' Objects are opened for read, with erased objects included.
+                        Dim acEnt As Entity = acTransMgr.GetObject(acObjId, OpenMode.ForRead, True)
                         Dim firstMoveDone As Boolean = False
                         Try
                             oProfileLabel = CType(ceApp.AeccCOMApp.ActiveDocument.ObjectIdToObject(acEnt.ObjectId.OldIdPtr), AeccPipe.AeccStructureProfileLabel)

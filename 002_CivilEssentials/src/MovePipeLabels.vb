@@ -83,7 +83,7 @@ Public Class MovePipeLabels
             Using NewTrans
                 Dim ss1 As ObjectId
                 For Each ss1 In AnArray
-                    Dim ent1 As Entity = CType(myTrans.GetObject(ss1, OpenMode.ForWrite, True), Entity)
+                    Dim ent1 As Entity = CType(myTrans.GetObject(ss1, OpenMode.ForRead, True), Entity)
                     ' An AutoCAD runtime error on one entity is reported, any first move is undone,
                     ' and the loop moves on to the next entity.
                     Dim firstMoveDone As Boolean = False

@@ -75,7 +75,7 @@ Public Class MovePipeLabels
 
                 For Each entid As ObjectId In ids
                     ' True also opens erased objects.
-                    Dim ent As Entity = DirectCast(tm.GetObject(entid, OpenMode.ForWrite, True), Entity)
+                    Dim ent As Entity = DirectCast(tm.GetObject(entid, OpenMode.ForRead, True), Entity)
                     ' An Autodesk runtime failure on one entity is reported, any first move is
                     ' undone, and the loop moves on to the next.
                     Dim FirstMoveDone As Boolean = False
