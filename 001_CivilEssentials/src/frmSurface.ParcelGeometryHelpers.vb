@@ -176,9 +176,11 @@ Partial Public Class frmSurface
         GoTo extract
 failed:
         Err.Clear()
+        ' Once halving has brought the distance to zero, a retry repeats the same failing call,
+        ' so the offset gives up with Nothing, which the callers skip.
+        If Value = 0 Then Return Nothing
         Value = Value / 2
-        ' Resume reruns the Offset call with the halved distance, so a failing offset keeps
-        ' retrying at half the previous distance until one succeeds.
+        ' Resume reruns the Offset call with the halved distance.
         Resume
 extract:
         On Error GoTo 0

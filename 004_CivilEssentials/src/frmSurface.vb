@@ -1692,7 +1692,8 @@ jump1:
     ''' Offsets oPl by Value and deletes oPl. A positive distance can land on either side, so the
     ''' area test below flips the sign when the first result encloses more than the original. When
     ''' Offset raises an error, Value is halved and Resume runs the Offset line again, so a narrow
-    ''' boundary gets a smaller inset instead of none.
+    ''' boundary gets a smaller inset instead of none. Once halving has brought Value to zero, the
+    ''' retry would repeat the same call, so Nothing is returned and oPl is kept.
     ''' </summary>
     Public Function OffsetInside(ByVal oPl As Autodesk.AutoCAD.Interop.Common.AcadLWPolyline, ByVal Value As Double) As Object()
         Dim ar As Double = oPl.Area
@@ -1701,6 +1702,7 @@ jump1:
         GoTo xp2
 xp:
         Err.Clear()
+        If Value = 0 Then Return Nothing
         Value = Value / 2
         Resume
 xp2:

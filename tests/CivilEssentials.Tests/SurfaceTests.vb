@@ -290,6 +290,32 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub SurfaceDialogBuildsTheSurfaceWhenAParcelOutlineCannotBeOffset()
+        Dim db = Start()
+        ' a parcel of the site with no boundary: its outline is one point, which no distance offsets
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim ms = CType(tr.GetObject(db.ModelSpaceId, OpenMode.ForWrite), BlockTableRecord)
+            Dim bare As New Parcel With {.Name = "Lot 2", .SiteId = db.AllObjects.OfType(Of Parcel)().Single().SiteId}
+            ms.AppendEntity(bare)
+            tr.AddNewlyCreatedDBObject(bare, True)
+            tr.Commit()
+        End Using
+        Dim f As New frmSurface
+        f.Show()
+        f.cboParcel.SelectedItem = "Lot 2"
+        f.txtDepth.Text = "-2"
+        f.cmdAppend.PerformClick()
+        f.txtOutputSurf.Text = "Pregrade"
+        ' OK runs on a thread of its own, so that an offset retried without end fails the test instead of hanging it
+        Dim ok As New Threading.Thread(Sub() f.cmdOK.PerformClick()) With {.IsBackground = True}
+        ok.Start()
+        Assert.True(ok.Join(TimeSpan.FromSeconds(60)))
+        Assert.Contains(db.AllObjects.OfType(Of TinSurface)(), Function(s) Not s.IsErased AndAlso s.Name = "Pregrade")
+        f.Dispose()
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub ChangeStyleDialogSetsTheStyleAndTheElevationRegions()
         Dim db = Start("@click OK", "@click OK")
         Dim f As New frmChangeStyle
