@@ -188,10 +188,10 @@ Public Class SurfaceLabelsExportImport
                 Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(vbLf & ex.Message)
             End Try
         Next
-        ' This is the same default name as the label export, so an NEZ export overwrites a label
-        ' export of the same drawing.
+        ' The default name is not the label export's, so a label export of the same drawing is
+        ' left as it is.
         If String.IsNullOrEmpty(fileName) Then
-            fileName = strFile & ".exportSurfLabel.txt"
+            fileName = strFile & ".exportSurfLabelNEZ.txt"
         End If
         SaveToFile(fileName, strSummaryToWrite)
     End Sub

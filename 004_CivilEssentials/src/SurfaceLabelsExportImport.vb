@@ -172,9 +172,10 @@ Public Class SurfaceLabelsExportImport
                 End Try
             Next
 
-            ' This is the same default name as the regular export, so an NEZ export overwrites it.
+            ' The default name is not the regular export's, so that export's file beside the
+            ' drawing is left as it is.
             If String.IsNullOrEmpty(fileName) Then
-                fileName = DWGFileName & ".exportSurfLabel.txt"
+                fileName = DWGFileName & ".exportSurfLabelNEZ.txt"
             End If
             SaveToFile(fileName, labelInfo)
         End If

@@ -163,6 +163,18 @@ Polyline 170
     End Sub
 
     <Fact>
+    Public Sub NEZExportWithoutAFileNameKeepsTheLabelExportBesideTheDrawing()
+        Dim db = Start("all", "all")
+        ' no file name: each export writes its default file beside the drawing
+        Lisp("(NET_SeldadorExportSurfaceLabels """")")
+        Lisp("(NET_SeldadorExportSurfaceLabelsNEZ """")")
+        Dim files = Directory.GetFiles(Path.GetDirectoryName(db.OriginalFileName), "*.txt").Select(Function(f) File.ReadAllText(f)).ToList()
+        Assert.Contains(files, Function(t) t.Contains("|SurfaceName:EG"))
+        Assert.Contains(files, Function(t) t.Trim() = "50,50,101")
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub MovingALabelToAnotherSurfaceKeepsItsOverriddenText()
         Dim db = Start()
         Using tr = db.TransactionManager.StartTransaction()
