@@ -212,7 +212,7 @@ Public Class frmSurfaceBorehole
         VectorToPlane(Z) = DP(Z) - t * NormalVector.Z
         'Now I have the vectorToPlane which is colinear with the NormalVector
         Intersection3D(p1, VectorToPlane, p2, p3, False)
-
+        Return t
 
     End Function
 

@@ -184,6 +184,7 @@ Public Class frmSurfaceOffset
         Intersection3D(p1, ClosestPoint, p2, p3, False)
 
 
+        distance = A
         DistanceToTriangle = distance
 
     End Function

@@ -204,7 +204,7 @@ Public Class frmSurfaceBorehole
         NewDPvector(2) = DP(2) - Dist * NormVector.Z
 
         Dim IntersectPt() As Double = Intersection3D(p1, NewDPvector, p2, p3, False)
-
+        Return Dist
 
     End Function
     ''' <summary>

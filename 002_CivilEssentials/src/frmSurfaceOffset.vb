@@ -141,6 +141,7 @@ Public Class frmSurfaceOffset
         ' Moves DP by del against the unit normal.
         pttemp(0) = DP(0) - del * u.X : pttemp(1) = DP(1) - del * u.Y : pttemp(2) = DP(2) - del * u.Z
         Dim intPoint() As Double = Intersection3D(p1, pttemp, p2, p3, False)
+        dist = del
         Return dist
     End Function
 

@@ -308,7 +308,7 @@ Public Class frmSurfaceBorehole
         'test two lines p1 to p2 and BaseP to point p4(No specific point is needed for p4, just make a vertical line off the edge of the triangle
         Intersection3D(p1, BaseP, p2, p3, False)
 
-        Return D
+        Return dist
     End Function
 
     ''' <summary>

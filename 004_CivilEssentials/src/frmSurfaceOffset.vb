@@ -201,6 +201,7 @@ Public Class frmSurfaceOffset
         IntxPt(Z) = DP(Z) - ArbitraryDistance * NormalVector.Z
 
         Intersection3D(p1, IntxPt, p2, p3, False)
+        DistanceToTriangle = ArbitraryDistance
 
     End Function
 
