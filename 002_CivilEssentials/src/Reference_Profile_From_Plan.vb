@@ -193,6 +193,7 @@ Friend Class Reference_Profile_From_Plan
     Public Overrides Function ToList() As Autodesk.AutoCAD.DatabaseServices.ResultBuffer
         Dim ReturnList As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer
 
+        If ReferenceProfile Is Nothing Then Return ReturnList
         ceResultBuffer.AddStringToResult(ReturnList, "reference alignment", ReferenceProfile.Alignment.Name)
         ceResultBuffer.AddStringToResult(ReturnList, "reference profile", ReferenceProfile.Name)
         ceResultBuffer.AddDecimalToResult(ReturnList, "reference station", dStation)

@@ -848,10 +848,12 @@ Class Reference_Profile_From_Plan
         ToString = "Reference=Profile::AlignName=" & ReferenceProfile.Alignment.Name & ",Profile=" & ReferenceProfile.Name & ",Station=" & Math.Round(dStation, 2).ToString
     End Function
     ''' <summary>
-    ''' Requires a resolved profile. The station is passed on as a Decimal.
+    ''' A broken link, whose profile did not resolve, gives an empty list. The station is passed on
+    ''' as a Decimal.
     ''' </summary>
     Public Overrides Function ToList() As ResultBuffer
         Dim rbList As ResultBuffer = New ResultBuffer
+        If ReferenceProfile Is Nothing Then Return rbList
         Call ceResultBuffer.AddStringToResult(rbList, "reference alignment", ReferenceProfile.Alignment.Name)
         Call ceResultBuffer.AddStringToResult(rbList, "reference profile", ReferenceProfile.Name)
         Call ceResultBuffer.AddDecimalToResult(rbList, "reference station", CDec(dStation))

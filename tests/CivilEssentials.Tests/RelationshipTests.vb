@@ -169,6 +169,26 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ARelationshipWhoseProfileIsGoneIsListedWithoutItsProfile()
+        ' an alignment along the x axis with a profile from elevation 100 to 110 over its 100 units
+        Dim db As Database = Open(Ground &
+            "Alignment 170" & vbLf & "  Name = Main" & vbLf &
+            "AlignmentLine" & vbLf & "  Start = 0,0" & vbLf & "  End = 100,0" & vbLf &
+            "Profile 171" & vbLf & "  Name = Main FG" & vbLf & "  AlignmentId = #170" & vbLf &
+            "ProfilePVI" & vbLf & "  Station = 0" & vbLf & "  Elevation = 100" & vbLf &
+            "ProfilePVI" & vbLf & "  Station = 100" & vbLf & "  Elevation = 110" & vbLf)
+        Assert.Equal("""101-ELEV""", Lisp("(ceAddProfileToPointSlopeAndDeltaRelationship #171 #101 0.02 0.5)"))
+        EraseObject(db, &H171)
+        Dim saved As String = Path.Combine(Path.GetTempPath(), "relations_" & Guid.NewGuid.ToString("N") & ".dwg")
+        db.SaveAs(saved, DwgVersion.Current)
+
+        AcApp.DocumentManager.Open(saved)
+        ' the profile link is listed with no alignment, profile or station to give
+        Assert.Contains("(""type"" ""Profile Station & Offset updates a Point via Slope and Delta"") (""reference information"" ())",
+                        Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
+    End Sub
+
+    <Fact>
     Public Sub WithAutoUpdateOnAnEditOfTheReferenceUpdatesTheTargetsInTurn()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")

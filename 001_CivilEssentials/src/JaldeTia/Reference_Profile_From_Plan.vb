@@ -171,6 +171,7 @@ Friend Class Reference_Profile_From_Plan
     Public Overrides Function ToList() As ResultBuffer
         Dim Results As New ResultBuffer
 
+        If ReferenceProfile Is Nothing Then Return Results
         Call AddStringToResult(Results, "reference alignment", ReferenceProfile.Alignment.Name)
         Call AddStringToResult(Results, "reference profile", ReferenceProfile.Name)
         Call AddDecimalToResult(Results, "reference station", dStation)
