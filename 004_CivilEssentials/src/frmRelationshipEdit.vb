@@ -87,6 +87,9 @@ Public Class frmRelationshipEdit
     End Sub
 
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
+        ' Slope or delta text that is not a number keeps the dialog open, as saving could not
+        ' convert it.
+        If _ceRelationship_Method = "SLOPEANDDELTA" AndAlso Not (IsNumeric(txtSlope.Text) AndAlso IsNumeric(txtDelta.Text)) Then Exit Sub
         Update()
         Me.Hide()
     End Sub

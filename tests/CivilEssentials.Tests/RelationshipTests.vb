@@ -409,6 +409,18 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub TheEditDialogWaitsForANumberForTheSlope()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0.02 0.5)")
+        Dim shown As String = Command("CEShowRelationship", "101", "@click cmdEdit2", "@set txtSlope abc", "@click cmdOk",
+                                      "@set txtSlope 3", "@click cmdOk", "@click cmdClose")
+        Assert.DoesNotContain("; error:", shown)
+        Assert.Contains("(""slope"" 0.03) (""delta"" 0.5)", Lisp("(NETGetRelationshipInfo ""101-ELEV"")"))
+        ' 100 + 50 x 0.03 + 0.5
+        Assert.Equal(102, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
+
+    <Fact>
     Public Sub EscapeAtTheDiagnosePickEndsTheCommand()
         Open()
         Dim run = Threading.Tasks.Task.Run(Function() Command("CEShowRelationship", "*cancel*"))
