@@ -42,7 +42,9 @@ Partial Public Class DebugSetttings
     End Sub
 
     Private Sub btn_OK_Click(sender As Object, e As EventArgs) Handles btn_OK.Click
-        ' The combo accepts typed text, so the level stored is not limited to 0–9.
+        ' The combo accepts typed text, so the level stored is not limited to 0–9. Text that is
+        ' not a number cannot be stored as the level, so it keeps the dialog open.
+        If Not IsNumeric(cmbB_DebugLevel.Text) Then Exit Sub
         DebugProc.g_LevelGlobal = cmbB_DebugLevel.Text
         DebugProc.g_FileWritePermit = chkB_toFile.Checked
         DebugProc.g_FileFullPath = txtB_PathAndFileName.Text

@@ -56,8 +56,9 @@ Public Class DebugSetttings
 
     Private Sub btn_OK_Click(sender As Object, e As EventArgs) Handles btn_OK.Click
 
-        ' CInt throws on text that isn't a number, and the combo also accepts typed text besides
-        ' the listed 0 to 9.
+        ' The combo also accepts typed text besides the listed 0 to 9. Text that isn't a number,
+        ' on which CInt would throw, keeps the dialog open.
+        If Not IsNumeric(Me.cmbB_DebugLevel.Text) Then Exit Sub
         DebugProc.g_LevelGlobal = CInt(Me.cmbB_DebugLevel.Text)
 
         DebugProc.g_FileWritePermit = Me.chkB_toFile.Checked

@@ -54,6 +54,8 @@ Public Class DebugSetttings
 
     Private Sub btn_OK_Click(sender As Object, e As EventArgs) Handles btn_OK.Click
 
+        ' Text that is not a number cannot be stored as the level, so it keeps the dialog open.
+        If Not IsNumeric(cmbB_DebugLevel.Text) Then Exit Sub
         'For debugging
         g_LevelGlobal = cmbB_DebugLevel.Text
 

@@ -226,4 +226,13 @@ Public Class StartTests
         DebugProc.g_FileWritePermit = False
         DebugProc.g_LevelGlobal = 0
     End Sub
+
+    <Fact>
+    Public Sub Debug_settings_wait_for_a_number_for_the_level()
+        NewDrawing("@set cmbB_DebugLevel x", "@click btn_OK", "@set cmbB_DebugLevel 3", "@click btn_OK")
+        Lisp("(DebugDialogBoxSettings)")
+        Assert.DoesNotContain("; error:", output.ToString())
+        Assert.Equal(3, DebugProc.g_LevelGlobal)
+        DebugProc.g_LevelGlobal = 0
+    End Sub
 End Class
