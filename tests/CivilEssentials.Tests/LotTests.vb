@@ -252,6 +252,15 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub GradeToolDialogWaitsForANumberInAnElevationBox()
+        Open("(net_frmGradeTool ((""GT:Block_1_Elevation"" 100.0) (""GT:Block_1_2_Delta"" 1.0) (""GT:GradeOption"" ""Hold Grade"")))",
+             "@set txtElev1 x", "@key txtElev1 Enter", "@set txtElev1 101", "@key txtElev1 Enter", "@show", "@click cmdClose")
+        Dim out = Run()
+        Assert.DoesNotContain("; error:", out)
+        Assert.Contains("txtElev2 (TextBox): ""102""", out)
+    End Sub
+
+    <Fact>
     Public Sub GradeToolOpensNothingWhenTheSecondPickIsCancelled()
         Dim db = Open("ce_GradeTool", "130", "*cancel*")
         Dim before = Windows.Forms.Application.OpenForms.OfType(Of frmGradeToolModeless)().Count()
