@@ -400,6 +400,12 @@ Public Class frmGradeTool
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         Dim regKey As Microsoft.Win32.RegistryKey
         regKey = Microsoft.Win32.Registry.CurrentUser
+        ' Nothing is read back while any box holds text that is not a number; the dialog stays open.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text) _
+            AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
         getInitialValues()
         Dim subKey As Microsoft.Win32.RegistryKey
         ' subKey is never assigned before this test, so CreateSubKey always runs. It opens the key

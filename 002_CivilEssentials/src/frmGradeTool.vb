@@ -427,6 +427,12 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Dim objRegKey = Microsoft.Win32.Registry.CurrentUser
+        ' Nothing is read back while any box holds text that is not a number; the dialog stays open.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text) _
+            AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
         Dim MyResBuff As ResultBuffer = getInitialValues()
         Dim myReg = objRegKey.CreateSubKey("Software\Civil Essentials\Grade Tool")
         If myReg IsNot Nothing Then

@@ -407,6 +407,12 @@ Public Class frmGradeTool
 
         Dim loUserRegistryKey As RegistryKey = Registry.CurrentUser
 
+        ' Nothing is read back while any box holds text that is not a number; the dialog stays open.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text) _
+            AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
         ' The returned buffer is discarded; the call still copies cboPointGroup.Text into
         ' SelectedPointGroup.
         getInitialValues()

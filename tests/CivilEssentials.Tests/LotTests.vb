@@ -261,6 +261,15 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub GradeToolDialogClosesOnceItsBoxesHoldNumbers()
+        Open("(net_frmGradeTool ((""GT:Block_1_Elevation"" 100.0) (""GT:Block_1_2_Delta"" 1.0)))",
+             "@set txtElev1", "@click cmdClose", "@set txtElev1 100", "@click cmdClose")
+        Dim out = Run()
+        Assert.DoesNotContain("; error:", out)
+        Assert.DoesNotContain(Windows.Forms.Application.OpenForms.OfType(Of frmGradeTool)(), Function(f) f.Visible)
+    End Sub
+
+    <Fact>
     Public Sub GradeToolOpensNothingWhenTheSecondPickIsCancelled()
         Dim db = Open("ce_GradeTool", "130", "*cancel*")
         Dim before = Windows.Forms.Application.OpenForms.OfType(Of frmGradeToolModeless)().Count()
