@@ -521,6 +521,11 @@ Public Class frmGradeTool
     ''' Both segments get the same rounded grade.
     ''' </summary>
     Private Sub Interpolate()
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         Dim Elev1 As Double = txtElev1.Text
         Dim Grade1_2 As Double
         Dim Dist1_2 As Double = txtDist1_2.Text
@@ -595,6 +600,11 @@ Public Class frmGradeTool
     ''' while keeping the far end's elevation.
     ''' </summary>
     Private Sub HoldElevation()
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         Dim Elev1 As Double = txtElev1.Text
         Dim Grade1_2 As Double
         Dim Dist1_2 As Double = txtDist1_2.Text
@@ -667,6 +677,11 @@ Public Class frmGradeTool
     ''' whole distance.
     ''' </summary>
     Private Sub CloseFields2_3()
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         'recalc grade 1_2 and elevation and delta1_2
         Default_Distance = txtDist1_2.Text
         Default_Grade = Grade1_2Field.Grade

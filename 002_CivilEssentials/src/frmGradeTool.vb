@@ -556,6 +556,11 @@ Public Class frmGradeTool
     ''' line.
     ''' </summary>
     Private Sub Interpolate()
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         Dim Elev1 As Double = txtElev1.Text
         Dim Dist1_2 As Double = txtDist1_2.Text
         Dim Delta1_2 As Double = txtDelta1_2.Text
@@ -624,6 +629,11 @@ Public Class frmGradeTool
     ''' third point exists; otherwise only visibility and enable states change.
     ''' </summary>
     Private Sub HoldElevation()
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
 
         Dim Elev1 As Double = txtElev1.Text
         Dim Dist1_2 As Double = txtDist1_2.Text
@@ -687,6 +697,11 @@ Public Class frmGradeTool
     ''' zeroed and hidden.
     ''' </summary>
     Private Sub CloseFields2_3()
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
 
         ' Keeps the current break so reopening three-point mode places point 2 where it was.
         Default_Distance = txtDist1_2.Text

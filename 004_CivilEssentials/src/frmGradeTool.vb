@@ -597,6 +597,11 @@ Public Class frmGradeTool
         Dim Delta2_3 As Double
         Dim Elev3 As Double
 
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         Elev1 = CDbl(txtElev1.Text)        ' First point Elevation
         Dist1_2 = CDbl(txtDist1_2.Text)           ' Distance between first, second points
         Delta1_2 = CDbl(txtDelta1_2.Text)         ' Elevation difference between first, second points
@@ -677,6 +682,11 @@ Public Class frmGradeTool
         Dim Delta2_3 As Double
         Dim Elev3 As Double
 
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         Elev1 = CDbl(txtElev1.Text)        ' First point Elevation
         Dist1_2 = CDbl(txtDist1_2.Text)           ' Distance between first, second points
         Delta1_2 = CDbl(txtDelta1_2.Text)         ' Elevation difference between first, second points
@@ -745,6 +755,11 @@ Public Class frmGradeTool
         Dim Delta2_3 As Double
         Dim Elev3 As Double
 
+        ' Nothing is recalculated while any box holds text that is not a number.
+        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
         ' Leg 1-2 is saved as the default before it is overwritten, so a later HoldElevation call
         ' can put point 2 back at the same distance and grade.
         Default_Distance = CDbl(txtDist1_2.Text)

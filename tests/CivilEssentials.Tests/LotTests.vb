@@ -270,6 +270,16 @@ AttributeDefinition 102
     End Sub
 
     <Fact>
+    Public Sub GradeToolDialogWaitsForANumberBeforeTakingAnotherGradingOption()
+        Open("(net_frmGradeTool ((""GT:Block_1_Elevation"" 100.0) (""GT:Block_1_2_Delta"" 1.0) (""GT:Block_1_2_Distance"" 50.0) (""GT:GradeOption"" ""Hold Grade"")))",
+             "@set txtElev1", "@click rbInterpolate", "@click rbHoldElevation", "@set txtElev1 100", "@click rbInterpolate", "@show", "@click cmdClose")
+        Dim out = Run()
+        Assert.DoesNotContain("; error:", out)
+        ' with numbers in the boxes the third point is shown
+        Assert.Contains("txtElev3 (TextBox): ", out)
+    End Sub
+
+    <Fact>
     Public Sub GradeToolOpensNothingWhenTheSecondPickIsCancelled()
         Dim db = Open("ce_GradeTool", "130", "*cancel*")
         Dim before = Windows.Forms.Application.OpenForms.OfType(Of frmGradeToolModeless)().Count()
