@@ -202,7 +202,7 @@ Partial Public Class frmExportToExcel
     Function LoadSavedPipeRuns() As Boolean
         Dim mySavePipeSelectionform As New frmPipeEdit4LoadSelection
 
-        If mySavePipeSelectionform.lstSavedSelections.Items.Count = 0 Then
+        If SelectPipe.lstSavedSelection.Items.Count = 0 Then
             MsgBox("There are no saved items to load")
             Return False
         End If

@@ -153,7 +153,7 @@ Partial Public Class frmExportToExcel
         ' open a dialog box to pick a selection set
         Dim frmContinueRename As New frmPipeEdit4LoadSelection
 
-        If frmContinueRename.lstSavedSelections.Items.Count = 0 Then
+        If SelectPipe.lstSavedSelection.Items.Count = 0 Then
             MsgBox("There are no saved items to load")
             Return False
 

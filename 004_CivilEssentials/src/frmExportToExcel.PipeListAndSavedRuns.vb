@@ -100,7 +100,7 @@ Partial Public Class frmExportToExcel
     End Sub
     Public Function LoadSavedPipeRuns() As Boolean
         Dim frmPipeEdit4LdSlctnInstance As New frmPipeEdit4LoadSelection
-        If frmPipeEdit4LdSlctnInstance.lstSavedSelections.Items.Count = 0 Then
+        If SelectPipe.lstSavedSelection.Items.Count = 0 Then
             MsgBox("There are no saved items to load")
             Return False
         End If

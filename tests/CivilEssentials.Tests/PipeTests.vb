@@ -492,6 +492,20 @@ AttributeReference
         Assert.Equal({"W0", "W1", "W2", "W3"}, loaded)
     End Sub
     <Fact>
+    Public Sub ExportToExcelLoadsASavedPipeSelection()
+        Open(Storm & "RegAppTableRecord 120" & vbLf & "  Name = runname" & vbLf,
+             "@set txtSavedSelectionName Run1", "@click cmdOk", "@select lstSavedSelections Run1", "@click OK")
+        Dim frm = ExcelDialog(Workbook(), False)
+        frm.cmdTab2Next.PerformClick()
+        frm.Controls.Find("lstPipes", True).OfType(Of ListBox)().Last().SetSelected(0, True) ' P1 alone
+        frm.cmdSaveSelection.PerformClick()
+        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
+        frm.cmdLoad.PerformClick()
+        Dim rows = frm.lstPipe.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text.Trim()).ToArray()
+        frm.Close()
+        Assert.Equal({"P1", "P1"}, rows)
+    End Sub
+    <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
