@@ -171,7 +171,7 @@ Partial Public Class frmExportToExcel
 
 
             result = (Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frmContinueRename))
-            If result = Windows.Forms.DialogResult.Ignore Then
+            If result = Windows.Forms.DialogResult.Ignore AndAlso frmContinueRename.lstSavedSelections.SelectedItem IsNot Nothing Then
                 ' delete the selected item
                 SelectPipe.DeleteSelectionSet(frmContinueRename.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(frmContinueRename.lstSavedSelections.SelectedItem.ToString)
@@ -179,8 +179,8 @@ Partial Public Class frmExportToExcel
         Loop While result = Windows.Forms.DialogResult.Ignore
 
 
-        ' Only OK loads a set and returns True; any other result returns False.
-        If result = Windows.Forms.DialogResult.OK Then
+        ' Only OK with a set highlighted loads it and returns True; any other result returns False.
+        If result = Windows.Forms.DialogResult.OK AndAlso frmContinueRename.lstSavedSelections.SelectedItem IsNot Nothing Then
             ' then update the selected index of the selection sets
 
             SelectPipe.lstSavedSelection.SelectedIndex = frmContinueRename.lstSavedSelections.SelectedIndex

@@ -114,12 +114,12 @@ Partial Public Class frmExportToExcel
             Next
             myresult = Application.ShowModalDialog(frmPipeEdit4LdSlctnInstance)
 
-            If myresult = DialogResult.Ignore Then
+            If myresult = DialogResult.Ignore AndAlso frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem IsNot Nothing Then
                 SelectPipe.DeleteSelectionSet(frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem.ToString)
             End If
         Loop Until myresult <> DialogResult.Ignore
-        If myresult = DialogResult.OK Then
+        If myresult = DialogResult.OK AndAlso frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem IsNot Nothing Then
             ' Both lists hold the same names in the same order, so the index can be copied across.
             SelectPipe.lstSavedSelection.SelectedIndex = frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedIndex
             SelectPipe.LoadSelectionSet(frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem.ToString)

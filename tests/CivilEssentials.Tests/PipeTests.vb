@@ -506,6 +506,34 @@ AttributeReference
         Assert.Equal({"P1", "P1"}, rows)
     End Sub
     <Fact>
+    Public Sub ExportToExcelLoadWithoutAHighlightedSavedSelectionDeletesAndLoadsNothing()
+        Open(Storm & "RegAppTableRecord 120" & vbLf & "  Name = runname" & vbLf, "@set txtSavedSelectionName Run1", "@click cmdOk")
+        Dim frm = ExcelDialog(Workbook(), False)
+        frm.cmdTab2Next.PerformClick()
+        frm.Controls.Find("lstPipes", True).OfType(Of ListBox)().Last().SetSelected(0, True) ' P1 alone
+        frm.cmdSaveSelection.PerformClick()
+        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
+        ' Delete with nothing highlighted shows the list again, which is cancelled
+        Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of frmPipeEdit4LoadSelection)().LastOrDefault(Function(x) x.Visible)
+                               If f Is Nothing OrElse buttons.Count = 0 Then Return
+                               CType(f.Controls(buttons.Dequeue()), Button).PerformClick()
+                           End Sub
+        t.Start()
+        frm.cmdLoad.PerformClick()
+        t.Dispose()
+        ' OK with nothing highlighted: the dialog says so, and nothing is loaded
+        CommandLine.SetInput(New StringReader("@click OK" & vbLf & "@click OK"))
+        frm.cmdLoad.PerformClick()
+        Dim saved = frm.Controls.Find("lstSavedSelection", True).OfType(Of ListBox)().Last().Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+        Dim rows = frm.lstPipe.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text.Trim()).ToArray()
+        frm.Close()
+        Assert.Contains("Run1", saved)
+        Assert.Equal({"P1 to P2", "P1", "P2"}, rows)
+    End Sub
+    <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
