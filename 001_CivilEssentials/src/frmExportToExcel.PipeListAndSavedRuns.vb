@@ -408,7 +408,7 @@ Partial Public Class frmExportToExcel
                     Dim ldp As PipeRunPipe = pr.GetPipe(item.Text.Trim)
                     Dim upstreamPipeName As String
                     If ldp.upstreamBranchPipes.Count > 1 Then
-                        upstreamPipeName = ldp.upstreamBranchPipes(0).Name
+                        upstreamPipeName = ldp.upstreamBranchPipes(1).Name
                     Else
                         upstreamPipeName = ldp.upstreamBranchPipes(0).Name
                     End If

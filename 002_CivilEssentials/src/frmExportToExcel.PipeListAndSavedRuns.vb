@@ -404,12 +404,12 @@ Partial Public Class frmExportToExcel
                 Dim CurrentRunPipe As PipeRunPipe = pr.GetPipe(item.Text.Trim)
                 Dim NewPipeString As String
                 If CurrentRunPipe.upstreamBranchPipes.Count > 1 Then
-                    NewPipeString = CurrentRunPipe.upstreamBranchPipes(0).Name
+                    NewPipeString = CurrentRunPipe.upstreamBranchPipes(1).Name
                 Else
                     NewPipeString = CurrentRunPipe.upstreamBranchPipes(0).Name
                 End If
 
-                ' The run that contains the first upstream branch pipe is the one being joined to
+                ' The run that contains the chosen upstream branch pipe is the one being joined to
                 ' or split from this run.
                 Dim TempPipeRun As PipeRun = PipeRun.GetPipeRunByPipeName(qGL_ListOfPipeRuns, NewPipeString)
 

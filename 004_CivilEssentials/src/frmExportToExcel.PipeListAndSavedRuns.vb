@@ -307,9 +307,8 @@ Partial Public Class frmExportToExcel
                         Dim ishiding As Boolean = e.Item.Checked
                         Dim currentPipe As PipeRunPipe = currentPipeRun.GetPipe(item.Text.Trim)
                         Dim UpstreamPipename As String
-                        ' The first upstream branch pipe is used whether there is one or several.
                         If currentPipe.upstreamBranchPipes.Count > 1 Then
-                            UpstreamPipename = currentPipe.upstreamBranchPipes(0).Name
+                            UpstreamPipename = currentPipe.upstreamBranchPipes(1).Name
                         Else
                             UpstreamPipename = currentPipe.upstreamBranchPipes(0).Name
                         End If

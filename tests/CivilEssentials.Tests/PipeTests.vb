@@ -534,6 +534,49 @@ AttributeReference
         Assert.Equal({"P1 to P2", "P1", "P2"}, rows)
     End Sub
     <Fact>
+    Public Sub ExportToExcelNestsTheOtherSideBranchUnderACheckedBranchPipe()
+        ' P3 and P4 drain into MH2 beside P1, whose run goes on through P2: three runs, P1 to P2, P3 and P4
+        Open(Storm & "Structure 104
+  Name = MH4
+  NetworkId = #100
+  Location = 50,40,99.5
+  RimElevation = 99.5
+  SumpElevation = 96
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Structure 105
+  Name = MH5
+  NetworkId = #100
+  Location = 50,-40,99.5
+  RimElevation = 99.5
+  SumpElevation = 96
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Pipe 112
+  Name = P3
+  NetworkId = #100
+  StartPoint = 50,40,97.0
+  EndPoint = 50,0,96.7
+  StartStructureId = #104
+  EndStructureId = #102
+  SizeName = 300 mm Concrete Pipe
+Pipe 113
+  Name = P4
+  NetworkId = #100
+  StartPoint = 50,-40,96.9
+  EndPoint = 50,0,96.7
+  StartStructureId = #105
+  EndStructureId = #102
+  SizeName = 300 mm Concrete Pipe
+")
+        Dim frm = ExcelDialog(Workbook(), False)
+        frm.cmdTab2Next.PerformClick()
+        frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
+        frm.lstPipe.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "     P3").Checked = True
+        Dim rows = frm.lstPipe.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text.Trim()).Where(Function(s) s <> "").ToArray()
+        frm.Close()
+        ' P4's run goes under P3; the run through the junction stays as it is
+        Assert.Equal({"P1 to P2", "P1", "P2", "P3", "P3", "P4"}, rows)
+    End Sub
+    <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
