@@ -111,7 +111,7 @@ Partial Public Class frmExportToExcel
 
             If AEIEConnectingPipe IsNot Nothing Then
 
-                UpStreamPipe = FindPipeProcessItem(AEIEConnectingPipe.Name)
+                UpStreamPipe = FindPipeProcessItem(AEIEConnectingPipe.Name, PipeNetwork.Name)
 
                 ' A pipe is upstream when its end structure is this pipe's start structure. The
                 ' ObjectId test keeps the current pipe from being taken as its own upstream pipe.
@@ -164,11 +164,11 @@ Partial Public Class frmExportToExcel
 
     End Function
 
-    Private Function FindPipeProcessItem(ByVal pipeName As String) As PipeImportExportProcessItem
+    Private Function FindPipeProcessItem(ByVal pipeName As String, Optional ByVal networkName As String = Nothing) As PipeImportExportProcessItem
 
-        ' Matches on pipe name only and gives Nothing when no item has that name.
+        ' Matches on pipe name, and on network when one is given; gives Nothing when no item matches.
         Return (From p In PipeIsLoaded.Items
-                Where p.PipeName = pipeName
+                Where p.PipeName = pipeName AndAlso (networkName Is Nothing OrElse p.NetworkName = networkName)
                 Select p).FirstOrDefault
     End Function
 

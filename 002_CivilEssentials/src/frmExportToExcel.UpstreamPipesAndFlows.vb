@@ -76,7 +76,7 @@ Partial Public Class frmExportToExcel
             End Try
 
             If currentpipeinstruct IsNot Nothing Then
-                Dim GrabStructurenamefromPipe As PipeImportExportProcessItem = FindPipeProcessItem(currentpipeinstruct.Name)
+                Dim GrabStructurenamefromPipe As PipeImportExportProcessItem = FindPipeProcessItem(currentpipeinstruct.Name, PipeNetwork.Name)
                 ' A neighbour is upstream when it ends at this pipe's start structure and is not
                 ' this pipe itself.
                 If currentpipeinstruct.EndStructure IsNot Nothing AndAlso currentpipeinstruct.EndStructure.ObjectID = curstartstructure.ObjectID AndAlso currentpipeinstruct.ObjectId <> CurrentPipe.ObjectId Then
@@ -110,11 +110,11 @@ Partial Public Class frmExportToExcel
 
 
     ''' <summary>
-    ''' Returns the first item with this name, or Nothing when none matches.
+    ''' Returns the first item with this name (in this network when one is given), or Nothing when none matches.
     ''' </summary>
-    Private Function FindPipeProcessItem(pipeName As String) As PipeImportExportProcessItem
+    Private Function FindPipeProcessItem(pipeName As String, Optional networkName As String = Nothing) As PipeImportExportProcessItem
         Return (From p In PipeIsLoaded.Items
-                Where p.PipeName = pipeName
+                Where p.PipeName = pipeName AndAlso (networkName Is Nothing OrElse p.NetworkName = networkName)
                 Select p).FirstOrDefault()
     End Function
 

@@ -106,7 +106,7 @@ Partial Public Class frmExportToExcel
 
             ' A pipe with no process item never matches, so its IsLoaded is never read.
             If AttachedPipe IsNot Nothing Then
-                Dim AttachedPipeProcessItem As PipeImportExportProcessItem = FindPipeProcessItem(AttachedPipe.Name)
+                Dim AttachedPipeProcessItem As PipeImportExportProcessItem = FindPipeProcessItem(AttachedPipe.Name, PipeNetwork.Name)
 
                 ' # The attached pipe flows into this structure, so it is upstream of the current pipe
                 If AttachedPipe.EndStructure IsNot Nothing AndAlso AttachedPipe.EndStructure.ObjectID = TheStructure.ObjectID AndAlso Not (AttachedPipe.ObjectId = ThePipe.ObjectId) Then
@@ -147,9 +147,9 @@ Partial Public Class frmExportToExcel
         End If
     End Function
 
-    Private Function FindPipeProcessItem(pipeName As String) As PipeImportExportProcessItem
+    Private Function FindPipeProcessItem(pipeName As String, Optional networkName As String = Nothing) As PipeImportExportProcessItem
         ' Option Compare Text makes this name match case-insensitive.
-        Return (From p In PipeIsLoaded.Items Where p.PipeName = pipeName Select p).FirstOrDefault
+        Return (From p In PipeIsLoaded.Items Where p.PipeName = pipeName AndAlso (networkName Is Nothing OrElse p.NetworkName = networkName) Select p).FirstOrDefault
     End Function
 
     Private Function GetPipeFromIndex(ByVal TheIndex As Integer) As PipeImportExportItem
