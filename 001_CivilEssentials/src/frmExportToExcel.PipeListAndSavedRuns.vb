@@ -415,16 +415,18 @@ Partial Public Class frmExportToExcel
 
                     Dim github As PipeRun = PipeRun.GetPipeRunByPipeName(qGL_ListOfPipeRuns, upstreamPipeName)
                     ldp.UpstreamPipeRun = github
-                    github.GetPipe(upstreamPipeName).ShouldHideUpstreamCheckBox = isselected
-                    ' A checked branch takes its upstream run out of the top-level list and nests
-                    ' it under the branch. Unchecking makes it a top-level run again.
-                    github.IncludeAsDownStreamPipeRun = Not isselected
-                    If isselected Then
-                        ldp.UpstreamPipeRun = github
-                        github.ChangePipeDirection(True)
-                    Else
-                        github.ChangePipeDirection(False)
-                        ldp.UpstreamPipeRun = Nothing
+                    If github IsNot Nothing Then
+                        github.GetPipe(upstreamPipeName).ShouldHideUpstreamCheckBox = isselected
+                        ' A checked branch takes its upstream run out of the top-level list and nests
+                        ' it under the branch. Unchecking makes it a top-level run again.
+                        github.IncludeAsDownStreamPipeRun = Not isselected
+                        If isselected Then
+                            ldp.UpstreamPipeRun = github
+                            github.ChangePipeDirection(True)
+                        Else
+                            github.ChangePipeDirection(False)
+                            ldp.UpstreamPipeRun = Nothing
+                        End If
                     End If
                     Dim numberofpiperuns As Integer
                     FillPipeListView(numberofpiperuns)

@@ -415,22 +415,24 @@ Partial Public Class frmExportToExcel
 
 
                 CurrentRunPipe.UpstreamPipeRun = TempPipeRun
-                Dim TempPipe As PipeRunPipe = TempPipeRun.GetPipe(NewPipeString)
-                TempPipe.ShouldHideUpstreamCheckBox = val
-                TempPipeRun.IncludeAsDownStreamPipeRun = Not val
-                ' Checked attaches the branch run upstream of this pipe, flips its direction and
-                ' stops it being listed as its own downstream run; unchecking reverses all three.
-                If val Then
+                If TempPipeRun IsNot Nothing Then
+                    Dim TempPipe As PipeRunPipe = TempPipeRun.GetPipe(NewPipeString)
+                    TempPipe.ShouldHideUpstreamCheckBox = val
+                    TempPipeRun.IncludeAsDownStreamPipeRun = Not val
+                    ' Checked attaches the branch run upstream of this pipe, flips its direction and
+                    ' stops it being listed as its own downstream run; unchecking reverses all three.
+                    If val Then
 
-                    CurrentRunPipe.UpstreamPipeRun = TempPipeRun
-                    TempPipeRun.ChangePipeDirection(True)
-
-
-                Else
-                    TempPipeRun.ChangePipeDirection(False)
+                        CurrentRunPipe.UpstreamPipeRun = TempPipeRun
+                        TempPipeRun.ChangePipeDirection(True)
 
 
-                    CurrentRunPipe.UpstreamPipeRun = Nothing
+                    Else
+                        TempPipeRun.ChangePipeDirection(False)
+
+
+                        CurrentRunPipe.UpstreamPipeRun = Nothing
+                    End If
                 End If
 
 

@@ -319,14 +319,16 @@ Partial Public Class frmExportToExcel
                         ' Checking a pipe links its upstream run to it. The upstream run's
                         ' checkbox is hidden, it is dropped as a downstream run, and its direction
                         ' is changed. Unchecking undoes these steps.
-                        UpStreamPipeRun.GetPipe(UpstreamPipename).ShouldHideUpstreamCheckBox = ishiding
-                        UpStreamPipeRun.IncludeAsDownStreamPipeRun = Not ishiding
-                        If ishiding = True Then
-                            currentPipe.UpstreamPipeRun = UpStreamPipeRun
-                            UpStreamPipeRun.ChangePipeDirection(True)
-                        Else
-                            UpStreamPipeRun.ChangePipeDirection(False)
-                            currentPipe.UpstreamPipeRun = Nothing
+                        If UpStreamPipeRun IsNot Nothing Then
+                            UpStreamPipeRun.GetPipe(UpstreamPipename).ShouldHideUpstreamCheckBox = ishiding
+                            UpStreamPipeRun.IncludeAsDownStreamPipeRun = Not ishiding
+                            If ishiding = True Then
+                                currentPipe.UpstreamPipeRun = UpStreamPipeRun
+                                UpStreamPipeRun.ChangePipeDirection(True)
+                            Else
+                                UpStreamPipeRun.ChangePipeDirection(False)
+                                currentPipe.UpstreamPipeRun = Nothing
+                            End If
                         End If
                         Dim tmppipecount As Integer
                         FillPipeListView(tmppipecount)

@@ -577,6 +577,35 @@ Pipe 113
         Assert.Equal({"P1 to P2", "P1", "P2", "P3", "P3", "P4"}, rows)
     End Sub
     <Fact>
+    Public Sub ExportToExcelLeavesTheRunsAsTheyAreWhenACheckedPipesBranchIsNotSelected()
+        ' P3 drains into MH2 beside P1, but only P1 and P2 are selected
+        Open(Storm & "Structure 104
+  Name = MH4
+  NetworkId = #100
+  Location = 50,40,99.5
+  RimElevation = 99.5
+  SumpElevation = 96
+  SizeName = 1200 mm dia Concentric Cylindrical Structure
+Pipe 112
+  Name = P3
+  NetworkId = #100
+  StartPoint = 50,40,97.0
+  EndPoint = 50,0,96.7
+  StartStructureId = #104
+  EndStructureId = #102
+  SizeName = 300 mm Concrete Pipe
+")
+        Dim frm = ExcelDialog(Workbook(), False)
+        frm.cmdTab2Next.PerformClick()
+        Dim pipes = frm.Controls.Find("lstPipes", True).OfType(Of ListBox)().Last()
+        pipes.SetSelected(pipes.FindStringExact("P1"), True)
+        pipes.SetSelected(pipes.FindStringExact("P2"), True)
+        frm.lstPipe.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "     P1").Checked = True
+        Dim rows = frm.lstPipe.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text.Trim()).Where(Function(s) s <> "").ToArray()
+        frm.Close()
+        Assert.Equal({"P1 to P2", "P1", "P2"}, rows)
+    End Sub
+    <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
