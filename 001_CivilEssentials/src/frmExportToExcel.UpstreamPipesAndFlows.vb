@@ -239,7 +239,7 @@ Partial Public Class frmExportToExcel
             If connectedHighEnd IsNot Nothing AndAlso connectedHighEnd.ObjectID = endStruct.ObjectID Then Continue For
 
             ' Check conditions
-            If listOfPipesSelected.Contains(connectedPipe) And listOfAlreadyAddedPipes.Contains(connectedPipe) = False Then
+            If connectedPipe.HasPipeRunPipe(listOfPipesSelected, connectedPipe.PipeName) And connectedPipe.HasPipeRunPipe(listOfAlreadyAddedPipes, connectedPipe.PipeName) = False Then
 
                 ' this is a pipe we are suppose to add to the udp totals
 

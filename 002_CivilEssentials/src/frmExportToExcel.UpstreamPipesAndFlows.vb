@@ -168,7 +168,7 @@ Partial Public Class frmExportToExcel
             If connectedHighEnd IsNot Nothing AndAlso connectedHighEnd.ObjectID = endStruct.ObjectID Then Continue For
             ' Unselected pipes stop the walk; the already-added list keeps the pipe that led here
             ' from being counted again and ends the recursion when the walk turns back.
-            If listOfPipesSelected.Contains(currentConnectedPipe) And Not listOfAlreadyAddedPipes.Contains(currentConnectedPipe) Then
+            If currentConnectedPipe.HasPipeRunPipe(listOfPipesSelected, currentConnectedPipe.PipeName) And Not currentConnectedPipe.HasPipeRunPipe(listOfAlreadyAddedPipes, currentConnectedPipe.PipeName) Then
                 listOfAlreadyAddedPipes.Add(currentConnectedPipe)
                 currentUdpTotal.UDPTotalPipeUDPValue1 += currentConnectedPipe.pipeAeccObj.GetUDP(Me.txtPipeUDP1Name).ToDouble
                 currentUdpTotal.UDPTotalPipeUDPValue2 += currentConnectedPipe.pipeAeccObj.GetUDP(Me.txtPipeUDP2Name).ToDouble

@@ -216,7 +216,7 @@ Partial Public Class frmExportToExcel
             ' Only pipes in the selected run are totalled. The pipe joins the done list before
             ' recursing, so a pipe reached again through another structure is not added twice, and
             ' a loop of pipes ends.
-            If listOfPipesSelected.Contains(currentPipe) = True And listOfAlreadyAddedPipes.Contains(currentPipe) = False Then
+            If currentPipe.HasPipeRunPipe(listOfPipesSelected, currentPipe.PipeName) = True And currentPipe.HasPipeRunPipe(listOfAlreadyAddedPipes, currentPipe.PipeName) = False Then
                 listOfAlreadyAddedPipes.Add(currentPipe)
 
                 ' # Get the UDP flow on the pipe

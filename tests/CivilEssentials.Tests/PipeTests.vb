@@ -606,6 +606,19 @@ Pipe 112
         Assert.Equal({"P1 to P2", "P1", "P2"}, rows)
     End Sub
     <Fact>
+    Public Sub ExportToExcelAddsTheUpstreamPipesUdpToAPipesUdpTotal()
+        Open(Storm)
+        Dim file As String = Workbook()
+        Dim frm = ExcelDialog(file, False)
+        frm.dgPipeData.Rows(2).Cells(1).Value = "b"
+        frm.dgPipeData.Rows(24).Cells(0).Value = "Wall Thickness" ' UDP1, summed over the pipes upstream
+        frm.dgPipeData.Rows(28).Cells(0).Value = "Wall Thickness" ' UDP total 1, the pipe's own added
+        frm.dgPipeData.Rows(28).Cells(1).Value = "ab"
+        Dim y = Exported(frm, file)
+        Assert.Equal({"P1", "P2"}, {y.ExcelRead("B16"), y.ExcelRead("B17")})
+        Assert.Equal(2 * CDbl(y.ExcelRead("AB16")), CDbl(y.ExcelRead("AB17")), 6)
+    End Sub
+    <Fact>
     Public Sub ImportFromExcelSetsThePipeCentreHalfItsHeightAboveTheInvertWithoutASizeColumn()
         Dim db = Open(Storm)
         Dim file As String = Workbook((16, 2, "P1"), (16, 19, "96.9"))
