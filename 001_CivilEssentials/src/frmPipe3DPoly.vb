@@ -174,7 +174,7 @@ Public Class frmPipe3DPoly
     ''' </summary>
     Function LoadSavedPipeRuns() As Boolean
         Dim FormLoadSelection = New frmPipeEdit4LoadSelection
-        If FormLoadSelection.lstSavedSelections.Items.Count = 0 Then
+        If SelectPipe.lstSavedSelection.Items.Count = 0 Then
             MsgBox("There are no saved items to load")
             Return False
         End If

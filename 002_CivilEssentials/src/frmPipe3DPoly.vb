@@ -216,7 +216,7 @@ Public Class frmPipe3DPoly
     Public Function LoadSavedPipeRuns() As Boolean
 
         Dim fSelect As New frmPipeEdit4LoadSelection
-        If fSelect.lstSavedSelections.Items.Count = 0 Then
+        If SelectPipe.lstSavedSelection.Items.Count = 0 Then
             MsgBox("There are no saved items to load")
             Return False
         End If

@@ -185,9 +185,7 @@ Public Class frmPipe3DPoly
         Dim frmPipeEdit4LoadSelection_ As New frmPipeEdit4LoadSelection()
         Dim RetVal As System.Windows.Forms.DialogResult
 
-        ' This count comes from the dialog as constructed, before it is refilled from the
-        ' control's list below.
-        If frmPipeEdit4LoadSelection_.lstSavedSelections.Items.Count = 0 Then
+        If SelectPipe.lstSavedSelection.Items.Count = 0 Then
             'there are no items
             MsgBox("There are no saved items to load")
             Return False
