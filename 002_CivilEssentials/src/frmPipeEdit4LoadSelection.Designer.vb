@@ -42,7 +42,7 @@ Partial Class frmPipeEdit4LoadSelection
         '
         'cmdOk
         '
-        Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.None
         Me.cmdOk.Location = New System.Drawing.Point(15, 204)
         Me.cmdOk.Name = "cmdOk"
         Me.cmdOk.Size = New System.Drawing.Size(72, 34)

@@ -524,8 +524,8 @@ AttributeReference
         t.Start()
         frm.cmdLoad.PerformClick()
         t.Dispose()
-        ' OK with nothing highlighted: the dialog says so, and nothing is loaded
-        CommandLine.SetInput(New StringReader("@click OK" & vbLf & "@click OK"))
+        ' OK with nothing highlighted: the dialog says so and stays open; cancelled, nothing is loaded
+        CommandLine.SetInput(New StringReader("@click OK" & vbLf & "@click OK" & vbLf & "@click cmdCancel"))
         frm.cmdLoad.PerformClick()
         Dim saved = frm.Controls.Find("lstSavedSelection", True).OfType(Of ListBox)().Last().Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
         Dim rows = frm.lstPipe.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text.Trim()).ToArray()

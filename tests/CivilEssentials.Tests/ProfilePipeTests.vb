@@ -537,6 +537,18 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub Pipe3DPolylinesLoadDialogStaysOpenWhenOkIsPressedWithNothingHighlighted()
+        Dim db = Start("RegAppTableRecord 1F9" & vbLf & "  Name = runname" & vbLf,
+                       "@select lstPipes 0", "@click cmdSaveSelection", "@set txtSavedSelectionName Run1", "@click cmdOk", "@check chkSelectAll on",
+                       "@click cmdLoad", "@click OK", "@click OK", "@select lstSavedSelections Run1", "@click OK",
+                       "@check RadioButton3DPolyline on", "@check RadioButtonShouldAddAtCenter on", "@check RadioButtonContinuous on", "@click cmdRun")
+        host.CallLisp("(NET_SeldadorCreatePipe3DPolys)")
+        ' the refusal keeps the list up, so Run1 (P1 alone) is then loaded
+        Assert.Equal("10,0 60,0", Vertices(Live(Of Polyline3d)(db).Single()))
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub PressurePipesGiveTheirPropertiesAndAFeatureLineAlongTheRun()
         Dim db = Start("")
         Dim props = CType(host.CallLisp("(NET_PipeDotNet #1F2)"), ResultBuffer).AsArray().Select(Function(v) v.Value).ToList()
