@@ -549,6 +549,34 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub Pipe3DPolylinesDeleteWithoutAHighlightedSavedSelectionDeletesNothing()
+        Start("RegAppTableRecord 1F9" & vbLf & "  Name = runname" & vbLf,
+              "@select lstPipes 0", "@click cmdSaveSelection", "@set txtSavedSelectionName Run1", "@click cmdOk", "@click cmdLoad")
+        ' Delete with nothing highlighted shows the list again, which is cancelled; then the dialog is cancelled
+        Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
+        Dim shown As Boolean
+        Dim saved As String() = Nothing
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = System.Windows.Forms.Application.OpenForms.OfType(Of frmPipeEdit4LoadSelection)().LastOrDefault(Function(x) x.Visible)
+                               If f IsNot Nothing AndAlso buttons.Count > 0 Then
+                                   shown = True
+                                   CType(f.Controls(buttons.Dequeue()), System.Windows.Forms.Button).PerformClick()
+                               ElseIf f Is Nothing AndAlso shown AndAlso saved Is Nothing Then
+                                   Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of frmPipe3DPoly)().Last()
+                                   saved = frm.Controls.Find("lstSavedSelection", True).OfType(Of System.Windows.Forms.ListBox)().Last().Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+                                   frm.cmdCancel.PerformClick()
+                               End If
+                           End Sub
+        t.Start()
+        host.CallLisp("(NET_SeldadorCreatePipe3DPolys)")
+        t.Dispose()
+        Assert.Empty(buttons)
+        Assert.Contains("Run1", saved)
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub PressurePipesGiveTheirPropertiesAndAFeatureLineAlongTheRun()
         Dim db = Start("")
         Dim props = CType(host.CallLisp("(NET_PipeDotNet #1F2)"), ResultBuffer).AsArray().Select(Function(v) v.Value).ToList()
