@@ -485,6 +485,34 @@ ProfilePVI
     End Sub
 
     <Fact>
+    Public Sub PipeDepthReportDeleteWithoutAHighlightedSavedSelectionDeletesNothing()
+        Start("RegAppTableRecord 1F9" & vbLf & "  Name = runname" & vbLf,
+              "@select TabControl1 1", "@select lstPipes 0", "@click cmdSaveSelection", "@set txtSavedSelectionName Run1", "@click cmdOk", "@click cmdLoad")
+        ' Delete with nothing highlighted shows the list again, which is cancelled; then the report is closed
+        Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
+        Dim shown As Boolean
+        Dim saved As String() = Nothing
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = System.Windows.Forms.Application.OpenForms.OfType(Of frmPipeEdit4LoadSelection)().LastOrDefault(Function(x) x.Visible)
+                               If f IsNot Nothing AndAlso buttons.Count > 0 Then
+                                   shown = True
+                                   CType(f.Controls(buttons.Dequeue()), System.Windows.Forms.Button).PerformClick()
+                               ElseIf f Is Nothing AndAlso shown AndAlso saved Is Nothing Then
+                                   Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of frmPipeDepthReport)().Last()
+                                   saved = frm.Controls.Find("lstSavedSelection", True).OfType(Of System.Windows.Forms.ListBox)().Last().Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+                                   frm.Close()
+                               End If
+                           End Sub
+        t.Start()
+        host.Execute("(ce_pipedepthreport)")
+        t.Dispose()
+        Assert.Empty(buttons)
+        Assert.Contains("Run1", saved)
+        host.Stop()
+    End Sub
+
+    <Fact>
     Public Sub PipeThicknessTableReturnsTheEditedRowsOnOkOnly()
         Start("", "@cell dgvThickness 1 thickness 70", "@click cmdOK", "@click cmdCancel")
         Dim table = CType(host.CallLisp("(CE_PipeThicknessTable ((""0"" ""0.3"" ""50"") (""0.3"" ""0.6"" ""65"")))"), ResultBuffer)
