@@ -141,6 +141,33 @@ Pipe 111
     End Sub
 
     <Fact>
+    Public Sub PipeEditorRunListDeleteWithoutAHighlightedSavedSelectionDeletesNothing()
+        Dim db = Open(Storm & "RegAppTableRecord 120" & vbLf & "  Name = runname" & vbLf,
+                      "@select lstPipes 0", "@click cmdSaveSelection", "@set txtSavedSelectionName Run1", "@click cmdOk", "@click cmdLoad")
+        ' Delete with nothing highlighted shows the list again, which is cancelled; then the run list is cancelled
+        Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
+        Dim shown As Boolean
+        Dim saved As String() = Nothing
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.OfType(Of frmPipeEdit4LoadSelection)().LastOrDefault(Function(x) x.Visible)
+                               If f IsNot Nothing AndAlso buttons.Count > 0 Then
+                                   shown = True
+                                   CType(f.Controls(buttons.Dequeue()), Button).PerformClick()
+                               ElseIf f Is Nothing AndAlso shown AndAlso saved Is Nothing Then
+                                   Dim frm = Application.OpenForms.OfType(Of frmPipeEdit4SelectRun)().Last()
+                                   saved = frm.Controls.Find("lstSavedSelection", True).OfType(Of ListBox)().Last().Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+                                   frm.cmdCancel.PerformClick()
+                               End If
+                           End Sub
+        t.Start()
+        Editor(db, Sub(frm) frm.cmdLoad.PerformClick(), &H110)
+        t.Dispose()
+        Assert.Empty(buttons)
+        Assert.Contains("Run1", saved)
+    End Sub
+
+    <Fact>
     Public Sub PipeEditorShowsTheSelectedPipesAndSavesAGridEditToTheDrawing()
         Dim db = Open(Storm)
         Lisp("(CE_UpdatePipeInfo #111 ""STARTPOINT"" (50.0 0.0 96.25))") ' P2 lowered by 0.3 at MH2 before the editor opens
