@@ -221,7 +221,7 @@ Partial Public Class frmExportToExcel
                 SelectPipe.lstSavedSelection.Items.Remove(mySavePipeSelectionform.lstSavedSelections.SelectedItem.ToString)
             End If
         Loop While dresult = System.Windows.Forms.DialogResult.Abort
-        If dresult = System.Windows.Forms.DialogResult.OK AndAlso mySavePipeSelectionform.lstSavedSelections.SelectedItem IsNot Nothing Then
+        If dresult = System.Windows.Forms.DialogResult.OK Then
             ' The index can be copied because the dialog list is filled from
             ' SelectPipe.lstSavedSelection in the same order.
             SelectPipe.lstSavedSelection.SelectedIndex = mySavePipeSelectionform.lstSavedSelections.SelectedIndex

@@ -179,8 +179,8 @@ Partial Public Class frmExportToExcel
         Loop While result = Windows.Forms.DialogResult.Ignore
 
 
-        ' Only OK with a set highlighted loads it and returns True; any other result returns False.
-        If result = Windows.Forms.DialogResult.OK AndAlso frmContinueRename.lstSavedSelections.SelectedItem IsNot Nothing Then
+        ' Only OK loads a set and returns True; any other result returns False.
+        If result = Windows.Forms.DialogResult.OK Then
             ' then update the selected index of the selection sets
 
             SelectPipe.lstSavedSelection.SelectedIndex = frmContinueRename.lstSavedSelections.SelectedIndex

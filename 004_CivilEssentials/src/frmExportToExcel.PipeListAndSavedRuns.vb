@@ -119,7 +119,7 @@ Partial Public Class frmExportToExcel
                 SelectPipe.lstSavedSelection.Items.Remove(frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem.ToString)
             End If
         Loop Until myresult <> DialogResult.Ignore
-        If myresult = DialogResult.OK AndAlso frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem IsNot Nothing Then
+        If myresult = DialogResult.OK Then
             ' Both lists hold the same names in the same order, so the index can be copied across.
             SelectPipe.lstSavedSelection.SelectedIndex = frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedIndex
             SelectPipe.LoadSelectionSet(frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem.ToString)
