@@ -401,11 +401,7 @@ Public Class frmGradeTool
         Dim regKey As Microsoft.Win32.RegistryKey
         regKey = Microsoft.Win32.Registry.CurrentUser
         ' Nothing is read back while any box holds text that is not a number; the dialog stays open.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text) _
-            AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
+        If Not (BoxesHoldNumbers() AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
         getInitialValues()
         Dim subKey As Microsoft.Win32.RegistryKey
         ' subKey is never assigned before this test, so CreateSubKey always runs. It opens the key
@@ -522,10 +518,7 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub Interpolate()
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
         Dim Elev1 As Double = txtElev1.Text
         Dim Grade1_2 As Double
         Dim Dist1_2 As Double = txtDist1_2.Text
@@ -601,10 +594,7 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub HoldElevation()
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
         Dim Elev1 As Double = txtElev1.Text
         Dim Grade1_2 As Double
         Dim Dist1_2 As Double = txtDist1_2.Text
@@ -678,10 +668,7 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub CloseFields2_3()
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
         'recalc grade 1_2 and elevation and delta1_2
         Default_Distance = txtDist1_2.Text
         Default_Grade = Grade1_2Field.Grade
@@ -874,6 +861,16 @@ Public Class frmGradeTool
         RecalcFields()
     End Sub
     ''' <summary>
+    ''' True when every elevation, distance, delta and grade box holds a number.
+    ''' </summary>
+    Private Function BoxesHoldNumbers() As Boolean
+        Return IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)
+    End Function
+
+    ''' <summary>
     ''' Recomputes the other boxes from the one named by WhichField, according to the checked
     ''' grading option.
     ''' </summary>
@@ -882,10 +879,7 @@ Public Class frmGradeTool
         ' second call finds IsDirty False unless the user edited a box in between.
         If IsDirty = True Then
             ' Nothing is recalculated while any box holds text that is not a number.
-            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+            If Not BoxesHoldNumbers() Then Exit Sub
             IsDirty = False
             Dim Elev1 As Double = txtElev1.Text
             Dim Grade1_2 As Double

@@ -428,11 +428,7 @@ Public Class frmGradeTool
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Dim objRegKey = Microsoft.Win32.Registry.CurrentUser
         ' Nothing is read back while any box holds text that is not a number; the dialog stays open.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text) _
-            AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
+        If Not (BoxesHoldNumbers() AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
         Dim MyResBuff As ResultBuffer = getInitialValues()
         Dim myReg = objRegKey.CreateSubKey("Software\Civil Essentials\Grade Tool")
         If myReg IsNot Nothing Then
@@ -557,10 +553,7 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub Interpolate()
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
         Dim Elev1 As Double = txtElev1.Text
         Dim Dist1_2 As Double = txtDist1_2.Text
         Dim Delta1_2 As Double = txtDelta1_2.Text
@@ -630,10 +623,7 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub HoldElevation()
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
 
         Dim Elev1 As Double = txtElev1.Text
         Dim Dist1_2 As Double = txtDist1_2.Text
@@ -698,10 +688,7 @@ Public Class frmGradeTool
     ''' </summary>
     Private Sub CloseFields2_3()
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
 
         ' Keeps the current break so reopening three-point mode places point 2 where it was.
         Default_Distance = txtDist1_2.Text
@@ -919,6 +906,16 @@ Public Class frmGradeTool
         RecalcFields()
     End Sub
     ''' <summary>
+    ''' True when every elevation, distance, delta and grade box holds a number.
+    ''' </summary>
+    Private Function BoxesHoldNumbers() As Boolean
+        Return IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)
+    End Function
+
+    ''' <summary>
     ''' Recomputes dependent fields from the one named in WhichField, using the formulas of the
     ''' checked break mode. Runs only when a box changed since the last pass, and every box must
     ''' hold a number. Grades are percent: delta = grade / 100 * distance.
@@ -926,10 +923,7 @@ Public Class frmGradeTool
     Private Sub RecalcFields()
         If IsDirty Then
             ' Nothing is recalculated while any box holds text that is not a number.
-            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+            If Not BoxesHoldNumbers() Then Exit Sub
             IsDirty = False
             Dim Elev1 As Double = txtElev1.Text
             Dim Dist1_2 As Double = txtDist1_2.Text

@@ -408,11 +408,7 @@ Public Class frmGradeTool
         Dim loUserRegistryKey As RegistryKey = Registry.CurrentUser
 
         ' Nothing is read back while any box holds text that is not a number; the dialog stays open.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text) _
-            AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
+        If Not (BoxesHoldNumbers() AndAlso IsNumeric(txtLeaderLength.Text) AndAlso IsNumeric(txtLeaderArrow.Text) AndAlso IsNumeric(txtTextSize.Text)) Then Exit Sub
         ' The returned buffer is discarded; the call still copies cboPointGroup.Text into
         ' SelectedPointGroup.
         getInitialValues()
@@ -598,10 +594,7 @@ Public Class frmGradeTool
         Dim Elev3 As Double
 
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
         Elev1 = CDbl(txtElev1.Text)        ' First point Elevation
         Dist1_2 = CDbl(txtDist1_2.Text)           ' Distance between first, second points
         Delta1_2 = CDbl(txtDelta1_2.Text)         ' Elevation difference between first, second points
@@ -683,10 +676,7 @@ Public Class frmGradeTool
         Dim Elev3 As Double
 
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
         Elev1 = CDbl(txtElev1.Text)        ' First point Elevation
         Dist1_2 = CDbl(txtDist1_2.Text)           ' Distance between first, second points
         Delta1_2 = CDbl(txtDelta1_2.Text)         ' Elevation difference between first, second points
@@ -756,10 +746,7 @@ Public Class frmGradeTool
         Dim Elev3 As Double
 
         ' Nothing is recalculated while any box holds text that is not a number.
-        If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+        If Not BoxesHoldNumbers() Then Exit Sub
         ' Leg 1-2 is saved as the default before it is overwritten, so a later HoldElevation call
         ' can put point 2 back at the same distance and grade.
         Default_Distance = CDbl(txtDist1_2.Text)
@@ -1034,6 +1021,16 @@ Public Class frmGradeTool
 
     End Sub
 
+    ''' <summary>
+    ''' True when every elevation, distance, delta and grade box holds a number.
+    ''' </summary>
+    Private Function BoxesHoldNumbers() As Boolean
+        Return IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
+            AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
+            AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
+            AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)
+    End Function
+
     Private Sub RecalcFields()
 
         Dim Elev1 As Double
@@ -1048,10 +1045,7 @@ Public Class frmGradeTool
 
         If IsDirty Then
             ' Nothing is recalculated while any box holds text that is not a number.
-            If Not (IsNumeric(txtElev1.Text) AndAlso IsNumeric(txtElev2.Text) AndAlso IsNumeric(txtElev3.Text) _
-                AndAlso IsNumeric(txtDist1_2.Text) AndAlso IsNumeric(txtDelta1_2.Text) _
-                AndAlso IsNumeric(txtDist2_3.Text) AndAlso IsNumeric(txtDelta2_3.Text) _
-                AndAlso IsNumeric(txtGrade1_2.Text) AndAlso IsNumeric(txtGrade2_3.Text)) Then Exit Sub
+            If Not BoxesHoldNumbers() Then Exit Sub
             ' Cleared first so that a LostFocus following an Enter recalculation does nothing
             ' unless the user has typed again.
             IsDirty = False
