@@ -186,7 +186,7 @@ Public Class frmPipe3DPoly
             Next
             intPostLoadSelectionForm = ShowModalDialog(FormLoadSelection)
 
-            If intPostLoadSelectionForm = Windows.Forms.DialogResult.Ignore AndAlso FormLoadSelection.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If intPostLoadSelectionForm = Windows.Forms.DialogResult.Ignore Then
                 SelectPipe.DeleteSelectionSet(FormLoadSelection.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(FormLoadSelection.lstSavedSelections.SelectedItem.ToString)
             End If

@@ -444,7 +444,7 @@ Public Class ceSelectPipe2
             MyDialogResult = Application.ShowModalDialog(DirectCast(myForm, System.Windows.Forms.Form))
             ' Ignore means delete the chosen saved selection and reopen the dialog with the
             ' refreshed list. The entry is removed from both the store and SelectPipe's list.
-            If MyDialogResult = System.Windows.Forms.DialogResult.Ignore AndAlso myForm.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If MyDialogResult = System.Windows.Forms.DialogResult.Ignore Then
                 SelectPipe.DeleteSelectionSet(myForm.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(myForm.lstSavedSelections.SelectedItem.ToString)
             End If

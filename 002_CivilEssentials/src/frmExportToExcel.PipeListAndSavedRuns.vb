@@ -171,7 +171,7 @@ Partial Public Class frmExportToExcel
 
 
             result = (Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frmContinueRename))
-            If result = Windows.Forms.DialogResult.Ignore AndAlso frmContinueRename.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If result = Windows.Forms.DialogResult.Ignore Then
                 ' delete the selected item
                 SelectPipe.DeleteSelectionSet(frmContinueRename.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(frmContinueRename.lstSavedSelections.SelectedItem.ToString)

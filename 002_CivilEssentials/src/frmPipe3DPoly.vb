@@ -239,7 +239,7 @@ Public Class frmPipe3DPoly
             dcResult = Application.ShowModalDialog(fSelect)
             ' Ignore is the delete request: remove the chosen set and show the list again. Any
             ' other result ends the loop.
-            If dcResult = Windows.Forms.DialogResult.Ignore AndAlso fSelect.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If dcResult = Windows.Forms.DialogResult.Ignore Then
                 'something to delete??
                 SelectPipe.DeleteSelectionSet(fSelect.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(fSelect.lstSavedSelections.SelectedItem.ToString)

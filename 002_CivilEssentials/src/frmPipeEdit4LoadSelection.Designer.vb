@@ -76,7 +76,7 @@ Partial Class frmPipeEdit4LoadSelection
         '
         'cmdDelete
         '
-        Me.cmdDelete.DialogResult = System.Windows.Forms.DialogResult.Ignore
+        Me.cmdDelete.DialogResult = System.Windows.Forms.DialogResult.None
         Me.cmdDelete.Location = New System.Drawing.Point(228, 102)
         Me.cmdDelete.Name = "cmdDelete"
         Me.cmdDelete.Size = New System.Drawing.Size(52, 23)

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Delete has no handler here; shown modally, it ends the dialog with Ignore.
+''' Delete ends the dialog with Ignore once a saved list is highlighted.
 ''' </summary>
 Public Class frmPipeEdit4LoadSelection
 
@@ -10,6 +10,13 @@ Public Class frmPipeEdit4LoadSelection
             Exit Sub
         End If
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Hide()
+    End Sub
+
+    Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
+        ' With nothing highlighted there is nothing to delete, so the dialog stays open.
+        If lstSavedSelections.SelectedItem Is Nothing Then Exit Sub
+        Me.DialogResult = System.Windows.Forms.DialogResult.Ignore
         Me.Hide()
     End Sub
 

@@ -664,7 +664,7 @@ Public Class frmPipeEdit4SelectRun
 
             ResultCode = Acad.ShowModalDialog(frm)
 
-            If ResultCode = Windows.Forms.DialogResult.Ignore AndAlso frm.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If ResultCode = Windows.Forms.DialogResult.Ignore Then
                 'Delete the selection
                 SelectPipe.DeleteSelectionSet(frm.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(frm.lstSavedSelections.SelectedItem.ToString)

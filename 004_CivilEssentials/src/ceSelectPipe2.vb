@@ -486,7 +486,7 @@ Public Class ceSelectPipe2
                 LoadSelectionSet.lstSavedSelections.Items.Add(Me.SelectPipe.lstSavedSelection.Items.Item(i).ToString)
             Next
             result = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(LoadSelectionSet)
-            If result = Windows.Forms.DialogResult.Ignore AndAlso LoadSelectionSet.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If result = Windows.Forms.DialogResult.Ignore Then
                 SelectPipe.DeleteSelectionSet(LoadSelectionSet.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(LoadSelectionSet.lstSavedSelections.SelectedItem.ToString)
             End If

@@ -114,7 +114,7 @@ Partial Public Class frmExportToExcel
             Next
             myresult = Application.ShowModalDialog(frmPipeEdit4LdSlctnInstance)
 
-            If myresult = DialogResult.Ignore AndAlso frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If myresult = DialogResult.Ignore Then
                 SelectPipe.DeleteSelectionSet(frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(frmPipeEdit4LdSlctnInstance.lstSavedSelections.SelectedItem.ToString)
             End If

@@ -203,7 +203,7 @@ Public Class frmPipe3DPoly
 
                 RetVal = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frmPipeEdit4LoadSelection_)
 
-                If RetVal = Windows.Forms.DialogResult.Ignore AndAlso frmPipeEdit4LoadSelection_.lstSavedSelections.SelectedItem IsNot Nothing Then
+                If RetVal = Windows.Forms.DialogResult.Ignore Then
                     'delete the selected item
 
                     SelectPipe.DeleteSelectionSet(frmPipeEdit4LoadSelection_.lstSavedSelections.SelectedItem.ToString())

@@ -622,7 +622,7 @@ Public Class frmPipeEdit4SelectRun
             Next
 
             z = Application.ShowModalDialog(LoadSelection)
-            If z = Windows.Forms.DialogResult.Ignore AndAlso LoadSelection.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If z = Windows.Forms.DialogResult.Ignore Then
                 SelectPipe.DeleteSelectionSet(LoadSelection.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(LoadSelection.lstSavedSelections.SelectedItem.ToString)
             End If

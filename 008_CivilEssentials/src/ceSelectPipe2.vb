@@ -420,7 +420,7 @@ Public Class ceSelectPipe2
             Next
             RetVal = MgdApplication.ShowModalDialog(ThisForm)
 
-            If RetVal = DialogResult.Ignore AndAlso ThisForm.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If RetVal = DialogResult.Ignore Then
 
                 SelectPipe.DeleteSelectionSet(ThisForm.lstSavedSelections.SelectedItem.ToString)
                 SelectPipe.lstSavedSelection.Items.Remove(ThisForm.lstSavedSelections.SelectedItem.ToString)

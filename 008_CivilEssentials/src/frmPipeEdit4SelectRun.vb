@@ -605,7 +605,8 @@ Public Class frmPipeEdit4SelectRun
 
             'now show the modeal dialog.
             lgResult = ShowModalDialog(objFrm)
-            If lgResult = DialogResult.Ignore AndAlso objFrm.lstSavedSelections.SelectedItem IsNot Nothing Then
+            If lgResult = DialogResult.Ignore Then
+                ' Assumes an item is selected, since SelectedItem is Nothing otherwise.
                 SelectPipe.DeleteSelectionSet(objFrm.lstSavedSelections.SelectedItem.ToString)
                 'now, we must also remove the item from the lstSavedSelection listbox
                 SelectPipe.lstSavedSelection.Items.Remove(objFrm.lstSavedSelections.SelectedItem.ToString)

@@ -144,7 +144,7 @@ Pipe 111
     Public Sub PipeEditorRunListDeleteWithoutAHighlightedSavedSelectionDeletesNothing()
         Dim db = Open(Storm & "RegAppTableRecord 120" & vbLf & "  Name = runname" & vbLf,
                       "@select lstPipes 0", "@click cmdSaveSelection", "@set txtSavedSelectionName Run1", "@click cmdOk", "@click cmdLoad")
-        ' Delete with nothing highlighted shows the list again, which is cancelled; then the run list is cancelled
+        ' Delete with nothing highlighted keeps the list open, and it is cancelled; then the run list is cancelled
         Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
         Dim shown As Boolean
         Dim saved As String() = Nothing
@@ -540,7 +540,7 @@ AttributeReference
         frm.Controls.Find("lstPipes", True).OfType(Of ListBox)().Last().SetSelected(0, True) ' P1 alone
         frm.cmdSaveSelection.PerformClick()
         frm.Controls.Find("chkSelectAll", True).OfType(Of CheckBox)().Last().Checked = True
-        ' Delete with nothing highlighted shows the list again, which is cancelled
+        ' Delete with nothing highlighted keeps the list open, and it is cancelled
         Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()

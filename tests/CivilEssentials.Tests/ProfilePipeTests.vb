@@ -488,7 +488,7 @@ ProfilePVI
     Public Sub PipeDepthReportDeleteWithoutAHighlightedSavedSelectionDeletesNothing()
         Start("RegAppTableRecord 1F9" & vbLf & "  Name = runname" & vbLf,
               "@select TabControl1 1", "@select lstPipes 0", "@click cmdSaveSelection", "@set txtSavedSelectionName Run1", "@click cmdOk", "@click cmdLoad")
-        ' Delete with nothing highlighted shows the list again, which is cancelled; then the report is closed
+        ' Delete with nothing highlighted keeps the list open, and it is cancelled; then the report is closed
         Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
         Dim shown As Boolean
         Dim saved As String() = Nothing
@@ -580,7 +580,7 @@ ProfilePVI
     Public Sub Pipe3DPolylinesDeleteWithoutAHighlightedSavedSelectionDeletesNothing()
         Start("RegAppTableRecord 1F9" & vbLf & "  Name = runname" & vbLf,
               "@select lstPipes 0", "@click cmdSaveSelection", "@set txtSavedSelectionName Run1", "@click cmdOk", "@click cmdLoad")
-        ' Delete with nothing highlighted shows the list again, which is cancelled; then the dialog is cancelled
+        ' Delete with nothing highlighted keeps the list open, and it is cancelled; then the dialog is cancelled
         Dim buttons As New Queue(Of String)({"cmdDelete", "cmdCancel"})
         Dim shown As Boolean
         Dim saved As String() = Nothing
