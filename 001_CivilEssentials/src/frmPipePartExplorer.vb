@@ -56,7 +56,7 @@ Public Class frmPipePartExplorer
 
 
         networks = doc.PipeNetworks
-        ' A drawing without a pipe network, or whose first network has no pipes, lists nothing here.
+        ' A drawing without a pipe network lists nothing; a first network without pipes, its name alone.
         If networks.Count = 0 Then Exit Sub
         network = networks.Item(0)
 

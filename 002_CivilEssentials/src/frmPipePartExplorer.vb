@@ -36,8 +36,7 @@ Public Class frmPipePartExplorer
 
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        ' This needs an active document whose first pipe network has at least one pipe at the
-        ' moment the form opens.
+        ' A drawing without a pipe network lists nothing; a first network without pipes, its name alone.
         Load_Pipe_Networks_List()
 
 
