@@ -930,10 +930,9 @@ Module AeccPipeExtensions
     <System.Runtime.CompilerServices.Extension()> _
     Public Function GetPipeInnerDepth(ByVal pipe As AeccPipe) As Double
 
-        ' Arches report InnerHeight. Every other shape reports InnerDiameterOrWidth, which for
-        ' a box is its width.
+        ' Boxes report InnerHeight. Every other shape reports InnerDiameterOrWidth.
         If pipe.SweptShape = 3 Then
-            '"3 = aeccArchedCulvert"
+            '"3 = eShapeBox"
             'Pipes with Width + Height
             ''Used for pipe edit forms
 
