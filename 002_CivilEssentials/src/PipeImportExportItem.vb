@@ -864,13 +864,13 @@ Public Class PipeImportExportItem
     End Property
 
     Public Function GetPointAtParam(param As Double) As Point3d
-        ' For param above 1 no value is assigned, so the default Point3d (0,0,0) is returned.
+        ' A param above 1 lies past the first pipe's end and raises an ArgumentOutOfRangeException.
         If param <= 1 Then
 
             Return ExportPipeGroup(0).pipeAeccObj.GetNETPipe().GetPointAtParam(param)
 
         Else
-
+            Throw New ArgumentOutOfRangeException(NameOf(param))
 
         End If
     End Function

@@ -780,6 +780,7 @@ Public Class PipeImportExportItem
         If param <= 1 Then
             Return ExportPipeGroup(0).pipeAeccObj.GetNETPipe.GetPointAtParam(param)
         End If
+        Throw New ArgumentOutOfRangeException(NameOf(param))
     End Function
 
     ''' <summary>

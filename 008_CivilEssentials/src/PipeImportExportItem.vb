@@ -786,13 +786,14 @@ gotpartsize:
         End Get
     End Property
     ''' <summary>
-    ''' Only the first pipe in the list is used. For a param above 1 no Return runs, so the
-    ''' result is the default Point3d at the origin.
+    ''' Only the first pipe in the list is used. A param above 1 lies past its end and raises an
+    ''' ArgumentOutOfRangeException.
     ''' </summary>
     Public Function GetPointAtParam(ByVal param As Double) As Autodesk.AutoCAD.Geometry.Point3d
         If param <= 1 Then
             Return Me.ExportPipeGroup.Item(0).pipeAeccObj.GetNETPipe().GetPointAtParam(param)
         End If
+        Throw New ArgumentOutOfRangeException(NameOf(param))
     End Function
     ''' <summary>
     ''' Largest MaximumCover over the group.
