@@ -531,42 +531,42 @@ Public Class frmAtt
         ' The key is "txtH", not the control name "txtTxtH" that Load looks up. "txtAng" and
         ' "txtTxtAng" differ the same way.
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtH"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtTxtH.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtTxtH.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtAng"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtTxtAng.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtTxtAng.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtObli"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtObli.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtObli.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtColor"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtColor.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtColor.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtMutiply"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtMutiply.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtMutiply.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtReNo"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtReNo.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtReNo.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtRound"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtRound.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtRound.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
         qGL_RetVal.Add(New TypedValue(LispDataType.Text, "txtDeci"))
-        qGL_RetVal.Add(New TypedValue(LispDataType.Double, txtDeci.Value))
+        qGL_RetVal.Add(New TypedValue(LispDataType.Double, CDbl(txtDeci.Value)))
         qGL_RetVal.Add(New TypedValue(LispDataType.ListEnd, -1))
 
         qGL_RetVal.Add(New TypedValue(LispDataType.ListBegin, -1))
