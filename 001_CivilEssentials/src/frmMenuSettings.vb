@@ -64,6 +64,9 @@ Public Class frmMenuSettings
         If INIDir = DWGPath Then
             MsgBox("It is local already")
             Exit Sub
+        ElseIf DWGPath = "" Then
+            MsgBox("Save the drawing first")
+            Exit Sub
         End If
 
 

@@ -72,6 +72,8 @@ Public Class frmMenuSettings
 
         If Currentdirectory = Drawingdirectory Then
             MsgBox("It is local already")
+        ElseIf Drawingdirectory = "" Then
+            MsgBox("Save the drawing first")
         Else
             Dim NewCopy As String = Drawingdirectory & "\menusettings.ini"
             ' Replaces any menusettings.ini that already exists in the drawing directory.

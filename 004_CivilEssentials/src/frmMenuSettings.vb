@@ -64,6 +64,9 @@ Public Class frmMenuSettings
         If iniDirectory = lclDirectory Then
             MsgBox("It is local already")
             Exit Sub
+        ElseIf lclDirectory = "" Then
+            MsgBox("Save the drawing first")
+            Exit Sub
         End If
 
         lclFullName = lclDirectory & "\menusettings.ini"
