@@ -1181,8 +1181,8 @@ Public Class GradeTool
             bear1 = pt1.GetVectorTo(pt2).AngleOnPlane(New Plane())
         End If
 
-        If PI < bear1 * 2 * PI Then
-            bear1 += PI
+        If bear1 < 0 Then
+            bear1 += 2 * PI
         End If
 
         Dim bear1str As String = ceApp.AcadCOMApp.ActiveDocument.Utility.AngleToString(bear1, AcAngleUnits.acDegreeMinuteSeconds, 4)

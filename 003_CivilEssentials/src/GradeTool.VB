@@ -977,8 +977,8 @@ Public Class GradeTool
 
         Dim bearing As Double = pt1.ToPoint2d.GetVectorTo(pt2.ToPoint2d).Angle
 
-        If (System.Math.PI < (bearing * (2 * System.Math.PI))) Then
-            bearing += System.Math.PI
+        If bearing < 0 Then
+            bearing += 2 * System.Math.PI
         End If
 
         Dim bearingstring As String = ceApp.AcadCOMApp.ActiveDocument.Utility.AngleToString(bearing, Autodesk.AutoCAD.Interop.Common.AcAngleUnits.acDegreeMinuteSeconds, 4)

@@ -905,7 +905,7 @@ Public Class GradeTool
   Public Function GetBearing(ByVal pt1 As Point3d, ByVal pt2 As Point3d) As String
     Dim cvec = pt1.ToPoint2d.GetVectorTo(pt2.ToPoint2d)
     Dim bn As Double = cvec.Angle
-    If Math.PI < bn * 2 * Math.PI Then bn += Math.PI
+    If bn < 0 Then bn += 2 * Math.PI
     Dim bn1 As String = ceApp.AcadCOMApp.ActiveDocument.Utility.AngleToString(bn, Autodesk.AutoCAD.Interop.Common.AcAngleUnits.acDegreeMinuteSeconds, 4)
     If bn1.Substring(5, 1) = "d" Then bn1 = bn1.Substring(1, 4) & "%d" & bn1.Substring(6)
     If bn1.Substring(4, 1) = "d" Then bn1 = bn1.Substring(1, 3) & "%d" & bn1.Substring(5)
