@@ -357,8 +357,8 @@ Friend Class FeatureLine_XYZ
 
     End Function
     Public Sub Delete()
-        ' Erases the whole feature line entity, not just the point this link inserted.
-        FeatureLineEntity.Delete()
+        ' Removes only the elevation point this link inserted, if any; the feature line stays.
+        If _PreviouslyInsertedX <> 0 And _PreviouslyInsertedY <> 0 And _PreviouslyInsertedZ <> 0 Then FeatureLineEntity.DeleteFeaturePoint(New Double() {_PreviouslyInsertedX, _PreviouslyInsertedY, _PreviouslyInsertedZ})
     End Sub
 
 End Class

@@ -343,10 +343,10 @@ Friend Class FeatureLine_XYZ
 	End Function
 
 	''' <summary>
-	''' Deletes the whole feature line entity, not just an inserted point.
+	''' Removes only the elevation point this link inserted, if any; the feature line stays.
 	''' </summary>
 	Public Sub Delete()
-		FeatureLineEntity.Delete()
+		If _PreviouslyInsertedX <> 0.0 And _PreviouslyInsertedY <> 0.0 And _PreviouslyInsertedZ <> 0.0 Then FeatureLineEntity.DeleteFeaturePoint(New Double() {_PreviouslyInsertedX, _PreviouslyInsertedY, _PreviouslyInsertedZ})
 	End Sub
 
 End Class

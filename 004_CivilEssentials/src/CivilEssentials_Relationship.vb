@@ -360,8 +360,8 @@ Class FeatureLine_XYZ
     End Function
 
     Public Sub Delete()
-        ' This deletes the whole feature line entity, not just this link.
-        FeatureLineEntity.Delete()
+        ' This removes only the elevation point this link inserted, if any; the feature line stays.
+        If _PreviouslyInsertedX <> 0.0 And _PreviouslyInsertedY <> 0.0 And _PreviouslyInsertedZ <> 0.0 Then FeatureLineEntity.DeleteFeaturePoint(New Double() {_PreviouslyInsertedX, _PreviouslyInsertedY, _PreviouslyInsertedZ})
     End Sub
 
 End Class
