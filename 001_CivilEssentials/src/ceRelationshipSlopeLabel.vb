@@ -1112,7 +1112,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
         'Is distance measured along polyline?
         If ReferenceLineHandle <> "" Then
 
-            ' On any failure in this block, loc_DistanceAlongPline keeps its default of 0.
+            ' On any failure here the relationship is marked broken and the label is left as it is.
             Try
 
                 'handle to entity
@@ -1125,7 +1125,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
                 objectID1 = acCurDb.GetObjectId(False, objectHandle1, 0)
 
                 Dim acTransMgr As Autodesk.AutoCAD.DatabaseServices.TransactionManager = acCurDb.TransactionManager
-                Dim acTrans As Transaction = acTransMgr.StartTransaction()
+                Using acTrans As Transaction = acTransMgr.StartTransaction()
 
                 Dim acPline As Curve = acTransMgr.GetObject(objectID1, OpenMode.ForRead)
 
@@ -1151,7 +1151,7 @@ ByVal ReferenceBlock2 As AutoCAD.Interop.Common.AcadBlockReference, ByVal Refere
                 loc_DistanceAlongPline = Math.Abs(PointDistance2 - PointDistance1)
 
                 acTrans.Commit()
-                acTrans.Dispose()
+                End Using
 
             Catch ex As Exception
                 _isRelationshipBroken = True

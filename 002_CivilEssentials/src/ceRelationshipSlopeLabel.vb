@@ -1191,7 +1191,7 @@ Class ceRelationshipSlopeLabel
                 Dim hThandLeLine As Handle = New Handle(lngHandVal)
                 myObjIDLine = myDb.GetObjectId(False, hThandLeLine, 0)
                 Dim acDbTransactionManagerLine As Autodesk.AutoCAD.DatabaseServices.TransactionManager = myDb.TransactionManager
-                Dim MyTransactionLine As Transaction = acDbTransactionManagerLine.StartTransaction()
+                Using MyTransactionLine As Transaction = acDbTransactionManagerLine.StartTransaction()
 
 
                 ' An entity that is not a Curve, or a handle not in the drawing, throws here; the
@@ -1218,7 +1218,7 @@ Class ceRelationshipSlopeLabel
                 ' direction.
                 LineADistance = Math.Abs(LineEndDistance - LineStartDistance)
                 MyTransactionLine.Commit()
-                MyTransactionLine.Dispose()
+                End Using
             Catch
                 _isRelationshipBroken = True
                 _isRelationshipBrokenReason &= "  ||  Reference Line can't be measured"

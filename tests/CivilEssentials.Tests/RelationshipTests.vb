@@ -253,6 +253,18 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
+    Public Sub ASlopeLabelThatCannotMeasureItsLineLeavesLaterEditsUpdatingTheirTargets()
+        Dim db As Database = Open()
+        Lisp("(ceAddPointToPointSlopeLabel #107 #108 T T T T T nil 10.0 1.0 2.5 #109)")
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0 1)")
+        EraseObject(db, &H109)
+        Command("CE_Add_Event")
+        SetElevation(db, &H107, 80)
+        SetElevation(db, &H100, 10)
+        Assert.Equal(11, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+    End Sub
+
+    <Fact>
     Public Sub SurfaceElevationGoesToThePointAndOnlyItsThreeItemsAreTaken()
         Dim db As Database = Open(Ground)
         Assert.Equal("""100-ELEV""", Lisp("(ceAddSurfaceToPointRelationship #140 #100 ""ELEV"")"))
