@@ -204,10 +204,11 @@ Partial Module Global_Relationship
             _CurrentlyClearingQueue = True
             Try
 
-            ' On a circular result the whole pass is abandoned and the queue is left untouched.
-            ' The next event runs the check again on the same handles.
+            ' On a circular result the whole pass is abandoned and the queued handles are dropped
+            ' without being updated, so the next event does not meet the same loop again.
             If CheckForCircular() Then
                 ddebug(11, "ReactorQueue.ProcessQueue circular reference found - aborting")
+                HandleCollection.Clear()
                 Exit Sub
             End If
 

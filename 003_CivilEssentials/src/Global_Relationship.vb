@@ -161,10 +161,11 @@ Module Global_Relationship
             _CurrentlyClearingQueue = True
             Try
 
-            ' On a circular result nothing has been dequeued yet. The handles stay queued, and
-            ' every later trigger repeats the check against the same set.
+            ' On a circular result the queued handles are dropped without being updated, so later
+            ' triggers do not meet the same loop again.
             If CheckForCircular() Then
                 ddebug(11, String.Format("ReactorQueue.ProcessQueue circular reference found - aborting"))
+                HandleCollection.Clear()
                 Exit Sub
             End If
             ItemsAddedWhileClearingQueue.Clear()

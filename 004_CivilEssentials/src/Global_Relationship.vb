@@ -770,11 +770,11 @@ Module Global_Relationship
             _CurrentlyClearingQueue = True
             Try
 
-            ' On a circular result the queue is left untouched. The same handles stay queued, and
-            ' every later trigger repeats this check and aborts again until the stored links
-            ' change.
+            ' On a circular result the queued handles are dropped without being updated, so later
+            ' triggers do not meet the same loop again.
             If Me.CheckForCircular Then
                 DebugProc.ddebug(11, "ReactorQueue.ProcessQueue circular reference found - aborting")
+                HandleCollection.Clear()
                 Exit Sub
             End If
 

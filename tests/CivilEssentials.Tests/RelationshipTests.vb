@@ -337,20 +337,18 @@ Public Class RelationshipTests
     End Sub
 
     <Fact>
-    Public Sub CircularRelationshipsStayQueuedUntilOneOfThemIsDeleted()
+    Public Sub CircularRelationshipsAreNotAppliedAndDoNotHoldUpLaterEdits()
         Dim db As Database = Open()
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #100 #101 0 1)")
         Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #101 #100 0 -1)")
+        Lisp("(ceAddPointToPointSlopeAndDeltaRelationship #107 #108 0 1)")
         Command("CE_Add_Event")
         SetElevation(db, &H100, 10)
         Command("ce_Clear_Reactor_Queue")
         Assert.Equal(101, Item(Of CogoPoint)(db, &H101).Elevation, 6)
-        Assert.Equal(1, CivilEssentials.Global_Relationship.myReactorQueue.Count)
-
-        Lisp("(NETDeleteARelationship ""100-ELEV"")")
-        Command("ce_Clear_Reactor_Queue")
-        Assert.Equal(0, CivilEssentials.Global_Relationship.myReactorQueue.Count)
-        Assert.Equal(11, Item(Of CogoPoint)(db, &H101).Elevation, 6)
+        ' an edit elsewhere is still carried to its target
+        SetElevation(db, &H107, 20)
+        Assert.Equal(21, Item(Of CogoPoint)(db, &H108).Elevation, 6)
     End Sub
 
     <Fact>
