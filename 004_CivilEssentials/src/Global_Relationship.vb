@@ -843,8 +843,9 @@ Module Global_Relationship
         Private RelationshipConnections As New Collection
 
         ''' <summary>
-        ''' Reads only the ceReference entries of the queued handles; ceUpdate links play no part in
-        ''' the test. Returns True at the first link that closes a loop and False when none does.
+        ''' Reads only the ceReference entries of the queued handles and of the targets they lead
+        ''' to; ceUpdate links play no part in the test. Returns True at the first link that closes
+        ''' a loop and False when none does.
         ''' </summary>
         Private Function CheckForCircular() As Boolean
 
@@ -857,9 +858,9 @@ Module Global_Relationship
             Dim index2 As Integer = 0
 
 
-            ' Only the queued handles are expanded; the links read from them are kept in Edges, and
-            ' a link that closes a loop among them counts as circular.
-            For index = 0 To IDColl.Count - 1
+            ' The queued handles and the targets appended below are expanded in turn; the links read
+            ' from them are kept in Edges, and a link that closes a loop among them counts as circular.
+            Do While index < IDColl.Count
 
                 Dim StrHand As String = CStr(IDColl(index))
 
@@ -906,6 +907,7 @@ Module Global_Relationship
                                         Return True
                                     Else
                                         Edges.Add(New String() {StrHand, strItems(index3)})
+                                        If IDColl.IndexOf(strItems(index3)) < 0 Then IDColl.Add(strItems(index3))
                                     End If
 
                                 Next index3
@@ -917,7 +919,8 @@ Module Global_Relationship
                     Next index2
                 End If
 
-            Next
+                index += 1
+            Loop
 
             Return False
 
